@@ -1,0 +1,61 @@
+Imports WelmeRio
+Imports OSGeo.OGR
+
+Namespace Global.App
+    ''' <summary>
+    ''' Metadane na Field_info
+    ''' </summary>
+    Class FieldDefinition
+        ''Private fields
+        Protected _name As String
+        Protected _dataType As FieldType
+        Protected _width As Integer
+        Protected _precision As Integer
+        Friend Sub New()
+
+        End Sub
+        'Constructor with params
+        Friend Sub New(ByVal sIMField As String, ByVal ssIMWidth As FieldType, ByVal val_1 As Integer, ByVal val_2 As Integer)
+            _name = sIMField
+            _dataType = ssIMWidth
+            _width = val_1
+            _precision = val_2
+        End Sub
+
+        Friend Property Name() As String
+            Get
+                Return _name
+            End Get
+            Set(ByVal value As String)
+                _name = value
+            End Set
+        End Property
+
+        Friend Property Width() As Integer
+            Get
+                Return _width
+            End Get
+            Set(ByVal value As Integer)
+                _width = value
+            End Set
+        End Property
+        Friend Property Precision() As Integer
+            Get
+                Return _precision
+            End Get
+            Set(ByVal value As Integer)
+                _precision = value
+            End Set
+        End Property
+        Friend Property DataType() As FieldType
+            Get
+                Return _dataType
+            End Get
+            Set(ByVal value As FieldType)
+                _dataType = value
+            End Set
+
+        End Property
+
+    End Class
+End Namespace

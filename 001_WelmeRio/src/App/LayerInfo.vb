@@ -1,0 +1,51 @@
+Imports WelmeRio
+Namespace Global.App
+    Class LayerInfo
+        ''Private fields
+
+        Protected _title As String
+        Protected _path As String
+        Protected _description As String
+        ''' <summary>
+        ''' Empty constructor
+        ''' </summary>
+        Friend Sub New()
+
+        End Sub
+        ''' <summary>
+        ''' Constructor with params
+        ''' </summary>
+        Friend Sub New(ByVal sact_min As String, ByVal sact_max As String, ByVal snodata As String)
+            _title = sact_min
+            _path = sact_max
+            _description = snodata
+        End Sub
+
+
+        Friend Property Title() As String
+            Get
+                Return _title
+            End Get
+            Set(ByVal value As String)
+                _title = value
+            End Set
+        End Property
+        Friend Property Path() As String
+            Get
+                Return _path
+            End Get
+            Set(ByVal value As String)
+                _path = value
+            End Set
+        End Property
+        Friend Property Description() As String
+            Get
+                Return _description
+            End Get
+            Set(ByVal value As String)
+                _description = value
+            End Set
+        End Property
+
+    End Class
+End Namespace

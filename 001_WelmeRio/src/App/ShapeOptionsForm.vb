@@ -1,0 +1,6 @@
+Imports WelmeRio
+Namespace Global.App
+Partial Friend Class ShapeOptionsForm
+
+End Class
+End Namespace

@@ -1,0 +1,351 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CleanPolylineWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing Then
+                If components IsNot Nothing Then
+                    components.Dispose()
+                End If
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CleanPolylineWizard))
+        Me.tabWiz = New System.Windows.Forms.TabControl()
+        Me.TabPage1 = New System.Windows.Forms.TabPage()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.cmbFields = New System.Windows.Forms.ComboBox()
+        Me.grFuzzy = New System.Windows.Forms.GroupBox()
+        Me.lblUnits = New System.Windows.Forms.Label()
+        Me.txtTolerance = New System.Windows.Forms.TextBox()
+        Me.txtDupResult = New System.Windows.Forms.TextBox()
+        Me.cmdOutLink = New System.Windows.Forms.Button()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtResult = New System.Windows.Forms.TextBox()
+        Me.cmdResult = New System.Windows.Forms.Button()
+        Me.cmdInputLayer = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.cmbLay = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.TabPage2 = New System.Windows.Forms.TabPage()
+        Me.helpBrowser = New System.Windows.Forms.WebBrowser()
+        Me.cmdFinish = New System.Windows.Forms.Button()
+        Me.cmdClose = New System.Windows.Forms.Button()
+        Me.labMessage = New System.Windows.Forms.Label()
+        Me.cmbResetFuzzy = New System.Windows.Forms.Button()
+        Me.tabWiz.SuspendLayout()
+        Me.TabPage1.SuspendLayout()
+        Me.grFuzzy.SuspendLayout()
+        Me.TabPage2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabWiz
+        '
+        Me.tabWiz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.tabWiz.Controls.Add(Me.TabPage1)
+        Me.tabWiz.Controls.Add(Me.TabPage2)
+        Me.tabWiz.Location = New System.Drawing.Point(2, 6)
+        Me.tabWiz.Name = "tabWiz"
+        Me.tabWiz.SelectedIndex = 0
+        Me.tabWiz.Size = New System.Drawing.Size(315, 327)
+        Me.tabWiz.TabIndex = 0
+        '
+        'TabPage1
+        '
+        Me.TabPage1.AutoScroll = True
+        Me.TabPage1.Controls.Add(Me.Label3)
+        Me.TabPage1.Controls.Add(Me.cmbFields)
+        Me.TabPage1.Controls.Add(Me.grFuzzy)
+        Me.TabPage1.Controls.Add(Me.txtDupResult)
+        Me.TabPage1.Controls.Add(Me.cmdOutLink)
+        Me.TabPage1.Controls.Add(Me.Label4)
+        Me.TabPage1.Controls.Add(Me.txtResult)
+        Me.TabPage1.Controls.Add(Me.cmdResult)
+        Me.TabPage1.Controls.Add(Me.cmdInputLayer)
+        Me.TabPage1.Controls.Add(Me.Label2)
+        Me.TabPage1.Controls.Add(Me.cmbLay)
+        Me.TabPage1.Controls.Add(Me.Label1)
+        Me.TabPage1.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage1.Name = "TabPage1"
+        Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage1.Size = New System.Drawing.Size(307, 301)
+        Me.TabPage1.TabIndex = 0
+        Me.TabPage1.Text = "Parameters"
+        Me.TabPage1.UseVisualStyleBackColor = True
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(17, 252)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(136, 13)
+        Me.Label3.TabIndex = 50
+        Me.Label3.Text = "Do not split polylines using:"
+        '
+        'cmbFields
+        '
+        Me.cmbFields.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbFields.FormattingEnabled = True
+        Me.cmbFields.Location = New System.Drawing.Point(19, 268)
+        Me.cmbFields.Name = "cmbFields"
+        Me.cmbFields.Size = New System.Drawing.Size(253, 21)
+        Me.cmbFields.TabIndex = 49
+        '
+        'grFuzzy
+        '
+        Me.grFuzzy.Controls.Add(Me.cmbResetFuzzy)
+        Me.grFuzzy.Controls.Add(Me.lblUnits)
+        Me.grFuzzy.Controls.Add(Me.txtTolerance)
+        Me.grFuzzy.Location = New System.Drawing.Point(9, 136)
+        Me.grFuzzy.Name = "grFuzzy"
+        Me.grFuzzy.Size = New System.Drawing.Size(292, 53)
+        Me.grFuzzy.TabIndex = 48
+        Me.grFuzzy.TabStop = False
+        Me.grFuzzy.Text = "Fuzzy tolerance (Optional)"
+        '
+        'lblUnits
+        '
+        Me.lblUnits.AutoSize = True
+        Me.lblUnits.Location = New System.Drawing.Point(196, 28)
+        Me.lblUnits.Name = "lblUnits"
+        Me.lblUnits.Size = New System.Drawing.Size(33, 13)
+        Me.lblUnits.TabIndex = 43
+        Me.lblUnits.Text = "units"
+        '
+        'txtTolerance
+        '
+        Me.txtTolerance.BackColor = System.Drawing.SystemColors.Window
+        Me.txtTolerance.Location = New System.Drawing.Point(73, 25)
+        Me.txtTolerance.Name = "txtTolerance"
+        Me.txtTolerance.Size = New System.Drawing.Size(102, 20)
+        Me.txtTolerance.TabIndex = 42
+        Me.txtTolerance.Text = "0"
+        Me.txtTolerance.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'txtDupResult
+        '
+        Me.txtDupResult.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtDupResult.Enabled = False
+        Me.txtDupResult.Location = New System.Drawing.Point(20, 217)
+        Me.txtDupResult.Name = "txtDupResult"
+        Me.txtDupResult.Size = New System.Drawing.Size(252, 20)
+        Me.txtDupResult.TabIndex = 43
+        '
+        'cmdOutLink
+        '
+        Me.cmdOutLink.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdOutLink.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.cmdOutLink.Image = CType(resources.GetObject("cmdOutLink.Image"), System.Drawing.Image)
+        Me.cmdOutLink.Location = New System.Drawing.Point(278, 214)
+        Me.cmdOutLink.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdOutLink.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdOutLink.Name = "cmdOutLink"
+        Me.cmdOutLink.Size = New System.Drawing.Size(23, 23)
+        Me.cmdOutLink.TabIndex = 42
+        Me.cmdOutLink.UseVisualStyleBackColor = True
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(17, 201)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(145, 13)
+        Me.Label4.TabIndex = 20
+        Me.Label4.Text = "Duplicated features layer name"
+        '
+        'txtResult
+        '
+        Me.txtResult.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtResult.Enabled = False
+        Me.txtResult.Location = New System.Drawing.Point(20, 98)
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.Size = New System.Drawing.Size(252, 20)
+        Me.txtResult.TabIndex = 16
+        '
+        'cmdResult
+        '
+        Me.cmdResult.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdResult.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.cmdResult.Image = CType(resources.GetObject("cmdResult.Image"), System.Drawing.Image)
+        Me.cmdResult.Location = New System.Drawing.Point(278, 95)
+        Me.cmdResult.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.Name = "cmdResult"
+        Me.cmdResult.Size = New System.Drawing.Size(23, 23)
+        Me.cmdResult.TabIndex = 14
+        Me.cmdResult.UseVisualStyleBackColor = True
+        '
+        'cmdInputLayer
+        '
+        Me.cmdInputLayer.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdInputLayer.Image = CType(resources.GetObject("cmdInputLayer.Image"), System.Drawing.Image)
+        Me.cmdInputLayer.Location = New System.Drawing.Point(278, 45)
+        Me.cmdInputLayer.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.Name = "cmdInputLayer"
+        Me.cmdInputLayer.Size = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.TabIndex = 10
+        Me.cmdInputLayer.UseVisualStyleBackColor = True
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(17, 81)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(68, 13)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Output layer"
+        '
+        'cmbLay
+        '
+        Me.cmbLay.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbLay.FormattingEnabled = True
+        Me.cmbLay.Location = New System.Drawing.Point(20, 45)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.Size = New System.Drawing.Size(252, 21)
+        Me.cmbLay.TabIndex = 1
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(17, 29)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(60, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Input layer"
+        '
+        'TabPage2
+        '
+        Me.TabPage2.Controls.Add(Me.helpBrowser)
+        Me.TabPage2.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage2.Name = "TabPage2"
+        Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage2.Size = New System.Drawing.Size(307, 301)
+        Me.TabPage2.TabIndex = 1
+        Me.TabPage2.Text = "Help"
+        Me.TabPage2.UseVisualStyleBackColor = True
+        '
+        'helpBrowser
+        '
+        Me.helpBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.helpBrowser.Location = New System.Drawing.Point(3, 3)
+        Me.helpBrowser.Margin = New System.Windows.Forms.Padding(0)
+        Me.helpBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.helpBrowser.Name = "helpBrowser"
+        Me.helpBrowser.Size = New System.Drawing.Size(301, 295)
+        Me.helpBrowser.TabIndex = 29
+        Me.helpBrowser.TabStop = False
+        '
+        'cmdFinish
+        '
+        Me.cmdFinish.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdFinish.Enabled = False
+        Me.cmdFinish.Location = New System.Drawing.Point(6, 361)
+        Me.cmdFinish.Name = "cmdFinish"
+        Me.cmdFinish.Size = New System.Drawing.Size(184, 22)
+        Me.cmdFinish.TabIndex = 0
+        Me.cmdFinish.Text = "OK"
+        Me.cmdFinish.UseVisualStyleBackColor = True
+        '
+        'cmdClose
+        '
+        Me.cmdClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdClose.AutoSize = True
+        Me.cmdClose.Location = New System.Drawing.Point(196, 360)
+        Me.cmdClose.Name = "cmdClose"
+        Me.cmdClose.Size = New System.Drawing.Size(121, 23)
+        Me.cmdClose.TabIndex = 1
+        Me.cmdClose.Text = "Close window"
+        Me.cmdClose.UseVisualStyleBackColor = True
+        '
+        'labMessage
+        '
+        Me.labMessage.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.labMessage.AutoSize = True
+        Me.labMessage.BackColor = System.Drawing.SystemColors.HighlightText
+        Me.labMessage.ForeColor = System.Drawing.Color.Red
+        Me.labMessage.Location = New System.Drawing.Point(12, 336)
+        Me.labMessage.Name = "labMessage"
+        Me.labMessage.Size = New System.Drawing.Size(50, 13)
+        Me.labMessage.TabIndex = 21
+        Me.labMessage.Text = "Messages"
+        '
+        'cmbResetFuzzy
+        '
+        Me.cmbResetFuzzy.Location = New System.Drawing.Point(10, 24)
+        Me.cmbResetFuzzy.Name = "cmbResetFuzzy"
+        Me.cmbResetFuzzy.Size = New System.Drawing.Size(57, 22)
+        Me.cmbResetFuzzy.TabIndex = 51
+        Me.cmbResetFuzzy.Text = "Reset"
+        Me.cmbResetFuzzy.UseVisualStyleBackColor = True
+        '
+        'CleanPolylineWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(320, 385)
+        Me.Controls.Add(Me.cmdClose)
+        Me.Controls.Add(Me.cmdFinish)
+        Me.Controls.Add(Me.tabWiz)
+        Me.Controls.Add(Me.labMessage)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(300, 300)
+        Me.Name = "CleanPolylineWizard"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.Text = "Clean polylines wizard"
+        Me.tabWiz.ResumeLayout(False)
+        Me.TabPage1.ResumeLayout(False)
+        Me.TabPage1.PerformLayout()
+        Me.grFuzzy.ResumeLayout(False)
+        Me.grFuzzy.PerformLayout()
+        Me.TabPage2.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents tabWiz As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdInputLayer As System.Windows.Forms.Button
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdFinish As System.Windows.Forms.Button
+    Friend WithEvents cmdClose As System.Windows.Forms.Button
+    Friend WithEvents helpBrowser As System.Windows.Forms.WebBrowser
+    Friend WithEvents cmdResult As System.Windows.Forms.Button
+    Friend WithEvents txtResult As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents labMessage As System.Windows.Forms.Label
+    Friend WithEvents txtDupResult As System.Windows.Forms.TextBox
+    Friend WithEvents cmdOutLink As System.Windows.Forms.Button
+    Friend WithEvents grFuzzy As System.Windows.Forms.GroupBox
+    Friend WithEvents lblUnits As System.Windows.Forms.Label
+    Friend WithEvents txtTolerance As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents cmbFields As ComboBox
+    Friend WithEvents cmbResetFuzzy As Button
+End Class

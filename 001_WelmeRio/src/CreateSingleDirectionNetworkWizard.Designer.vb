@@ -1,0 +1,331 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class CreateSingleDirectionNetworkWizard
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(CreateSingleDirectionNetworkWizard))
+        Me.tabWiz = New System.Windows.Forms.TabControl()
+        Me.TabPage1 = New System.Windows.Forms.TabPage()
+        Me.cmbToLevelField = New System.Windows.Forms.ComboBox()
+        Me.cmbCostsField = New System.Windows.Forms.ComboBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.cmbFromLevelField = New System.Windows.Forms.ComboBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtResult = New System.Windows.Forms.TextBox()
+        Me.cmdResult = New System.Windows.Forms.Button()
+        Me.cmdInputLayer = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.cmbLay = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.TabPage2 = New System.Windows.Forms.TabPage()
+        Me.helpBrowser = New System.Windows.Forms.WebBrowser()
+        Me.cmdFinish = New System.Windows.Forms.Button()
+        Me.cmdClose = New System.Windows.Forms.Button()
+        Me.labMessage = New System.Windows.Forms.Label()
+        Me.cmbDirField = New System.Windows.Forms.ComboBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.tabWiz.SuspendLayout()
+        Me.TabPage1.SuspendLayout()
+        Me.TabPage2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabWiz
+        '
+        Me.tabWiz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.tabWiz.Controls.Add(Me.TabPage1)
+        Me.tabWiz.Controls.Add(Me.TabPage2)
+        Me.tabWiz.Location = New System.Drawing.Point(2, 6)
+        Me.tabWiz.Name = "tabWiz"
+        Me.tabWiz.SelectedIndex = 0
+        Me.tabWiz.Size = New System.Drawing.Size(315, 407)
+        Me.tabWiz.TabIndex = 0
+        '
+        'TabPage1
+        '
+        Me.TabPage1.AutoScroll = True
+        Me.TabPage1.Controls.Add(Me.cmbDirField)
+        Me.TabPage1.Controls.Add(Me.Label3)
+        Me.TabPage1.Controls.Add(Me.cmbToLevelField)
+        Me.TabPage1.Controls.Add(Me.cmbCostsField)
+        Me.TabPage1.Controls.Add(Me.Label5)
+        Me.TabPage1.Controls.Add(Me.Label6)
+        Me.TabPage1.Controls.Add(Me.cmbFromLevelField)
+        Me.TabPage1.Controls.Add(Me.Label4)
+        Me.TabPage1.Controls.Add(Me.txtResult)
+        Me.TabPage1.Controls.Add(Me.cmdResult)
+        Me.TabPage1.Controls.Add(Me.cmdInputLayer)
+        Me.TabPage1.Controls.Add(Me.Label2)
+        Me.TabPage1.Controls.Add(Me.cmbLay)
+        Me.TabPage1.Controls.Add(Me.Label1)
+        Me.TabPage1.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage1.Name = "TabPage1"
+        Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage1.Size = New System.Drawing.Size(307, 381)
+        Me.TabPage1.TabIndex = 0
+        Me.TabPage1.Text = "Input layer"
+        Me.TabPage1.UseVisualStyleBackColor = True
+        '
+        'cmbToLevelField
+        '
+        Me.cmbToLevelField.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbToLevelField.FormattingEnabled = True
+        Me.cmbToLevelField.Location = New System.Drawing.Point(107, 215)
+        Me.cmbToLevelField.Name = "cmbToLevelField"
+        Me.cmbToLevelField.Size = New System.Drawing.Size(148, 21)
+        Me.cmbToLevelField.TabIndex = 26
+        '
+        'cmbCostsField
+        '
+        Me.cmbCostsField.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbCostsField.FormattingEnabled = True
+        Me.cmbCostsField.Location = New System.Drawing.Point(107, 255)
+        Me.cmbCostsField.Name = "cmbCostsField"
+        Me.cmbCostsField.Size = New System.Drawing.Size(148, 21)
+        Me.cmbCostsField.TabIndex = 24
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Location = New System.Drawing.Point(17, 218)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(74, 13)
+        Me.Label5.TabIndex = 25
+        Me.Label5.Text = "To level field:"
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Location = New System.Drawing.Point(17, 258)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(53, 13)
+        Me.Label6.TabIndex = 23
+        Me.Label6.Text = "Cost field:"
+        '
+        'cmbFromLevelField
+        '
+        Me.cmbFromLevelField.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbFromLevelField.FormattingEnabled = True
+        Me.cmbFromLevelField.Location = New System.Drawing.Point(107, 179)
+        Me.cmbFromLevelField.Name = "cmbFromLevelField"
+        Me.cmbFromLevelField.Size = New System.Drawing.Size(148, 21)
+        Me.cmbFromLevelField.TabIndex = 24
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Location = New System.Drawing.Point(17, 182)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(84, 13)
+        Me.Label4.TabIndex = 23
+        Me.Label4.Text = "From level field:"
+        '
+        'txtResult
+        '
+        Me.txtResult.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtResult.Enabled = False
+        Me.txtResult.Location = New System.Drawing.Point(20, 98)
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.Size = New System.Drawing.Size(235, 20)
+        Me.txtResult.TabIndex = 16
+        '
+        'cmdResult
+        '
+        Me.cmdResult.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdResult.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.cmdResult.Image = CType(resources.GetObject("cmdResult.Image"), System.Drawing.Image)
+        Me.cmdResult.Location = New System.Drawing.Point(267, 98)
+        Me.cmdResult.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.Name = "cmdResult"
+        Me.cmdResult.Size = New System.Drawing.Size(23, 23)
+        Me.cmdResult.TabIndex = 14
+        Me.cmdResult.UseVisualStyleBackColor = True
+        '
+        'cmdInputLayer
+        '
+        Me.cmdInputLayer.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdInputLayer.Image = CType(resources.GetObject("cmdInputLayer.Image"), System.Drawing.Image)
+        Me.cmdInputLayer.Location = New System.Drawing.Point(267, 45)
+        Me.cmdInputLayer.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.Name = "cmdInputLayer"
+        Me.cmdInputLayer.Size = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.TabIndex = 10
+        Me.cmdInputLayer.UseVisualStyleBackColor = True
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(17, 81)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(82, 13)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Save results as:"
+        '
+        'cmbLay
+        '
+        Me.cmbLay.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbLay.FormattingEnabled = True
+        Me.cmbLay.Location = New System.Drawing.Point(20, 45)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.Size = New System.Drawing.Size(235, 21)
+        Me.cmbLay.TabIndex = 1
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(17, 29)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(60, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Input layer:"
+        '
+        'TabPage2
+        '
+        Me.TabPage2.Controls.Add(Me.helpBrowser)
+        Me.TabPage2.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage2.Name = "TabPage2"
+        Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage2.Size = New System.Drawing.Size(307, 381)
+        Me.TabPage2.TabIndex = 1
+        Me.TabPage2.Text = "Help"
+        Me.TabPage2.UseVisualStyleBackColor = True
+        '
+        'helpBrowser
+        '
+        Me.helpBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.helpBrowser.Location = New System.Drawing.Point(3, 3)
+        Me.helpBrowser.Margin = New System.Windows.Forms.Padding(0)
+        Me.helpBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.helpBrowser.Name = "helpBrowser"
+        Me.helpBrowser.Size = New System.Drawing.Size(301, 375)
+        Me.helpBrowser.TabIndex = 29
+        Me.helpBrowser.TabStop = False
+        '
+        'cmdFinish
+        '
+        Me.cmdFinish.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdFinish.Enabled = False
+        Me.cmdFinish.Location = New System.Drawing.Point(6, 441)
+        Me.cmdFinish.Name = "cmdFinish"
+        Me.cmdFinish.Size = New System.Drawing.Size(184, 22)
+        Me.cmdFinish.TabIndex = 0
+        Me.cmdFinish.Text = "&Finish"
+        Me.cmdFinish.UseVisualStyleBackColor = True
+        '
+        'cmdClose
+        '
+        Me.cmdClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdClose.AutoSize = True
+        Me.cmdClose.Location = New System.Drawing.Point(196, 440)
+        Me.cmdClose.Name = "cmdClose"
+        Me.cmdClose.Size = New System.Drawing.Size(121, 23)
+        Me.cmdClose.TabIndex = 1
+        Me.cmdClose.Text = "Cancel"
+        Me.cmdClose.UseVisualStyleBackColor = True
+        '
+        'labMessage
+        '
+        Me.labMessage.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.labMessage.AutoSize = True
+        Me.labMessage.BackColor = System.Drawing.SystemColors.HighlightText
+        Me.labMessage.ForeColor = System.Drawing.Color.Red
+        Me.labMessage.Location = New System.Drawing.Point(12, 416)
+        Me.labMessage.Name = "labMessage"
+        Me.labMessage.Size = New System.Drawing.Size(50, 13)
+        Me.labMessage.TabIndex = 21
+        Me.labMessage.Text = "message"
+        '
+        'cmbDirField
+        '
+        Me.cmbDirField.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbDirField.FormattingEnabled = True
+        Me.cmbDirField.Location = New System.Drawing.Point(107, 141)
+        Me.cmbDirField.Name = "cmbDirField"
+        Me.cmbDirField.Size = New System.Drawing.Size(148, 21)
+        Me.cmbDirField.TabIndex = 28
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(17, 144)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(74, 13)
+        Me.Label3.TabIndex = 27
+        Me.Label3.Text = "Direction field:"
+        '
+        'CreateSingleDirectionNetworkWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(320, 465)
+        Me.Controls.Add(Me.cmdClose)
+        Me.Controls.Add(Me.cmdFinish)
+        Me.Controls.Add(Me.tabWiz)
+        Me.Controls.Add(Me.labMessage)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(300, 300)
+        Me.Name = "CreateSingleDirectionNetworkWizard"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.Text = "Create single-directional road network"
+        Me.tabWiz.ResumeLayout(False)
+        Me.TabPage1.ResumeLayout(False)
+        Me.TabPage1.PerformLayout()
+        Me.TabPage2.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents tabWiz As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents cmdInputLayer As Button
+    Friend WithEvents Label2 As Label
+    Friend WithEvents cmbLay As ComboBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents cmdFinish As Button
+    Friend WithEvents cmdClose As Button
+    Friend WithEvents helpBrowser As WebBrowser
+    Friend WithEvents cmdResult As Button
+    Friend WithEvents txtResult As TextBox
+    Friend WithEvents labMessage As Label
+    Friend WithEvents cmbCostsField As ComboBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents cmbToLevelField As ComboBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents cmbFromLevelField As ComboBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents cmbDirField As ComboBox
+    Friend WithEvents Label3 As Label
+End Class

@@ -1,0 +1,352 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class PolylinesToPointsWizard
+    Inherits System.Windows.Forms.Form
+
+    'Форма переопределяет dispose для очистки списка компонентов.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Является обязательной для конструктора форм Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    'Примечание: следующая процедура является обязательной для конструктора форм Windows Forms
+    'Для ее изменения используйте конструктор форм Windows Form.  
+    'Не изменяйте ее в редакторе исходного кода.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(PolylinesToPointsWizard))
+        Me.tabWiz = New System.Windows.Forms.TabControl()
+        Me.TabPage1 = New System.Windows.Forms.TabPage()
+        Me.chkAngle = New System.Windows.Forms.CheckBox()
+        Me.chkPos = New System.Windows.Forms.CheckBox()
+        Me.chkDuplicates = New System.Windows.Forms.CheckBox()
+        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.opMiddle = New System.Windows.Forms.RadioButton()
+        Me.opNodes = New System.Windows.Forms.RadioButton()
+        Me.opVertices = New System.Windows.Forms.RadioButton()
+        Me.chkM = New System.Windows.Forms.CheckBox()
+        Me.chkZ = New System.Windows.Forms.CheckBox()
+        Me.txtResult = New System.Windows.Forms.TextBox()
+        Me.cmdResult = New System.Windows.Forms.Button()
+        Me.cmdInputLayer = New System.Windows.Forms.Button()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.cmbLay = New System.Windows.Forms.ComboBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.TabPage2 = New System.Windows.Forms.TabPage()
+        Me.helpBrowser = New System.Windows.Forms.WebBrowser()
+        Me.cmdFinish = New System.Windows.Forms.Button()
+        Me.cmdClose = New System.Windows.Forms.Button()
+        Me.labMessage = New System.Windows.Forms.Label()
+        Me.tabWiz.SuspendLayout()
+        Me.TabPage1.SuspendLayout()
+        Me.GroupBox1.SuspendLayout()
+        Me.TabPage2.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabWiz
+        '
+        Me.tabWiz.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.tabWiz.Controls.Add(Me.TabPage1)
+        Me.tabWiz.Controls.Add(Me.TabPage2)
+        Me.tabWiz.Location = New System.Drawing.Point(2, 6)
+        Me.tabWiz.Name = "tabWiz"
+        Me.tabWiz.SelectedIndex = 0
+        Me.tabWiz.Size = New System.Drawing.Size(279, 349)
+        Me.tabWiz.TabIndex = 0
+        '
+        'TabPage1
+        '
+        Me.TabPage1.AutoScroll = True
+        Me.TabPage1.Controls.Add(Me.chkAngle)
+        Me.TabPage1.Controls.Add(Me.chkPos)
+        Me.TabPage1.Controls.Add(Me.chkDuplicates)
+        Me.TabPage1.Controls.Add(Me.GroupBox1)
+        Me.TabPage1.Controls.Add(Me.chkM)
+        Me.TabPage1.Controls.Add(Me.chkZ)
+        Me.TabPage1.Controls.Add(Me.txtResult)
+        Me.TabPage1.Controls.Add(Me.cmdResult)
+        Me.TabPage1.Controls.Add(Me.cmdInputLayer)
+        Me.TabPage1.Controls.Add(Me.Label2)
+        Me.TabPage1.Controls.Add(Me.cmbLay)
+        Me.TabPage1.Controls.Add(Me.Label1)
+        Me.TabPage1.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage1.Name = "TabPage1"
+        Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage1.Size = New System.Drawing.Size(271, 323)
+        Me.TabPage1.TabIndex = 0
+        Me.TabPage1.Text = "Настройки"
+        Me.TabPage1.UseVisualStyleBackColor = True
+        '
+        'chkAngle
+        '
+        Me.chkAngle.AutoSize = True
+        Me.chkAngle.Location = New System.Drawing.Point(20, 248)
+        Me.chkAngle.Name = "chkAngle"
+        Me.chkAngle.Size = New System.Drawing.Size(173, 17)
+        Me.chkAngle.TabIndex = 21
+        Me.chkAngle.Text = "Добавить угол наклона линии"
+        Me.chkAngle.UseVisualStyleBackColor = True
+        '
+        'chkPos
+        '
+        Me.chkPos.AutoSize = True
+        Me.chkPos.Location = New System.Drawing.Point(20, 225)
+        Me.chkPos.Name = "chkPos"
+        Me.chkPos.Size = New System.Drawing.Size(207, 17)
+        Me.chkPos.TabIndex = 22
+        Me.chkPos.Text = "Добавить порядковый номер вершины"
+        Me.chkPos.UseVisualStyleBackColor = True
+        '
+        'chkDuplicates
+        '
+        Me.chkDuplicates.AutoSize = True
+        Me.chkDuplicates.Location = New System.Drawing.Point(20, 202)
+        Me.chkDuplicates.Name = "chkDuplicates"
+        Me.chkDuplicates.Size = New System.Drawing.Size(149, 17)
+        Me.chkDuplicates.TabIndex = 20
+        Me.chkDuplicates.Text = "Исключить дубликаты ?"
+        Me.chkDuplicates.UseVisualStyleBackColor = True
+        '
+        'GroupBox1
+        '
+        Me.GroupBox1.Controls.Add(Me.opMiddle)
+        Me.GroupBox1.Controls.Add(Me.opNodes)
+        Me.GroupBox1.Controls.Add(Me.opVertices)
+        Me.GroupBox1.Location = New System.Drawing.Point(20, 133)
+        Me.GroupBox1.Name = "GroupBox1"
+        Me.GroupBox1.Size = New System.Drawing.Size(245, 46)
+        Me.GroupBox1.TabIndex = 19
+        Me.GroupBox1.TabStop = False
+        Me.GroupBox1.Text = "Создать точки на "
+        '
+        'opMiddle
+        '
+        Me.opMiddle.AutoSize = True
+        Me.opMiddle.Location = New System.Drawing.Point(157, 19)
+        Me.opMiddle.Name = "opMiddle"
+        Me.opMiddle.Size = New System.Drawing.Size(88, 17)
+        Me.opMiddle.TabIndex = 5
+        Me.opMiddle.Text = "в центре линии"
+        Me.opMiddle.UseVisualStyleBackColor = True
+        '
+        'opNodes
+        '
+        Me.opNodes.AutoSize = True
+        Me.opNodes.Location = New System.Drawing.Point(85, 19)
+        Me.opNodes.Name = "opNodes"
+        Me.opNodes.Size = New System.Drawing.Size(56, 17)
+        Me.opNodes.TabIndex = 4
+        Me.opNodes.Text = "узлах"
+        Me.opNodes.UseVisualStyleBackColor = True
+        '
+        'opVertices
+        '
+        Me.opVertices.AutoSize = True
+        Me.opVertices.Checked = True
+        Me.opVertices.Location = New System.Drawing.Point(6, 19)
+        Me.opVertices.Name = "opVertices"
+        Me.opVertices.Size = New System.Drawing.Size(63, 17)
+        Me.opVertices.TabIndex = 3
+        Me.opVertices.TabStop = True
+        Me.opVertices.Text = "вершинах"
+        Me.opVertices.UseVisualStyleBackColor = True
+        '
+        'chkM
+        '
+        Me.chkM.AutoSize = True
+        Me.chkM.Location = New System.Drawing.Point(20, 294)
+        Me.chkM.Name = "chkM"
+        Me.chkM.Size = New System.Drawing.Size(80, 17)
+        Me.chkM.TabIndex = 18
+        Me.chkM.Text = "Coord M ?"
+        Me.chkM.UseVisualStyleBackColor = True
+        '
+        'chkZ
+        '
+        Me.chkZ.AutoSize = True
+        Me.chkZ.Location = New System.Drawing.Point(20, 271)
+        Me.chkZ.Name = "chkZ"
+        Me.chkZ.Size = New System.Drawing.Size(78, 17)
+        Me.chkZ.TabIndex = 17
+        Me.chkZ.Text = "Coord Z ?"
+        Me.chkZ.UseVisualStyleBackColor = True
+        '
+        'txtResult
+        '
+        Me.txtResult.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtResult.Enabled = False
+        Me.txtResult.Location = New System.Drawing.Point(20, 98)
+        Me.txtResult.Name = "txtResult"
+        Me.txtResult.Size = New System.Drawing.Size(216, 20)
+        Me.txtResult.TabIndex = 16
+        '
+        'cmdResult
+        '
+        Me.cmdResult.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdResult.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.cmdResult.Image = CType(resources.GetObject("cmdResult.Image"), System.Drawing.Image)
+        Me.cmdResult.Location = New System.Drawing.Point(242, 95)
+        Me.cmdResult.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdResult.Name = "cmdResult"
+        Me.cmdResult.Size = New System.Drawing.Size(23, 23)
+        Me.cmdResult.TabIndex = 14
+        Me.cmdResult.UseVisualStyleBackColor = True
+        '
+        'cmdInputLayer
+        '
+        Me.cmdInputLayer.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdInputLayer.Image = CType(resources.GetObject("cmdInputLayer.Image"), System.Drawing.Image)
+        Me.cmdInputLayer.Location = New System.Drawing.Point(242, 43)
+        Me.cmdInputLayer.MaximumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.MinimumSize = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.Name = "cmdInputLayer"
+        Me.cmdInputLayer.Size = New System.Drawing.Size(23, 23)
+        Me.cmdInputLayer.TabIndex = 10
+        Me.cmdInputLayer.UseVisualStyleBackColor = True
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(17, 81)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(68, 13)
+        Me.Label2.TabIndex = 2
+        Me.Label2.Text = "Выходной :"
+        '
+        'cmbLay
+        '
+        Me.cmbLay.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmbLay.FormattingEnabled = True
+        Me.cmbLay.Location = New System.Drawing.Point(20, 45)
+        Me.cmbLay.Name = "cmbLay"
+        Me.cmbLay.Size = New System.Drawing.Size(216, 21)
+        Me.cmbLay.TabIndex = 1
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(17, 29)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(60, 13)
+        Me.Label1.TabIndex = 0
+        Me.Label1.Text = "Входной :"
+        '
+        'TabPage2
+        '
+        Me.TabPage2.Controls.Add(Me.helpBrowser)
+        Me.TabPage2.Location = New System.Drawing.Point(4, 22)
+        Me.TabPage2.Name = "TabPage2"
+        Me.TabPage2.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage2.Size = New System.Drawing.Size(271, 323)
+        Me.TabPage2.TabIndex = 1
+        Me.TabPage2.Text = "Справка"
+        Me.TabPage2.UseVisualStyleBackColor = True
+        '
+        'helpBrowser
+        '
+        Me.helpBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.helpBrowser.Location = New System.Drawing.Point(3, 3)
+        Me.helpBrowser.Margin = New System.Windows.Forms.Padding(0)
+        Me.helpBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.helpBrowser.Name = "helpBrowser"
+        Me.helpBrowser.Size = New System.Drawing.Size(265, 317)
+        Me.helpBrowser.TabIndex = 29
+        Me.helpBrowser.TabStop = False
+        '
+        'cmdFinish
+        '
+        Me.cmdFinish.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdFinish.Enabled = False
+        Me.cmdFinish.Location = New System.Drawing.Point(6, 385)
+        Me.cmdFinish.Name = "cmdFinish"
+        Me.cmdFinish.Size = New System.Drawing.Size(148, 22)
+        Me.cmdFinish.TabIndex = 0
+        Me.cmdFinish.Text = "Выполнить"
+        Me.cmdFinish.UseVisualStyleBackColor = True
+        '
+        'cmdClose
+        '
+        Me.cmdClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdClose.AutoSize = True
+        Me.cmdClose.Location = New System.Drawing.Point(160, 384)
+        Me.cmdClose.Name = "cmdClose"
+        Me.cmdClose.Size = New System.Drawing.Size(121, 23)
+        Me.cmdClose.TabIndex = 1
+        Me.cmdClose.Text = "Закрыть"
+        Me.cmdClose.UseVisualStyleBackColor = True
+        '
+        'labMessage
+        '
+        Me.labMessage.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.labMessage.AutoSize = True
+        Me.labMessage.BackColor = System.Drawing.SystemColors.HighlightText
+        Me.labMessage.ForeColor = System.Drawing.Color.Red
+        Me.labMessage.Location = New System.Drawing.Point(12, 358)
+        Me.labMessage.Name = "labMessage"
+        Me.labMessage.Size = New System.Drawing.Size(50, 13)
+        Me.labMessage.TabIndex = 22
+        Me.labMessage.Text = "Message"
+        '
+        'PolylinesToPointsWizard
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.ClientSize = New System.Drawing.Size(284, 409)
+        Me.Controls.Add(Me.labMessage)
+        Me.Controls.Add(Me.cmdClose)
+        Me.Controls.Add(Me.cmdFinish)
+        Me.Controls.Add(Me.tabWiz)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(300, 300)
+        Me.Name = "PolylinesToPointsWizard"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.Text = "Линии в точки"
+        Me.tabWiz.ResumeLayout(False)
+        Me.TabPage1.ResumeLayout(False)
+        Me.TabPage1.PerformLayout()
+        Me.GroupBox1.ResumeLayout(False)
+        Me.GroupBox1.PerformLayout()
+        Me.TabPage2.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents tabWiz As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdInputLayer As System.Windows.Forms.Button
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cmbLay As System.Windows.Forms.ComboBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents cmdFinish As System.Windows.Forms.Button
+    Friend WithEvents cmdClose As System.Windows.Forms.Button
+    Friend WithEvents helpBrowser As System.Windows.Forms.WebBrowser
+    Friend WithEvents cmdResult As System.Windows.Forms.Button
+    Friend WithEvents txtResult As System.Windows.Forms.TextBox
+    Friend WithEvents chkM As System.Windows.Forms.CheckBox
+    Friend WithEvents chkZ As System.Windows.Forms.CheckBox
+    Friend WithEvents labMessage As System.Windows.Forms.Label
+    Friend WithEvents chkAngle As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPos As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDuplicates As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents opMiddle As System.Windows.Forms.RadioButton
+    Friend WithEvents opNodes As System.Windows.Forms.RadioButton
+    Friend WithEvents opVertices As System.Windows.Forms.RadioButton
+End Class

@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module DataSelectors
+End Module
+End Namespace

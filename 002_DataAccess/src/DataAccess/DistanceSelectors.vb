@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module DistanceSelectors
+End Module
+End Namespace

@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module KeyValueSelectors
+End Module
+End Namespace

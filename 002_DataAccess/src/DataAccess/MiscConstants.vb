@@ -1,0 +1,5 @@
+Namespace DataAccess
+Module MiscConstants
+    Private Const DefaultCount As Integer = 7
+End Module
+End Namespace

@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module OdMatrixSelectors
+End Module
+End Namespace

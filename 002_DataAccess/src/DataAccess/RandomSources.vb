@@ -1,0 +1,4 @@
+Namespace DataAccess
+Module RandomSources
+End Module
+End Namespace

@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module StateCopyModule
+End Module
+End Namespace

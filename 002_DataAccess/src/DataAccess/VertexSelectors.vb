@@ -1,0 +1,6 @@
+Option Strict On
+
+Namespace DataAccess
+Module VertexSelectors
+End Module
+End Namespace
