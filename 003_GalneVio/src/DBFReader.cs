@@ -233,6 +233,17 @@ namespace GalneVio
         }
 
         /// <summary>
+        /// Returns the values of the current record by field name.
+        /// </summary>
+        public Dictionary<String, object> GetRecord()
+        {
+            var record = new Dictionary<String, object>();
+            for (int i = 0; i < this.fields.Count; i++)
+                record[this.fields[i].name] = this.values[i];
+            return record;
+        }
+
+        /// <summary>
         /// Returns the zero-based zero-based index of the specified field name.
         /// </summary>
         /// <param name="fieldName">Name of the column/header whose index should be retrieved.</param>

@@ -337,9 +337,8 @@ namespace GalneVio
             try
             {
                 int edgeIndex = 0;
-                // Starts at 1 although DataIndex is zero-based. The edges of record k are
-                // therefore recomputed while the cursor is on record k+1.
-                int reconstructEdgeIndex = 1;
+                // The zero-based record number, which the edges carry as DataIndex.
+                int reconstructEdgeIndex = 0;
                 // Sorting by DataIndex lets one forward pass over the records match each edge.
                 var edges = network.Graph.Edges.ToArray().OrderBy(a=>a.Polyline.DataIndex).ToArray();
                 while (dbfReader.MoveNext())

@@ -123,6 +123,7 @@ namespace GalneVio
             // Only this edge goes into the spatial index; lookups reach its reverse through
             // CreateReverseEdge.
             var tempEdge = new NetworkEdge(source, target, cost, polyline);
+            tempEdge.Direction = this.GetEdgeDirection(tempEdge);
             this.graph.AddEdge(tempEdge);
             try
             {
@@ -136,6 +137,7 @@ namespace GalneVio
             {
                 // Both directions share one polyline and one cost.
                 var reversedEdge = new NetworkEdge(target, source, cost, polyline);
+                reversedEdge.Direction = this.GetEdgeDirection(reversedEdge);
                 this.graph.AddEdge(reversedEdge);
             }
         }
@@ -657,6 +659,16 @@ namespace GalneVio
         #endregion
 
         #region Closures
+        /// <summary>
+        /// FromTo if the edge runs in the digitized direction of its polyline, else ToFrom.
+        /// </summary>
+        private Direction GetEdgeDirection(NetworkEdge a)
+        {
+            if (a.Polyline == null)
+                return Direction.Bidirectional;
+            return this.IsForwardEdge(a) ? Direction.FromTo : Direction.ToFrom;
+        }
+
         /// <summary>
         /// Checks if the specified edge runs in the digitized direction of its polyline.
         /// </summary>

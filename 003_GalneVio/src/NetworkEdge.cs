@@ -30,6 +30,10 @@ namespace GalneVio
         /// Represents the event handler to invoke during a tag change.
         /// </summary>
         private EventHandler tagChanged;
+        /// <summary>
+        /// Way the edge runs along its polyline: FromTo or ToFrom (set by Network.AddEdge).
+        /// </summary>
+        private Direction direction;
 
         /// <summary>
         /// Initializes a new instance of the <see cref="NetworkEdge"/> structure.
@@ -46,6 +50,7 @@ namespace GalneVio
             this.tag = tag;
             this.tagChanged = null;
             this.polyline = null;
+            this.direction = Direction.Bidirectional;
         }
 
         /// <summary>
@@ -157,13 +162,27 @@ namespace GalneVio
         }
 
         /// <summary>
+        /// Gets the way the edge runs along its polyline: <see cref="F:GalneVio.Direction.FromTo"/> from its
+        /// first point, <see cref="F:GalneVio.Direction.ToFrom"/> from its last; Bidirectional for an edge
+        /// that Network.AddEdge did not add.
+        /// </summary>
+        public Direction Direction
+        {
+            get { return this.direction; }
+            internal set { this.direction = value; }
+        }
+
+        /// <summary>
         /// Creates the reverse edge of the current edge and returns it as a new edge.
         /// </summary>
         /// <returns>A <see cref="T:GalneVio.NetworkEdge"/> that represents the reverse of the original.</returns>
         public NetworkEdge CreateReverseEdge()
         {
             // The reverse shares the same cost and polyline and starts with no subscribers.
-            return new NetworkEdge(this.Target, this.Source, this.Tag, this.Polyline);
+            var reverse = new NetworkEdge(this.Target, this.Source, this.Tag, this.Polyline);
+            reverse.direction = this.direction == Direction.FromTo ? Direction.ToFrom
+                : this.direction == Direction.ToFrom ? Direction.FromTo : this.direction;
+            return reverse;
         }
 
         /// <summary>

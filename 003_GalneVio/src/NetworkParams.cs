@@ -88,5 +88,35 @@ namespace GalneVio
             get;
             set;
         }
+
+        /// <summary>
+        /// Gets or sets the name of the cost field read by CreateFromShapefile; empty for constant costs.
+        /// </summary>
+        public string AttributeName { get; set; }
+
+        /// <summary>
+        /// Gets or sets the from-to cost: the constant cost, or the factor applied to the cost field.
+        /// </summary>
+        public double AConst { get; set; } = 1;
+
+        /// <summary>
+        /// Gets or sets the constant to-from cost, used when no cost field is named.
+        /// </summary>
+        public double BConst { get; set; } = 1;
+
+        /// <summary>
+        /// Gets or sets the name of the node level field; empty for constant levels.
+        /// </summary>
+        public string NetworkLevelName { get; set; }
+
+        /// <summary>
+        /// Gets or sets the constant from node level.
+        /// </summary>
+        public int NetworkALevel { get; set; } = 1;
+
+        /// <summary>
+        /// Gets or sets the constant to node level.
+        /// </summary>
+        public int NetworkBLevel { get; set; } = 1;
     }
 }

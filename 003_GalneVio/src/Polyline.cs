@@ -41,6 +41,14 @@ namespace GalneVio
         }
 
         /// <summary>
+        /// Joins polylines whose end and start points meet into one polyline (see MergeConnectedPolylines).
+        /// </summary>
+        public Polyline(IEnumerable<Polyline> polylines)
+            : this(MergeConnectedPolylines(polylines)._points)
+        {
+        }
+
+        /// <summary>
         /// 数据索引
         /// </summary>
         public int DataIndex { get; set; }
