@@ -18,12 +18,12 @@ Partial Public Class CYVOVOOutRun
             Dim sErrMsg As String = String.Empty
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             ' The input must open before anything else. Returning here skips the licence check and
             ' writes no metadata entry.
             If ETInData Is Nothing Then
                 ' This message is passed False, unlike the processing messages further down.
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
@@ -35,11 +35,11 @@ Partial Public Class CYVOVOOutRun
             Else
                 ' A named reference that fails to open is not rejected here. It reaches the engine
                 ' as Nothing, the same as no reference.
-                ETRefData = DatasetHandle.subGetInputDataFromName(sReferenceDatasetName, "")
+                ETRefData = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10. Any other value reports the
             ' licence problem and leaves sErrMsg set for the final error message.
@@ -51,7 +51,7 @@ Partial Public Class CYVOVOOutRun
                 ' An invalid licence code still lets this tool run when the extension is present.
                 ' No feature-count limit applies here, unlike the point and line builders further
                 ' down.
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' sErrMsg is set even when the run goes ahead. If the engine then returns
                     ' Nothing, this text is what gets appended to the error message.
                     sErrMsg = StringDecoder.Decode(55866)
@@ -71,7 +71,7 @@ Partial Public Class CYVOVOOutRun
                 ' sErrMsg is never overwritten by the name-exists message.
                 Dim sTmpName As String = sOutFName
                 ' An output that already exists is refused rather than overwritten.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -79,14 +79,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' A Nothing result is the only failure signal from the engine. The origin values
                 ' are passed exactly as given, including the 0.0 defaults.
@@ -103,13 +103,13 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     ' The metadata entry is written before the messages, so a successful run is
                     ' logged even if a message call later throws.
@@ -117,13 +117,13 @@ Partial Public Class CYVOVOOutRun
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     ' An engine failure is still logged, with the success flag False.
                     Return 1
@@ -132,10 +132,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 ' A licence or name refusal writes no metadata entry. Only runs that reached the
                 ' engine are logged.
@@ -145,7 +145,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             ' An exception anywhere in the body is reported by its message alone and returns 1
             ' without a metadata entry.
             Return 1
@@ -169,9 +169,9 @@ Partial Public Class CYVOVOOutRun
             Dim sErrMsg As String = String.Empty
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
@@ -180,11 +180,11 @@ Partial Public Class CYVOVOOutRun
             If sReferenceDatasetName = vbNullString Then
                 ETRefData = Nothing
             Else
-                ETRefData = DatasetHandle.subGetInputDataFromName(sReferenceDatasetName, "")
+                ETRefData = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is refused unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -194,7 +194,7 @@ Partial Public Class CYVOVOOutRun
             Else
                 ' An invalid code with the extension present still runs, with no limit on feature
                 ' count.
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bAllAvailable = True
@@ -210,7 +210,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' This check is reached only when the licence allowed the run.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -218,14 +218,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' A Nothing result means failure, and sErrMsg may still hold the licence text set
                 ' above.
@@ -241,26 +241,26 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     ' This is the only path that returns 0.
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -268,10 +268,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -279,7 +279,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -304,9 +304,9 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(57976) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
@@ -314,12 +314,12 @@ Partial Public Class CYVOVOOutRun
             If DatasetKind.sDatasetType(ETInData) = "table" Then
                 ' Only the "table" type is rejected here. Every other dataset type goes on to the
                 ' licence check.
-                GeneralConstants.subFormMessage("Sort Shapes tool only works with Shapes. The input has to be a feature class instead of a table." & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile("Sort Shapes tool only works with Shapes. The input has to be a feature class instead of a table." & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -329,7 +329,7 @@ Partial Public Class CYVOVOOutRun
             Else
                 ' As in ScaleShapes, an invalid code with the extension present runs with no
                 ' feature limit.
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bAllAvailable = True
@@ -346,7 +346,7 @@ Partial Public Class CYVOVOOutRun
                 Dim sTmpName As String = sOutFName
                 ' This is skipped when the licence already failed, so the licence message
                 ' survives.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -354,29 +354,29 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' The sort fields are parsed only after the licence and name checks pass. A bad
                 ' field list therefore costs nothing when the run was going to be refused anyway.
-                Dim sortfiels As Dictionary(Of String, String) = UpdateRuleParser.FieldsListToDictionary(ETInData, sortFields, StringDecoder.Decode(5708))
+                Dim sortfiels As Dictionary(Of String, String) = UpdateRuleParser.ParseUpdateRules(ETInData, sortFields, StringDecoder.Decode(5708))
 
                 ' A Nothing dictionary and an empty one end the same way, with the same message
                 ' and a return of 1. Both happen before the engine runs, so no output and no
                 ' metadata entry are made.
                 If sortfiels Is Nothing Then
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(62440) & NativeMethods.GetLineFeed(), sProcName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(62440) & NativeMethods.GetNewLine(), sProcName, False)
                     Return 1
                 End If
 
                 If sortfiels.Count = 0 Then
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(62440) & NativeMethods.GetLineFeed(), sProcName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(62440) & NativeMethods.GetNewLine(), sProcName, False)
                     Return 1
                 End If
 
@@ -394,26 +394,26 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     ' Only an engine result that is not Nothing reaches this 0.
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -421,10 +421,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -432,7 +432,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -454,9 +454,9 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
@@ -464,12 +464,12 @@ Partial Public Class CYVOVOOutRun
             If Not (DatasetKind.sDatasetType(ETInData) = "line" Or DatasetKind.sDatasetType(ETInData) = "curve") Then
                 ' The type check comes before the licence check, so a wrong type never reports a
                 ' licence problem.
-                GeneralConstants.subFormMessage("Cogo Inverse tool only works with Lines. The input has to be a line feature class instead of a table." & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile("Cogo Inverse tool only works with Lines. The input has to be a line feature class instead of a table." & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -478,7 +478,7 @@ Partial Public Class CYVOVOOutRun
                 bAllAvailable = False
             Else
                 ' An invalid code with the extension present runs with no feature limit.
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bAllAvailable = True
@@ -494,7 +494,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' This check is reached only when the licence allowed the run.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -502,14 +502,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' All formatting options are forwarded unchanged. Nothing here checks sDirType,
                 ' sDirUnits or the precision values.
@@ -526,42 +526,42 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
 
             Else
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
             End If
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -584,20 +584,20 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' fail if we don't have lines
             If Not (DatasetKind.sDatasetType(ETInData) = "line") Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(3205) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -606,7 +606,7 @@ Partial Public Class CYVOVOOutRun
                 bAllAvailable = False
             Else
                 ' Without a valid code, the run needs both the extension and a small input.
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Passing 1 forces OGR to count the features even when that needs a full
                         ' scan, so a large input can make this check slow.
@@ -632,7 +632,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' This check is reached only when the licence and the count allowed the run.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -640,14 +640,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' dOffset defaults to 0.0. The side and offset are forwarded without any check
                 ' here.
@@ -663,25 +663,25 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -689,10 +689,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -700,7 +700,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -723,20 +723,20 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' fail if we don't have lines
             If Not (DatasetKind.sDatasetType(ETInData) = "line") Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(3205) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -744,7 +744,7 @@ Partial Public Class CYVOVOOutRun
                 sErrMsg = StringDecoder.Decode(55714)
                 bAllAvailable = False
             Else
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' The count is forced, so it may scan the whole layer.
                         Dim count As Long = ETInData.ActiveLayer.GetFeatureCount(1)
@@ -769,7 +769,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' The name check is skipped once the licence or count has already refused the run.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -777,14 +777,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' dLength defaults to 0.0. The station distance, side and length source are
                 ' forwarded unchecked.
@@ -800,25 +800,25 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -826,10 +826,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -837,7 +837,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -860,20 +860,20 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' fail if we don't have points
             If Not (DatasetKind.sDatasetType(ETInData) = "point") Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -881,7 +881,7 @@ Partial Public Class CYVOVOOutRun
                 sErrMsg = StringDecoder.Decode(55714)
                 bAllAvailable = False
             Else
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' The forced count may need a full scan of the input layer.
                         Dim count As Long = ETInData.ActiveLayer.GetFeatureCount(1)
@@ -905,7 +905,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' This check is reached only when every earlier check passed.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -913,14 +913,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' The field names reach the engine as strings. Nothing here checks that they exist
                 ' on the input.
@@ -936,25 +936,25 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -962,10 +962,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -973,7 +973,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
 
@@ -996,20 +996,20 @@ Partial Public Class CYVOVOOutRun
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.subGetInputDataFromName(sInDatasetName, "")
+            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' fail if we don't have points
             If Not (DatasetKind.sDatasetType(ETInData) = "point") Then
-                GeneralConstants.subFormMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineFeed(), sProcName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
             ' Check the license
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
 
             ' The run is blocked unless this sum is exactly 10.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -1017,7 +1017,7 @@ Partial Public Class CYVOVOOutRun
                 sErrMsg = StringDecoder.Decode(55714)
                 bAllAvailable = False
             Else
-                If Not LicenseState.IsValid(LicenseState.GetLicenseCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' The count is forced, so it can be slow on a large input.
                         Dim count As Long = ETInData.ActiveLayer.GetFeatureCount(1)
@@ -1041,7 +1041,7 @@ Partial Public Class CYVOVOOutRun
             If bAllAvailable Then
                 Dim sTmpName As String = sOutFName
                 ' This check is reached only when the licence and count allowed the run.
-                If DatasetHandle.bExistsETGDB(sTmpName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sTmpName) Then
                     sErrMsg = StringDecoder.Decode(55887)
                     bAllAvailable = False
                 Else
@@ -1049,14 +1049,14 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bCheckOpenFile As Boolean = EnvironmentSetup.subCheck_Advanced_SpatialTools_Operations()
-            bCheckOpenFile = EnvironmentSetup.subCheck_SpatialTools_Operations()
+            Dim bCheckOpenFile As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bCheckOpenFile = EnvironmentSetup.InitializeEnvironment()
 
             ' Proceed if we got a go from above
             If bAllAvailable Then
 
                 ' Setup the Engine Processor and parameters
-                GeneralConstants.subFormMessage(StringDecoder.Decode(42845), sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sProcName, True)
 
                 ' A Nothing result is the only failure signal. In that case sErrMsg is empty
                 ' unless a licence message was set.
@@ -1073,25 +1073,25 @@ Partial Public Class CYVOVOOutRun
                     klOutData.Dataset.Dispose()
 
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, True, "", "")
 
                     ' MESSAGE: Successfully processed
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55914), sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sProcName, True)
 
                     ' Close dialogue and return to tool box
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 0
 
                 Else
                     ' add the output file name to the list of A/O files
-                    GeneralConstants.subWrite_MetadataAO(sProcName, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, False, "", "")
 
                     ' MESSAGE: Error processing
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                     ' Close processing info and leave the dialogue box open
-                    GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
@@ -1099,10 +1099,10 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 ' MESSAGE: Error processing
-                GeneralConstants.subFormMessage(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sErrMsg, sProcName, True)
 
                 ' Close processing info and leave the dialogue box open
-                GeneralConstants.subFormMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                 Return 1
 
@@ -1110,7 +1110,7 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             ' MESSAGE: Error processing
-            GeneralConstants.subFormMessage(ex.Message & NativeMethods.GetLineFeed(), sProcName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             ' A caught exception returns 1 with no metadata entry.
             Return 1
         Finally

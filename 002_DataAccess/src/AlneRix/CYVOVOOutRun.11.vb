@@ -6,7 +6,7 @@ Partial Public Class CYVOVOOutRun
     ''' <summary>
     ''' Builds the largest inscribed circle of each input polygon into a new dataset at sOutFName.
     ''' Returns 0 on success and 1 on every failure, including a refused licence and a thrown
-    ''' exception. Errors are reported through USGSDataModuleWriteFinishItem and are not rethrown.
+    ''' exception. Errors are reported through WriteToLogFile and are not rethrown.
     ''' </summary>
     Public Function PolygonsToMaxInscribedCircles(ByVal sInDatasetName As String, ByVal sOutFName As String) As Integer
         Dim sFn As String = "PolygonsToMaxInscribedCircles"
@@ -23,11 +23,11 @@ Partial Public Class CYVOVOOutRun
 
             ' The input is opened before the licence checks because the feature-count limit below
             ' reads its active layer.
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
@@ -35,23 +35,23 @@ Partial Public Class CYVOVOOutRun
             ' geometry commands accept any dataset that opens.
             If DatasetKind.GetDatasetType(inDs) <> ET_FILE Then
 
-                sMsg = "Input dataset must be a file." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Input dataset must be a file." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             ' Unless 2 * CountBuffer(5) + CountBuffer(2) + CountBuffer(9) equals 10, the command
             ' is refused with msg80 and the mode checks are skipped.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
                 ' Outside enterprise mode the extension is required. Without it the code is
                 ' msg80a.
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' GetFeatureCount(1) forces OGR to compute an exact count, even when that
                         ' means reading every feature.
@@ -77,9 +77,9 @@ Partial Public Class CYVOVOOutRun
             ' keeps its msg80 or msg80a code, and msg107 appears only when the licence itself
             ' passed.
             If bLic = True Then
-                ' When DbCase is true for the output name and ".shp", the command is refused with
+                ' When OutputExists is true for the output name, the command is refused with
                 ' msg107.
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -89,12 +89,12 @@ Partial Public Class CYVOVOOutRun
 
             ' Both setup calls run on every path that gets this far, before the bLic decision is
             ' acted on.
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' A Nothing result is the only failure signal from this call. An exception from it
                 ' goes to the Catch below.
@@ -106,24 +106,24 @@ Partial Public Class CYVOVOOutRun
                     ' before success is recorded.
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                     ' This empty call ends every normal path, success or failure. The Catch path
                     ' returns without making it.
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     ' Only a granted licence reaches this branch, so sAvail carries no licence
                     ' code here.
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
@@ -131,9 +131,9 @@ Partial Public Class CYVOVOOutRun
 
                 ' sAvail holds msg80, msg80a or msg107, whichever check refused the command.
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -142,9 +142,9 @@ Partial Public Class CYVOVOOutRun
         Catch Excep As Exception
 
             ' Any exception, including one from opening the input or counting its features, ends
-            ' the command with 1. The message is the exception text plus gLocation.
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            ' the command with 1. The message is the exception text plus GetLastErrorMessage.
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -172,30 +172,30 @@ Partial Public Class CYVOVOOutRun
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
             ' Inputs that are not ET_FILE are refused before any licence check runs.
             If DatasetKind.GetDatasetType(inDs) <> ET_FILE Then
 
-                sMsg = "Input dataset must be a file." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Input dataset must be a file." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' The exact count is forced, and more than 100 features are refused with
                         ' msg80.
@@ -218,7 +218,7 @@ Partial Public Class CYVOVOOutRun
             If bLic = True Then
                 ' The output-name test runs only when the licence passed. A true result replaces
                 ' the outcome with msg107.
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -226,12 +226,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' Nothing signals failure, and the failure record is saved with False.
                 Dim outDs As DatasetHandle = GeometryTools.ogrCreateDataSetDeepestPoints(inDs, sOutFName)
@@ -240,29 +240,29 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -270,8 +270,8 @@ Partial Public Class CYVOVOOutRun
 
         Catch Excep As Exception
 
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -298,22 +298,22 @@ Partial Public Class CYVOVOOutRun
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' The 100-feature limit applies here exactly as in the polygon commands
                         ' above.
@@ -334,7 +334,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bLic = True Then
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -342,12 +342,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' Alignment is fixed at "NONE" and the distance at 0.0. Only FeaturesToRectangles
                 ' and FeaturesToEnvelopes vary these arguments.
@@ -357,29 +357,29 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -387,8 +387,8 @@ Partial Public Class CYVOVOOutRun
 
 
         Catch Excep As Exception
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -417,22 +417,22 @@ Partial Public Class CYVOVOOutRun
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Outside enterprise mode with the extension, more than 100 features are
                         ' refused with msg80.
@@ -453,7 +453,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bLic = True Then
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -461,12 +461,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' The "Envelope" type is the only one that receives a non-zero distance from these
                 ' commands.
@@ -476,20 +476,20 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
@@ -497,9 +497,9 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -507,8 +507,8 @@ Partial Public Class CYVOVOOutRun
 
 
         Catch Excep As Exception
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -535,22 +535,22 @@ Partial Public Class CYVOVOOutRun
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Outside enterprise mode with the extension, more than 100 features are
                         ' refused with msg80.
@@ -571,7 +571,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bLic = True Then
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -579,12 +579,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' Alignment "NONE" and distance 0.0 are fixed for this type.
                 Dim outDs As DatasetHandle = GeometryTools.ogrCreateDataSetByType(inDs, sOutFName, "Circle", "NONE", 0.0)
@@ -593,20 +593,20 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
@@ -614,9 +614,9 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -624,8 +624,8 @@ Partial Public Class CYVOVOOutRun
 
 
         Catch Excep As Exception
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -652,22 +652,22 @@ Partial Public Class CYVOVOOutRun
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Outside enterprise mode with the extension, more than 100 features are
                         ' refused with msg80.
@@ -688,7 +688,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bLic = True Then
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -696,12 +696,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' Alignment "NONE" and distance 0.0 are fixed for this type.
                 Dim outDs As DatasetHandle = GeometryTools.ogrCreateDataSetByType(inDs, sOutFName, "ConvexPolygon", "NONE", 0.0)
@@ -710,20 +710,20 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
@@ -731,17 +731,17 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
             End If
 
         Catch Excep As Exception
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -767,11 +767,11 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sAlign As String
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sInDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
@@ -788,17 +788,17 @@ Partial Public Class CYVOVOOutRun
                 ' An empty value, including the default "", or any other text logs this warning
                 ' and continues with "NONE". It does not stop the command.
                 sMsg = "Unknown alignment option, NONE is assumed."
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
                 sAlign = "NONE"
             End If
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Outside enterprise mode with the extension, more than 100 features are
                         ' refused with msg80.
@@ -819,7 +819,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bLic = True Then
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -827,12 +827,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' sAlign is always one of "NONE", "X" or "XY" by this point.
                 Dim outDs As DatasetHandle = GeometryTools.ogrCreateDataSetByType(inDs, sOutFName, "Rectangle", sAlign, 0.0)
@@ -841,20 +841,20 @@ Partial Public Class CYVOVOOutRun
                     outDs.ActiveLayer.Dispose()
                     outDs.Dataset.Dispose()
 
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, True, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, True, "", "")
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sInDatasetName, sOutFName, False, "", "")
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sInDatasetName, sOutFName, False, "", "")
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
@@ -862,17 +862,17 @@ Partial Public Class CYVOVOOutRun
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
             End If
 
         Catch Excep As Exception
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally
@@ -901,35 +901,35 @@ Partial Public Class CYVOVOOutRun
             Dim sOutDName As String
             ' The target is opened first. Failure to open either dataset returns 1 with its own
             ' message before any licence check runs.
-            Dim inDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sTargetDatasetName, "")
+            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             If inDs Is Nothing Then
 
-                sMsg = "Failed to open target Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open target Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
-            Dim inSDs As DatasetHandle = DatasetHandle.oOpenDatasetByName(sSourceDatasetName, "")
+            Dim inSDs As DatasetHandle = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             If inSDs Is Nothing Then
 
-                sMsg = "Failed to open source Dataset." + NativeMethods.gLocation()
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
 
                 Return 1
             End If
 
             sOutDName = FolderValidator.sFileName(sOutFName)
 
-            Call LicenseChecker.UtilLicensedTo()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bBeta = LicenseChecker.UtilIsLicensed(GWBasicItem)
+                bBeta = LicenseChecker.ReportLicenseProblem(GWBasicItem)
                 sAvail = "msg80"
                 bLic = False
             Else
                 ' Outside enterprise mode only the extension decides. Unlike the geometry
                 ' commands, there is no feature-count limit here.
-                If Not LicenseState.IsEnterpriseMode(LicenseState.GetLicenseMode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' msg80a is set before the extension test, so it stays in sAvail even when the
                     ' licence is granted, unless msg107 replaces it.
                     sAvail = "msg80a"
@@ -946,7 +946,7 @@ Partial Public Class CYVOVOOutRun
             If bLic = True Then
                 ' The output-name test applies only after a granted licence, and a true result
                 ' refuses with msg107.
-                If DatasetHandle.DbCase(sOutFName, ".shp") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sAvail = "msg107"
                     bLic = False
                 Else
@@ -954,20 +954,20 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bRetVal = EnvironmentSetup.UtilEnterpriseGeodbInit()
-            bRetVal = EnvironmentSetup.UtilLicensedTo()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
+            bRetVal = EnvironmentSetup.InitializeEnvironment()
 
             If bLic Then
                 sMsg = "Creating output polygon dataset"
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
                 ' Field names are evaluated against the source dataset, not the target.
-                Dim slFields As List(Of String) = UpdateRuleParser.EvaluateInputList(inSDs, sFieldList, "Source Fields")
+                Dim slFields As List(Of String) = UpdateRuleParser.ParseFieldList(inSDs, sFieldList, "Source Fields")
                 ' An empty list returns 1 after "Creating output" has already been logged, before
                 ' any output exists. It skips the closing empty call.
                 If (slFields.Count = 0) Then
-                    sMsg = "No fields were selected for copying" + NativeMethods.gLocation()
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, False)
+                    sMsg = "No fields were selected for copying" + NativeMethods.GetLastErrorMessage()
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, False)
                     Return 1
                 End If
                 ' Nothing signals failure. The layer is then disposed before its data source, as
@@ -980,31 +980,31 @@ Partial Public Class CYVOVOOutRun
 
                     ' The source dataset name goes in the last argument, so the saved record names
                     ' both inputs.
-                    Call GeneralConstants.GWSaveMessage(sFn, sTargetDatasetName, sOutFName, True, "", sSourceDatasetName)
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sTargetDatasetName, sOutFName, True, "", sSourceDatasetName)
 
                     sMsg = "Processing completed successfully"
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 0
                 Else
-                    Call GeneralConstants.GWSaveMessage(sFn, sTargetDatasetName, sOutFName, False, "", sSourceDatasetName)
+                    Call GeneralConstants.WriteTransactionLogEntry(sFn, sTargetDatasetName, sOutFName, False, "", sSourceDatasetName)
                     ' sAvail may still hold msg80a from the mode check here, although the licence
                     ' passed.
                     sMsg = "Error " + sAvail
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                    Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                    Call GeneralConstants.WriteToLogFile("", "", False)
 
                     Return 1
                 End If
             Else
 
                 sMsg = "Error " + sAvail
-                Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
-                Call GeneralConstants.USGSDataModuleWriteFinishItem("", "", False)
+                Call GeneralConstants.WriteToLogFile("", "", False)
 
                 Return 1
 
@@ -1012,8 +1012,8 @@ Partial Public Class CYVOVOOutRun
 
         Catch Excep As Exception
             ' Exceptions from either open, the field evaluation or the copy all end here with 1.
-            sMsg = Excep.Message + NativeMethods.gLocation()
-            Call GeneralConstants.USGSDataModuleWriteFinishItem(sMsg, sFn, True)
+            sMsg = Excep.Message + NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sFn, True)
 
             Return 1
         Finally

@@ -25,26 +25,26 @@ Partial Public Class CYVOVOOutRun
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 OrderFields = 1
                 GoTo ExitFunction
             End If
             sAuxOutFName = FolderValidator.DropExtensionFromPath(sOutFName)
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             ' Any other result of this sum blocks the run. A licence request is made, but the step
             ' still fails this time whatever the request returns, so the caller has to run it
             ' again once a licence is in place.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
                 ' Without an activated licence this step still runs when the extension is present,
                 ' and no feature-count limit applies here. The message is assigned first, so it is
                 ' appended to the failure text if the output step later fails.
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMessaging = "No Network OnDemand license found. This functionality requires Network OnDemand Extension."
                     If LicenseState.HasExtension Then
                         bIsGood = True
@@ -60,7 +60,7 @@ Partial Public Class CYVOVOOutRun
             If bIsGood = True Then
                 ' This runs only after licensing passes, so sMessaging describes the first check
                 ' that failed.
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -70,19 +70,19 @@ Partial Public Class CYVOVOOutRun
 
             ' Configuration runs after validation and before any output is written, on failing
             ' paths as well.
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim aOutFieldList As List(Of String)
-                aOutFieldList = UpdateRuleParser.ValidateOrderFieldList(srcFeatLay, sFieldList, "0")
+                aOutFieldList = UpdateRuleParser.ParseFieldList(srcFeatLay, sFieldList, "0")
 
                 ' An empty validated list fails before any output is created, and no run log entry
                 ' is written. Only the outcome of the output step reaches the run log.
                 If aOutFieldList.Count = 0 Then
-                    GeneralConstants.WriteMessage("No fields found as input for the requested Order Fields." + NativeMethods.LineBreak(), sFunctionName, False)
+                    GeneralConstants.WriteToLogFile("No fields found as input for the requested Order Fields." + NativeMethods.GetNewLine(), sFunctionName, False)
                     OrderFields = 1
                     GoTo ExitFunction
                 End If
@@ -96,17 +96,17 @@ Partial Public Class CYVOVOOutRun
                     ' logged as successful.
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     OrderFields = 0
                     GoTo ExitFunction
                 Else
                     ' The failed write is logged against the input and output names before the
                     ' failure message is written.
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     OrderFields = 1
                     GoTo ExitFunction
                 End If
@@ -114,15 +114,15 @@ Partial Public Class CYVOVOOutRun
 
             ' This is reached only when licensing or the output name check failed. These failures
             ' are reported but not written to the run log.
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             OrderFields = 1
             GoTo ExitFunction
 
         Catch ex As Exception
             ' Any exception ends the step with 1 and no run log entry; the exception message is
             ' all that is reported.
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             OrderFields = 1
             GoTo ExitFunction
         End Try
@@ -151,21 +151,21 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 RedefineFields = 1
                 GoTo ExitFunction
             End If
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
                 ' As in OrderFields, the extension alone lets the step run, and no count limit
                 ' applies.
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMessaging = "No Network OnDemand license found. This functionality requires Network OnDemand Extension."
                     If LicenseState.HasExtension Then
                         bIsGood = True
@@ -179,7 +179,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -187,11 +187,11 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim pNewFeatLay As DatasetHandle
 
@@ -199,27 +199,27 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     RedefineFields = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     RedefineFields = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             RedefineFields = 1
             GoTo ExitFunction
 
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             RedefineFields = 1
             GoTo ExitFunction
         End Try
@@ -245,21 +245,21 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 DeleteMultipleFields = 1
                 GoTo ExitFunction
             End If
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
                 ' As in OrderFields, the extension alone lets the step run, and no count limit
                 ' applies.
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMessaging = "No Network OnDemand license found. This functionality requires Network OnDemand Extension."
                     If LicenseState.HasExtension Then
                         bIsGood = True
@@ -273,7 +273,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -281,19 +281,19 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim aOutFieldList As List(Of String)
                 ' No listed field matched the input, so nothing is written and no run log entry is
                 ' made.
-                aOutFieldList = UpdateRuleParser.ValidateFieldList(srcFeatLay, sFieldList, "0")
+                aOutFieldList = UpdateRuleParser.ParseFieldList(srcFeatLay, sFieldList, "0")
 
                 If aOutFieldList.Count = 0 Then
-                    GeneralConstants.WriteMessage("No fields found as input for the requested Delete Fields." + NativeMethods.LineBreak(), sFunctionName, False)
+                    GeneralConstants.WriteToLogFile("No fields found as input for the requested Delete Fields." + NativeMethods.GetNewLine(), sFunctionName, False)
                     DeleteMultipleFields = 1
                     GoTo ExitFunction
                 End If
@@ -303,27 +303,27 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     DeleteMultipleFields = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     DeleteMultipleFields = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             DeleteMultipleFields = 1
             GoTo ExitFunction
 
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             DeleteMultipleFields = 1
             GoTo ExitFunction
         End Try
@@ -354,14 +354,14 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 ReverseGeocoding = 1
                 GoTo ExitFunction
             End If
 
             refFeatLay = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If refFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open reference feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open reference feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 ReverseGeocoding = 1
                 GoTo ExitFunction
             End If
@@ -379,7 +379,7 @@ ExitFunction:
                 ' Both left fields must be given. A blank one fails the step before any licence
                 ' check and without a run log entry.
                 If sFromLeftField = "" Or sToLeftField = "" Then
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(64153) + NativeMethods.LineBreak(), sFunctionName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(64153) + NativeMethods.GetNewLine(), sFunctionName, False)
                     ReverseGeocoding = 1
                     GoTo ExitFunction
                 Else
@@ -390,7 +390,7 @@ ExitFunction:
             ElseIf UCase(sType) = StringDecoder.Decode(64323) Then
                 ' All four range fields are required for this type.
                 If sFromLeftField = "" Or sToLeftField = "" Or sFromRightField = "" Or sToRightField = "" Then
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(64338) + NativeMethods.LineBreak(), sFunctionName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(64338) + NativeMethods.GetNewLine(), sFunctionName, False)
                     ReverseGeocoding = 1
                     GoTo ExitFunction
                 Else
@@ -410,16 +410,16 @@ ExitFunction:
             Dim aAdditionalFieldList As List(Of String)
             ' The extra fields are checked against the reference layer, not the input, and this
             ' happens before the licence check.
-            aAdditionalFieldList = UpdateRuleParser.ValidateFieldList(refFeatLay, sAdditionalFields, "0")
+            aAdditionalFieldList = UpdateRuleParser.ParseFieldList(refFeatLay, sAdditionalFields, "0")
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' Unlike the field steps, a present extension without activation still
                     ' requires both layers to be small; without the extension the step fails.
                     If LicenseState.HasExtension Then
@@ -445,7 +445,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -453,11 +453,11 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim pNewFeatLay As DatasetHandle
 
@@ -467,27 +467,27 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     ReverseGeocoding = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     ReverseGeocoding = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             ReverseGeocoding = 1
             GoTo ExitFunction
 
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             ReverseGeocoding = 1
             GoTo ExitFunction
         End Try
@@ -519,14 +519,14 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 PerpendicularsToPolylines = 1
                 GoTo ExitFunction
             End If
 
             refFeatLay = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If refFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open reference feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open reference feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 PerpendicularsToPolylines = 1
                 GoTo ExitFunction
             End If
@@ -534,13 +534,13 @@ ExitFunction:
             sGeomType = DatasetKind.GetGeometryType(srcFeatLay)
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         lSrcCount = srcFeatLay.ActiveLayer.GetFeatureCount(1)
                         lRefCount = refFeatLay.ActiveLayer.GetFeatureCount(1)
@@ -563,7 +563,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -571,11 +571,11 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim pNewFeatLay As DatasetHandle
 
@@ -583,27 +583,27 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     PerpendicularsToPolylines = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     PerpendicularsToPolylines = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             PerpendicularsToPolylines = 1
             GoTo ExitFunction
 
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             PerpendicularsToPolylines = 1
             GoTo ExitFunction
         End Try
@@ -635,14 +635,14 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open input feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open input feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 PointIntersection = 1
                 GoTo ExitFunction
             End If
 
             refFeatLay = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If refFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage("Could not open reference feature dataset. " + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Could not open reference feature dataset. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 PointIntersection = 1
                 GoTo ExitFunction
             End If
@@ -650,13 +650,13 @@ ExitFunction:
             sGeomType = DatasetKind.GetGeometryType(srcFeatLay)
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         lSrcCount = srcFeatLay.ActiveLayer.GetFeatureCount(1)
                         lRefCount = refFeatLay.ActiveLayer.GetFeatureCount(1)
@@ -679,7 +679,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -687,11 +687,11 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim pNewFeatLay As DatasetHandle
                 '...Perform the Intersection.
@@ -700,27 +700,27 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     PointIntersection = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     PointIntersection = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             PointIntersection = 1
             GoTo ExitFunction
 
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             PointIntersection = 1
             GoTo ExitFunction
         End Try
@@ -748,27 +748,27 @@ ExitFunction:
 
             srcFeatLay = DatasetHandle.OpenDataset(sInDatasetName, "")
             If srcFeatLay Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(57976) + NativeMethods.LineBreak(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) + NativeMethods.GetNewLine(), sFunctionName, False)
                 ThinPoints = 1
                 GoTo ExitFunction
             End If
 
             ' The geometry type is checked before licensing, so an unsupported input fails without
             ' a licence request. The same type value is passed to the thinning call.
-            If DatasetKind.GetGeometryType(srcFeatLay) <> StringDecoder.Decode(324) Then
-                GeneralConstants.WriteMessage("Selected Geometry Type is not supported. " + NativeMethods.LineBreak(), sFunctionName, False)
+            If DatasetKind.GetDatasetType(srcFeatLay) <> StringDecoder.Decode(324) Then
+                GeneralConstants.WriteToLogFile("Selected Geometry Type is not supported. " + NativeMethods.GetNewLine(), sFunctionName, False)
                 ThinPoints = 1
                 GoTo ExitFunction
             End If
 
             '...Check extension
-            LicenseChecker.LoadStatus()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseRequested = LicenseChecker.RequestLicense(StringDecoder.Decode(41751))
+                bLicenseRequested = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessaging = "This functionality requires Network or Network OnDemand Extension to be activated."
                 bIsGood = False
             Else
-                If Not LicenseState.IsActivated(LicenseState.GetStatus()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         lSrcCount = srcFeatLay.ActiveLayer.GetFeatureCount(1)
                         ' Only the input is counted because this step has no reference layer. More
@@ -790,7 +790,7 @@ ExitFunction:
 
             '...Validate Input Name
             If bIsGood = True Then
-                If DatasetHandle.IsOutputNameInvalid(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessaging = "Output layer must be provided"
                     bIsGood = False
                 Else
@@ -798,18 +798,18 @@ ExitFunction:
                 End If
             End If
 
-            bEnvironOk = EnvironmentSetup.ConfigureGdal()
-            bEnvironOk = EnvironmentSetup.ConfigureOgr()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
+            bEnvironOk = EnvironmentSetup.InitializeEnvironment()
 
             If bIsGood = True Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFunctionName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFunctionName, True)
 
                 Dim pNewFeatLay As DatasetHandle
 
                 ' A link name this check rejects does not fail the step. The name is cleared and
                 ' thinning runs without a link output.
-                If DatasetHandle.IsOutputNameInvalid(sOutLinkName, StringDecoder.Decode(189)) Then
-                    GeneralConstants.WriteMessage("Output Link layer not provided", sFunctionName, True)
+                If DatasetHandle.OutputExists(sOutLinkName) Then
+                    GeneralConstants.WriteToLogFile("Output Link layer not provided", sFunctionName, True)
                     sOutLinkName = ""
                 End If
 
@@ -819,26 +819,26 @@ ExitFunction:
                 If pNewFeatLay IsNot Nothing Then
                     pNewFeatLay.ActiveLayer.Dispose()
                     pNewFeatLay.Dataset.Dispose()
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     ThinPoints = 0
                     GoTo ExitFunction
                 Else
-                    GeneralConstants.WriteRunLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     ThinPoints = 1
                     GoTo ExitFunction
                 End If
             End If
 
-            GeneralConstants.WriteMessage("Could not complete the requested task." + sMessaging, sFunctionName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile("Could not complete the requested task." + sMessaging, sFunctionName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             ThinPoints = 1
             GoTo ExitFunction
         Catch ex As Exception
-            GeneralConstants.WriteMessage(ex.Message + NativeMethods.LineBreak(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(ex.Message + NativeMethods.GetNewLine(), sFunctionName, True)
             ThinPoints = 1
             GoTo ExitFunction
         End Try

@@ -19,29 +19,29 @@ Partial Public Class CYVOVOOutRun
             sError = String.Empty
             ' If opening fails the method returns 1 at once with the native error text. No licence
             ' check runs and nothing is logged.
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' ConnectPoints compares against a different dataset type code, with a different
             ' message, than the line tools. Any other type stops the run before the licence check.
             If DatasetKind.GetDatasetType(pInDataset) <> StringDecoder.Decode(324) Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             ' The licence counts must satisfy this sum: twice buffer 5, plus buffers 2 and 9,
             ' equal to 10. Any other total shows the licence error, sets the invalid-licence
             ' reason and refuses the run, so the output path is never checked.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     ' A non-full licence with the extension is capped by input feature count. More
                     ' than 100 features refuses the run, so exactly 100 still runs. A non-full
@@ -64,7 +64,7 @@ Partial Public Class CYVOVOOutRun
                 ' An existing output is never overwritten, and the run is refused with the
                 ' output-exists reason. This test only happens once the licence has passed, so a
                 ' licence refusal keeps its own reason in sError.
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -74,16 +74,16 @@ Partial Public Class CYVOVOOutRun
             Dim bSetupOutFileOK As Boolean
             ' Both setup calls run even when a check has already refused the run, because they
             ' come before the bOK test below.
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
                 ' This start message is written only after every check has passed, so it marks the
                 ' point where the worker is actually called.
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 ' A Nothing result is the only failure signal checked from the worker. An
-                ' exception thrown inside it skips SaveLayerToLog and ends in the Catch below.
+                ' exception thrown inside it skips WriteTransactionLogEntry and ends in the Catch below.
                 Dim pOutDataset As DatasetHandle = KeyValueSelectors.ConnectPoints(pInDataset, sOutFName, iNumberNeighbours, dCutOff, bAddDuplicates)
                 If pOutDataset IsNot Nothing Then
                     ' The layer is released before the dataset that holds it, and both are
@@ -91,28 +91,28 @@ Partial Public Class CYVOVOOutRun
                     ' is recorded.
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
                 ' This is reached when processing ran but gave no output. Only this path saves a
                 ' failed log entry, while refusals from the checks just write a message.
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             ' A check refused the run, so no log entry is saved and only the reason held in sError
             ' is reported.
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             ' All tools in this class return 0 only when an output dataset came back, and 1 for
             ' every refusal, failed run or exception.
             Return 1
@@ -133,24 +133,24 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             If DatasetKind.GetDatasetType(pInDataset) <> StringDecoder.Decode(773) Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 sError = StringDecoder.Decode(55866)
                 ' Here a non-full licence with the extension runs with no feature-count cap.
                 ' sError already holds the licence reason at that point.
@@ -163,7 +163,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -171,36 +171,36 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 ' The worker gets a fixed decoded string after the distance, which callers cannot
                 ' change.
                 Dim pOutDataset As DatasetHandle = KeyValueSelectors.StationPoints(pInDataset, sOutFName, dStationDistance, StringDecoder.Decode(5281))
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -222,19 +222,19 @@ Partial Public Class CYVOVOOutRun
             Dim bOK As Boolean
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 sError = StringDecoder.Decode(55866)
                 ' As in StationPoints, a non-full licence with the extension runs here without any
                 ' feature-count cap.
@@ -247,7 +247,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -255,34 +255,34 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 Dim pOutDataset As DatasetHandle = DistanceSelectors.SelectAndFlip(pInDataset, sOutFName, sSQLExpression, sAlias, sCategory)
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -301,24 +301,24 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             If DatasetKind.GetDatasetType(pInDataset) <> StringDecoder.Decode(773) Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     Dim lFeatureCount As Long = pInDataset.ActiveLayer.GetFeatureCount(1)
                     ' The cap counts input features, not output. Even when the input is within
@@ -337,7 +337,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -345,36 +345,36 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 ' The fourth worker argument is fixed to False here, so callers of this method
                 ' cannot set it.
                 Dim pOutDataset As DatasetHandle = DistanceSelectors.CleanDangles(pInDataset, sOutFName, dDanglingTol, bNearest, False, dFuzzy)
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -393,19 +393,19 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     Dim lFeatureCount As Long = pInDataset.ActiveLayer.GetFeatureCount(1)
                     If lFeatureCount > 100 Then
@@ -422,7 +422,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -430,12 +430,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 ' The field list and update rules are parsed against the input dataset only after
                 ' every check has passed. Both calls get the same decoded third argument.
                 Dim lstDissolveFields As List(Of String) = UpdateRuleParser.ParseFieldList(pInDataset, sDissolveFields, StringDecoder.Decode(5708))
@@ -444,24 +444,24 @@ Partial Public Class CYVOVOOutRun
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -483,9 +483,9 @@ Partial Public Class CYVOVOOutRun
             Dim bOK As Boolean
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
@@ -500,12 +500,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     Dim lFeatureCount As Long = pInDataset.ActiveLayer.GetFeatureCount(1)
                     If lFeatureCount > 100 Then
@@ -522,7 +522,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -530,35 +530,35 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 Dim pOutDataset As DatasetHandle = DistanceSelectors.BufferPolylines(pInDataset, sOutFName, sSideOption, bEndOption, dBufferDistance, sBufferField,
                                                                                      bDissolve, sDissolveFields, sStatisticsFields, bCreateMultipart)
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -576,24 +576,24 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             If DatasetKind.GetDatasetType(pInDataset) <> StringDecoder.Decode(773) Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     Dim lFeatureCount As Long = pInDataset.ActiveLayer.GetFeatureCount(1)
                     If lFeatureCount > 100 Then
@@ -610,10 +610,10 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
-                ElseIf DatasetHandle.FileExists(sRenodedFName, StringDecoder.Decode(189)) Then
+                ElseIf DatasetHandle.OutputExists(sRenodedFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -621,36 +621,36 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 Dim pOutDataset As DatasetHandle = DistanceSelectors.RenodePolylines(pInDataset, sOutFName, sRenodedFName)
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
                     ' Only sOutFName is written to the log; sRenodedFName is not recorded even
                     ' when it was produced.
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 
@@ -673,24 +673,24 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             If DatasetKind.GetDatasetType(pInDataset) <> StringDecoder.Decode(773) Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
             End If
 
             ' check the license; in demo mode the output is limited to 100 features
-            LicenseChecker.Validate()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bLicenseMsg As Boolean = LicenseChecker.ShowLicenseError(StringDecoder.Decode(41751))
+                Dim bLicenseMsg As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sError = StringDecoder.Decode(55714)
                 bOK = False
-            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseType()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     Dim lFeatureCount As Long = pInDataset.ActiveLayer.GetFeatureCount(1)
                     If lFeatureCount > 100 Then
@@ -707,7 +707,7 @@ Partial Public Class CYVOVOOutRun
                 bOK = True
             End If
             If bOK Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sError = StringDecoder.Decode(55887)
                     bOK = False
                 Else
@@ -715,36 +715,36 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             Dim bSetupOutFileOK As Boolean
-            bSetupOutFileOK = EnvironmentSetup.SetOutFileEnvironment()
-            bSetupOutFileOK = EnvironmentSetup.SetupOutFileClean()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
+            bSetupOutFileOK = EnvironmentSetup.InitializeEnvironment()
 
             ' process only if all checks passed
             If bOK Then
-                GeneralConstants.WriteMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 ' The three flags pick which node kinds are written, and sLinkField defaults to
                 ' empty. No check here requires any flag to be set.
                 Dim pOutDataset As DatasetHandle = DistanceSelectors.ExportNodes(pInDataset, sOutFName, bDangling, bPseudo, bRegular, sLinkField)
                 If pOutDataset IsNot Nothing Then
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
-                    GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
-                GeneralConstants.SaveLayerToLog(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-                GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-                GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
-            GeneralConstants.WriteMessage(StringDecoder.Decode(36796) & sError, sFuncName, True)
-            GeneralConstants.WriteMessage(StringDecoder.Decode(55933), "", False)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sError, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Return 1
 
         Catch exc As Exception
             ' generic error message generated when current function crashes
-            GeneralConstants.WriteMessage(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
         End Try
 

@@ -27,33 +27,33 @@ Partial Public Class CYVOVOOutRun
             If apInDataset Is Nothing Then
                 ' Open and geometry failures return before the licence check. They log with the
                 ' third argument False, unlike the later records, and write no DDX record.
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
             ' Only plain geomPOLYLINE input is accepted. A geomMPOLYLINE input is refused here,
             ' although the split and snap commands accept it as a reference.
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             ' The run goes on only when twice CountBuffer(5) plus CountBuffer(2) plus
             ' CountBuffer(9) sums to exactly 10. Any other sum refuses this command and registers
-            ' the failure under gsFREEOPERATION. This test follows LoadLicense, and that order
+            ' the failure under gsFREEOPERATION. This test follows RefreshLicense, and that order
             ' should be kept.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
                 ' Unrestricted levels skip both the extension test and the feature cap. Restricted
                 ' levels need the extension.
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         'get the feature count for this layer
                         Dim iFeatCnt As Long = apInDataset.ActiveLayer.GetFeatureCount(1)
@@ -81,7 +81,7 @@ Partial Public Class CYVOVOOutRun
                 ' An existing output is never overwritten, because the command refuses it instead.
                 ' This test runs only after the licence passed, so a licence refusal keeps its own
                 ' message in sUserErrMsg.
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -91,17 +91,17 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
             ' Both clears run whether or not the checks passed, before any started record is
             ' written.
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
                 ' The started record is written only once every check has passed. A refused run
                 ' logs just gERRORFAILED with its reason.
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'call the function to fill small gaps
                 Dim apRetLayer As DatasetHandle
@@ -120,23 +120,23 @@ Partial Public Class CYVOVOOutRun
                     apRetLayer.Dataset.Dispose()
                     ' The success flag is written as text, so CStr(True) gives "True" and
                     ' CStr(False) gives "False".
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                     sRecord = gSBLANKSTRING
                     ' This blank record is written without sLogFName, unlike the records before
                     ' it.
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
@@ -145,19 +145,19 @@ Partial Public Class CYVOVOOutRun
                 ' missing extension, the size cap or an existing output. Each check runs only if
                 ' the earlier ones passed.
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
 
         Catch ex As Exception
-            ' An exception logs only its message and gLineMsg. No DDX record and no blank record
+            ' An exception logs only its message and GetNewLine. No DDX record and no blank record
             ' follow it.
-            Dim sRecord As String = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            Dim sRecord As String = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -185,13 +185,13 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
@@ -202,12 +202,12 @@ Partial Public Class CYVOVOOutRun
             ' dispatch below.
             apRefDataset = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If apRefDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENREFDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENREFDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
             'get the geometry type of the reference layer
-            Dim sRefGeom As String = DatasetKind.gsGetDatasourceTypeByDD(apRefDataset)
+            Dim sRefGeom As String = DatasetKind.GetGeometryType(apRefDataset)
 
             'set up a dictionary to hold the text version of the update info
             Dim dictColMapRecs As System.Collections.Generic.Dictionary(Of String,
@@ -220,13 +220,13 @@ Partial Public Class CYVOVOOutRun
             ' ParseUpdateRules has already run above, before the licence and output checks. Any
             ' exception it raises lands in the Catch and returns 1 even on a run that would have
             ' been refused. SplitPolylines parses only after its checks pass.
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         'get the feature count for both layers
                         Dim iSrcFeatCnt As Long = apInDataset.ActiveLayer.GetFeatureCount(1)
@@ -251,7 +251,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -261,13 +261,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'call the function to split the source lines with the reference layer
                 Dim apRetSrcLayer As DatasetHandle
@@ -286,33 +286,33 @@ Partial Public Class CYVOVOOutRun
                     ' The returned layer is disposed before its dataset, as an OGR layer is not
                     ' valid after its data source is closed.
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim sRecord As String = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            Dim sRecord As String = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -347,13 +347,13 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
@@ -363,22 +363,22 @@ Partial Public Class CYVOVOOutRun
             ' refused here.
             apRefDataset = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If apRefDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENREFDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENREFDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
             'get the geometry type of the reference layer
-            Dim sRefGeom As String = DatasetKind.gsGetDatasourceTypeByDD(apRefDataset)
+            Dim sRefGeom As String = DatasetKind.GetGeometryType(apRefDataset)
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         'get the feature count for both layers
                         Dim iSrcFeatCnt As Long = apInDataset.ActiveLayer.GetFeatureCount(1)
@@ -403,7 +403,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -413,13 +413,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'call the function to snap the source lines with the reference layer
                 Dim apRetSrcLayer As DatasetHandle
@@ -440,33 +440,33 @@ Partial Public Class CYVOVOOutRun
                     'close the datasets
                     apRetSrcLayer.ActiveLayer.Dispose()
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim sRecord As String = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            Dim sRecord As String = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -500,25 +500,25 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         'get the feature count for this layer
                         Dim iSrcFeatCnt As Long = apInDataset.ActiveLayer.GetFeatureCount(1)
@@ -542,7 +542,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -552,8 +552,8 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
@@ -561,7 +561,7 @@ Partial Public Class CYVOVOOutRun
                 ' in ParseUpdateRules therefore leaves a started record with no ended record, and
                 ' the Catch returns 1.
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'set up a dictionary to hold the text version of the update info
                 Dim dictColMapRecs As System.Collections.Generic.Dictionary(Of String,
@@ -576,33 +576,33 @@ Partial Public Class CYVOVOOutRun
                     'close the datasets
                     apRetSrcLayer.ActiveLayer.Dispose()
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim sRecord As String = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            Dim sRecord As String = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -637,25 +637,25 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' sUserErrMsg is set before the extension test, so the refused branch needs no
                     ' assignment of its own. Here a restricted licence needs only the extension,
                     ' with no feature count cap.
@@ -672,7 +672,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -682,13 +682,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'send this specific subset to the core processing function for processing
                 Dim apRetSrcLayer As DatasetHandle
@@ -700,26 +700,26 @@ Partial Public Class CYVOVOOutRun
                     'close the datasets
                     apRetSrcLayer.ActiveLayer.Dispose()
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
@@ -727,8 +727,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             Dim sRecord As String
 
-            sRecord = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            sRecord = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -759,25 +759,25 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         'get the feature count for this layer
                         Dim iFeatCnt As Long = apInDataset.ActiveLayer.GetFeatureCount(1)
@@ -801,7 +801,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -811,13 +811,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'send this specific subset to the core processing function for processing
                 Dim apRetSrcLayer As DatasetHandle
@@ -826,26 +826,26 @@ Partial Public Class CYVOVOOutRun
                     'close the datasets
                     apRetSrcLayer.ActiveLayer.Dispose()
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
@@ -853,8 +853,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex1 As Exception
             Dim sRecord As String
 
-            sRecord = ex1.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            sRecord = ex1.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally
@@ -888,25 +888,25 @@ Partial Public Class CYVOVOOutRun
             Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
-                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+                sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
-            If DatasetKind.gsGetDatasourceTypeByDD(apInDataset) <> geomPOLYLINE Then
-                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.gLineMsg()
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, False)
+            If DatasetKind.GetGeometryType(apInDataset) <> geomPOLYLINE Then
+                sRecord = gERRORNOTTARGETGEOMETRY & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, False)
                 Return 1
             End If
 
             'check operation
             Dim bOKToCont As Boolean
-            LicenseChecker.LoadLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bReported As Boolean = LicenseChecker.RegisterFailure(gsFREEOPERATION)
+                Dim bReported As Boolean = LicenseChecker.ReportLicenseProblem(gsFREEOPERATION)
                 sUserErrMsg = gERRORFREEFUNCNOTAVAILABLE
                 bOKToCont = False
             Else
-                If Not LicenseState.IsUnrestricted(LicenseState.GetLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' sUserErrMsg is set before the branch, so a missing extension already carries
                     ' its message when bOKToCont turns False.
                     sUserErrMsg = gERRORNOEXTENSION
@@ -922,7 +922,7 @@ Partial Public Class CYVOVOOutRun
 
             'check output : better m.b. non-existant
             If bOKToCont Then
-                If DatasetHandle.gOutputDataExists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserErrMsg = gERROROUTDATASETEXISTS
                     bOKToCont = False
                 Else
@@ -932,13 +932,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'clean up the error messages file on disk if it exists
-            Dim bSynchOK As Boolean = EnvironmentSetup.ClearErrorMessages()
-            bSynchOK = EnvironmentSetup.ClearProblemFeatures()
+            Dim bSynchOK As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSynchOK = EnvironmentSetup.InitializeEnvironment()
 
             'send the status message to the log
             If bOKToCont = True Then
                 sRecord = gUSERSTATUSSTARTEDFNC
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 'send this specific subset to the core processing function for processing
                 Dim apRetSrcLayer As DatasetHandle
@@ -951,28 +951,28 @@ Partial Public Class CYVOVOOutRun
                     ' The layer goes before its dataset, since an OGR layer belongs to its data
                     ' source.
                     apRetSrcLayer.Dataset.Dispose()
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sRecord = gUSERSTATUSENDEDFNC
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
                     Return 0
                 Else
-                    GeneralConstants.gWriteDDXLayerRec(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sLogFName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sRecord = gERRORFAILED & sUserErrMsg
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                    GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                     sRecord = gSBLANKSTRING
-                    GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                    GeneralConstants.WriteToLogFile(sRecord)
 
                     Return 1
                 End If
             Else
                 sRecord = gERRORFAILED & sUserErrMsg
-                GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+                GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
                 sRecord = gSBLANKSTRING
-                GeneralConstants.gWriteRunstreamLogRec(sRecord)
+                GeneralConstants.WriteToLogFile(sRecord)
 
                 Return 1
             End If
@@ -980,10 +980,10 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             Dim sRecord As String
 
-            ' Any exception returns 1 with only its message and gLineMsg logged. No DDX record is
+            ' Any exception returns 1 with only its message and GetNewLine logged. No DDX record is
             ' written on this path.
-            sRecord = ex.Message & NativeMethods.gLineMsg()
-            GeneralConstants.gWriteRunstreamLogRec(sRecord, sLogFName, True)
+            sRecord = ex.Message & NativeMethods.GetNewLine()
+            GeneralConstants.WriteToLogFile(sRecord, sLogFName, True)
 
             Return 1
         Finally

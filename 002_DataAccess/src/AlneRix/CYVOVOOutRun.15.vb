@@ -57,35 +57,35 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     ' Opening and type failures return before licensing runs. They write no
-                    ' LogOperation record and no cProcDone line, and the native error text is
+                    ' WriteTransactionLogEntry record and no cProcDone line, and the native error text is
                     ' appended to explain why the dataset could not be read.
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
                 ' Only line layers are accepted. Any other layer type is refused before any
                 ' licensing or output checks run.
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
                     ' Reached when the weighted sum 2 * CountBuffer(5) + CountBuffer(2) +
                     ' CountBuffer(9) is not exactly 10. For example, counts 3, 2 and 2 give 6 + 2
                     ' + 2 = 10 and take the Else branch. The run is refused here whatever
-                    ' CheckExtNetwork returns, because bContinue stays False.
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    ' ReportLicenseProblem returns, because bContinue stays False.
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
@@ -93,7 +93,7 @@ Namespace AlneRix
                     ' at most 100 features. For example, 100 features pass and 101 are refused
                     ' with cFeatureLimitExceeded. The count is only taken on this path, so runs
                     ' with a valid network never request it.
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         If LicenseState.HasExtension Then
                             lFeatCount = pInTL.ActiveLayer.GetFeatureCount(1)
                             If lFeatCount > 100 Then
@@ -117,9 +117,7 @@ Namespace AlneRix
                 ' existing output is never overwritten; the task fails and the caller must remove
                 ' the file first.
                 If bContinue Then
-                    ' Existence is judged through cDefaultDriver, so the name is tested as a
-                    ' dataset of the default driver's format.
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -127,14 +125,14 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     ' cOpStarted is logged only after every check has passed, so it marks runs
                     ' that actually reached the operation.
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' The flip receives the opened input handle and the output name. The output
                     ' must not exist yet, which was checked above.
                     Dim pOutTL As DatasetHandle = DistanceSelectors.FlipPolylinesZ(pInTL, sOutFName, bDownSlope)
@@ -149,29 +147,29 @@ Namespace AlneRix
 
                         ' CStr(True) records the outcome as the text "True"; the failure path
                         ' records "False".
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        ' The operation produced no dataset. This is recorded through LogOperation
+                        ' The operation produced no dataset. This is recorded through WriteTransactionLogEntry
                         ' with "False", the counterpart of "True" on the success path.
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
-                    ' A licensing or existence refusal writes no LogOperation record. Only a run
+                    ' A licensing or existence refusal writes no WriteTransactionLogEntry record. Only a run
                     ' that reached the operation is recorded, on success or failure.
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
@@ -180,8 +178,8 @@ Namespace AlneRix
                 ' Any exception returns 1. The native error text is appended so that a failure
                 ' raised inside the native library carries its own message alongside the managed
                 ' one.
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -212,26 +210,26 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
@@ -239,7 +237,7 @@ Namespace AlneRix
                     ' network id with the extension present still runs here, and no feature limit
                     ' is applied. sErrDescription is set first so that cNetworkNotInit is already
                     ' in place when the extension is missing.
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         sErrDescription = cNetworkNotInit
                         If LicenseState.HasExtension Then
                             bContinue = True
@@ -253,7 +251,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -261,12 +259,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' The same routine serves DensifyPolylines. Only the last argument differs:
                     ' True here with the generalize tolerance, False there with the densify
                     ' tolerance.
@@ -277,32 +275,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -333,32 +331,32 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
                     ' As in GeneralizePolylines, an invalid network id with the extension present
                     ' runs with no feature limit.
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         sErrDescription = cNetworkNotInit
                         If LicenseState.HasExtension Then
                             bContinue = True
@@ -372,7 +370,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -380,12 +378,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' The last argument is False where GeneralizePolylines passes True; dDensTol
                     ' travels in the same position as dGenTol.
                     Dim pOutTL As DatasetHandle = DistanceSelectors.GenerDensifyPolylinesSmoothBZ(pInTL, sOutFName, dDensTol, False)
@@ -395,32 +393,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -454,16 +452,16 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
@@ -472,20 +470,20 @@ Namespace AlneRix
                 ' example, 1 or 21 become 3, while 2 and 20 are kept.
                 If iSmoothness < 2 Or iSmoothness > 20 Then
                     sMsg = cInvalidParamValue
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     iSmoothness = 3
                 End If
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         If LicenseState.HasExtension Then
                             lFeatCount = pInTL.ActiveLayer.GetFeatureCount(1)
                             If lFeatCount > 100 Then
@@ -505,7 +503,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -513,12 +511,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' Bezier has no second shape parameter, so iSmoothness fills both slots that
                     ' SmoothBSpline fills with smoothness and freedom and SmoothTSpline fills with
                     ' smoothness and tension.
@@ -531,32 +529,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -592,16 +590,16 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
@@ -609,7 +607,7 @@ Namespace AlneRix
                 ' SmoothBezier.
                 If iSmoothness < 2 Or iSmoothness > 20 Then
                     sMsg = cInvalidParamValue
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     iSmoothness = 3
                 End If
                 ' Out-of-range freedom is logged and replaced with 5, and the accepted range is 3
@@ -617,21 +615,21 @@ Namespace AlneRix
                 ' smoothness check, so both substitutions can happen in one call.
                 If iFreedom < 3 Or iFreedom > 10 Then
                     sMsg = cInvalidFreedomValue
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     iFreedom = 5
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         If LicenseState.HasExtension Then
                             lFeatCount = pInTL.ActiveLayer.GetFeatureCount(1)
                             If lFeatCount > 100 Then
@@ -651,7 +649,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -659,12 +657,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' The argument order is smoothness and then freedom, matching the slots
                     ' SmoothBezier fills with iSmoothness twice. dDensify and dGeneralize default
                     ' to 0 when omitted and are passed on as given.
@@ -677,32 +675,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -737,16 +735,16 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
@@ -754,28 +752,28 @@ Namespace AlneRix
                 ' SmoothBezier.
                 If iSmoothness < 2 Or iSmoothness > 20 Then
                     sMsg = cInvalidParamValue
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     iSmoothness = 3
                 End If
                 ' Out-of-range tension is logged and replaced with 10, and the accepted range is 1
                 ' to 100 inclusive. For example, 0 or 101 become 10.
                 If iTension < 1 Or iTension > 100 Then
                     sMsg = cInvalidTensionValue
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     iTension = 10
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         If LicenseState.HasExtension Then
                             lFeatCount = pInTL.ActiveLayer.GetFeatureCount(1)
                             If lFeatCount > 100 Then
@@ -795,7 +793,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -803,12 +801,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' The argument order is smoothness and then tension. dDensify and dGeneralize
                     ' default to 0 when omitted and are passed on as given.
                     Dim pOutTL As DatasetHandle = DistanceSelectors.InterpolatePolylinesZ(pInTL, sOutFName, cGeomSmoothedByTension, _
@@ -819,32 +817,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -880,30 +878,30 @@ Namespace AlneRix
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
-                If (DatasetKind.GetLayerType(pInTL) <> cTopolayerTypeLine) Then
-                    sMsg = cTopolayerNotLine + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                If (DatasetKind.GetDatasetType(pInTL) <> cTopolayerTypeLine) Then
+                    sMsg = cTopolayerNotLine + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         If LicenseState.HasExtension Then
                             lFeatCount = pInTL.ActiveLayer.GetFeatureCount(1)
                             If lFeatCount > 100 Then
@@ -923,7 +921,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -931,12 +929,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' sDuplFName and sSortField are handed to the merge exactly as the caller gave
                     ' them, including their empty defaults. Only sOutFName is tested for existence
                     ' here, not sDuplFName.
@@ -947,32 +945,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 
@@ -1001,26 +999,26 @@ Namespace AlneRix
 
             Try
 
-                Dim pInTL As DatasetHandle = DatasetHandle.GetTopolayer(sInDatasetName, "")
+                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
-                    sMsg = cTopolayerNotInit + NativeMethods.GetErrorText()
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, False)
+                    sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
                     Return 1
                 End If
 
 
                 'CHECK FOR ETGWA 
-                LicenseChecker.CheckForETGWA()
+                LicenseChecker.RefreshLicense()
 
                 'CHECK THE NETWORK
                 If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) <> 10) Then
-                    bRes = LicenseChecker.CheckExtNetwork(cModKeyRun)
+                    bRes = LicenseChecker.ReportLicenseProblem(cModKeyRun)
                     sErrDescription = cArcPartSInvalid
                     bContinue = False
                 Else
                     ' As in GeneralizePolylines, an invalid network id with the extension present
                     ' runs with no feature limit.
-                    If Not LicenseState.IsNetworkValid(LicenseState.GetNetworkId()) Then
+                    If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                         sErrDescription = cNetworkNotInit
                         If LicenseState.HasExtension Then
                             bContinue = True
@@ -1034,7 +1032,7 @@ Namespace AlneRix
 
 
                 If bContinue Then
-                    If DatasetHandle.Exists(sOutFName, cDefaultDriver) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrDescription = cFileAlreadyExists
                         bContinue = False
                     Else
@@ -1042,12 +1040,12 @@ Namespace AlneRix
                     End If
                 End If
 
-                bOK = EnvironmentSetup.CheckOptionalModulesETGWA()
-                bOK = EnvironmentSetup.CheckAdvancedLicense()
+                bOK = EnvironmentSetup.InitializeEnvironment()
+                bOK = EnvironmentSetup.InitializeEnvironment()
 
                 If bContinue Then
                     sMsg = cOpStarted
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     ' cGeomFixM and cNetZMShpFolder are passed through unchanged; the input handle
                     ' is passed as opened.
                     Dim pOutTL As DatasetHandle = StateCopyModule.Convert3DTo2DShape(pInTL, sOutFName, cGeomFixM, cNetZMShpFolder)
@@ -1057,32 +1055,32 @@ Namespace AlneRix
                         pOutTL.ActiveLayer.Dispose()
                         pOutTL.Dataset.Dispose()
 
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(True), "", "")
                         sMsg = cOpOK
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 0
                     Else
-                        GeneralConstants.LogOperation(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sBeginLine, sInDatasetName, sOutFName, CStr(False), "", "")
                         sMsg = "Error: " + sErrDescription
-                        bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                         sMsg = cProcDone
-                        bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                        bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                         Return 1
                     End If
                 Else
                     sMsg = "Error: " + sErrDescription
-                    bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                     sMsg = cProcDone
-                    bRes = GeneralConstants.LogMessage(sMsg, "", False)
+                    bRes = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
 
 
             Catch ex As Exception
-                sMsg = ex.Message + NativeMethods.GetErrorText()
-                bRes = GeneralConstants.LogMessage(sMsg, sBeginLine, True)
+                sMsg = ex.Message + NativeMethods.GetLastErrorMessage()
+                bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
 

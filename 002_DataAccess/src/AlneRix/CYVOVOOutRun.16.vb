@@ -37,32 +37,32 @@ Partial Public Class CYVOVOOutRun
 			' A missing or unopenable input returns 1 before the licence is loaded. No licence
 			' dialog appears and nothing is written to the command log for it.
 			If ipInDst Is Nothing Then
-				sMsg = LOC_GEN036 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 			' Any other geometry type is rejected here, before any licence check or output file is
 			' touched.
 			If DatasetKind.GetDatasetType(ipInDst) <> GEO_MULTIPOINTS Then ' Only accept multipoints
-				sMsg = LOC_GEN052 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN052 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 
 			' Check whether the tool is licensed
-			Call LicenseChecker.ETChkLoadLicense()
+			Call LicenseChecker.RefreshLicense()
 			' VB evaluates the arithmetic before the "=", so the whole weighted sum is compared
 			' with 10. For example, counts of 3, 2 and 2 give 2*3+2+2 = 10 and pass. Counts of 3,
 			' 2 and 3 give 11, which shows the licence error and ends the run with the general
 			' failure message.
 			If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-				Call LicenseChecker.ShowLicenseError("")
+				Call LicenseChecker.ReportLicenseProblem("")
 				sErrMsg = ""
 				bCanUseSHP = False
 			Else
 				' A tool that is not enabled by its own mask can still run when an extension is
 				' present. Without one, the run ends in LOC_GEN004 and no conversion is attempted.
-				If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+				If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
 					sErrMsg = ""
 					If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
 				Else
@@ -73,7 +73,7 @@ Partial Public Class CYVOVOOutRun
 			If bCanUseSHP Then
 				' An output name that carries a coordinate system is refused rather than applied.
 				' Such a name always ends in LOC_GEN004, even when the licence check passed.
-				If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+				If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
 					sErrMsg = ""
 					bCanUseSHP = False
 				Else
@@ -83,11 +83,11 @@ Partial Public Class CYVOVOOutRun
 
 			' Both calls run on every path that reaches this point, whether or not the output is
 			' allowed.
-			Call EnvironmentSetup.DatasetHasZ()
-			Call EnvironmentSetup.DatasetHasM()
+			Call EnvironmentSetup.InitializeEnvironment()
+			Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ipOutDst = GeometryConverter.MultipointsToPolylines(ipInDst, sOutFName, GEO_ESRI_SHAPEFILE, bKeepZ, bKeepM)
                 If ipOutDst IsNot Nothing Then
                     ' In GDAL/OGR a layer belongs to its dataset, so the layer is released first.
@@ -96,33 +96,33 @@ Partial Public Class CYVOVOOutRun
                     ' logged as done.
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     ' LOC_GEN002 is logged with an empty procedure name on every outcome after the
                     ' checks, success or failure. It therefore closes the log of each completed
                     ' run.
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -151,28 +151,28 @@ Partial Public Class CYVOVOOutRun
         Try
 			ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ipInDst Is Nothing Then
-                sMsg = LOC_GEN036 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
             ' Only polylines are accepted. Any other type returns 1 with LOC_GEN053 before the
             ' licence is loaded.
             If DatasetKind.GetDatasetType(ipInDst) <> GEO_POLYLINES Then ' Only accept polylines
-                sMsg = LOC_GEN053 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN053 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
 
             ' Check whether the tool is licensed
-            Call LicenseChecker.ETChkLoadLicense()
+            Call LicenseChecker.RefreshLicense()
             ' Same licence sum as the other converters: the weighted total must be exactly 10 or
             ' the licence error is shown.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Call LicenseChecker.ShowLicenseError("")
+                Call LicenseChecker.ReportLicenseProblem("")
                 sErrMsg = ""
                 bCanUseSHP = False
             Else
-                If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = ""
                     If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
                 Else
@@ -181,7 +181,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCanUseSHP Then
-                If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+                If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
                     sErrMsg = ""
                     bCanUseSHP = False
                 Else
@@ -189,40 +189,40 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Call EnvironmentSetup.DatasetHasZ()
-            Call EnvironmentSetup.DatasetHasM()
+            Call EnvironmentSetup.InitializeEnvironment()
+            Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' Unlike MultipointsToPolylines, no output format constant is passed here.
                 ipOutDst = GeometryConverter.PolylinesToMultipoints(ipInDst, sOutFName, bKeepZ, bKeepM)
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
 		Finally
 
@@ -257,26 +257,26 @@ Partial Public Class CYVOVOOutRun
 
             ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ipInDst Is Nothing Then
-                sMsg = LOC_GEN036 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
             ' Only points are accepted. Any other type returns 1 with LOC_GEN001.
             If DatasetKind.GetDatasetType(ipInDst) <> GEO_POINTS Then ' Only accept points
-                sMsg = LOC_GEN001 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN001 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
 
 
-            Call LicenseChecker.ETChkLoadLicense()
+            Call LicenseChecker.RefreshLicense()
             ' Licence sum must total exactly 10; see MultipointsToPolylines for a worked example.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Call LicenseChecker.ShowLicenseError("")
+                Call LicenseChecker.ReportLicenseProblem("")
                 sErrMsg = ""
                 bCanUseSHP = False
             Else
-                If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = ""
                     If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
                 Else
@@ -285,7 +285,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCanUseSHP Then
-                If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+                If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
                     sErrMsg = ""
                     bCanUseSHP = False
                 Else
@@ -293,11 +293,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Call EnvironmentSetup.DatasetHasZ()
-            Call EnvironmentSetup.DatasetHasM()
+            Call EnvironmentSetup.InitializeEnvironment()
+            Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' PointsToLines also serves PointsToPolygons and PointsToMultipoints, which differ
                 ' only in the geometry constant. A change to its parameters affects all three
                 ' methods.
@@ -305,30 +305,30 @@ Partial Public Class CYVOVOOutRun
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -363,25 +363,25 @@ Partial Public Class CYVOVOOutRun
 
             ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ipInDst Is Nothing Then
-                sMsg = LOC_GEN036 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
             If DatasetKind.GetDatasetType(ipInDst) <> GEO_POINTS Then ' Only accept points
-                sMsg = LOC_GEN001 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN001 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
 
 
-            Call LicenseChecker.ETChkLoadLicense()
+            Call LicenseChecker.RefreshLicense()
             ' Licence sum must total exactly 10, as in the other converters.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Call LicenseChecker.ShowLicenseError("")
+                Call LicenseChecker.ReportLicenseProblem("")
                 sErrMsg = ""
                 bCanUseSHP = False
             Else
-                If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = ""
                     If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
                 Else
@@ -390,7 +390,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCanUseSHP Then
-                If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+                If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
                     sErrMsg = ""
                     bCanUseSHP = False
                 Else
@@ -398,40 +398,40 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Call EnvironmentSetup.DatasetHasZ()
-            Call EnvironmentSetup.DatasetHasM()
+            Call EnvironmentSetup.InitializeEnvironment()
+            Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' GEO_POLYGONS selects polygon output from the shared points converter.
                 ipOutDst = GeometryConverter.PointsToLines(ipInDst, sOutFName, sIdField, sOrderField, GEO_POLYGONS, sZFieldName, sMFieldName, sLinkField)
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -462,25 +462,25 @@ Partial Public Class CYVOVOOutRun
 
             ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ipInDst Is Nothing Then
-                sMsg = LOC_GEN036 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
             If DatasetKind.GetDatasetType(ipInDst) <> GEO_POINTS Then ' Only accept points
-                sMsg = LOC_GEN001 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN001 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
 
 
-            Call LicenseChecker.ETChkLoadLicense()
+            Call LicenseChecker.RefreshLicense()
             ' Licence sum must total exactly 10, as in the other converters.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Call LicenseChecker.ShowLicenseError("")
+                Call LicenseChecker.ReportLicenseProblem("")
                 sErrMsg = ""
                 bCanUseSHP = False
             Else
-                If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = ""
                     If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
                 Else
@@ -489,7 +489,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCanUseSHP Then
-                If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+                If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
                     sErrMsg = ""
                     bCanUseSHP = False
                 Else
@@ -497,40 +497,40 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Call EnvironmentSetup.DatasetHasZ()
-            Call EnvironmentSetup.DatasetHasM()
+            Call EnvironmentSetup.InitializeEnvironment()
+            Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' GEO_MULTIPOINTS selects multipoint output from the shared points converter.
                 ipOutDst = GeometryConverter.PointsToLines(ipInDst, sOutFName, sIdField, sOrderField, GEO_MULTIPOINTS, sZFieldName, sMFieldName, sLinkField)
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -559,24 +559,24 @@ Partial Public Class CYVOVOOutRun
 			sErrMsg = String.Empty
 			ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
 			If ipInDst Is Nothing Then
-				sMsg = LOC_GEN036 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 			If DatasetKind.GetDatasetType(ipInDst) <> GEO_MULTIPOINTS Then ' Only accept multipoints
-				sMsg = LOC_GEN052 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN052 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 
-			Call LicenseChecker.ETChkLoadLicense()
+			Call LicenseChecker.RefreshLicense()
 			' Licence sum must total exactly 10, as in the other converters.
 			If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-				Call LicenseChecker.ShowLicenseError("")
+				Call LicenseChecker.ReportLicenseProblem("")
 				sErrMsg = ""
 				bCanUseSHP = False
 			Else
-				If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+				If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
 					sErrMsg = ""
 					If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
 				Else
@@ -586,7 +586,7 @@ Partial Public Class CYVOVOOutRun
 
 
 			If bCanUseSHP Then
-				If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+				If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
 					sErrMsg = ""
 					bCanUseSHP = False
 				Else
@@ -594,41 +594,41 @@ Partial Public Class CYVOVOOutRun
 				End If
 			End If
 
-			Call EnvironmentSetup.DatasetHasZ()
-			Call EnvironmentSetup.DatasetHasM()
+			Call EnvironmentSetup.InitializeEnvironment()
+			Call EnvironmentSetup.InitializeEnvironment()
 			If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' bKeepZ and bKeepM are passed straight through. Both default to False, so Z and M
                 ' are dropped unless the caller asks for them.
                 ipOutDst = GeometryConverter.MultipointsToPoints(ipInDst, sOutFName, bKeepZ, bKeepM)
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -664,13 +664,13 @@ Partial Public Class CYVOVOOutRun
 
 			ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
 			If ipInDst Is Nothing Then
-				sMsg = LOC_GEN036 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 			If DatasetKind.GetDatasetType(ipInDst) <> GEO_POLYLINES Then ' Only accept polylines
-				sMsg = LOC_GEN053 & NativeMethods.NewLine()
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+				sMsg = LOC_GEN053 & NativeMethods.GetNewLine()
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
 				Return 1
 			End If
 
@@ -679,19 +679,19 @@ Partial Public Class CYVOVOOutRun
 			' the Catch turns that into 1.
 			If Not (sOption.ToUpper = TorvaRiaWareTypes.PLPT_OPT_VERTEX.ToUpper Or sOption.ToUpper = TorvaRiaWareTypes.PLPT_OPT_DN.ToUpper Or sOption.ToUpper = TorvaRiaWareTypes.PLPT_OPT_EVERY.ToUpper) Then
 				sMsg = LOC_GEN050
-				Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+				Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
 				Return 1
 			End If
 
 
-			Call LicenseChecker.ETChkLoadLicense()
+			Call LicenseChecker.RefreshLicense()
 			' Licence sum must total exactly 10, as in the other converters.
 			If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-				Call LicenseChecker.ShowLicenseError("")
+				Call LicenseChecker.ReportLicenseProblem("")
 				sErrMsg = ""
 				bCanUseSHP = False
 			Else
-				If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+				If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
 					sErrMsg = ""
 					If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
 				Else
@@ -700,7 +700,7 @@ Partial Public Class CYVOVOOutRun
 			End If
 
 			If bCanUseSHP Then
-				If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+				If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
 					sErrMsg = ""
 					bCanUseSHP = False
 				Else
@@ -708,11 +708,11 @@ Partial Public Class CYVOVOOutRun
 				End If
 			End If
 
-			Call EnvironmentSetup.DatasetHasZ()
-			Call EnvironmentSetup.DatasetHasM()
+			Call EnvironmentSetup.InitializeEnvironment()
+			Call EnvironmentSetup.InitializeEnvironment()
 			If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' Argument order differs from the method's own parameter order: bRemoveDuplicates
                 ' comes before bPosition and bAngle here. Keep the two lists matched by position
                 ' when either one changes.
@@ -720,31 +720,31 @@ Partial Public Class CYVOVOOutRun
                 If ipOutDst IsNot Nothing Then
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
 
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 
@@ -778,26 +778,26 @@ Partial Public Class CYVOVOOutRun
             sErrMsg = String.Empty
             ipInDst = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ipInDst Is Nothing Then
-                sMsg = LOC_GEN036 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN036 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
             ' Or does not short-circuit, so GetDatasetType is evaluated twice. Any type other than
             ' polylines or polygons returns 1 with LOC_GEN064.
             If Not (DatasetKind.GetDatasetType(ipInDst) = GEO_POLYLINES Or DatasetKind.GetDatasetType(ipInDst) = GEO_POLYGONS) Then ' Only accept polylines or polygons
-                sMsg = LOC_GEN064 & NativeMethods.NewLine()
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, False)
+                sMsg = LOC_GEN064 & NativeMethods.GetNewLine()
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, False)
                 Return 1
             End If
 
-            Call LicenseChecker.ETChkLoadLicense()
+            Call LicenseChecker.RefreshLicense()
             ' Licence sum must total exactly 10, as in the other converters.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Call LicenseChecker.ShowLicenseError("")
+                Call LicenseChecker.ReportLicenseProblem("")
                 sErrMsg = ""
                 bCanUseSHP = False
             Else
-                If Not LicenseState.IsToolEnabled(LicenseState.GetToolMask()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sErrMsg = ""
                     If LicenseState.HasExtension Then bCanUseSHP = True Else bCanUseSHP = False
                 Else
@@ -807,7 +807,7 @@ Partial Public Class CYVOVOOutRun
 
 
             If bCanUseSHP Then
-                If DatasetHandle.ETNameHasCS(sOutFName) Then ' DON'T use coordinate system
+                If DatasetHandle.OutputExists(sOutFName) Then ' DON'T use coordinate system
                     sErrMsg = ""
                     bCanUseSHP = False
                 Else
@@ -815,11 +815,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Call EnvironmentSetup.DatasetHasZ()
-            Call EnvironmentSetup.DatasetHasM()
+            Call EnvironmentSetup.InitializeEnvironment()
+            Call EnvironmentSetup.InitializeEnvironment()
             If bCanUseSHP Then
                 sMsg = LOC_GEN037
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 ' Output is always requested as an ESRI shapefile. The False and empty-string
                 ' arguments are passed as fixed values on every call.
                 ipOutDst = StateCopyModule.ExplodeMultipart(ipInDst, sOutFName, GEO_ESRI_SHAPEFILE, False, "")
@@ -828,32 +828,32 @@ Partial Public Class CYVOVOOutRun
                     ' MultipointsToPolylines.
                     ipOutDst.ActiveLayer.Dispose()
                     ipOutDst.Dataset.Dispose()
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, True, "", "")
                     sMsg = LOC_GEN045
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 0
                 Else
                     ' A converter that returns Nothing is logged as a failed command, unlike a run
                     ' stopped by the licence or name check.
-                    GeneralConstants.LogCommand(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sPROC_NAME, sInDatasetName, sOutFName, False, "", "")
                     sMsg = LOC_GEN004 & sErrMsg
-                    Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                    Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                     sMsg = LOC_GEN002
-                    Call GeneralConstants.LogETMsg(sMsg, "", False)
+                    Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                     lRet = 1
                 End If
             Else
                 sMsg = LOC_GEN004 & sErrMsg
-                Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+                Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
                 sMsg = LOC_GEN002
-                Call GeneralConstants.LogETMsg(sMsg, "", False)
+                Call GeneralConstants.WriteToLogFile(sMsg, "", False)
                 lRet = 1
             End If
         Catch ex As Exception
-            sMsg = ex.Message & NativeMethods.NewLine()
-            Call GeneralConstants.LogETMsg(sMsg, sPROC_NAME, True)
+            sMsg = ex.Message & NativeMethods.GetNewLine()
+            Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
 

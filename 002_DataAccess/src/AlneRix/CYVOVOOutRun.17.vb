@@ -26,19 +26,19 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             Dim bLicenseOk As Boolean
 
             ' Any result other than 10 from this sum refuses the run: bLicenseOk is set to False,
             ' and the final branch logs sLicMsg after "ERROR: " and returns 1.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
@@ -46,7 +46,7 @@ Partial Public Class CYVOVOOutRun
                 ' Without a fixed licence for this machine code, the extension alone lets the run
                 ' go ahead. sLicMsg keeps "Fixed license not found." in that case, and it is the
                 ' text logged if the conversion later returns Nothing.
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sLicMsg = "Fixed license not found."
                     If LicenseState.HasExtension Then
                         bLicenseOk = True
@@ -61,7 +61,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -70,11 +70,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 Dim pOutDS As DatasetHandle = GeometryConverter.ConvertToShapeZ(pFC, sOutFName, sZFieldName, bM)
@@ -85,28 +85,28 @@ Partial Public Class CYVOVOOutRun
                     pOutDS.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
                     ' An empty message with an empty function name ends each run's log entries, on
                     ' both success and failure.
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
             ' Every exception becomes return code 1. The last native error text is appended to the
             ' managed message so the log keeps both.
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try
@@ -136,27 +136,27 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Geometry type check
             If DatasetKind.GetGeometryType(pFC) <> "Point" Then
-                GeneralConstants.WriteToProcLog("Input dataset must be a point dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Input dataset must be a point dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
             Else
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sLicMsg = "Fixed license not found."
                     If LicenseState.HasExtension Then
                         bLicenseOk = True
@@ -171,7 +171,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -180,11 +180,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 Dim pOutFC As DatasetHandle = GeometryConverter.ConvertPointsToZM(pFC, sOutFName, "", sZFieldName, sMFieldName)
@@ -194,24 +194,24 @@ Partial Public Class CYVOVOOutRun
                     pOutFC.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try
@@ -237,27 +237,27 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Geometry type check
             If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
-                GeneralConstants.WriteToProcLog("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
             Else
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sLicMsg = "Fixed license not found."
                     If LicenseState.HasExtension Then
                         bLicenseOk = True
@@ -272,7 +272,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -281,11 +281,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 Dim pOutFC As DatasetHandle = GeometryConverter.ConvertPolygonsToPolylines(pFC, sOutFName, bKeepZ, bKeepM)
@@ -296,24 +296,24 @@ Partial Public Class CYVOVOOutRun
                     pOutFC.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try
@@ -344,21 +344,21 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Geometry type check
             If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
-                GeneralConstants.WriteToProcLog("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             ' The output name is checked here, before the licence step. A bad name returns 1 with
             ' its own log text, no "ERROR:" prefix and no closing empty entry. The check inside
             ' the licence block then sees a name that has already passed.
-            If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
-                GeneralConstants.WriteToProcLog("Invalid output dataset name." & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+            If DatasetHandle.OutputExists(sOutFName) Then
+                GeneralConstants.WriteToLogFile("Invalid output dataset name." & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
@@ -370,7 +370,7 @@ Partial Public Class CYVOVOOutRun
                 sOption.ToUpper = "Interior Vertices".ToUpper Or
                 sOption.ToUpper = "All Vertices".ToUpper Then
             Else
-                GeneralConstants.WriteToProcLog("Invalid polygon-to-point conversion option.  Options are: " & vbCrLf &
+                GeneralConstants.WriteToLogFile("Invalid polygon-to-point conversion option.  Options are: " & vbCrLf &
                     "Centroids" & vbCrLf &
                     "Exterior Vertices" & vbCrLf &
                     "Interior Vertices" & vbCrLf &
@@ -379,17 +379,17 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             Dim bLicenseOk As Boolean
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
             Else
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sLicMsg = "Fixed license not found."
                     If LicenseState.HasExtension Then
                         bLicenseOk = True
@@ -404,7 +404,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -413,11 +413,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 Dim pOutFC As DatasetHandle = GeometryConverter.ConvertPolygonsToPoints(pFC, sOutFName, sOption, bRemoveDuplicates, sProcLogPath, sResultFileName, bPosition, bKeepZ, bKeepM)
@@ -427,24 +427,24 @@ Partial Public Class CYVOVOOutRun
                     pOutFC.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try
@@ -474,27 +474,27 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Geometry type check
-            If DatasetKind.GetGeometryType(pFC) <> "Polyline" Then
-                GeneralConstants.WriteToProcLog("Input dataset must be a polyline dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+            If DatasetKind.GetGeometryType(pFC) <> "LineString" Then
+                GeneralConstants.WriteToLogFile("Input dataset must be a polyline dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
             Else
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sLicMsg = "Fixed license not found."
                     If LicenseState.HasExtension Then
                         bLicenseOk = True
@@ -509,7 +509,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -518,11 +518,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 Dim pOutFC As DatasetHandle = GeometryConverter.ConvertPolylinesToPolygons(pFC, sOutFName, bUsePolylineChains, bForceClosure, dTol)
@@ -533,24 +533,24 @@ Partial Public Class CYVOVOOutRun
                     pOutFC.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try
@@ -655,7 +655,7 @@ Partial Public Class CYVOVOOutRun
     ''' </summary>
     Public Function WriteLogEntry(ByVal sMessage As String, ByVal sFunction As String) As Integer
         Try
-            GeneralConstants.WriteToProcLog(sMessage, sFunction, False)
+            GeneralConstants.WriteToLogFile(sMessage, sFunction, False)
             Return 0
         Catch oEx As Exception
             Return 1
@@ -672,15 +672,15 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim bFolderChangedOk As Boolean
-            If FileSystemHelper.Computer.FileSystem.DirectoryExists(sPath) Then
-                Dim info As DirectoryInfo = FileSystemHelper.Computer.FileSystem.GetDirectoryInfo(sPath)
+            If My.Computer.FileSystem.DirectoryExists(sPath) Then
+                Dim info As DirectoryInfo = My.Computer.FileSystem.GetDirectoryInfo(sPath)
                 ' The attribute mask is tested bit by bit, so a folder with other attributes
                 ' besides ReadOnly still counts as read-only.
                 If (CInt(info.Attributes) And FileAttributes.ReadOnly) > 0 Then
                     Dim msgReadOnly As MsgBoxResult = MsgBox("Temp folder you specified is read-only.  Please specify a different temp folder.")
                     bFolderChangedOk = FolderValidator.RestoreDefaultFolder()
                 Else
-                    bFolderChangedOk = FolderValidator.ChangeFolder("TempProjFolder", sPath)
+                    bFolderChangedOk = FolderValidator.ChangeFolder("TempPath", sPath)
                 End If
             Else
                 Dim msgNonExistent As MsgBoxResult = MsgBox("Specified temp folder cannot be accessed or does not exist.  Please specify a different temp folder (in read-write mode).")
@@ -704,7 +704,7 @@ Partial Public Class CYVOVOOutRun
     ''' </summary>
     Public Function IsLicensed() As Integer
         Try
-            If LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+            If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 Return 0
             Else
                 Return 1
@@ -819,13 +819,13 @@ Partial Public Class CYVOVOOutRun
             'Dataset check
             Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
-                GeneralConstants.WriteToProcLog("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
             'Geometry type check
             If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
-                GeneralConstants.WriteToProcLog("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
+                GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
 
@@ -833,16 +833,16 @@ Partial Public Class CYVOVOOutRun
             Dim sCriterion As String = "Area"
 
             'Tool logic
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
 
             'Check license limits, if any
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bIsLicensed As Boolean = LicenseChecker.IsProductLicensed("VelriVan ETL Tools")
+                Dim bIsLicensed As Boolean = LicenseChecker.ReportLicenseProblem("VelriVan ETL Tools")
                 sLicMsg = "OK Advanced"
                 bLicenseOk = False
 
             Else
-                If Not LicenseState.HasFixedLicense(LicenseState.GetMachineCode()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Passing 1 as the force flag makes OGR count the features by reading the
                         ' layer when the driver has no stored count. On large inputs this can be
@@ -869,7 +869,7 @@ Partial Public Class CYVOVOOutRun
             'Output check
             If bLicenseOk Then
                 'Check output name
-                If DatasetHandle.IsInvalidName(sOutFName, "FeatureClass") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sLicMsg = "Invalid output dataset name."
                     bLicenseOk = False
                 Else
@@ -878,27 +878,27 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check memory handling
-            Dim bSetup As Boolean = EnvironmentSetup.SetupMemoryHandling()
-            bSetup = EnvironmentSetup.SetupProgressDialog()
+            Dim bSetup As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bSetup = EnvironmentSetup.InitializeEnvironment()
 
             If bLicenseOk Then
-                GeneralConstants.WriteToProcLog("Creating output dataset...", sFunctionName, True)
+                GeneralConstants.WriteToLogFile("Creating output dataset...", sFunctionName, True)
 
                 'Exec function
                 If (sEliminationMethod = "SizeBased" _
                                 Or sEliminationMethod = "ReplaceByNeighbor" _
                                 Or sEliminationMethod = "AttributeBased") Then
                 Else
-                    ' This return and the two below skip SaveToProcLog and the closing empty log
+                    ' This return and the two below skip WriteTransactionLogEntry and the closing empty log
                     ' entry that the other outcomes write.
-                    GeneralConstants.WriteToProcLog("Invalid elimination method.", sFunctionName, False)
+                    GeneralConstants.WriteToLogFile("Invalid elimination method.", sFunctionName, False)
                     Return 1
                 End If
 
                 ' An empty expression is refused for every method. Nothing else about the
                 ' expression is checked here.
                 If sExpression = "" Then
-                    GeneralConstants.WriteToProcLog("Size criterion or filter expression is not valid.", sFunctionName, False)
+                    GeneralConstants.WriteToLogFile("Size criterion or filter expression is not valid.", sFunctionName, False)
                     Return 1
                 End If
 
@@ -906,7 +906,7 @@ Partial Public Class CYVOVOOutRun
                 ' sJoinField.
                 If sEliminationMethod = "AttributeBased" Then
                     If sJoinField = "" Then
-                        GeneralConstants.WriteToProcLog("Invalid join field.", sFunctionName, False)
+                        GeneralConstants.WriteToLogFile("Invalid join field.", sFunctionName, False)
                         Return 1
                     End If
                 End If
@@ -919,24 +919,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDS.Dataset.Dispose()
 
                     'Save in proc log
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToProcLog("Done.", sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile("Done.", sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.SaveToProcLog(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                    GeneralConstants.WriteToProcLog("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sFunctionName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.WriteToProcLog("ERROR: " & sLicMsg, sFunctionName, True)
-                GeneralConstants.WriteToProcLog("", "", False)
+                GeneralConstants.WriteToLogFile("ERROR: " & sLicMsg, sFunctionName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch oEx As Exception
-            GeneralConstants.WriteToProcLog(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
+            GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
         End Try

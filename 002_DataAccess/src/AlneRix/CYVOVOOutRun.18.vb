@@ -33,24 +33,24 @@ Namespace AlneRix
         Dim sErr As String = String.Empty
         ' Input failures return here, before the licence gate. Nothing is logged as an end of run
         ' and no metadata record is written.
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         ' Non-vector input is turned away before any licence state is read.
         If DatasetKind.OGRGetDatasetType(ogDSInVect) <> VECTOR_DATASET_TYPE Then
-          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
 
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         Dim ifeas As Boolean
         ' Only an exact total of 10 leads to the checks below. For example, counts of 3, 2 and 2
         ' give 2*3+2+2 = 10.
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -68,7 +68,7 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
@@ -77,7 +77,7 @@ Namespace AlneRix
         ' travels in sErr to the log below.
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -87,8 +87,8 @@ Namespace AlneRix
 
         ' Driver registration runs whether or not the run will go ahead. It always comes before
         ' the tool creates the output.
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
           Call GeneralConstants.WriteToLogFile(INF_RUNNINGTOOL, sFName, True)
@@ -139,14 +139,14 @@ Namespace AlneRix
             pogOutDS.Dataset.Dispose()
 
             ' The success flag is passed as the text "True" or "False" from CStr.
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             ' The end-of-run line is logged without a function name on every path that gets past
             ' input checks.
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             ' sErr is always empty here, since every step that sets it also sets ifeas to False.
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
@@ -160,7 +160,7 @@ Namespace AlneRix
         End If
       Catch ex As Exception
         ' The last GDAL/OGR error text is appended, because many failures surface only through it.
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -178,21 +178,21 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         If DatasetKind.OGRGetDatasetType(ogDSInVect) <> VECTOR_DATASET_TYPE Then
-          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
 
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         Dim ifeas As Boolean
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -210,7 +210,7 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
@@ -218,7 +218,7 @@ Namespace AlneRix
         If ifeas = True Then
           Dim sTmp As String = sOutFName
           ' An existing output stops the run, leaving the dataset untouched.
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -226,8 +226,8 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
           Call GeneralConstants.WriteToLogFile(INF_RUNNINGTOOL, sFName, True)
@@ -240,13 +240,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -258,7 +258,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -278,21 +278,21 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         If DatasetKind.OGRGetDatasetType(ogDSInVect) <> VECTOR_DATASET_TYPE Then
-          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
 
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         Dim ifeas As Boolean
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -310,14 +310,14 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
 
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -325,8 +325,8 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
           Call GeneralConstants.WriteToLogFile(INF_RUNNINGTOOL, sFName, True)
@@ -339,13 +339,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -357,7 +357,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -377,17 +377,17 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
 
         Dim ifeas As Boolean
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -405,14 +405,14 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
 
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -420,8 +420,8 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
           Call GeneralConstants.WriteToLogFile(INF_RUNNINGTOOL, sFName, True)
@@ -432,13 +432,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -450,7 +450,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -467,16 +467,16 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         Dim ifeas As Boolean
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -494,13 +494,13 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -508,8 +508,8 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
 
@@ -521,13 +521,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -539,7 +539,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -556,9 +556,9 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         ' An omitted tolerance arrives as 0 (Nothing for a Double), so it is replaced here just
@@ -567,10 +567,10 @@ Namespace AlneRix
         If dAreaTol <= 0 Then dAreaTol = 999999999999999.0
 
         Dim ifeas As Boolean
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -588,13 +588,13 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -602,8 +602,8 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
           Call GeneralConstants.WriteToLogFile(INF_RUNNINGTOOL, sFName, True)
@@ -613,13 +613,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -631,7 +631,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try
@@ -651,21 +651,21 @@ Namespace AlneRix
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.ogOpenDataset(sInDatasetName, "")
+        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
-          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
         If DatasetKind.OGRGetDatasetType(ogDSInVect) <> VECTOR_DATASET_TYPE Then
-          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorText(), sFName, False)
+          Call GeneralConstants.WriteToLogFile(ERR_VECTORDATASET & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
         End If
 
         Dim ifeas As Boolean
-        Call LicenseChecker.InitLicFeature()
+        Call LicenseChecker.RefreshLicense()
         If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
           'PuntosGratis - Puntos Pagados + Puntos CEE + Puntos de Red >= 0 (10)
-          If Not LicenseState.IsNoCheck(LicenseState.GetDoChecks()) Then
+          If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
             If LicenseState.HasExtension Then
               ' Poner aquí el control de nº de parcelas, ang de giro
               Dim lFeatureNo As Long = ogDSInVect.ActiveLayer.GetFeatureCount(1)
@@ -683,14 +683,14 @@ Namespace AlneRix
             ifeas = True
           End If
         Else
-          ifeas = LicenseChecker.CheckLicenseKey(K_BASIC_FEA_OGIS)
+          ifeas = LicenseChecker.ReportLicenseProblem(K_BASIC_FEA_OGIS)
           sErr = "No OGIS Basic Features"
           ifeas = False
         End If
 
         If ifeas = True Then
           Dim sTmp As String = sOutFName
-          If DatasetHandle.bDSExist(sTmp, OUT_FORMAT) Then
+          If DatasetHandle.OutputExists(sTmp) Then
             sErr = ERR_OUTDATASETEXIST
             ifeas = False
           Else
@@ -698,9 +698,9 @@ Namespace AlneRix
           End If
         End If
 
-        Dim bInit As Boolean = EnvironmentSetup.RegisterGdalDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
-        bInit = EnvironmentSetup.RegisterOgrDrivers()
+        Dim bInit As Boolean = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
+        bInit = EnvironmentSetup.InitializeEnvironment()
 
         If ifeas = True Then
 
@@ -712,13 +712,13 @@ Namespace AlneRix
             pogOutDS.ActiveLayer.Dispose()
             pogOutDS.Dataset.Dispose()
 
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(True), "", "")
             Call GeneralConstants.WriteToLogFile(INF_OPERAT_SUCCESS, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 0
 
           Else
-            Call GeneralConstants.CreateRegISOXML(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
+            Call GeneralConstants.WriteTransactionLogEntry(sFName, sInDatasetName, sOutFName, CStr(False), "", "")
             Call GeneralConstants.WriteToLogFile(ERR_EXECUTINGTOOL & sErr, sFName, True)
             Call GeneralConstants.WriteToLogFile(INF_SCS_NORMALEND, "", False)
             Return 1
@@ -730,7 +730,7 @@ Namespace AlneRix
           Return 1
         End If
       Catch ex As Exception
-        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorText(), sFName, True)
+        Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
       End Try

@@ -32,30 +32,30 @@ Partial Public Class CYVOVOOutRun
             ' This exit and the type check return before the start message, so they write no
             ' workflow report and no StrProcessEnd line.
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' Only a polygon set is accepted. Any other type, including Unknown, is refused before
             ' the licence is looked at.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' The licence gate passes only when this sum is exactly 10; any other value refuses
             ' the job as not licensed. Past the gate, modify authorization runs with no feature
             ' limit. Without it, the extension must be present and the input may hold at most 100
             ' features: 100 runs, 101 is refused.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                ' On this branch the job is refused whatever EvalEntKeyLevel reports.
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                ' On this branch the job is refused whatever ReportLicenseProblem reports.
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         ' The count is taken from the active layer only.
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
@@ -75,12 +75,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             ' This runs only after the licence passed, so a licence refusal message is never
-            ' replaced by the output check. An output name that IsGeodatabaseClass recognises is
+            ' replaced by the output check. An output name that OutputExists reports is
             ' refused.
             If bReady = True Then
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -89,11 +89,11 @@ Partial Public Class CYVOVOOutRun
             End If
             ' Both loads run even when the job was refused, and always before the start message is
             ' written.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
                 ' The only failure signal from the tool is a Nothing result. An exception it
                 ' raises goes to the Catch below and also returns 1.
@@ -107,25 +107,25 @@ Partial Public Class CYVOVOOutRun
                     ' The workflow report is written after the tool succeeds and after it fails,
                     ' with the flag telling them apart. Jobs refused before the tool ran get no
                     ' report.
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception is logged with its message and the current stack line and mapped to
             ' 1, including exceptions thrown by the checks. The empty Finally adds nothing.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -158,13 +158,13 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' The input must be an arc set, not a polygon set as in the other jobs.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_ArcSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrArcDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrArcDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
@@ -180,7 +180,7 @@ Partial Public Class CYVOVOOutRun
                 ' that opens with the wrong type stops the job.
                 If Not pLabelDataset Is Nothing Then
                     If Not DataAccess.DatasetKind.GetDatasetType(pLabelDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonLabel Then
-                        DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrLabelDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                        DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrLabelDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                         Return 1
                     End If
                 End If
@@ -188,15 +188,15 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate as CleanPolygons. The 100-feature limit counts the arc
             ' input, not the labels.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -218,7 +218,7 @@ Partial Public Class CYVOVOOutRun
             If bReady = True Then
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -226,11 +226,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run whether or not the job was refused.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
                 ' pLabelDataset may be Nothing here, either from a blank name or from a failed
                 ' open.
@@ -241,24 +241,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Any exception, including one from opening the label dataset, returns 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -291,25 +291,25 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' Only a polygon set is accepted.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate and 100-feature limit as CleanPolygons.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -331,7 +331,7 @@ Partial Public Class CYVOVOOutRun
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
                 ' A geodatabase-class output is refused only after the licence passed.
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -339,17 +339,17 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run even for a refused job.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
                 ' This only writes a log note. Both widths are passed on as given, so zero or
                 ' negative values reach the tool unchanged. Either width at or below zero triggers
                 ' the note, e.g. min 0.0 with max 5.0.
                 If (dMinWidth <= 0.0 Or dMaxWidth <= 0.0) Then
-                    pInit = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrSettingDefaultWidths, sProcessInfoLogFName, True)
+                    pInit = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrSettingDefaultWidths, sProcessInfoLogFName, True)
                 End If
 
                 ' Both paths get the same widths. Only the non-single path receives sOption.
@@ -365,24 +365,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception maps to 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -415,25 +415,25 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' Only a polygon set is accepted.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate and 100-feature limit as CleanPolygons.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -454,8 +454,8 @@ Partial Public Class CYVOVOOutRun
             If bReady = True Then
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
-                ' Output that IsGeodatabaseClass recognises is refused.
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                ' Output that OutputExists reports is refused.
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -463,16 +463,16 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run even for a refused job.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
                 ' This only writes a log note. A zero or negative distance still reaches the tool
                 ' as given. dMaxArea gets no such check.
                 If dDistance <= 0 Then
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrSettingDefaultDistances, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrSettingDefaultDistances, sProcessInfoLogFName, True)
                 End If
 
                 ' bSingle selects the PolygonTools routine. Both routines take the same four
@@ -488,24 +488,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception maps to 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -537,7 +537,7 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
@@ -545,20 +545,20 @@ Partial Public Class CYVOVOOutRun
             ' only polygon sets. Only Unknown is rejected, and it is reported with the
             ' polygon-dataset message.
             If DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_Unknown Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate as CleanPolygons. The 100-feature limit applies to
             ' whatever type passed the check above.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -580,7 +580,7 @@ Partial Public Class CYVOVOOutRun
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
                 ' A geodatabase-class output is refused.
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -588,16 +588,16 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run even for a refused job.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
                 ' This only writes a log note. The distance reaches the tool unchanged, zero and
                 ' negative included.
                 If dDistance <= 0 Then
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrSettingDefaultDistances, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrSettingDefaultDistances, sProcessInfoLogFName, True)
                 End If
 
                 pOutDataset = DataAccess.GeoprocessingTools.CreateConcaveHull(pInDataset, sOutFName, dDistance)
@@ -607,24 +607,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception maps to 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -657,25 +657,25 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' Only a polygon set is accepted.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate and 100-feature limit as CleanPolygons.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -697,7 +697,7 @@ Partial Public Class CYVOVOOutRun
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
                 ' A geodatabase-class output is refused.
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -705,11 +705,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run even for a refused job.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
 
                 ' dDensTol is passed on without any range check or log note, unlike the distance
@@ -725,24 +725,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception maps to 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try
@@ -775,25 +775,25 @@ Partial Public Class CYVOVOOutRun
 
             pInDataset = DataAccess.DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrCantOpenDatasetInProcess & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             ' Only a polygon set is accepted.
             If Not DataAccess.DatasetKind.GetDatasetType(pInDataset) = DataAccess.RtnDatasetType.Dataset_Type_PolygonSet Then
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.ErrPolygonDataset & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, False)
                 Return 1
             End If
 
             'Check on the feature count.  If we dont have advanced yet, then limit to 100 featcn
-            DataAccess.LicenseChecker.LoadKey()
+            DataAccess.LicenseChecker.RefreshLicense()
             ' This is the same licence gate and 100-feature limit as CleanPolygons.
             If Not (2 * DataAccess.LookupTables.CountBuffer(5) + DataAccess.LookupTables.CountBuffer(2) + DataAccess.LookupTables.CountBuffer(9)) = 10 Then
-                rslt = DataAccess.LicenseChecker.EvalEntKeyLevel("Level II")
+                rslt = DataAccess.LicenseChecker.ReportLicenseProblem("Level II")
                 sMsg = My.Resources.ErrNotLicensed
                 bReady = False
             Else
-                If Not DataAccess.LicenseState.HasModifyAuth(DataAccess.LicenseState.GetTransName()) Then
+                If Not DataAccess.LicenseState.IsFullLicense(DataAccess.LicenseState.GetLicenseLevel()) Then
                     If DataAccess.LicenseState.HasExtension Then
                         nFeatCnt = pInDataset.ActiveLayer.GetFeatureCount(1)
                         If nFeatCnt > 100 Then
@@ -815,7 +815,7 @@ Partial Public Class CYVOVOOutRun
                 Dim sMsg2 As String
                 sMsg2 = sOutFName
                 ' A geodatabase-class output is refused.
-                If DataAccess.DatasetHandle.IsGeodatabaseClass(sMsg2, DataAccess.RtnDatasetType.Dataset_Type_Unknown) Then
+                If DataAccess.DatasetHandle.OutputExists(sMsg2) Then
                     sMsg = My.Resources.ErrOutXGDB
                     bReady = False
                 Else
@@ -823,11 +823,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
             ' These loads run even for a refused job.
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadConfiguration()
-            bConfigLoaded = DataAccess.EnvironmentSetup.LoadFollowDirection()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
+            bConfigLoaded = DataAccess.EnvironmentSetup.InitializeEnvironment()
 
             If bReady Then
-                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteMessage(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
+                Dim pInit As Boolean = DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrStartProcess, sProcessInfoLogFName, True)
 
 
                 ' The standalone path calls DensifyPolygonsV3, the same routine DensifyPolygons
@@ -844,24 +844,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDataset.ActiveLayer.Dispose()
                     pOutDataset.Dataset.Dispose()
 
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgSuccess, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, True, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgSuccess, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 0
                 Else
-                    DataAccess.GeneralConstants.WorkflowReport(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                    DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                    DataAccess.GeneralConstants.WriteTransactionLogEntry(sProcessInfoLogFName, sInDatasetName, sOutFName, False, "", "")
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                    DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                     Return 1
                 End If
             Else
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
-                DataAccess.GeneralConstants.WriteMessage(My.Resources.StrProcessEnd, "", False)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.msgFail & sMsg, sProcessInfoLogFName, True)
+                DataAccess.GeneralConstants.WriteToLogFile(My.Resources.StrProcessEnd, "", False)
                 Return 1
             End If
         Catch ex As Exception
             ' Every exception maps to 1.
-            DataAccess.GeneralConstants.WriteMessage(ex.Message & DataAccess.NativeMethods.GetCurrentStackLine(), sProcessInfoLogFName, True)
+            DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
         End Try

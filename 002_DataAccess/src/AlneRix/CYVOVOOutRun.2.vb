@@ -67,7 +67,7 @@ Partial Public Class CYVOVOOutRun
 			If Trim(sReferenceDatasetName.Length) = 0 Then
 				reader2 = Nothing
 			Else
-				reader2 = DatasetHandle.OpenVector(sReferenceDatasetName, "")
+				reader2 = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
 			End If
 
 			If (bExtentsFromReferenceDataset = True) Then
@@ -78,8 +78,8 @@ Partial Public Class CYVOVOOutRun
 					' it nothing is built.
 					Case reader2 Is Nothing
 
-						sWarningMsgFName = DS_RestrictedDataset & NativeMethods.CR()
-						Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+						sWarningMsgFName = DS_RestrictedDataset & NativeMethods.GetNewLine()
+						Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 						Return 1
 
 					Case Else
@@ -91,9 +91,9 @@ Partial Public Class CYVOVOOutRun
 
 						' A degenerate extent is rejected. For example, a dataset holding a single
 						' point has a width and height of 0.
-						If cyvoVoOutRef.GetWidth() <= 0 Or cyvoVoOutRef.GetHeight() <= 0 Then
-							sWarningMsgFName = RG_BadVectorData_NxNCellSize & NativeMethods.CR()
-							Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+						If cyvoVoOutRef.Width() <= 0 Or cyvoVoOutRef.Height() <= 0 Then
+							sWarningMsgFName = RG_BadVectorData_NxNCellSize & NativeMethods.GetNewLine()
+							Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 							Return 1
 						End If
 				End Select
@@ -103,31 +103,31 @@ Partial Public Class CYVOVOOutRun
 				' height are 0 and the next check rejects the request.
 				cyvoVoOutRef = New DataAccess.Envelope(dMinX, dMaxX, dMinY, dMaxY)
 
-				If cyvoVoOutRef.GetWidth() <= 0 Or cyvoVoOutRef.GetHeight() <= 0 Then
-					sWarningMsgFName = RG_BadVectorData_NxNCellSize & NativeMethods.CR()
-					Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+				If cyvoVoOutRef.Width() <= 0 Or cyvoVoOutRef.Height() <= 0 Then
+					sWarningMsgFName = RG_BadVectorData_NxNCellSize & NativeMethods.GetNewLine()
+					Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 					Return 1
 				End If
 
 				' Without a reference dataset the run still goes on after the warning. cs is left
 				' as Nothing, so no spatial reference is passed to the generator.
 				If (reader2 Is Nothing) Then
-					sWarningMsgFName = cDSP_RestrictedDataset & NativeMethods.CR()
-					Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+					sWarningMsgFName = cDSP_RestrictedDataset & NativeMethods.GetNewLine()
+					Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 					cs = Nothing
 				Else
 					cs = reader2.ActiveLayer.GetSpatialRef()
 				End If
 			End If
 
-			LicenseChecker.RunCheck()
+			LicenseChecker.RefreshLicense()
 			' This check comes first. When it fails, the licence key is never read and the decoded
 			' text becomes the user message.
 			If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-				Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+				Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
 				sUserMessage = StringDecoder.Decode(55714)
 				bOKToContinue = False
-			ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+			ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
 				sUserMessage = cmU_NoSubModuleLicence_ErrNum & vbCrLf
 				If LicenseState.HasExtension Then
 					bOKToContinue = True
@@ -141,7 +141,7 @@ Partial Public Class CYVOVOOutRun
 			' The overwrite test runs only after the licence checks pass, so a licence refusal is
 			' reported in preference to an existing output. An existing output is never replaced.
 			If (bOKToContinue) Then
-				If DatasetHandle.Dataset_Exists(sOutFName) Then
+				If DatasetHandle.OutputExists(sOutFName) Then
 					sUserMessage = cmE_ErrorOverWrite & vbCrLf
 					bOKToContinue = False
 				Else
@@ -152,14 +152,14 @@ Partial Public Class CYVOVOOutRun
 			Dim bOffSet As Boolean
 
 			' These run on every path that reaches this point, before the decision to generate.
-			bOffSet = EnvironmentSetup.InitTransformFeature()
-			bOffSet = EnvironmentSetup.InitTransformGeometry()
+			bOffSet = EnvironmentSetup.InitializeEnvironment()
+			bOffSet = EnvironmentSetup.InitializeEnvironment()
 
 			'''''THERE IS A LICENSE
 			If (bOKToContinue) Then
 
 				sWarningMsgFName = "Operation in progress."
-				GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 				Dim newlayer As DatasetHandle = FeatureGenerator.CreateTilesFromExtent(sOutFName, _
 													   cyvoVoOutRef, _
@@ -179,24 +179,24 @@ Partial Public Class CYVOVOOutRun
 
 					' Metadata is written on both success and failure; the fourth argument records
 					' which one happened.
-					GeneralConstants.CreateMetaFile(sEpithet, "", sOutFName, True, "", "")
+					GeneralConstants.WriteTransactionLogEntry(sEpithet, "", sOutFName, True, "", "")
 
 					sWarningMsgFName = cmU_WarningOperationCompleted
-					GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 					sWarningMsgFName = Done
-					GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 					Return 0
 				Else
-					GeneralConstants.CreateMetaFile(sEpithet, "", sOutFName, False, "", "")
+					GeneralConstants.WriteTransactionLogEntry(sEpithet, "", sOutFName, False, "", "")
 
 					'Output an error message.
 					sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMessage
-					GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 					sWarningMsgFName = Done
-					GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 					Return 1
 				End If
@@ -204,10 +204,10 @@ Partial Public Class CYVOVOOutRun
 				' sUserMessage holds the reason set above: the decoded text, the no-licence text
 				' or the overwrite error.
 				sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMessage
-				GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 				sWarningMsgFName = Done
-				GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 				Return 1
 			End If
@@ -216,7 +216,7 @@ Partial Public Class CYVOVOOutRun
 
 			' Any exception becomes return code 1 with its message shown. The Finally block does
 			' nothing.
-			GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+			GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
 			Return 1
 
@@ -275,7 +275,7 @@ Partial Public Class CYVOVOOutRun
 			If Trim(sReferenceDatasetName.Length) = 0 Then
 				reader2 = Nothing
 			Else
-				reader2 = DatasetHandle.OpenVector(sReferenceDatasetName, "")
+				reader2 = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
 			End If
 
 			' With a reference dataset, the origin is read from its extent and overwrites the
@@ -286,8 +286,8 @@ Partial Public Class CYVOVOOutRun
 
 					Case reader2 Is Nothing
 
-						sWarningMsgFName = DS_RestrictedDataset & NativeMethods.CR()
-						GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+						sWarningMsgFName = DS_RestrictedDataset & NativeMethods.GetNewLine()
+						GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 						Return 1
 
 					Case Else
@@ -296,15 +296,15 @@ Partial Public Class CYVOVOOutRun
 						cs = reader2.ActiveLayer.GetSpatialRef()
 						cyvoVoOutRef = reader2.GetExtent()
 						dLowerLeftX = cyvoVoOutRef.MinX
-						dLowerLeftY = cyvoVoOutRef.MaxX
+						dLowerLeftY = cyvoVoOutRef.MinY
 				End Select
 			Else
 
 				' As in CreateTilesExtent, a missing reference dataset only produces a warning,
 				' and the tiles are built with cs as Nothing.
 				If (reader2 Is Nothing) Then
-					sWarningMsgFName = cDSP_RestrictedDataset & NativeMethods.CR()
-					Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+					sWarningMsgFName = cDSP_RestrictedDataset & NativeMethods.GetNewLine()
+					Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 					cs = Nothing
 				Else
 					cs = reader2.ActiveLayer.GetSpatialRef()
@@ -318,7 +318,7 @@ Partial Public Class CYVOVOOutRun
 			sSizeRepresents.ToLower <> cmO_HEXAGONSIDELENGTH And _
 			sSizeRepresents.ToLower <> cmO_HEXAGONWIDTH Then
 				sWarningMsgFName = cmU_ParameterError
-				Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+				Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 				sSizeRepresents = cmO_HEXAGONWIDTH
 
 			End If
@@ -345,7 +345,7 @@ Partial Public Class CYVOVOOutRun
 				Case Else
 
 					sWarningMsgFName = "Unrecognized tile type. Aborted processing."
-					Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+					Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 					Return 1
 			End Select
 
@@ -397,12 +397,12 @@ Partial Public Class CYVOVOOutRun
 
 			' Same licence sequence as CreateTilesExtent: the check above first, then the key,
 			' then the extension.
-			LicenseChecker.RunCheck()
+			LicenseChecker.RefreshLicense()
 			If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-				Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+				Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
 				sUserMessage = StringDecoder.Decode(55714)
 				bOKToContinue = False
-			ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+			ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
 				sUserMessage = cmU_NoSubModuleLicence_ErrNum & vbCrLf
 				' The run continues without a key when the extension is present. The no-licence
 				' text is only shown if generation fails.
@@ -417,7 +417,7 @@ Partial Public Class CYVOVOOutRun
 
 			' Checked only once the licence passes, so an existing output is never overwritten.
 			If (bOKToContinue) Then
-				If DatasetHandle.Dataset_Exists(sOutFName) Then
+				If DatasetHandle.OutputExists(sOutFName) Then
 					sUserMessage = cmE_ErrorOverWrite & vbCrLf
 					bOKToContinue = False
 				Else
@@ -427,14 +427,14 @@ Partial Public Class CYVOVOOutRun
 
 			Dim bOffSet As Boolean
 
-			bOffSet = EnvironmentSetup.InitTransformFeature()
-			bOffSet = EnvironmentSetup.InitTransformGeometry()
+			bOffSet = EnvironmentSetup.InitializeEnvironment()
+			bOffSet = EnvironmentSetup.InitializeEnvironment()
 
 			'''''THERE IS A LICENSE
 			If (bOKToContinue) Then
 
 				sWarningMsgFName = "Operation in progress."
-				GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 				' The generator receives dWidth as the tile size and is not given sSizeRepresents,
 				' so the conversion above alone decides how dSize is read.
@@ -455,41 +455,41 @@ Partial Public Class CYVOVOOutRun
 					newlayer.ActiveLayer.Dispose()
 					newlayer.Dataset.Dispose()
 
-					GeneralConstants.CreateMetaFile(sEpithet, "", sOutFName, True, "", "")
+					GeneralConstants.WriteTransactionLogEntry(sEpithet, "", sOutFName, True, "", "")
 
 					sWarningMsgFName = cmU_WarningOperationCompleted
-					GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 					sWarningMsgFName = Done
-					GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 					Return 0
 				Else
 					' Metadata is still written on failure, flagged False.
-					GeneralConstants.CreateMetaFile(sEpithet, "", sOutFName, False, "", "")
+					GeneralConstants.WriteTransactionLogEntry(sEpithet, "", sOutFName, False, "", "")
 
 					'Output an error message.
 					sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMessage
-					GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 					sWarningMsgFName = Done
-					GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+					GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 					Return 1
 				End If
 			Else
 				sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMessage
-				GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
 				sWarningMsgFName = Done
-				GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+				GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
 				Return 1
 			End If
 
 		Catch exc As Exception 'Catch #1
 
-			GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+			GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
 			Return 1
 
@@ -533,26 +533,26 @@ Partial Public Class CYVOVOOutRun
             Dim inDs As DatasetHandle
             ' The input must open and hold polygons. Either failure returns 1 before the licence
             ' check, with no metadata written.
-            inDs = DatasetHandle.OpenVector(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If inDs Is Nothing Then
-                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            If DatasetKind.GetGeoType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
-                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+            If DatasetKind.GetDatasetType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
+                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            LicenseChecker.RunCheck()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sUserMsgFName = StringDecoder.Decode(55714)
                 bOKToContinue = False
-            ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' Trial mode: without a licence key but with the extension, at most 100 input
                 ' polygons are accepted. Exactly 100 still runs.
                 If LicenseState.HasExtension Then
@@ -579,7 +579,7 @@ Partial Public Class CYVOVOOutRun
             If (bOKToContinue) Then
 
                 ' Checked only after the licence passes; an existing output is never overwritten.
-                If DatasetHandle.Dataset_Exists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserMsgFName = cmE_ErrorOverWrite & vbCrLf
                     bOKToContinue = False
                 Else
@@ -589,14 +589,14 @@ Partial Public Class CYVOVOOutRun
 
             Dim bOffSet As Boolean
 
-            bOffSet = EnvironmentSetup.InitTransformFeature()
-            bOffSet = EnvironmentSetup.InitTransformGeometry()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
 
 
             If (bOKToContinue) Then
 
                 sWarningMsgFName = "Operation in progress."
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 Dim newlayer As DatasetHandle
 
@@ -616,24 +616,24 @@ Partial Public Class CYVOVOOutRun
                     newlayer.ActiveLayer.Dispose()
                     newlayer.Dataset.Dispose()
 
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, True, "", "")
 
                     sWarningMsgFName = cmU_WarningOperationCompleted
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 0
                 Else
                     ' Metadata is still written on failure, flagged False.
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, False, "", "")
 
                     sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 1
                 End If
@@ -642,10 +642,10 @@ Partial Public Class CYVOVOOutRun
                 ' sUserMsgFName carries the reason: the decoded text, the trial limit, the missing
                 ' licence or the overwrite error.
                 sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 sWarningMsgFName = Done
-                GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                 Return 1
             End If
@@ -653,7 +653,7 @@ Partial Public Class CYVOVOOutRun
         Catch exc As Exception 'Catch #1
 
             ' Any exception becomes return code 1 with its message shown.
-            GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
             Return 1
 
@@ -693,26 +693,26 @@ Partial Public Class CYVOVOOutRun
             Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
-            inDs = DatasetHandle.OpenVector(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If inDs Is Nothing Then
-                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            If DatasetKind.GetGeoType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
-                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+            If DatasetKind.GetDatasetType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
+                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            LicenseChecker.RunCheck()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sUserMsgFName = StringDecoder.Decode(55714)
                 bOKToContinue = False
-            ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' Trial mode allows at most 100 input polygons. GetFeatureCount(1) forces a full
                 ' count when the driver cannot report one cheaply.
                 If LicenseState.HasExtension Then
@@ -736,7 +736,7 @@ Partial Public Class CYVOVOOutRun
             If (bOKToContinue) Then
 
                 ' Checked only after the licence passes; an existing output is never overwritten.
-                If DatasetHandle.Dataset_Exists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserMsgFName = cmE_ErrorOverWrite & vbCrLf
                     bOKToContinue = False
                 Else
@@ -746,14 +746,14 @@ Partial Public Class CYVOVOOutRun
 
             Dim bOffSet As Boolean
 
-            bOffSet = EnvironmentSetup.InitTransformFeature()
-            bOffSet = EnvironmentSetup.InitTransformGeometry()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
 
 
             If (bOKToContinue) Then
 
                 sWarningMsgFName = "Operation in progress."
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 Dim newlayer As DatasetHandle
 
@@ -772,41 +772,41 @@ Partial Public Class CYVOVOOutRun
                     newlayer.ActiveLayer.Dispose()
                     newlayer.Dataset.Dispose()
 
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, True, "", "")
 
                     sWarningMsgFName = cmU_WarningOperationCompleted
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 0
                 Else
                     ' Metadata is still written on failure, flagged False.
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, False, "", "")
 
                     sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 1
                 End If
             Else
 
                 sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 sWarningMsgFName = Done
-                GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                 Return 1
             End If
 
         Catch exc As Exception 'Catch #1
 
-            GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
             Return 1
 
@@ -849,26 +849,26 @@ Partial Public Class CYVOVOOutRun
             Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
-            inDs = DatasetHandle.OpenVector(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If inDs Is Nothing Then
-                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
-            If DatasetKind.GetGeoType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
-                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+            If DatasetKind.GetDatasetType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
+                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
 
                 Return 1
             End If
 
-            LicenseChecker.RunCheck()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sUserMsgFName = StringDecoder.Decode(55714)
                 bOKToContinue = False
-            ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' Trial mode allows at most 100 input polygons. GetFeatureCount(1) forces a full
                 ' count when the driver cannot report one cheaply.
                 If LicenseState.HasExtension Then
@@ -892,7 +892,7 @@ Partial Public Class CYVOVOOutRun
             If (bOKToContinue) Then
 
                 ' Checked only after the licence passes; an existing output is never overwritten.
-                If DatasetHandle.Dataset_Exists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserMsgFName = cmE_ErrorOverWrite & vbCrLf
                     bOKToContinue = False
                 Else
@@ -902,14 +902,14 @@ Partial Public Class CYVOVOOutRun
 
             Dim bOffSet As Boolean
 
-            bOffSet = EnvironmentSetup.InitTransformFeature()
-            bOffSet = EnvironmentSetup.InitTransformGeometry()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
 
 
             If (bOKToContinue) Then
 
                 sWarningMsgFName = "Operation in progress."
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 Dim newlayer As DatasetHandle
 
@@ -929,41 +929,41 @@ Partial Public Class CYVOVOOutRun
                     newlayer.ActiveLayer.Dispose()
                     newlayer.Dataset.Dispose()
 
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, True, "", "")
 
                     sWarningMsgFName = cmU_WarningOperationCompleted
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 0
                 Else
                     ' Metadata is still written on failure, flagged False.
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, False, "", "")
 
                     sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 1
                 End If
             Else
 
                 sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 sWarningMsgFName = Done
-                GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                 Return 1
             End If
 
         Catch exc As Exception 'Catch #1
 
-            GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
             Return 1
 
@@ -1006,26 +1006,26 @@ Partial Public Class CYVOVOOutRun
             Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
-            inDs = DatasetHandle.OpenVector(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If inDs Is Nothing Then
-                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+                sWarningMsgFName = "THE INPUT DATASET IS UNREADABLE." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            If DatasetKind.GetGeoType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
-                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.CR()
-                Dim bOk As Boolean = GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, False)
+            If DatasetKind.GetDatasetType(inDs) <> cyvoVoGeoTypeExpected.Polygon Then
+                sWarningMsgFName = "THE INPUT DATASET MUST BE POLYGONAL." & NativeMethods.GetNewLine()
+                Dim bOk As Boolean = GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, False)
                 Return 1
             End If
 
-            LicenseChecker.RunCheck()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bNotified As Boolean = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                Dim bNotified As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sUserMsgFName = StringDecoder.Decode(55714)
                 bOKToContinue = False
-            ElseIf Not LicenseState.IsLicensed(LicenseState.ReadKey()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' Trial mode allows at most 100 input polygons. GetFeatureCount(1) forces a full
                 ' count when the driver cannot report one cheaply.
                 If LicenseState.HasExtension Then
@@ -1049,7 +1049,7 @@ Partial Public Class CYVOVOOutRun
             If (bOKToContinue) Then
 
                 ' Checked only after the licence passes; an existing output is never overwritten.
-                If DatasetHandle.Dataset_Exists(sOutFName) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sUserMsgFName = cmE_ErrorOverWrite & vbCrLf
                     bOKToContinue = False
                 Else
@@ -1059,13 +1059,13 @@ Partial Public Class CYVOVOOutRun
 
             Dim bOffSet As Boolean
 
-            bOffSet = EnvironmentSetup.InitTransformFeature()
-            bOffSet = EnvironmentSetup.InitTransformGeometry()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
+            bOffSet = EnvironmentSetup.InitializeEnvironment()
 
             If (bOKToContinue) Then
 
                 sWarningMsgFName = "Operation in progress."
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 Dim newlayer As DatasetHandle
 
@@ -1086,34 +1086,34 @@ Partial Public Class CYVOVOOutRun
                     newlayer.ActiveLayer.Dispose()
                     newlayer.Dataset.Dispose()
 
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, True, "", "")
 
                     sWarningMsgFName = cmU_WarningOperationCompleted
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 0
                 Else
                     ' Metadata is still written on failure, flagged False.
-                    GeneralConstants.CreateMetaFile(sEpithet, sInDatasetName, sOutFName, False, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sEpithet, sInDatasetName, sOutFName, False, "", "")
 
                     sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                     sWarningMsgFName = Done
-                    GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                    GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                     Return 1
                 End If
             Else
 
                 sWarningMsgFName = cmU_CouldNotComplete_ErrNum & sUserMsgFName
-                GeneralConstants.ErrorMsg(sWarningMsgFName, sEpithet, True)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, sEpithet, True)
 
                 sWarningMsgFName = Done
-                GeneralConstants.ErrorMsg(sWarningMsgFName, "", False)
+                GeneralConstants.WriteToLogFile(sWarningMsgFName, "", False)
 
                 Return 1
             End If
@@ -1121,7 +1121,7 @@ Partial Public Class CYVOVOOutRun
         Catch exc As Exception 'Catch #1
 
             ' Any exception becomes return code 1 with its message shown.
-            GeneralConstants.ErrorMsg(exc.Message & NativeMethods.CR(), sEpithet, True)
+            GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetNewLine(), sEpithet, True)
 
             Return 1
 

@@ -27,22 +27,21 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            ' An input that cannot be opened, or whose layer name is not sLABELPOLYLAY, returns 1
+            ' An input that cannot be opened, or whose geometry type is not sLABELPOLYLAY, returns 1
             ' at once. The native error stack is added to the logged text.
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            ' Only datasets whose layer name equals sLABELPOLYLAY are accepted as polygon input.
-            ' The name, not the geometry inside the layer, is what gets compared.
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            ' Only datasets whose geometry type equals sLABELPOLYLAY (polygons) are accepted.
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
@@ -51,13 +50,13 @@ Partial Public Class CYVOVOOutRun
             ' For example, 25 becomes 3 and 1 becomes 3, while 2 and 20 are kept as given.
             If iSmoothness < 2 Or iSmoothness > 20 Then
                 sMsg = bALG_BadSmoothnessValueUsingDefault
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
                 iSmoothness = 3
             End If
 
             ' The module dimensions are set up right before the buffer counts are read, in every
             ' operation.
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             ' The licence gate passes only when twice the count for buffer 5, plus the counts for
             ' buffers 2 and 9, comes to exactly 10. For example, counts 3, 2 and 2 give 6 + 2 + 2
@@ -65,12 +64,12 @@ Partial Public Class CYVOVOOutRun
             ' same way as one that is too low. Every operation in this class repeats this same
             ' test, so a change here must be copied to all eight.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Passing 1 to GetFeatureCount forces OGR to count the features even when
                         ' the driver would have to scan the whole layer. A driver that cannot
@@ -97,7 +96,7 @@ Partial Public Class CYVOVOOutRun
             ' message is never replaced by the already-exists message. Whichever check fails first
             ' sets sErrDescription.
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -107,12 +106,12 @@ Partial Public Class CYVOVOOutRun
 
             ' The undo step is opened before the feature-creation event. Both are opened after the
             ' checks have set bCheck and before bCheck is tested.
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' Bezier has no second shape parameter. The smoothness value also fills the slot
                 ' that B-spline uses for freedom and T-spline uses for tension.
@@ -127,37 +126,37 @@ Partial Public Class CYVOVOOutRun
 
                     ' The outcome is recorded as the text "True" or "False", with the input and
                     ' output names. The early returns and the Catch block record no event.
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
                     ' Every outcome written after the tool runs ends with this empty, unflagged
                     ' message. The early returns above do not write it.
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     ' This branch is reached only after every check has passed, so sErrDescription
                     ' is still empty. The logged text is then just the failure message.
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
@@ -166,8 +165,8 @@ Partial Public Class CYVOVOOutRun
             ' Any exception inside the Try is logged with the native error stack and becomes a
             ' return value of 1. No outcome event is recorded on this path.
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -191,25 +190,25 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
             If iSmoothness < 2 Or iSmoothness > 20 Then
                 sMsg = bALG_BadSmoothnessValueUsingDefault
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
                 iSmoothness = 3
             End If
 
@@ -217,19 +216,19 @@ Partial Public Class CYVOVOOutRun
             ' becomes 5.
             If iFreedom < 3 Or iFreedom > 10 Then
                 sMsg = bALG_BadFreedomValueUsingDefault
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
                 iFreedom = 5
             End If
 
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim iFeatures As Long = pDS.ActiveLayer.GetFeatureCount(1)
                         If iFeatures > 100 Then
@@ -248,7 +247,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -256,12 +255,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' iFreedom goes in the slot after smoothness, where the Bezier version passes
                 ' smoothness again.
@@ -271,41 +270,41 @@ Partial Public Class CYVOVOOutRun
                     pOutPolyDS.ActiveLayer.Dispose()
                     pOutPolyDS.Dataset.Dispose()
 
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
 
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -330,25 +329,25 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
             If iSmoothness < 2 Or iSmoothness > 20 Then
                 sMsg = bALG_BadSmoothnessValueUsingDefault
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
                 iSmoothness = 3
             End If
 
@@ -356,19 +355,19 @@ Partial Public Class CYVOVOOutRun
             ' 101 becomes 10.
             If iTension < 1 Or iTension > 100 Then
                 sMsg = bALG_BadTensionValueUsingDefault
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
                 iTension = 10
             End If
 
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim iFeatures As Long = pDS.ActiveLayer.GetFeatureCount(1)
                         If iFeatures > 100 Then
@@ -387,7 +386,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -395,12 +394,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSmoothPolygons(pDS, sOutFName, etVecDSI.cgADSITypeName, iSmoothness, iTension, dDensify, dGeneralize)
 
@@ -408,41 +407,41 @@ Partial Public Class CYVOVOOutRun
                     pOutPolyDS.ActiveLayer.Dispose()
                     pOutPolyDS.Dataset.Dispose()
 
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
 
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -471,45 +470,45 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            ' The reference dataset must open, but its layer name is only read here and not
+            ' The reference dataset must open, but its geometry type is only read here and not
             ' compared with any expected layer.
-            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDS(sReferenceDatasetName, "")
+            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
 
             If pRefDs Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
             Dim sRefLayerName As String
-            sRefLayerName = DatasetKind.sGetLayerName(pRefDs)
+            sRefLayerName = DatasetKind.GetGeometryType(pRefDs)
 
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim iFeatures As Long = pDS.ActiveLayer.GetFeatureCount(1)
                         ' Both datasets count toward the trial limit. The run is refused if either
@@ -531,7 +530,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -539,12 +538,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSnapPolygons(pDS, pRefDs, sOutFName, dSnapTol, sSnapWhat, sSnapToWhat, bSnapToZ)
 
@@ -552,41 +551,41 @@ Partial Public Class CYVOVOOutRun
                     pOutPolyDS.ActiveLayer.Dispose()
                     pOutPolyDS.Dataset.Dispose()
 
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
 
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -610,48 +609,48 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDS(sReferenceDatasetName, "")
+            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If pRefDs Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            ' The reference dataset must have the sWSHLINKSLAY layer name. Any other layer,
+            ' The reference dataset must have the sWSHLINKSLAY geometry type (lines). Any other layer,
             ' including a second polygon layer, is refused as the wrong geometry type.
-            If DatasetKind.sGetLayerName(pRefDs) <> sWSHLINKSLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pRefDs) <> sWSHLINKSLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Only the input polygons count toward the 100-feature limit. The line
                         ' dataset is not counted.
@@ -672,7 +671,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -680,12 +679,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bPartitionPolygons(pDS, pRefDs, sOutFName)
 
@@ -693,41 +692,41 @@ Partial Public Class CYVOVOOutRun
                     pOutPolyDS.ActiveLayer.Dispose()
                     pOutPolyDS.Dataset.Dispose()
 
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
 
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -751,31 +750,31 @@ Partial Public Class CYVOVOOutRun
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+                sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            If DatasetKind.sGetLayerName(pDS) <> sLABELPOLYLAY Then
-                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetErrorStackDescription()
-                Call GeneralConstants.LogMessage(sErrDescription, sProcName, False)
+            If DatasetKind.GetGeometryType(pDS) <> sLABELPOLYLAY Then
+                sErrDescription = cGWUtil.bFERR_InvalidGeomType & NativeMethods.GetLastErrorMessage()
+                Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
 
                 Return 1
             End If
 
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
 
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bCheck = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim iFeatures As Long = pDS.ActiveLayer.GetFeatureCount(1)
                         If iFeatures > 100 Then
@@ -794,7 +793,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bCheck Then
-                If DatasetHandle.DatasetExists(sOutFName, "DATASET_TYPE") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sErrDescription = cGVUtil.bVEC_DatasetAlreadyExists
                     bCheck = False
                 Else
@@ -802,12 +801,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bStartEdit = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bCheck = True Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' The triangulation tool returns Nothing to signal failure. That is the only
                 ' result treated as a failed run here.
@@ -817,41 +816,41 @@ Partial Public Class CYVOVOOutRun
                     pOutPolyDS.ActiveLayer.Dispose()
                     pOutPolyDS.Dataset.Dispose()
 
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 0
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
 
                     sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                    bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                     sMsg = ""
-                    bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                    bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                     Return 1
                 End If
 
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 sMsg = ""
-                bchk = GeneralConstants.LogMessage(sMsg, "", False)
+                bchk = GeneralConstants.WriteToLogFile(sMsg, "", False)
 
                 Return 1
             End If
 
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = (ex.Message & NativeMethods.GetErrorStackDescription())
-            Dim bchk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = (ex.Message & NativeMethods.GetLastErrorMessage())
+            Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
         End Try
@@ -881,16 +880,16 @@ Partial Public Class CYVOVOOutRun
 
             ' The roads dataset is opened only so its features can be counted. The cost routine
             ' receives the path again, not this handle.
-            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             Dim bLicensed As Boolean = False
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bLicensed = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' If the open failed, this count raises an exception, and the Catch block
                         ' turns it into a return value of 1. On Pro and Teams models the count is
@@ -913,12 +912,12 @@ Partial Public Class CYVOVOOutRun
 
             ' Unlike the polygon operations, the network builds do not test whether sOutFName
             ' already exists before running.
-            Dim bStartEdit As Boolean = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            Dim bStartEdit As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bLicensed Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bChk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bChk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' The arguments keep the same order as this method's own parameters, with the
                 ' from-to cost first and the to-from cost second.
@@ -926,17 +925,17 @@ Partial Public Class CYVOVOOutRun
                     fromLevelField, toLevelField, FromToCostField, ToFromCostField)
 
                 If iRet = 0 Then
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    GeneralConstants.LogMessage(sMsg, sProcName, True)
-                    GeneralConstants.LogMessage("", "", False)
+                    GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
                     ' The network failure message is the feature-class creation failure, not the
                     ' smoothing failure text used on the licence path.
                     sMsg = cGVUtil.bVEC_CreateFeatureClassFailure
-                    GeneralConstants.LogMessage(sMsg, sProcName, True)
-                    GeneralConstants.LogMessage("", "", False)
+                    GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                 End If
 
                 ' The cost routine's code is returned as given. Callers can see values other than
@@ -944,14 +943,14 @@ Partial Public Class CYVOVOOutRun
                 Return iRet
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                GeneralConstants.LogMessage(sMsg, sProcName, True)
-                GeneralConstants.LogMessage("", "", False)
+                GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = ex.Message & NativeMethods.GetErrorStackDescription()
-            Call GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
         End Try
     End Function
@@ -975,16 +974,16 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim sMsg As String = String.Empty
 
-            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDS(sInDatasetName, "")
+            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             Dim bLicensed As Boolean = False
-            Call LicenseChecker.InitModDims()
+            Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim bEnabled As Boolean = LicenseChecker.bGWOEnabled(enuMODID.rtView)
+                Dim bEnabled As Boolean = LicenseChecker.ReportLicenseProblem(enuMODID.rtView)
                 sErrDescription = cGWUtil.bFORM_NotValidTrialVersion
                 bLicensed = False
             Else
                 'check the size of the input dataset  - see if under the 100 features
-                If Not LicenseState.IsProTeamsModel(LicenseState.GWModelID()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim iFeatures As Long = pRoadsDS.ActiveLayer.GetFeatureCount(1)
                         If iFeatures > 100 Then
@@ -1002,27 +1001,27 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bStartEdit As Boolean = EnvironmentSetup.bStartUndoStep()
-            bStartEdit = EnvironmentSetup.bStartFeatureCreationEvent()
+            Dim bStartEdit As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bStartEdit = EnvironmentSetup.InitializeEnvironment()
 
             If bLicensed Then
                 sMsg = bALG_runingSmoothPolygons
-                Dim bChk = GeneralConstants.LogMessage(sMsg, sProcName, True)
+                Dim bChk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' The order differs from this method's parameters. The cost field comes first,
                 ' then the from and to levels, and the direction field comes last.
                 Dim iRet As Integer = MiscConstants.CalculateSingleDirectionalNetworkCosts(sInDatasetName, sOutFName, CostField, fromLevelField, toLevelField, directionField)
 
                 If iRet = 0 Then
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sMsg = bALG_SmoothPolygonsSuccesOp
-                    GeneralConstants.LogMessage(sMsg, sProcName, True)
-                    GeneralConstants.LogMessage("", "", False)
+                    GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                 Else
-                    GeneralConstants.LogEvent(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sProcName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sMsg = cGVUtil.bVEC_CreateFeatureClassFailure
-                    GeneralConstants.LogMessage(sMsg, sProcName, True)
-                    GeneralConstants.LogMessage("", "", False)
+                    GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                    GeneralConstants.WriteToLogFile("", "", False)
                 End If
 
                 ' As in the two-way build, any non-zero code from the cost routine is passed back
@@ -1030,14 +1029,14 @@ Partial Public Class CYVOVOOutRun
                 Return iRet
             Else
                 sMsg = (bALG_SmoothPolygonsFailureOp & sErrDescription)
-                GeneralConstants.LogMessage(sMsg, sProcName, True)
-                GeneralConstants.LogMessage("", "", False)
+                GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
+                GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
         Catch ex As System.Exception
             Dim sMsg As String
-            sMsg = ex.Message & NativeMethods.GetErrorStackDescription()
-            Call GeneralConstants.LogMessage(sMsg, sProcName, True)
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            Call GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
         End Try
     End Function

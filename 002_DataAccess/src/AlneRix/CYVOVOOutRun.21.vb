@@ -44,12 +44,12 @@ Namespace AlneRix
                 theNetwork = NetworkStore.ReadNetwork(sNetworkName)
 
                 'Test it to see if it is supported
-                If theNetwork.Params.NetworkType <> enumESRINetworkType.NT_ESRIGeodatabaseLinks Then
+                If theNetwork.Params.NetworkType <> NetworkType.NT_ESRIGeodatabaseLinks Then
                     ' Only geodatabase-link networks are handled. Any other type stops here,
                     ' before any layer is opened.
-                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetErrorInfo()
+                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetLastErrorMessage()
 
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -58,12 +58,12 @@ Namespace AlneRix
                 ' A missing points layer and a layer that is not a feature dataset are reported
                 ' separately. Each returns 1 at once.
                 If pointsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsMpointLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsMpointLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(pointsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsMpointLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsMpointLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -75,12 +75,12 @@ Namespace AlneRix
                 If barriersLayerName <> "" Then
                     barriersDataset = DatasetHandle.OpenDataset(barriersLayerName, "")
                     If barriersDataset Is Nothing Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     ElseIf DatasetKind.GetDatasetType(barriersDataset) <> enumDEDtype.DET_FeatureDataset Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     End If
                 End If
@@ -90,14 +90,14 @@ Namespace AlneRix
 
                 ' Licensing is checked only after all inputs have opened, so an input error is
                 ' reported before any licence message.
-                LicenseChecker.CheckPointLicensing()
+                LicenseChecker.RefreshLicense()
 
                 Dim bCanDo As Boolean
 
                 ' Any result other than 10 refuses the run whatever the licence level. The
                 ' operation name is passed to the evaluation allocation, but bCanDo stays False.
                 If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then 'i.e. EPER inputs and GPS
-                    Dim bEvalAllocated As Boolean = LicenseChecker.xbAllocateEval("Shortest path")
+                    Dim bEvalAllocated As Boolean = LicenseChecker.ReportLicenseProblem("Shortest path")
                     sWhyCantDo = gcsAllErrID
                     bCanDo = False
                 ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -122,15 +122,15 @@ Namespace AlneRix
                     bCanDo = True
                 End If
 
-                Dim bIsValid As Boolean = EnvironmentSetup.CheckInputEnvironment()
-                bIsValid = EnvironmentSetup.CheckOutputEnvironment()
+                Dim bIsValid As Boolean = EnvironmentSetup.InitializeEnvironment()
+                bIsValid = EnvironmentSetup.InitializeEnvironment()
 
                 'Output fname must not already exist
                 If True = bCanDo Then
                     ' This is tested only while bCanDo is still True, so sWhyCantDo keeps the
                     ' first reason found. An existing output refuses the run rather than being
                     ' written over.
-                    If True = DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If True = DatasetHandle.OutputExists(sOutFName) Then
                         sWhyCantDo = StringDecoder.Decode(55887)
                         bCanDo = False
                     Else
@@ -141,7 +141,7 @@ Namespace AlneRix
                 If True = bCanDo Then
                     ' The start prompt comes before generation, so it appears even if generation
                     ' then fails.
-                    Dim retval As Boolean = GeneralConstants.L_PromptErr(StringDecoder.Decode(42845), sLogMsg, True)
+                    Dim retval As Boolean = GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sLogMsg, True)
 
                     'Now create the out tables
                     Dim outPathMD As DatasetHandle = OdMatrixSelectors.generateShortestPath(theNetwork, sOutFName, pointsDataset, tolerance, _
@@ -155,31 +155,31 @@ Namespace AlneRix
                         outPathMD.ActiveLayer.Dispose()
                         outPathMD.Dataset.Dispose()
                         'Performed successfully
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55914), sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
 
                     Else
                         'Error message: Shortest path unsuccessful
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
                         ' sWhyCantDo is still empty on this path because bCanDo was True, so only
                         ' the general failure text is shown.
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 1
                     End If
                 Else
                     'Failure - prompt and log
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
             Catch excError As System.Exception
-                ' NativeMethods.GetErrorInfo is appended to the exception message, as in every
+                ' NativeMethods.GetLastErrorMessage is appended to the exception message, as in every
                 ' other error prompt in this method.
-                GeneralConstants.L_PromptErr(excError.Message + NativeMethods.GetErrorInfo(), sLogMsg, True)
+                GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
             End Try
 
@@ -226,12 +226,12 @@ Namespace AlneRix
                 theNetwork = NetworkStore.ReadNetwork(sNetworkName)
 
                 'Test it to see if it is supported
-                If theNetwork.Params.NetworkType <> enumESRINetworkType.NT_ESRIGeodatabaseLinks Then
+                If theNetwork.Params.NetworkType <> NetworkType.NT_ESRIGeodatabaseLinks Then
                     ' Only geodatabase-link networks are handled. Other types return 1 before any
                     ' layer is opened.
-                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetErrorInfo()
+                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetLastErrorMessage()
 
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -240,12 +240,12 @@ Namespace AlneRix
                 ' The origin must open and be a feature dataset. Each failure is reported
                 ' separately and returns 1.
                 If originsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsOriginSLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(originsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsOriginSLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginSLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -254,12 +254,12 @@ Namespace AlneRix
                 Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationsLayerName, "")
                 ' The destinations follow the same two checks as the origin.
                 If destinationsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(destinationsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsDestinSLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinSLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -270,12 +270,12 @@ Namespace AlneRix
                 If barriersLayerName <> "" Then
                     barriersDataset = DatasetHandle.OpenDataset(barriersLayerName, "")
                     If barriersDataset Is Nothing Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     ElseIf DatasetKind.GetDatasetType(barriersDataset) <> enumDEDtype.DET_FeatureDataset Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     End If
                 End If
@@ -283,14 +283,14 @@ Namespace AlneRix
                 'Test for valid conditions - provide an explanation if not so that we'll set bCanDo to false
                 Dim sWhyCantDo As String = String.Empty
 
-                LicenseChecker.CheckPointLicensing()
+                LicenseChecker.RefreshLicense()
 
                 Dim bCanDo As Boolean
 
                 ' This check refuses the run for any result other than 10, before the licence
                 ' level is looked at.
                 If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then 'i.e. EPER inputs and GPS
-                    Dim bEvalAllocated As Boolean = LicenseChecker.xbAllocateEval("Traveling salesman")
+                    Dim bEvalAllocated As Boolean = LicenseChecker.ReportLicenseProblem("Traveling salesman")
                     sWhyCantDo = gcsAllErrID
                     bCanDo = False
                 ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -313,14 +313,14 @@ Namespace AlneRix
                     bCanDo = True
                 End If
 
-                Dim bIsValid As Boolean = EnvironmentSetup.CheckInputEnvironment()
-                bIsValid = EnvironmentSetup.CheckOutputEnvironment()
+                Dim bIsValid As Boolean = EnvironmentSetup.InitializeEnvironment()
+                bIsValid = EnvironmentSetup.InitializeEnvironment()
 
                 'Output fname must not already exist
                 If True = bCanDo Then
                     ' The existing-output test runs only if no earlier reason was set, so
                     ' sWhyCantDo holds the first reason.
-                    If True = DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If True = DatasetHandle.OutputExists(sOutFName) Then
                         sWhyCantDo = StringDecoder.Decode(55887)
                         bCanDo = False
                     Else
@@ -335,36 +335,36 @@ Namespace AlneRix
 
                     ' Here the start prompt comes after generation, so it is issued once the
                     ' output has already been produced or has failed.
-                    Dim retval As Boolean = GeneralConstants.L_PromptErr(StringDecoder.Decode(42845), sLogMsg, True)
+                    Dim retval As Boolean = GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sLogMsg, True)
                     ' A Nothing handle is the failure signal. On success both handles are
                     ' released, layer first, before logging.
                     If Not outPathMD Is Nothing Then
                         outPathMD.ActiveLayer.Dispose()
                         outPathMD.Dataset.Dispose()
                         'Performed successfully
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55914), sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     Else
                         'Error message: Traveling salesman unsuccessful
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
                         ' sWhyCantDo is empty on this path, so only the general failure text
                         ' appears.
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 1
                     End If
                 Else
                     'Failure - prompt and log
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
             Catch excError As System.Exception
                 ' Exceptions from any step return 1, with the native error text appended.
-                GeneralConstants.L_PromptErr(excError.Message + NativeMethods.GetErrorInfo(), sLogMsg, True)
+                GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
             End Try
 
@@ -416,11 +416,11 @@ Namespace AlneRix
                 theNetwork = NetworkStore.ReadNetwork(sNetworkName)
 
                 'Test it to see if it is supported
-                If theNetwork.Params.NetworkType <> enumESRINetworkType.NT_ESRIGeodatabaseLinks Then
+                If theNetwork.Params.NetworkType <> NetworkType.NT_ESRIGeodatabaseLinks Then
                     ' Only geodatabase-link networks are handled. Other types return 1 at once.
-                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetErrorInfo()
+                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetLastErrorMessage()
 
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -429,12 +429,12 @@ Namespace AlneRix
                 ' The origins must open and be a feature dataset. Each failure returns 1 with its
                 ' own message.
                 If originsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsOriginMLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginMLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(originsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsOriginMLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginMLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -442,12 +442,12 @@ Namespace AlneRix
                 Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationPointLayerName, "")
                 ' The destinations are held to the same two checks as the origins.
                 If destinationsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsDestinMLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinMLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(destinationsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsDestinMLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinMLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -458,12 +458,12 @@ Namespace AlneRix
                 If barriersLayerName <> "" Then
                     barriersDataset = DatasetHandle.OpenDataset(barriersLayerName, "")
                     If barriersDataset Is Nothing Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     ElseIf DatasetKind.GetDatasetType(barriersDataset) <> enumDEDtype.DET_FeatureDataset Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     End If
                 End If
@@ -471,13 +471,13 @@ Namespace AlneRix
                 'Test for valid conditions - provide an explanation if not so that we'll set bCanDo to false
                 Dim sWhyCantDo As String = String.Empty
 
-                LicenseChecker.CheckPointLicensing()
+                LicenseChecker.RefreshLicense()
 
                 Dim bCanDo As Boolean
 
                 ' Any result other than 10 refuses the run whatever the licence level.
                 If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then 'i.e. EPER inputs and GPS
-                    Dim bEvalAllocated As Boolean = LicenseChecker.xbAllocateEval("OD Matrix generation")
+                    Dim bEvalAllocated As Boolean = LicenseChecker.ReportLicenseProblem("OD Matrix generation")
                     sWhyCantDo = gcsAllErrID
                     bCanDo = False
                 ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -500,14 +500,14 @@ Namespace AlneRix
                     bCanDo = True
                 End If
 
-                Dim bIsValid As Boolean = EnvironmentSetup.CheckInputEnvironment()
-                bIsValid = EnvironmentSetup.CheckOutputEnvironment()
+                Dim bIsValid As Boolean = EnvironmentSetup.InitializeEnvironment()
+                bIsValid = EnvironmentSetup.InitializeEnvironment()
 
                 'Output fname must not already exist
                 If True = bCanDo Then
                     ' Checked only while bCanDo is True, so an earlier reason in sWhyCantDo is not
                     ' replaced.
-                    If True = DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If True = DatasetHandle.OutputExists(sOutFName) Then
                         sWhyCantDo = StringDecoder.Decode(55887)
                         bCanDo = False
                     Else
@@ -518,7 +518,7 @@ Namespace AlneRix
                 If True = bCanDo Then
                     ' The start prompt is issued before generation, so it appears even when
                     ' generation fails.
-                    Dim retval As Boolean = GeneralConstants.L_PromptErr(StringDecoder.Decode(42845), sLogMsg, True)
+                    Dim retval As Boolean = GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sLogMsg, True)
 
                     'Now create the out tables
                     Dim outPathMD As DatasetHandle = OdMatrixSelectors.generateODMatrix(theNetwork, originsDataset, destinationsDataset, sOutFName, tolerance, _
@@ -531,28 +531,28 @@ Namespace AlneRix
                         outPathMD.ActiveLayer.Dispose()
                         outPathMD.Dataset.Dispose()
                         'Performed successfully
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55914), sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     Else
                         'Error message: travel unsuccessful
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
                         ' sWhyCantDo is empty here, so only the general failure text is shown.
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 1
                     End If
                 Else
                     'Failure - prompt and log
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
             Catch excError As System.Exception
                 ' Every exception returns 1, with the native error text appended to its message.
-                GeneralConstants.L_PromptErr(excError.Message + NativeMethods.GetErrorInfo(), sLogMsg, True)
+                GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
             End Try
         End Function ' ODMatrix
@@ -600,12 +600,12 @@ Namespace AlneRix
                 theNetwork = NetworkStore.ReadNetwork(sNetworkName)
 
                 'Test it to see if it is supported
-                If theNetwork.Params.NetworkType <> enumESRINetworkType.NT_ESRIGeodatabaseLinks Then
+                If theNetwork.Params.NetworkType <> NetworkType.NT_ESRIGeodatabaseLinks Then
                     ' Only geodatabase-link networks are handled. Other types return 1 before any
                     ' layer is opened.
-                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetErrorInfo()
+                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetLastErrorMessage()
 
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -621,8 +621,8 @@ Namespace AlneRix
                 ' opening is checked, not the feature-dataset type that the barriers layer must
                 ' have.
                 If destinationsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsFacilitiesNL + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsFacilitiesNL + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -630,8 +630,8 @@ Namespace AlneRix
                 Dim originsDataset As DatasetHandle = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
                 ' Customers serve as origins. A layer that cannot be opened returns 1 at once.
                 If originsDataset Is Nothing Then
-                    Dim sErrMsg As String = gsCustomersNL + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gsCustomersNL + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -642,12 +642,12 @@ Namespace AlneRix
                 If barriersLayerName <> "" Then
                     barriersDataset = DatasetHandle.OpenDataset(barriersLayerName, "")
                     If barriersDataset Is Nothing Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     ElseIf DatasetKind.GetDatasetType(barriersDataset) <> enumDEDtype.DET_FeatureDataset Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     End If
                 End If
@@ -655,13 +655,13 @@ Namespace AlneRix
                 'Test for valid conditions - provide an explanation if not so that we'll set bCanDo to false
                 Dim sWhyCantDo As String = String.Empty
 
-                LicenseChecker.CheckPointLicensing()
+                LicenseChecker.RefreshLicense()
 
                 Dim bCanDo As Boolean
 
                 ' Any result other than 10 refuses the run whatever the licence level.
                 If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                    Dim bEvalAllocated As Boolean = LicenseChecker.xbAllocateEval("Allocate network")
+                    Dim bEvalAllocated As Boolean = LicenseChecker.ReportLicenseProblem("Allocate network")
                     sWhyCantDo = gcsAllErrID
                     bCanDo = False
                 ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -684,15 +684,15 @@ Namespace AlneRix
                     bCanDo = True
                 End If
 
-                Dim bIsValid As Boolean = EnvironmentSetup.CheckInputEnvironment()
-                bIsValid = EnvironmentSetup.CheckOutputEnvironment()
+                Dim bIsValid As Boolean = EnvironmentSetup.InitializeEnvironment()
+                bIsValid = EnvironmentSetup.InitializeEnvironment()
 
                 'Output fnames must not already exist
                 If True = bCanDo Then
                     ' Both outputs must be absent, and the run is refused if either one already
                     ' exists. VB's Or evaluates both calls.
-                    Dim bLinksExist As Boolean = DatasetHandle.DatasetExists(sOutLinkFN, StringDecoder.Decode(189))
-                    If bLinksExist Or DatasetHandle.DatasetExists(sOutFacilitiesFN, StringDecoder.Decode(189)) Then
+                    Dim bLinksExist As Boolean = DatasetHandle.OutputExists(sOutLinkFN)
+                    If bLinksExist Or DatasetHandle.OutputExists(sOutFacilitiesFN) Then
                         sWhyCantDo = StringDecoder.Decode(55887)
                         bCanDo = False
                     Else
@@ -704,7 +704,7 @@ Namespace AlneRix
                 If True = bCanDo Then
                     ' The start prompt is issued before generation, so it appears even if
                     ' generation fails.
-                    Dim retval As Boolean = GeneralConstants.L_PromptErr(StringDecoder.Decode(42845), sLogMsg, True)
+                    Dim retval As Boolean = GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sLogMsg, True)
 
                     'Now create the out tables
 
@@ -719,29 +719,29 @@ Namespace AlneRix
                         outNetMD.ActiveLayer.Dispose()
                         outNetMD.Dataset.Dispose()
                         'Performed successfully
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sFacilitiesDatasetName, sOutLinkFN, CStr(True), "", sCustomersDatasetName)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55914), sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sFacilitiesDatasetName, sOutLinkFN, CStr(True), "", sCustomersDatasetName)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     Else
                         'Error message: allocate unsuccessful
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sFacilitiesDatasetName, sOutLinkFN, CStr(False), "", sCustomersDatasetName)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sFacilitiesDatasetName, sOutLinkFN, CStr(False), "", sCustomersDatasetName)
                         ' sWhyCantDo is empty on this path, so only the general failure text
                         ' appears.
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 1
                     End If
                 Else
                     'Failure - prompt and log
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
             Catch excError As System.Exception
                 ' Every exception returns 1, with the native error text appended.
-                GeneralConstants.L_PromptErr(excError.Message + NativeMethods.GetErrorInfo(), sLogMsg, True)
+                GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
             End Try
         End Function ' AllocateBasedOnNetwork
@@ -797,11 +797,11 @@ Namespace AlneRix
                 theNetwork = NetworkStore.ReadNetwork(sNetworkName)
 
                 'Test it to see if it is supported
-                If theNetwork.Params.NetworkType <> enumESRINetworkType.NT_ESRIGeodatabaseLinks Then
+                If theNetwork.Params.NetworkType <> NetworkType.NT_ESRIGeodatabaseLinks Then
                     ' Only geodatabase-link networks are handled. Other types return 1 at once.
-                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetErrorInfo()
+                    Dim sErrMsg As String = StringDecoder.Decode(70586) + NativeMethods.GetLastErrorMessage()
 
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -810,12 +810,12 @@ Namespace AlneRix
                 ' The origins must open and be a feature dataset. Each failure returns 1 with its
                 ' own message.
                 If originsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsOriginSLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(originsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsOriginSLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsOriginSLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -823,12 +823,12 @@ Namespace AlneRix
                 Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationPointLayerName, "")
                 ' The destinations are held to the same two checks.
                 If destinationsDataset Is Nothing Then
-                    Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 ElseIf DatasetKind.GetDatasetType(destinationsDataset) <> enumDEDtype.DET_FeatureDataset Then
-                    Dim sErrMsg As String = gcsDestinSLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                    GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                    Dim sErrMsg As String = gcsDestinSLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                     Return 1
                 End If
 
@@ -839,12 +839,12 @@ Namespace AlneRix
                 If barriersLayerName <> "" Then
                     barriersDataset = DatasetHandle.OpenDataset(barriersLayerName, "")
                     If barriersDataset Is Nothing Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     ElseIf DatasetKind.GetDatasetType(barriersDataset) <> enumDEDtype.DET_FeatureDataset Then
-                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetErrorInfo()
-                        GeneralConstants.L_PromptErr(sErrMsg, sLogMsg, False)
+                        Dim sErrMsg As String = gcsBarriersLayerName + gcsNotDESource + NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sErrMsg, sLogMsg, False)
                         Return 1
                     End If
                 End If
@@ -852,13 +852,13 @@ Namespace AlneRix
                 'Test for valid conditions - provide an explanation if not so that we'll set bCanDo to false
                 Dim sWhyCantDo As String = String.Empty
 
-                LicenseChecker.CheckPointLicensing()
+                LicenseChecker.RefreshLicense()
 
                 Dim bCanDo As Boolean
 
                 ' Any result other than 10 refuses the run whatever the licence level.
                 If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then 'i.e. EPER inputs and GPS
-                    Dim bEvalAllocated As Boolean = LicenseChecker.xbAllocateEval("Closest facilities")
+                    Dim bEvalAllocated As Boolean = LicenseChecker.ReportLicenseProblem("Closest facilities")
                     sWhyCantDo = gcsAllErrID
                     bCanDo = False
                 ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -881,14 +881,14 @@ Namespace AlneRix
                     bCanDo = True
                 End If
 
-                Dim bIsValid As Boolean = EnvironmentSetup.CheckInputEnvironment()
-                bIsValid = EnvironmentSetup.CheckOutputEnvironment()
+                Dim bIsValid As Boolean = EnvironmentSetup.InitializeEnvironment()
+                bIsValid = EnvironmentSetup.InitializeEnvironment()
 
                 'Output fname must not already exist
                 If True = bCanDo Then
                     ' Checked only while bCanDo is True, so an earlier reason is kept. An existing
                     ' output refuses the run.
-                    If True = DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If True = DatasetHandle.OutputExists(sOutFName) Then
                         sWhyCantDo = StringDecoder.Decode(55887)
                         bCanDo = False
                     Else
@@ -899,7 +899,7 @@ Namespace AlneRix
                 If True = bCanDo Then
                     ' The start prompt is issued before generation, so it appears even when
                     ' generation fails.
-                    Dim retval As Boolean = GeneralConstants.L_PromptErr(StringDecoder.Decode(42845), sLogMsg, True)
+                    Dim retval As Boolean = GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sLogMsg, True)
 
                     'Now create the out tables
                     Dim outPathMD As DatasetHandle = OdMatrixSelectors.generateLocationAllocation(theNetwork, originsDataset, destinationsDataset, sOutFName, tolerance, _
@@ -912,28 +912,28 @@ Namespace AlneRix
                         outPathMD.ActiveLayer.Dispose()
                         outPathMD.Dataset.Dispose()
                         'Performed successfully
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55914), sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     Else
                         'Error message: travel unsuccessful
-                        GeneralConstants.L_PromptLogMsg(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
+                        GeneralConstants.WriteTransactionLogEntry(sLogMsg, sNetworkName, sOutFName, CStr(False), "", "")
                         ' sWhyCantDo is empty here, so only the general failure text is shown.
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                        GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 1
                     End If
                 Else
                     'Failure - prompt and log
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
-                    GeneralConstants.L_PromptErr(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) + sWhyCantDo, sLogMsg, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
             Catch excError As System.Exception
                 ' Every exception returns 1, with the native error text appended to its message.
-                GeneralConstants.L_PromptErr(excError.Message + NativeMethods.GetErrorInfo(), sLogMsg, True)
+                GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
             End Try
         End Function ' ClosestFacilities

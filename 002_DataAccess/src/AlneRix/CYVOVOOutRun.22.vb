@@ -26,22 +26,22 @@ Partial Public Class CYVOVOOutRun
             ' If ReadNetwork returns Nothing, reading Params throws and the Catch below turns that
             ' into a return of 1.
             If Not theNetwork.Params.NetworkType = NetworkType.Road Then
-                Dim errstr As String = StringDecoder.Decode(70586) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+                Dim errstr As String = StringDecoder.Decode(70586) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
             'read points layer
-            Dim vPtLayer As DatasetHandle = DatasetHandle.CreateFromLayerName(pointsLayerName, "")
+            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
-                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
             ' The points layer must report exactly the geometry type name decoded here. Any other
             ' layer is refused before licensing is checked.
-            If Not DatasetKind.GeometryTypeName(vPtLayer) = StringDecoder.Decode(324) Then
-                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+            If Not DatasetKind.GetDatasetType(vPtLayer) = StringDecoder.Decode(324) Then
+                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
             'read barriers layer
@@ -49,17 +49,17 @@ Partial Public Class CYVOVOOutRun
             ' An empty barrier name means no barriers. vBarrierLayer then stays Nothing and is
             ' passed on as Nothing.
             If Not barriersLayerName = "" Then
-                vBarrierLayer = DatasetHandle.CreateFromLayerName(barriersLayerName, "")
+                vBarrierLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If vBarrierLayer Is Nothing Then
-                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
                 ' Barriers must pass the same geometry test as the points and use the same error
                 ' message.
-                If Not DatasetKind.GeometryTypeName(vBarrierLayer) = StringDecoder.Decode(324) Then
-                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                If Not DatasetKind.GetDatasetType(vBarrierLayer) = StringDecoder.Decode(324) Then
+                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
             End If
@@ -67,22 +67,22 @@ Partial Public Class CYVOVOOutRun
 
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             ' The run is allowed only when twice CountBuffer(5) plus CountBuffer(2) plus
             ' CountBuffer(9) is exactly 10. For example, counts of 3, 2 and 2 give 6 + 2 + 2 = 10
             ' and pass, while 3, 2 and 3 give 11 and fail. A failed sum refuses the run at any
             ' licence level, and the licence branches below are not reached.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                ' Whatever CreateNewThread returns, this branch refuses the run and logs the
+                ' Whatever ReportLicenseProblem returns, this branch refuses the run and logs the
                 ' reason set on the next line.
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
                 ' A full licence has no size limit. Below that, the run needs the extension, and
                 ' even then only networks of at most 100 vertices are accepted: 100 passes and 101
                 ' is refused. Without the extension the vertex count is never read.
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -100,8 +100,8 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
 
 
             ' The output check runs only after the licence checks pass, so whyNot keeps the
@@ -111,7 +111,7 @@ Partial Public Class CYVOVOOutRun
                 Dim ofile As String = sOutFName
                 ' An existing output is never overwritten. The run is refused and nothing is
                 ' written to that file.
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -122,7 +122,7 @@ Partial Public Class CYVOVOOutRun
             ' This branch is reached only when the licence allowed the run and the output file
             ' does not exist yet.
             If canUseThread Then
-                GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                 ' Cutoff costs, the cutoff field and the overlap flag are passed through
                 ' unchecked. The last argument is always False here.
                 Dim v2 As DatasetHandle = OdMatrixSelectors.vdnPartitionNetwork(theNetwork, sOutFName, vPtLayer, tolerance, cutoffCosts, cutoffFieldName,
@@ -132,23 +132,23 @@ Partial Public Class CYVOVOOutRun
                 If v2 Is Nothing Then
                     ' Execution notes are written with False on failure and True on success,
                     ' always before the log lines.
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
-                    GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
                     ' This closing line, with an empty function name, ends every run that reached
                     ' the licence decision. The early input-check returns above end without it.
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 ' The layer is disposed before the dataset that owns it. Both are closed before
                 ' the execution notes and success lines are written.
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55914), errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
-                GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
@@ -156,8 +156,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             ' Every exception ends here as a return of 1 with its message logged, so none reaches
             ' the caller.
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -178,34 +178,34 @@ Partial Public Class CYVOVOOutRun
         Try
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             If Not theNetwork.Params.NetworkType = NetworkType.Road Then
-                Dim errstr As String = StringDecoder.Decode(70586) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+                Dim errstr As String = StringDecoder.Decode(70586) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
             'read points layer
-            Dim vPtLayer As DatasetHandle = DatasetHandle.CreateFromLayerName(pointsLayerName, "")
+            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
-                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
-            If Not DatasetKind.GeometryTypeName(vPtLayer) = StringDecoder.Decode(324) Then
-                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+            If Not DatasetKind.GetDatasetType(vPtLayer) = StringDecoder.Decode(324) Then
+                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
             'read barriers layer
             Dim vBarrierLayer As DatasetHandle = Nothing
             If Not barriersLayerName = "" Then
-                vBarrierLayer = DatasetHandle.CreateFromLayerName(barriersLayerName, "")
+                vBarrierLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If vBarrierLayer Is Nothing Then
-                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
-                If Not DatasetKind.GeometryTypeName(vBarrierLayer) = StringDecoder.Decode(324) Then
-                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                If Not DatasetKind.GetDatasetType(vBarrierLayer) = StringDecoder.Decode(324) Then
+                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
             End If
@@ -213,13 +213,13 @@ Partial Public Class CYVOVOOutRun
 
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -237,13 +237,13 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
 
 
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -252,31 +252,31 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If canUseThread Then
-                GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                 ' vBarrierLayer is Nothing when no barrier name was given.
                 Dim v2 As DatasetHandle = OdMatrixSelectors.vdnIdentifyUnreachableLinks(theNetwork, sOutFName, vPtLayer, tolerance,
                                     vBarrierLayer, barriersDirectionField)
                 If v2 Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
-                    GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55914), errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
-                GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -298,22 +298,22 @@ Partial Public Class CYVOVOOutRun
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             ' Any network type other than SDN is refused before the licence is checked.
             If Not (theNetwork.Params.NetworkType = NetworkType.SDN) Then
-                GeneralConstants.writelog(StringDecoder.Decode(71433) & NativeMethods.ErrorMessage(), errFunName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetLastErrorMessage(), errFunName, False)
                 Return 1
             End If
 
             'check for limits and licensing
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             ' Same licence and core gate as in PartitionNetwork: the weighted sum must equal 10,
             ' and limited licences allow at most 100 vertices.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -331,11 +331,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -344,29 +344,29 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If canUseThread Then
-                GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                 Dim v2 As DatasetHandle = DataSelectors.vdnSDNFindSinks(theNetwork, sOutFName)
                 If v2 Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
-                    GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55914), errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
-                GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -386,20 +386,20 @@ Partial Public Class CYVOVOOutRun
             'read the network from the Network Store
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             If Not (theNetwork.Params.NetworkType = NetworkType.SDN) Then
-                GeneralConstants.writelog(StringDecoder.Decode(71433) & NativeMethods.ErrorMessage(), errFunName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetLastErrorMessage(), errFunName, False)
                 Return 1
             End If
 
             'check for limits and licensing
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -417,11 +417,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -430,29 +430,29 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If canUseThread Then
-                GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                 Dim v2 As DatasetHandle = DataSelectors.vdnSDNFindSources(theNetwork, sOutFName)
                 If v2 Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
-                    GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55914), errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
-                GeneralConstants.writelog(StringDecoder.Decode(36796) & whyNot, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & whyNot, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -472,20 +472,20 @@ Partial Public Class CYVOVOOutRun
             'read the network from the Network Store
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             If Not (theNetwork.Params.NetworkType = NetworkType.SDN) Then
-                GeneralConstants.writelog(StringDecoder.Decode(71433) & NativeMethods.ErrorMessage(), errFunName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetLastErrorMessage(), errFunName, False)
                 Return 1
             End If
 
             'check for limits and licensing
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -503,11 +503,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -519,29 +519,29 @@ Partial Public Class CYVOVOOutRun
             If canUseThread Then
                 Dim v2 As DatasetHandle = DataSelectors.vdnSDNCheckForLoops(theNetwork, sOutFName)
                 If v2 Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
                     Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                    GeneralConstants.writelog(sAction, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
                 Dim sAction2 As String = StringDecoder.Decode(55914)
-                GeneralConstants.writelog(sAction2, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction2, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
                 Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                GeneralConstants.writelog(sAction, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -563,19 +563,19 @@ Partial Public Class CYVOVOOutRun
             'read the network from the Network Store
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             If Not (theNetwork.Params.NetworkType = NetworkType.SDN) Then
-                GeneralConstants.writelog(StringDecoder.Decode(71433) & NativeMethods.ErrorMessage(), errFunName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetLastErrorMessage(), errFunName, False)
                 Return 1
             End If
             'read points
-            Dim vPtLayer As DatasetHandle = DatasetHandle.CreateFromLayerName(pointsLayerName, "")
+            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
-                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+                Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
-            If Not DatasetKind.GeometryTypeName(vPtLayer) = StringDecoder.Decode(324) Then
-                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                GeneralConstants.writelog(errstr, errFunName, False)
+            If Not DatasetKind.GetDatasetType(vPtLayer) = StringDecoder.Decode(324) Then
+                Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                 Return 1
             End If
 
@@ -583,15 +583,15 @@ Partial Public Class CYVOVOOutRun
             Dim vBarrierLayer As DatasetHandle = Nothing
             ' An empty barrier name passes Nothing to the trace.
             If Not barriersLayerName = "" Then
-                vBarrierLayer = DatasetHandle.CreateFromLayerName(barriersLayerName, "")
+                vBarrierLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If vBarrierLayer Is Nothing Then
-                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                    Dim errstr As String = StringDecoder.Decode(70649) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
-                If Not DatasetKind.GeometryTypeName(vBarrierLayer) = StringDecoder.Decode(324) Then
-                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.ErrorMessage()
-                    GeneralConstants.writelog(errstr, errFunName, False)
+                If Not DatasetKind.GetDatasetType(vBarrierLayer) = StringDecoder.Decode(324) Then
+                    Dim errstr As String = StringDecoder.Decode(3411) & NativeMethods.GetLastErrorMessage()
+                    GeneralConstants.WriteToLogFile(errstr, errFunName, False)
                     Return 1
                 End If
             End If
@@ -599,13 +599,13 @@ Partial Public Class CYVOVOOutRun
             'check for limits and licensing
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -623,11 +623,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -645,42 +645,42 @@ Partial Public Class CYVOVOOutRun
                 Select Case sDirection.ToLower
                     Case StringDecoder.Decode(71694)
                         ' The start line is logged only for a valid direction.
-                        GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                         ' The last argument is always empty, so callers cannot pass a barrier
                         ' direction field here.
                         v2 = DataSelectors.vdnSDNTraverseNetwork(theNetwork, sOutFName, vPtLayer, tolerance, SDNAlgorithms.SDNTraceDirection.Upstream, vBarrierLayer, "")
                     Case StringDecoder.Decode(71711)
-                        GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                         v2 = DataSelectors.vdnSDNTraverseNetwork(theNetwork, sOutFName, vPtLayer, tolerance, SDNAlgorithms.SDNTraceDirection.Downstream, vBarrierLayer, "")
                     Case Else
-                        Dim sAction As String = StringDecoder.Decode(71732) & NativeMethods.ErrorMessage()
-                        GeneralConstants.writelog(sAction, errFunName, False)
+                        Dim sAction As String = StringDecoder.Decode(71732) & NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sAction, errFunName, False)
                         Return 1
                 End Select
                 If v2 Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
                     Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                    GeneralConstants.writelog(sAction, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 v2.ActiveLayer.Dispose() : v2.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
                 Dim sAction2 As String = StringDecoder.Decode(55914)
-                GeneralConstants.writelog(sAction2, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction2, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
                 Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                GeneralConstants.writelog(sAction, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function
@@ -701,20 +701,20 @@ Partial Public Class CYVOVOOutRun
             'read the network from the Network Store
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
             If Not (theNetwork.Params.NetworkType = NetworkType.SDN) Then
-                GeneralConstants.writelog(StringDecoder.Decode(71433) & NativeMethods.ErrorMessage(), errFunName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetLastErrorMessage(), errFunName, False)
                 Return 1
             End If
 
             'check for limits and licensing
             Dim canUseThread As Boolean
             Dim whyNot As String = String.Empty
-            LicenseChecker.DetermineCoresToUse()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                Dim threadCreated As Boolean = LicenseChecker.CreateNewThread(StringDecoder.Decode(41751))
+                Dim threadCreated As Boolean = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 whyNot = StringDecoder.Decode(55714)
                 canUseThread = False
             Else
-                If Not LicenseState.IsFullVersion(LicenseState.CurrentLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         Dim nbrVertices As Long = theNetwork.Vertices.Count()
                         If nbrVertices > 100 Then
@@ -732,11 +732,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            Dim bringupLicenseForm As Boolean = EnvironmentSetup.CheckLicense()
-            bringupLicenseForm = EnvironmentSetup.CheckOutputPermissions()
+            Dim bringupLicenseForm As Boolean = EnvironmentSetup.InitializeEnvironment()
+            bringupLicenseForm = EnvironmentSetup.InitializeEnvironment()
             If canUseThread Then
                 Dim ofile As String = sOutFName
-                If DatasetHandle.FileExists(ofile, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(ofile) Then
                     whyNot = StringDecoder.Decode(55887)
                     canUseThread = False
                 Else
@@ -747,7 +747,7 @@ Partial Public Class CYVOVOOutRun
             If canUseThread Then
                 ' The start line is logged before the classification is validated. An invalid
                 ' value therefore leaves a start line followed by an error.
-                GeneralConstants.writelog(StringDecoder.Decode(42845), errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), errFunName, True)
                 'check for valid value for classification
                 Dim strClassification As String = sClassification.ToLower
                 Dim classification As StreamClassification
@@ -759,37 +759,37 @@ Partial Public Class CYVOVOOutRun
                     ' An unknown classification returns 1 without execution notes or the closing
                     ' log line.
                     Case Else
-                        Dim sAction As String = StringDecoder.Decode(71883) & NativeMethods.ErrorMessage()
-                        GeneralConstants.writelog(sAction, errFunName, False)
+                        Dim sAction As String = StringDecoder.Decode(71883) & NativeMethods.GetLastErrorMessage()
+                        GeneralConstants.WriteToLogFile(sAction, errFunName, False)
                         Return 1
                 End Select
                 ' Here vPtLayer holds the output dataset, not a points layer, and it is closed the
                 ' same way as in the other tools.
                 Dim vPtLayer As DatasetHandle = DataSelectors.vdnSDNClassifyStreams(theNetwork, sOutFName, classification)
                 If vPtLayer Is Nothing Then
-                    GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, False)
+                    GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, False)
                     Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                    GeneralConstants.writelog(sAction, errFunName, True)
-                    GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
                 vPtLayer.ActiveLayer.Dispose() : vPtLayer.Dataset.Dispose()
 
-                GeneralConstants.WriteExecutionNotes(errFunName, sNetworkName, sOutFName, True)
+                GeneralConstants.WriteTransactionLogEntry(errFunName, sNetworkName, sOutFName, True)
                 Dim sAction2 As String = StringDecoder.Decode(55914)
-                GeneralConstants.writelog(sAction2, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction2, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
             Else
                 Dim sAction As String = StringDecoder.Decode(36796) & whyNot
-                GeneralConstants.writelog(sAction, errFunName, True)
-                GeneralConstants.writelog(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(sAction, errFunName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
             Return 0
         Catch ex As Exception
-            Dim errstr As String = ex.Message & NativeMethods.ErrorMessage()
-            GeneralConstants.writelog(errstr, errFunName, True)
+            Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
         End Try
     End Function

@@ -30,7 +30,7 @@ Partial Public Class CYVOVOOutRun
             ' The network type is checked before any licence work, so a network of the wrong type
             ' is refused without touching licence state.
             If dsNet.Params.NetworkType <> GalneVio.NetworkType.NetTypeSimpleDrain Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(71433) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(71433) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
@@ -42,13 +42,13 @@ Partial Public Class CYVOVOOutRun
             If barriersLayerName <> "" Then
                 bariersLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If bariersLayer Is Nothing Then
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(70649) & NativeMethods.GetLineBreak(), sFuncName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(70649) & NativeMethods.GetNewLine(), sFuncName, False)
                     Return 1
                 End If
                 ' A barriers layer that opens but has the wrong geometry type is refused outright
                 ' rather than ignored.
-                If DatasetKind.GetGeometryTypeName(bariersLayer) <> StringDecoder.Decode(324) Then
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineBreak(), sFuncName, False)
+                If DatasetKind.GetDatasetType(bariersLayer) <> StringDecoder.Decode(324) Then
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sFuncName, False)
                     Return 1
                 End If
             End If
@@ -59,20 +59,20 @@ Partial Public Class CYVOVOOutRun
             Dim bContinue As Boolean
             Dim bLicenseWarned As Boolean
             Dim nVertices As Long
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             ' The run is allowed only if twice the first lookup count plus the other two comes to
             ' exactly 10. For example, counts of 3, 2 and 2 give 6+2+2 = 10 and pass. Any other
             ' total reports the licence as invalid and refuses the run before the network size is
             ' looked at.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
                 ' Below the unlimited level the run needs the extension and a network of at most
                 ' 100 vertices, so 100 runs and 101 is refused. Without the extension the run is
                 ' refused whatever the size.
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         nVertices = dsNet.Vertices.Count()
                         If nVertices > 100 Then
@@ -91,15 +91,15 @@ Partial Public Class CYVOVOOutRun
             End If
 
             Dim bStop As Boolean
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             ' when running, check that output layers don't exist
             If bContinue Then
                 ' Both the catchment output and the sinks layer must be absent, and if either
                 ' exists the run is refused rather than overwriting it. This check is reached only
                 ' after the licence passes, so a licence message takes precedence over an
                 ' existing-output message.
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Or DatasetHandle.DatasetExists(sSinksLayerName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Or DatasetHandle.OutputExists(sSinksLayerName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -108,7 +108,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bContinue Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 Dim raster_out As DatasetHandle _
                     = DataSelectors.DelineateCatchment(dsNet, sOutFName, sSinksLayerName, bariersLayer)
                 ' A Nothing result means the delineation failed. On success the layer is disposed
@@ -119,30 +119,30 @@ Partial Public Class CYVOVOOutRun
                     raster_out.ActiveLayer.Dispose()
                     raster_out.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sNetworkName, sOutFName, True, "", "")
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sNetworkName, sOutFName, True, "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sNetworkName, sOutFName, False, "", "")
-                ' A processing failure is logged through ReportRunInfo as an unsuccessful run. The
-                ' refusals above never reach ReportRunInfo, so only runs that actually started
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sNetworkName, sOutFName, False, "", "")
+                ' A processing failure is logged through WriteTransactionLogEntry as an unsuccessful run. The
+                ' refusals above never reach WriteTransactionLogEntry, so only runs that actually started
                 ' appear there.
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
                 Return 1
             End If
 
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
             Return 1
 
         Catch ex As Exception
             ' Any exception, including one from reading the network, is shown and becomes return
-            ' code 1. No run is reported through ReportRunInfo on this path.
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            ' code 1. No run is reported through WriteTransactionLogEntry on this path.
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         End Try
 
@@ -176,7 +176,7 @@ Partial Public Class CYVOVOOutRun
             ' Only road networks are accepted, and this is checked before any input layer is
             ' opened.
             If dsNet.Params.NetworkType <> GalneVio.NetworkType.NetTypeRoad Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(70586) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(70586) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             '
@@ -186,12 +186,12 @@ Partial Public Class CYVOVOOutRun
             Dim pointsLayer As DatasetHandle _
                  = DatasetHandle.OpenDataset(pointsLayerName, "")
             If pointsLayer Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' A points layer of any other geometry type is refused before the licence is checked.
-            If DatasetKind.GetGeometryTypeName(pointsLayer) <> StringDecoder.Decode(324) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(pointsLayer) <> StringDecoder.Decode(324) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             '
@@ -203,11 +203,11 @@ Partial Public Class CYVOVOOutRun
             If barriersLayerName <> "" Then
                 bariersLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If bariersLayer Is Nothing Then
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(70649) & NativeMethods.GetLineBreak(), sFuncName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(70649) & NativeMethods.GetNewLine(), sFuncName, False)
                     Return 1
                 End If
-                If DatasetKind.GetGeometryTypeName(bariersLayer) <> StringDecoder.Decode(324) Then
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineBreak(), sFuncName, False)
+                If DatasetKind.GetDatasetType(bariersLayer) <> StringDecoder.Decode(324) Then
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sFuncName, False)
                     Return 1
                 End If
             End If
@@ -218,15 +218,15 @@ Partial Public Class CYVOVOOutRun
             Dim bContinue As Boolean
             Dim bLicenseWarned As Boolean
             Dim nVertices As Long
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             ' This is the same licence gate as the catchment tool: the lookup total must be
             ' exactly 10, and a limited licence caps the network at 100 vertices.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         nVertices = dsNet.Vertices.Count()
                         If nVertices > 100 Then
@@ -245,13 +245,13 @@ Partial Public Class CYVOVOOutRun
             End If
 
             Dim bStop As Boolean
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             ' when running, check that output layers don't exist
             If bContinue Then
                 ' Only the main output name is tested here, because this tool has no second output
                 ' layer.
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -261,7 +261,7 @@ Partial Public Class CYVOVOOutRun
 
             If bContinue Then
                 ' Do the model run
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
                 Dim serviceAreaCenters As DatasetHandle _
                         = OdMatrixSelectors.ServiceAreaCenters(dsNet, sOutFName, pointsLayer, tolerance,
                                                                 cutoffCosts, cutoffFieldName,
@@ -273,25 +273,25 @@ Partial Public Class CYVOVOOutRun
                     serviceAreaCenters.ActiveLayer.Dispose()
                     serviceAreaCenters.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sNetworkName, sOutFName, True, "", "")
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sNetworkName, sOutFName, True, "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sNetworkName, sOutFName, False, "", "")
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sNetworkName, sOutFName, False, "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
                 Return 1
             End If
 
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         End Try
 
@@ -320,29 +320,29 @@ Partial Public Class CYVOVOOutRun
             '
             ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' An input of any other geometry type is refused before the licence is checked.
-            If DatasetKind.GetGeometryTypeName(ds) <> StringDecoder.Decode(790) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(2508) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(ds) <> StringDecoder.Decode(790) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(2508) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
             '
             ' Check run permissions
             '
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             ' The licence gate needs the lookup total to be exactly 10, the same rule as the other
             ' tools in this class.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
                 ' Unlike the network and clustering tools there is no size cap here. A limited
                 ' licence with the extension runs on an input of any size.
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bContinue = True
@@ -357,21 +357,21 @@ Partial Public Class CYVOVOOutRun
             If bContinue Then
                 ' The existing-output test runs only after the licence passes, so an existing
                 ' output never hides a licence refusal.
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
                     bContinue = True
                 End If
             End If
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             '
             ' Now can run
             '
             If bContinue Then
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
 
                 ' Do the model run
                 polygonOut = GeoprocessingTools2.PolygonOuterBoundary(ds, sOutFName, False)
@@ -383,31 +383,31 @@ Partial Public Class CYVOVOOutRun
                     polygonOut.ActiveLayer.Dispose()
                     polygonOut.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, True, "", "")
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, False, "", "")
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, False, "", "")
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                 Return 1
             End If
             '
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
 
@@ -443,28 +443,28 @@ Partial Public Class CYVOVOOutRun
             '
             ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' Only the polygon geometry type checked here is accepted, and the check comes before
             ' the licence.
-            If DatasetKind.GetGeometryTypeName(ds) <> StringDecoder.Decode(790) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(2508) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(ds) <> StringDecoder.Decode(790) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(2508) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
             '
             ' Check run permissions
             '
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
                 ' A limited licence needs only the extension, with no cap on the number of input
                 ' features.
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bContinue = True
@@ -477,21 +477,21 @@ Partial Public Class CYVOVOOutRun
             End If
             ' when running, check that output layers don't exist
             If bContinue Then
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
                     bContinue = True
                 End If
             End If
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             '
             ' Now can run
             '
             If bContinue Then
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
 
                 ' Do the model run
                 polygonOut = GeoprocessingTools2.BufferPolygonsNoOverlaps(ds, sOutFName, dBufferDist, sPolygonIDField, bMerge, sPrecision)
@@ -503,31 +503,31 @@ Partial Public Class CYVOVOOutRun
                     polygonOut.ActiveLayer.Dispose()
                     polygonOut.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, True, "", "")
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, False, "", "")
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, False, "", "")
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                 Return 1
             End If
             '
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
 
@@ -563,27 +563,27 @@ Partial Public Class CYVOVOOutRun
             '
             ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' The input must match the polyline geometry type checked here, or it is refused
             ' before the licence check.
-            If DatasetKind.GetGeometryTypeName(ds) <> StringDecoder.Decode(773) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(3205) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(ds) <> StringDecoder.Decode(773) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3205) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
             '
             ' Check run permissions
             '
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
                 ' A limited licence with the extension runs with no feature-count cap.
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bContinue = True
@@ -596,21 +596,21 @@ Partial Public Class CYVOVOOutRun
             End If
             ' when running, check that output layers don't exist
             If bContinue Then
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
                     bContinue = True
                 End If
             End If
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             '
             ' Now can run
             '
             If bContinue Then
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
 
                 ' Do the model run
                 polygonOut = GeoprocessingTools2.BufferPolylinesNoOverlaps(ds, sOutFName, sPolylineIDField, dBufferDist, sBufferField, sPrecision)
@@ -622,31 +622,31 @@ Partial Public Class CYVOVOOutRun
                     polygonOut.ActiveLayer.Dispose()
                     polygonOut.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, True, "", "")
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, False, "", "")
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, False, "", "")
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                 Return 1
             End If
             '
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
 
@@ -678,28 +678,28 @@ Partial Public Class CYVOVOOutRun
             '
             ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(14454) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' The input must match the point geometry type checked here, or it is refused before
             ' the licence check.
-            If DatasetKind.GetGeometryTypeName(ds) <> StringDecoder.Decode(324) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(3411) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(ds) <> StringDecoder.Decode(324) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(3411) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
             '
             ' Check run permissions
             '
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
                 ' A limited licence with the extension runs with no cap on the number of points,
                 ' unlike the clustering tool.
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     sMsg = StringDecoder.Decode(55866)
                     If LicenseState.HasExtension Then
                         bContinue = True
@@ -712,21 +712,21 @@ Partial Public Class CYVOVOOutRun
             End If
             ' when running, check that output layers don't exist
             If bContinue Then
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
                     bContinue = True
                 End If
             End If
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             '
             ' Now can run
             '
             If bContinue Then
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
 
                 ' Do the model run
                 polygonOut = GeoprocessingTools2.BufferPointsNoOverlaps(ds, sOutFName, dBufferDist)
@@ -738,31 +738,31 @@ Partial Public Class CYVOVOOutRun
                     polygonOut.ActiveLayer.Dispose()
                     polygonOut.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, True, "", "")
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, False, "", "")
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, False, "", "")
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                 Return 1
             End If
             '
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
 
@@ -797,26 +797,26 @@ Partial Public Class CYVOVOOutRun
             '
             ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(57976) & NativeMethods.GetLineBreak(), sFuncName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
             ' A layer of any other geometry type is refused before its features are counted for
             ' the licence.
-            If DatasetKind.GetGeometryTypeName(ds) <> StringDecoder.Decode(324) Then
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(58043) & NativeMethods.GetLineBreak(), sFuncName, False)
+            If DatasetKind.GetDatasetType(ds) <> StringDecoder.Decode(324) Then
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(58043) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
 
             '
             ' Check run permissions
             '
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportInvalid(StringDecoder.Decode(41751))
+                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMsg = StringDecoder.Decode(55714)
                 bContinue = False
             Else
-                If Not LicenseState.IsUnlimited(LicenseState.GetLicenseLevel()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' With force set to 1, OGR counts the features even when the driver has no
                         ' fast count, which can mean reading the whole layer. On a limited licence
@@ -838,7 +838,7 @@ Partial Public Class CYVOVOOutRun
             End If
             ' when running, check that output layers don't exist
             If bContinue Then
-                If DatasetHandle.DatasetExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -846,7 +846,7 @@ Partial Public Class CYVOVOOutRun
                     ' so a name made of spaces counts as no centres layer. The main output and a
                     ' given centres layer must both be absent for the run to go ahead.
                     If Len(Trim(sOutCentersLayer)) > 0 Then
-                        If DatasetHandle.DatasetExists(sOutCentersLayer, StringDecoder.Decode(189)) Then
+                        If DatasetHandle.OutputExists(sOutCentersLayer) Then
                             sMsg = StringDecoder.Decode(55887)
                             bContinue = False
                         Else
@@ -857,14 +857,14 @@ Partial Public Class CYVOVOOutRun
                     End If
                 End If
             End If
-            bStop = EnvironmentSetup.CheckStopRequestFile()
-            bStop = EnvironmentSetup.StopRequested()
+            bStop = EnvironmentSetup.InitializeEnvironment()
+            bStop = EnvironmentSetup.InitializeEnvironment()
             '
             ' Now can run
             '
             If bContinue Then
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(42845), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
 
                 ' Do the model run
                 clustersOut = KeyValueSelectors.PointsKMeansClusters(ds, sOutFName, iNumClusters, sOutCentersLayer)
@@ -876,31 +876,31 @@ Partial Public Class CYVOVOOutRun
                     clustersOut.ActiveLayer.Dispose()
                     clustersOut.Dataset.Dispose()
                     ' report run
-                    GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, True, "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, True, "", "")
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55914), sFuncName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
 
-                    GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                     Return 0
                 End If
                 ' Failure in processing
-                GeneralConstants.ReportRunInfo(sFuncName, sInDatasetName, sOutFName, False, "", "")
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, False, "", "")
 
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-                GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
                 Return 1
             End If
             '
             ' Can't run
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.DisplayMessage(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
 
             Return 1
 
         Catch ex As Exception
-            GeneralConstants.DisplayMessage(ex.Message & NativeMethods.GetLineBreak(), sFuncName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
 

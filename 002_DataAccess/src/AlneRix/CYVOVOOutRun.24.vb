@@ -39,28 +39,28 @@ Partial Public Class CYVOVOOutRun
 
 			' Each check below runs only while bFail is still False, so sMessage keeps the first
 			' failure reason and later checks cannot overwrite it.
-			eInLayer = DatasetHandle.OpenDataSet(sInDatasetName, "")
+			eInLayer = DatasetHandle.OpenDataset(sInDatasetName, "")
 			If eInLayer Is Nothing Then
 				sReturn = "Could not find the input dataset." & NativeMethods.GetNewLine()
-				GeneralConstants.PublishMessage(sReturn, cThisProcedure, False)
+				GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, False)
 				' Missing input and wrong geometry return at once, before any licence check, and
 				' no data source is published for them.
 				Return 1
 			End If
 
 			' The comparison is an exact string match on the name reported for the layer.
-			If DatasetKind.GetGeometryName(eInLayer) = "Polygon" Then
+			If DatasetKind.GetGeometryType(eInLayer) = "Polygon" Then
 			Else
 				sReturn = "The input is not a Polygon dataset." & NativeMethods.GetNewLine()
-				bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, False)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, False)
 				Return 1
 			End If
 
-			LicenseChecker.ValidateMinCL()
+			LicenseChecker.RefreshLicense()
 
 			If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
 			Else
-				bCanRun = LicenseChecker.ValidateFeatureLimits("FlowDirection")
+				bCanRun = LicenseChecker.ReportLicenseProblem("FlowDirection")
 				sMessage = "Flow Direction limits."
 				bFail = True
 			End If
@@ -88,7 +88,7 @@ Partial Public Class CYVOVOOutRun
 
 			If Not (bFail) Then
 				' A True result here is treated as a failure and stops the run.
-				If DatasetHandle.ValidateOutLayer(sOutFName, sReturn) Then
+				If DatasetHandle.OutputExists(sOutFName) Then
 					sMessage = "Invalid output dataset."
 					bFail = True
 				Else
@@ -96,12 +96,12 @@ Partial Public Class CYVOVOOutRun
 			Else
 			End If
 
-			bReturn = EnvironmentSetup.ValidateRunTime()
-			bReturn = EnvironmentSetup.ValidateUser()
+			bReturn = EnvironmentSetup.InitializeEnvironment()
+			bReturn = EnvironmentSetup.InitializeEnvironment()
 
 			If Not (bFail) Then
 				sReturn = "Interpolate the Filled DEM"
-				bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 
 				' The field list is resolved against the input layer, so names in sFieldListToProp
 				' must exist there.
@@ -113,34 +113,34 @@ Partial Public Class CYVOVOOutRun
 					' closed before the output is published.
 					eOutLayer.ActiveLayer.Dispose()
 					eOutLayer.Dataset.Dispose()
-					GeneralConstants.PublishDataSource(cThisProcedure, sInDatasetName, sOutFName, True, "", "")
+					GeneralConstants.WriteTransactionLogEntry(cThisProcedure, sInDatasetName, sOutFName, True, "", "")
 					sReturn = "Done."
-					bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+					bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 					sReturn = ""
-					GeneralConstants.PublishMessage(sReturn, "", False)
+					GeneralConstants.WriteToLogFile(sReturn, "", False)
 					Return 0
 				Else
 					' A Nothing result still publishes the data source, with the success flag
 					' False.
-					GeneralConstants.PublishDataSource(cThisProcedure, sInDatasetName, sOutFName, False, "", "")
+					GeneralConstants.WriteTransactionLogEntry(cThisProcedure, sInDatasetName, sOutFName, False, "", "")
 					sReturn = "Error: " & sMessage
-					bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+					bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 					sReturn = ""
-					GeneralConstants.PublishMessage(sReturn, "", False)
+					GeneralConstants.WriteToLogFile(sReturn, "", False)
 					Return 1
 				End If
 			Else
 				sReturn = "Error: " & sMessage
-				GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+				GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 				sReturn = ""
-				bReturn = GeneralConstants.PublishMessage(sReturn, "", False)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, "", False)
 				Return 1
 			End If
 
 		Catch ex As Exception
 			Dim sTemp As String
 			sTemp = ex.Message & NativeMethods.GetNewLine()
-			bReturn = GeneralConstants.PublishMessage(sTemp, cThisProcedure, True)
+			bReturn = GeneralConstants.WriteToLogFile(sTemp, cThisProcedure, True)
 			Return 1
 
 		Finally
@@ -168,25 +168,25 @@ Partial Public Class CYVOVOOutRun
 
 			sMessage = String.Empty
 
-			eInLayer = DatasetHandle.OpenDataSet(sInDatasetName, "")
+			eInLayer = DatasetHandle.OpenDataset(sInDatasetName, "")
 			If eInLayer Is Nothing Then
 				sReturn = "Could not find the input dataset." & NativeMethods.GetNewLine()
-				bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, False)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, False)
 				Return 1
 			End If
 
-			If DatasetKind.GetGeometryName(eInLayer) = "Point" Then
+			If DatasetKind.GetGeometryType(eInLayer) = "Point" Then
 			Else
 				sReturn = "The input is not a Point dataset." & NativeMethods.GetNewLine()
-				bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, False)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, False)
 				Return 1
 			End If
 
-			LicenseChecker.ValidateMinCL()
+			LicenseChecker.RefreshLicense()
 
 			If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10 Then
 			Else
-				bCanRun = LicenseChecker.ValidateFeatureLimits("FlowDirection")
+				bCanRun = LicenseChecker.ReportLicenseProblem("FlowDirection")
 				sMessage = "Flow Direction limits."
 				bFail = True
 			End If
@@ -209,7 +209,7 @@ Partial Public Class CYVOVOOutRun
 			End If
 
 			If Not (bFail) Then
-				If DatasetHandle.ValidateOutLayer(sOutFName, sReturn) Then
+				If DatasetHandle.OutputExists(sOutFName) Then
 					sMessage = "Invalid output dataset."
 					bFail = True
 				Else
@@ -217,12 +217,12 @@ Partial Public Class CYVOVOOutRun
 			Else
 			End If
 
-			bReturn = EnvironmentSetup.ValidateRunTime()
-			bReturn = EnvironmentSetup.ValidateUser()
+			bReturn = EnvironmentSetup.InitializeEnvironment()
+			bReturn = EnvironmentSetup.InitializeEnvironment()
 
 			If Not (bFail) Then
 				sReturn = "Interpolate the Filled DEM"
-				bReturn = GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 
 				eOutLayer = AttributeTransferTool.VoronoiDiagramToLines(eInLayer, sOutFName, dCutOff)
 
@@ -231,32 +231,32 @@ Partial Public Class CYVOVOOutRun
 					' output is published.
 					eOutLayer.ActiveLayer.Dispose()
 					eOutLayer.Dataset.Dispose()
-					GeneralConstants.PublishDataSource(cThisProcedure, sInDatasetName, sOutFName, True, "", "")
+					GeneralConstants.WriteTransactionLogEntry(cThisProcedure, sInDatasetName, sOutFName, True, "", "")
 					sReturn = "Done."
-					GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+					GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 					sReturn = ""
-					bReturn = GeneralConstants.PublishMessage(sReturn, "", False)
+					bReturn = GeneralConstants.WriteToLogFile(sReturn, "", False)
 					Return 0
 				Else
-					GeneralConstants.PublishDataSource(cThisProcedure, sInDatasetName, sOutFName, False, "", "")
+					GeneralConstants.WriteTransactionLogEntry(cThisProcedure, sInDatasetName, sOutFName, False, "", "")
 					sReturn = "Error: " & sMessage
-					GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+					GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 					sReturn = ""
-					bReturn = GeneralConstants.PublishMessage(sReturn, "", False)
+					bReturn = GeneralConstants.WriteToLogFile(sReturn, "", False)
 					Return 1
 				End If
 			Else
 				sReturn = "Error: " & sMessage
-				GeneralConstants.PublishMessage(sReturn, cThisProcedure, True)
+				GeneralConstants.WriteToLogFile(sReturn, cThisProcedure, True)
 				sReturn = ""
-				bReturn = GeneralConstants.PublishMessage(sReturn, "", False)
+				bReturn = GeneralConstants.WriteToLogFile(sReturn, "", False)
 				Return 1
 			End If
 
 		Catch ex As Exception
 			Dim sTemp As String
 			sTemp = ex.Message & NativeMethods.GetNewLine()
-			bReturn = GeneralConstants.PublishMessage(sTemp, cThisProcedure, True)
+			bReturn = GeneralConstants.WriteToLogFile(sTemp, cThisProcedure, True)
 			Return 1
 
 		Finally

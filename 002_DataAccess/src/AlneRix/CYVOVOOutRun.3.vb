@@ -38,32 +38,32 @@ Partial Public Class CYVOVOOutRun
             Dim lValue As Long
             Dim LineOutput As DatasetHandle
 
-            pLineDS = DatasetHandle.FromExisting(sInDatasetName, "")
+            pLineDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             ' A Nothing result means the input could not be opened. The method stops before any
             ' licence check, so nothing is logged as a started run.
             If pLineDS Is Nothing Then
-                sMsg = "Unable to retrieve input dataset information." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                sMsg = "Unable to retrieve input dataset information." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
             ' Only a single format key is accepted for the line input. A wrong format is reported
             ' even when no licence is present, because this check comes first.
-            If DatasetKind.GetFormatKey(pLineDS) <> StringDecoder.Decode(773) Then
-                sMsg = "Only shapefile dataset format is suported." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+            If DatasetKind.GetDatasetType(pLineDS) <> StringDecoder.Decode(773) Then
+                sMsg = "Only shapefile dataset format is suported." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' A run gets past this test only when twice the first buffer count plus the other two
             ' equals exactly 10. For example, counts of 3, 2 and 2 give 2*3+2+2 = 10. Any other
             ' total refuses the run whatever the licence level is.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -93,7 +93,7 @@ Partial Public Class CYVOVOOutRun
                 ' This check runs only when the licence allowed the run, so a licence refusal
                 ' keeps its own message. An existing output is never replaced. It is reported and
                 ' the method returns 1.
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -101,15 +101,15 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
 
             If bOKToRun Then
                 ' The start message is logged only when every check has passed and the generator
                 ' is about to run. Refusals skip it and go straight to the failure messages.
                 sMsg = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 LineOutput = FeatureGenerator.CreateRandomPointsOnPolylines(pLineDS, sOutFName,
                                                                           sNumberPointsField, iNumberPoints,
                                                                            dMinDistanceToEnds, sDistToEndField, 1000000)
@@ -124,29 +124,29 @@ Partial Public Class CYVOVOOutRun
 
                     ' The outcome is recorded as the text "True" or "False" together with the
                     ' input and output names.
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
                     ' When the generator returns Nothing after all checks passed, sMessage is
                     ' usually still empty, so only the general failure text is shown.
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 ' Refusals from the licence, feature-count or output checks reach this branch with
                 ' sMessage naming the reason. They return 1 without calling the generator.
                 sMsg = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
@@ -155,8 +155,8 @@ Partial Public Class CYVOVOOutRun
             ' Any exception, from opening the dataset, counting features or generating, is shown
             ' with its message and turned into status 1. Callers never receive an exception from
             ' this method.
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -209,26 +209,26 @@ Partial Public Class CYVOVOOutRun
             If Trim(sReferenceDatasetName.Length) = 0 Then
                 pRefDS = Nothing
             Else
-                pRefDS = DatasetHandle.FromExisting(sReferenceDatasetName, "")
+                pRefDS = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
             ' The reference dataset is required in this branch. An empty name and a name that
             ' could not be opened both end here with status 1.
             If bExtentsFromReferenceDataset Then
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     ' In this branch both the extent and the spatial reference come from the
                     ' reference dataset, so the grid matches its coordinate system.
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
-                    pExtent = pRefDS.GetDatasetPSEnvelope()
+                    pExtent = pRefDS.GetExtent()
                     ' An empty or degenerate reference envelope, such as a single point, has zero
                     ' width or height and is refused here.
                     If pExtent.Width() <= 0 Or pExtent.Height() <= 0 Then
-                        Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.MsgDetailsInLogFile()
-                        bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                        Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.GetLastErrorMessage()
+                        bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                         Return 1
                     End If
                 End If
@@ -240,15 +240,15 @@ Partial Public Class CYVOVOOutRun
                 ' 500 and MaxX 500 give width 0, and MinX 600 with MaxX 500 gives width -100. Both
                 ' return 1.
                 If pExtent.Width() <= 0 Or pExtent.Height() <= 0 Then
-                    Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     ' Without a reference dataset the message is shown but the run goes on. The
                     ' grid is then created with a Nothing spatial reference.
                     If pRefDS Is Nothing Then
-                        Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.MsgDetailsInLogFile()
-                        bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                        Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.GetLastErrorMessage()
+                        bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                         pRefSpatialRef = Nothing
                     Else
                         pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
@@ -257,9 +257,9 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -279,7 +279,7 @@ Partial Public Class CYVOVOOutRun
             If bOKToRun Then
                 ' An existing output is never overwritten. Its message replaces any licence text
                 ' set above.
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -287,13 +287,13 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
 
             If bOKToRun Then
                 Dim sMsg As String = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 Dim PointGrid As DatasetHandle
                 ' This overload fills the given extent with cells of the given size. The number of
                 ' rows and columns follows from the extent and the cell size.
@@ -304,32 +304,32 @@ Partial Public Class CYVOVOOutRun
 
                     ' Grid runs have no input dataset, so the input name is logged as an empty
                     ' string.
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 Dim sMsg As String = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
 
         Catch ex As Exception
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -379,7 +379,7 @@ Partial Public Class CYVOVOOutRun
             If Trim(sReferenceDatasetName.Length) = 0 Then
                 pRefDS = Nothing
             Else
-                pRefDS = DatasetHandle.FromExisting(sReferenceDatasetName, "")
+                pRefDS = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
 
@@ -387,25 +387,25 @@ Partial Public Class CYVOVOOutRun
             ' the licence is checked.
             If bOriginFromReferenceDataset Then
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
-                    pExtent = pRefDS.GetDatasetPSEnvelope()
+                    pExtent = pRefDS.GetExtent()
                     ' When the origin comes from the reference dataset, the values the caller
                     ' passed in dLowerLeftX and dLowerLeftY are overwritten here, so only the
                     ' reference dataset's envelope decides where the grid starts.
                     dLowerLeftX = pExtent.MinX
-                    dLowerLeftY = pExtent.MaxX
+                    dLowerLeftY = pExtent.MinY
 
                 End If
             Else
                 ' With an explicit origin, the reference dataset only supplies the spatial
                 ' reference. Without one, the message is shown and the grid is built with none.
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     pRefSpatialRef = Nothing
                 Else
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
@@ -413,9 +413,9 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -432,7 +432,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bOKToRun Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -440,13 +440,13 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
 
             If bOKToRun Then
                 Dim sMsg As String = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 Dim PointGrid As DatasetHandle
                 ' This overload places iNumColumns by iNumRows cells of the given size, starting
                 ' at the lower-left origin.
@@ -456,32 +456,32 @@ Partial Public Class CYVOVOOutRun
                     PointGrid.ActiveLayer.Dispose()
                     PointGrid.Dataset.Dispose()
 
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 Dim sMsg As String = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
 
         Catch ex As Exception
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -527,23 +527,23 @@ Partial Public Class CYVOVOOutRun
             If Trim(sReferenceDatasetName.Length) = 0 Then
                 pRefDS = Nothing
             Else
-                pRefDS = DatasetHandle.FromExisting(sReferenceDatasetName, "")
+                pRefDS = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
 
             If bExtentsFromReferenceDataset Then
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
-                    pExtent = pRefDS.GetDatasetPSEnvelope()
+                    pExtent = pRefDS.GetExtent()
                     ' The same width and height rule applies to a reference envelope as to given
                     ' bounds. A zero or negative size in either direction returns 1.
                     If pExtent.Width() <= 0 Or pExtent.Height() <= 0 Then
-                        Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.MsgDetailsInLogFile()
-                        bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                        Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.GetLastErrorMessage()
+                        bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                         Return 1
                     End If
                 End If
@@ -551,15 +551,15 @@ Partial Public Class CYVOVOOutRun
                 ' As in PointGridExtent, the arguments go in the order min X, max X, min Y, max Y.
                 pExtent = New Envelope(dMinX, dMaxX, dMinY, dMaxY)
                 If pExtent.Width() <= 0 Or pExtent.Height() <= 0 Then
-                    Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(30998) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     ' A missing reference dataset is not fatal when explicit bounds are given. The
                     ' grid is written with a Nothing spatial reference.
                     If pRefDS Is Nothing Then
-                        Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.MsgDetailsInLogFile()
-                        bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                        Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.GetLastErrorMessage()
+                        bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                         pRefSpatialRef = Nothing
                     Else
                         pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
@@ -569,9 +569,9 @@ Partial Public Class CYVOVOOutRun
 
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -588,7 +588,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bOKToRun Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -596,13 +596,13 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
 
             If bOKToRun Then
                 Dim sMsg As String = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 Dim VectorGrid As DatasetHandle
                 ' sGridType and the cell sizes pass through as given. The generator decides how
                 ' cells are shaped inside the extent.
@@ -611,32 +611,32 @@ Partial Public Class CYVOVOOutRun
                     VectorGrid.ActiveLayer.Dispose()
                     VectorGrid.Dataset.Dispose()
 
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 Dim sMsg As String = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
 
         Catch ex As Exception
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -681,31 +681,31 @@ Partial Public Class CYVOVOOutRun
             If Trim(sReferenceDatasetName.Length) = 0 Then
                 pRefDS = Nothing
             Else
-                pRefDS = DatasetHandle.FromExisting(sReferenceDatasetName, "")
+                pRefDS = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             End If
 
 
 
             If bOriginFromReferenceDataset Then
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(56970) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     Return 1
                 Else
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
-                    pExtent = pRefDS.GetDatasetPSEnvelope()
+                    pExtent = pRefDS.GetExtent()
                     ' When the origin comes from the reference dataset, the caller's dLowerLeftX
                     ' and dLowerLeftY are replaced from the envelope. pExtent is used only to read
                     ' those values; nothing else in this method uses it.
                     dLowerLeftX = pExtent.MinX
-                    dLowerLeftY = pExtent.MaxX
+                    dLowerLeftY = pExtent.MinY
                 End If
             Else
                 ' With an explicit origin, a missing reference dataset only costs the spatial
                 ' reference. The run continues after the message.
                 If pRefDS Is Nothing Then
-                    Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.MsgDetailsInLogFile()
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                    Dim sMsg As String = StringDecoder.Decode(57013) & NativeMethods.GetLastErrorMessage()
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                     pRefSpatialRef = Nothing
                 Else
                     pRefSpatialRef = pRefDS.ActiveLayer.GetSpatialRef()
@@ -713,9 +713,9 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -730,7 +730,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bOKToRun Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -738,13 +738,13 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
 
             If bOKToRun Then
                 Dim sMsg As String = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 Dim VectorGrid As DatasetHandle
                 ' The origin, column and row counts and cell sizes pass through as given.
                 VectorGrid = FeatureGenerator.CreateVectorGrid(sOutFName, sGridType, dLowerLeftX, dLowerLeftY, iNumColumns, iNumRows,
@@ -753,32 +753,32 @@ Partial Public Class CYVOVOOutRun
                     VectorGrid.ActiveLayer.Dispose()
                     VectorGrid.Dataset.Dispose()
 
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, "", sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, "", sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 Dim sMsg As String = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
 
         Catch ex As Exception
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -813,27 +813,27 @@ Partial Public Class CYVOVOOutRun
             Dim lValue As Long
             Dim PolyOut As DatasetHandle
 
-            pDS = DatasetHandle.FromExisting(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sMsg = "Unable to retrieve input dataset information." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                sMsg = "Unable to retrieve input dataset information." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
             ' This input needs a different format key from the line input of
             ' RandomPointsOnPolylines. Any other format returns 1 before licensing.
-            If DatasetKind.GetFormatKey(pDS) <> StringDecoder.Decode(324) Then
-                sMsg = "Only points MapInfoab file dataset format is suported for inpout dataset." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+            If DatasetKind.GetDatasetType(pDS) <> StringDecoder.Decode(324) Then
+                sMsg = "Only points MapInfoab file dataset format is suported for inpout dataset." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -858,7 +858,7 @@ Partial Public Class CYVOVOOutRun
             If bOKToRun Then
                 ' The output is never replaced. An existing file ends the run with its own
                 ' message.
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -866,12 +866,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
             If bOKToRun Then
                 sMsg = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 ' bRemoveHoles is used only by this variant. dTol is passed unchanged, and per its
                 ' description zero or negative means no complexity reduction.
                 PolyOut = GeoprocessingTools.MakePolygonsFromPointsCS(pDS, sOutFName, dTol, bRemoveHoles)
@@ -881,31 +881,31 @@ Partial Public Class CYVOVOOutRun
 
                     ' The input and output names are logged with the outcome, as in
                     ' RandomPointsOnPolylines.
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 sMsg = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 
@@ -940,26 +940,26 @@ Partial Public Class CYVOVOOutRun
             Dim lValue As Long
             Dim PolyOut As DatasetHandle
 
-            pDS = DatasetHandle.FromExisting(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
-                sMsg = "Unable to retrieve input dataset information." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+                sMsg = "Unable to retrieve input dataset information." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
             ' The same input format is required as in PointsToClusterPolygonsS.
-            If DatasetKind.GetFormatKey(pDS) <> StringDecoder.Decode(324) Then
-                sMsg = "Only points MapInfoab file dataset format is suported for inpout dataset." & NativeMethods.MsgDetailsInLogFile()
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, False)
+            If DatasetKind.GetDatasetType(pDS) <> StringDecoder.Decode(324) Then
+                sMsg = "Only points MapInfoab file dataset format is suported for inpout dataset." & NativeMethods.GetLastErrorMessage()
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, False)
                 Return 1
             End If
 
 
             'get license and check limitations or reject
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bFeatureLicensed = LicenseChecker.IsFeatureLicensed(StringDecoder.Decode(41751))
+                bFeatureLicensed = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bOKToRun = False
             ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
@@ -982,7 +982,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bOKToRun Then
-                If DatasetHandle.FileExists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = " Output file already exists."
                     bOKToRun = False
                 Else
@@ -990,12 +990,12 @@ Partial Public Class CYVOVOOutRun
                 End If
             End If
 
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbersNAD83()
-            bProjectionOK = EnvironmentSetup.ProjectionIsBCAlbers()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
+            bProjectionOK = EnvironmentSetup.InitializeEnvironment()
 
             If bOKToRun Then
                 sMsg = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 ' sClusterPolygonType passes through as given, with "Convex" when omitted.
                 ' ProcNameEngl is also handed to the generator, unlike the other methods, which
                 ' use it nowhere.
@@ -1004,25 +1004,25 @@ Partial Public Class CYVOVOOutRun
                     PolyOut.ActiveLayer.Dispose()
                     PolyOut.Dataset.Dispose()
 
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(True), "", "")
                     sMsg = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogMessage(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(ProcName, sInDatasetName, sOutFName, CStr(False), "", "")
                     sMsg = StringDecoder.Decode(36796) & sMessage
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                     sMsg = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                     Return 1
                 End If
             Else
                 sMsg = StringDecoder.Decode(36796) & sMessage
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
                 sMsg = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.LogAndShowMessage(sMsg, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sMsg, "", False)
                 Return 1
             End If
 
@@ -1030,8 +1030,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             ' Any exception, including one raised during clustering, is shown with its message and
             ' returned as status 1.
-            Dim sMsg As String = ex.Message & NativeMethods.MsgDetailsInLogFile()
-            bSuccess = GeneralConstants.LogAndShowMessage(sMsg, ProcName, True)
+            Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
+            bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
         End Try
 

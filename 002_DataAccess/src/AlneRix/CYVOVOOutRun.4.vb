@@ -53,15 +53,15 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ВХОДНОГО НАБОРА ДАННЫХ
-            oInDS = DatasetHandle.GetExisting(sInDatasetName, "")
+            oInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             ' The missing-input and wrong-type exits log with False as the third argument and
             ' write no run report. The later checks log through the common path at the end
             ' instead.
             If oInDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 FindClosestPoint = 1
@@ -72,9 +72,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа входного набора данных
             If DatasetKind.GetDatasetType(oInDS) <> StringDecoder.Decode(324) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 FindClosestPoint = 1
@@ -83,11 +83,11 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' This sum is read right after CheckLicense and must come to exactly 10. Any other
             ' total, above or below, shows the license message and rejects the run.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -121,7 +121,7 @@ Partial Public Class CYVOVOOutRun
                 ' This check runs only when the license allowed the job, so a license reason
                 ' already in sReason is never overwritten. An existing output makes the job fail
                 ' instead of overwriting it.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -131,17 +131,17 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' Both environment calls run even when a check above has already rejected the job.
             ' Their results are not looked at before the tool is called.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             ' From here on, every path returns 1 except a non-Nothing result from the tool.
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 ' СОЗДАНИЕ КОРОТКИХ ВЕКТОРОВ, СОЕДИНЯЮЩИХ ТОЧКИ К БЛИЖАЙШЕЙ ТОЧЕЧНОЙ СЕТИ
                 oOutDS = GeoprocessingTools.FindClosestPoint(oInDS, sOutFName, dCutOff)
@@ -154,13 +154,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.ActiveLayer.Dispose()
                     oOutDS.Dataset.Dispose()
 
-                    GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     FindClosestPoint = 0
@@ -170,14 +170,14 @@ Partial Public Class CYVOVOOutRun
                 ' This is reached only when the tool returned Nothing after every check passed.
                 ' sReason is still empty here, so the log gets the fixed prefix with nothing after
                 ' it.
-                GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 FindClosestPoint = 1
@@ -188,10 +188,10 @@ Partial Public Class CYVOVOOutRun
             sNotification = StringDecoder.Decode(36796) + sReason
             ' This is the rejection path from the license or output check. No run report is
             ' written, and sReason holds whichever reason was set last.
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             FindClosestPoint = 1
@@ -199,9 +199,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             FindClosestPoint = 1
@@ -261,13 +261,13 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ВХОДНОГО НАБОРА ДАННЫХ
-            oInDS = DatasetHandle.GetExisting(sInDatasetName, "")
+            oInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             ' Early exits before the license check return 1 without writing a run report.
             If oInDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConnectToClosestPoint = 1
@@ -278,9 +278,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа входного набора данных
             If DatasetKind.GetDatasetType(oInDS) <> StringDecoder.Decode(324) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConnectToClosestPoint = 1
@@ -289,11 +289,11 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' The weighted sum must be exactly 10. Any other total shows the license message and
             ' sets the license reason.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -325,7 +325,7 @@ Partial Public Class CYVOVOOutRun
             If bContinue Then
                 ' An existing output rejects the run instead of being overwritten. This is skipped
                 ' after a license rejection, so that reason survives.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -335,15 +335,15 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' These run on every path past the type check, including rejected runs.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 ' СОЗДАНИЕ КОРОТКИХ ВЕКТОРОВ, СОЕДИНЯЮЩИХ ТОЧКИ К БЛИЖАЙШЕЙ ТОЧЕЧНОЙ СЕТИ
                 oOutDS = GeoprocessingTools.ConnectToClosestPoint(oInDS, sOutFName, dCutOff, bAddDuplicates)
@@ -355,13 +355,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.ActiveLayer.Dispose()
                     oOutDS.Dataset.Dispose()
 
-                    GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     ConnectToClosestPoint = 0
@@ -370,14 +370,14 @@ Partial Public Class CYVOVOOutRun
 
                 ' The tool gave no result although every check passed. sReason is empty, so only
                 ' the fixed text is logged.
-                GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 ConnectToClosestPoint = 1
@@ -387,10 +387,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' A license or output rejection ends here without a run report.
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             ConnectToClosestPoint = 1
@@ -398,9 +398,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             ConnectToClosestPoint = 1
@@ -463,12 +463,12 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ВХОДНОГО НАБОРА ДАННЫХ
-            oInDS = DatasetHandle.GetExisting(sInDatasetName, "")
+            oInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If oInDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConnectUnstructuredPoints = 1
@@ -479,9 +479,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа входного набора данных
             If DatasetKind.GetDatasetType(oInDS) <> StringDecoder.Decode(324) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(3411) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConnectUnstructuredPoints = 1
@@ -490,11 +490,11 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' Only a total of exactly 10 lets the job continue. Otherwise the license message is
             ' shown and the run is rejected.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -526,7 +526,7 @@ Partial Public Class CYVOVOOutRun
             If bContinue Then
                 ' This runs only after the license allowed the job. An existing output is refused,
                 ' never replaced.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -536,15 +536,15 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' Environment setup happens even for runs already rejected above.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 ' СОЗДАНИЕ КОРОТКИХ ВЕКТОРОВ, СОЕДИНЯЮЩИХ СОСЕДНИЕ ТОЧКИ
                 oOutDS = GeoprocessingTools.ConnectUnstructuredPoints(oInDS, sOutFName, dMaxGap, bAvoidLoops)
@@ -557,13 +557,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.ActiveLayer.Dispose()
                     oOutDS.Dataset.Dispose()
 
-                    GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     ConnectUnstructuredPoints = 0
@@ -572,14 +572,14 @@ Partial Public Class CYVOVOOutRun
 
                 ' The tool returned Nothing after all checks passed. sReason is empty on this
                 ' path.
-                GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                GeneralConstants.AddToLogFile(sNotification, "", False)
+                GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 ConnectUnstructuredPoints = 1
@@ -589,10 +589,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' License or output rejection: the reason is logged and no run report is written.
-            GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             ConnectUnstructuredPoints = 1
@@ -600,9 +600,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             ConnectUnstructuredPoints = 1
@@ -663,15 +663,15 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ВХОДНОГО НАБОРА ДАННЫХ
-            oInDS = DatasetHandle.GetExisting(sInDatasetName, "")
+            oInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             ' The type check that follows rejects only one dataset type, the code that is also
             ' given to Exists for the output. It does not require one exact type as the connector
             ' jobs do.
             If oInDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 BuildThiessen = 1
@@ -682,9 +682,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа входного набора данных
             If DatasetKind.GetDatasetType(oInDS) = StringDecoder.Decode(189) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(58552) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(58552) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 BuildThiessen = 1
@@ -693,11 +693,11 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' The weighted sum must equal 10 exactly. Any other total rejects the run with the
             ' license reason.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -727,7 +727,7 @@ Partial Public Class CYVOVOOutRun
             If bContinue Then
                 ' This is skipped after a license rejection. An existing output fails the run
                 ' rather than being overwritten.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -737,15 +737,15 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' Both setups run whatever the checks above decided.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 ' ПОСТРОЕНИЕ ПОЛИГОНОВ ВЕРОЯТНОСТНОГО ВЛИЯНИЯ (МЕТОДОМ ТИССЕНА)
                 oOutDS = GeoprocessingTools.BuildThiessen(oInDS, sOutFName, dBufferDistance, bAttributes)
@@ -758,13 +758,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.ActiveLayer.Dispose()
                     oOutDS.Dataset.Dispose()
 
-                    GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     BuildThiessen = 0
@@ -773,14 +773,14 @@ Partial Public Class CYVOVOOutRun
 
                 ' Nothing came back from the tool after all checks passed. sReason is empty here,
                 ' so the message is just the prefix.
-                GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                GeneralConstants.AddToLogFile(sNotification, "", False)
+                GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 BuildThiessen = 1
@@ -790,10 +790,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' A rejected run logs its reason here without a run report.
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             BuildThiessen = 1
@@ -801,9 +801,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             BuildThiessen = 1
@@ -857,12 +857,12 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ВХОДНОГО НАБОРА ДАННЫХ
-            oInDS = DatasetHandle.GetExisting(sInDatasetName, "")
+            oInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If oInDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConvexHull = 1
@@ -873,9 +873,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа входного набора данных
             If DatasetKind.GetDatasetType(oInDS) = StringDecoder.Decode(189) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(58552) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(58552) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 ConvexHull = 1
@@ -885,11 +885,11 @@ Partial Public Class CYVOVOOutRun
             bOutDSCreation = False
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' Only a total of exactly 10 passes. Otherwise the license message is shown and the
             ' job stops.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -913,7 +913,7 @@ Partial Public Class CYVOVOOutRun
             'проверка наличия существующего (или отсутствия) файла выходного набора данных
             If bContinue Then
                 ' This runs only when the license allowed the job. An existing output is refused.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -923,15 +923,15 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' These run even when the job has already been rejected.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 ' ОПРЕДЕЛИТЬ КОНВЕКТОР, ОХВАТЫВАЮЩИЙ ВХОДНОЙ ТОЧЕЧНЫЙ НАБОР ДАННЫХ
                 oOutDS = GeoprocessingTools.ConvexHull(oInDS, sOutFName)
@@ -943,13 +943,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.ActiveLayer.Dispose()
                     oOutDS.Dataset.Dispose()
 
-                    GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     ConvexHull = 0
@@ -958,14 +958,14 @@ Partial Public Class CYVOVOOutRun
 
                 ' On this path sReason may still hold the license text set above, or it may be
                 ' empty.
-                GeneralConstants.WriteRunReport(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sInDatasetName, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 ConvexHull = 1
@@ -975,10 +975,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' A rejection from the license or output check ends here without a run report.
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             ConvexHull = 1
@@ -986,9 +986,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             ConvexHull = 1
@@ -1053,14 +1053,14 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ЦЕЛЕВОГО НАБОРА ДАННЫХ
-            oTargetDS = DatasetHandle.GetExisting(sTargetDatasetName, "")
+            oTargetDS = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             ' The target is checked first, so when both inputs are missing only the target is
             ' reported.
             If oTargetDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(58757) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(58757) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferPolylineAttributes = 1
@@ -1068,12 +1068,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'ПРОВЕРКА НАЛИЧИЯ ИСХОДНОГО НАБОРА ДАННЫХ
-            oSourceDS = DatasetHandle.GetExisting(sSourceDatasetName, "")
+            oSourceDS = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             If oSourceDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(58826) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(58826) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferPolylineAttributes = 1
@@ -1082,10 +1082,10 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' Only an exact total of 10 lets the transfer go on.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -1116,7 +1116,7 @@ Partial Public Class CYVOVOOutRun
             If bContinue Then
                 ' Reached only after the license allowed the run. An existing output is not
                 ' overwritten.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -1126,9 +1126,9 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' Environment setup runs for rejected runs too.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
@@ -1137,7 +1137,7 @@ Partial Public Class CYVOVOOutRun
                 ' The search distance is narrowed to Single for the tool, which keeps about seven
                 ' significant digits. For example, 12345.6789 arrives as about 12345.68. This is
                 ' the only job here that hands sProcName and sModuleName to its tool.
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 'ПЕРЕНОС АТРИБУТИВНОЙ ИНФОРМАЦИИ ВХОДНОГО ТИПА ПОЛИЛИНИИ
                 '(ПИКЕТИРОВКА, СТАНЦИИ И ПР.) ИЗ ВХОДНОГО В ВЫХОДНОЙ НАБОР ДАННЫХ
@@ -1154,13 +1154,13 @@ Partial Public Class CYVOVOOutRun
 
                     ' The report names the target as input, with the source dataset name in the
                     ' last argument.
-                    GeneralConstants.WriteRunReport(sMsgHeader, sTargetDatasetName, sOutFName, CStr(True), "", sSourceDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sTargetDatasetName, sOutFName, CStr(True), "", sSourceDatasetName)
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     TransferPolylineAttributes = 0
@@ -1168,14 +1168,14 @@ Partial Public Class CYVOVOOutRun
                 End If
 
                 ' The tool returned Nothing after all checks passed, so sReason is empty.
-                GeneralConstants.WriteRunReport(sMsgHeader, sTargetDatasetName, sOutFName, CStr(False), "", sSourceDatasetName)
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sTargetDatasetName, sOutFName, CStr(False), "", sSourceDatasetName)
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 TransferPolylineAttributes = 1
@@ -1185,10 +1185,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' A license or output rejection is logged here without a run report.
-            GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             TransferPolylineAttributes = 1
@@ -1196,9 +1196,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             TransferPolylineAttributes = 1
@@ -1267,14 +1267,14 @@ Partial Public Class CYVOVOOutRun
             sReason = String.Empty
 
             'ПРОВЕРКА НАЛИЧИЯ ЦЕЛЕВОГО НАБОРА ДАННЫХ
-            oTargetDS = DatasetHandle.GetExisting(sTargetDataset, "")
+            oTargetDS = DatasetHandle.OpenDataset(sTargetDataset, "")
             ' The target gets both its existence and its type checked before the source is opened.
             ' A bad target therefore stops the job without touching the source.
             If oTargetDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(14454) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferAttributesPolygonsToPolylines = 1
@@ -1284,9 +1284,9 @@ Partial Public Class CYVOVOOutRun
             'проверка типа целевого набора данных
             If DatasetKind.GetDatasetType(oTargetDS) <> StringDecoder.Decode(773) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(3205) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(3205) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferAttributesPolygonsToPolylines = 1
@@ -1294,12 +1294,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'ПРОВЕРКА НАЛИЧИЯ НАБОРА ДАННЫХ-ИСТОЧНИКА
-            oSourceDS = DatasetHandle.GetExisting(sSourceDataset, "")
+            oSourceDS = DatasetHandle.OpenDataset(sSourceDataset, "")
             If oSourceDS Is Nothing Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(52039) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(52039) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferAttributesPolygonsToPolylines = 1
@@ -1311,9 +1311,9 @@ Partial Public Class CYVOVOOutRun
             ' The source must be exactly the polygon type code.
             If sTempString <> StringDecoder.Decode(790) Then
                 'вых. сообщение
-                sNotification = StringDecoder.Decode(3588) + NativeMethods.GetLastErrorDescription()
+                sNotification = StringDecoder.Decode(3588) + NativeMethods.GetLastErrorMessage()
                 'запись в лог-файл и останов
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, False)
 
                 'присвоение кода завершения
                 TransferAttributesPolygonsToPolylines = 1
@@ -1326,12 +1326,12 @@ Partial Public Class CYVOVOOutRun
 
 
             'ПРОВЕРКА ЛИЦЕНЗИИ
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             ' The update rules were already parsed against the target above, before this license
             ' check. An exception from parsing goes to the Catch even when the license would have
             ' rejected the run.
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseMsg = LicenseChecker.ShowLicenseMessage(StringDecoder.Decode(41751))
+                bLicenseMsg = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sReason = StringDecoder.Decode(55714)
                 bContinue = False
             Else
@@ -1363,7 +1363,7 @@ Partial Public Class CYVOVOOutRun
             'проверка наличия существующего (или отсутствия) файла выходного набора данных
             If bContinue Then
                 ' Checked only after the license passed. An existing output fails the run.
-                If DatasetHandle.Exists(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sReason = StringDecoder.Decode(55887)
                     bContinue = False
                 Else
@@ -1373,15 +1373,15 @@ Partial Public Class CYVOVOOutRun
 
 
             'УСТАНОВКИ ОКРУЖЕНИЯ ДЛЯ ГЕОПРОЦЕССИНГА
-            bSuccess = EnvironmentSetup.SetGeoProcEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
             ' These run whatever the checks above decided.
-            bSuccess = EnvironmentSetup.SetOgrEnvironments()
+            bSuccess = EnvironmentSetup.InitializeEnvironment()
 
 
             If bContinue Then
                 'начало записи в лог-файл
                 sNotification = StringDecoder.Decode(42845)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 'ПЕРЕДАЧА АТРИБУТИВНОЙ ИНФОРМАЦИИ ОТ ПОЛИГОНОВ К ПЕРЕСЕКАЮЩИМ ИХ 
                 'КОНТУРАМ ЛИНЕЙНЫХ ОБЪЕКТОВ
@@ -1398,13 +1398,13 @@ Partial Public Class CYVOVOOutRun
                     oOutDS.Dataset.Dispose()
 
                     ' Unlike the polyline transfer, this report carries no source dataset name.
-                    GeneralConstants.WriteRunReport(sMsgHeader, sTargetDataset, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sTargetDataset, sOutFName, CStr(True), "", "")
 
                     sNotification = StringDecoder.Decode(55914)
-                    bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                    bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                     sNotification = StringDecoder.Decode(55933)
-                    GeneralConstants.AddToLogFile(sNotification, "", False)
+                    GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                     'присвоение кода завершения
                     TransferAttributesPolygonsToPolylines = 0
@@ -1412,14 +1412,14 @@ Partial Public Class CYVOVOOutRun
                 End If
 
                 ' The tool returned Nothing after every check passed, so sReason is empty here.
-                GeneralConstants.WriteRunReport(sMsgHeader, sTargetDataset, sOutFName, CStr(False), "", "")
+                GeneralConstants.WriteTransactionLogEntry(sMsgHeader, sTargetDataset, sOutFName, CStr(False), "", "")
 
                 'вых. сообщение
                 sNotification = StringDecoder.Decode(36796) + sReason
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
                 sNotification = StringDecoder.Decode(55933)
-                bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+                bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
                 'присвоение кода завершения
                 TransferAttributesPolygonsToPolylines = 1
@@ -1429,10 +1429,10 @@ Partial Public Class CYVOVOOutRun
             'вых. сообщение
             sNotification = StringDecoder.Decode(36796) + sReason
             ' A rejected run logs its reason without writing a run report.
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             sNotification = StringDecoder.Decode(55933)
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, "", False)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, "", False)
 
             'присвоение кода завершения
             TransferAttributesPolygonsToPolylines = 1
@@ -1440,9 +1440,9 @@ Partial Public Class CYVOVOOutRun
 
         Catch ex As Exception
             'вых. сообщение
-            sNotification = ex.Message + NativeMethods.GetLastErrorDescription()
+            sNotification = ex.Message + NativeMethods.GetLastErrorMessage()
             'запись в лог-файл и выход
-            bSuccess = GeneralConstants.AddToLogFile(sNotification, sMsgHeader, True)
+            bSuccess = GeneralConstants.WriteToLogFile(sNotification, sMsgHeader, True)
 
             'присвоение кода завершения
             TransferAttributesPolygonsToPolylines = 1

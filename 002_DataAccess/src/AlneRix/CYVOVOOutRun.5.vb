@@ -21,22 +21,22 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvReady As Boolean
 
             Dim sMessage As String = String.Empty
-            ' A failed open returns at once, before UpdateAppFinish. The user sees the message,
+            ' A failed open returns at once, before WriteTransactionLogEntry. The user sees the message,
             ' but the run is not recorded as finished.
             Dim pTargetDS As DatasetHandle = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             If pTargetDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(58757) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(58757) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
             Dim pJoinDS As DatasetHandle = DatasetHandle.OpenDataset(sJoinDatasetName, "")
             If pJoinDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(59026) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(59026) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
             ' The gate passes only when the weighted sum is exactly 10. For example, counts of 4,
             ' 1 and 1 give 2*4+1+1 = 10. Any other total stops the run with the licence message.
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
@@ -44,7 +44,7 @@ Partial Public Class CYVOVOOutRun
             Else
                 ' With a blank driver name the run is allowed with no further checks. Otherwise
                 ' the extension must be present and the feature cap below applies.
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' GetFeatureCount(1) forces a full count even where the driver would find
                         ' it costly. The cap is strict: a layer of exactly 100 features passes and
@@ -70,7 +70,7 @@ Partial Public Class CYVOVOOutRun
             ' The output name is checked only when the earlier checks passed, so sMessage keeps
             ' the first failure reason instead of being overwritten.
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -81,10 +81,10 @@ Partial Public Class CYVOVOOutRun
             ' Environment setup runs on both the pass and the fail path, after all checks and
             ' before any tool call.
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
 
                 Dim pOutDS As DatasetHandle = Nothing
                 ' Both sides are upper-cased, so the join type matches case-insensitively. A
@@ -102,7 +102,7 @@ Partial Public Class CYVOVOOutRun
                     ' An unrecognised join type leaves pOutDS as Nothing. It then falls into the
                     ' failure branch below and is recorded as a failed run.
                     pOutDS = Nothing
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(59131) & NativeMethods.GetErrorString(), sAppName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(59131) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 End If
                 If Not pOutDS Is Nothing Then
                     ' The layer is released before the dataset that owns it; in OGR a layer
@@ -111,28 +111,28 @@ Partial Public Class CYVOVOOutRun
                     pOutDS.Dataset.Dispose()
                     ' The outcome is passed as a string, with CStr(True) giving "True". The join
                     ' dataset goes in the last slot so both inputs appear in the record.
-                    GeneralConstants.UpdateAppFinish(sAppName, sTargetDatasetName, sOutFName, CStr(True), "", sJoinDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sTargetDatasetName, sOutFName, CStr(True), "", sJoinDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sTargetDatasetName, sOutFName, CStr(False), "", sJoinDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sTargetDatasetName, sOutFName, CStr(False), "", sJoinDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
             ' The native error string is appended so that any pending native error appears beside
             ' the .NET message.
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -154,19 +154,19 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
 
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     ' Unlike the two-input tools, no 100-feature limit is applied here.
                     If LicenseState.HasExtension Then
                         bEnvOK = True
@@ -182,7 +182,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -191,10 +191,10 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 Dim pOutDS As DatasetHandle
                 ' The cutoff is narrowed to Single here, with the same precision loss as in
                 ' SpatialJoin.
@@ -202,26 +202,26 @@ Partial Public Class CYVOVOOutRun
                 If Not pOutDS Is Nothing Then
                     pOutDS.ActiveLayer.Dispose()
                     pOutDS.Dataset.Dispose()
-                    GeneralConstants.UpdateAppFinish(sAppName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sInDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -242,22 +242,22 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
             Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sNearDatasetName, "")
             If pNearDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(52039) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         If pInDS.ActiveLayer.GetFeatureCount(1) > 100 Or pNearDS.ActiveLayer.GetFeatureCount(1) > 100 Then
                             sMessage = StringDecoder.Decode(55755)
@@ -277,7 +277,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -286,36 +286,36 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 ' dCutOff is passed at full Double precision here, without the CSng narrowing used
                 ' by SpatialJoin.
                 Dim pOutDS As DatasetHandle = AttributeTransferTool.ABNear(pInDS, pNearDS, sOutFName, dCutOff, sAlgOption, sAlgEngine, bKeepSourceSref)
                 If Not pOutDS Is Nothing Then
                     pOutDS.ActiveLayer.Dispose()
                     pOutDS.Dataset.Dispose()
-                    GeneralConstants.UpdateAppFinish(sAppName, sInDatasetName, sOutFName, CStr(True), "", sNearDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sInDatasetName, sOutFName, CStr(True), "", sNearDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sInDatasetName, sOutFName, CStr(False), "", sNearDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sInDatasetName, sOutFName, CStr(False), "", sNearDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -346,22 +346,22 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sFacilitiesDatasetName, "")
             If pInDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
             Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
             If pNearDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(52039) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Both facilities and customers are capped at 100 features in limited
                         ' mode.
@@ -385,7 +385,7 @@ Partial Public Class CYVOVOOutRun
             If bEnvOK Then
                 ' Either name already in use blocks the run. The non-short-circuit Or checks both
                 ' names every time.
-                If DatasetHandle.IsFileNameUsed(sOutLinkFN, StringDecoder.Decode(189)) Or DatasetHandle.IsFileNameUsed(sOutFacilitiesFN, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutLinkFN) Or DatasetHandle.OutputExists(sOutFacilitiesFN) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -394,10 +394,10 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 ' iNumFacilities and the optional field names are forwarded without validation,
                 ' and empty field names are passed as they are.
                 Dim pOutDS As DatasetHandle = AttributeTransferTool.ABAllocate(pInDS, pNearDS, sOutLinkFN, sOutFacilitiesFN, iNumFacilities, sFacNameField, sFacTypeField, sCustNameField, dCutOff, bKeepCustomersLayerSref)
@@ -406,26 +406,26 @@ Partial Public Class CYVOVOOutRun
                     pOutDS.Dataset.Dispose()
                     ' Only sOutLinkFN is recorded as the output; sOutFacilitiesFN does not appear
                     ' in the finish record.
-                    GeneralConstants.UpdateAppFinish(sAppName, sFacilitiesDatasetName, sOutLinkFN, CStr(True), "", sCustomersDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sFacilitiesDatasetName, sOutLinkFN, CStr(True), "", sCustomersDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sFacilitiesDatasetName, sOutLinkFN, CStr(False), "", sCustomersDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sFacilitiesDatasetName, sOutLinkFN, CStr(False), "", sCustomersDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -446,24 +446,24 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sCentersDatasetName, "")
             If pInDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
             Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sDestDatasetName, "")
             If pNearDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(52039) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
             Dim sCentersGeoType As String = DatasetKind.GetDatasetType(pInDS)
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         If pInDS.ActiveLayer.GetFeatureCount(1) > 100 Or pNearDS.ActiveLayer.GetFeatureCount(1) > 100 Then
                             sMessage = StringDecoder.Decode(55755)
@@ -483,7 +483,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -492,36 +492,36 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 ' The cutoff goes through as a Double, unlike SpiderDiagram, which narrows it to
                 ' Single.
                 Dim pOutDS As DatasetHandle = AttributeTransferTool.ABSpiderDiagramAttributeLink(pInDS, pNearDS, sOutFName, sCentersLink, sDestLink, dCutOff, sAlgOption, sAlgEngine, bKeepSourceSref)
                 If Not pOutDS Is Nothing Then
                     pOutDS.ActiveLayer.Dispose()
                     pOutDS.Dataset.Dispose()
-                    GeneralConstants.UpdateAppFinish(sAppName, sCentersDatasetName, sOutFName, CStr(True), "", sDestDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sCentersDatasetName, sOutFName, CStr(True), "", sDestDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sCentersDatasetName, sOutFName, CStr(False), "", sDestDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sCentersDatasetName, sOutFName, CStr(False), "", sDestDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -542,24 +542,24 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sCentersDatasetName, "")
             If pInDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
             Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sDestDatasetName, "")
             If pNearDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(52039) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
             Dim sCentersGeoType As String = DatasetKind.GetDatasetType(pInDS)
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         If pInDS.ActiveLayer.GetFeatureCount(1) > 100 Or pNearDS.ActiveLayer.GetFeatureCount(1) > 100 Then
                             sMessage = StringDecoder.Decode(55755)
@@ -579,7 +579,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -588,35 +588,35 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 ' CSng narrows the cutoff to Single, which keeps about 7 significant digits.
                 Dim pOutDS As DatasetHandle = AttributeTransferTool.ABSpiderDiagram(pInDS, pNearDS, sOutFName, CSng(dCutOff), sAlgOption, sAlgEngine, bKeepSourceSref)
                 If Not pOutDS Is Nothing Then
                     pOutDS.ActiveLayer.Dispose()
                     pOutDS.Dataset.Dispose()
-                    GeneralConstants.UpdateAppFinish(sAppName, sCentersDatasetName, sOutFName, CStr(True), "", sDestDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sCentersDatasetName, sOutFName, CStr(True), "", sDestDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
 
-                    GeneralConstants.UpdateAppFinish(sAppName, sCentersDatasetName, sOutFName, CStr(False), "", sDestDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sCentersDatasetName, sOutFName, CStr(False), "", sDestDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
 
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 
@@ -637,7 +637,7 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             Dim pSourceDS As DatasetHandle = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             If pSourceDS Is Nothing Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(14454) & NativeMethods.GetErrorString(), sAppName, False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
 
@@ -651,7 +651,7 @@ Partial Public Class CYVOVOOutRun
                 ' A reference that fails to open is reported, but the run continues with
                 ' pReferenceDS as Nothing. That also skips the type match below.
                 If pReferenceDS Is Nothing Then
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(59550) & NativeMethods.GetErrorString(), sAppName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(59550) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 End If
             Else
                 pReferenceDS = Nothing
@@ -661,21 +661,21 @@ Partial Public Class CYVOVOOutRun
                 Dim sReferenceDatasetType As String = DatasetKind.GetDatasetType(pReferenceDS)
 
                 ' A reference must have the same dataset type as the source. A mismatch returns 1
-                ' before the licence check and is not recorded by UpdateAppFinish.
+                ' before the licence check and is not recorded by WriteTransactionLogEntry.
                 If sSourceDatasetType <> sReferenceDatasetType Then
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(59625) & NativeMethods.GetErrorString(), sAppName, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(59625) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                     Return 1
                 End If
             End If
 
 
-            LicenseChecker.CheckLicense()
+            LicenseChecker.RefreshLicense()
             If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
                 bLicenseReported = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                 sMessage = StringDecoder.Decode(55714)
                 bEnvOK = False
             Else
-                If Not LicenseState.IsBlank(LicenseState.GetDriverName()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Only the source is counted here; the reference's size is not checked.
                         If pSourceDS.ActiveLayer.GetFeatureCount(1) > 100 Then
@@ -696,7 +696,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bEnvOK Then
-                If DatasetHandle.IsFileNameUsed(sOutFName, StringDecoder.Decode(189)) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMessage = StringDecoder.Decode(55887)
                     bEnvOK = False
                 Else
@@ -705,10 +705,10 @@ Partial Public Class CYVOVOOutRun
             End If
 
             bEnvReady = EnvironmentSetup.InitializeEnvironment()
-            bEnvReady = EnvironmentSetup.CheckAppStart()
+            bEnvReady = EnvironmentSetup.InitializeEnvironment()
 
             If bEnvOK Then
-                GeneralConstants.ReportMessage(StringDecoder.Decode(42845), sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sAppName, True)
                 Dim pOutDS As DatasetHandle
                 ' One dataset type goes to the linear remover. Every other type goes to the
                 ' polygon remover.
@@ -722,24 +722,24 @@ Partial Public Class CYVOVOOutRun
                     pOutDS.Dataset.Dispose()
                     ' sReferenceDatasetName is recorded as given, which is an empty string when no
                     ' reference was used.
-                    GeneralConstants.UpdateAppFinish(sAppName, sSourceDatasetName, sOutFName, CStr(True), "", sReferenceDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55914), sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sSourceDatasetName, sOutFName, CStr(True), "", sReferenceDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 Else
-                    GeneralConstants.UpdateAppFinish(sAppName, sSourceDatasetName, sOutFName, CStr(False), "", sReferenceDatasetName)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                    GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sAppName, sSourceDatasetName, sOutFName, CStr(False), "", sReferenceDatasetName)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
             Else
-                GeneralConstants.ReportMessage(StringDecoder.Decode(36796) & sMessage, sAppName, True)
-                GeneralConstants.ReportMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMessage, sAppName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            GeneralConstants.ReportMessage(ex.Message & NativeMethods.GetErrorString(), sAppName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
 

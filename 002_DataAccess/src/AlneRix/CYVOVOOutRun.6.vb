@@ -25,19 +25,19 @@ Partial Public Class CYVOVOOutRun
             sMsg = String.Empty
 
             'Try to acquire the source and target datasets
-            tmpSourceCls = DatasetHandle.COpenStandardDataset(sSourceDatasetName, "")
+            tmpSourceCls = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             ' Both datasets are opened before the licence check because the limited mode counts
             ' features on their active layers. Each open failure returns 1 before anything is
             ' written.
             If tmpSourceCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 TransferAttributes = 1
                 Exit Try
             End If
 
-            tmpTargetCls = DatasetHandle.COpenStandardDataset(sTargetDatasetName, "")
+            tmpTargetCls = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             If tmpTargetCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开第二个数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开第二个数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 TransferAttributes = 1
                 Exit Try
             End If
@@ -50,15 +50,15 @@ Partial Public Class CYVOVOOutRun
 
             sFileGeodatabasePath = DatasetKind.CGetParentPath(tmpSourceCls)
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             ' This first licence check passes only when the weighted sum comes to exactly 10; any
-            ' other total refuses the command. bOutFlag becomes False here whatever CCheckLicense
+            ' other total refuses the command. bOutFlag becomes False here whatever ReportLicenseProblem
             ' returns.
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' Below the required licence level, the extension allows a limited run. Without
                 ' the extension the command is refused and only the code "7998" is logged.
                 If LicenseState.HasExtension Then
@@ -87,7 +87,7 @@ Partial Public Class CYVOVOOutRun
                 ' This check runs only after the licence has passed, so a licence refusal keeps
                 ' its own message in sMsg. An existing output name ends the command with 1, so an
                 ' existing dataset is never overwritten.
-                If DatasetHandle.CDatasetExists(sOutFName, vbCrLf) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = vbCrLf & "所要输出的数据集已存在，不能进行此操作。" & vbCrLf
                     bOutFlag = False
                 Else
@@ -96,23 +96,23 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
             ' Both environments are set on every path, including refused ones, and always before
             ' the tool call.
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license and if the inputs not null
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim dicTagetFieldOpp As Dictionary(Of String, String)
                 ' sTransferFields is a semicolon-separated list. An empty map stops the command
                 ' with 1 before any output is created, whether nothing matched or the lookup
                 ' failed.
-                dicTagetFieldOpp = UpdateRuleParser.CGetOppField(tmpSourceCls, sTransferFields, ";")
+                dicTagetFieldOpp = UpdateRuleParser.ParseUpdateRules(tmpSourceCls, sTransferFields, ";")
                 If dicTagetFieldOpp.Count = 0 Then
-                    GeneralConstants.CWriteLog("寻找要转出的属性字段时出现错误或者不存在要转出的字段." & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                    GeneralConstants.WriteToLogFile("寻找要转出的属性字段时出现错误或者不存在要转出的字段." & NativeMethods.GetLastErrorMessage(), sFunName, False)
                     TransferAttributes = 1
                     Exit Try
                 End If
@@ -131,29 +131,29 @@ Partial Public Class CYVOVOOutRun
                     pCDS.Dataset.Dispose()
 
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sSourceDatasetName, sOutFName, CStr(True), "", sTargetDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sSourceDatasetName, sOutFName, CStr(True), "", sTargetDatasetName)
 
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     TransferAttributes = 0
                     Exit Try
                 Else
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sSourceDatasetName, sOutFName, CStr(False), "", sTargetDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sSourceDatasetName, sOutFName, CStr(False), "", sTargetDatasetName)
 
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     TransferAttributes = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 TransferAttributes = 1
@@ -163,7 +163,7 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             ' Every exception becomes return code 1 instead of propagating to the caller. The
             ' native library's last error text is appended to the exception message in the log.
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             TransferAttributes = 1
             Exit Try
         End Try
@@ -186,9 +186,9 @@ Partial Public Class CYVOVOOutRun
             sMsg = String.Empty
             Dim tmpBaseCls As DatasetHandle
 
-            tmpBaseCls = DatasetHandle.COpenStandardDataset(sBaseDatasetName, "")
+            tmpBaseCls = DatasetHandle.OpenDataset(sBaseDatasetName, "")
             If tmpBaseCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开基础数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开基础数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 MergeMulti = 1
                 Exit Try
             End If
@@ -199,12 +199,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvFlag As Boolean
 
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 ' The extension is not consulted, so no feature-capped run exists for this
                 ' command.
                 sMsg = vbCrLf & "7998"
@@ -215,7 +215,7 @@ Partial Public Class CYVOVOOutRun
 
             'Determine whether the output result exists
             If bOutFlag Then
-                If DatasetHandle.CDatasetExists(sOutFName, vbCrLf) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = vbCrLf & "所要输出的数据集已存在，不能进行此操作。" & vbCrLf
                     bOutFlag = False
                 Else
@@ -224,21 +224,21 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim lstMergeDTName As List(Of String)
                 ' The merge inputs are split on ";" and passed by name, not opened here. An empty
                 ' list returns 1 before the merge runs, so a bad name only surfaces inside
                 ' CMergeMulti.
-                lstMergeDTName = FolderValidator.CLstCutString(sMergeDatasetNames, ";")
+                lstMergeDTName = UpdateRuleParser.SplitList(sMergeDatasetNames, ";")
                 If lstMergeDTName.Count = 0 Then
-                    GeneralConstants.CWriteLog("合并指定的数据集时出现错误或者不存在要合并的数据集." & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                    GeneralConstants.WriteToLogFile("合并指定的数据集时出现错误或者不存在要合并的数据集." & NativeMethods.GetLastErrorMessage(), sFunName, False)
                     MergeMulti = 1
                     Exit Try
                 End If
@@ -253,29 +253,29 @@ Partial Public Class CYVOVOOutRun
                     pCDS.Dataset.Dispose()
 
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sBaseDatasetName, sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sBaseDatasetName, sOutFName, CStr(True), "", "")
 
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     MergeMulti = 0
                     Exit Try
                 Else
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sBaseDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sBaseDatasetName, sOutFName, CStr(False), "", "")
 
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     MergeMulti = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 MergeMulti = 1
@@ -283,7 +283,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             MergeMulti = 1
             Exit Try
         End Try
@@ -311,15 +311,15 @@ Partial Public Class CYVOVOOutRun
             Dim tmpSeparatorCls As DatasetHandle
 
             'Obtaining the vector data set 
-            tmpInCls = DatasetHandle.COpenStandardDataset(sInDatasetName, "")
+            tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
             If tmpInCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 SplitByLocation = 1
                 Exit Try
             End If
-            tmpSeparatorCls = DatasetHandle.COpenStandardDataset(sSplitDatasetName, "")
+            tmpSeparatorCls = DatasetHandle.OpenDataset(sSplitDatasetName, "")
             If tmpSeparatorCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 SplitByLocation = 1
                 Exit Try
             End If
@@ -330,12 +330,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvFlag As Boolean
 
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     'The feature count is no more than 100
                     Dim lSourceFeatureCount As Long = tmpInCls.ActiveLayer.GetFeatureCount(1)
@@ -355,12 +355,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim bSucceedFlag As Boolean
@@ -371,29 +371,29 @@ Partial Public Class CYVOVOOutRun
 
                 If bSucceedFlag Then
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, "", CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, "", CStr(True), "", "")
 
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     SplitByLocation = 0
                     Exit Try
                 Else
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, "", CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, "", CStr(False), "", "")
 
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     SplitByLocation = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 SplitByLocation = 1
@@ -401,7 +401,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SplitByLocation = 1
             Exit Try
         End Try
@@ -427,9 +427,9 @@ Partial Public Class CYVOVOOutRun
             Dim tmpInCls As DatasetHandle
 
             'Obtaining the vector data set 
-            tmpInCls = DatasetHandle.COpenStandardDataset(sInDatasetName, "")
+            tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
             If tmpInCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 SplitByAttributes = 1
                 Exit Try
             End If
@@ -440,12 +440,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvFlag As Boolean
 
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     'The feature count is no more than 100
                     Dim lSourceFeatureCount As Long = tmpInCls.ActiveLayer.GetFeatureCount(1)
@@ -466,12 +466,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim bSucceedFlag As Boolean
@@ -480,23 +480,23 @@ Partial Public Class CYVOVOOutRun
 
                 If bSucceedFlag Then
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     SplitByAttributes = 0
                     Exit Try
                 Else
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     SplitByAttributes = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 SplitByAttributes = 1
@@ -504,7 +504,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SplitByAttributes = 1
             Exit Try
         End Try
@@ -533,9 +533,9 @@ Partial Public Class CYVOVOOutRun
             Dim tmpClipCls As DatasetHandle
 
             'Obtaining the vector data set 
-            tmpClipCls = DatasetHandle.COpenStandardDataset(sClipDatasetName, "")
+            tmpClipCls = DatasetHandle.OpenDataset(sClipDatasetName, "")
             If tmpClipCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 BatchErase = 1
                 Exit Try
             End If
@@ -546,12 +546,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvFlag As Boolean
 
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 sMsg = vbCrLf & "7998"
                 bOutFlag = False
             Else
@@ -559,20 +559,20 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license and if the inputs not null
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim lstInDTName As List(Of String)
                 ' An empty list returns 1 before anything is written. The inputs are passed by
                 ' name, so a missing dataset only shows up inside CBatchClip.
-                lstInDTName = FolderValidator.CLstCutString(sInDatasetNames, ";")
+                lstInDTName = UpdateRuleParser.SplitList(sInDatasetNames, ";")
                 If lstInDTName.Count = 0 Then
-                    GeneralConstants.CWriteLog("指定裁切的数据集时出现错误或者不存在要裁切的数据集." & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                    GeneralConstants.WriteToLogFile("指定裁切的数据集时出现错误或者不存在要裁切的数据集." & NativeMethods.GetLastErrorMessage(), sFunName, False)
                     BatchErase = 1
                     Exit Try
                 End If
@@ -589,23 +589,23 @@ Partial Public Class CYVOVOOutRun
 
                 If bSucceedFlag Then
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     BatchErase = 0
                     Exit Try
                 Else
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     BatchErase = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 BatchErase = 1
@@ -613,7 +613,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             BatchErase = 1
             Exit Try
         End Try
@@ -639,9 +639,9 @@ Partial Public Class CYVOVOOutRun
             Dim tmpClipCls As DatasetHandle
 
             'Obtaining the vector data set 
-            tmpClipCls = DatasetHandle.COpenStandardDataset(sClipDatasetName, "")
+            tmpClipCls = DatasetHandle.OpenDataset(sClipDatasetName, "")
             If tmpClipCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 BatchClip = 1
                 Exit Try
             End If
@@ -652,12 +652,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvFlag As Boolean
 
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 sMsg = vbCrLf & "7998"
                 bOutFlag = False
             Else
@@ -665,18 +665,18 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
             'Execute if having license and if the inputs not null
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim lstInDTName As List(Of String)
                 ' An empty list returns 1 before the clip routine runs.
-                lstInDTName = FolderValidator.CLstCutString(sInDatasetNames, ";")
+                lstInDTName = UpdateRuleParser.SplitList(sInDatasetNames, ";")
                 If lstInDTName.Count = 0 Then
-                    GeneralConstants.CWriteLog("指定裁切的数据集时出现错误或者不存在要裁切的数据集." & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                    GeneralConstants.WriteToLogFile("指定裁切的数据集时出现错误或者不存在要裁切的数据集." & NativeMethods.GetLastErrorMessage(), sFunName, False)
                     BatchClip = 1
                     Exit Try
                 End If
@@ -690,23 +690,23 @@ Partial Public Class CYVOVOOutRun
 
                 If bSucceedFlag Then
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     BatchClip = 0
                     Exit Try
                 Else
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     BatchClip = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 BatchClip = 1
@@ -714,7 +714,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             BatchClip = 1
             Exit Try
         End Try
@@ -747,16 +747,16 @@ Partial Public Class CYVOVOOutRun
             sMsg = String.Empty
 
             'Try to acquire the input and merge  datasets
-            tmpInCls = DatasetHandle.COpenStandardDataset(sInDatasetName, "")
+            tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
             If tmpInCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 SymmetricalDifference = 1
                 Exit Try
             End If
 
-            tmpMergeCls = DatasetHandle.COpenStandardDataset(sMergeDatasetName, "")
+            tmpMergeCls = DatasetHandle.OpenDataset(sMergeDatasetName, "")
             If tmpMergeCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开第二个数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开第二个数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 SymmetricalDifference = 1
                 Exit Try
             End If
@@ -769,12 +769,12 @@ Partial Public Class CYVOVOOutRun
 
             sFileGeodatabasePath = DatasetKind.CGetParentPath(tmpInCls)
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     'The feature count is no more than 100
                     Dim lSourceFeatureCount As Long = tmpInCls.ActiveLayer.GetFeatureCount(1)
@@ -795,7 +795,7 @@ Partial Public Class CYVOVOOutRun
 
             'Determine whether the output result exists
             If bOutFlag Then
-                If DatasetHandle.CDatasetExists(sOutFName, vbCrLf) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = vbCrLf & "所要输出的数据集已存在，不能进行此操作。" & vbCrLf
                     bOutFlag = False
                 Else
@@ -804,12 +804,12 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
 
             'Execute if having license and if the inputs not null
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim pCDS As DatasetHandle
@@ -823,29 +823,29 @@ Partial Public Class CYVOVOOutRun
                     pCDS.Dataset.Dispose()
 
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
 
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     SymmetricalDifference = 0
                     Exit Try
                 Else
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
 
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     SymmetricalDifference = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 SymmetricalDifference = 1
@@ -853,7 +853,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SymmetricalDifference = 1
             Exit Try
         End Try
@@ -882,16 +882,16 @@ Partial Public Class CYVOVOOutRun
             sMsg = String.Empty
 
             'Try to acquire the input and merge  datasets
-            tmpInCls = DatasetHandle.COpenStandardDataset(sInDatasetName, "")
+            tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
             If tmpInCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 AdvancedMerge = 1
                 Exit Try
             End If
 
-            tmpMergeCls = DatasetHandle.COpenStandardDataset(sMergeDatasetName, "")
+            tmpMergeCls = DatasetHandle.OpenDataset(sMergeDatasetName, "")
             If tmpMergeCls Is Nothing Then
-                GeneralConstants.CWriteLog(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                GeneralConstants.WriteToLogFile(vbCrLf & "打开分割数据集时出现错误, " & NativeMethods.GetLastErrorMessage(), sFunName, False)
                 AdvancedMerge = 1
                 Exit Try
             End If
@@ -912,7 +912,7 @@ Partial Public Class CYVOVOOutRun
                 Case "NEW"
                     iMergeOption = 2
                 Case Else
-                    GeneralConstants.CWriteLog("计算失败,请定义参数." & NativeMethods.CFuncRetErrorMsg(), sFunName, False)
+                    GeneralConstants.WriteToLogFile("计算失败,请定义参数." & NativeMethods.GetLastErrorMessage(), sFunName, False)
                     AdvancedMerge = 1
                     Exit Try
             End Select
@@ -922,12 +922,12 @@ Partial Public Class CYVOVOOutRun
             Dim bLicenseFlag As Boolean
             Dim bEnvFlag As Boolean
             'Check the license
-            LicenseChecker.InitLicense()
+            LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bLicenseFlag = LicenseChecker.CCheckLicense("Advanced")
+                bLicenseFlag = LicenseChecker.ReportLicenseProblem("Advanced")
                 sMsg = vbCrLf & "许可证验证失败，不能进行此操作。" & vbCrLf
                 bOutFlag = False
-            ElseIf Not LicenseState.CheckLicenseLevel(LicenseState.GetLicenseLevel()) Then
+            ElseIf Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                 If LicenseState.HasExtension Then
                     'The feature count is no more than 100
                     Dim lSourceFeatureCount As Long = tmpInCls.ActiveLayer.GetFeatureCount(1)
@@ -948,7 +948,7 @@ Partial Public Class CYVOVOOutRun
 
             'Determine whether the output result exists
             If bOutFlag Then
-                If DatasetHandle.CDatasetExists(sOutFName, vbCrLf) Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     sMsg = vbCrLf & "所要输出的数据集已存在，不能进行此操作。" & vbCrLf
                     bOutFlag = False
                 Else
@@ -957,11 +957,11 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Set the environment
-            bEnvFlag = EnvironmentSetup.SetGdalEnvironment()
-            bEnvFlag = EnvironmentSetup.SetOgrEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
+            bEnvFlag = EnvironmentSetup.InitializeEnvironment()
             'Execute if having license and if the inputs not null
             If bOutFlag Then
-                GeneralConstants.CWriteLog("计算开始：" & vbCrLf, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算开始：" & vbCrLf, sFunName, True)
 
                 'Perform a task according to the properties given 
                 Dim pCDS As DatasetHandle
@@ -978,29 +978,29 @@ Partial Public Class CYVOVOOutRun
                     pCDS.Dataset.Dispose()
 
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
 
                     'Return success if the task succeeded
-                    GeneralConstants.CWriteLog(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile(vbCrLf & "计算成功." & vbCrLf, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning success
                     AdvancedMerge = 0
                     Exit Try
                 Else
                     'Write to the log file
-                    GeneralConstants.WriteToolLog(sFunName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sFunName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
 
-                    GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                    GeneralConstants.CWriteLog("计算完成!", "", False)
+                    GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                    GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                     'Returning error
                     AdvancedMerge = 1
                     Exit Try
                 End If
             Else
-                GeneralConstants.CWriteLog("计算失败" & vbCrLf & sMsg, sFunName, True)
-                GeneralConstants.CWriteLog("计算完成!", "", False)
+                GeneralConstants.WriteToLogFile("计算失败" & vbCrLf & sMsg, sFunName, True)
+                GeneralConstants.WriteToLogFile("计算完成!", "", False)
 
                 'Returning error
                 AdvancedMerge = 1
@@ -1008,7 +1008,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
         Catch ex As Exception
-            GeneralConstants.CWriteLog(ex.Message & NativeMethods.CFuncRetErrorMsg(), sFunName, True)
+            GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             AdvancedMerge = 1
             Exit Try
         End Try

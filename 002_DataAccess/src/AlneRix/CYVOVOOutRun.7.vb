@@ -37,20 +37,20 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 ' Both open failures log the same msg8, so the log does not say which dataset
                 ' could not be opened. The method returns before the license check and without the
                 ' closing log call.
                 Return 1
             End If
 
-            Dim pIntersectDataset As DatasetHandle = DatasetHandle.Open(sIntersectDatasetName, "")
+            Dim pIntersectDataset As DatasetHandle = DatasetHandle.OpenDataset(sIntersectDatasetName, "")
             If pIntersectDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                Dim bRes = GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
@@ -59,21 +59,21 @@ Partial Public Class CYVOVOOutRun
 
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             ' When this sum is not 10, the call is refused whatever the edition. The value
-            ' returned by ShowMessage is replaced by False two lines later, so answering the
+            ' returned by ReportLicenseProblem is replaced by False two lines later, so answering the
             ' message never lets the operation continue.
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' Without a full edition, the extension allows the intersect only when
                         ' both layers have at most 100 features. For example, 100 and 100 run, but
@@ -101,7 +101,7 @@ Partial Public Class CYVOVOOutRun
             ' reason for refusal, never both.
             If bQuickTest Then
                 ' An existing output is refused rather than overwritten.
-                If DatasetHandle.Exists(sOutFName, "") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     qResult = msgOutExists
                     sErrorString = qResult
                     bQuickTest = False
@@ -114,13 +114,13 @@ Partial Public Class CYVOVOOutRun
             Dim bOut As Boolean
             ' Both setup calls run even when the operation was already refused, and their results
             ' are not checked.
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 Dim pOperDataset As DatasetHandle
                 If bForceTopology = True Then
@@ -137,31 +137,31 @@ Partial Public Class CYVOVOOutRun
 
                     ' CStr(True) passes the text "True". The failure branch passes "False" in the
                     ' same position.
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sIntersectDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sIntersectDatasetName)
 
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
                     ' This closing call is made on both outcomes of the operation, but not after
                     ' an open failure or an exception.
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sIntersectDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sIntersectDatasetName)
                     ' sErrorString is empty here because the license and output checks passed, so
                     ' only msg2 is logged.
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
             ' An exception logs only its message and returns the same code 1 as a refusal, so
             ' callers cannot tell the two apart.
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -189,17 +189,17 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pMrgDataset As DatasetHandle = DatasetHandle.Open(sMergeDatasetName, "")
+            Dim pMrgDataset As DatasetHandle = DatasetHandle.OpenDataset(sMergeDatasetName, "")
             If pMrgDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                Dim bRes = GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
@@ -208,18 +208,18 @@ Partial Public Class CYVOVOOutRun
 
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     If LicenseState.HasExtension Then
                         ' As in IntersectPolygons, without a full edition the extension allows the
                         ' merge only when both layers have at most 100 features.
@@ -241,7 +241,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bQuickTest Then
-                If DatasetHandle.Exists(sOutFName, "") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     qResult = msgOutExists
                     sErrorString = qResult
                     bQuickTest = False
@@ -252,13 +252,13 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 Dim pOperDataset As DatasetHandle
                 ' bAllAttributes is forwarded together with two empty strings and True.
@@ -270,25 +270,25 @@ Partial Public Class CYVOVOOutRun
                     pOperDataset.ActiveLayer.Dispose()
                     pOperDataset.Dataset.Dispose()
 
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sMergeDatasetName)
 
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sMergeDatasetName)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -317,17 +317,17 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pEraseDataset As DatasetHandle = DatasetHandle.Open(sEraseDatasetName, "")
+            Dim pEraseDataset As DatasetHandle = DatasetHandle.OpenDataset(sEraseDatasetName, "")
             If pEraseDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                Dim bRes = GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
@@ -335,18 +335,18 @@ Partial Public Class CYVOVOOutRun
             Dim sGeomType As String = DatasetKind.GetGeometryType(pInDataset)
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     ' Unlike intersect and merge, the extension here lifts the refusal with no
@@ -364,7 +364,7 @@ Partial Public Class CYVOVOOutRun
 
             If bQuickTest Then
                 ' The output check runs only when the license passed.
-                If DatasetHandle.Exists(sOutFName, "") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     qResult = msgOutExists
                     sErrorString = qResult
                     bQuickTest = False
@@ -375,13 +375,13 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 Dim pOperDataset As DatasetHandle
                 ' The comparison is exact and case sensitive, so only "Polygon" reaches the
@@ -408,25 +408,25 @@ Partial Public Class CYVOVOOutRun
                     pOperDataset.ActiveLayer.Dispose()
                     pOperDataset.Dataset.Dispose()
 
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sEraseDatasetName)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sEraseDatasetName)
 
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sEraseDatasetName)
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sEraseDatasetName)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -456,17 +456,17 @@ Partial Public Class CYVOVOOutRun
 
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pClipDataset As DatasetHandle = DatasetHandle.Open(sClipDatasetName, "")
+            Dim pClipDataset As DatasetHandle = DatasetHandle.OpenDataset(sClipDatasetName, "")
             If pClipDataset Is Nothing Then
-                Dim sMessage As String = msg8 & NativeMethods.NewLine()
-                Dim bRes = GeneralConstants.LogExport(sMessage, sLogFileName, False)
+                Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
+                Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
@@ -474,18 +474,18 @@ Partial Public Class CYVOVOOutRun
             Dim sGeomType As String = DatasetKind.GetGeometryType(pInDataset)
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     ' As in EraseSingle, the extension lets the clip run with no feature limit,
@@ -501,7 +501,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             If bQuickTest Then
-                If DatasetHandle.Exists(sOutFName, "") Then
+                If DatasetHandle.OutputExists(sOutFName) Then
                     qResult = msgOutExists
                     sErrorString = qResult
                     bQuickTest = False
@@ -512,13 +512,13 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 Dim pOperDataset As DatasetHandle
                 ' Only the exact text "Polygon" takes the polygon tools. Lines always use the
@@ -542,23 +542,23 @@ Partial Public Class CYVOVOOutRun
                     pOperDataset.Dataset.Dispose()
 
 
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sClipDatasetName)
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(True), "", sClipDatasetName)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    GeneralConstants.LogETGWa(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sClipDatasetName)
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sLogFileName, sInDatasetName, sOutFName, CStr(False), "", sClipDatasetName)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -588,18 +588,18 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     bQuickTest = False
@@ -611,39 +611,39 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 ' The layer list arrives as one string and is split by ParseList before the call.
-                Dim pLayerList As List(Of String) = UpdateRuleParser.ParseList(sInLayerList)
+                Dim pLayerList As List(Of String) = UpdateRuleParser.SplitList(sInLayerList)
                 Dim bOper As Boolean = PostGisTransfer.DeleteLayers(sDatabaseServer, sDatabaseName, pLayerList, sPort, sUserName, sPass)
 
 
                 ' Failure here logs msg2 alone, since sErrorString is empty once the license
                 ' passed.
                 If bOper = True Then
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
             ' An exception logs its message and returns 1 without the closing log call.
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -666,20 +666,20 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
                 ' Without a full edition, the export is refused even when the extension is
                 ' present.
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     bQuickTest = False
@@ -691,37 +691,37 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
-                Dim pLayerList As List(Of String) = UpdateRuleParser.ParseList(sInLayerList)
+                Dim pLayerList As List(Of String) = UpdateRuleParser.SplitList(sInLayerList)
                 ' The connection values are handed to ExportLayers in the order given by its
                 ' signature, which differs from this method's own order.
                 Dim bOper As Boolean = PostGisTransfer.ExportLayers(pLayerList, sDatabaseServer, sDatabaseName, sPort, sUserName, sPass)
 
 
                 If bOper = True Then
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -743,19 +743,19 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
                 ' The extension does not lift this refusal.
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     bQuickTest = False
@@ -767,35 +767,35 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
-                Dim pLayerList As List(Of String) = UpdateRuleParser.ParseList(sInLayerList)
+                Dim pLayerList As List(Of String) = UpdateRuleParser.SplitList(sInLayerList)
                 Dim bOper As Boolean = PostGisTransfer.ImportLayers(sDatabaseServer, sDatabaseName, pLayerList, sOutWorkspaceName, sPort, sUserName, sPass)
 
 
                 If bOper = True Then
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -821,18 +821,18 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     bQuickTest = False
@@ -844,44 +844,44 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 ' sInDatasetNames is one string holding several names, which ParseDatasetNames
                 ' splits into a list.
-                Dim pDatasetNames As List(Of String) = FolderValidator.ParseDatasetNames(sInDatasetNames)
+                Dim pDatasetNames As List(Of String) = UpdateRuleParser.SplitList(sInDatasetNames)
 
                 ' An empty parsed list returns 1 after logging gs60242, before anything is written
                 ' and without the closing log call.
                 If pDatasetNames.Count = 0 Then
-                    bRes = GeneralConstants.LogExport(gs60242 & NativeMethods.NewLine(), sLogFileName, False)
+                    bRes = GeneralConstants.WriteToLogFile(gs60242 & NativeMethods.GetNewLine(), sLogFileName, False)
                     Return 1
                 End If
 
                 ' No check is made for an existing sOutFileName before the export.
                 Dim bOper As Boolean = FormatConverter.ExportToGeoPackage(pDatasetNames, sOutFileName)
                 If bOper = True Then
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 
@@ -903,18 +903,18 @@ Partial Public Class CYVOVOOutRun
             sErrorString = String.Empty
 
             '2. Check the license
-            LicenseChecker.Refresh()
+            LicenseChecker.RefreshLicense()
             Dim qResult As String
 
             '2.01 Quick Test
             Dim bQuickTest As Boolean
             If Not ((2 * LookupTables.CountBuffer(5)) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                bQuickTest = LicenseChecker.ShowMessage(msgQuick)
+                bQuickTest = LicenseChecker.ReportLicenseProblem(msgQuick)
                 qResult = msgQuick
                 sErrorString = qResult
                 bQuickTest = False
             Else
-                If Not LicenseState.IsAuthorized(LicenseState.GetEdition()) Then
+                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
                     qResult = msgBasic
                     sErrorString = qResult
                     bQuickTest = False
@@ -926,13 +926,13 @@ Partial Public Class CYVOVOOutRun
 
             '3. Set the output properties for existing data sets
             Dim bOut As Boolean
-            bOut = EnvironmentSetup.SetWorkspace()
-            bOut = EnvironmentSetup.SetGeometry()
+            bOut = EnvironmentSetup.InitializeEnvironment()
+            bOut = EnvironmentSetup.InitializeEnvironment()
 
             '4. Execute operation
             If bQuickTest Then
                 'Continue with the Operation
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg3, sLogFileName, True)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg3, sLogFileName, True)
 
                 ' bOper starts as False so that a data source that fails to open falls through to
                 ' the failure branch.
@@ -946,30 +946,30 @@ Partial Public Class CYVOVOOutRun
                     ' Trim turns Nothing into an empty string, so an omitted, empty or blank list
                     ' all leave pLayerList as Nothing.
                     If Trim(sInLayerList).Length > 0 Then
-                        pLayerList = UpdateRuleParser.ParseList(sInLayerList)
+                        pLayerList = UpdateRuleParser.SplitList(sInLayerList)
                     End If
                     bOper = FormatConverter.ImportLayers(pinDataSource, sOutWorkspaceName, pLayerList)
                 End If
 
                 ' Success depends only on the value returned by ImportLayers.
                 If bOper = True Then
-                    bRes = GeneralConstants.LogExport(msg4, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg4, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 0
                 Else
-                    bRes = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                    bRes = GeneralConstants.LogExport("", "", False)
+                    bRes = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                    bRes = GeneralConstants.WriteToLogFile("", "", False)
                     Return 1
                 End If
             Else
-                Dim bRes As Boolean = GeneralConstants.LogExport(msg2 & sErrorString, sLogFileName, True)
-                bRes = GeneralConstants.LogExport("", "", False)
+                Dim bRes As Boolean = GeneralConstants.WriteToLogFile(msg2 & sErrorString, sLogFileName, True)
+                bRes = GeneralConstants.WriteToLogFile("", "", False)
                 Return 1
             End If
 
         Catch ex As Exception
             ' An exception logs only its message and returns 1, the same code as a refusal.
-            Dim bRes As Boolean = GeneralConstants.LogExport(ex.Message & NativeMethods.NewLine(), sLogFileName, True)
+            Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
 

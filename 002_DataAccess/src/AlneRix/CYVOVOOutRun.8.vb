@@ -28,19 +28,19 @@ Partial Public Class CYVOVOOutRun
             Dim pEnvelope As Envelope
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             ' The license passes this first test only when 2 * CountBuffer(5) + CountBuffer(2) +
             ' CountBuffer(9) totals exactly 10. For example, values 4, 1 and 1 give 8 + 1 + 1 = 10
             ' and go on to the key check, while 4, 1 and 2 give 11 and fail. On failure the
-            ' CheckFeature result in bCheckLicense does not change the outcome.
+            ' ReportLicenseProblem result in bCheckLicense does not change the outcome.
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
                 ' Here only a valid key grants the run. Unlike the GML, OSM and GeoJSON
                 ' converters, HasExtension is not consulted.
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     sLicenseStatus = StringDecoder.GetString(55866)
                     bValidLicense = False
                 Else
@@ -50,15 +50,15 @@ Partial Public Class CYVOVOOutRun
             ' Both environment steps run whether the license passed or not. bEnvironment is
             ' overwritten and never read afterwards, so a setup result of False does not stop the
             ' run.
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             ' On this path sLicenseStatus is still empty. A failure message below therefore
             ' carries only the generic failure text.
             If (bValidLicense = True) Then
                 ' The start message is logged only after the license has passed. A refused run
                 ' logs just the failure text.
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 ' Entry 5708 is also the separator used to split layer lists. The envelope text
@@ -72,22 +72,22 @@ Partial Public Class CYVOVOOutRun
                 ' error-message slot is cleared with an empty sub name.
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportRESTLayer = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportRESTLayer = 1 '1  'failure
@@ -95,11 +95,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportRESTLayer = 1 '1  'Failure
@@ -111,8 +111,8 @@ Partial Public Class CYVOVOOutRun
             ' Any exception, including one from license, parsing or environment steps, ends here
             ' with 1. The native error details are appended to the exception text. Unlike the
             ' other failure paths, the error-message slot is not cleared afterwards.
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportRESTLayer = 1 '1 'failure
@@ -147,24 +147,24 @@ Partial Public Class CYVOVOOutRun
             sLicenseStatus = String.Empty
 
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     sLicenseStatus = StringDecoder.GetString(55866)
                     bValidLicense = False
                 Else
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 pEnvelope = NativeMethods.ParseEnvelope(sEnvelope, StringDecoder.GetString(5708))
@@ -177,22 +177,22 @@ Partial Public Class CYVOVOOutRun
                             sUserName, sPassword)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportMultipleRESTLayers = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportMultipleRESTLayers = 1 '1  'failure
@@ -200,11 +200,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportMultipleRESTLayers = 1 '1  'Failure
@@ -213,8 +213,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportMultipleRESTLayers = 1 '1 'failure
@@ -247,24 +247,24 @@ Partial Public Class CYVOVOOutRun
             sLicenseStatus = String.Empty
 
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     sLicenseStatus = StringDecoder.GetString(55866)
                     bValidLicense = False
                 Else
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
 
@@ -274,22 +274,22 @@ Partial Public Class CYVOVOOutRun
                 bOK = PostGisTransfer.ImportWfsLayers(sURL, pListOfNames, sOutWorkspaceName, "", "")
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportWFSLayers = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportWFSLayers = 1 '1  'failure
@@ -297,11 +297,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportWFSLayers = 1 '1  'Failure
@@ -310,8 +310,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportWFSLayers = 1 '1 'failure
@@ -344,23 +344,23 @@ Partial Public Class CYVOVOOutRun
 
             ' The input is opened before any license work, so a bad input path returns 1 without
             ' initialising the license or the environment.
-            pInDS = DatasetHandle.Open(sInDatasetName)
+            pInDS = DatasetHandle.OpenDataset(sInDatasetName)
             If (pInDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ImportFromGML = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' For this converter an installed extension stands in for an invalid key. The
                     ' status text is set only when both the key and the extension fail.
                     If (LicenseState.HasExtension) Then
@@ -373,11 +373,11 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 ' The converter receives the handle that was opened above. The handle is opened
@@ -385,22 +385,22 @@ Partial Public Class CYVOVOOutRun
                 bOK = FormatConverter.ToGml(pInDS, sOutFName)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromGML = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromGML = 1 '1  'failure
@@ -409,11 +409,11 @@ Partial Public Class CYVOVOOutRun
 
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportFromGML = 1 '1  'Failure
@@ -422,8 +422,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportFromGML = 1 '1 'failure
@@ -459,23 +459,23 @@ Partial Public Class CYVOVOOutRun
 
             ' The input is opened before the license check. A bad path returns 1 without touching
             ' the license or the environment.
-            pInDS = DatasetHandle.Open(sInDatasetName)
+            pInDS = DatasetHandle.OpenDataset(sInDatasetName)
             If (pInDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ImportFromOSM = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' An installed extension stands in for an invalid key. The status text is set
                     ' only when both fail.
                     If (LicenseState.HasExtension) Then
@@ -488,32 +488,32 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 bOK = FormatConverter.ToOsm(pInDS, sOutFName, sGeometryType)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromOSM = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromOSM = 1 '1  'failure
@@ -522,11 +522,11 @@ Partial Public Class CYVOVOOutRun
 
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportFromOSM = 1 '1  'Failure
@@ -535,8 +535,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportFromOSM = 1 '1 'failure
@@ -573,21 +573,21 @@ Partial Public Class CYVOVOOutRun
             ' input still returns 1 before the license check.
             pInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If (pInDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ExportToGeoJson = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' Here the status text is set before the extension test. So even when
                     ' HasExtension grants the run, sLicenseStatus is not empty and is added to the
                     ' message if the conversion later fails.
@@ -612,32 +612,32 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 bOK = FormatConverter.ToGeoJson(pInDS, sOutFName)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ExportToGeoJson = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ExportToGeoJson = 1 '1  'failure
@@ -646,11 +646,11 @@ Partial Public Class CYVOVOOutRun
 
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ExportToGeoJson = 1 '1  'Failure
@@ -659,8 +659,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ExportToGeoJson = 1 '1 'failure
@@ -693,23 +693,23 @@ Partial Public Class CYVOVOOutRun
 
             ' The input is opened before the license check. A bad path returns 1 without touching
             ' the license or the environment.
-            pInDS = DatasetHandle.Open(sInDatasetName)
+            pInDS = DatasetHandle.OpenDataset(sInDatasetName)
             If (pInDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ImportFromGeoJson = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' An installed extension stands in for an invalid key. The status text is set
                     ' only when both fail.
                     If (LicenseState.HasExtension) Then
@@ -722,32 +722,32 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 bOK = FormatConverter.FromGeoJson(pInDS, sOutFName, sGeometryType)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromGeoJson = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     ImportFromGeoJson = 1 '1  'failure
@@ -756,11 +756,11 @@ Partial Public Class CYVOVOOutRun
 
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportFromGeoJson = 1 '1  'Failure
@@ -769,8 +769,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportFromGeoJson = 1 '1 'failure
@@ -814,8 +814,8 @@ Partial Public Class CYVOVOOutRun
             ' message and leaves pReferenceSR as Nothing. This message is also logged when no
             ' reference name was given at all.
             If (pReferenceDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(61499) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(61499) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 pReferenceSR = Nothing
@@ -827,13 +827,13 @@ Partial Public Class CYVOVOOutRun
             End If
             sLicenseStatus = String.Empty
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' The status text is set before the extension test. It stays set even when the
                     ' extension grants the run.
                     sLicenseStatus = StringDecoder.GetString(55866)
@@ -856,11 +856,11 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 ' bZ, bM, bAttributes and bForce are passed in a different order from the method's
@@ -883,28 +883,28 @@ Partial Public Class CYVOVOOutRun
                     pFC.Dataset.Dispose()
                     ' The created layer is recorded with a text flag of "True". The failure branch
                     ' records "False", so the output path is registered either way.
-                    GeneralConstants.AddCreatedLayer(pSubName, "", sOutFName, CStr(True), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(pSubName, "", sOutFName, CStr(True), "", "")
 
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     Generate = 0 '0  'Successful Return
                     Exit Function
                 Else
                     ' The failed output is still registered, with "False" as its flag.
-                    GeneralConstants.AddCreatedLayer(pSubName, "", sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteTransactionLogEntry(pSubName, "", sOutFName, CStr(False), "", "")
 
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     Generate = 1 '1  'failure
@@ -912,11 +912,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 Generate = 1 '1  'Failure
@@ -925,8 +925,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             Generate = 1 '1 'failure
@@ -961,8 +961,8 @@ Partial Public Class CYVOVOOutRun
             ' A bad input dataset returns 1 before the delimiter and the license are checked.
             pInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If (pInDS Is Nothing) Then
-                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(14454) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 Ungenerate = 1 '1  'failure
@@ -981,21 +981,21 @@ Partial Public Class CYVOVOOutRun
             Else
                 ' An unrecognised delimiter is reported and fails the call. No default separator
                 ' is assumed.
-                sMsg = StringDecoder.GetString(61651) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(61651) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 Ungenerate = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' The status text is set before the extension test. It stays set even when the
                     ' extension grants the run.
                     sLicenseStatus = StringDecoder.GetString(55866)
@@ -1018,33 +1018,33 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                     pSubName,
                                     True)
                 ' WriteGenerate gets the normalised delimiter, never the raw keyword.
                 bOK = GenerateConverter.WriteGenerate(pInDS, sOutFName, sDelimiter, bAttributes, bEnv, iPrec)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     Ungenerate = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 "",
                                 False)
                     Ungenerate = 1 '1  'failure
@@ -1053,11 +1053,11 @@ Partial Public Class CYVOVOOutRun
 
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 Ungenerate = 1 '1  'Failure
@@ -1066,8 +1066,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             Ungenerate = 1 '1 'failure
@@ -1100,8 +1100,8 @@ Partial Public Class CYVOVOOutRun
             ' The input file must exist before any license work is done. A missing file returns 1
             ' with only an error message and no start message.
             If (System.IO.File.Exists(sInFile) = False) Then
-                sMsg = StringDecoder.GetString(61768) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(61768) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ImportFromGoogle = 1 '1  'failure
@@ -1110,21 +1110,21 @@ Partial Public Class CYVOVOOutRun
             ' The output workspace must already be an existing directory. It is not created here,
             ' and a missing folder returns 1 before the license check.
             If (CBool(System.IO.Directory.Exists(sOutWorkspaceName)) = False) Then
-                sMsg = StringDecoder.GetString(61829) & NativeMethods.GetErrorDetails()
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                sMsg = StringDecoder.GetString(61829) & NativeMethods.GetLastErrorMessage()
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    False)
                 ImportFromGoogle = 1 '1  'failure
                 Exit Function
             End If
 
-            LicenseChecker.Initialize()
+            LicenseChecker.RefreshLicense()
             If ((2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9)) = 10) = False Then
-                bCheckLicense = LicenseChecker.CheckFeature(StringDecoder.GetString(41751))
+                bCheckLicense = LicenseChecker.ReportLicenseProblem(StringDecoder.GetString(41751))
                 sLicenseStatus = StringDecoder.GetString(55714)
                 bValidLicense = False
             Else
-                If (LicenseState.IsValid(LicenseState.ReadKey()) = False) Then
+                If (LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False) Then
                     ' The status text is set before the extension test. It stays set even when the
                     ' extension grants the run, and then appears in any later failure message.
                     sLicenseStatus = StringDecoder.GetString(55866)
@@ -1137,11 +1137,11 @@ Partial Public Class CYVOVOOutRun
                     bValidLicense = True
                 End If
             End If
-            bEnvironment = EnvironmentSetup.Initialize()
-            bEnvironment = EnvironmentSetup.Configure()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
+            bEnvironment = EnvironmentSetup.InitializeEnvironment()
             If (bValidLicense = True) Then
                 sMsg = StringDecoder.GetString(42845)
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
 
@@ -1150,22 +1150,22 @@ Partial Public Class CYVOVOOutRun
                 bOK = XmlCache.ImportKml(sInFile, sOutWorkspaceName)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Successful
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportFromGoogle = 0 '0  'Successful Return
                     Exit Function
                 Else
                     sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    pSubName,
                                    True)
                     sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful, but return Error Message
-                    bRet = GeneralConstants.Messages(sMsg,
+                    bRet = GeneralConstants.WriteToLogFile(sMsg,
                                    "",
                                    False)
                     ImportFromGoogle = 1 '1  'failure
@@ -1173,11 +1173,11 @@ Partial Public Class CYVOVOOutRun
                 End If
             Else
                 sMsg = StringDecoder.GetString(36796) & sLicenseStatus
-                Dim bRet As Boolean = GeneralConstants.Messages(sMsg,
+                Dim bRet As Boolean = GeneralConstants.WriteToLogFile(sMsg,
                                                    pSubName,
                                                    True)
                 sMsg = StringDecoder.GetString(55933)    'Leave Error Message Empty when Unsuccessful
-                bRet = GeneralConstants.Messages(sMsg,
+                bRet = GeneralConstants.WriteToLogFile(sMsg,
                                     "",
                                     False)
                 ImportFromGoogle = 1 '1  'Failure
@@ -1186,8 +1186,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As System.Exception
             Dim sMsg As System.String
             Dim bRet As Boolean
-            sMsg = ex.Message & NativeMethods.GetErrorDetails()
-            bRet = GeneralConstants.Messages(sMsg,
+            sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
+            bRet = GeneralConstants.WriteToLogFile(sMsg,
                                 pSubName,
                                 True)
             ImportFromGoogle = 1 '1 'failure

@@ -32,11 +32,11 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 ' An open failure returns before the licence check, and shows only the error,
                 ' without the closing message the later paths show.
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
@@ -44,7 +44,7 @@ Namespace AlneRix
                 ' field of matching name. Moving an option to another field changes what WriteKml
                 ' receives.
                 Dim lInfo As New XmlCache.LayerInfo
-                Dim sShapeType As String = DatasetKind.GetShapeType(dsIn)
+                Dim sShapeType As String = DatasetKind.GetDatasetType(dsIn)
                 lInfo._layerName = sKMLDescription
                 lInfo._layerPath = Path.GetFileNameWithoutExtension(sInDatasetName)
                 lInfo._layerFormat = sShapeType
@@ -97,11 +97,11 @@ Namespace AlneRix
 
                 Dim bShown As Boolean
                 Dim lCount As Long
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 ' Unless this sum of lookup counts equals 10, the run is refused whatever the
-                ' licence level, after LicenseChecker.Check has been called.
+                ' licence level, after LicenseChecker.ReportLicenseProblem has been called.
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -130,33 +130,33 @@ Namespace AlneRix
                 ' The GDAL data and PROJ library settings are applied whether or not the run was
                 ' allowed, and always before the conversion call below.
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     ' iPrec (default 6) is passed to WriteKml unchanged.
                     Dim bResult As Boolean = XmlCache.WriteKml(dsIn, sOutFName, lInfo, iPrec)
                     If bResult Then
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
                     ' On this path sReason is still empty, so a WriteKml failure is reported
                     ' without a reason.
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
                 ' Any exception is shown with the last native error appended and is turned into
                 ' return value 1.
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -176,16 +176,16 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenExisting(sInDatasetName)
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName)
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -202,28 +202,28 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim bResult As Boolean = FormatConverter.ConvertMapInfo(dsIn, sOutFName)
                     If bResult Then
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -242,9 +242,9 @@ Namespace AlneRix
                 Dim sReason As String = String.Empty
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -261,28 +261,28 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim bResult As Boolean = FormatConverter.ConvertDxf(sInCADFileName, sOutFName)
                     If bResult Then
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -300,34 +300,34 @@ Namespace AlneRix
             Try
                 ' Load and check input dataset
                 '
-                dsIn = DatasetHandle.Open(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 ' Only a dataset whose Description equals this value is zipped. Any other dataset
                 ' returns 1.
                 If dsIn.Description <> StringDecoder.Decode(1329) Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(62125) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(62125) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 bProceed = True
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     ' The outcome of ZipShapefile is not tested, so success is reported unless it
                     ' throws.
                     StateCopyModule.ZipShapefile(sInDatasetName, sOutFName, "", "")
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 0
                 End If
 
                 Return 0
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -346,9 +346,9 @@ Namespace AlneRix
                 Dim sReason As String = ""
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -356,28 +356,28 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim bResult As Boolean = StateCopyModule.CreateFileGdb(sOutWorkspaceName, sFileGDBName)
                     If bResult Then
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -399,16 +399,16 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -430,7 +430,7 @@ Namespace AlneRix
                 If bProceed Then
                     ' The existence check runs only after the licence allows the run, so a licence
                     ' refusal keeps its own reason.
-                    If DatasetHandle.OutputExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sReason = StringDecoder.Decode(55887)
                         bProceed = False
                     Else
@@ -439,11 +439,11 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim dsOut As DatasetHandle = StateCopyModule.SelectFeatures(dsIn, sOutFName, sSQLExpression, sFunction, sModule, False)
                     If dsOut IsNot Nothing Then
                         ' The layer is disposed before its dataset. In OGR a layer belongs to its
@@ -452,23 +452,23 @@ Namespace AlneRix
                         dsOut.Dataset.Dispose()
                         ' Only operations that produce dsOut are logged. The result is recorded as
                         ' "True" or "False" through CStr.
-                        GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -490,24 +490,24 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 ' A failure to open the reference dataset has its own message, distinct from the
                 ' one for the input dataset.
-                Dim dsRef As DatasetHandle = DatasetHandle.Open(sReferenceDatasetName, "")
+                Dim dsRef As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
                 If dsRef Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(59550) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(59550) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -526,7 +526,7 @@ Namespace AlneRix
                 End If
 
                 If bProceed Then
-                    If DatasetHandle.OutputExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sReason = StringDecoder.Decode(55887)
                         bProceed = False
                     Else
@@ -535,32 +535,32 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim dsOut As DatasetHandle = StateCopyModule.ProjectDataset(dsIn, dsRef, sOutFName, sFunction, sModule)
                     If dsOut IsNot Nothing Then
                         dsOut.ActiveLayer.Dispose()
                         dsOut.Dataset.Dispose()
-                        GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -585,17 +585,17 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 Dim bShown As Boolean
                 Dim iFCount As Long
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -620,7 +620,7 @@ Namespace AlneRix
                 End If
 
                 If bProceed Then
-                    If DatasetHandle.OutputExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sReason = StringDecoder.Decode(55887)
                         bProceed = False
                     Else
@@ -629,32 +629,32 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     Dim dsOut As DatasetHandle = StateCopyModule.BufferFeatures(dsIn, sOutFName, dBufferDistance, sBufferField, bDissolve, sDissolveFields, sStatisticsFields, bCreateMultipart)
                     If dsOut IsNot Nothing Then
                         dsOut.ActiveLayer.Dispose()
                         dsOut.Dataset.Dispose()
-                        GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 
@@ -674,16 +674,16 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.Open(sInDatasetName, "")
+                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
                 End If
 
                 Dim bShown As Boolean
-                LicenseChecker.Refresh()
+                LicenseChecker.RefreshLicense()
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bShown = LicenseChecker.Check(StringDecoder.Decode(41751))
+                    bShown = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
                     sReason = StringDecoder.Decode(55714)
                     bProceed = False
                 Else
@@ -702,7 +702,7 @@ Namespace AlneRix
                 End If
 
                 If bProceed Then
-                    If DatasetHandle.OutputExists(sOutFName, StringDecoder.Decode(189)) Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sReason = StringDecoder.Decode(55887)
                         bProceed = False
                     Else
@@ -711,34 +711,34 @@ Namespace AlneRix
                 End If
 
                 Dim bInit As Boolean
-                bInit = EnvironmentSetup.SetGdalData()
-                bInit = EnvironmentSetup.SetProjLib()
+                bInit = EnvironmentSetup.InitializeEnvironment()
+                bInit = EnvironmentSetup.InitializeEnvironment()
 
                 If bProceed Then
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(42845), sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     ' The layer and dataset of dsOut are released here after the call; dsIn is
                     ' left open by every method in this class.
                     Dim dsOut As DatasetHandle = StateCopyModule.MoveFeatures(dsIn, sOutFName, StringDecoder.Decode(5281), dDeltaX, dDeltaY)
                     If dsOut IsNot Nothing Then
                         dsOut.ActiveLayer.Dispose()
                         dsOut.Dataset.Dispose()
-                        GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55914), sTitle, True)
-                        GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                        GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(True), "", "")
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sTitle, True)
+                        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                         Return 0
                     End If
-                    GeneralConstants.LogOperation(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                    GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                    GeneralConstants.WriteTransactionLogEntry(sTitle, sInDatasetName, sOutFName, CStr(False), "", "")
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                     Return 1
                 End If
 
-                GeneralConstants.ShowMessage(StringDecoder.Decode(36796) & sReason, sTitle, True)
-                GeneralConstants.ShowMessage(StringDecoder.Decode(55933), "", False)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sReason, sTitle, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False)
                 Return 1
 
             Catch ex As Exception
-                GeneralConstants.ShowMessage(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
+                GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
             End Try
 

@@ -44,10 +44,10 @@ Namespace AlneRix
                 Dim pEventTable As DatasetHandle = Nothing
                 ' The event table must be opened before the licence gate, because the restricted
                 ' tier counts its features.
-                pEventTable = DatasetHandle.OpenFromString(sEventTableName, "")
+                pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
                 If pEventTable Is Nothing Then
-                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -60,13 +60,13 @@ Namespace AlneRix
                 ' While this sum is not 10, the run is refused whatever the tier or feature count.
                 ' In this branch bValid is always False.
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
                 Else
                     ' A full version runs with no feature limit. Below it, only the extension
                     ' allows a run, and then only on small inputs.
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' An argument of 1 asks OGR to count every feature, even when the
                             ' driver cannot supply a cheap count. On large tables this can mean a
@@ -94,7 +94,7 @@ Namespace AlneRix
                     ' This runs only after the licence gate passes. An existing table with the
                     ' output name stops the run, so nothing already in the database is
                     ' overwritten.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -103,14 +103,14 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only go into the main part of the function if it is valid to do so.
                     ' Reached only when both the licence gate and the output name check have
                     ' passed.
-                    GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     Dim oOutputFeatureClass As DatasetHandle = RouteToolFactory.ConcatenateEvents(pEventTable, sOutFName, sEventKeyFieldName, sFromMeasureField, sToMeasureField, sDissolveFieldName)
 
@@ -122,9 +122,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(False), "", "")
 
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -138,23 +138,23 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(True), "", "")
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
                 End If
 
-                GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' Exceptions return 1 with only the message logged. No transaction entry and no
                 ' end line are written on this path.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally
@@ -182,10 +182,10 @@ Namespace AlneRix
                 Dim sErrMsg As String = String.Empty
 
                 Dim pEventTable As DatasetHandle = Nothing
-                pEventTable = DatasetHandle.OpenFromString(sEventTableName, "")
+                pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
                 If pEventTable Is Nothing Then
-                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -194,11 +194,11 @@ Namespace AlneRix
                 Dim lRecordCount As Long
                 Dim bVersionLevel As Boolean
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
                 Else
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' Only the event table is counted against the limit of 100.
                             lRecordCount = pEventTable.ActiveLayer.GetFeatureCount(1)
@@ -220,7 +220,7 @@ Namespace AlneRix
                 If bValid Then
                     ' An existing table with the output name refuses the run, so earlier output is
                     ' never replaced.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -229,12 +229,12 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only go into the main part of the function if it is valid to do so.
-                    GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     Dim oOutputFeatureClass As DatasetHandle = RouteToolFactory.DissolveEvents(pEventTable, sOutFName, sEventKeyFieldName, sFromMeasureField, sToMeasureField, sDissolveFieldName)
 
@@ -243,9 +243,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(False), "", "")
 
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -257,23 +257,23 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(True), "", "")
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
 
                 End If
 
-                GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' An exception is logged and returns 1, with no transaction entry written.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally
@@ -301,26 +301,26 @@ Namespace AlneRix
                 Dim sErrMsg As String = String.Empty
 
                 Dim pInRouteDataset As DatasetHandle = Nothing
-                pInRouteDataset = DatasetHandle.OpenFromString(sInRouteDatasetName, "")
+                pInRouteDataset = DatasetHandle.OpenDataset(sInRouteDatasetName, "")
                 If pInRouteDataset Is Nothing Then
-                    Dim sTempVar As String = "missing_in_route_dataset" & NativeMethods.DotLine()
-                    Call GeneralConstants.WriteToLog(sTempVar, sMethodName, False)
+                    Dim sTempVar As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
+                    Call GeneralConstants.WriteToLogFile(sTempVar, sMethodName, False)
                     Return 1
                 End If
 
                 ' Only a route dataset whose type string is "etg_eline" is accepted. Any other
                 ' type returns 1 before the licence is checked.
                 If DatasetKind.GetDatasetTypeString(pInRouteDataset) <> "etg_eline" Then
-                    Dim sTempVar2 As String = "no_line_route_dataset" & NativeMethods.DotLine()
-                    Call GeneralConstants.WriteToLog(sTempVar2, sMethodName, False)
+                    Dim sTempVar2 As String = "no_line_route_dataset" & NativeMethods.GetNewLine()
+                    Call GeneralConstants.WriteToLogFile(sTempVar2, sMethodName, False)
                     Return 1
                 End If
 
                 Dim pEventTable As DatasetHandle = Nothing
-                pEventTable = DatasetHandle.OpenFromString(sEventTableName, "")
+                pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
                 If pEventTable Is Nothing Then
-                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
                 ' The event type is compared without regard to case, so "Point" and "POLYLINE" are
@@ -330,8 +330,8 @@ Namespace AlneRix
                 Else
                     ' Any event type other than point or polyline stops here, before the licence
                     ' refresh.
-                    Dim sMsg As String = "id_event_type_string" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "id_event_type_string" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -340,11 +340,11 @@ Namespace AlneRix
                 Dim lRecordCount As Long
                 Dim bVersionLevel As Boolean
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
                 Else
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' Only the route dataset is counted against the limit here. The event
                             ' table's size is not checked.
@@ -366,7 +366,7 @@ Namespace AlneRix
 
                 If bValid Then
                     ' An output name already in the database refuses the run.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -375,12 +375,12 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only go into the main part of the function if it is valid to do so.
-                    GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     Dim oOutputTable As DatasetHandle = RouteToolFactory.ReconstructEventsFromRouteEvents(pInRouteDataset, pEventTable, sOutFName, sRouteKeyFieldName, sEventType, sEventKeyFieldName, sFromMeasureField, sToMeasureField)
 
@@ -389,9 +389,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(False), "", "")
 
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -402,23 +402,23 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sEventTableName, sOutFName, CStr(True), "", "")
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
 
                 End If
 
-                GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' An exception is logged and returns 1, with no transaction entry.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally
@@ -443,19 +443,19 @@ Namespace AlneRix
                 Dim sErrMsg As String = String.Empty
 
                 Dim pInDataset As DatasetHandle = Nothing
-                pInDataset = DatasetHandle.OpenFromString(sInDatasetName, "")
+                pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInDataset Is Nothing Then
-                    Dim sMsg As String = "missing_d1_copy" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_d1_copy" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
                 Dim pRouteDataset As DatasetHandle = Nothing
-                pRouteDataset = DatasetHandle.OpenFromString(sRouteDatasetName, "")
+                pRouteDataset = DatasetHandle.OpenDataset(sRouteDatasetName, "")
 
                 If pRouteDataset Is Nothing Then
-                    Dim sMsg As String = "missing_d2_copy" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_d2_copy" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -470,12 +470,12 @@ Namespace AlneRix
                 ' While this sum is not 10, the run is refused whatever the tier.
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
 
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
 
                 Else
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' Both inputs are counted. On the restricted tier, either one above
                             ' 100 refuses the run. For example, 50 input features with 101 routes
@@ -501,7 +501,7 @@ Namespace AlneRix
                 If bValid Then
                     ' An existing table with the output name stops the run before any tool is
                     ' called.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -510,12 +510,12 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only execute if the output data feature class passed the qualification test
-                    GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     Dim pLocatedEvents As DatasetHandle = Nothing
                     If sInDatasetType = "point" Then
@@ -533,8 +533,8 @@ Namespace AlneRix
                         ' An input type that is not point, line or polygon returns 1 after the
                         ' gate has passed. No transaction entry and no end line are written on
                         ' this path.
-                        Dim sMsg As String = "missing_input_file" & NativeMethods.DotLine()
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                        Dim sMsg As String = "missing_input_file" & NativeMethods.GetNewLine()
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                         Return 1
                     End If
 
@@ -544,9 +544,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInDatasetName, sOutFName, CStr(False), "", sRouteDatasetName)
 
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -558,23 +558,23 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInDatasetName, sOutFName, CStr(True), "", sRouteDatasetName)
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
 
                 End If
 
-                GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' An exception is logged and returns 1, with no transaction entry.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally
@@ -602,31 +602,31 @@ Namespace AlneRix
                 Dim sErrMsg As String = String.Empty
 
                 Dim pInRouteDataset As DatasetHandle = Nothing
-                pInRouteDataset = DatasetHandle.OpenFromString(sInRouteDatasetName, "")
+                pInRouteDataset = DatasetHandle.OpenDataset(sInRouteDatasetName, "")
                 If pInRouteDataset Is Nothing Then
-                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
                 ' The routes must be of type "etg_eline" and the calibration points must be of
                 ' type "point". Either mismatch returns 1 before the licence is checked.
                 If DatasetKind.GetDatasetTypeString(pInRouteDataset) <> "etg_eline" Then
-                    Dim sMsg As String = "no_line_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "no_line_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
                 Dim pCalibrationPointsDataset As DatasetHandle = Nothing
-                pCalibrationPointsDataset = DatasetHandle.OpenFromString(sCalibrationPointsDatasetName, "")
+                pCalibrationPointsDataset = DatasetHandle.OpenDataset(sCalibrationPointsDatasetName, "")
                 If pCalibrationPointsDataset Is Nothing Then
-                    Dim sMsg As String = "missing_c2_copy" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_c2_copy" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
                 If DatasetKind.GetDatasetTypeString(pCalibrationPointsDataset) <> "point" Then
-                    Dim sMsg As String = "invalid_c2_copy" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "invalid_c2_copy" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -639,8 +639,8 @@ Namespace AlneRix
                 ElseIf sCalibrateMethod.ToUpper = "maintain_event_positions_name".ToUpper Then
                     oMeasureMethod = False
                 Else
-                    Dim sMsg As String = "unknown_calibrate_method" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "unknown_calibrate_method" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -650,11 +650,11 @@ Namespace AlneRix
                 Dim lRecordCount_InRoutes As Long
                 Dim bVersionLevel As Boolean
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
                 Else
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' Both the routes and the calibration points are counted. Either one
                             ' above 100 refuses the run on the restricted tier.
@@ -678,7 +678,7 @@ Namespace AlneRix
 
                 If bValid Then
                     ' An output name already in the database refuses the run.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -687,12 +687,12 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only execute if the output data feature class passed the qualification test
-                    Call GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    Call GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     ' The tolerance is passed as a full Double here, with no narrowing to Single.
                     Dim pCalibratedEvents As DatasetHandle = RouteToolFactory.CalibrateRoute(pInRouteDataset, pCalibrationPointsDataset, sOutFName, sRouteKeyFieldName, sPointKeyFieldName, dSearchTol, bUseM, sMFieldName, oMeasureMethod, bExtrapolateBefore, bInterpolateBetween, bExtrapolateAfter, bIgnoreGaps)
@@ -704,9 +704,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInRouteDatasetName, sOutFName, CStr(False), "", sCalibrationPointsDatasetName)
 
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -718,9 +718,9 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInRouteDatasetName, sOutFName, CStr(True), "", sCalibrationPointsDatasetName)
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
@@ -728,14 +728,14 @@ Namespace AlneRix
                 End If
 
                 Dim sErrorText As String = "tool_execution_failed" & sErrMsg
-                GeneralConstants.WriteToLog(sErrorText, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile(sErrorText, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' An exception is logged and returns 1, with no transaction entry.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally
@@ -764,17 +764,17 @@ Namespace AlneRix
                 Dim sErrMsg As String = String.Empty
 
                 Dim pInDataset As DatasetHandle = Nothing
-                pInDataset = DatasetHandle.OpenFromString(sInDatasetName, "")
+                pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInDataset Is Nothing Then
-                    Dim sMsg As String = "missing_d1_copy" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "missing_d1_copy" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
                 ' Only input of type "etg_eline" is accepted.
                 If DatasetKind.GetDatasetTypeString(pInDataset) <> "etg_eline" Then
-                    Dim sMsg As String = "no_line_route_dataset" & NativeMethods.DotLine()
-                    GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                    Dim sMsg As String = "no_line_route_dataset" & NativeMethods.GetNewLine()
+                    GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                     Return 1
                 End If
 
@@ -784,11 +784,11 @@ Namespace AlneRix
                 Dim bVersionLevel As Boolean
                 ' While this sum is not 10, the run is refused whatever the tier.
                 If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
-                    bVersionLevel = LicenseChecker.IsVersionBasicOrBetter("CONCATENATE")
+                    bVersionLevel = LicenseChecker.ReportLicenseProblem("CONCATENATE")
                     sErrMsg = "checkout_gdb_feat_limit"
                     bValid = False
                 Else
-                    If LicenseState.IsFullVersion(LicenseState.GetLicenseLevel()) = False Then
+                    If LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) = False Then
                         If LicenseState.HasExtension = True Then
                             ' The input line dataset is counted, and more than 100 features is
                             ' refused on the restricted tier.
@@ -810,7 +810,7 @@ Namespace AlneRix
 
                 If bValid Then
                     ' An existing output name refuses the run before any route is built.
-                    If DatasetHandle.IsTableInDatabase(sOutFName, "item_name_etg_eroutes") Then
+                    If DatasetHandle.OutputExists(sOutFName) Then
                         sErrMsg = "concatenated_route_event_layer_name_warning"
                         bValid = False
                     Else
@@ -819,12 +819,12 @@ Namespace AlneRix
                 End If
 
                 Dim bCanEdit As Boolean
-                bCanEdit = EnvironmentSetup.CanEdit()
-                bCanEdit = EnvironmentSetup.CanPost()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
+                bCanEdit = EnvironmentSetup.InitializeEnvironment()
 
                 'PERFORM THE EXECUTION
                 If bValid Then 'Only execute if the output data feature class passed the qualification test
-                    GeneralConstants.WriteToLog("prohibited_create_concatenated_routes", sMethodName, True)
+                    GeneralConstants.WriteToLogFile("prohibited_create_concatenated_routes", sMethodName, True)
 
                     Dim oECreateRoutes As DatasetHandle = Nothing
 
@@ -841,15 +841,15 @@ Namespace AlneRix
                         ' normal failure path and writes a "False" transaction entry and the end
                         ' line.
                         Dim sMsg As String = "unknown_measures_from_origin"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, False)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, False)
                         oECreateRoutes = Nothing
                     End If
 
                     If oECreateRoutes Is Nothing Then
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInDatasetName, sOutFName, CStr(False), "", "")
                         'Write some information about the failure to the log.
-                        GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 1
 
                     Else
@@ -860,23 +860,23 @@ Namespace AlneRix
                         Call GeneralConstants.WriteTransactionLogEntry(sMethodName, sInDatasetName, sOutFName, CStr(True), "", "")
 
                         Dim sMsg As String = "action_was_completed_successfully"
-                        GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                        GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
 
-                        GeneralConstants.WriteToLog("log_end_line", "", False)
+                        GeneralConstants.WriteToLogFile("log_end_line", "", False)
                         Return 0
 
                     End If
 
                 End If
 
-                GeneralConstants.WriteToLog("tool_execution_failed" & sErrMsg, sMethodName, True)
-                GeneralConstants.WriteToLog("log_end_line", "", False)
+                GeneralConstants.WriteToLogFile("tool_execution_failed" & sErrMsg, sMethodName, True)
+                GeneralConstants.WriteToLogFile("log_end_line", "", False)
                 Return 1
 
             Catch ex As Exception
                 ' An exception is logged and returns 1, with no transaction entry.
-                Dim sMsg As String = ex.Message & NativeMethods.DotLine()
-                GeneralConstants.WriteToLog(sMsg, sMethodName, True)
+                Dim sMsg As String = ex.Message & NativeMethods.GetNewLine()
+                GeneralConstants.WriteToLogFile(sMsg, sMethodName, True)
                 Return 1
 
             Finally

@@ -9,7 +9,10 @@ Friend Class Envelope
     Protected _maxX As Double
     Protected _maxY As Double
 
-    Public Sub New(ByVal minXValue As Double, ByVal minYValue As Double, ByVal maxXValue As Double, ByVal maxYValue As Double)
+    ''' <summary>
+    ''' Takes the bounds in OGR's order: MinX, MaxX, MinY, MaxY.
+    ''' </summary>
+    Public Sub New(ByVal minXValue As Double, ByVal maxXValue As Double, ByVal minYValue As Double, ByVal maxYValue As Double)
 
         _minX = minXValue
         _minY = minYValue
@@ -53,6 +56,14 @@ Friend Class Envelope
             _maxY = value
         End Set
     End Property
+
+    Public Function Width() As Double
+        Return _maxX - _minX
+    End Function
+
+    Public Function Height() As Double
+        Return _maxY - _minY
+    End Function
 
 End Class
 End Namespace

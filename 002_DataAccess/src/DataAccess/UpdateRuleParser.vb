@@ -1,0 +1,74 @@
+Namespace DataAccess
+''' <summary>
+''' Reads the list arguments of the entry points: plain lists (layer or dataset names), field lists
+''' checked against a dataset, and "field=rule" lists (update rules, field pairs).
+''' </summary>
+Friend Module UpdateRuleParser
+
+    ''' <summary>
+    ''' Separators a list may use when the one given is not in the text (the wizards join with
+    ''' Chr(0), line feeds, semicolons or commas).
+    ''' </summary>
+    Private ReadOnly ListSeparators As String() = {ChrW(0), vbCrLf, vbLf, ";", ","}
+
+    ''' <summary>
+    ''' Separators between a field and its rule or paired field.
+    ''' </summary>
+    Private ReadOnly PairSeparators As Char() = {"="c, ":"c, "/"c, ControlChars.Tab}
+
+    ''' <summary>
+    ''' Splits a list on sSeparator, or, when the text does not hold it, on the first of Chr(0),
+    ''' line feed, ";" or "," that it holds. Entries are trimmed and empty ones dropped.
+    ''' </summary>
+    Friend Function SplitList(ByVal sList As String, Optional ByVal sSeparator As String = "") As List(Of String)
+        Dim result As New List(Of String)
+        If String.IsNullOrEmpty(sList) Then Return result
+        Dim sSep As String = sSeparator
+        If String.IsNullOrEmpty(sSep) OrElse Not sList.Contains(sSep) Then
+            sSep = ListSeparators.FirstOrDefault(Function(s) sList.Contains(s))
+        End If
+        Dim parts As String() = If(sSep Is Nothing, New String() {sList}, sList.Split(New String() {sSep}, StringSplitOptions.None))
+        For Each sPart As String In parts
+            If sPart.Trim().Length > 0 Then result.Add(sPart.Trim())
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The listed names that are fields of ds, in list order and spelt as ds spells them; names
+    ''' that are not fields are dropped.
+    ''' </summary>
+    Friend Function ParseFieldList(ByVal ds As DatasetHandle, ByVal sList As String, ByVal sSeparator As String) As List(Of String)
+        Dim result As New List(Of String)
+        For Each sName As String In SplitList(sList, sSeparator)
+            Dim sField As String = FindField(ds, sName)
+            If sField IsNot Nothing AndAlso Not result.Contains(sField) Then result.Add(sField)
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Entries "field=rule" (or field:rule, field/rule, field TAB rule) keyed by the fields of ds
+    ''' they name; an entry without a rule maps to "". Entries naming no field of ds are dropped.
+    ''' </summary>
+    Friend Function ParseUpdateRules(ByVal ds As DatasetHandle, ByVal sList As String, ByVal sSeparator As String) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each sEntry As String In SplitList(sList, sSeparator)
+            Dim k As Integer = sEntry.IndexOfAny(PairSeparators)
+            Dim sField As String = FindField(ds, If(k < 0, sEntry, sEntry.Substring(0, k)).Trim())
+            If sField IsNot Nothing Then result(sField) = If(k < 0, String.Empty, sEntry.Substring(k + 1).Trim())
+        Next
+        Return result
+    End Function
+
+    Private Function FindField(ByVal ds As DatasetHandle, ByVal sName As String) As String
+        Dim oDefn As OSGeo.OGR.FeatureDefn = ds.ActiveLayer.GetLayerDefn()
+        For i As Integer = 0 To oDefn.GetFieldCount() - 1
+            Dim sField As String = oDefn.GetFieldDefn(i).GetName()
+            If String.Equals(sField, sName, StringComparison.OrdinalIgnoreCase) Then Return sField
+        Next
+        Return Nothing
+    End Function
+
+End Module
+End Namespace
