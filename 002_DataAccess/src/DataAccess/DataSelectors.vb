@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module DataSelectors
+Partial Module DataSelectors
 End Module
 End Namespace

@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module DistanceSelectors
+Partial Module DistanceSelectors
 End Module
 End Namespace

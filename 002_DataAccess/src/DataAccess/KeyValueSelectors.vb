@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module KeyValueSelectors
+Partial Module KeyValueSelectors
 End Module
 End Namespace

@@ -1,5 +1,5 @@
 Namespace DataAccess
-Module MiscConstants
+Partial Module MiscConstants
     Private Const DefaultCount As Integer = 7
 End Module
 End Namespace

@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module OdMatrixSelectors
+Partial Module OdMatrixSelectors
 End Module
 End Namespace

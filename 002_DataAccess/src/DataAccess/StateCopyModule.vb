@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module StateCopyModule
+Partial Module StateCopyModule
 End Module
 End Namespace

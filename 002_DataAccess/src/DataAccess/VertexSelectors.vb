@@ -1,6 +1,6 @@
 Option Strict On
 
 Namespace DataAccess
-Module VertexSelectors
+Partial Module VertexSelectors
 End Module
 End Namespace
