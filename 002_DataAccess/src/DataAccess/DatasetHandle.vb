@@ -211,7 +211,7 @@ Friend Class DatasetHandle
 	''' </summary>
 	Friend Shared Sub CopyAttributes(ByVal oSource As OSGeo.OGR.Feature, ByVal oTarget As OSGeo.OGR.Feature)
 		For i As Integer = 0 To oSource.GetFieldCount() - 1
-			If Not oSource.IsFieldSet(i) Then Continue For
+			If Not oSource.IsFieldSetAndNotNull(i) Then Continue For
 			Dim oField As OSGeo.OGR.FieldDefn = oSource.GetFieldDefnRef(i)
 			Dim sField As String = oField.GetName()
 			Dim iTarget As Integer = oTarget.GetFieldIndex(sField)

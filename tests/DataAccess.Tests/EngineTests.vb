@@ -1,0 +1,103 @@
+Imports System.IO
+Imports AlneRix
+Imports DataAccess
+Imports OSGeo.OGR
+Imports Xunit
+
+' The engine keeps its settings, log and history in process-wide places, so the tests run one
+' at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The engine's entry points as the wizards call them, and the shared dataset helpers the workers
+''' use. Each test gets its own folder, which also holds the engine's settings, log and history.
+''' </summary>
+Public Class EngineTests
+    Private ReadOnly _dir As String
+
+    Public Sub New()
+        _dir = Path.Combine(Path.GetTempPath(), "DataAccess.Tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(_dir)
+        ' Settings go to a folder of the test's own (XDG_DATA_HOME is LocalApplicationData under
+        ' Mono); ralleTra writes its settings file into ETSpatialTechniques/VelriVan there.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(_dir, "settings"))
+        Directory.CreateDirectory(Path.Combine(_dir, "settings", "ETSpatialTechniques", "VelriVan"))
+        Assert.Equal(0, New CYVOVOOutRun(False).SetTempFolder(_dir))
+    End Sub
+
+    Private Function Log() As String
+        Return File.ReadAllText(Path.Combine(_dir, "VelriVan.log"))
+    End Function
+
+    ''' <summary>
+    ''' Writes a one-polygon layer through the shared output helper; sName may be "x.gpkg\layer".
+    ''' </summary>
+    Private Function WriteSquare(ByVal sName As String) As String
+        Dim sPath As String = Path.Combine(_dir, sName)
+        Dim h As DatasetHandle = DatasetHandle.CreateOutput(sPath, wkbGeometryType.wkbPolygon, Nothing)
+        Using f As New Feature(h.ActiveLayer.GetLayerDefn())
+            f.SetGeometry(Geometry.CreateFromWkt("POLYGON((0 0,10 0,10 10,0 10,0 0))"))
+            Assert.Equal(0, h.ActiveLayer.CreateFeature(f))
+        End Using
+        h.ActiveLayer.Dispose()
+        h.Dataset.Dispose()
+        Return sPath
+    End Function
+
+    <Fact>
+    Public Sub WizardCallIsRefusedByTheLicenceAndWritesNothing()
+        Dim sIn As String = WriteSquare("squares.shp")
+        Dim sOut As String = Path.Combine(_dir, "squaresZ.shp")
+        Dim ret As Integer = New CYVOVOOutRun(True, "23134").ShapeToShapeZ(sIn, sOut, "", False)
+        Assert.Equal(1, ret)
+        Assert.Contains("ERROR: Fixed license not found.  ShapeToShapeZ", Log())
+        Assert.False(File.Exists(sOut))
+    End Sub
+
+    <Fact>
+    Public Sub ExistingOutputIsRefusedBeforeTheTool()
+        Dim sIn As String = WriteSquare("squares.shp")
+        Dim sOut As String = WriteSquare("points.shp")
+        Dim stamp As DateTime = File.GetLastWriteTimeUtc(sOut)
+        Assert.Equal(1, New CYVOVOOutRun(True, "").PolygonsToPoints(sIn, sOut, "Centroids"))
+        Assert.Contains("Invalid output dataset name.", Log())
+        Assert.DoesNotContain("Fixed license", Log())
+        Assert.Equal(stamp, File.GetLastWriteTimeUtc(sOut))
+    End Sub
+
+    <Fact>
+    Public Sub OpensShapefilesAndGeoPackageLayersAndAnswersExistence()
+        Dim sShp As String = WriteSquare("squares.shp")
+        Dim sGpkg As String = Path.Combine(_dir, "data.gpkg")
+        WriteSquare("data.gpkg\squares")
+
+        Dim h As DatasetHandle = DatasetHandle.OpenDataset(sShp, "")
+        Assert.Equal(1L, h.ActiveLayer.GetFeatureCount(1))
+        Assert.Equal("Polygon", DatasetKind.GetGeometryType(h))
+        h.Dataset.Dispose()
+        h = DatasetHandle.OpenDataset(sGpkg & "\squares", "")
+        Assert.Equal("squares", h.ActiveLayer.GetName())
+        Assert.Equal(10.0, h.GetExtent().Width())
+        h.Dataset.Dispose()
+
+        Assert.Null(DatasetHandle.OpenDataset(Path.Combine(_dir, "missing.shp"), ""))
+        Assert.Null(DatasetHandle.OpenDataset(sGpkg & "\missing", ""))
+        Assert.True(DatasetHandle.OutputExists(sShp))
+        Assert.True(DatasetHandle.OutputExists(sGpkg & "\squares"))
+        Assert.False(DatasetHandle.OutputExists(sGpkg & "\missing"))
+        Assert.True(DatasetHandle.OutputExists(""))
+    End Sub
+
+    <Fact>
+    Public Sub RunRecordsAreListedByTheResultsDialog()
+        GeneralConstants.WriteTransactionLogEntry("ConvexHull", "in.shp", "out.shp", CStr(True), "", "")
+        GeneralConstants.WriteTransactionLogEntry("Buffer Polygons", "a.gpkg\x", "b.shp", CStr(False), "", "c.shp")
+        Dim sHistory As String = Path.Combine(_dir, "CYVOVO_History.xml")
+        Using frm As New GarteMex.EtHistoryViewForm(sHistory)
+            Dim tree As TreeView = frm.Controls.OfType(Of TreeView)().Single()
+            Assert.Equal(2, tree.Nodes.Count)
+            Assert.Equal("Output: out.shp", tree.Nodes(0).Nodes(4).Text)
+        End Using
+    End Sub
+
+End Class
