@@ -105,6 +105,8 @@ Friend Class DatasetHandle
 	Friend Shared Function OpenDataset(ByVal sName As String, Optional ByVal sOptions As String = "") As DatasetHandle
 		If String.IsNullOrWhiteSpace(sName) Then Return Nothing
 		EnvironmentSetup.InitializeEnvironment()
+		' A failure leaves its own reason for NativeMethods.GetLastErrorMessage, not an older one.
+		OSGeo.GDAL.Gdal.ErrorReset()
 		Dim sPath As String = NormalisePath(sName)
 		Dim ds As OSGeo.OGR.DataSource = Nothing
 		Dim lyr As OSGeo.OGR.Layer = Nothing
