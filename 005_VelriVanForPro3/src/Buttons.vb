@@ -15,8 +15,9 @@ Friend Class CYVOVO12Results
         Try
             Dim sPath As String = ""
             Dim FilePath As String
-            FilePath = System.Environment.GetEnvironmentVariable("temp", EnvironmentVariableTarget.User)
-            FilePath = FilePath & "\ET_Temp\CYVOVO_History.xml"
+            ' The user's temp folder (Mono reads no user-level environment variables).
+            FilePath = System.IO.Path.GetTempPath()
+            FilePath = System.IO.Path.Combine(FilePath, "ET_Temp", "CYVOVO_History.xml")
             If Not System.IO.File.Exists(FilePath) Then
                 MsgBox("No history file found")
                 Exit Sub

@@ -326,7 +326,7 @@ Module EGWFunc
             End If
             k = 16
             ' When no key is found, sPath is empty and this checks "\WelmeRio.exe".
-            Dim sDir As String = sPath & "\WelmeRio.exe"
+            Dim sDir As String = (sPath & "\WelmeRio.exe").Replace("\"c, Path.DirectorySeparatorChar)
             If Not File.Exists(sDir) Then
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & Environment.NewLine &
                        "Open ET GeoWizards dialog from Windows ==> Settings to correct.")

@@ -319,7 +319,7 @@ Module EGWFunc
 
             ' If no registry key is found, InstallPath stays empty, this file test fails, and the
             ' user gets the configuration message.
-            Dim ExePath As String = InstallPath & "\WelmeRio.exe"
+            Dim ExePath As String = (InstallPath & "\WelmeRio.exe").Replace("\"c, IO.Path.DirectorySeparatorChar)
             If Not System.IO.File.Exists(ExePath) Then
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & vbNewLine & "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
                 Exit Sub
@@ -396,7 +396,7 @@ Class CYVOVO12UG
             Dim sTrg As String
             ' If the install path is empty, this becomes "\VelriVan.chm", and the existence
             ' check below reports the guide as not found.
-            sTrg = sUGPath & "\" & "VelriVan.chm"
+            sTrg = (sUGPath & "\" & "VelriVan.chm").Replace("\"c, IO.Path.DirectorySeparatorChar)
             If Not System.IO.File.Exists(sTrg) Then
                 MsgBox("ET GeoWizards User Guide not found.")
                 Exit Sub
@@ -420,11 +420,11 @@ Class CYVOVO12Results
             Dim sLayerPath As String = ""
             Dim sWinTmp As String
             Dim sHist As String
-            ' Reads TEMP from the user environment. The history file is expected at
-            ' %TEMP%\ET_Temp\CYVOVO_History.xml.
-            sWinTmp = Environment.GetEnvironmentVariable("temp", EnvironmentVariableTarget.User)
-            sHist = "\ET_Temp\CYVOVO_History.xml"
-            sHistFilePath = sWinTmp & sHist
+            ' The user's temp folder (Mono reads no user-level environment variables). The history
+            ' file is expected at %TEMP%\ET_Temp\CYVOVO_History.xml.
+            sWinTmp = IO.Path.GetTempPath()
+            sHist = IO.Path.Combine("ET_Temp", "CYVOVO_History.xml")
+            sHistFilePath = IO.Path.Combine(sWinTmp, sHist)
             If Not System.IO.File.Exists(sHistFilePath) Then
                 MsgBox("No history file found")
                 Exit Sub

@@ -1,0 +1,142 @@
+// Stand-in for ArcGIS Pro's data access (ArcGIS.Core.Data, ArcGIS.Core.Geometry.GeometryType): a feature
+// class, its datastore and its shape type, with only the members the Pro add-ins 005 and 009 call. The
+// shape type is read from the data through Debian's libgdal (OGR).
+using System;
+using System.IO;
+using System.Runtime.InteropServices;
+using ArcGIS.Core.Geometry;
+
+namespace ArcGIS.Core.Geometry
+{
+    public enum GeometryType { Unknown, Point, Multipoint, Polyline, Polygon }
+}
+
+namespace ArcGIS.Core.Data
+{
+    public abstract class Datastore
+    {
+        readonly string path;
+
+        internal Datastore(string path)
+        {
+            this.path = path;
+        }
+
+        /// <summary>"DATABASE=" followed by the folder (or .gdb folder) that holds the data.</summary>
+        public string GetConnectionString()
+        {
+            return "DATABASE=" + path;
+        }
+    }
+
+    /// <summary>A folder of files such as shapefiles.</summary>
+    public class FileSystemDatastore : Datastore
+    {
+        internal FileSystemDatastore(string folder) : base(folder) { }
+    }
+
+    /// <summary>A file geodatabase (.gdb folder).</summary>
+    public class Geodatabase : Datastore
+    {
+        internal Geodatabase(string gdbPath) : base(gdbPath) { }
+    }
+
+    public abstract class Dataset
+    {
+        readonly string name;
+        readonly Datastore datastore;
+
+        internal Dataset(string name, Datastore datastore)
+        {
+            this.name = name;
+            this.datastore = datastore;
+        }
+
+        public string GetName()
+        {
+            return name;
+        }
+
+        public Datastore GetDatastore()
+        {
+            return datastore;
+        }
+    }
+
+    public class FeatureClassDefinition
+    {
+        readonly GeometryType shapeType;
+
+        internal FeatureClassDefinition(GeometryType shapeType)
+        {
+            this.shapeType = shapeType;
+        }
+
+        public GeometryType GetShapeType()
+        {
+            return shapeType;
+        }
+    }
+
+    public class FeatureClass : Dataset
+    {
+        readonly FeatureClassDefinition definition;
+
+        FeatureClass(string name, Datastore datastore, GeometryType shapeType) : base(name, datastore)
+        {
+            definition = new FeatureClassDefinition(shapeType);
+        }
+
+        public FeatureClassDefinition GetDefinition()
+        {
+            return definition;
+        }
+
+        /// <summary>
+        /// Opens the data at path: "x.gdb/name" is the feature class name in the file geodatabase x.gdb; any other path
+        /// is a file (a shapefile, ...) whose dataset name is the file name without extension.
+        /// </summary>
+        internal static FeatureClass Open(string path)
+        {
+            path = path.Replace('\\', '/');
+            int gdb = path.IndexOf(".gdb/", StringComparison.OrdinalIgnoreCase);
+            string source = gdb >= 0 ? path.Substring(0, gdb + 4) : path;
+            string name = gdb >= 0 ? path.Substring(gdb + 5) : Path.GetFileNameWithoutExtension(path);
+            Datastore store = gdb >= 0 ? (Datastore)new Geodatabase(source) : new FileSystemDatastore(Path.GetDirectoryName(path));
+            return new FeatureClass(name, store, ReadShapeType(source, gdb >= 0 ? name : null));
+        }
+
+        const uint GDAL_OF_VECTOR = 0x04;
+        [DllImport("libgdal.so.32")] static extern void GDALAllRegister();
+        [DllImport("libgdal.so.32")] static extern IntPtr GDALOpenEx(string path, uint flags, IntPtr drivers, IntPtr options, IntPtr siblings);
+        [DllImport("libgdal.so.32")] static extern IntPtr GDALDatasetGetLayer(IntPtr ds, int index);
+        [DllImport("libgdal.so.32")] static extern IntPtr GDALDatasetGetLayerByName(IntPtr ds, string name);
+        [DllImport("libgdal.so.32")] static extern int OGR_L_GetGeomType(IntPtr layer);
+        [DllImport("libgdal.so.32")] static extern void GDALClose(IntPtr ds);
+
+        static GeometryType ReadShapeType(string source, string layerName)
+        {
+            GDALAllRegister();
+            IntPtr ds = GDALOpenEx(source, GDAL_OF_VECTOR, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero);
+            if (ds == IntPtr.Zero) throw new IOException("Cannot open " + source);
+            try
+            {
+                IntPtr layer = layerName == null ? GDALDatasetGetLayer(ds, 0) : GDALDatasetGetLayerByName(ds, layerName);
+                if (layer == IntPtr.Zero) throw new IOException("No feature class " + layerName + " in " + source);
+                // OGR geometry codes: 2.5D flag in the high bit, ISO Z/M as +1000/+2000/+3000.
+                switch ((OGR_L_GetGeomType(layer) & 0x7FFFFFFF) % 1000)
+                {
+                    case 1: return GeometryType.Point;
+                    case 4: return GeometryType.Multipoint;
+                    case 2: case 5: return GeometryType.Polyline;
+                    case 3: case 6: return GeometryType.Polygon;
+                    default: return GeometryType.Unknown;
+                }
+            }
+            finally
+            {
+                GDALClose(ds);
+            }
+        }
+    }
+}
