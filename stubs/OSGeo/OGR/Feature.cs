@@ -133,7 +133,13 @@ namespace OSGeo.OGR
 
         public string[] GetFieldAsStringList(int id) { return StrList(OGR_F_GetFieldAsStringList(h, id)); }
 
-        public void SetField(int id, string value) { OGR_F_SetFieldString(h, id, value); }
+        /// <summary>A null string sets the field to NULL.</summary>
+        public void SetField(int id, string value)
+        {
+            if (value == null) OGR_F_SetFieldNull(h, id);
+            else OGR_F_SetFieldString(h, id, value);
+        }
+
         public void SetField(string field_name, string value) { SetField(Index(field_name), value); }
         public void SetField(int id, int value) { OGR_F_SetFieldInteger(h, id, value); }
         public void SetField(string field_name, int value) { SetField(Index(field_name), value); }
