@@ -1,9 +1,9 @@
 // Stand-in for ArcGIS Pro's data access (ArcGIS.Core.Data, ArcGIS.Core.Geometry.GeometryType): a feature
 // class, its datastore and its shape type, with only the members the Pro add-ins 005 and 009 call. The
-// shape type is read from the data through Debian's libgdal (OGR).
+// shape type is read from the data through OGR (stubs/OSGeo).
 using System;
 using System.IO;
-using System.Runtime.InteropServices;
+using OSGeo.OGR;
 using ArcGIS.Core.Geometry;
 
 namespace ArcGIS.Core.Geometry
@@ -106,36 +106,21 @@ namespace ArcGIS.Core.Data
             return new FeatureClass(name, store, ReadShapeType(source, gdb >= 0 ? name : null));
         }
 
-        const uint GDAL_OF_VECTOR = 0x04;
-        [DllImport("libgdal.so.32")] static extern void GDALAllRegister();
-        [DllImport("libgdal.so.32")] static extern IntPtr GDALOpenEx(string path, uint flags, IntPtr drivers, IntPtr options, IntPtr siblings);
-        [DllImport("libgdal.so.32")] static extern IntPtr GDALDatasetGetLayer(IntPtr ds, int index);
-        [DllImport("libgdal.so.32")] static extern IntPtr GDALDatasetGetLayerByName(IntPtr ds, string name);
-        [DllImport("libgdal.so.32")] static extern int OGR_L_GetGeomType(IntPtr layer);
-        [DllImport("libgdal.so.32")] static extern void GDALClose(IntPtr ds);
-
         static GeometryType ReadShapeType(string source, string layerName)
         {
-            GDALAllRegister();
-            IntPtr ds = GDALOpenEx(source, GDAL_OF_VECTOR, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero);
-            if (ds == IntPtr.Zero) throw new IOException("Cannot open " + source);
-            try
+            using (DataSource ds = Ogr.Open(source, 0))
             {
-                IntPtr layer = layerName == null ? GDALDatasetGetLayer(ds, 0) : GDALDatasetGetLayerByName(ds, layerName);
-                if (layer == IntPtr.Zero) throw new IOException("No feature class " + layerName + " in " + source);
-                // OGR geometry codes: 2.5D flag in the high bit, ISO Z/M as +1000/+2000/+3000.
-                switch ((OGR_L_GetGeomType(layer) & 0x7FFFFFFF) % 1000)
+                if (ds == null) throw new IOException("Cannot open " + source);
+                Layer layer = layerName == null ? ds.GetLayerByIndex(0) : ds.GetLayerByName(layerName);
+                if (layer == null) throw new IOException("No feature class " + layerName + " in " + source);
+                switch (Ogr.GT_Flatten(layer.GetGeomType()))
                 {
-                    case 1: return GeometryType.Point;
-                    case 4: return GeometryType.Multipoint;
-                    case 2: case 5: return GeometryType.Polyline;
-                    case 3: case 6: return GeometryType.Polygon;
+                    case wkbGeometryType.wkbPoint: return GeometryType.Point;
+                    case wkbGeometryType.wkbMultiPoint: return GeometryType.Multipoint;
+                    case wkbGeometryType.wkbLineString: case wkbGeometryType.wkbMultiLineString: return GeometryType.Polyline;
+                    case wkbGeometryType.wkbPolygon: case wkbGeometryType.wkbMultiPolygon: return GeometryType.Polygon;
                     default: return GeometryType.Unknown;
                 }
-            }
-            finally
-            {
-                GDALClose(ds);
             }
         }
     }
