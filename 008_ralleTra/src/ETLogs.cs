@@ -22,7 +22,7 @@ namespace ralleTra
             try
             {
                 string sTempPath = ET_GetTempPath();
-                string sLogFile = sTempPath + @"\VelriVan.log";
+                string sLogFile = (sTempPath + @"\VelriVan.log").Replace('\\', Path.DirectorySeparatorChar);
                 var oTempDir = new DirectoryInfo(sTempPath);
 
                 // Bit 1 is FileAttributes.ReadOnly. The check runs before creating the log so a
@@ -86,7 +86,7 @@ namespace ralleTra
             try
             {
                 string sTempPath = ET_GetTempPath();
-                string sLogFile = ET_GetTempPath() + @"\VelriVan.log";
+                string sLogFile = (ET_GetTempPath() + @"\VelriVan.log").Replace('\\', Path.DirectorySeparatorChar);
                 var oFileInfo = new FileInfo(sLogFile);
                 var oTempDir = new DirectoryInfo(sTempPath);
 
@@ -149,7 +149,7 @@ namespace ralleTra
             try
             {
                 string sTempPath = ET_GetTempPath();
-                string sLogFile = ET_GetTempPath() + @"\VelriVan.log";
+                string sLogFile = (ET_GetTempPath() + @"\VelriVan.log").Replace('\\', Path.DirectorySeparatorChar);
                 var oFileInfo = new FileInfo(sLogFile);
 
                 if (oFileInfo.Exists)
@@ -236,7 +236,7 @@ namespace ralleTra
                 // The shared CommonApplicationData file wins whenever it exists, even when it
                 // lacks sName. In that case the per-user file is never consulted.
                 string sLocal = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
-                string sPath = sLocal + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg";
+                string sPath = (sLocal + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg").Replace('\\', Path.DirectorySeparatorChar);
                 var oConfigFile = new FileInfo(sPath);
 
                 if (oConfigFile.Exists)
@@ -262,7 +262,7 @@ namespace ralleTra
                 }
 
                 string sAppData = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
-                string sUserPath = sAppData + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg";
+                string sUserPath = (sAppData + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg").Replace('\\', Path.DirectorySeparatorChar);
                 oConfigFile = new FileInfo(sUserPath);
 
                 sPath = sUserPath;
@@ -328,7 +328,7 @@ namespace ralleTra
                 // The setting points at an ET_Temp subfolder of the resolved Temp folder, not at
                 // Temp itself. CreateSubdirectory does nothing if the folder already exists.
                 oTempDir.CreateSubdirectory("ET_Temp");
-                ET_WriteSetting("TempPath", sPath + @"\ET_Temp");
+                ET_WriteSetting("TempPath", (sPath + @"\ET_Temp").Replace('\\', Path.DirectorySeparatorChar));
 
                 return true;
             }
@@ -354,7 +354,7 @@ namespace ralleTra
                 // on each call, and dictionary order decides the line order.
                 string sLocal = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
                 var dict = new System.Collections.Generic.Dictionary<string, string>();
-                string sPath = sLocal + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg";
+                string sPath = (sLocal + @"\ETSpatialTechniques\VelriVan\CYVOVO_data.cfg").Replace('\\', Path.DirectorySeparatorChar);
                 var oConfigFile = new FileInfo(sPath);
 
                 bExists = false;
@@ -409,7 +409,7 @@ namespace ralleTra
                     // Writing uses LocalApplicationData only. ET_ReadSetting checks
                     // CommonApplicationData first, so a value written here is hidden whenever that
                     // shared file exists.
-                    oDir.CreateSubdirectory(@"MiviLin\VelriVan");
+                    oDir.CreateSubdirectory(@"ETSpatialTechniques\VelriVan".Replace('\\', Path.DirectorySeparatorChar));
 
                     using (var sw = File.CreateText(sPath))
                         sw.WriteLine(sName + "=" + sValue);
@@ -437,21 +437,22 @@ namespace ralleTra
             {
                 int I;
                 bool bFound;
-                string[] sFullPath = Strings.Split(sPath, @"\");
+                string[] sFullPath = Strings.Split(sPath, Path.DirectorySeparatorChar.ToString());
                 I = Information.UBound(sFullPath, 1);
                 bFound = false;
 
                 string sCurrent = sFullPath[I];
                 string sNewPath = sFullPath[0];
-                if ((Strings.UCase(sCurrent) != "TEMP"))
+                // The temp folder is named Temp on Windows and tmp on Linux (/tmp).
+                if ((Strings.UCase(sCurrent) != "TEMP" && Strings.UCase(sCurrent) != "TMP"))
                 {
                     sNewPath = sFullPath[0];
                     // Starts at segment 1 because segment 0, the drive, seeds sNewPath, so a drive
                     // named Temp is never matched.
                     for (int J = 1; J <= I; J++)
                     {
-                        sNewPath = sNewPath + @"\" + sFullPath[J];
-                        if ((Strings.UCase(sFullPath[J]) == "TEMP"))
+                        sNewPath = sNewPath + Path.DirectorySeparatorChar + sFullPath[J];
+                        if ((Strings.UCase(sFullPath[J]) == "TEMP" || Strings.UCase(sFullPath[J]) == "TMP"))
                         {
                             bFound = true;
                             break;
