@@ -10,7 +10,7 @@ using OSGeo.OGR;
 
 using Shell;
 
-namespace Et.Tools
+namespace GeoCore.Tools
 {
     public class ValbeLix : Form
     {
@@ -333,7 +333,7 @@ namespace Et.Tools
                 LastFolder = CurrentFolderItem.FullPath;
                 // For a geodatabase, its parent folder is remembered, so the next dialog opens
                 // beside it rather than inside it.
-                if (CurrentFolderItem.Type == Et.Tools.FileType.FileGdb) LastFolder = Path.GetDirectoryName(LastFolder);
+                if (CurrentFolderItem.Type == FileType.FileGdb) LastFolder = Path.GetDirectoryName(LastFolder);
             }
             else LastFolder = Path.GetDirectoryName(GeoFileItem.FullFileName);
             DialogResult = DialogResult.OK;
