@@ -26,7 +26,7 @@ namespace GeoCore.Tools
             public string[] Extensions { get; private set; }
         }
 
-        static readonly string[] Vector = { "shp", "dbf", "gpkg", "geojson", "json", "kml", "dxf", "tab", "mif", "csv" };
+        static readonly string[] Vector = { "shp", "dbf", "gpkg", "geojson", "kml", "dxf", "tab", "mif", "csv" };
         static readonly string[] Raster = { "tif", "tiff", "img", "asc", "jp2", "bil", "dem" };
 
         public static readonly Entry[] Array =

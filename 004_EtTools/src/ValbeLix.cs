@@ -9,6 +9,7 @@ using System.Windows.Forms;
 using OSGeo.OGR;
 
 using Shell;
+using ShapeFile = ET.ShapeFile;
 
 namespace GeoCore.Tools
 {
@@ -20,9 +21,9 @@ namespace GeoCore.Tools
         /// </summary>
         private static string LastFolder;
 
-        public static readonly string EsriDataFile = @"\w001001.adf";
-        public static readonly string EsriFileGdb = @"\gdb";
-        public static readonly string EsriTinDataFile = @"\tedg.adf";
+        public static readonly string EsriDataFile = Path.DirectorySeparatorChar + "w001001.adf";
+        public static readonly string EsriFileGdb = Path.DirectorySeparatorChar + "gdb";
+        public static readonly string EsriTinDataFile = Path.DirectorySeparatorChar + "tedg.adf";
         //-------------------------------------------------------------------------------
         #region Properties
         public FileItem CurrentFolderItem { get; private set; }
@@ -83,6 +84,11 @@ namespace GeoCore.Tools
         public ValbeLix()
         {
             InitializeComponent();
+            // Under Mono the finalizer of a tool strip control host disposes its control, which lays
+            // the tool strip out again with images that may be finalized already and throws on the
+            // finalizer thread. The hosts are disposed with the form instead.
+            GC.SuppressFinalize(tbPath);
+            GC.SuppressFinalize(cbFileType);
             ShowInTaskbar = false;
             // Shell icons must be appended to ilSmall before ResizeIcons copies it; otherwise they
             // are missing from the padded list. Both lists receive a folder icon and then a
@@ -255,7 +261,7 @@ namespace GeoCore.Tools
                 }
                 else
                 {
-                    if (File.Exists(CurrentFolderItem.FullPath + "\\" + tbFileName.Text))
+                    if (File.Exists(Path.Combine(CurrentFolderItem.FullPath, tbFileName.Text)))
                     {
                         fileExists = true;
                     }
@@ -265,13 +271,13 @@ namespace GeoCore.Tools
                         // supported extension. For example, typing "roads.tif" warns if
                         // "roads.shp" is present.
                         string newFileNameWoExt = Path.GetFileNameWithoutExtension(tbFileName.Text);
-                        fileExists = SupportedFileTypes.Array.Any(sft => sft.Extensions.Any(ext => File.Exists(CurrentFolderItem.FullPath + "\\" + newFileNameWoExt + "." + ext)));
+                        fileExists = SupportedFileTypes.Array.Any(sft => sft.Extensions.Any(ext => File.Exists(Path.Combine(CurrentFolderItem.FullPath, newFileNameWoExt + "." + ext))));
                     }
 
                     // ESRI RASTER OR TIN
                     if (!fileExists)
                     {
-                        string asGridFolder = CurrentFolderItem.FullPath + "\\" + tbFileName.Text + "\\";
+                        string asGridFolder = Path.Combine(CurrentFolderItem.FullPath, tbFileName.Text);
                         string file = asGridFolder + EsriDataFile;
                         fileExists = File.Exists(file);
                         if (!fileExists)
@@ -393,10 +399,13 @@ namespace GeoCore.Tools
             ReadFolderTask.Start();
 
         }
-        private void AddFileItemToListViewXThread(FileItem fileItem)
+        private void AddFileItemToListViewXThread(FileItem fileItem, System.Threading.CancellationToken token)
         {
             this.BeginInvoke((Action)(() =>
             {
+                // A row still queued from a cancelled read would land in the list cleared for the
+                // next read, so it is dropped.
+                if (token.IsCancellationRequested) return;
                 ListViewItem lvItem = CreateListViewItem(fileItem);
                 lvFiles.Items.Add(lvItem);
                 // Repaints every 10 rows so that a long read shows progress.
@@ -575,12 +584,88 @@ namespace GeoCore.Tools
             { // must be raster
                 fileItem.Type = FileType.Raster;
                 fileItem.GeoItem.FileType = GeoFileType.Raster;
+                fileItem.GeoItem.GeoType = GeoType.Raster;
             }
 
             return fileItem;
         }
 
-    
+
+        /// <summary>
+        /// Rows for a file OGR reads as vector data (GeoPackage, GeoJSON, KML, DXF, MapInfo, CSV ...),
+        /// typed by the driver that reads it and by each layer's geometry. A GeoPackage, or a file of
+        /// several layers, gives one row per layer named file + FilePartSeparator + layer, and so is
+        /// the layer's FullFeatureName. Shapefiles and dBase tables are left to GetGeoType, and so is
+        /// what OGR does not read as vector data (null).
+        /// </summary>
+        private List<FileItem> ReadOgrLayers(FileItem fileItem)
+        {
+            string ext = Path.GetExtension(fileItem.FullPath).ToUpper();
+            if (ext == ".SHP" || ext == ".DBF") return null;
+
+            DataSource dataSource = Ogr.Open(fileItem.FullPath, 0);
+            if (dataSource == null) return null;
+            try
+            {
+                string driverName = dataSource.GetDriver().GetName();
+                GeoFileType fileType;
+                if (!OgrFileTypes.TryGetValue(driverName, out fileType)) fileType = GeoFileType.Unknown;
+                int count = dataSource.GetLayerCount();
+                bool oneRowPerLayer = count > 1 || fileType == GeoFileType.GeoPackage;
+                List<FileItem> items = new List<FileItem>();
+                for (int pos = 0; pos < count; pos++)
+                {
+                    Layer layer = dataSource.GetLayerByIndex(pos);
+                    string layerName = layer.GetName();
+                    FileItem item = fileItem;
+                    if (oneRowPerLayer)
+                    {
+                        item = new FileItem()
+                        {
+                            ShellItem = fileItem.ShellItem,
+                            FullPath = fileItem.FullPath,
+                            Name = fileItem.Name + FileItem.FilePartSeparator + layerName,
+                            Size = fileItem.Size,
+                            LastWriteTime = fileItem.LastWriteTime,
+                            GeoItem = new GeoFileItem() { FullFileName = fileItem.FullPath, FullFeatureName = fileItem.FullPath + FileItem.FilePartSeparator + layerName }
+                        };
+                    }
+                    item.GeoItem.LayerName = layerName;
+                    item.GeoItem.LayerIndex = pos;
+                    item.GeoItem.FileType = fileType;
+
+                    // Layers that may hold any geometry (DXF, MapInfo, KML ...) are typed by their
+                    // first feature's geometry.
+                    wkbGeometryType geomType = layer.GetGeomType();
+                    if (geomType == wkbGeometryType.wkbUnknown)
+                    {
+                        using (Feature feature = layer.GetNextFeature())
+                        {
+                            Geometry geometry = feature?.GetGeometryRef();
+                            if (geometry != null) geomType = geometry.GetGeometryType();
+                        }
+                    }
+                    SetTypeFromGeometry(item, geomType);
+                    layer.Dispose();
+                    items.Add(item);
+                }
+                return items;
+            }
+            finally
+            {
+                dataSource.Dispose();
+            }
+        }
+
+        /// <summary>OGR driver name -> the file type a row reports.</summary>
+        private static readonly Dictionary<string, GeoFileType> OgrFileTypes = new Dictionary<string, GeoFileType>()
+        {
+            { "ESRI Shapefile", GeoFileType.Shapefile }, { "OpenFileGDB", GeoFileType.FileGDB }, { "FileGDB", GeoFileType.FileGDB },
+            { "GPKG", GeoFileType.GeoPackage }, { "GeoJSON", GeoFileType.GeoJSON }, { "GeoJSONSeq", GeoFileType.GeoJSON },
+            { "KML", GeoFileType.KML }, { "LIBKML", GeoFileType.KML }, { "DXF", GeoFileType.DXF },
+            { "MapInfo File", GeoFileType.MapInfo }, { "CSV", GeoFileType.CSV }
+        };
+
         private ListViewItem CreateListViewItem(FileItem fileItem)
         {
             ListViewItem fileItemList = new ListViewItem(fileItem.Name, fileItem.IconIndex);
@@ -661,7 +746,7 @@ namespace GeoCore.Tools
                     }
 
 
-                    AddFileItemToListViewXThread(fi2);
+                    AddFileItemToListViewXThread(fi2, token);
                 }
                  
                 if (!WorkplaceOnly)
@@ -692,14 +777,17 @@ namespace GeoCore.Tools
                             fi2.Size = fi4.Length;
                             fi2.LastWriteTime = fi4.LastWriteTime;
 
-                            fi2 = GetGeoType(fi2);
-
-                            // A file is kept only when FilterFolder accepts its type for the
-                            // selected file type index, and then only if the caller's Filter, when
-                            // one is set, also accepts it.
-                            if (FilterFolder(fi2) && ((fi2.Type != FileType.Folder && fi2.Type != FileType.FileGdb && Filter != null) ? Filter(fi2) : true))
+                            // A file OGR reads as vector data gives a row per layer; the rest are
+                            // typed by GetGeoType.
+                            foreach (FileItem fi3 in ReadOgrLayers(fi2) ?? new List<FileItem>() { GetGeoType(fi2) })
                             {
-                                AddFileItemToListViewXThread(fi2);
+                                // A file is kept only when FilterFolder accepts its type for the
+                                // selected file type index, and then only if the caller's Filter, when
+                                // one is set, also accepts it.
+                                if (FilterFolder(fi3) && ((fi3.Type != FileType.Folder && fi3.Type != FileType.FileGdb && Filter != null) ? Filter(fi3) : true))
+                                {
+                                    AddFileItemToListViewXThread(fi3, token);
+                                }
                             }
                         }
                         catch (IOException)
@@ -810,6 +898,58 @@ namespace GeoCore.Tools
             }
             return (vectorDataset, driver);
         }
+
+        /// <summary>Types a layer's row by the geometry type OGR reports for it.</summary>
+        private static void SetTypeFromGeometry(FileItem fileItem, wkbGeometryType geomType)
+        {
+            switch (geomType)
+            {
+                case wkbGeometryType.wkbPolygon:
+                case wkbGeometryType.wkbMultiPolygon:
+                case wkbGeometryType.wkbPolygon25D:
+                case wkbGeometryType.wkbMultiPolygon25D:
+                case wkbGeometryType.wkbPolygonM:
+                case wkbGeometryType.wkbMultiPolygonM:
+                case wkbGeometryType.wkbPolygonZM:
+                case wkbGeometryType.wkbMultiPolygonZM:
+                    fileItem.Type = FileType.Polygon;
+                    fileItem.GeoItem.GeoType = GeoType.Polygon;
+                    break;
+
+                case wkbGeometryType.wkbLineString:
+                case wkbGeometryType.wkbMultiLineString:
+                case wkbGeometryType.wkbLineString25D:
+                case wkbGeometryType.wkbMultiLineString25D:
+                case wkbGeometryType.wkbLineStringM:
+                case wkbGeometryType.wkbMultiLineStringM:
+                case wkbGeometryType.wkbLineStringZM:
+                case wkbGeometryType.wkbMultiLineStringZM:
+                    fileItem.Type = FileType.Polyline;
+                    fileItem.GeoItem.GeoType = GeoType.Polyline;
+                    break;
+                case wkbGeometryType.wkbMultiPoint:
+                case wkbGeometryType.wkbMultiPoint25D:
+                case wkbGeometryType.wkbMultiPointM:
+                case wkbGeometryType.wkbMultiPointZM:
+                    fileItem.Type = FileType.Multipoint;
+                    fileItem.GeoItem.GeoType = GeoType.Multipoint;
+                    break;
+                case wkbGeometryType.wkbPoint:
+                case wkbGeometryType.wkbPoint25D:
+                case wkbGeometryType.wkbPointM:
+                case wkbGeometryType.wkbPointZM:
+                    fileItem.Type = FileType.Point;
+                    fileItem.GeoItem.GeoType = GeoType.Point;
+                    break;
+                // Geometry types not listed here, including layers without geometry, are
+                // treated as tables.
+                default:
+                    fileItem.Type = FileType.Table;
+                    fileItem.GeoItem.GeoType = GeoType.Table;
+                    break;
+            }
+        }
+
         private void ReadFolderForFileGdb(FileItem fileItem, System.Threading.CancellationToken token)
         {
 
@@ -845,54 +985,9 @@ namespace GeoCore.Tools
 
                     // LayerIndex records the layer's position so that the caller can reopen it by
                     // index.
-                    fileItemfgdb.GeoItem = new GeoFileItem() { FileType = GeoFileType.FileGDB, FullFileName = dataSource, LayerName = layerName, LayerIndex = pos };
+                    fileItemfgdb.GeoItem = new GeoFileItem() { FileType = GeoFileType.FileGDB, FullFileName = dataSource, LayerName = layerName, LayerIndex = pos, FullFeatureName = dataSource + FileItem.FilePartSeparator + layerName };
 
-                    switch (layer.GetGeomType())
-                    {
-                        case wkbGeometryType.wkbPolygon:
-                        case wkbGeometryType.wkbMultiPolygon:
-                        case wkbGeometryType.wkbPolygon25D:
-                        case wkbGeometryType.wkbMultiPolygon25D:
-                        case wkbGeometryType.wkbPolygonM:
-                        case wkbGeometryType.wkbMultiPolygonM:
-                        case wkbGeometryType.wkbPolygonZM:
-                        case wkbGeometryType.wkbMultiPolygonZM:
-                            fileItemfgdb.Type = FileType.Polygon;
-                            fileItemfgdb.GeoItem.GeoType = GeoType.Polygon;
-                            break;
-
-                        case wkbGeometryType.wkbLineString:
-                        case wkbGeometryType.wkbMultiLineString:
-                        case wkbGeometryType.wkbLineString25D:
-                        case wkbGeometryType.wkbMultiLineString25D:
-                        case wkbGeometryType.wkbLineStringM:
-                        case wkbGeometryType.wkbMultiLineStringM:
-                        case wkbGeometryType.wkbLineStringZM:
-                        case wkbGeometryType.wkbMultiLineStringZM:
-                            fileItemfgdb.Type = FileType.Polyline;
-                            fileItemfgdb.GeoItem.GeoType = GeoType.Polyline;
-                            break;
-                        case wkbGeometryType.wkbMultiPoint:
-                        case wkbGeometryType.wkbMultiPoint25D:
-                        case wkbGeometryType.wkbMultiPointM:
-                        case wkbGeometryType.wkbMultiPointZM:
-                            fileItemfgdb.Type = FileType.Multipoint;
-                            fileItemfgdb.GeoItem.GeoType = GeoType.Multipoint;
-                            break;
-                        case wkbGeometryType.wkbPoint:
-                        case wkbGeometryType.wkbPoint25D:
-                        case wkbGeometryType.wkbPointM:
-                        case wkbGeometryType.wkbPointZM:
-                            fileItemfgdb.Type = FileType.Point;
-                            fileItemfgdb.GeoItem.GeoType = GeoType.Point;
-                            break;
-                        // Geometry types not listed here, including layers without geometry, are
-                        // treated as tables.
-                        default:
-                            fileItemfgdb.Type = FileType.Table;
-                            fileItemfgdb.GeoItem.GeoType = GeoType.Table;
-                            break;
-                    }
+                    SetTypeFromGeometry(fileItemfgdb, layer.GetGeomType());
 
                     layer.Dispose();
 
@@ -904,7 +999,7 @@ namespace GeoCore.Tools
                     }
                     else if (Filter == null || Filter(fileItemfgdb))
                     {
-                        AddFileItemToListViewXThread(fileItemfgdb);
+                        AddFileItemToListViewXThread(fileItemfgdb, token);
                     }
                 }
             }
@@ -1050,11 +1145,12 @@ namespace GeoCore.Tools
                 {
                     returnGeoItem.FileType = GeoFileType.FileGDB;
                     returnGeoItem.FullFileName = CurrentFolderItem.FullPath;
+                    returnGeoItem.FullFeatureName = CurrentFolderItem.FullPath + FileItem.FilePartSeparator + tbFileName.Text;
                 }
                 else
                 {
                     returnGeoItem.FileType = GeoFileType.Unknown;
-                    returnGeoItem.FullFileName = CurrentFolderItem.FullPath + @"\" + tbFileName.Text;
+                    returnGeoItem.FullFileName = Path.Combine(CurrentFolderItem.FullPath, tbFileName.Text);
                 }
                 return returnGeoItem;
             }
@@ -1128,7 +1224,7 @@ namespace GeoCore.Tools
                 dlg.Text = "New Folder";
                 if (dlg.ShowDialog() != DialogResult.OK) return;
 
-                string path = CurrentFolderItem?.FullPath + @"\" + dlg.NewName;
+                string path = Path.Combine(CurrentFolderItem?.FullPath, dlg.NewName);
                 Directory.CreateDirectory(path);
 
                 SetPath(CurrentFolderItem.FullPath);
@@ -1162,7 +1258,7 @@ namespace GeoCore.Tools
                     newFileGdbName += ".gdb";
                 }
 
-                DataSource gdb = Ogr.GetDriverByName("FileGDB").CreateDataSource(CurrentFolderItem?.FullPath + @"\" + newFileGdbName, null);
+                DataSource gdb = Ogr.GetDriverByName("OpenFileGDB").CreateDataSource(Path.Combine(CurrentFolderItem?.FullPath, newFileGdbName), null);
                 gdb.Dispose();
 
                 SetPath(CurrentFolderItem.FullPath);
@@ -1425,7 +1521,9 @@ namespace GeoCore.Tools
             // 
             // ilLarge
             // 
-            this.ilLarge.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("ilLarge.ImageStream")));
+            this.ilLarge.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit;
+            this.ilLarge.ImageSize = new System.Drawing.Size(32, 32);
+            this.ilLarge.Images.AddStrip((System.Drawing.Image)(resources.GetObject("ilLarge.ImageStrip")));
             this.ilLarge.TransparentColor = System.Drawing.Color.Transparent;
             this.ilLarge.Images.SetKeyName(0, "ettv-32x32-a.png");
             this.ilLarge.Images.SetKeyName(1, "ettv-32x32-b.png");
@@ -1439,7 +1537,8 @@ namespace GeoCore.Tools
             // 
             // ilSmall
             // 
-            this.ilSmall.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("ilSmall.ImageStream")));
+            this.ilSmall.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit;
+            this.ilSmall.Images.AddStrip((System.Drawing.Image)(resources.GetObject("ilSmall.ImageStrip")));
             this.ilSmall.TransparentColor = System.Drawing.Color.Transparent;
             this.ilSmall.Images.SetKeyName(0, "points16.png");
             this.ilSmall.Images.SetKeyName(1, "polylines16.png");
