@@ -18,10 +18,9 @@ Public Class EngineTests
     Public Sub New()
         _dir = Path.Combine(Path.GetTempPath(), "DataAccess.Tests", Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(_dir)
-        ' Settings go to a folder of the test's own (XDG_DATA_HOME is LocalApplicationData under
-        ' Mono); ralleTra writes its settings file into ETSpatialTechniques/VelriVan there.
+        ' The engine's settings file goes to a folder of the test's own (XDG_DATA_HOME is
+        ' LocalApplicationData under Mono).
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(_dir, "settings"))
-        Directory.CreateDirectory(Path.Combine(_dir, "settings", "ETSpatialTechniques", "VelriVan"))
         Assert.Equal(0, New CYVOVOOutRun(False).SetTempFolder(_dir))
     End Sub
 
