@@ -13,34 +13,14 @@ Imports Xunit
 ''' use. Each test gets its own folder, which also holds the engine's settings, log and history.
 ''' </summary>
 Public Class EngineTests
-    Private ReadOnly _dir As String
-
-    Public Sub New()
-        _dir = Path.Combine(Path.GetTempPath(), "DataAccess.Tests", Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(_dir)
-        ' The engine's settings file goes to a folder of the test's own (XDG_DATA_HOME is
-        ' LocalApplicationData under Mono).
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(_dir, "settings"))
-        Assert.Equal(0, New CYVOVOOutRun(False).SetTempFolder(_dir))
-    End Sub
+    Private ReadOnly _dir As String = NewFolder()
 
     Private Function Log() As String
-        Return File.ReadAllText(Path.Combine(_dir, "VelriVan.log"))
+        Return ReadLog(_dir)
     End Function
 
-    ''' <summary>
-    ''' Writes a one-polygon layer through the shared output helper; sName may be "x.gpkg\layer".
-    ''' </summary>
     Private Function WriteSquare(ByVal sName As String) As String
-        Dim sPath As String = Path.Combine(_dir, sName)
-        Dim h As DatasetHandle = DatasetHandle.CreateOutput(sPath, wkbGeometryType.wkbPolygon, Nothing)
-        Using f As New Feature(h.ActiveLayer.GetLayerDefn())
-            f.SetGeometry(Geometry.CreateFromWkt("POLYGON((0 0,10 0,10 10,0 10,0 0))"))
-            Assert.Equal(0, h.ActiveLayer.CreateFeature(f))
-        End Using
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return sPath
+        Return WriteLayer(Path.Combine(_dir, sName), wkbGeometryType.wkbPolygon, 0, "POLYGON((0 0,10 0,10 10,0 10,0 0))")
     End Function
 
     <Fact>

@@ -1,0 +1,94 @@
+Imports System.IO
+Imports AlneRix
+Imports DataAccess
+Imports OSGeo.OGR
+
+''' <summary>
+''' Small layers for the engine's tests, written and read back through the engine's own dataset
+''' helpers, and a folder per test that also holds the engine's settings, log and history.
+''' </summary>
+Public Module TestLayers
+
+    ''' <summary>A new empty folder; the engine's settings, log and history go there too.</summary>
+    Public Function NewFolder() As String
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), "DataAccess.Tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        ' XDG_DATA_HOME is LocalApplicationData under Mono, where the engine keeps its settings.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(sDir, "settings"))
+        Call New CYVOVOOutRun(False).SetTempFolder(sDir)
+        Return sDir
+    End Function
+
+    ''' <summary>The engine's log written in the folder.</summary>
+    Public Function ReadLog(ByVal sDir As String) As String
+        Return File.ReadAllText(Path.Combine(sDir, "VelriVan.log"))
+    End Function
+
+    ''' <summary>
+    ''' Writes a layer (sPath may be "x.gpkg\layer") with one feature per item: "WKT" or
+    ''' "WKT|name=value|name=value". Fields come from the first item: Integer, Real or String by
+    ''' the look of the value. SRS: none, or an EPSG code.
+    ''' </summary>
+    Public Function WriteLayer(ByVal sPath As String, ByVal eType As wkbGeometryType, ByVal iEpsg As Integer, ByVal ParamArray items() As String) As String
+        Dim oSrs As OSGeo.OSR.SpatialReference = Nothing
+        If iEpsg > 0 Then
+            oSrs = New OSGeo.OSR.SpatialReference("")
+            oSrs.ImportFromEPSG(iEpsg)
+        End If
+        Dim h As DatasetHandle = DatasetHandle.CreateOutput(sPath, eType, oSrs)
+        If items.Length > 0 Then
+            For Each sPair As String In items(0).Split("|"c).Skip(1)
+                Dim kv() As String = sPair.Split("="c)
+                Dim eField As FieldType = FieldType.OFTString
+                If Integer.TryParse(kv(1), Nothing) Then
+                    eField = FieldType.OFTInteger
+                ElseIf Double.TryParse(kv(1), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing) Then
+                    eField = FieldType.OFTReal
+                End If
+                h.ActiveLayer.CreateField(New FieldDefn(kv(0), eField), 1)
+            Next
+        End If
+        For Each sItem As String In items
+            Dim parts() As String = sItem.Split("|"c)
+            Using f As New Feature(h.ActiveLayer.GetLayerDefn())
+                f.SetGeometry(Geometry.CreateFromWkt(parts(0)))
+                For Each sPair As String In parts.Skip(1)
+                    Dim kv() As String = sPair.Split("="c)
+                    f.SetField(kv(0), kv(1))
+                Next
+                h.ActiveLayer.CreateFeature(f)
+            End Using
+        Next
+        h.ActiveLayer.Dispose()
+        h.Dataset.Dispose()
+        Return sPath
+    End Function
+
+    ''' <summary>
+    ''' The features of a layer in reading order: each a dictionary of its field values as text,
+    ''' with the geometry's ISO WKT under the key "".
+    ''' </summary>
+    Public Function ReadLayer(ByVal sPath As String) As List(Of Dictionary(Of String, String))
+        Dim rows As New List(Of Dictionary(Of String, String))
+        Dim h As DatasetHandle = DatasetHandle.OpenDataset(sPath, "")
+        If h Is Nothing Then Throw New IOException("cannot open " & sPath)
+        Dim oDefn As FeatureDefn = h.ActiveLayer.GetLayerDefn()
+        h.ActiveLayer.ResetReading()
+        Dim f As Feature = h.ActiveLayer.GetNextFeature()
+        While f IsNot Nothing
+            Dim row As New Dictionary(Of String, String)
+            For i As Integer = 0 To oDefn.GetFieldCount() - 1
+                row(oDefn.GetFieldDefn(i).GetName()) = f.GetFieldAsString(i)
+            Next
+            Dim sWkt As String = ""
+            If f.GetGeometryRef() IsNot Nothing Then f.GetGeometryRef().ExportToIsoWkt(sWkt)
+            row("") = sWkt
+            rows.Add(row)
+            f.Dispose()
+            f = h.ActiveLayer.GetNextFeature()
+        End While
+        h.Dataset.Dispose()
+        Return rows
+    End Function
+
+End Module
