@@ -7,10 +7,11 @@ Partial Module DuplicateRemovalTool
 
     ''' <summary>
     ''' Drops duplicate geometries of the source, or those duplicating pReferenceDS (may be Nothing).
+    ''' The same exact-duplicate removal the entry runs for points, which works for every geometry type.
     ''' </summary>
     Public Function ABRemoveDuplicatesPolygonFeatures(ByVal pSourceDS As DatasetHandle, ByVal sOutFName As String,
                                                       ByVal sAlgOption As String, ByVal pReferenceDS As DatasetHandle) As DatasetHandle
-        Throw New NotImplementedException()
+        Return KeyValueSelectors.ABRemoveDuplicatesLinearFeatures(pSourceDS, sOutFName, 0, sAlgOption, pReferenceDS)
     End Function
 
 End Module
