@@ -30,10 +30,9 @@ Public Class CYVOVO12Results
             Dim sOutFCPath As String = ""
 
             Dim pTempPath As String
-            ' Reads the user-level TEMP variable, not the process value. If it is unset, the path
-            ' starts at "\ET_Temp".
-            pTempPath = System.Environment.GetEnvironmentVariable("temp", EnvironmentVariableTarget.User)
-            pTempPath = pTempPath & "\ET_Temp\CYVOVO_History.xml"
+            ' The user's temp folder (Mono reads no user-level environment variables).
+            pTempPath = System.IO.Path.GetTempPath()
+            pTempPath = System.IO.Path.Combine(pTempPath, "ET_Temp", "CYVOVO_History.xml")
 
             aHistList = New GarteMex.EtHistoryViewForm(pTempPath)
             aHistList.Text = "ET GeoWizards Results"

@@ -15,7 +15,7 @@ Public Class CYVOVO12UG
         ' root-relative "\VelriVan.chm" on the current drive.
         Try
             Dim pInstallpath As String = ET_GetInstallPath()
-            Dim fileEntry As String = pInstallpath & "\VelriVan.chm"
+            Dim fileEntry As String = (pInstallpath & "\VelriVan.chm").Replace("\"c, Path.DirectorySeparatorChar)
             If (Not File.Exists(fileEntry)) Then
                 MsgBox("ET GeoWizards User Guide not found.")
                 Exit Sub

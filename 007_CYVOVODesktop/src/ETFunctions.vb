@@ -67,9 +67,9 @@ Module ETFunctions
             Dim pWorkspace As IWorkspace
             pWorkspace = pDataset.Workspace
             If pWorkspace.IsDirectory Then
-                Return pWorkspace.PathName & "\" & pDataset.BrowseName & ".shp"
+                Return (pWorkspace.PathName & "\" & pDataset.BrowseName & ".shp").Replace("\"c, Path.DirectorySeparatorChar)
             Else
-                Return pWorkspace.PathName & "\" & pDataset.BrowseName
+                Return (pWorkspace.PathName & "\" & pDataset.BrowseName).Replace("\"c, Path.DirectorySeparatorChar)
             End If
         Catch ex As Exception
             Return ""
@@ -279,21 +279,17 @@ Module ETFunctions
                 Dim sReturn As String
                 sReturn = ET_PathAndNameFromString(sOutFName, sPath, sName)
                 Dim myObj As Object
-                Dim myType As Type
                 If dbType = "Shapefile" Then
-                    ' The factory is created from its ProgID at run time, so that COM class must
-                    ' be registered. If it is not, the exception returns Nothing.
-                    myType = Type.GetTypeFromProgID("esriDataSourcesFile.ShapefileWorkspaceFactory")
-                    myObj = Activator.CreateInstance(myType)
+                    ' The factory is created from its ProgID at run time, so that class must be
+                    ' registered. If it is not, the exception returns Nothing.
+                    myObj = CreateObject("esriDataSourcesFile.ShapefileWorkspaceFactory")
                     pWorkspaceFactory = myObj
                 ElseIf dbType = "PGDB" Then
-                    myType = Type.GetTypeFromProgID("esriDataSourcesGDB.AccessWorkspaceFactory")
-                    myObj = Activator.CreateInstance(myType)
+                    myObj = CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory")
                     pWorkspaceFactory = myObj
 
                 ElseIf dbType = "FGDB" Then
-                    myType = Type.GetTypeFromProgID("esriDataSourcesGDB.FileGDBWorkspaceFactory")
-                    myObj = Activator.CreateInstance(myType)
+                    myObj = CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory")
                     pWorkspaceFactory = myObj
 
                 Else
@@ -328,7 +324,7 @@ Module ETFunctions
             Dim nleftlen As Integer ' number of characters in the path
             Dim scompsym As String ' symbol to search for in the full name input string
             nlen = Len(sFullName)
-            scompsym = "\"
+            scompsym = Path.DirectorySeparatorChar
             ' Example: C:\data\roads.shp has 17 characters with the last backslash at 8. That
             ' gives sPath = C:\data (7 characters) and sNam = roads.shp (9).
             For nleftlen = nlen To 0 Step -1
@@ -369,7 +365,7 @@ Module ETFunctions
             Dim nleftlen As Integer ' number of characters in the path
             Dim scompsym As String ' symbol to search for in the full name input string
             nlen = Len(sFullName)
-            scompsym = "\"
+            scompsym = Path.DirectorySeparatorChar
             Dim nlast As Long = 1
             For nleftlen = nlen To 0 Step -1
                 ' Search, starting at the end, for the last occurence of the directory separator, then split into path and name

@@ -48,7 +48,7 @@ Public Class RunCYVOVOButton
             Dim regVal, exePath, arguments As String
             Dim sOutFeatureClass As String
             regVal = ET_GetInstallPath()
-            exePath = regVal & "\WelmeRio.exe"
+            exePath = (regVal & "\WelmeRio.exe").Replace("\"c, Path.DirectorySeparatorChar)
 
             If (Not File.Exists(exePath)) Then
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & vbCrLf & "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
