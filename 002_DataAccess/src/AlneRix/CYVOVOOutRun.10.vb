@@ -365,7 +365,7 @@ Partial Public Class CYVOVOOutRun
 
                 ' The sort fields are parsed only after the licence and name checks pass. A bad
                 ' field list therefore costs nothing when the run was going to be refused anyway.
-                Dim sortfiels As Dictionary(Of String, String) = UpdateRuleParser.ParseUpdateRules(ETInData, sortFields, StringDecoder.Decode(5708))
+                Dim sortfiels As Dictionary(Of String, String) = UpdateRuleParser.FieldsListToDictionary(ETInData, sortFields, StringDecoder.Decode(5708))
 
                 ' A Nothing dictionary and an empty one end the same way, with the same message
                 ' and a return of 1. Both happen before the engine runs, so no output and no

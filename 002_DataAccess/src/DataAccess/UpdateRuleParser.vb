@@ -61,6 +61,22 @@ Friend Module UpdateRuleParser
         Return result
     End Function
 
+    ''' <summary>
+    ''' A flat list "field;value;field;value;..." (the sort wizard's fields, each followed by
+    ''' Ascending or Descending) as field -> value, keyed by the fields of ds as ds spells them, in
+    ''' list order; a last field without a value maps to "". Pairs naming no field of ds are dropped,
+    ''' and a field listed again keeps its first value.
+    ''' </summary>
+    Friend Function FieldsListToDictionary(ByVal ds As DatasetHandle, ByVal sList As String, ByVal sSeparator As String) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim items As List(Of String) = SplitList(sList, sSeparator)
+        For i As Integer = 0 To items.Count - 1 Step 2
+            Dim sField As String = FindField(ds, items(i))
+            If sField IsNot Nothing AndAlso Not result.ContainsKey(sField) Then result.Add(sField, If(i + 1 < items.Count, items(i + 1), String.Empty))
+        Next
+        Return result
+    End Function
+
     Private Function FindField(ByVal ds As DatasetHandle, ByVal sName As String) As String
         Dim oDefn As OSGeo.OGR.FeatureDefn = ds.ActiveLayer.GetLayerDefn()
         For i As Integer = 0 To oDefn.GetFieldCount() - 1
