@@ -238,7 +238,7 @@ Public Class BufferWizard
                     Dim fieldType As String = fieldName
                     Dim numb1 As Integer = 0
                     Dim numb2 As Integer = 0
-                    Dim ftype = App.FieldService.GetFieldType(layerName, fieldType, numb1, numb2)
+                    Dim ftype = App.FieldService.GetFieldTypeName(layerName, fieldType, numb1, numb2)
                     Dim lvoX = pFlexGrid.Left + rec.Left
                     Dim lvoY = pFlexGrid.Top + rec.Top
                     Dim lvoW = pFlexGrid.Item(flxColLast, flxRolLast).Size.Width
@@ -296,7 +296,7 @@ Public Class BufferWizard
             Return
         End If
         ' Units are shown only after the input path passes validation.
-        lblUnits.Text = App.LayerService.GetLayerUnits(lay)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(lay)
         Dim res = txtResult.Text
         If Trim(res).Length = 0 Then
             labMessage.Text = "Строка ""Выходной слой"" should contain data source"
@@ -312,7 +312,7 @@ Public Class BufferWizard
         ' not looked up.
         If txtBufferDistance.Text.Length = 0 Then
             If cmbFields.Text.Length > 0 Then
-                Dim pres = App.FieldService.CheckExistField(lay, cmbFields.Text)
+                Dim pres = App.FieldService.CheckFieldExistence(lay, cmbFields.Text)
                 If pres = False Then
                     labMessage.Text = App.StringTable.Lookup(55204)
                     cmdFinish.Enabled = False
@@ -404,7 +404,7 @@ Public Class BufferWizard
         cmbFields.Items.Clear()
         ' Clearing the text raises cmbFields_TextChanged and so re-runs finishBlock.
         cmbFields.Text = ""
-        Dim fieldList As List(Of String) = App.FieldService.GetListFieldNameForBuffer(input, "ТЕКСТОВАЯ СТРОКА", False)
+        Dim fieldList As List(Of String) = App.FieldService.GetFieldNamesList(input, "ТЕКСТОВАЯ СТРОКА", False)
         ' Returning here leaves cmbDisFields and the rule grid as they were for the previous
         ' layer.
         If fieldList Is Nothing Then
@@ -416,7 +416,7 @@ Public Class BufferWizard
 
         Next
         ' обновление списка полей для рассортировки
-        fieldList = App.FieldService.GetListFieldNameForBuffer(input, App.StringTable.Lookup(8196), False)
+        fieldList = App.FieldService.GetFieldNamesList(input, App.StringTable.Lookup(8196), False)
         If fieldList Is Nothing Then
             Return
         End If
@@ -436,7 +436,7 @@ Public Class BufferWizard
             For rowIDX = 0 To .RowCount - 1
                 Dim fn As String = cmbDisFields.Items(rowIDX).ToString
                 .Rows(rowIDX).Cells(0).Value = fn
-                Dim fieldType As String = App.FieldService.GetFieldType(cmbLay.Text, fn, 0, 0)
+                Dim fieldType As String = App.FieldService.GetFieldTypeName(cmbLay.Text, fn, 0, 0)
                 ' Numeric and unrecognised types default to MEAN, and text fields default to
                 ' COUNT.
                 If fieldType = "ЧИСЛОВОЕ ЗНАЧЕНИЕ" Then

@@ -10,6 +10,7 @@ Partial Friend Class MainForm
     'performed prior load
     Public Sub New()
         MyBase.New()
+        InitializeComponent()
 
         'Show app
         LookupStrings.ou()
@@ -204,6 +205,126 @@ Partial Friend Class MainForm
     Dim wizardToolTip As New ToolTip   'tooltip
     Dim defaultWidth As Integer = 100
     Dim defaultHeight As Integer = 100
+    Dim bands() As Button                'band buttons in band order (band index 1 to 13)
+
+    'Position app: the saved position and size are applied by the constructor
+    Private Sub PositionApp()
+        Me.StartPosition = FormStartPosition.Manual
+    End Sub
+
+    'Load parameters: the user settings as last saved
+    Private Sub LoadParameters()
+        AppGlobals.Settings.Reload()
+    End Sub
+
+    'Band buttons in band order, with their names; the first band is open until ExpandBand opens another
+    Private Sub InitializeBands()
+        bands = {bndPoints, bndConvert, bndPolygons, bndPolylines, bndAllocation, bndGeoproc, bndSampling,
+                 bndFields, bndLinRef, bndBasic, bndMisc, bndInout, bndNetwork}
+        For i As Integer = 0 To bands.Length - 1
+            bands(i).Text = TextTables.Bands(i)
+            bands(i).Tag = i + 1
+        Next
+        ExpandBand(1)
+    End Sub
+
+    'Open band index (1-based): the bands up to it stay on top, the others go to the bottom, and the
+    'wizard list between them shows the band's rows
+    Private Sub ExpandBand(ByVal index As Integer)
+        If index < 1 OrElse index > bands.Length Then index = 1
+        activeWizardIndex = index
+        pnlWizards.SuspendLayout()
+        ' Docking runs from the back of the z-order to the front, so each control is brought to the
+        ' front in the order it is to be docked: top bands downwards, bottom bands upwards, list last.
+        For i As Integer = 1 To bands.Length
+            bands(i - 1).Dock = If(i <= index, DockStyle.Top, DockStyle.Bottom)
+        Next
+        For i As Integer = 1 To index
+            bands(i - 1).BringToFront()
+        Next
+        For i As Integer = bands.Length To index + 1 Step -1
+            bands(i - 1).BringToFront()
+        Next
+        dgvWizards.Dock = DockStyle.Fill
+        dgvWizards.BringToFront()
+        pnlWizards.ResumeLayout()
+
+        dgvWizards.Rows.Clear()
+        For Each row As String() In TextTables.WizardRows
+            If row(0) = TextTables.Bands(index - 1) Then
+                ' A grey icon marks a wizard that is not in this build.
+                Dim n As Integer = dgvWizards.Rows.Add(row(3), If(WizardType(row(1)) Is Nothing, imgBtnGrey, imgBtn15))
+                dgvWizards.Rows(n).Tag = row
+            End If
+        Next
+    End Sub
+
+    'Select the row of the wizard last opened (its row name)
+    Private Sub SelectActiveWizard(ByVal category As String)
+        For Each r As DataGridViewRow In dgvWizards.Rows
+            If CStr(r.Cells(0).Value) = category Then
+                dgvWizards.CurrentCell = r.Cells(0)
+                r.Selected = True
+            End If
+        Next
+    End Sub
+
+    'The wizard form class of a row, Nothing while the wizard is not in this build
+    Private Function WizardType(ByVal className As String) As Type
+        Return GetType(MainForm).Assembly.GetType("WelmeRio." & className)
+    End Function
+
+    'Open the wizard of a row (with its mode argument), owned by the main window
+    Private Sub RunWizard(ByVal row As String())
+        Dim wizard As Type = WizardType(row(1))
+        If wizard Is Nothing Then
+            MsgBox(row(3) & ": this wizard is not in this build yet.")
+            Return
+        End If
+        activeWizardCategory = row(3)
+        Dim frm As Form
+        If row(2).Length > 0 Then
+            frm = CType(Activator.CreateInstance(wizard, row(2)), Form)
+        Else
+            frm = CType(Activator.CreateInstance(wizard), Form)
+        End If
+        frm.Show(Me)
+    End Sub
+
+    Private Sub band_Click(sender As Object, e As EventArgs) Handles bndPoints.Click, bndConvert.Click, bndPolygons.Click,
+            bndPolylines.Click, bndAllocation.Click, bndGeoproc.Click, bndSampling.Click, bndFields.Click, bndLinRef.Click,
+            bndBasic.Click, bndMisc.Click, bndInout.Click, bndNetwork.Click
+        ExpandBand(CInt(CType(sender, Button).Tag))
+    End Sub
+
+    Private Sub dgvWizards_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvWizards.CellClick
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = wizRun.Index Then RunWizard(CType(dgvWizards.Rows(e.RowIndex).Tag, String()))
+    End Sub
+
+    Private Sub dgvWizards_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvWizards.CellDoubleClick
+        If e.RowIndex >= 0 Then RunWizard(CType(dgvWizards.Rows(e.RowIndex).Tag, String()))
+    End Sub
+
+    Private Sub btnGo_Click(sender As Object, e As EventArgs) Handles btnGo.Click
+        If dgvWizards.SelectedRows.Count > 0 Then RunWizard(CType(dgvWizards.SelectedRows(0).Tag, String()))
+    End Sub
+
+    'Show or hide the help pane; hidden, the window keeps the 215-wide wizard column
+    Private Sub btnExpand_Click(sender As Object, e As EventArgs) Handles btnExpand.Click
+        showHelp = Not showHelp
+        wizardToolTip.RemoveAll()
+        If showHelp Then
+            Me.MaximumSize = Size.Empty
+            Me.Width = If(AppGlobals.Settings.wizWidth > 215, AppGlobals.Settings.wizWidth, 800)
+            btnExpand.Image = ButtonImages.arrows_close
+            wizardToolTip.SetToolTip(btnExpand, StringTable.Lookup(44293))
+        Else
+            Me.Width = 215
+            Me.MaximumSize = New Size(215, 1500)
+            btnExpand.Image = ButtonImages.arrows_open
+            wizardToolTip.SetToolTip(btnExpand, StringTable.Lookup(44274))
+        End If
+    End Sub
 
 End Class
 

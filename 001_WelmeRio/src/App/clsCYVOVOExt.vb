@@ -35,9 +35,15 @@ Namespace Global.App
         Dim ETErrCaption4 As String = StringTable.Lookup(7573)
         Dim ETErrCaption5 As String = StringTable.Lookup(7550)
         Dim ETErrCaption6 As String = StringTable.Lookup(7592)
+
+        ''' <summary>
+        ''' Called first at start-up ("Show app"); touching the module sets its captions.
+        ''' </summary>
+        Friend Sub ou()
+        End Sub
     End Module
 
-    Module NativeMethods
+    Partial Module NativeMethods
         Public Const MaxBufferSize As Integer = 4194304
         Public Declare Function GetWindowRect Lib "user32.dll" (ByVal hWnd As Integer, ByRef lpRect As NativeRect) As Integer
         Public DefaultDelay As Integer = 2000
@@ -51,7 +57,7 @@ Namespace Global.App
         End Structure
     End Module
 
-    Friend Module TextTables
+    Partial Friend Module TextTables
         Friend DefaultText As String = StringTable.Lookup(5976)
         Friend Codes() As Integer = New Integer(20) {}
         Friend Weights() As Integer = New Integer(10) {}

@@ -1,0 +1,32 @@
+Imports WelmeRio
+
+Namespace Global.App
+    ''' <summary>
+    ''' The last checks before a wizard runs its engine call.
+    ''' </summary>
+    Friend Module InputValidator
+        ''' <summary>
+        ''' True when the input layer (and the reference layer, when one is given) opens in OGR;
+        ''' otherwise errorText tells which does not, and the wizard shows it in ResultDialog.
+        ''' </summary>
+        Friend Function CheckLayerSelection(ByVal layer As String, ByRef errorText As String, Optional ByVal reference As String = "") As Boolean
+            For Each path As String In {layer, reference}
+                If path Is layer OrElse Not String.IsNullOrEmpty(path) Then
+                    If Not PathValidator.IsValidPath(path) Then
+                        errorText = "The layer does not open: " & path
+                        Return False
+                    End If
+                End If
+            Next
+            errorText = String.Empty
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' State of the language certificate: none is installed.
+        ''' </summary>
+        Friend Function sa() As Boolean
+            Return False
+        End Function
+    End Module
+End Namespace

@@ -1,0 +1,154 @@
+Imports WelmeRio
+Imports OSGeo
+Imports GeoCore
+
+Namespace Global.App
+    ''' <summary>
+    ''' Layer access for the wizards over OGR: the host's layers, output-path checks, the units
+    ''' label, default tolerance, geometry type name and extent of a layer. Each function stands
+    ''' here once; the other names the wizards use for it are listed in APPNAMES.md.
+    ''' </summary>
+    Friend Module LayerService
+
+        ''' <summary>
+        ''' The host's layers (ResultStore) whose geometry is one of the given types, as a 1-based
+        ''' Collection of their paths, in the host's order.
+        ''' </summary>
+        Friend Function LoadLayers(ByVal types As List(Of GeoType)) As Collection
+            Dim col As New Collection
+            For Each item As String() In ResultStore.Layers
+                Dim geometry As GeoType
+                If HostGeoType(item(3), geometry) AndAlso types.Contains(geometry) Then col.Add(item(4))
+            Next
+            Return col
+        End Function
+
+        ''' <summary>
+        ''' The hosts name a layer's geometry Polygon, Polyline, Point or Multipoint.
+        ''' </summary>
+        Private Function HostGeoType(ByVal geometry As String, ByRef geoType As GeoType) As Boolean
+            Select Case geometry.Trim().ToLowerInvariant()
+                Case "polygon" : geoType = GeoCore.GeoType.Polygon
+                Case "polyline" : geoType = GeoCore.GeoType.Polyline
+                Case "point" : geoType = GeoCore.GeoType.Point
+                Case "multipoint" : geoType = GeoCore.GeoType.Multipoint
+                Case Else : Return False
+            End Select
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' The output path as the engine takes it (trimmed; empty when no output was chosen).
+        ''' </summary>
+        Friend Function BuildResultPath(ByVal outputLayer As String) As String
+            If outputLayer Is Nothing Then Return String.Empty
+            Return outputLayer.Trim()
+        End Function
+
+        ''' <summary>
+        ''' For an existing output layer: True when it can be opened for writing.
+        ''' </summary>
+        Friend Function IsLayerFileValid(ByVal outputLayer As String) As Boolean
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(outputLayer, True)
+            If handle Is Nothing Then Return False
+            handle.Close()
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' The units label of a layer: the linear unit name of its spatial reference, the angular one
+        ''' for geographic coordinates, empty when the layer has none or does not open.
+        ''' </summary>
+        Friend Function GetLayerSrefLinearUnits(ByVal layer As String) As String
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return String.Empty
+            Try
+                Dim srs As OSR.SpatialReference = handle.Layer.GetSpatialRef()
+                If srs Is Nothing Then Return String.Empty
+                If srs.IsGeographic() <> 0 Then Return srs.GetAngularUnitsName()
+                Return srs.GetLinearUnitsName()
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The default fuzzy tolerance of a layer: 1/10000 of the longer side of its extent (0 when
+        ''' the layer does not open).
+        ''' </summary>
+        Friend Function GetDefaultFuzzyTolerance(ByVal layer As String) As Double
+            Dim ext As Extent = GetLayerExtent(layer)
+            If ext Is Nothing Then Return 0
+            Return Math.Max(ext.MaxX - ext.MinX, ext.MaxY - ext.MinY) / 10000.0
+        End Function
+
+        ''' <summary>
+        ''' The layer's geometry as a GeoType name (Point, Multipoint, Polyline, Polygon), or "" when
+        ''' the layer does not open or holds another kind.
+        ''' </summary>
+        Friend Function GetLayerGeoType(ByVal layer As String) As String
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return String.Empty
+            Try
+                Select Case OGR.Ogr.GT_Flatten(handle.Layer.GetGeomType())
+                    Case OGR.wkbGeometryType.wkbPoint : Return GeoCore.GeoType.Point.ToString()
+                    Case OGR.wkbGeometryType.wkbMultiPoint : Return GeoCore.GeoType.Multipoint.ToString()
+                    Case OGR.wkbGeometryType.wkbLineString, OGR.wkbGeometryType.wkbMultiLineString : Return GeoCore.GeoType.Polyline.ToString()
+                    Case OGR.wkbGeometryType.wkbPolygon, OGR.wkbGeometryType.wkbMultiPolygon : Return GeoCore.GeoType.Polygon.ToString()
+                End Select
+                Return String.Empty
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' True when the layer's geometry carries Z values.
+        ''' </summary>
+        Friend Function CheckForZ(ByVal layer As String) As Boolean
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return False
+            Try
+                Return OGR.Ogr.GT_HasZ(handle.Layer.GetGeomType()) <> 0
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The layer's extent, named after the layer; Nothing when the layer does not open.
+        ''' </summary>
+        Friend Function GetLayerExtent(ByVal layer As String) As Extent
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return Nothing
+            Try
+                Dim env As New OGR.Envelope()
+                handle.Layer.GetExtent(env, 1)
+                Return New Extent(env.MinX, env.MinY, env.MaxX, env.MaxY, handle.Layer.GetName())
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' The layer part of a path: the name after the container separator, or the file name
+        ''' without its extension.
+        ''' </summary>
+        Friend Function GetLayerName(ByVal layer As String) As String
+            Dim path As String = layer.Trim().Replace("\"c, "/"c)
+            If IO.File.Exists(path) Then Return IO.Path.GetFileNameWithoutExtension(path)
+            Return IO.Path.GetFileNameWithoutExtension(path.Substring(path.LastIndexOf("/"c) + 1))
+        End Function
+
+        ''' <summary>
+        ''' The data source part of a path: the container of a container\layer path, or the file.
+        ''' </summary>
+        Friend Function GetDatasetFromLayer(ByVal layer As String) As String
+            Dim path As String = layer.Trim()
+            If IO.File.Exists(path.Replace("\"c, "/"c)) Then Return path
+            Dim cut As Integer = path.LastIndexOfAny(New Char() {"\"c, "/"c})
+            If cut <= 0 Then Return path
+            Return path.Substring(0, cut)
+        End Function
+    End Module
+End Namespace
