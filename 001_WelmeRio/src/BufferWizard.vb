@@ -27,9 +27,9 @@ Public Class BufferWizard
         ' lists in step.
         geoTypeList = New List(Of GeoCore.GeoType)
         geoTypeList.Add(GeoCore.GeoType.Polygon)
-        geoTypeList.Add(GeoCore.GeoType.PolyLine)
+        geoTypeList.Add(GeoCore.GeoType.Polyline)
         geoTypeList.Add(GeoCore.GeoType.Point)
-        geoTypeList.Add(GeoCore.GeoType.MultiPoint)
+        geoTypeList.Add(GeoCore.GeoType.Multipoint)
 
         labMessage.Text = ""
 
@@ -48,7 +48,7 @@ Public Class BufferWizard
             Dim shortLayerName = geoItem.FullFeatureName
             ' For a VectSet the folder itself is remembered; otherwise the file's folder is. The
             ' next dialog opens there.
-            If geoItem.FileType = GeoCore.GeoFileType.VectSet Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 ' РЅР° РїР°РїРєСѓ
                 App.AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
@@ -66,10 +66,10 @@ Public Class BufferWizard
         End Try
     End Sub
     Private Function selFilterFileInput(geoItem As GeoCore.Tools.FileItem) As Boolean
-        Return geoItem.GeoItem.GeoType = GeoCore.GeoType.Polygon Or geoItem.GeoItem.GeoType = GeoCore.GeoType.PolyLine Or geoItem.GeoItem.GeoType = GeoCore.GeoType.Point Or geoItem.GeoItem.GeoType = GeoCore.GeoType.MultiPoint
+        Return geoItem.GeoItem.GeoType = GeoCore.GeoType.Polygon Or geoItem.GeoItem.GeoType = GeoCore.GeoType.Polyline Or geoItem.GeoItem.GeoType = GeoCore.GeoType.Point Or geoItem.GeoItem.GeoType = GeoCore.GeoType.Multipoint
     End Function
     Private Function selFilterFileOutput(geoItem As GeoCore.Tools.FileItem) As Boolean
-        Return geoItem.GeoItem.FileType = GeoCore.GeoFileType.VectSet Or geoItem.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile
+        Return geoItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or geoItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
         Try
@@ -86,7 +86,7 @@ Public Class BufferWizard
             Dim geoItem = dlg.Save
             Dim outputLayer As String
             If geoItem IsNot Nothing Then
-                If geoItem.FileType = GeoCore.GeoFileType.VectSet Then
+                If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' Inside a VectSet the layer path is the folder, a backslash and the layer
                     ' name.
                     outputLayer = geoItem.FullFileName + "\" + geoItem.LayerName

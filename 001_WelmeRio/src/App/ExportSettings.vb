@@ -8,7 +8,7 @@ Namespace Global.App
         Protected _fileSuffix As String
         Protected _extension As String
 
-        Protected _format As ExportFormat
+        Protected _format As Extent
         Protected _separator As String
         Protected _columnAliases As Dictionary(Of String, String)
         Protected _template As String
@@ -73,11 +73,11 @@ Namespace Global.App
             End Set
         End Property
 
-        Friend Property Format() As ExportFormat
+        Friend Property Format() As Extent
             Get
                 Return _format
             End Get
-            Set(ByVal value As ExportFormat)
+            Set(ByVal value As Extent)
                 _format = value
             End Set
         End Property

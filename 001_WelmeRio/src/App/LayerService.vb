@@ -11,14 +11,14 @@ Namespace Global.App
     Friend Module LayerService
 
         ''' <summary>
-        ''' The host's layers (ResultStore) whose geometry is one of the given types, as a 1-based
-        ''' Collection of their paths, in the host's order.
+        ''' The host's layers (ResultStore) whose geometry is one of the given types (Vector: any), as
+        ''' a 1-based Collection of their paths, in the host's order.
         ''' </summary>
         Friend Function LoadLayers(ByVal types As List(Of GeoType)) As Collection
             Dim col As New Collection
             For Each item As String() In ResultStore.Layers
                 Dim geometry As GeoType
-                If HostGeoType(item(3), geometry) AndAlso types.Contains(geometry) Then col.Add(item(4))
+                If HostGeoType(item(3), geometry) AndAlso (types.Contains(geometry) OrElse types.Contains(GeoType.Vector)) Then col.Add(item(4))
             Next
             Return col
         End Function
