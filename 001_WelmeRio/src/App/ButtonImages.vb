@@ -11,9 +11,9 @@ Namespace Global.App
         Friend ReadOnly down1 As Image = Plain(16, 16)
         Friend ReadOnly arrows_open As Image = Plain(16, 16)
         Friend ReadOnly arrows_close As Image = Plain(16, 16)
-        Friend ReadOnly btn15 As Image = Plain(15, 15)
-        Friend ReadOnly btn25 As Image = Plain(25, 25)
-        Friend ReadOnly btnGrey As Image = Plain(15, 15)
+        Friend ReadOnly btn15 As Image = Plain(15, 15, Color.YellowGreen)
+        Friend ReadOnly btn25 As Image = Plain(25, 25, Color.YellowGreen)
+        Friend ReadOnly btnGrey As Image = Plain(15, 15, Color.DarkGray)
         Friend ReadOnly hex_flat As Image = Plain(43, 43)
         Friend ReadOnly hex_pointy As Image = Plain(43, 43)
         Friend ReadOnly sq_flat As Image = Plain(43, 43)
@@ -28,10 +28,10 @@ Namespace Global.App
         Friend ReadOnly flip_ul As Image = Plain(124, 102)
         Friend ReadOnly flip_ur As Image = Plain(124, 102)
 
-        Private Function Plain(ByVal width As Integer, ByVal height As Integer) As Image
+        Private Function Plain(ByVal width As Integer, ByVal height As Integer, Optional ByVal fill As Color = Nothing) As Image
             Dim bmp As New Bitmap(width, height)
             Using g As Graphics = Graphics.FromImage(bmp)
-                g.Clear(Color.Gainsboro)
+                g.Clear(If(fill.IsEmpty, Color.Gainsboro, fill))
                 g.DrawRectangle(Pens.DimGray, 0, 0, width - 1, height - 1)
             End Using
             Return bmp

@@ -249,6 +249,7 @@ Partial Friend Class MainForm
         dgvWizards.BringToFront()
         pnlWizards.ResumeLayout()
 
+        dgvWizards.CurrentCell = Nothing
         dgvWizards.Rows.Clear()
         For Each row As String() In TextTables.WizardRows
             If row(0) = TextTables.Bands(index - 1) Then
@@ -262,10 +263,7 @@ Partial Friend Class MainForm
     'Select the row of the wizard last opened (its row name)
     Private Sub SelectActiveWizard(ByVal category As String)
         For Each r As DataGridViewRow In dgvWizards.Rows
-            If CStr(r.Cells(0).Value) = category Then
-                dgvWizards.CurrentCell = r.Cells(0)
-                r.Selected = True
-            End If
+            If CStr(r.Cells(0).Value) = category Then r.Selected = True
         Next
     End Sub
 

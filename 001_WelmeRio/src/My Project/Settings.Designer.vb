@@ -78,7 +78,7 @@ Namespace My
             End Set
         End Property
 
-        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("600")>
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("760")>
         Public Property wizHeight() As Integer
             Get
                 Return CType(Me("wizHeight"), Integer)
