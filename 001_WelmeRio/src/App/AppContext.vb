@@ -7,24 +7,24 @@ Namespace Global.App
     ''' lvl and Computer are My.Computer (Screen, FileSystem).
     ''' </summary>
     Friend Module AppContext
-        Friend ReadOnly Property MainForms As My.MyProject.MyForms
+        Friend ReadOnly Property MainForms As Global.WelmeRio.My.MyProject.MyForms
             Get
-                Return My.Forms
+                Return Global.WelmeRio.My.Forms
             End Get
         End Property
-        Friend ReadOnly Property Workspace As My.MyApplication
+        Friend ReadOnly Property Workspace As Global.WelmeRio.My.MyApplication
             Get
-                Return My.Application
+                Return Global.WelmeRio.My.Application
             End Get
         End Property
-        Friend ReadOnly Property lvl As My.MyComputer
+        Friend ReadOnly Property lvl As Global.WelmeRio.My.MyComputer
             Get
-                Return My.Computer
+                Return Global.WelmeRio.My.Computer
             End Get
         End Property
-        Friend ReadOnly Property Computer As My.MyComputer
+        Friend ReadOnly Property Computer As Global.WelmeRio.My.MyComputer
             Get
-                Return My.Computer
+                Return Global.WelmeRio.My.Computer
             End Get
         End Property
     End Module

@@ -9,9 +9,9 @@ Namespace Global.App
     Friend Module AppGlobals
         Friend Const LayerSign As String = "\"
 
-        Friend ReadOnly Property Settings As My.MySettings
+        Friend ReadOnly Property Settings As Global.WelmeRio.My.MySettings
             Get
-                Return My.Settings
+                Return Global.WelmeRio.My.Settings
             End Get
         End Property
     End Module
