@@ -662,7 +662,7 @@ Partial Public Class CYVOVOOutRun
         ByVal bOriginFromReferenceDataset As Boolean,
         Optional ByVal sReferenceDatasetName As String = "", Optional ByVal dLowerLeftX As Double = 0, Optional ByVal dLowerLeftY As Double = 0) As Integer
 
-        Dim ProcName As String = gsProjectName & ".CYVOVOOutRun.VectorGridExtent"
+        Dim ProcName As String = gsProjectName & ".CYVOVOOutRun.VectorGridOrigin"
         Dim ProcNameEngl As String = gcProjNameEngl & ".CYVOVOOutRun.VectorGridExtent"
         Dim sErrorString As String = ""
 
