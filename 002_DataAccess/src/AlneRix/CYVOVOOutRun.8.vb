@@ -1079,6 +1079,39 @@ Partial Public Class CYVOVOOutRun
 
     '***************************************************************************************************************************************************
 
+    'Error text for the result of an entry point
+    Public Shared Function GetLastError(ByVal sResult As String) As String
+        ' The wizards show this after a run that did not return 0. Every entry point logs its failure
+        ' text (the failure entry and the licence status, or the exception and GDAL's message) and
+        ' then closes with the empty error-message line, so the last other line of the log is the
+        ' reason. A result of 0 has no error text; an empty log gives the generic failure text.
+        Try
+            Dim sLog As String = String.Empty
+            Dim sLines() As String
+            If (Trim(sResult) = "0") Then
+                GetLastError = String.Empty
+                Exit Function
+            End If
+            If (ralleTra.ETLogs.ETO_ReadLog(sLog) = True) Then
+                sLines = Split(sLog, vbCrLf)
+                For i As Integer = sLines.Length - 1 To 0 Step -1
+                    ' Skip blank lines and the closing line written with an empty sub name.
+                    If (Trim(sLines(i)).Length > 0 And Trim(sLines(i)) <> Trim(StringDecoder.GetString(55933))) Then
+                        GetLastError = Trim(sLines(i))
+                        Exit Function
+                    End If
+                Next
+            End If
+            GetLastError = StringDecoder.GetString(36796)
+            Exit Function
+        Catch ex As System.Exception
+            GetLastError = ex.Message & NativeMethods.GetLastErrorMessage()
+            Exit Function
+        Finally
+            'Nothing
+        End Try
+    End Function
+
     'Import Features from Google
     Public Function ImportFromGoogle(ByVal sInFile As String,
                                      ByVal sOutWorkspaceName As String) As Integer
