@@ -90,6 +90,8 @@ Public Class Jobs15Tests
         Assert.True(FormatConverter.FromGeoJson(h, P("all.shp"), "All"))
         Assert.Equal("MULTIPOINT ((1 2)) 1 | MULTIPOINT ((3 4),(5 6)) 2", Rows("all_point.shp"))
         Assert.Equal("LINESTRING (0 0,1 1) 3", Rows("all_line.shp"))
+        Assert.True(FormatConverter.FromGeoJson(h, P("all.gpkg\mixed"), "All"))
+        Assert.Equal("LINESTRING (0 0,1 1) 3", Rows("all.gpkg\mixed_line"))
     End Sub
 
     <Fact>

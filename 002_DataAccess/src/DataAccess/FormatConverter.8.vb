@@ -84,10 +84,10 @@ Partial Module FormatConverter
 
     ''' <summary>
     ''' Copies the features of the layers into a new output sOutFName (its format by extension, see
-    ''' DatasetHandle.CreateOutput) with the fields of the layers that hold them and the first layer's SRS. Only
-    ''' features of eKind are copied (every kind for wkbUnknown). A shapefile holds one geometry type, so
-    ''' when the layers hold several kinds each goes to its own output, the name with "_point", "_line"
-    ''' or "_polygon" added. Single and multi geometries of a kind share one output of the multi type.
+    ''' DatasetHandle.CreateOutput) with the fields of the layers that hold them and the first layer's
+    ''' SRS. Only features of eKind are copied (every kind for wkbUnknown). A shapefile holds one
+    ''' geometry type, so when the layers hold several kinds each goes to its own output, the name (or
+    ''' the layer name in a container) with "_point", "_line" or "_polygon" added. Single and multi geometries of a kind share one output of the multi type.
     ''' A table or a layer without features is copied as it is. False when there is nothing of eKind or
     ''' an output cannot be created. The outputs are closed.
     ''' </summary>
@@ -124,7 +124,7 @@ Partial Module FormatConverter
             Dim sOut As String = sOutFName
             If kinds.Count > 1 Then
                 Dim sSuffix As String = If(k = wkbGeometryType.wkbPoint, "_point", If(k = wkbGeometryType.wkbLineString, "_line", "_polygon"))
-                Dim sExt As String = IO.Path.GetExtension(sOutFName)
+                Dim sExt As String = IO.Path.GetExtension(sOutFName.Substring(sOutFName.LastIndexOfAny({"\"c, "/"c}) + 1))
                 sOut = sOutFName.Substring(0, sOutFName.Length - sExt.Length) & sSuffix & sExt
             End If
             Dim h As DatasetHandle = DatasetHandle.CreateOutput(sOut, eType, pLayers(0).GetSpatialRef())
