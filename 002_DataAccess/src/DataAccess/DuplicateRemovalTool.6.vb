@@ -251,20 +251,12 @@ Partial Module DuplicateRemovalTool
                     bAllDone = False
                     Continue For
                 End If
-                Dim h As DatasetHandle = CreateOverlayTarget(sOut, pIn, Nothing, bForceTopology)
+                Dim h As DatasetHandle = OverlayLayer(pIn, pClipDS, sOut, Not bErase, bForceTopology)
                 If h Is Nothing Then
                     bAllDone = False
                     Continue For
                 End If
-                Try
-                    If bErase Then
-                        pIn.ActiveLayer.Erase(pClipDS.ActiveLayer, h.ActiveLayer, OverlayForceOptions(bForceTopology))
-                    Else
-                        pIn.ActiveLayer.Clip(pClipDS.ActiveLayer, h.ActiveLayer, OverlayForceOptions(bForceTopology))
-                    End If
-                Finally
-                    CloseOutput(h)
-                End Try
+                CloseOutput(h)
             Finally
                 pIn.Dataset.Dispose()
             End Try
@@ -442,7 +434,7 @@ Partial Module DuplicateRemovalTool
     ''' Name of the output sName in a workspace: a layer of a .gdb/.gpkg/.sqlite container, else a
     ''' shapefile in the folder. Characters a file name cannot hold become "_".
     ''' </summary>
-    Private Function WorkspaceLayerName(ByVal sWorkspace As String, ByVal sName As String) As String
+    Friend Function WorkspaceLayerName(ByVal sWorkspace As String, ByVal sName As String) As String
         Dim sWs As String = sWorkspace.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar).TrimEnd(IO.Path.DirectorySeparatorChar)
         Dim sSafe As String = sName.Trim()
         For Each c As Char In "\/:*?""<>|"
