@@ -7,5 +7,20 @@ Friend Class AboutBox
 	Inherits System.Windows.Forms.Form
     Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
 
+    'Version and release date of this build; the licence state is the program's own (unregistered)
+    Private Sub AboutBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        labCompany.Text = ProductConstants.ProductName
+        labVersion.Text = "Version " & ProductConstants.ProductVersion
+        labBuilt.Text = "Released " & ProductConstants.ReleaseDate
+        If ProductConstants.IsUnlocked Then
+            labLicensed.Text = "Registered"
+        Else
+            labLicensed.Text = "Unregistered"
+            labRegister.Text = "This copy is not registered."
+            labPurchase.Text = ProductConstants.NotLicensedMessage
+        End If
+        labSupport.Text = "support@vendor.example"
+    End Sub
+
 End Class
 End Namespace

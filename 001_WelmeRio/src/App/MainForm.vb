@@ -307,6 +307,21 @@ Partial Friend Class MainForm
         If dgvWizards.SelectedRows.Count > 0 Then RunWizard(CType(dgvWizards.SelectedRows(0).Tag, String()))
     End Sub
 
+    Private Sub btnAbout_Click(sender As Object, e As EventArgs) Handles btnAbout.Click
+        Using frm As New AboutBox()
+            frm.ShowDialog(Me)
+        End Using
+    End Sub
+
+    'the engine's settings and log screens, the same ones its ShowSettings and ShowLog open
+    Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
+        Call New AlneRix.CYVOVOOutRun(False).ShowSettings()
+    End Sub
+
+    Private Sub btnLog_Click(sender As Object, e As EventArgs) Handles btnLog.Click
+        Call New AlneRix.CYVOVOOutRun(False).ShowLog()
+    End Sub
+
     'Show or hide the help pane; hidden, the window keeps the 215-wide wizard column
     Private Sub btnExpand_Click(sender As Object, e As EventArgs) Handles btnExpand.Click
         showHelp = Not showHelp

@@ -6,6 +6,8 @@ Partial Class LogForm
 
     Private Sub LogForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ShowLogText()
+        ' The buttons take the focus, so the log is not shown all selected.
+        Me.ActiveControl = cmdClose
     End Sub
 
     Private Sub cmdClear_Click(sender As Object, e As EventArgs) Handles cmdClear.Click

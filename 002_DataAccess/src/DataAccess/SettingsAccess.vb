@@ -20,6 +20,7 @@ Friend Class EngineSettings
     Friend useProgress As Boolean = False
     Friend useMemory As Boolean = False
     Friend runInDebug As Boolean = False
+    Friend closeMain As Boolean = False
 
     Friend Shared Function Load() As EngineSettings
         Dim s As New EngineSettings()
@@ -28,6 +29,7 @@ Friend Class EngineSettings
         Boolean.TryParse(ralleTra.ETLogs.ET_ReadSetting("UseProgress"), s.useProgress)
         Boolean.TryParse(ralleTra.ETLogs.ET_ReadSetting("UseMemory"), s.useMemory)
         Boolean.TryParse(ralleTra.ETLogs.ET_ReadSetting("RunInDebug"), s.runInDebug)
+        Boolean.TryParse(ralleTra.ETLogs.ET_ReadSetting("CloseMain"), s.closeMain)
         Return s
     End Function
 
@@ -38,7 +40,8 @@ Friend Class EngineSettings
         Dim ok As Boolean = ralleTra.ETLogs.ET_WriteSetting("CurvesDensificationTolerance", curvesDensificationTolerance.ToString(Globalization.CultureInfo.InvariantCulture)) _
             And ralleTra.ETLogs.ET_WriteSetting("UseProgress", useProgress.ToString()) _
             And ralleTra.ETLogs.ET_WriteSetting("UseMemory", useMemory.ToString()) _
-            And ralleTra.ETLogs.ET_WriteSetting("RunInDebug", runInDebug.ToString())
+            And ralleTra.ETLogs.ET_WriteSetting("RunInDebug", runInDebug.ToString()) _
+            And ralleTra.ETLogs.ET_WriteSetting("CloseMain", closeMain.ToString())
         If Not ok Then Throw New IO.IOException("The settings could not be saved.")
     End Sub
 End Class

@@ -37,6 +37,8 @@ Partial Class ShapeOptionsForm
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents cmdValidate As System.Windows.Forms.Button
+    Friend WithEvents chkDebugMode As System.Windows.Forms.CheckBox
 
     'NOTE: The following procedure is required by the Windows Form Designer
     <System.Diagnostics.DebuggerStepThrough()> _
@@ -52,6 +54,8 @@ Partial Class ShapeOptionsForm
         Me.Label2 = New System.Windows.Forms.Label()
         Me.TextBox2 = New System.Windows.Forms.TextBox()
         Me.Button1 = New System.Windows.Forms.Button()
+        Me.cmdValidate = New System.Windows.Forms.Button()
+        Me.chkDebugMode = New System.Windows.Forms.CheckBox()
         Me.chkProgress = New System.Windows.Forms.CheckBox()
         Me.chkUseMemory = New System.Windows.Forms.CheckBox()
         Me.chkCloseMain = New System.Windows.Forms.CheckBox()
@@ -67,6 +71,7 @@ Partial Class ShapeOptionsForm
         Me.Frame1.Controls.Add(Me.cmdResultShape)
         Me.Frame1.Controls.Add(Me.Label1)
         Me.Frame1.Controls.Add(Me.TextBox1)
+        Me.Frame1.Controls.Add(Me.cmdValidate)
         Me.Frame1.Controls.Add(Me.Label2)
         Me.Frame1.Controls.Add(Me.TextBox2)
         Me.Frame1.Controls.Add(Me.Button1)
@@ -86,9 +91,9 @@ Partial Class ShapeOptionsForm
         '
         'txtResult
         '
-        Me.txtResult.Location = New System.Drawing.Point(130, 19)
+        Me.txtResult.Location = New System.Drawing.Point(150, 19)
         Me.txtResult.Name = "txtResult"
-        Me.txtResult.Size = New System.Drawing.Size(222, 20)
+        Me.txtResult.Size = New System.Drawing.Size(202, 20)
         Me.txtResult.TabIndex = 0
         '
         'cmdResultShape
@@ -109,34 +114,43 @@ Partial Class ShapeOptionsForm
         '
         'TextBox1
         '
-        Me.TextBox1.Location = New System.Drawing.Point(130, 51)
+        Me.TextBox1.Location = New System.Drawing.Point(150, 51)
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.Size = New System.Drawing.Size(80, 20)
         Me.TextBox1.TabIndex = 2
+        '
+        'cmdValidate
+        '
+        Me.cmdValidate.Location = New System.Drawing.Point(236, 49)
+        Me.cmdValidate.Name = "cmdValidate"
+        Me.cmdValidate.Size = New System.Drawing.Size(75, 23)
+        Me.cmdValidate.TabIndex = 3
+        Me.cmdValidate.Text = "Validate"
+        Me.ToolTip.SetToolTip(Me.cmdValidate, "The tolerance is a number from 1 to 10")
         '
         'Label2
         '
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(10, 86)
         Me.Label2.Name = "Label2"
-        Me.Label2.Text = "Log file"
+        Me.Label2.Text = "Program folder"
         '
         'TextBox2
         '
-        Me.TextBox2.Location = New System.Drawing.Point(130, 83)
+        Me.TextBox2.Location = New System.Drawing.Point(150, 83)
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.ReadOnly = True
-        Me.TextBox2.Size = New System.Drawing.Size(222, 20)
+        Me.TextBox2.Size = New System.Drawing.Size(162, 20)
         Me.TextBox2.TabIndex = 3
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(358, 81)
+        Me.Button1.Location = New System.Drawing.Point(318, 81)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(32, 23)
+        Me.Button1.Size = New System.Drawing.Size(72, 23)
         Me.Button1.TabIndex = 4
-        Me.Button1.Text = "..."
-        Me.ToolTip.SetToolTip(Me.Button1, "Show the log")
+        Me.Button1.Text = "Check..."
+        Me.ToolTip.SetToolTip(Me.Button1, "Check the environment and the install path the add-ins read")
         '
         'chkProgress
         '
@@ -162,32 +176,41 @@ Partial Class ShapeOptionsForm
         Me.chkCloseMain.TabIndex = 3
         Me.chkCloseMain.Text = "Close the main window after a run"
         '
+        'chkDebugMode
+        '
+        Me.chkDebugMode.AutoSize = True
+        Me.chkDebugMode.Location = New System.Drawing.Point(22, 214)
+        Me.chkDebugMode.Name = "chkDebugMode"
+        Me.chkDebugMode.TabIndex = 4
+        Me.chkDebugMode.Text = "Run in debug mode"
+        '
         'cmdOK
         '
-        Me.cmdOK.Location = New System.Drawing.Point(256, 222)
+        Me.cmdOK.Location = New System.Drawing.Point(256, 246)
         Me.cmdOK.Name = "cmdOK"
         Me.cmdOK.Size = New System.Drawing.Size(75, 24)
-        Me.cmdOK.TabIndex = 4
+        Me.cmdOK.TabIndex = 5
         Me.cmdOK.Text = "OK"
         '
         'cmdCancel
         '
         Me.cmdCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.cmdCancel.Location = New System.Drawing.Point(337, 222)
+        Me.cmdCancel.Location = New System.Drawing.Point(337, 246)
         Me.cmdCancel.Name = "cmdCancel"
         Me.cmdCancel.Size = New System.Drawing.Size(75, 24)
-        Me.cmdCancel.TabIndex = 5
+        Me.cmdCancel.TabIndex = 6
         Me.cmdCancel.Text = "Cancel"
         '
         'ShapeOptionsForm
         '
         Me.AcceptButton = Me.cmdOK
         Me.CancelButton = Me.cmdCancel
-        Me.ClientSize = New System.Drawing.Size(424, 258)
+        Me.ClientSize = New System.Drawing.Size(424, 282)
         Me.Controls.Add(Me.Frame1)
         Me.Controls.Add(Me.chkProgress)
         Me.Controls.Add(Me.chkUseMemory)
         Me.Controls.Add(Me.chkCloseMain)
+        Me.Controls.Add(Me.chkDebugMode)
         Me.Controls.Add(Me.cmdOK)
         Me.Controls.Add(Me.cmdCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog

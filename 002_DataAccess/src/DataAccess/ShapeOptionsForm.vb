@@ -1,7 +1,10 @@
 Namespace DataAccess
 ''' <summary>
-''' The engine's settings: temp folder, curve densification tolerance, progress dialog and memory
-''' use. OK saves them; Cancel leaves them as they were.
+''' The engine's settings: temp (result) folder, curve densification tolerance, progress dialog, memory
+''' use, closing the main window and debug mode. OK hands them to the engine's own setters
+''' (SetTempFolder, SetCurveDensificationTolerance, UseProgressDialog, UseMemoryForTempData,
+''' runInDebug), which keep them in the settings file; Cancel leaves them as they were. Opened by
+''' CYVOVOOutRun.ShowSettings, which the program's Settings button calls.
 ''' </summary>
 Partial Class ShapeOptionsForm
 
@@ -9,9 +12,12 @@ Partial Class ShapeOptionsForm
         Dim oSettings As EngineSettings = SettingsAccess.Settings
         txtResult.Text = ralleTra.ETLogs.ET_GetTempPath()
         TextBox1.Text = oSettings.curvesDensificationTolerance.ToString(Globalization.CultureInfo.InvariantCulture)
-        TextBox2.Text = IO.Path.Combine(txtResult.Text, "VelriVan.log")
+        TextBox2.Text = Application.StartupPath
         chkProgress.Checked = oSettings.useProgress
         chkUseMemory.Checked = oSettings.useMemory
+        chkCloseMain.Checked = oSettings.closeMain
+        chkDebugMode.Checked = oSettings.runInDebug
+        Button1.Visible = EnvironmentCheckType() IsNot Nothing
     End Sub
 
     Private Sub cmdResultShape_Click(sender As Object, e As EventArgs) Handles cmdResultShape.Click
@@ -21,29 +27,52 @@ Partial Class ShapeOptionsForm
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The program's environment check (App.EnvironmentCheckForm, where the install path the add-ins
+    ''' read is set), when the engine runs inside the program; Nothing under another host.
+    ''' </summary>
+    Private Function EnvironmentCheckType() As Type
+        Dim oProgram As Reflection.Assembly = Reflection.Assembly.GetEntryAssembly()
+        If oProgram Is Nothing Then Return Nothing
+        Return oProgram.GetType("App.EnvironmentCheckForm")
+    End Function
+
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Using frm As New LogForm()
+        Using frm As Form = CType(Activator.CreateInstance(EnvironmentCheckType()), Form)
             frm.ShowDialog(Me)
         End Using
     End Sub
 
-    Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        Dim oSettings As EngineSettings = SettingsAccess.Settings
+    ''' <summary>
+    ''' True when the tolerance box holds a number from 1 to 10 (the range the engine keeps);
+    ''' otherwise says so.
+    ''' </summary>
+    Private Function ValidTolerance(ByRef dTol As Double) As Boolean
+        If Double.TryParse(TextBox1.Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, dTol) _
+            AndAlso dTol >= 1 AndAlso dTol <= 10 Then Return True
+        MsgBox("The curve densification tolerance must be a number from 1 to 10.")
+        TextBox1.Focus()
+        Return False
+    End Function
+
+    Private Sub cmdValidate_Click(sender As Object, e As EventArgs) Handles cmdValidate.Click
         Dim dTol As Double
-        If Double.TryParse(TextBox1.Text, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, dTol) Then
-            oSettings.curvesDensificationTolerance = Math.Max(1, Math.Min(10, dTol))
-        End If
-        oSettings.useProgress = chkProgress.Checked
-        oSettings.useMemory = chkUseMemory.Checked
-        Try
-            oSettings.Save()
-            If txtResult.Text <> ralleTra.ETLogs.ET_GetTempPath() AndAlso IO.Directory.Exists(txtResult.Text) Then
-                FolderValidator.ChangeFolder("TempPath", txtResult.Text)
-            End If
-        Catch ex As Exception
-            MsgBox(ex.Message)
+        If ValidTolerance(dTol) Then MsgBox("The curve densification tolerance " & dTol.ToString(Globalization.CultureInfo.InvariantCulture) & " is valid.")
+    End Sub
+
+    Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
+        Dim dTol As Double
+        If Not ValidTolerance(dTol) Then Return
+        ' Each engine setter saves the whole settings object, this choice with it.
+        SettingsAccess.Settings.closeMain = chkCloseMain.Checked
+        Dim oEngine As New AlneRix.CYVOVOOutRun(False)
+        Dim iFailed As Integer = oEngine.SetCurveDensificationTolerance(dTol) + oEngine.UseProgressDialog(chkProgress.Checked) _
+            + oEngine.UseMemoryForTempData(chkUseMemory.Checked) + oEngine.runInDebug(chkDebugMode.Checked)
+        If txtResult.Text <> ralleTra.ETLogs.ET_GetTempPath() Then iFailed += oEngine.SetTempFolder(txtResult.Text)
+        If iFailed > 0 Then
+            MsgBox("The settings could not be saved.")
             Return
-        End Try
+        End If
         DialogResult = DialogResult.OK
         Me.Close()
     End Sub
