@@ -1,5 +1,6 @@
-// Stand-in for GDAL's C# (SWIG) binding: the one call GDAL 3.6's C API lacks (Voronoi diagram), made on
-// Debian's GEOS (libgeos_c.so.1, the library GDAL itself uses), geometries passed as WKB.
+// Stand-in for GDAL's C# (SWIG) binding: the calls GDAL 3.6's C API lacks (Voronoi diagram; buffer with
+// end cap and single-side options, OGR_G_BufferEx from GDAL 3.10), made on Debian's GEOS (libgeos_c.so.1,
+// the library GDAL itself uses), geometries passed as WKB.
 using System;
 using System.Runtime.InteropServices;
 
@@ -23,32 +24,66 @@ namespace OSGeo
         [DllImport(Lib, CallingConvention = CC)] static extern void GEOSGeom_destroy_r(IntPtr c, IntPtr g);
         [DllImport(Lib, CallingConvention = CC)] static extern void GEOSFree_r(IntPtr c, IntPtr p);
 
+        [DllImport(Lib, CallingConvention = CC)] static extern IntPtr GEOSBufferParams_create_r(IntPtr c);
+        [DllImport(Lib, CallingConvention = CC)] static extern void GEOSBufferParams_destroy_r(IntPtr c, IntPtr p);
+        [DllImport(Lib, CallingConvention = CC)] static extern int GEOSBufferParams_setEndCapStyle_r(IntPtr c, IntPtr p, int style);
+        [DllImport(Lib, CallingConvention = CC)] static extern int GEOSBufferParams_setQuadrantSegments_r(IntPtr c, IntPtr p, int quadSegs);
+        [DllImport(Lib, CallingConvention = CC)] static extern int GEOSBufferParams_setSingleSided_r(IntPtr c, IntPtr p, int singleSided);
+        [DllImport(Lib, CallingConvention = CC)] static extern IntPtr GEOSBufferWithParams_r(IntPtr c, IntPtr g, IntPtr p, double width);
+
         /// <summary>GEOSVoronoiDiagram on WKB input; returns the diagram as WKB.</summary>
         internal static byte[] Voronoi(byte[] sites, byte[] envelope, double tolerance, int onlyEdges)
+        {
+            return Apply(sites, "GEOSVoronoiDiagram", (reader, g) =>
+            {
+                IntPtr env = envelope == null ? IntPtr.Zero : GEOSWKBReader_read_r(ctx, reader, envelope, (UIntPtr)envelope.Length);
+                try { return GEOSVoronoiDiagram_r(ctx, g, env, tolerance, onlyEdges); }
+                finally { if (env != IntPtr.Zero) GEOSGeom_destroy_r(ctx, env); }
+            });
+        }
+
+        /// <summary>GEOSBufferWithParams on WKB input (endCap 1 round, 2 flat, 3 square; single-sided: a
+        /// positive width on the left, a negative one on the right); returns the buffer as WKB.</summary>
+        internal static byte[] Buffer(byte[] wkb, double width, int quadSegs, int endCap, bool singleSided)
+        {
+            return Apply(wkb, "GEOSBufferWithParams", (reader, g) =>
+            {
+                IntPtr p = GEOSBufferParams_create_r(ctx);
+                try
+                {
+                    GEOSBufferParams_setEndCapStyle_r(ctx, p, endCap);
+                    GEOSBufferParams_setQuadrantSegments_r(ctx, p, quadSegs);
+                    GEOSBufferParams_setSingleSided_r(ctx, p, singleSided ? 1 : 0);
+                    return GEOSBufferWithParams_r(ctx, g, p, width);
+                }
+                finally { GEOSBufferParams_destroy_r(ctx, p); }
+            });
+        }
+
+        /// <summary>Reads the WKB, runs op (reader, geometry) -> result and writes the result as WKB.</summary>
+        static byte[] Apply(byte[] wkb, string name, Func<IntPtr, IntPtr, IntPtr> op)
         {
             lock (gate)
             {
                 if (ctx == IntPtr.Zero) ctx = GEOS_init_r();
                 IntPtr reader = GEOSWKBReader_create_r(ctx), writer = GEOSWKBWriter_create_r(ctx);
-                IntPtr g = IntPtr.Zero, env = IntPtr.Zero, result = IntPtr.Zero;
+                IntPtr g = IntPtr.Zero, result = IntPtr.Zero;
                 try
                 {
-                    g = GEOSWKBReader_read_r(ctx, reader, sites, (UIntPtr)sites.Length);
-                    if (envelope != null) env = GEOSWKBReader_read_r(ctx, reader, envelope, (UIntPtr)envelope.Length);
+                    g = GEOSWKBReader_read_r(ctx, reader, wkb, (UIntPtr)wkb.Length);
                     if (g == IntPtr.Zero) throw new ApplicationException("GEOS could not read the geometry");
-                    result = GEOSVoronoiDiagram_r(ctx, g, env, tolerance, onlyEdges);
-                    if (result == IntPtr.Zero) throw new ApplicationException("GEOSVoronoiDiagram failed");
+                    result = op(reader, g);
+                    if (result == IntPtr.Zero) throw new ApplicationException(name + " failed");
                     UIntPtr size;
                     IntPtr buf = GEOSWKBWriter_write_r(ctx, writer, result, out size);
-                    var wkb = new byte[(int)size];
-                    Marshal.Copy(buf, wkb, 0, wkb.Length);
+                    var bytes = new byte[(int)size];
+                    Marshal.Copy(buf, bytes, 0, bytes.Length);
                     GEOSFree_r(ctx, buf);
-                    return wkb;
+                    return bytes;
                 }
                 finally
                 {
                     if (result != IntPtr.Zero) GEOSGeom_destroy_r(ctx, result);
-                    if (env != IntPtr.Zero) GEOSGeom_destroy_r(ctx, env);
                     if (g != IntPtr.Zero) GEOSGeom_destroy_r(ctx, g);
                     GEOSWKBReader_destroy_r(ctx, reader);
                     GEOSWKBWriter_destroy_r(ctx, writer);

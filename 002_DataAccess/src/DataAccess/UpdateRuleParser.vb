@@ -48,15 +48,22 @@ Friend Module UpdateRuleParser
     End Function
 
     ''' <summary>
-    ''' Entries "field=rule" (or field:rule, field/rule, field TAB rule) keyed by the fields of ds
-    ''' they name; an entry without a rule maps to "". Entries naming no field of ds are dropped.
+    ''' Entries "field=rule" (or field:rule, field/rule, field TAB rule, or field, entry 7802, rule
+    ''' as the wizards' grids join them) keyed by the fields of ds they name; an entry without a
+    ''' rule maps to "". Entries naming no field of ds are dropped.
     ''' </summary>
     Friend Function ParseUpdateRules(ByVal ds As DatasetHandle, ByVal sList As String, ByVal sSeparator As String) As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        Dim sGridPair As String = StringDecoder.Decode(7802)
         For Each sEntry As String In SplitList(sList, sSeparator)
-            Dim k As Integer = sEntry.IndexOfAny(PairSeparators)
+            Dim k As Integer = sEntry.IndexOf(sGridPair, StringComparison.Ordinal)
+            Dim iSkip As Integer = sGridPair.Length
+            If k < 0 Then
+                k = sEntry.IndexOfAny(PairSeparators)
+                iSkip = 1
+            End If
             Dim sField As String = FindField(ds, If(k < 0, sEntry, sEntry.Substring(0, k)).Trim())
-            If sField IsNot Nothing Then result(sField) = If(k < 0, String.Empty, sEntry.Substring(k + 1).Trim())
+            If sField IsNot Nothing Then result(sField) = If(k < 0, String.Empty, sEntry.Substring(k + iSkip).Trim())
         Next
         Return result
     End Function

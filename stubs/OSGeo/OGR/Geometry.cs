@@ -1,5 +1,6 @@
 // Stand-in for GDAL's C# (SWIG) binding, OSGeo.OGR.Geometry: P/Invoke over Debian's libgdal (libgdal.so.32);
-// VoronoiDiagram goes to GEOS (libgeos_c.so.1), which GDAL 3.6's C API does not expose for it.
+// VoronoiDiagram and Buffer with options (OGR_G_BufferEx, GDAL 3.10) go to GEOS (libgeos_c.so.1), which
+// GDAL 3.6's C API does not expose for them.
 // Lifetimes as in SWIG: a geometry made here (New, CreateFrom*, results of operations, Clone) is owned and
 // destroyed on Dispose; one got with GetGeometryRef belongs to its feature/geometry; the *Directly calls hand
 // the argument over to the receiver.
@@ -355,6 +356,27 @@ namespace OSGeo.OGR
         public Geometry VoronoiDiagram(double tolerance = 0.0, int onlyEdges = 0, Geometry envelope = null)
         {
             Geometry g = CreateFromWkb(Geos.Voronoi(ToWkb(), envelope == null ? null : envelope.ToWkb(), tolerance, onlyEdges));
+            IntPtr srs = OGR_G_GetSpatialReference(h);
+            if (g != null && srs != IntPtr.Zero) OGR_G_AssignSpatialReference(g.h, srs);
+            return g;
+        }
+
+        /// <summary>Buffer with options as GDAL 3.10's OGR_G_BufferEx takes them, through GEOS:
+        /// ENDCAP_STYLE=ROUND|FLAT|SQUARE, QUADRANT_SEGMENTS=n, SINGLE_SIDED=YES|NO (a positive distance
+        /// buffers the left side, a negative one the right). Keeps this geometry's spatial reference.</summary>
+        public Geometry Buffer(double distance, string[] options)
+        {
+            var o = new System.Collections.Generic.Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+            foreach (string kv in options ?? new string[0])
+            {
+                int i = kv.IndexOf('=');
+                if (i > 0) o[kv.Substring(0, i).Trim()] = kv.Substring(i + 1).Trim();
+            }
+            string v;
+            int cap = !o.TryGetValue("ENDCAP_STYLE", out v) ? 1 : v.Equals("FLAT", StringComparison.OrdinalIgnoreCase) ? 2 : v.Equals("SQUARE", StringComparison.OrdinalIgnoreCase) ? 3 : 1;
+            int quad = o.TryGetValue("QUADRANT_SEGMENTS", out v) ? int.Parse(v) : 8;
+            bool single = o.TryGetValue("SINGLE_SIDED", out v) && (v.Equals("YES", StringComparison.OrdinalIgnoreCase) || v.Equals("TRUE", StringComparison.OrdinalIgnoreCase) || v == "1");
+            Geometry g = CreateFromWkb(Geos.Buffer(ToWkb(), distance, quad, cap, single));
             IntPtr srs = OGR_G_GetSpatialReference(h);
             if (g != null && srs != IntPtr.Zero) OGR_G_AssignSpatialReference(g.h, srs);
             return g;
