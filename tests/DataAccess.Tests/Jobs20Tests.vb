@@ -124,7 +124,7 @@ Public Class Jobs20Tests
         Dim sStats As String = "V" & s7802 & StringDecoder.Decode(52241) & s5274 & "D" & s7802 & StringDecoder.Decode(52234) & s5274
         Dim rows = Run(DistanceSelectors.BufferPolylines(h, Out("bd1.shp"), "", True, 5, "D", True, "K" & s5274, sStats, True))
         ' D=0 buffers nothing, so only group x remains: one multipart feature of both buffers.
-        Assert.Equal({"x 3 2"}, rows.Select(Function(r) r("K") & " " & Num(r("V")) & " " & r("D")))
+        Assert.Equal({"x 3 2"}, rows.Select(Function(r) r("K") & " " & Num(r("MEAN_V")) & " " & r("COUNT_D")))
         Assert.StartsWith("MULTIPOLYGON", rows(0)(""))
         Assert.Equal(40.0, Area(rows(0)))
         Assert.Equal(2, Run(DistanceSelectors.BufferPolylines(h, Out("bd2.shp"), "", True, 5, "D", True, "K" & s5274, sStats, False)).Count)

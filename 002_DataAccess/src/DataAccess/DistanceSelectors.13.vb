@@ -179,9 +179,11 @@ Partial Module DistanceSelectors
     ''' Merges lines that meet end to end at a pseudo node (where exactly two line ends meet) when
     ''' the dissolve fields have equal values (with no dissolve field, at every pseudo node). A
     ''' merged line runs the way the line read first among its lines runs, and starts from the
-    ''' values of its first line; each field with an update rule gets the rule's value over the
-    ''' merged lines (PolylineNodeTools.SetMergedValue). Multipart lines and lines closing on
-    ''' themselves are written as they are.
+    ''' values of its first line; each field with an update rule (the wizard's rule, then
+    ''' optionally 7802 and a second field, not needed here) gets that statistic of the merged
+    ''' lines' values as the buffer tools read it (StateCopyModule.BufferStatisticName: mean, sum,
+    ''' count, first, last); any other rule keeps the first line's value. Multipart lines and lines
+    ''' closing on themselves are written as they are.
     ''' </summary>
     Public Function CleanPseudoNodes(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                      ByVal lstDissolveFields As List(Of String),
@@ -272,9 +274,12 @@ Partial Module DistanceSelectors
                     o.SetGeometryDirectly(PolylineNodeTools.LineOf(oCoords, oParts(k).Is3D))
                     DatasetHandle.CopyAttributes(oMerged(0), o)
                     For Each oRule As KeyValuePair(Of String, String) In dictUpdateRules
+                        Dim sRule As String = StateCopyModule.BufferStatisticName(PolylineNodeTools.RuleName(oRule.Value))
+                        Dim iSource As Integer = oMerged(0).GetFieldIndex(oRule.Key)
                         Dim iTarget As Integer = o.GetFieldIndex(oRule.Key)
                         If iTarget < 0 AndAlso oRule.Key.Length > 10 Then iTarget = o.GetFieldIndex(oRule.Key.Substring(0, 10))
-                        If iTarget >= 0 Then PolylineNodeTools.SetMergedValue(oRule.Value, oMerged, oMerged(0).GetFieldIndex(oRule.Key), o, iTarget)
+                        If sRule Is Nothing OrElse iTarget < 0 Then Continue For
+                        StateCopyModule.SetBufferStatistic(o, iTarget, sRule, oMerged.Where(Function(m) m.IsFieldSetAndNotNull(iSource)).ToList(), iSource)
                     Next
                     hOut.ActiveLayer.CreateFeature(o)
                 End Using
@@ -291,9 +296,10 @@ Partial Module DistanceSelectors
     ''' bEndOption is set, else round ends (one side is always flat ended). Without bDissolve each
     ''' buffer keeps its line's fields. With bDissolve the buffers of lines with equal values in
     ''' sDissolveFields (all lines when none is listed) are merged, and hold those fields and the
-    ''' statistics of sStatisticsFields ("field 7802 rule 5274 ...", rules as
-    ''' PolylineNodeTools.SetMergedValue). bCreateMultipart writes a buffer in several parts as one
-    ''' multipart feature, else one feature per part.
+    ''' statistics of sStatisticsFields ("field 7802 rule 5274 ...") as the buffer tool writes
+    ''' them (StateCopyModule.BufferStatisticName: MEAN_field, SUM_, COUNT_, FIRST_, LAST_).
+    ''' bCreateMultipart writes a buffer in several parts as one multipart feature, else one
+    ''' feature per part.
     ''' </summary>
     Public Function BufferPolylines(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                     ByVal sSideOption As String, ByVal bEndOption As Boolean,
@@ -308,22 +314,22 @@ Partial Module DistanceSelectors
         Dim oOptions As String() = If(sSide = StringDecoder.Decode(78739) OrElse sSide = StringDecoder.Decode(78713),
                                       {"SINGLE_SIDED=YES"}, {"ENDCAP_STYLE=" & If(bEndOption, "FLAT", "ROUND")})
         Dim oDissolve As List(Of String) = UpdateRuleParser.ParseFieldList(pInDataset, sDissolveFields, StringDecoder.Decode(5274))
-        Dim oStatistics As New List(Of String())
+        ' Each statistic: its source field, its rule's name and the output field's name.
+        Dim oStatistics As New List(Of Tuple(Of Integer, String, String))
         For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
-            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, 2, StringSplitOptions.None)
+            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
             Dim iField As Integer = oLayer.FindFieldIndex(parts(0).Trim(), 0)
-            If iField >= 0 AndAlso Not oDissolve.Contains(oDefn.GetFieldDefn(iField).GetName()) Then
-                oStatistics.Add({oDefn.GetFieldDefn(iField).GetName(), If(parts.Length > 1, parts(1), "")})
-            End If
+            Dim sRule As String = If(parts.Length > 1, StateCopyModule.BufferStatisticName(parts(1).Trim()), Nothing)
+            If iField >= 0 AndAlso sRule IsNot Nothing Then oStatistics.Add(Tuple.Create(iField, sRule, sRule & "_" & oDefn.GetFieldDefn(iField).GetName()))
         Next
 
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, If(bCreateMultipart, wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbPolygon), oLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         If bDissolve Then
             AttributeTransferTool.AddListedFields(hOut, pInDataset, oDissolve)
-            For Each s As String() In oStatistics
-                Dim eType As FieldType = oDefn.GetFieldDefn(oDefn.GetFieldIndex(s(0))).GetFieldType()
-                hOut.ActiveLayer.CreateField(New FieldDefn(s(0), PolylineNodeTools.MergedFieldType(s(1), eType)), 1)
+            For Each s As Tuple(Of Integer, String, String) In oStatistics
+                Dim eType As FieldType = If(s.Item2 = "COUNT", FieldType.OFTInteger, If(s.Item2 = "MEAN" OrElse s.Item2 = "SUM", FieldType.OFTReal, oDefn.GetFieldDefn(s.Item1).GetFieldType()))
+                hOut.ActiveLayer.CreateField(New FieldDefn(s.Item3, eType), 1)
             Next
         Else
             hOut.CopyFields(pInDataset)
@@ -364,8 +370,8 @@ Partial Module DistanceSelectors
                     PolylineNodeTools.WritePolygons(hOut, u, bCreateMultipart,
                         Sub(o)
                             AttributeTransferTool.CopyListedFields(oGroup(0), o, oDissolve)
-                            For Each s As String() In oStatistics
-                                PolylineNodeTools.SetMergedValue(s(1), oGroup, oGroup(0).GetFieldIndex(s(0)), o, o.GetFieldIndex(s(0)))
+                            For Each s As Tuple(Of Integer, String, String) In oStatistics
+                                StateCopyModule.SetBufferStatistic(o, o.GetFieldIndex(s.Item3), s.Item2, oGroup.Where(Function(m) m.IsFieldSetAndNotNull(s.Item1)).ToList(), s.Item1)
                             Next
                         End Sub)
                 End Using
@@ -472,7 +478,7 @@ Partial Module DistanceSelectors
     ''' <summary>
     ''' What the line-network workers above share, kept in one class so the other parts of this
     ''' partial module can name their own helpers freely: the linear parts of a layer as vertex
-    ''' lists, their nodes, cutting them where they cross, and writing lines and merged values.
+    ''' lists, their nodes, cutting them where they cross, writing lines and polygons.
     ''' </summary>
     Private NotInheritable Class PolylineNodeTools
 
@@ -759,46 +765,11 @@ Partial Module DistanceSelectors
         End Sub
 
         ''' <summary>The rule of a wizard grid entry: the text before 7802 (which may be followed by a second field).</summary>
-        Private Shared Function RuleName(ByVal sRule As String) As String
+        Friend Shared Function RuleName(ByVal sRule As String) As String
             Dim s As String = If(sRule, "")
             Dim k As Integer = s.IndexOf(StringDecoder.Decode(7802), StringComparison.Ordinal)
             Return If(k >= 0, s.Substring(0, k), s).Trim()
         End Function
-
-        ''' <summary>The output field type of a merged value: count integer, sum and mean real, else the field's own.</summary>
-        Friend Shared Function MergedFieldType(ByVal sRule As String, ByVal eSource As FieldType) As FieldType
-            Select Case RuleName(sRule)
-                Case StringDecoder.Decode(52234) : Return FieldType.OFTInteger
-                Case StringDecoder.Decode(52252), StringDecoder.Decode(52241) : Return FieldType.OFTReal
-                Case Else : Return eSource
-            End Select
-        End Function
-
-        ''' <summary>
-        ''' Sets field iTarget of oTarget from field iSource of the features merged into it, by the
-        ''' rule the wizards' grids give (keys as the spatial join reads them): 52234 the count of set
-        ''' values, 52252 their sum, 52241 their mean, 53688 the last one; any other rule (53673,
-        ''' none) the first one.
-        ''' </summary>
-        Friend Shared Sub SetMergedValue(ByVal sRule As String, ByVal oGroup As List(Of Feature), ByVal iSource As Integer,
-                                         ByVal oTarget As Feature, ByVal iTarget As Integer)
-            If iSource < 0 OrElse iTarget < 0 Then Return
-            Dim oSet As List(Of Feature) = oGroup.Where(Function(o) o.IsFieldSetAndNotNull(iSource)).ToList()
-            Dim sName As String = RuleName(sRule)
-            If sName = StringDecoder.Decode(52234) Then
-                oTarget.SetField(iTarget, oSet.Count)
-            ElseIf oSet.Count = 0 Then
-                oTarget.SetFieldNull(iTarget)
-            ElseIf sName = StringDecoder.Decode(52252) Then
-                oTarget.SetField(iTarget, oSet.Sum(Function(o) o.GetFieldAsDouble(iSource)))
-            ElseIf sName = StringDecoder.Decode(52241) Then
-                oTarget.SetField(iTarget, oSet.Average(Function(o) o.GetFieldAsDouble(iSource)))
-            ElseIf sName = StringDecoder.Decode(53688) Then
-                oTarget.SetField(iTarget, oSet(oSet.Count - 1).GetFieldAsString(iSource))
-            Else
-                oTarget.SetField(iTarget, oSet(0).GetFieldAsString(iSource))
-            End If
-        End Sub
 
     End Class
 

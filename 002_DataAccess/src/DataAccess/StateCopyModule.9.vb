@@ -211,7 +211,7 @@ Partial Module StateCopyModule
     ''' Output name prefix of a buffer statistics rule as the buffer wizard passes it; Nothing for an
     ''' unknown rule.
     ''' </summary>
-    Private Function BufferStatisticName(ByVal sRule As String) As String
+    Friend Function BufferStatisticName(ByVal sRule As String) As String
         If sRule = "MEAN" OrElse sRule = StringDecoder.Decode(52241) Then Return "MEAN"
         If sRule = "COUNT" OrElse sRule = StringDecoder.Decode(52234) Then Return "COUNT"
         If sRule = StringDecoder.Decode(52252) Then Return "SUM"
@@ -223,7 +223,7 @@ Partial Module StateCopyModule
     ''' <summary>
     ''' Sets output field iOut from the set values of field iField in the dissolved features.
     ''' </summary>
-    Private Sub SetBufferStatistic(ByVal o As Feature, ByVal iOut As Integer, ByVal sRule As String, ByVal values As List(Of Feature), ByVal iField As Integer)
+    Friend Sub SetBufferStatistic(ByVal o As Feature, ByVal iOut As Integer, ByVal sRule As String, ByVal values As List(Of Feature), ByVal iField As Integer)
         If sRule = "COUNT" Then
             o.SetField(iOut, values.Count)
         ElseIf values.Count = 0 Then
