@@ -22,9 +22,9 @@ Public Class CalibrateRoutesWizard
         ' Both type lists must exist before FillInputLayer and FillRefLayer run, since those read
         ' them.
         m_vt = New List(Of GeoType)
-        m_vt.Add(GeoType.Line)
+        m_vt.Add(GeoType.Polyline)
         m_vtRef = New List(Of GeoType)
-        m_vtRef.Add(GeoType.Route)
+        m_vtRef.Add(GeoType.Point)
         ' Clears the placeholder text set in the designer.
         labMessage.Text = ""
         FillInputLayer()
@@ -88,7 +88,7 @@ Public Class CalibrateRoutesWizard
                 FilenameEx = CurItem.FullFeatureName
                 ' For a geodatabase the database itself is remembered as the next start path.
                 ' Otherwise the folder holding the file is remembered.
-                If CurItem.FileType = GeoFileType.Geodatabase Then
+                If CurItem.FileType = GeoFileType.FileGDB Then
                     AppGlobals.Settings.inputDialogPath = CurItem.FullFileName
                 Else
                     AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(CurItem.FullFileName)
@@ -108,13 +108,13 @@ Public Class CalibrateRoutesWizard
     ''' Only line layers are offered as input.
     ''' </summary>
     Private Function FilterLay(ByVal pGeoFileItem As GeoCore.Tools.FileItem) As Boolean
-        Return pGeoFileItem.GeoItem.GeoType = GeoCore.GeoType.Line
+        Return pGeoFileItem.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
     ''' <summary>
     ''' Only geodatabase or shapefile targets are offered for output.
     ''' </summary>
     Private Function FilterSave(ByVal pGeoFileItem As GeoCore.Tools.FileItem) As Boolean
-        Return pGeoFileItem.GeoItem.FileType = GeoCore.GeoFileType.Geodatabase Or pGeoFileItem.GeoItem.FileType = GeoCore.GeoFileType.Shape
+        Return pGeoFileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or pGeoFileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 #End Region
 
@@ -126,7 +126,7 @@ Public Class CalibrateRoutesWizard
         'layer di input
         Dim layName As String = cmbLay.Text
 
-        'reference layer (routes)
+        'reference layer (calibration points)
         Dim layNameRef As String = cmbRefLay.Text
 
         'Nome out layer
@@ -248,7 +248,7 @@ Public Class CalibrateRoutesWizard
             If CurItem IsNot Nothing Then
                 ' In a geodatabase the output is a feature name inside the database. Otherwise it
                 ' is the file path.
-                If CurItem.FileType = GeoFileType.Geodatabase Then
+                If CurItem.FileType = GeoFileType.FileGDB Then
                     FilenameEx = CurItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = CurItem.FullFileName
                 Else
@@ -300,7 +300,7 @@ Public Class CalibrateRoutesWizard
                 Exit Sub
             Else
                 FilenameEx = CurItem.FullFeatureName
-                If CurItem.FileType = GeoFileType.Geodatabase Then
+                If CurItem.FileType = GeoFileType.FileGDB Then
                     ' Shares inputDialogPath with the input layer picker, so both browse from the
                     ' last place used.
                     AppGlobals.Settings.inputDialogPath = CurItem.FullFileName
@@ -319,11 +319,11 @@ Public Class CalibrateRoutesWizard
         End Try
     End Sub
     ''' <summary>
-    ''' Only route layers are offered as reference.
+    ''' Only point layers (the calibration points) are offered as reference.
     ''' </summary>
     Private Function FilterRefLay(ByVal pGeoFileItem As GeoCore.Tools.FileItem) As Boolean
         Select Case pGeoFileItem.GeoItem.GeoType
-            Case GeoCore.GeoType.Route
+            Case GeoCore.GeoType.Point
                 Return True
             Case Else
                 Return False
@@ -353,7 +353,7 @@ Public Class CalibrateRoutesWizard
             Exit Sub
         End If
         'verifica che sia genenrata
-        If Not LayerService.CheckValidLayer(layName) Then
+        If Not PathValidator.IsValidPath(layName) Then
             Dim messageBoxVB As MsgBoxResult = MsgBox(StringTable.Lookup(71182))
             ' Clearing the text raises cmbLay.TextChanged, which empties the route ID list and
             ' reruns SetParam. That nested run stops at the empty-name check and shows its
@@ -385,7 +385,7 @@ Public Class CalibrateRoutesWizard
 
         ' The tolerance is read in the input layer's units. The label is only refreshed once the
         ' earlier checks pass.
-        lblUnits.Text = LayerService.GetLayerUnits(layName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layName)
         If IsNumeric(Trim(txtTolerance.Text)) Then
             Dim tolerance As Double = Convert.ToDouble(Trim(txtTolerance.Text))
             ' Zero and negative tolerances are rejected, the same as non-numeric text.
@@ -433,7 +433,7 @@ Public Class CalibrateRoutesWizard
         ' When the reference layer fails this check, op0 is forced and op1 is locked. If op0 was
         ' not already checked, setting it raises op0.CheckedChanged and reruns SetParam. That
         ' nested run finds op0 already checked, so it does not loop.
-        If Not LayerService.CheckValidLayer(LayNameRef) Then
+        If Not PathValidator.IsValidPath(LayNameRef) Then
             op0.Checked = True
             op1.Enabled = False
         Else
@@ -501,7 +501,7 @@ Public Class CalibrateRoutesWizard
         If lay.Length = 0 Then
             Exit Sub
         End If
-        Dim colList As List(Of String) = FieldService.GetListFieldsNameFromLayer(lay, StringTable.Lookup(8196), False)
+        Dim colList As List(Of String) = FieldService.GetFieldNamesList(lay, StringTable.Lookup(8196), False)
         If colList Is Nothing Then
             Exit Sub
         End If
@@ -513,7 +513,7 @@ Public Class CalibrateRoutesWizard
     End Sub
     Private Sub cmbOIDOUTIndexChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.SelectedIndexChanged
     End Sub
-    Private Sub cmbOIDOutTextChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.TextChanged
+    Private Sub cmbOIDOutTextChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.TextChanged, cmbRouteIdField.SelectedIndexChanged
         SetParam()
     End Sub
 #End Region
@@ -531,7 +531,7 @@ Public Class CalibrateRoutesWizard
             Exit Sub
         End If
 
-        Dim colList As List(Of String) = FieldService.GetListFieldsNameFromLayer(layRef, StringTable.Lookup(8196), False)
+        Dim colList As List(Of String) = FieldService.GetFieldNamesList(layRef, StringTable.Lookup(8196), False)
         If colList Is Nothing Then
             Exit Sub
         End If
@@ -539,7 +539,7 @@ Public Class CalibrateRoutesWizard
             Dim idx As Integer = cmbPointLinkField.Items.Add(FieldName)
         Next
         ' The M list uses a different field filter from the link and route ID lists.
-        colList = FieldService.GetListFieldsNameFromLayer(layRef, StringTable.Lookup(8183), False)
+        colList = FieldService.GetFieldNamesList(layRef, StringTable.Lookup(8183), False)
         If colList Is Nothing Then
             Exit Sub
         End If
@@ -550,7 +550,7 @@ Public Class CalibrateRoutesWizard
     End Sub
     Private Sub cmbPointLinkFieldSelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbPointLinkField.SelectedIndexChanged
     End Sub
-    Private Sub cmbPointLinkFieldTextChanged(sender As Object, e As EventArgs) Handles cmbPointLinkField.TextChanged
+    Private Sub cmbPointLinkFieldTextChanged(sender As Object, e As EventArgs) Handles cmbPointLinkField.TextChanged, cmbPointLinkField.SelectedIndexChanged
         SetParam()
     End Sub
 #End Region

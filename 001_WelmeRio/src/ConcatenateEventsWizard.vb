@@ -50,7 +50,7 @@ Public Class ConcatenateEventsWizard
     ''' Used as the save dialog filter. It accepts only file geodatabase, Access and Oracle tables.
     ''' </summary>
     Private Function IsTable(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB_Table Or item.GeoItem.FileType = GeoCore.GeoFileType.Access_Table Or item.GeoItem.FileType = GeoCore.GeoFileType.Oracle_Table
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
   
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -77,7 +77,7 @@ Public Class ConcatenateEventsWizard
                 ' The file geodatabase uses the feature name as the result. Other formats use the
                 ' full file name.
                 Select Case fileItem.FileType
-                    Case GeoCore.GeoFileType.FileGDB_Table
+                    Case GeoCore.GeoFileType.FileGDB
                         ResultTableName = fileItem.FullFeatureName
                         AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                     Case Else
@@ -211,7 +211,7 @@ Public Class ConcatenateEventsWizard
             Exit Sub
         Else
             ' TableName is always set here, because the empty-table branch above exits first.
-            If FieldService.FieldExists(TableName, Trim(cmbEventField.Text)) = False Then
+            If FieldService.CheckFieldExistence(TableName, Trim(cmbEventField.Text)) = False Then
                 labMessage.Text = StringTable.Lookup(70373)
                 cmdFinish.Enabled = False
                 Exit Sub
@@ -223,7 +223,7 @@ Public Class ConcatenateEventsWizard
             cmdFinish.Enabled = False
             Exit Sub
         Else
-            If FieldService.FieldExists(TableName, Trim(cmbDissolveField.Text)) = False Then
+            If FieldService.CheckFieldExistence(TableName, Trim(cmbDissolveField.Text)) = False Then
                 labMessage.Text = StringTable.Lookup(70483)
                 cmdFinish.Enabled = False
                 Exit Sub
@@ -262,7 +262,7 @@ Public Class ConcatenateEventsWizard
             TableName = fileItem.FullFeatureName
             ' For a file geodatabase table, the remembered folder is the geodatabase path itself.
             ' For other formats it is the parent folder.
-            If fileItem.FileType = GeoCore.GeoFileType.FileGDB_Table Then
+            If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fileItem.FullFileName)
@@ -328,7 +328,7 @@ Public Class ConcatenateEventsWizard
 
         ' The route ID and dissolve lists share one field lookup. The measure lists use a second
         ' lookup with a different key.
-        Dim FieldList As List(Of String) = FieldService.GetFieldNames(TableName, StringTable.Lookup(8196), False)
+        Dim FieldList As List(Of String) = FieldService.GetFieldNamesList(TableName, StringTable.Lookup(8196), False)
         If FieldList Is Nothing Then Exit Sub
 
 
@@ -340,7 +340,7 @@ Public Class ConcatenateEventsWizard
 
 
 
-        FieldList = FieldService.GetFieldNames(TableName, StringTable.Lookup(8183), False)
+        FieldList = FieldService.GetFieldNamesList(TableName, StringTable.Lookup(8183), False)
         ' If only this lookup returns Nothing, the measure lists stay empty while the ID and
         ' dissolve lists are filled.
         If FieldList Is Nothing Then Exit Sub

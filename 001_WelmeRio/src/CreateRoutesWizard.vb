@@ -15,7 +15,7 @@ Public Class CreateRoutesWizard
         helpBrowser.Navigate(URLAddress)
         ' LoadLayers receives this list, so only linear layers are offered.
         Me.gt = New List(Of GeoCore.GeoType)
-        gt.Add(GeoCore.GeoType.linear)
+        gt.Add(GeoCore.GeoType.Polyline)
         labMessage.Text = ""
         ' This must follow InitializeComponent, because it fills cmbLay.
         getAvailableLayers()
@@ -45,7 +45,7 @@ Public Class CreateRoutesWizard
 
             ' An OE item is itself the container, so the next dialog reopens on the file; other
             ' types reopen on their folder.
-            If gi.FileType = GeoFileType.OE Then
+            If gi.FileType = GeoFileType.FileGDB Then
 
                 AppGlobals.Settings.inputDialogPath = gi.FullFileName
 
@@ -70,14 +70,14 @@ Public Class CreateRoutesWizard
     Private Function geoLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
 
         ' The input dialog lists only items with linear geometry.
-        Return fsd.GeoItem.GeoType = GeoCore.GeoType.linear
+        Return fsd.GeoItem.GeoType = GeoCore.GeoType.Polyline
 
     End Function
 
     Private Function treeLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
 
         ' The output dialog lists only OE and Database items.
-        Return fsd.GeoItem.FileType = GeoFileType.OE Or fsd.GeoItem.FileType = GeoFileType.Database
+        Return fsd.GeoItem.FileType = GeoFileType.FileGDB Or fsd.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -104,12 +104,12 @@ Public Class CreateRoutesWizard
 
             If Not gi Is Nothing Then
 
-                If gi.FileType = GeoFileType.OE Then
+                If gi.FileType = GeoFileType.FileGDB Then
 
                     ' For OE files the layer lives inside the file, so the name is the file path,
-                    ' a "|" separator and the layer name. The saved dialog path then keeps the
+                    ' the container/layer separator and the layer name. The saved dialog path then keeps the
                     ' whole file rather than its folder.
-                    layerName = gi.FullFileName & Chr(124) & gi.LayerName
+                    layerName = gi.FullFileName & AppGlobals.LayerSign & gi.LayerName
                     AppGlobals.Settings.outputDialogPath = gi.FullFileName
                 Else
                     layerName = gi.FullFileName
@@ -385,7 +385,7 @@ Public Class CreateRoutesWizard
         cmbM.Text = ""
 
         ' The M combos and the ID combo are filled from two separate lookups of the same layer.
-        Dim entCols As List(Of String) = FieldService.GetFieldNames(fn, StringTable.Lookup(8183), False)
+        Dim entCols As List(Of String) = FieldService.GetFieldNamesList(fn, StringTable.Lookup(8183), False)
 
         ' If this returns Nothing, the ID list stays empty and checkRequired keeps Finish
         ' disabled.
@@ -397,7 +397,7 @@ Public Class CreateRoutesWizard
             cmbM.Items.Add(fname)
         Next
 
-        entCols = FieldService.GetFieldNames(fn, StringTable.Lookup(8196), False)
+        entCols = FieldService.GetFieldNamesList(fn, StringTable.Lookup(8196), False)
 
         If entCols Is Nothing Then Exit Sub
 
@@ -483,7 +483,7 @@ Public Class CreateRoutesWizard
 
     End Sub
 
-    Private Sub cmbIdField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbIdField.TextChanged
+    Private Sub cmbIdField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbIdField.TextChanged, cmbIdField.SelectedIndexChanged
 
         checkRequired()
     End Sub
@@ -493,7 +493,7 @@ Public Class CreateRoutesWizard
         Dim box As TextBox = CType(sender, TextBox)
         Dim ch As Char = e.KeyChar
         ' Setting Handled to True drops the keystroke from the box.
-        e.Handled = NativeMethods.HandleNumericKey(box, ch)
+        e.Handled = NativeMethods.FilterIntegerKeyChar(box, ch)
 
     End Sub
 

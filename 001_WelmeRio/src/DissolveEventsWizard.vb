@@ -59,8 +59,8 @@ Public Class DissolveEventsWizard
     ''' The save dialog offers only SDE feature classes and ArcGIS files as output targets.
     ''' </summary>
     Private Function outputNewTableFilter(ByVal aFileItem As GeoCore.Tools.FileItem) As Boolean
-        If (aFileItem.GeoItem.FileType = GeoFileType.SDEFeatureClass) Or _
-             (aFileItem.GeoItem.FileType = GeoFileType.ArcGIS) Then
+        If (aFileItem.GeoItem.FileType = GeoFileType.FileGDB) Or _
+             (aFileItem.GeoItem.FileType = GeoFileType.Shapefile) Then
             Return True
         End If
         Return False
@@ -92,7 +92,7 @@ Public Class DissolveEventsWizard
             ' For an SDE feature class the full name is remembered as the dialog path, and for a
             ' file only its folder is, so the next dialog opens there.
             If Not lFile Is Nothing Then
-                If lFile.FileType = GeoFileType.SDEFeatureClass Then
+                If lFile.FileType = GeoFileType.FileGDB Then
                     outputPath = lFile.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = lFile.FullFileName
                 Else
@@ -238,7 +238,7 @@ Public Class DissolveEventsWizard
             Return
         End If
 
-        If Not App.FieldService.isValidField(lInputTable, Trim(Me.cmbEventField.Text)) Then
+        If Not App.FieldService.CheckFieldExistence(lInputTable, Trim(Me.cmbEventField.Text)) Then
             Me.labMessage.Text = "Invalid event measure field"
             Me.cmdFinish.Enabled = False
             Return
@@ -250,7 +250,7 @@ Public Class DissolveEventsWizard
             Return
         End If
 
-        If Not App.FieldService.isValidField(lInputTable, Trim(Me.cmbDissolveField.Text)) Then
+        If Not App.FieldService.CheckFieldExistence(lInputTable, Trim(Me.cmbDissolveField.Text)) Then
             Me.labMessage.Text = "Invalid dissolve field"
             Me.cmdFinish.Enabled = False
             Return
@@ -292,7 +292,7 @@ Public Class DissolveEventsWizard
             ' FullFeatureName is what goes into the combo for both SDE and file items.
             lFileName = lFile.FullFeatureName
 
-            If lFile.FileType = GeoFileType.SDEFeatureClass Then
+            If lFile.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = lFile.FullFileName
 
             Else
@@ -359,7 +359,7 @@ Public Class DissolveEventsWizard
         Dim lFieldName As String
         Dim lFieldNames As List(Of String)
 
-        lFieldNames = App.FieldService.getFieldListGeneral(lTable, GeoCore.ETWizardConstants.numericalFields, False)
+        lFieldNames = App.FieldService.GetFieldNamesList(lTable, GeoCore.ETWizardConstants.numericalFields, False)
         If lFieldNames Is Nothing Then
             Return
         End If
@@ -370,7 +370,7 @@ Public Class DissolveEventsWizard
 
         Next
 
-        lFieldNames = App.FieldService.getFieldListGeneral(lTable, GeoCore.ETWizardConstants.numericalFields, False)
+        lFieldNames = App.FieldService.GetFieldNamesList(lTable, GeoCore.ETWizardConstants.numericalFields, False)
         If lFieldNames Is Nothing Then
             Return
         End If

@@ -141,7 +141,7 @@ Public Class FeaturesFromEventsWizard
 
             ' A PgTable has no directory, so its full name becomes the next start path. For
             ' file-based layers the containing folder is kept.
-            If geoFile.FileType = GeoFileType.PgTable Then
+            If geoFile.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoFile.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoFile.FullFileName)
@@ -167,7 +167,7 @@ Public Class FeaturesFromEventsWizard
     End Function
 
     Private Function isShapeOrPgTable(gfi As GeoCore.Tools.FileItem) As Boolean
-        Return gfi.GeoItem.FileType = GeoFileType.PgTable Or gfi.GeoItem.FileType = GeoFileType.Shape
+        Return gfi.GeoItem.FileType = GeoFileType.FileGDB Or gfi.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -199,7 +199,7 @@ Public Class FeaturesFromEventsWizard
 
                 ' For a PgTable the feature name is the output. For a file it is the full file
                 ' name.
-                If outgfi.FileType = GeoFileType.PgTable Then
+                If outgfi.FileType = GeoFileType.FileGDB Then
                     geoName = outgfi.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = outgfi.FullFileName
                 Else
@@ -369,7 +369,7 @@ Public Class FeaturesFromEventsWizard
 
         End If
 
-        If Not LayerService.IsLayerSupported(iFile) Then
+        If Not PathValidator.IsValidPath(iFile) Then
             ' Not a known geo format
             Dim result As MsgBoxResult = MsgBox(Lang.c2672, MsgBoxStyle.OkOnly)
             ' Clearing the text re-enters enableStart through cmbLay_TextChanged. That re-entry
@@ -419,7 +419,7 @@ Public Class FeaturesFromEventsWizard
         End If
 
         ' Rotte id field in accord with layer structure
-        If Not FieldService.IsFieldFromLayer(iFile, Trim(cmbRouteIdField.Text)) Then
+        If Not FieldService.CheckFieldExistence(iFile, Trim(cmbRouteIdField.Text)) Then
             ' The route-id field is checked against the route layer, while the event field below
             ' is checked against the event table.
             labMessage.Text = Lang.c1923
@@ -437,7 +437,7 @@ Public Class FeaturesFromEventsWizard
         End If
 
         ' Event field in accord with layer structure
-        If Not FieldService.IsFieldFromLayer(iEventTalbe, Trim(cmbEventField.Text)) Then
+        If Not FieldService.CheckFieldExistence(iEventTalbe, Trim(cmbEventField.Text)) Then
             labMessage.Text = Lang.c3260
             cmdFinish.Enabled = False
             Exit Sub
@@ -494,7 +494,7 @@ Public Class FeaturesFromEventsWizard
             'Get input surface layer name
             Dim lay As String = geoFile1.FullFeatureName
 
-            If geoFile1.FileType = GeoFileType.PgTable Then
+            If geoFile1.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoFile1.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoFile1.FullFileName)
@@ -564,7 +564,7 @@ Public Class FeaturesFromEventsWizard
         Dim Result As List(Of String)
         ' The route-id and event combos share one field filter, and the measure combos use
         ' another.
-        Result = FieldService.FieldNames(fileName, LangCommon.s8196, False)
+        Result = FieldService.GetFieldNamesList(fileName, LangCommon.s8196, False)
         If Result Is Nothing Then
             Exit Sub
         End If
@@ -579,7 +579,7 @@ Public Class FeaturesFromEventsWizard
     Private Sub cmbRouteIdField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.SelectedIndexChanged
     End Sub
 
-    Private Sub cmbRouteIdField_TextChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.TextChanged
+    Private Sub cmbRouteIdField_TextChanged(sender As Object, e As EventArgs) Handles cmbRouteIdField.TextChanged, cmbRouteIdField.SelectedIndexChanged
         enableStart()
     End Sub
     Private Sub fillEventFieldCombo()
@@ -601,7 +601,7 @@ Public Class FeaturesFromEventsWizard
         Dim Result As List(Of String)
 
         ' Event Fields
-        Result = FieldService.FieldNames(fileName, LangCommon.s8196, False)
+        Result = FieldService.GetFieldNamesList(fileName, LangCommon.s8196, False)
         If Result Is Nothing Then
             Exit Sub
         End If
@@ -612,7 +612,7 @@ Public Class FeaturesFromEventsWizard
         Next
 
         ' M fields
-        Result = FieldService.FieldNames(fileName, LangCommon.s8183, False)
+        Result = FieldService.GetFieldNamesList(fileName, LangCommon.s8183, False)
         ' If the measure query returns Nothing, the event field stays filled but the measure
         ' combos stay empty. enableStart then blocks on the measure check.
         If Result Is Nothing Then

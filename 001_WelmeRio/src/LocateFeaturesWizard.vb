@@ -33,11 +33,11 @@ Public Class LocateFeaturesWizard
         Dim htmlPath As String = StringTable.Lookup(26263) & htmlBrFilePath & StringTable.Lookup(71995)
         helpBrowser.Navigate(htmlPath)
         inGeoTypes = New List(Of GeoType)
-        inGeoTypes.Add(GeoType.Point)
+        inGeoTypes.Add(GeoType.Polyline)
         refGeoTypes = New List(Of GeoType)
-        refGeoTypes.Add(GeoType.Line)
+        refGeoTypes.Add(GeoType.Polyline)
         refGeoTypes.Add(GeoType.Point)
-        refGeoTypes.Add(GeoType.Relate)
+        refGeoTypes.Add(GeoType.Polygon)
         labMessage.Text = ""
         FillLayersCombo()
         FillRefLayersCombo()
@@ -101,7 +101,7 @@ Public Class LocateFeaturesWizard
             Select Case fileItem.FileType
                 ' For a coverage the full file name is remembered as the next start path. For
                 ' other types it is the file's directory.
-                Case GeoFileType.Coverage  ' a coverage
+                Case GeoFileType.FileGDB  ' a coverage
                     AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
                 Case Else
                     AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
@@ -121,13 +121,13 @@ Public Class LocateFeaturesWizard
 
     ' Filter routine to condition the dialog
     Private Function IsGoodInPutLayer(ByVal item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.Point
+        Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
 
 
     ' Filter routine to condition the output dialog
     Private Function IsGoodOutputFile(ByVal item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.Coverage Or _
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or _
                 item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
@@ -150,7 +150,7 @@ Public Class LocateFeaturesWizard
             If Not fileItem Is Nothing Then
                 ' A coverage output is named by its feature name. Other outputs use the full file
                 ' name.
-                If fileItem.FileType = GeoFileType.Coverage Then
+                If fileItem.FileType = GeoFileType.FileGDB Then
                     outputfileName = fileItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
@@ -285,7 +285,7 @@ Public Class LocateFeaturesWizard
             cmdFinish.Enabled = False
             Exit Sub
         End If
-        Dim Exists As Boolean = LayerService.CheckLayerExists(inputLayer)
+        Dim Exists As Boolean = PathValidator.IsValidPath(inputLayer)
         If Not Exists Then
             MsgBox(StringTable.Lookup(71182)) ' layer does not exist, try again
             ' Clearing the text raises TextChanged, which empties the field list and runs this
@@ -320,7 +320,7 @@ Public Class LocateFeaturesWizard
         End If
         ' The route ID field is looked up in the input layer, the same layer FindRouteFields lists
         ' from.
-        Dim fieldExists As Boolean = FieldService.CheckFieldExists(inputLayer, Trim(cmbRouteIdField.Text))
+        Dim fieldExists As Boolean = FieldService.CheckFieldExistence(inputLayer, Trim(cmbRouteIdField.Text))
         If Not fieldExists Then
             labMessage.Text = StringTable.Lookup(71235) ' field does not exist
             cmdFinish.Enabled = False
@@ -328,7 +328,7 @@ Public Class LocateFeaturesWizard
         End If
         ' The units label is refreshed only after the earlier checks pass, so until then it can
         ' still show the units of a previous layer.
-        lblUnits.Text = LayerService.GetProjectionUnits(inputLayer)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inputLayer)
         Dim refGeoType As String = LayerService.GetLayerGeoType(refLayer)
         ' Tolerance is checked only when the reference layer's geometry type string differs from
         ' StringTable entry 9993.
@@ -368,7 +368,7 @@ Public Class LocateFeaturesWizard
                 Exit Sub
             End If
             Dim lyrName As String = fileItem.FullFeatureName
-            If fileItem.FileType = GeoFileType.Coverage Then
+            If fileItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
@@ -388,9 +388,9 @@ Public Class LocateFeaturesWizard
     ' Filter routine to condition the dialog
     Private Function IsGoodReferenceLayer(ByVal item As FileItem) As Boolean
         ' These types must stay in step with refGeoTypes.
-        Return item.GeoItem.GeoType = GeoType.Line Or _
+        Return item.GeoItem.GeoType = GeoType.Polyline Or _
                 item.GeoItem.GeoType = GeoType.Point Or _
-                item.GeoItem.GeoType = GeoType.Relate
+                item.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -426,7 +426,7 @@ Public Class LocateFeaturesWizard
         If inputLayer.Length = 0 Then
             Return
         End If
-        Dim inputFields As List(Of String) = FieldService.GetLayerFields(inputLayer, StringTable.Lookup(8196), False)
+        Dim inputFields As List(Of String) = FieldService.GetFieldNamesList(inputLayer, StringTable.Lookup(8196), False)
         ' If no field list comes back, the combo is left empty and the route field check will
         ' fail.
         If inputFields Is Nothing Then
@@ -441,7 +441,7 @@ Public Class LocateFeaturesWizard
 
     End Sub
 
-    Private Sub cmbRouteIdField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRouteIdField.TextChanged
+    Private Sub cmbRouteIdField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRouteIdField.TextChanged, cmbRouteIdField.SelectedIndexChanged
         CheckIODataLoad()
     End Sub
 

@@ -72,5 +72,13 @@ Namespace Global.App
                 handle.Close()
             End Try
         End Function
+
+        ''' <summary>
+        ''' The result text of a route event run that did not return 0 (DissolveEventsWizard); the
+        ''' engine logs the reason.
+        ''' </summary>
+        Friend Function CreateEventFLstatsMessage(ByVal stats As Integer) As String
+            Return "Route event dissolve failed (result " & stats & "); the log holds the reason."
+        End Function
     End Module
 End Namespace
