@@ -3,7 +3,7 @@ Imports GeoCore.Tools
 Imports AlneRix
 Imports App
 
-Public Class CreateTilesWizard
+Partial Public Class CreateTilesWizard
     ''' <summary>
     ''' The file name is appended with no separator, so DirectoryPath must already end with one.
     ''' </summary>
@@ -19,10 +19,10 @@ Public Class CreateTilesWizard
 
         '- filling geo-types
         geoTypes = New List(Of GeoType)
-        geoTypes.Add(GeoType.POLYGON)
-        geoTypes.Add(GeoType.LINE)
-        geoTypes.Add(GeoType.POINT)
-        geoTypes.Add(GeoType.TEXT)
+        geoTypes.Add(GeoType.Polygon)
+        geoTypes.Add(GeoType.Polyline)
+        geoTypes.Add(GeoType.Point)
+        geoTypes.Add(GeoType.Text)
 
         labMessage.Text = ""
         '---- Tile shape
@@ -64,7 +64,7 @@ Public Class CreateTilesWizard
 
             ' A feature layer lives inside a container file, so the whole file path is remembered.
             ' Other types remember only their directory.
-            If eif.FileType = GeoFileType.FEATURE_LAYER Then
+            If eif.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = eif.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(eif.FullFileName)
@@ -88,15 +88,15 @@ Public Class CreateTilesWizard
     End Sub
 
     Private Function isVectorFileRasterSetter(ByVal fileItem As FileItem) As Boolean
-        Return fileItem.GeoItem.GeoType = GeoType.POLYGON _
-        Or fileItem.GeoItem.GeoType = GeoType.LINE _
-        Or fileItem.GeoItem.GeoType = GeoType.POINT _
-        Or fileItem.GeoItem.GeoType = GeoType.TEXT
+        Return fileItem.GeoItem.GeoType = GeoType.Polygon _
+        Or fileItem.GeoItem.GeoType = GeoType.Polyline _
+        Or fileItem.GeoItem.GeoType = GeoType.Point _
+        Or fileItem.GeoItem.GeoType = GeoType.Text
     End Function
 
     Private Function isVectorLayerFileSetter(ByVal fileItem As FileItem) As Boolean
-        Return fileItem.GeoItem.FileType = GeoFileType.FEATURE_LAYER _
-       Or fileItem.GeoItem.FileType = GeoFileType.SHAPEFILE
+        Return fileItem.GeoItem.FileType = GeoFileType.FileGDB _
+       Or fileItem.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -113,11 +113,11 @@ Public Class CreateTilesWizard
 
             Dim fileName As String
 
-            ' A feature layer is addressed as "file:layer". Only a plain path is checked for
+            ' A feature layer is addressed as file, LayerSign, layer. Only a plain path is checked for
             ' writability, and only when it passes the ".shp" path check.
             If eif IsNot Nothing Then
-                If eif.FileType = GeoFileType.FEATURE_LAYER Then
-                    fileName = eif.FullFileName & ":" & eif.LayerName
+                If eif.FileType = GeoFileType.FileGDB Then
+                    fileName = eif.FullFileName & AppGlobals.LayerSign & eif.LayerName
                     AppGlobals.Settings.outputDialogPath = eif.FullFileName
                 Else
                     fileName = eif.FullFileName
@@ -340,7 +340,7 @@ Public Class CreateTilesWizard
                 cmdFinish.Enabled = False
                 Exit Sub
             Else
-                Dim units As String = LayerService.GetLayerUnitName(pathInputLayer)
+                Dim units As String = LayerService.GetLayerSrefLinearUnits(pathInputLayer)
                 lblUnits.Text = units
             End If
 
@@ -353,7 +353,7 @@ Public Class CreateTilesWizard
                 If Not PathValidator.IsValidPath(pathInputLayer, ".shp") Then
                     lblUnits.Text = ".shp"
                 Else
-                    Dim units As String = LayerService.GetLayerUnitName(pathInputLayer)
+                    Dim units As String = LayerService.GetLayerSrefLinearUnits(pathInputLayer)
                     lblUnits.Text = units
                 End If
 
@@ -441,7 +441,7 @@ Public Class CreateTilesWizard
         ' The filter is chosen per key press from the current mode. Existing text is not
         ' refiltered, but switching to origin resets both boxes to "0".
         If opOrigin.Checked Then
-            e.Handled = NativeMethods.FilterKeyCharFromZero(txtB, c)
+            e.Handled = NativeMethods.FilterIntegerKeyChar(txtB, c)
         Else
             e.Handled = NativeMethods.FilterKeyChar(txtB, c, True)
         End If
@@ -510,7 +510,7 @@ Public Class CreateTilesWizard
         End If
         If chks = True Then
             '- фиксируем работающий слой
-            Dim extent As ExportFormat = LayerService.GetLayerBoundary(layerName)
+            Dim extent As Extent = LayerService.GetLayerExtent(layerName)
             ' A layer without a readable boundary zeros all four boxes, even in origin mode.
             If extent Is Nothing Then
                 txtMinX.Text = "0"

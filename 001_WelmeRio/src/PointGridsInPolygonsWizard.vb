@@ -74,7 +74,7 @@ Public Class PointGridsInPolygonsWizard
             LayerName = GeoFI.FullFeatureName
 
             'smart set input dialog path
-            If GeoFI.FileType = GeoCore.GeoFileType.Davi Then
+            If GeoFI.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = GeoFI.FullFileName
             Else
                 Dim strDirName As String = System.IO.Path.GetDirectoryName(GeoFI.FullFileName)
@@ -108,7 +108,7 @@ Public Class PointGridsInPolygonsWizard
     Private Function ПроверитьВыбораКаталога(ByVal фИнфо As GeoCore.Tools.FileItem) As Boolean
 
         ' The output dialog accepts only Davi or Ascii targets.
-        Return (фИнфо.GeoItem.FileType = GeoCore.GeoFileType.Davi Or фИнфо.GeoItem.FileType = GeoCore.GeoFileType.Ascii)
+        Return (фИнфо.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or фИнфо.GeoItem.FileType = GeoCore.GeoFileType.CSV)
 
     End Function
     '
@@ -138,7 +138,7 @@ Public Class PointGridsInPolygonsWizard
             If fi IsNot Nothing Then
 
                 'устанавливаем имя выходного слоя
-                If fi.FileType = GeoCore.GeoFileType.Davi Then
+                If fi.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A Davi output is addressed as the file path plus the layer name, joined with
                     ' a backslash.
                     LayerName = fi.FullFileName & "\" & fi.LayerName
@@ -339,11 +339,11 @@ Public Class PointGridsInPolygonsWizard
 
     End Sub
     '
-    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged
+    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged, cmbSize.SelectedIndexChanged
         ЗаполнитьГипсометрию()
     End Sub
     '
-    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged
+    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged, cmbAngle.SelectedIndexChanged
         ЗаполнитьГипсометрию()
     End Sub
 #End Region
@@ -395,7 +395,7 @@ Public Class PointGridsInPolygonsWizard
         ' rechecked.
         cmbAngle.Text = ""
         ' для выбранного слоя определяем список полей
-        listsize = App.FieldService.GetFieldNames(Layname, "Integer", False)
+        listsize = App.FieldService.GetFieldNamesList(Layname, "Integer", False)
         '
         If listsize Is Nothing Then
             Exit Sub
@@ -434,7 +434,7 @@ Public Class PointGridsInPolygonsWizard
 
         Dim ch As Char = e.KeyChar
 
-        e.Handled = App.NativeMethods.OnlyChars(tb, ch)
+        e.Handled = App.NativeMethods.FilterKeyChar(tb, ch, False)
 
 
 
@@ -511,7 +511,7 @@ Public Class PointGridsInPolygonsWizard
 
         End If
         '
-        lblUnits.Text = App.LayerService.GetUnitName(strLay)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(strLay)
         '
         Dim namefile As String = txtResult.Text
 

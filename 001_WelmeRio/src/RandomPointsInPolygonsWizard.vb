@@ -40,9 +40,9 @@ Public Class RandomPointsInPolygonsWizard
 
             Dim layName As String = spIt.FullFeatureName
 
-            ' For a shapefile the full file name is remembered as the next start path, for other
+            ' For a geodatabase the full file name is remembered as the next start path, for other
             ' sources only the directory.
-            If spIt.FileType = GeoFileType.ShapeFile Then
+            If spIt.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = spIt.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(spIt.FullFileName)
@@ -69,7 +69,7 @@ Public Class RandomPointsInPolygonsWizard
     ''' The output dialog offers only shapefiles and tables.
     ''' </summary>
     Private Function CanEdit(ByVal spIt As FileItem) As Boolean
-        Return spIt.GeoItem.FileType = GeoFileType.ShapeFile Or spIt.GeoItem.FileType = GeoFileType.Table
+        Return spIt.GeoItem.FileType = GeoFileType.Shapefile Or spIt.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -93,8 +93,8 @@ Public Class RandomPointsInPolygonsWizard
 
             Dim outLayName As String
             If Not spIt Is Nothing Then
-                If spIt.FileType = GeoFileType.ShapeFile Then
-                    ' A shapefile output name is the file name, a separator from the string table,
+                If spIt.FileType = GeoFileType.FileGDB Then
+                    ' A geodatabase output name is the file name, a separator from the string table,
                     ' then the layer name.
                     outLayName = spIt.FullFileName + StringTable.Lookup(5310) + spIt.LayerName
                     AppGlobals.Settings.outputDialogPath = spIt.FullFileName
@@ -254,8 +254,8 @@ Public Class RandomPointsInPolygonsWizard
         End If
 
         ' Unit labels are refreshed only once the input layer path is valid.
-        lblUnits.Text = LayerService.GetUnitsStr(layerNamelayerName)
-        lblUnits1.Text = LayerService.GetUnitsStr(layerNamelayerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layerNamelayerName)
+        lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(layerNamelayerName)
 
         Dim outLayer = txtResult.Text
         t = Trim(outLayer)
@@ -302,7 +302,7 @@ Public Class RandomPointsInPolygonsWizard
 
     End Sub
 
-    Private Sub cmbNumPointsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumPointsField.TextChanged
+    Private Sub cmbNumPointsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumPointsField.TextChanged, cmbNumPointsField.SelectedIndexChanged
         CheckEnabled()
     End Sub
 
@@ -383,7 +383,7 @@ Public Class RandomPointsInPolygonsWizard
 
         Dim txtB As TextBox = CType(sender, TextBox)
         Dim s As Char = e.KeyChar
-        e.Handled = NativeMethods.OnlyInt(txtB, s)
+        e.Handled = NativeMethods.FilterIntegerKeyChar(txtB, s)
 
     End Sub
 

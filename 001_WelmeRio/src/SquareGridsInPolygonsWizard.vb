@@ -29,7 +29,7 @@ Public Class SquareGridsInPolygonsWizard
         ' inpGeoTypes must be set before fillLayerCombo runs, because it is the filter passed to
         ' LayerService.LoadLayers.
         inpGeoTypes = New List(Of GeoType)
-        inpGeoTypes.Add(GeoType.Polygon8)
+        inpGeoTypes.Add(GeoType.Polygon)
 
         labMessage.Text = ""
         ' The four angle sources are matched by their looked-up text in doEnab, cmdFinish_Click
@@ -98,12 +98,12 @@ Public Class SquareGridsInPolygonsWizard
 
         ' Accepts the same single geometry type as inpGeoTypes, so browsed layers match the
         ' preloaded list.
-        Return pt.GeoItem.GeoType = GeoType.Polygon8
+        Return pt.GeoItem.GeoType = GeoType.Polygon
 
     End Function
     Private Function FilterShape(pt As GeoCore.Tools.FileItem) As Boolean
 
-        Return pt.GeoItem.FileType = GeoFileType.FileGDB Or pt.GeoItem.FileType = GeoFileType.Shape
+        Return pt.GeoItem.FileType = GeoFileType.FileGDB Or pt.GeoItem.FileType = GeoFileType.Shapefile
 
     End Function
 
@@ -308,7 +308,7 @@ Public Class SquareGridsInPolygonsWizard
                 Exit Sub
             Else
                 ' The units label is refreshed only once the layer path has passed validation.
-                lblUnits.Text = LayerService.GetLayerUnits(lay)
+                lblUnits.Text = LayerService.GetLayerSrefLinearUnits(lay)
             End If
 
         End If
@@ -365,11 +365,11 @@ Public Class SquareGridsInPolygonsWizard
 
     End Sub
 
-    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged
+    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged, cmbSize.SelectedIndexChanged
         doEnab()
     End Sub
 
-    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged
+    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged, cmbAngle.SelectedIndexChanged
         doEnab()
     End Sub
 
@@ -419,7 +419,7 @@ Public Class SquareGridsInPolygonsWizard
         cmbSize.Text = ""
         cmbAngle.Text = ""
 
-        listItems = FieldService.ListColumnNames(strLayerName, StringTable.Lookup(8183), False)
+        listItems = FieldService.GetFieldNamesList(strLayerName, StringTable.Lookup(8183), False)
 
         If Not listItems Is Nothing Then
             ' Size and angle fields are offered from the same column list.
@@ -452,7 +452,7 @@ Public Class SquareGridsInPolygonsWizard
 
         Dim tb_ As TextBox = DirectCast(sender, TextBox)
         Dim str As Char = e.KeyChar
-        e.Handled = NativeMethods.FilterNumberKeyChar(tb_, str)
+        e.Handled = NativeMethods.FilterKeyChar(tb_, str, False)
 
     End Sub
 

@@ -4,6 +4,23 @@ Imports GeoCore
 Imports GeoCore.Tools
 
 Public Class UniformPointsInPolygonsWizard
+    ' The wizard's texts. The angle sources are the words the engine tells apart: "random" turns each
+    ' polygon's points by a random angle; a value, a field or zero set it.
+    Private Const strHelpNavPrefix As String = "file://"
+    Private Const strHelpFolderFromBasicTools As String = "/Help/BasicTools/"
+    Private Const strHTMLExt As String = ""
+    Private Const strFieldValue As String = "value"
+    Private Const strAngleField As String = "field"
+    Private Const strAngleZero As String = "zero"
+    Private Const strAngleRandom As String = "random"
+    Private Const strProcessingName As String = "Points uniform in polygon"
+    Private Const msgWizard As String = "Points uniform in polygon"
+    Private Const msgSelectInputLayer As String = "Select Input layer"
+    Private Const msgCheckLayerString As String = "Check layer string"
+    Private Const msgSelectOutputLayer As String = "Select output layer"
+    Private Const msgCannotOverwrite As String = "Cannot overwrite the layer: "
+    Private Const strCOMPLETED As String = "Points created."
+    Private Const strERROR As String = "Points were not created."
     Dim helpFile As String = App.AppContext.Workspace.Info.DirectoryPath & strHelpFolderFromBasicTools & "UniformPointsInPolygons.html"
     Dim prjList As List(Of GeoType)
 
@@ -15,7 +32,7 @@ Public Class UniformPointsInPolygonsWizard
         Dim strHelp As String = strHelpNavPrefix & helpFile & strHTMLExt
         helpBrowser.Navigate(strHelp)
         prjList = New List(Of GeoType)
-        prjList.Add(GeoType.tpPolygon)
+        prjList.Add(GeoType.Polygon)
         labMessage.Text = ""
 
         ' Angle
@@ -45,7 +62,7 @@ Public Class UniformPointsInPolygonsWizard
             End If
             Dim strLayerName As String = fileObj.FullFeatureName()
             ' Save file path to settings
-            If fileObj.FileType = GeoFileType.gftCoverage Then
+            If fileObj.FileType = GeoFileType.FileGDB Then
                 ' For a coverage the full path is remembered; for other files only the folder.
                 AppGlobals.Settings.inputDialogPath = fileObj.FullFileName
             Else
@@ -64,11 +81,11 @@ Public Class UniformPointsInPolygonsWizard
     End Sub
     Private Function LayerFilter(GeoFileItem As GeoCore.Tools.FileItem) As Boolean
         ' The input picker lists polygon layers only.
-        Return GeoFileItem.GeoItem.GeoType = GeoCore.GeoType.tpPolygon
+        Return GeoFileItem.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
     Private Function LayerOut(GeoFileItem As GeoCore.Tools.FileItem) As Boolean
         ' Output may be written only as a coverage or a shape file.
-        Return GeoFileItem.GeoItem.FileType = GeoFileType.gftCoverage Or GeoFileItem.GeoItem.FileType = GeoFileType.gftShape
+        Return GeoFileItem.GeoItem.FileType = GeoFileType.FileGDB Or GeoFileItem.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
@@ -85,10 +102,10 @@ Public Class UniformPointsInPolygonsWizard
             Dim geoFile As GeoFileItem = myDlg.Save
 
             If geoFile IsNot Nothing Then
-                If geoFile.FileType = GeoFileType.gftCoverage Then
-                    ' Coverage output joins the file and layer name with CoverageLayerSplitter;
+                If geoFile.FileType = GeoFileType.FileGDB Then
+                    ' Coverage output joins the file and layer name with LayerSign;
                     ' other formats use the file path alone.
-                    strResFile = geoFile.FullFileName & CoverageLayerSplitter & geoFile.LayerName
+                    strResFile = geoFile.FullFileName & AppGlobals.LayerSign & geoFile.LayerName
                     AppGlobals.Settings.outputDialogPath = geoFile.FullFileName
                 Else
                     strResFile = geoFile.FullFileName
@@ -256,7 +273,7 @@ Public Class UniformPointsInPolygonsWizard
 
         ' Units are refreshed only once the input path passes the check above, so a bad path
         ' leaves the old units shown.
-        lblUnits.Text = LayerService.getLayerUnitMetric(inLayerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inLayerName)
         Dim outPointName As String = txtResult.Text
         If Trim(outPointName).Length = 0 Then
             labMessage.Text = msgSelectOutputLayer 'Select output layer"
@@ -312,11 +329,11 @@ Public Class UniformPointsInPolygonsWizard
 
     End Sub
 
-    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged
+    Private Sub cmbSize_TextChanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged, cmbSize.SelectedIndexChanged
         Call readyForProcess()
     End Sub
 
-    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged
+    Private Sub cmbAngle_TextChanged(sender As Object, e As EventArgs) Handles cmbAngle.TextChanged, cmbAngle.SelectedIndexChanged
         Call readyForProcess()
     End Sub
 
@@ -358,7 +375,7 @@ Public Class UniformPointsInPolygonsWizard
         cmbSize.Text = ""
         cmbAngle.Text = ""
         Dim lstFields As List(Of String)
-        lstFields = FieldService.getFieldsByType(strLayerIn, "", False)
+        lstFields = FieldService.GetFieldNamesList(strLayerIn, "", False)
         If lstFields Is Nothing Then
             Return
         End If
@@ -391,7 +408,7 @@ Public Class UniformPointsInPolygonsWizard
     Private Sub txtNumPoints_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtNumPoints.KeyPress
         Dim sender_ As TextBox = sender
         Dim KeyChar As Char = e.KeyChar
-        Dim res As Boolean = NativeMethods.DigitKeyPress(sender_, KeyChar)
+        Dim res As Boolean = NativeMethods.FilterIntegerKeyChar(sender_, KeyChar)
         e.Handled = res
     End Sub
 

@@ -53,23 +53,29 @@ Public Class Wizards8Tests
         Return text
     End Function
 
-    <Fact>
-    Public Sub LinRefRowsOpenTheirWizards()
+    ''' <summary>Opens each named row of a band with Go and returns the class names of the opened wizards.</summary>
+    Friend Shared Function OpenRows(ByVal band As Func(Of App.MainForm, Button), ByVal rows() As String) As String()
         Using main As New App.MainForm()
             main.Show()
-            main.bndLinRef.PerformClick()
+            band(main).PerformClick()
             Dim names = main.dgvWizards.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-            For Each row In {"Calibrate Routes", "Concatenate Events", "Create Routes", "Dissolve Events", "Features From Events", "Locate Features"}
+            For Each row In rows
                 main.dgvWizards.ClearSelection()
                 main.dgvWizards.Rows(names.IndexOf(row)).Selected = True
                 main.btnGo.PerformClick()
             Next
-            Assert.Equal({"CalibrateRoutesWizard", "ConcatenateEventsWizard", "CreateRoutesWizard", "DissolveEventsWizard", "FeaturesFromEventsWizard", "LocateFeaturesWizard"},
-                         main.OwnedForms.Select(Function(f) f.GetType().Name).OrderBy(Function(n) n))
+            Dim opened = main.OwnedForms.Select(Function(f) f.GetType().Name).OrderBy(Function(n) n).ToArray()
             For Each f In main.OwnedForms
                 f.Close()
             Next
+            Return opened
         End Using
+    End Function
+
+    <Fact>
+    Public Sub LinRefRowsOpenTheirWizards()
+        Assert.Equal({"CalibrateRoutesWizard", "ConcatenateEventsWizard", "CreateRoutesWizard", "DissolveEventsWizard", "FeaturesFromEventsWizard", "LocateFeaturesWizard"},
+                     OpenRows(Function(m) m.bndLinRef, {"Calibrate Routes", "Concatenate Events", "Create Routes", "Dissolve Events", "Features From Events", "Locate Features"}))
     End Sub
 
     <Fact>
