@@ -17,7 +17,12 @@ namespace OSGeo.GDAL
         public static int GetUseExceptions() { return Native.UseExceptions ? 1 : 0; }
 
         public static void SetConfigOption(string pszKey, string pszValue) { CPLSetConfigOption(pszKey, pszValue); }
-        public static string GetConfigOption(string pszKey, string pszDefault) { return Str(CPLGetConfigOption(pszKey, pszDefault)); }
+        public static string GetConfigOption(string pszKey, string pszDefault)
+        {
+            // GDAL hands the default pointer back when the option is unset; the marshalled copy is freed by then.
+            IntPtr value = CPLGetConfigOption(pszKey, null);
+            return value == IntPtr.Zero ? pszDefault : Str(value);
+        }
 
         public static string VersionInfo(string request) { return Str(GDALVersionInfo(request)); }
 
