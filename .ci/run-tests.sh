@@ -5,7 +5,8 @@ set -uo pipefail
 SLN=${1:-All.sln}
 LOG=$(mktemp)
 export MONO_ENV_OPTIONS=--debug
-xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test "$SLN" -c Release --no-build 2>&1 | tee "$LOG"
+# A random first display number keeps runs side by side from taking the same display.
+xvfb-run -a -n $((100 + RANDOM % 5000)) -s "-screen 0 1280x1024x24" dotnet test "$SLN" -c Release --no-build 2>&1 | tee "$LOG"
 rc=${PIPESTATUS[0]}
 read -r p f n < <(grep -E '^(Passed|Failed)! +- Failed:' "$LOG" |
   sed -E 's/.*Failed: *([0-9]+), Passed: *([0-9]+).*/\2 \1/' |
