@@ -15,13 +15,6 @@ Public Class Jobs10Tests
     End Function
 
     ''' <summary>Closes the worker's output as the entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(h.FilePath)
-    End Function
-
     Private Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
         Return Geometry.CreateFromWkt(row(""))
     End Function

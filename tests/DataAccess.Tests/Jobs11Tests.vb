@@ -15,13 +15,6 @@ Public Class Jobs11Tests
     End Function
 
     ''' <summary>Closes the worker's output as the entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(h.FilePath)
-    End Function
-
     Private Function Output(ByVal sName As String) As String
         Return Path.Combine(_dir, sName)
     End Function

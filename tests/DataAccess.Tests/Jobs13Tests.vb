@@ -24,13 +24,6 @@ Public Class Jobs13Tests
     End Function
 
     ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle, ByVal sName As String) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(P(sName))
-    End Function
-
     Private Shared Function Area(ByVal row As Dictionary(Of String, String)) As Double
         Return Geometry.CreateFromWkt(row("")).Area()
     End Function
@@ -52,7 +45,7 @@ Public Class Jobs13Tests
         Dim src As DatasetHandle = Poly("src.shp", SquareA & "|landuse=forest|code=1", SquareB & "|landuse=field|code=2")
         Dim tgt As DatasetHandle = Poly("tgt.shp", "POLYGON((1 1,12 1,12 9,1 9,1 1))|name=t1", "POLYGON((30 0,40 0,40 9,30 0))|name=t2")
         Dim dic As Dictionary(Of String, String) = UpdateRuleParser.ParseUpdateRules(src, "LANDUSE=ValueEqual;code;", ";")
-        Dim rows = Written(DuplicateRemovalTool.CTransferAttributes(src, tgt, P("out.shp"), dic, True), "out.shp")
+        Dim rows = Written(DuplicateRemovalTool.CTransferAttributes(src, tgt, P("out.shp"), dic, True))
         Assert.Equal(2, rows.Count)
         Assert.Equal({"t1", "forest", "1"}, {rows(0)("name"), rows(0)("landuse"), rows(0)("code")})
         Assert.Equal({"t2", "", ""}, {rows(1)("name"), rows(1)("landuse"), rows(1)("code")})
@@ -64,7 +57,7 @@ Public Class Jobs13Tests
         Dim tgt As DatasetHandle = Poly("tgt.shp", "POLYGON((1 1,9 1,9 9,1 1))|landuse=", "POLYGON((1 1,9 9,1 9,1 1))|landuse=old", "POLYGON((11 1,19 1,19 9,11 1))|landuse=old")
         For Each kv In {({"ValueEqual", "forest forest "}), ({"NullNot", "forest forest old"}), ({"NullEqual", "forest old old"})}
             Dim dic As New Dictionary(Of String, String) From {{"landuse", kv(0)}}
-            Dim rows = Written(DuplicateRemovalTool.CTransferAttributes(src, tgt, P(kv(0) & ".shp"), dic, True), kv(0) & ".shp")
+            Dim rows = Written(DuplicateRemovalTool.CTransferAttributes(src, tgt, P(kv(0) & ".shp"), dic, True))
             Assert.Equal(kv(1), String.Join(" ", rows.Select(Function(r) r("landuse"))))
         Next
     End Sub
@@ -75,7 +68,7 @@ Public Class Jobs13Tests
         Poly("m1.shp", SquareB & "|name=b|extra=5")
         Poly("m2.shp", SquareMid & "|name=c")
         Dim names = UpdateRuleParser.SplitList(P("m1.shp") & ";" & P("m2.shp") & ";", ";")
-        Dim rows = Written(DuplicateRemovalTool.CMergeMulti(base, names, P("out.shp"), "", vbNewLine & "---" & vbNewLine), "out.shp")
+        Dim rows = Written(DuplicateRemovalTool.CMergeMulti(base, names, P("out.shp"), "", vbNewLine & "---" & vbNewLine))
         Assert.Equal({"a", "b", "c"}, rows.Select(Function(r) r("name")))
         Assert.False(rows(1).ContainsKey("extra"))
     End Sub
@@ -151,11 +144,11 @@ Public Class Jobs13Tests
     Public Sub SymmetricalDifferenceKeepsWhatOnlyOneInputCovers()
         Dim pIn As DatasetHandle = Poly("in.shp", SquareA & "|name=a")
         Dim pMerge As DatasetHandle = Poly("merge.shp", SquareMid & "|kind=b")
-        Dim rows = Written(DuplicateRemovalTool.CSymmetricalDifference(pIn, pMerge, P("out.gpkg\sd"), True, vbCrLf, "---" & vbCrLf, True), "out.gpkg\sd")
+        Dim rows = Written(DuplicateRemovalTool.CSymmetricalDifference(pIn, pMerge, P("out.gpkg\sd"), True, vbCrLf, "---" & vbCrLf, True))
         Assert.Equal({"a|", "|b"}, rows.Select(Function(r) r("name") & "|" & r("kind")))
         Assert.All(rows, Sub(r) Assert.Equal(50.0, Area(r)))
         Assert.StartsWith("MULTIPOLYGON", rows(0)(""))
-        rows = Written(DuplicateRemovalTool.CSymmetricalDifference(pIn, pMerge, P("out.gpkg\sd2"), False, vbCrLf, "---" & vbCrLf, False), "out.gpkg\sd2")
+        rows = Written(DuplicateRemovalTool.CSymmetricalDifference(pIn, pMerge, P("out.gpkg\sd2"), False, vbCrLf, "---" & vbCrLf, False))
         Assert.False(rows(0).ContainsKey("kind"))
         Assert.StartsWith("POLYGON", rows(0)(""))
     End Sub
@@ -164,7 +157,7 @@ Public Class Jobs13Tests
     Public Sub AdvancedMergeNewWritesTheSharedAreaAsAFeatureOfItsOwn()
         Dim pIn As DatasetHandle = Poly("in.shp", SquareA & "|name=a")
         Dim pMerge As DatasetHandle = Poly("merge.shp", SquareMid & "|kind=b")
-        Dim rows = Written(DuplicateRemovalTool.CAdvancedMerge(pIn, pMerge, P("out.shp"), 2, True, True), "out.shp")
+        Dim rows = Written(DuplicateRemovalTool.CAdvancedMerge(pIn, pMerge, P("out.shp"), 2, True, True))
         Assert.Equal({"|b 50", "a| 50", "a|b 50"}, rows.Select(Function(r) r("name") & "|" & r("kind") & " " & CStr(Area(r))).OrderBy(Function(s) s))
     End Sub
 
@@ -174,7 +167,7 @@ Public Class Jobs13Tests
         Dim pMerge As DatasetHandle = Poly("merge.shp", SquareMid & "|name=b")
         For Each kv In {({"-1", "a 50|b 50"}), ({"0", "a 100|b 50"}), ({"1", "a 50|b 100"})}
             Dim sOut As String = "out" & kv(0) & ".shp"
-            Dim rows = Written(DuplicateRemovalTool.CAdvancedMerge(pIn, pMerge, P(sOut), CShort(kv(0)), False, False), sOut)
+            Dim rows = Written(DuplicateRemovalTool.CAdvancedMerge(pIn, pMerge, P(sOut), CShort(kv(0)), False, False))
             Assert.Equal(kv(1), String.Join("|", rows.Select(Function(r) r("name") & " " & CStr(Area(r))).OrderBy(Function(s) s)))
         Next
         Assert.Null(DuplicateRemovalTool.CAdvancedMerge(pIn, pMerge, P("out5.shp"), 5, False, False))

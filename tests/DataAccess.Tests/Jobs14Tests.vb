@@ -24,13 +24,6 @@ Public Class Jobs14Tests
     End Function
 
     ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle, ByVal sName As String) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(P(sName))
-    End Function
-
     ''' <summary>"WKT-type area" of each row, e.g. "MULTIPOLYGON 50".</summary>
     Private Shared Function Shapes(ByVal rows As List(Of Dictionary(Of String, String))) As String()
         Return rows.Select(Function(r) r("").Split(" "c)(0) & " " & CStr(Geometry.CreateFromWkt(r("")).Area())).ToArray()
@@ -48,11 +41,11 @@ Public Class Jobs14Tests
     Public Sub IntersectCarriesBothAttributeSetsAndTopologyKeepsOnlyPolygons()
         Dim pIn As DatasetHandle = Poly("in.shp", SquareA & "|name=a")
         Dim pIs As DatasetHandle = Poly("is.shp", SquareMid & "|name=z|kind=k", SquareLeft & "|name=t|kind=touch")
-        Dim rows = Written(GeoprocessingTools.IntersectWithTopology(pIn, pIs, P("o.gpkg\topo")), "o.gpkg\topo")
+        Dim rows = Written(GeoprocessingTools.IntersectWithTopology(pIn, pIs, P("o.gpkg\topo")))
         Assert.Equal({"a z k"}, rows.Select(Function(r) r("name") & " " & r("name_1") & " " & r("kind")))
         Assert.Equal({"MULTIPOLYGON 50"}, Shapes(rows))
         ' Without topology the line where the squares touch is written too.
-        rows = Written(DuplicateRemovalTool.IntersectPolygons(pIn, pIs, P("o.gpkg\all")), "o.gpkg\all")
+        rows = Written(DuplicateRemovalTool.IntersectPolygons(pIn, pIs, P("o.gpkg\all")))
         Assert.Equal({"POLYGON 50", "LINESTRING 0"}, Shapes(rows))
         Assert.Equal("touch", rows(1)("kind"))
     End Sub
@@ -61,10 +54,10 @@ Public Class Jobs14Tests
     Public Sub MergeAppendsTheMergeLayerAndRefusesAnotherKind()
         Dim pIn As DatasetHandle = Poly("in.shp", SquareA & "|name=a")
         Dim pMrg As DatasetHandle = Poly("m.shp", SquareLeft & "|name=b|extra=5")
-        Dim rows = Written(DuplicateRemovalTool.MergeLayers(pIn, pMrg, P("o.gpkg\all"), True, "", "", True), "o.gpkg\all")
+        Dim rows = Written(DuplicateRemovalTool.MergeLayers(pIn, pMrg, P("o.gpkg\all"), True, "", "", True))
         Assert.Equal({"a ", "b 5"}, rows.Select(Function(r) r("name") & " " & r("extra")))
         Assert.Equal({"MULTIPOLYGON 100", "MULTIPOLYGON 100"}, Shapes(rows))
-        rows = Written(DuplicateRemovalTool.MergeLayers(pIn, pMrg, P("o.gpkg\own"), False, "", "", True), "o.gpkg\own")
+        rows = Written(DuplicateRemovalTool.MergeLayers(pIn, pMrg, P("o.gpkg\own"), False, "", "", True))
         Assert.False(rows(1).ContainsKey("extra"))
         Dim lines As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("l.shp"), wkbGeometryType.wkbLineString, 0, "LINESTRING(0 0,1 1)"), "")
         Assert.Null(DuplicateRemovalTool.MergeLayers(pIn, lines, P("bad.shp"), True, "", "", True))
@@ -76,10 +69,10 @@ Public Class Jobs14Tests
         Dim pIn As DatasetHandle = Poly("in.shp", SquareA & "|name=a")
         Dim pOver As DatasetHandle = Poly("over.shp", "POLYGON((6 0,15 0,15 10,6 10,6 0))")
         Dim results = {
-            Written(GeoprocessingTools.ErasePolygonsWithTopology(pIn, pOver, P("o.gpkg\e1")), "o.gpkg\e1"),
-            Written(DuplicateRemovalTool.ErasePolygons(pIn, pOver, P("o.gpkg\e2"), "EraseSingle", MelroDor.MelroDor.gs13821, False), "o.gpkg\e2"),
-            Written(GeoprocessingTools.ClipPolygonsWithTopology(pIn, pOver, P("o.gpkg\c1")), "o.gpkg\c1"),
-            Written(DuplicateRemovalTool.ClipPolygons(pIn, pOver, P("o.gpkg\c2"), "ClipSingle", MelroDor.MelroDor.gs3122, False), "o.gpkg\c2")}
+            Written(GeoprocessingTools.ErasePolygonsWithTopology(pIn, pOver, P("o.gpkg\e1"))),
+            Written(DuplicateRemovalTool.ErasePolygons(pIn, pOver, P("o.gpkg\e2"), "EraseSingle", MelroDor.MelroDor.gs13821, False)),
+            Written(GeoprocessingTools.ClipPolygonsWithTopology(pIn, pOver, P("o.gpkg\c1"))),
+            Written(DuplicateRemovalTool.ClipPolygons(pIn, pOver, P("o.gpkg\c2"), "ClipSingle", MelroDor.MelroDor.gs3122, False))}
         Assert.Equal({"MULTIPOLYGON 60", "POLYGON 60", "MULTIPOLYGON 40", "POLYGON 40"}, results.Select(Function(r) Shapes(r).Single()))
         Assert.All(results, Sub(r) Assert.Equal("a", r.Single()("name")))
         Assert.Contains(MelroDor.MelroDor.gs13821 & " 1", ReadLog(_dir))
@@ -89,11 +82,11 @@ Public Class Jobs14Tests
     Public Sub LinesAndOtherKindsAreClippedAndErased()
         Dim pClip As DatasetHandle = Poly("clip.shp", SquareA)
         Dim lines As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("l.shp"), wkbGeometryType.wkbLineString, 0, "LINESTRING(-5 5,15 5)|id=1"), "")
-        Assert.Equal("MULTILINESTRING ((0 5,10 5))", Written(GeoprocessingTools.ClipLinesWithTopology(lines, pClip, P("o.gpkg\lc")), "o.gpkg\lc").Single()(""))
-        Assert.Equal("MULTILINESTRING ((-5 5,0 5),(10 5,15 5))", Written(GeoprocessingTools.EraseLinesWithTopology(lines, pClip, P("o.gpkg\le")), "o.gpkg\le").Single()(""))
+        Assert.Equal("MULTILINESTRING ((0 5,10 5))", Written(GeoprocessingTools.ClipLinesWithTopology(lines, pClip, P("o.gpkg\lc"))).Single()(""))
+        Assert.Equal("MULTILINESTRING ((-5 5,0 5),(10 5,15 5))", Written(GeoprocessingTools.EraseLinesWithTopology(lines, pClip, P("o.gpkg\le"))).Single()(""))
         Dim pts As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("p.shp"), wkbGeometryType.wkbPoint, 0, "POINT(1 1)|id=1", "POINT(20 20)|id=2"), "")
-        Assert.Equal("1", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pc.shp"), True, "ClipSingle", MelroDor.MelroDor.gs3122), "pc.shp").Single()("id"))
-        Assert.Equal("2", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pe.shp"), False, "EraseSingle", MelroDor.MelroDor.gs13821), "pe.shp").Single()("id"))
+        Assert.Equal("1", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pc.shp"), True, "ClipSingle", MelroDor.MelroDor.gs3122)).Single()("id"))
+        Assert.Equal("2", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pe.shp"), False, "EraseSingle", MelroDor.MelroDor.gs13821)).Single()("id"))
     End Sub
 
     ''' <summary>A shapefile whose layer name is a new table name, with two features.</summary>

@@ -22,14 +22,6 @@ Public Class Jobs16Tests
         Return DatasetHandle.OpenDataset(WriteLayer(Out(sName), eType, iEpsg, items), "")
     End Function
 
-    Private Shared Function Run(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        Dim sPath As String = h.OutputName
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(sPath)
-    End Function
-
     Private Shared Function Num(ByVal s As String) As Double
         Return Double.Parse(s, CultureInfo.InvariantCulture)
     End Function
@@ -109,7 +101,7 @@ Public Class Jobs16Tests
     <Fact>
     Public Sub SelectAndExportCopiesMatchingFeaturesAndABadClauseWritesNothing()
         Dim dsIn As DatasetHandle = Layer("pts.shp", wkbGeometryType.wkbPoint, 0, "POINT (0 0)|v=1", "POINT (1 1)|v=2", "POINT (2 2)|v=3")
-        Dim rows = Run(StateCopyModule.SelectFeatures(dsIn, Out("sel.shp"), "v >= 2", "", "", False))
+        Dim rows = Written(StateCopyModule.SelectFeatures(dsIn, Out("sel.shp"), "v >= 2", "", "", False))
         Assert.Equal({"2", "3"}, rows.Select(Function(r) r("v")))
         Assert.ThrowsAny(Of Exception)(Function() StateCopyModule.SelectFeatures(dsIn, Out("bad.shp"), "nofield > ", "", "", False))
         Assert.False(File.Exists(Out("bad.shp")))
@@ -119,7 +111,7 @@ Public Class Jobs16Tests
     Public Sub ProjectUsesTheReferenceSystemAndNeedsBothSystems()
         Dim dsIn As DatasetHandle = Layer("geo.shp", wkbGeometryType.wkbPoint, 4326, "POINT (10 50)|v=1")
         Dim dsRef As DatasetHandle = Layer("merc.shp", wkbGeometryType.wkbPoint, 3857, "POINT (0 0)")
-        Dim rows = Run(StateCopyModule.ProjectDataset(dsIn, dsRef, Out("proj.shp"), "", ""))
+        Dim rows = Written(StateCopyModule.ProjectDataset(dsIn, dsRef, Out("proj.shp"), "", ""))
         Dim g As Geometry = Geometry.CreateFromWkt(rows.Single()(""))
         Assert.Equal(1113194.9, g.GetX(0), 1)
         Assert.Equal(6446275.8, g.GetY(0), 1)
@@ -131,7 +123,7 @@ Public Class Jobs16Tests
     <Fact>
     Public Sub BufferByFixedDistanceKeepsEveryFeatureAndItsFields()
         Dim dsIn As DatasetHandle = Layer("wells.shp", wkbGeometryType.wkbPoint, 0, "POINT (0 0)|name=a", "POINT (10 0)|name=b")
-        Dim rows = Run(StateCopyModule.BufferFeatures(dsIn, Out("buf.shp"), 1.0, "", False, "", "", False))
+        Dim rows = Written(StateCopyModule.BufferFeatures(dsIn, Out("buf.shp"), 1.0, "", False, "", "", False))
         Assert.Equal({"a", "b"}, rows.Select(Function(r) r("name")))
         Assert.All(rows, Sub(r) Assert.Equal(Math.PI, Geometry.CreateFromWkt(r("")).Area(), 2))
     End Sub
@@ -143,7 +135,7 @@ Public Class Jobs16Tests
         ' As BufferWizard builds them: no distance, the distance field, fields and rules ending in 5274.
         Dim s5274 As String = StringDecoder.Decode(5274), s7802 As String = StringDecoder.Decode(7802)
         Dim sRules As String = "v" & s7802 & "MEAN" & s5274 & "cls" & s7802 & "COUNT" & s5274 & "n" & s7802 & StringDecoder.Decode(53688) & s5274
-        Dim rows = Run(StateCopyModule.BufferFeatures(dsIn, Out("dis.shp"), 0, "r", True, "cls" & s5274, sRules, False))
+        Dim rows = Written(StateCopyModule.BufferFeatures(dsIn, Out("dis.shp"), 0, "r", True, "cls" & s5274, sRules, False))
         Assert.Equal({"a 3 2 last", "b 6 1 only"}, rows.Select(Function(r) r("cls") & " " & Num(r("MEAN_v")) & " " & r("COUNT_cls") & " " & r("LAST_n")))
         Assert.Equal(4 * Math.PI, Geometry.CreateFromWkt(rows(1)("")).Area(), 1)
         Assert.Null(StateCopyModule.BufferFeatures(dsIn, Out("nofield.shp"), 0, "missing", False, "", "", False))
@@ -152,16 +144,16 @@ Public Class Jobs16Tests
     <Fact>
     Public Sub BufferMultipartKeepsApartPiecesInOneFeatureOtherwiseOnePerPiece()
         Dim dsIn As DatasetHandle = Layer("two.shp", wkbGeometryType.wkbPoint, 0, "POINT (0 0)|v=1", "POINT (10 0)|v=2")
-        Dim multi = Run(StateCopyModule.BufferFeatures(dsIn, Out("multi.gpkg"), 1.0, "", True, "", "", True))
+        Dim multi = Written(StateCopyModule.BufferFeatures(dsIn, Out("multi.gpkg"), 1.0, "", True, "", "", True))
         Assert.Equal(2, Geometry.CreateFromWkt(multi.Single()("")).GetGeometryCount())
-        Dim parts = Run(StateCopyModule.BufferFeatures(dsIn, Out("single.gpkg"), 1.0, "", True, "", "", False))
+        Dim parts = Written(StateCopyModule.BufferFeatures(dsIn, Out("single.gpkg"), 1.0, "", True, "", "", False))
         Assert.Equal(2, parts.Count)
     End Sub
 
     <Fact>
     Public Sub MoveTranslatesEveryVertex()
         Dim dsIn As DatasetHandle = Layer("sq.gpkg", wkbGeometryType.wkbPolygon, 0, "POLYGON ((0 0,1 0,1 1,0 0))|v=7")
-        Dim rows = Run(StateCopyModule.MoveFeatures(dsIn, Out("moved.gpkg"), StringDecoder.Decode(5281), 10, -5))
+        Dim rows = Written(StateCopyModule.MoveFeatures(dsIn, Out("moved.gpkg"), StringDecoder.Decode(5281), 10, -5))
         Assert.Equal("POLYGON ((10 -5,11 -5,11 -4,10 -5))", rows.Single()(""))
         Assert.Equal("7", rows(0)("v"))
     End Sub

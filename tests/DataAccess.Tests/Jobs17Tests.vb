@@ -14,13 +14,6 @@ Public Class Jobs17Tests
         Return DatasetHandle.OpenDataset(WriteLayer(Path.Combine(_dir, sName), eType, 0, items), "")
     End Function
 
-    Private Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(h.FilePath)
-    End Function
-
     Private Function Output(ByVal sName As String) As String
         Return Path.Combine(_dir, sName)
     End Function

@@ -25,17 +25,9 @@ Public Class Jobs21Tests
         Return Path.Combine(_dir, "out" & _n & ".shp")
     End Function
 
-    Private Shared Function Run(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        Dim sPath As String = h.OutputName
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(sPath)
-    End Function
-
     ''' <summary>The output's geometries as WKT, whole numbers without the ".0" GDAL may write.</summary>
     Private Shared Function Wkts(ByVal h As DatasetHandle) As String()
-        Return Run(h).Select(Function(r) Text.RegularExpressions.Regex.Replace(r(""), "\.0\b", "")).ToArray()
+        Return Written(h).Select(Function(r) Text.RegularExpressions.Regex.Replace(r(""), "\.0\b", "")).ToArray()
     End Function
 
     <Fact>
@@ -55,7 +47,7 @@ Public Class Jobs21Tests
         Dim hRef As DatasetHandle = Lines("LINESTRING (4 -1,4 1)", "LINESTRING (7 -1,7 1)")
         ' The split wizard's grid: "field/option|" and "field/option/paired field|".
         Dim rules = UpdateRuleParser.ParseUpdateRules(h, "len/ <= |fr/split/to|name/=|", "|")
-        Dim rows = Run(DistanceSelectors.SplitPolylinesWithLines(h, hRef, Out(), rules))
+        Dim rows = Written(DistanceSelectors.SplitPolylinesWithLines(h, hRef, Out(), rules))
         Assert.Equal({"LINESTRING (0 0,4 0)", "LINESTRING (4 0,7 0)", "LINESTRING (7 0,10 0)"}, rows.Select(Function(r) r("")))
         Assert.Equal({"4", "3", "3"}, rows.Select(Function(r) CDbl(r("len")).ToString()))
         Assert.Equal({"0-40", "40-70", "70-100"}, rows.Select(Function(r) r("fr") & "-" & r("to")))
@@ -118,7 +110,7 @@ Public Class Jobs21Tests
     <Fact>
     Public Sub PolylineZCharacteristicsGivesZRangeAndDirectionOrNodata()
         Dim h As DatasetHandle = Layer(wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 5.123,10 10 7.456,20 0 1)|id=1", "LINESTRING Z (0 0 1,5 5 2,0 0 1)|id=2")
-        Dim rows = Run(DistanceSelectors.PolylineZCharacteristics(h, Out(), 2, 1, -9))
+        Dim rows = Written(DistanceSelectors.PolylineZCharacteristics(h, Out(), 2, 1, -9))
         Assert.Equal({"1", "7.46", "90", "2"}, {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}.Select(Function(k) CDbl(rows(0)(k)).ToString()))
         Assert.Equal({"1", "2", "-9", "-9"}, {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}.Select(Function(k) CDbl(rows(1)(k)).ToString()))
     End Sub
@@ -126,7 +118,7 @@ Public Class Jobs21Tests
     <Fact>
     Public Sub PolylineCharacteristicsGivesLengthShapeAndFractalDimension()
         Dim h As DatasetHandle = Lines("LINESTRING (0 0,3 4,6 0)|id=1")
-        Dim row = Run(DistanceSelectors.PolylineCharacteristics(h, Out(), 2, True))(0)
+        Dim row = Written(DistanceSelectors.PolylineCharacteristics(h, Out(), 2, True))(0)
         Assert.Equal({"10", "3", "6", "1.67", "3.8"}, {"LENGTH", "VERTICES", "STRAIGHT", "SINUOSITY", "FRACTAL"}.Select(Function(k) CDbl(row(k)).ToString()))
     End Sub
 

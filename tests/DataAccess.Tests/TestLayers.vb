@@ -2,6 +2,7 @@ Imports System.IO
 Imports AlneRix
 Imports DataAccess
 Imports OSGeo.OGR
+Imports Xunit
 
 ''' <summary>
 ''' Small layers for the engine's tests, written and read back through the engine's own dataset
@@ -62,6 +63,22 @@ Public Module TestLayers
         h.ActiveLayer.Dispose()
         h.Dataset.Dispose()
         Return sPath
+    End Function
+
+    ''' <summary>Writes a layer as WriteLayer does (no SRS) and opens it as the entry points open their inputs.</summary>
+    Friend Function OpenLayer(ByVal sPath As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
+        Return DatasetHandle.OpenDataset(WriteLayer(sPath, eType, 0, items), "")
+    End Function
+
+    ''' <summary>
+    ''' The features a worker wrote: its handle closed as the entry points close it (layer, then
+    ''' dataset), then read back.
+    ''' </summary>
+    Friend Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
+        Assert.NotNull(h)
+        h.ActiveLayer.Dispose()
+        h.Dataset.Dispose()
+        Return ReadLayer(h.OutputName)
     End Function
 
     ''' <summary>

@@ -182,7 +182,9 @@ Friend Class DatasetHandle
 				ds = OSGeo.OGR.Ogr.GetDriverByName(sDriver).CreateDataSource(sContainer, New String() {})
 			End If
 			If ds Is Nothing Then Return Nothing
-			Dim lyr As OSGeo.OGR.Layer = ds.CreateLayer(sLayer, oSrs, eGeometryType, New String() {})
+			' Shapefiles store their text as UTF-8 (with a .cpg), so any script survives.
+			Dim sOptions() As String = If(sDriver = ShapefileDriver, New String() {"ENCODING=UTF-8"}, New String() {})
+			Dim lyr As OSGeo.OGR.Layer = ds.CreateLayer(sLayer, oSrs, eGeometryType, sOptions)
 			If lyr Is Nothing Then
 				ds.Dispose()
 				Return Nothing
