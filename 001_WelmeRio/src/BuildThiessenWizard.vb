@@ -22,10 +22,10 @@ Public Sub New()
         ' browse dialog offer the same layers. The list is filled before AddLayers, which reads
         ' it.
         lstFT = New List(Of GeoCore.GeoType)
-        lstFT.Add(GeoCore.GeoType.iPoint)
-        lstFT.Add(GeoCore.GeoType.iMultiPoint)
-        lstFT.Add(GeoCore.GeoType.iPolyline)
-        lstFT.Add(GeoCore.GeoType.iMultiPolyline)
+        lstFT.Add(GeoCore.GeoType.Point)
+        lstFT.Add(GeoCore.GeoType.Multipoint)
+        lstFT.Add(GeoCore.GeoType.Polyline)
+        lstFT.Add(GeoCore.GeoType.Polyline)
         labMessage.Text = ""
         AddLayers()
 
@@ -47,7 +47,7 @@ Public Sub New()
             layerName = fileItem.FullFeatureName
             ' For a geodatabase the database file itself is remembered as the next start path; for
             ' other files, their folder is.
-            If fileItem.FileType = GeoCore.GeoFileType.GeoDatabase Then
+            If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fileItem.FullFileName)
@@ -63,11 +63,11 @@ Public Sub New()
     End Sub
 
     Private Function InputLayerFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.iPoint Or item.GeoItem.GeoType = GeoCore.GeoType.iMultiPoint Or item.GeoItem.GeoType = GeoCore.GeoType.iPolyline Or item.GeoItem.GeoType = GeoCore.GeoType.iMultiPolyline
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point Or item.GeoItem.GeoType = GeoCore.GeoType.Multipoint Or item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Function OutputLayerFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.GeoDatabase Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -86,7 +86,7 @@ Public Sub New()
             dlg.Filter = New Predicate(Of GeoCore.Tools.FileItem)(AddressOf OutputLayerFilter)
             fileItem = dlg.Save()
             If fileItem IsNot Nothing Then
-                If fileItem.FileType = GeoCore.GeoFileType.GeoDatabase Then
+                If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A geodatabase result is addressed as the database file, a looked-up
                     ' separator, then the layer name.
                     resultPath = fileItem.FullFileName + App.StringTable.Lookup(5310) + fileItem.LayerName
@@ -199,7 +199,7 @@ Public Sub New()
                 labMessage.Text = App.StringTable.Lookup(45796)
                 cmdFinish.Enabled = False
             Else
-                lblUnits.Text = App.LayerService.GetLayerUnits(inputLayer)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputLayer)
                 labMessage.Text = ""
                 cmdFinish.Enabled = True
             End If

@@ -24,7 +24,7 @@ Public Class ConnectToClosestPointsWizard
         alLayType = New List(Of GeoType)
         ' Only point layers are offered. The browse dialog applies the same rule through
         ' Geo_Filter.
-        alLayType.Add(GeoType.inPoint)
+        alLayType.Add(GeoType.Point)
         labMessage.Text = ""
 
         LoadLayers()
@@ -46,7 +46,7 @@ Public Class ConnectToClosestPointsWizard
             inLay = oGeoItem.FullFeatureName
             ' For a GDB the remembered path is the database itself, since the layer lives inside
             ' it. For a file it is the containing directory.
-            If oGeoItem.FileType = GeoFileType.GDB Then
+            If oGeoItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = oGeoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(oGeoItem.FullFileName)
@@ -68,14 +68,14 @@ Public Class ConnectToClosestPointsWizard
 
     Private Function Geo_Filter(ByVal Item As FileItem) As Boolean
         ' Hides every item that is not a point layer in the input dialog.
-        Return Item.GeoItem.GeoType = GeoType.inPoint
+        Return Item.GeoItem.GeoType = GeoType.Point
 
     End Function
 
     Private Function File_Filter(ByVal Item As FileItem) As Boolean
         Dim res As Boolean
         ' Output may go into a GDB or a plain file.
-        res = Item.GeoItem.FileType = GeoFileType.GDB Or Item.GeoItem.FileType = GeoFileType.FILE_
+        res = Item.GeoItem.FileType = GeoFileType.FileGDB Or Item.GeoItem.FileType = GeoFileType.Shapefile
         Return res
 
     End Function
@@ -97,7 +97,7 @@ Public Class ConnectToClosestPointsWizard
             Dim oGeoItem As GeoFileItem = oFileDialog.Save()
 
             If Not oGeoItem Is Nothing Then
-                If oGeoItem.FileType = GeoFileType.GDB Then
+                If oGeoItem.FileType = GeoFileType.FileGDB Then
                     ' GDB output is addressed as database path, slash, layer name.
                     outLay = oGeoItem.FullFileName & "/" & oGeoItem.LayerName
                     AppGlobals.Settings.outputDialogPath = oGeoItem.FullFileName
@@ -225,7 +225,7 @@ Public Class ConnectToClosestPointsWizard
         End If
         ' The units label is refreshed only when both layer fields pass, so it follows the current
         ' input layer.
-        lblUnits.Text = LayerService.UnitsName(slay1)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(slay1)
 
         Dim docheck As Boolean = IsNumeric(Trim(txtTolerance.Text))
         Dim dvalue As Double

@@ -19,7 +19,7 @@ Public Class ConnectUnstructuredPointsWizard
         ' Must be set before LoadLastObjects, which passes it to LoadLayers, so the combo is
         ' pre-filled only with point layers.
         lastGeoTypes = New List(Of GeoType)
-        lastGeoTypes.Add(GeoType.POINT)
+        lastGeoTypes.Add(GeoType.Point)
 
         ' Clears the designer placeholder text so no message shows until a check fails.
         labMessage.Text = "" 'Clear
@@ -43,7 +43,7 @@ Public Class ConnectUnstructuredPointsWizard
             itemName = selectedItem.FullFeatureName
             ' For SQLite the remembered path is the database file itself, since layers live inside
             ' it; for other types it is the containing folder.
-            If selectedItem.FileType = GeoFileType.SQLITE Then
+            If selectedItem.FileType = GeoFileType.GeoPackage Then
                 App.AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(selectedItem.FullFileName)
@@ -62,11 +62,11 @@ Public Class ConnectUnstructuredPointsWizard
     End Sub
     Private Function FilterEverything(arg As FileItem) As Boolean
         ' Only point layers can be picked as input.
-        Return arg.GeoItem.GeoType = GeoType.POINT
+        Return arg.GeoItem.GeoType = GeoType.Point
     End Function
     Private Function FilterVector(arg As FileItem) As Boolean
         ' Output can only be a SQLite or shapefile layer.
-        Return arg.GeoItem.FileType = GeoFileType.SQLITE Or arg.GeoItem.FileType = GeoFileType.SHAPEFILE
+        Return arg.GeoItem.FileType = GeoFileType.GeoPackage Or arg.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -89,7 +89,7 @@ Public Class ConnectUnstructuredPointsWizard
             geofileOut = fdlg.Save
 
             If geofileOut IsNot Nothing Then
-                If geofileOut.FileType = GeoFileType.SQLITE Then
+                If geofileOut.FileType = GeoFileType.GeoPackage Then
                     ' A SQLite output is addressed as file path, a looked-up separator, then the
                     ' layer name.
                     fname = geofileOut.FullFileName & App.StringTable.Lookup(5310) & geofileOut.LayerName
@@ -160,7 +160,7 @@ Public Class ConnectUnstructuredPointsWizard
 
         ' The search distance was already checked to be numeric and above zero, because Finish is
         ' enabled only then. A return of 0 means success.
-        errNum = cyvovo.ConnectUnstructuredPoints(inputLayer, outputLayer, Convert.ToDouble(tolerance), bUseLoops)
+        errNum = cyvovo.ConnectUnstructuredPoints(inputLayer, outputLayer, Convert.ToDouble(tolerance), Not bUseLoops)
         If errNum = 0 Then
             App.ResultStore.SaveResultPath(outputLayer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = App.StringTable.Lookup(19852)
@@ -231,7 +231,7 @@ Public Class ConnectUnstructuredPointsWizard
         End If
 
         ' The units label is refreshed only once both layers are set.
-        lblUnits.Text = App.LayerService.GetSuffix(idxLay)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(idxLay)
 
         If IsNumeric(Trim(txtTolerance.Text)) Then
             Dim temp As Double = Convert.ToDouble(Trim(txtTolerance.Text))

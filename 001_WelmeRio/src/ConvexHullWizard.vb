@@ -17,10 +17,10 @@ Public Class ConvexHullWizard
         ' Keep this list in step with IncludeInputGeoTypes so the combo and the file dialog offer
         ' the same layer kinds.
         geoTypes = New Generic.List(Of GeoCore.GeoType)
-        geoTypes.Add(GeoCore.GeoType.LayerPolygon)
-        geoTypes.Add(GeoCore.GeoType.LayerLine)
-        geoTypes.Add(GeoCore.GeoType.LayerPoint)
-        geoTypes.Add(GeoCore.GeoType.LayerPOD)
+        geoTypes.Add(GeoCore.GeoType.Polygon)
+        geoTypes.Add(GeoCore.GeoType.Polyline)
+        geoTypes.Add(GeoCore.GeoType.Point)
+        geoTypes.Add(GeoCore.GeoType.Multipoint)
 
         ' Clears the designer's placeholder text before the first check sets a message.
         Me.labMessage.Text = ""
@@ -71,7 +71,7 @@ Public Class ConvexHullWizard
             layerName = geoItem.FullFeatureName
 
             ' memo the path
-            If geoItem.FileType = GeoCore.GeoFileType.Table Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -94,16 +94,16 @@ Public Class ConvexHullWizard
 
     'Filters the GeoFileItems in the FileDialog to the desired GeoTypes
     Private Function IncludeInputGeoTypes(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.LayerPolygon Or _
-               item.GeoItem.GeoType = GeoCore.GeoType.LayerLine Or _
-               item.GeoItem.GeoType = GeoCore.GeoType.LayerPoint Or _
-               item.GeoItem.GeoType = GeoCore.GeoType.LayerPOD
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or _
+               item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or _
+               item.GeoItem.GeoType = GeoCore.GeoType.Point Or _
+               item.GeoItem.GeoType = GeoCore.GeoType.Multipoint
     End Function
 
     'Filters the GeoFileItems in the FileDialog to the desired GeoTypes
     Private Function IncludeOutputGeoTypes(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.Table Or _
-               item.GeoItem.FileType = GeoCore.GeoFileType.GeoCollection
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+               item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -125,7 +125,7 @@ Public Class ConvexHullWizard
 
             If Not gcItem Is Nothing Then
                 ' For a table, the remembered path is the file itself rather than its folder.
-                If gcItem.FileType = GeoCore.GeoFileType.Table Then
+                If gcItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     fcName = gcItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = gcItem.FullFileName
                 Else

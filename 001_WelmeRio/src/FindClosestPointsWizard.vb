@@ -43,7 +43,7 @@ Public Class FindClosestPointsWizard
             layNam = gfi.FullFeatureName
             ' For a coverage, the next dialog opens at the item's full file name. Other types open
             ' at the containing folder.
-            If gfi.FileType = GeoCore.GeoFileType.Coverage Then
+            If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = gfi.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gfi.FullFileName)
@@ -72,7 +72,7 @@ Public Class FindClosestPointsWizard
     ''' Output accepts any coverage or shape file, whatever its geometry.
     ''' </summary>
     Private Function functionToFilterToAllVectorLayers(ByVal file As GeoCore.Tools.FileItem) As Boolean
-        Return file.GeoItem.FileType = GeoCore.GeoFileType.Coverage Or file.GeoItem.FileType = GeoCore.GeoFileType.Shape
+        Return file.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or file.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
 
@@ -90,7 +90,7 @@ Public Class FindClosestPointsWizard
             dlg.Filter = AddressOf functionToFilterToAllVectorLayers
             Dim gfi As GeoCore.GeoFileItem = dlg.Save
             If gfi IsNot Nothing Then
-                If gfi.FileType = GeoCore.GeoFileType.Coverage Then
+                If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' Coverage output is named from the coverage file, a lookup separator and the
                     ' layer name. Other types use the file name alone.
                     layNam = gfi.FullFileName + App.StringTable.Lookup(5310) + gfi.LayerName
@@ -217,7 +217,7 @@ Public Class FindClosestPointsWizard
         End If
 
         ' Units are refreshed only after the input path and output checks have passed.
-        lblUnits.Text = App.LayerService.GetLayerUnits(inLayNam)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inLayNam)
 
         'special check for Tolerance
         Dim isnum As Boolean = IsNumeric(Trim(txtTolerance.Text))

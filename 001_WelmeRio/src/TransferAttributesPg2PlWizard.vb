@@ -1,8 +1,9 @@
 Imports System.IO
 Imports GeoCore
+Imports App
 
 ''' <summary>
-''' Wizard form. cmbLay holds polygon layers, and cmbRefLay holds polyline layers. Both go, with the
+''' Wizard form. cmbLay holds polyline layers, and cmbRefLay holds polygon layers. Both go, with the
 ''' output path and two field lists, to TransferAttributesPolygonsToPolylines. Finish is enabled
 ''' only by ValidateParameters, which every input change calls.
 ''' </summary>
@@ -34,12 +35,12 @@ Public Class TransferAttributesPg2PlWizard
         helpBrowser.Navigate(helpURL)
 
         ' create the list that will hold the output geometry type of the layers we 
-        ' want to load up in the input layer combo box
+        ' want to load up in the overlay layer combo box
         polygonGeoTypes = New List(Of GeoType)
         polygonGeoTypes.Add(GeoType.Polygon)
 
         ' create the list that will hold the reference geo type of the layers we are
-        ' going to load up in the overlay layer combo box
+        ' going to load up in the input layer combo box
         polylineGeoTypes = New List(Of GeoType)
         polylineGeoTypes.Add(GeoType.Polyline)
 
@@ -71,7 +72,7 @@ Public Class TransferAttributesPg2PlWizard
             etFileDlg.SetPath(fileDlgInitialPath)
 
             ' Set the filter for the input geometry type
-            etFileDlg.Filter = AddressOf FilterByPointGeoType
+            etFileDlg.Filter = AddressOf FilterByPolylineGeoType
             selResult = etFileDlg.ShowDialog()
             selectedItem = etFileDlg.GeoFileItem
 
@@ -83,7 +84,7 @@ Public Class TransferAttributesPg2PlWizard
 
             ' For a file geodatabase the geodatabase itself is remembered, for other files the
             ' parent directory, so the next dialog opens there.
-            If (selectedItem.FileType = GeoFileType.FileGeodatabase) Then
+            If (selectedItem.FileType = GeoFileType.FileGDB) Then
                 AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(selectedItem.FullFileName)
@@ -104,12 +105,12 @@ Public Class TransferAttributesPg2PlWizard
 
     ' Filter functions for the open file dialog
     Private Function FilterByPointGeoType(item As Tools.FileItem) As Boolean
-        ' Accepts only polygon layers, for the cmbLay dialog.
+        ' Accepts only polygon layers, for the cmbRefLay dialog.
         Return (item.GeoItem.GeoType = GeoType.Polygon)
     End Function
     Private Function FilterByAllGeoFileTypes(item As Tools.FileItem) As Boolean
         ' The save dialog offers only file geodatabases and shapefiles, whatever their geometry.
-        Return (item.GeoItem.FileType = GeoFileType.FileGeodatabase Or item.GeoItem.FileType = GeoFileType.Shapefile)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     ' Click on the result layer open file dialog button
@@ -134,7 +135,7 @@ Public Class TransferAttributesPg2PlWizard
             Dim selectedFileItem = etFileDlg.Save()
 
             If (selectedFileItem IsNot Nothing) Then
-                If selectedFileItem.FileType = GeoFileType.FileGeodatabase Then
+                If selectedFileItem.FileType = GeoFileType.FileGDB Then
                     ' For a geodatabase, the layer name is appended to the geodatabase path with
                     ' the 5310 separator.
                     fullFileLayerName = selectedFileItem.FullFileName & StringTable.Lookup(5310) & selectedFileItem.LayerName
@@ -354,7 +355,7 @@ Public Class TransferAttributesPg2PlWizard
                     Dim typeIdx As Integer = 0
                     Dim fieldIdx As Integer = 0
 
-                    fieldType = FieldService.GetFieldType(cmbLay.Text, fieldName, typeIdx, fieldIdx)
+                    fieldType = FieldService.GetFieldTypeName(cmbLay.Text, fieldName, typeIdx, fieldIdx)
 
                     Dim locX = pFlexGrid.Left + rect.Left
                     Dim locY = pFlexGrid.Top + rect.Top
@@ -412,7 +413,7 @@ Public Class TransferAttributesPg2PlWizard
 
                             Dim typeIdx As Integer = 0
                             Dim fieldIdx As Integer = 0
-                            objFieldType = FieldService.GetFieldType(cmbLay.Text, objFieldName, typeIdx, fieldIdx)
+                            objFieldType = FieldService.GetFieldTypeName(cmbLay.Text, objFieldName, typeIdx, fieldIdx)
 
                             If objFieldType = StringTable.Lookup(8183) Then
                                 lstFields.Items.Add(objFieldName)
@@ -609,7 +610,7 @@ Public Class TransferAttributesPg2PlWizard
         ' Create the list of Geo layer file names to be loaded
         Dim layerFNames = New Collection
         Try
-            layerFNames = LayerService.LoadLayers(polygonGeoTypes)
+            layerFNames = LayerService.LoadLayers(polylineGeoTypes)
 
             ' Is Nothing = False means the collection exists.
             If layerFNames Is Nothing = False Then
@@ -631,7 +632,7 @@ Public Class TransferAttributesPg2PlWizard
         ' Create the list of Geo layer file names to be loaded
         Dim layerFNames = New Collection
         Try
-            layerFNames = LayerService.LoadLayers(polylineGeoTypes)
+            layerFNames = LayerService.LoadLayers(polygonGeoTypes)
 
             If layerFNames Is Nothing = False Then
                 If layerFNames.Count > 0 Then
@@ -662,7 +663,7 @@ Public Class TransferAttributesPg2PlWizard
         End If
 
         ' Get the list of field names of the input layer
-        fieldNames = FieldService.FetchFieldNames(inputLayerFileName, StringTable.Lookup(8196), False)
+        fieldNames = FieldService.GetFieldNamesList(inputLayerFileName, StringTable.Lookup(8196), False)
 
         If fieldNames Is Nothing Then
             Return
@@ -725,9 +726,9 @@ Public Class TransferAttributesPg2PlWizard
 
             ' Display the input open file dialog
             eFileDlg.SetPath(fileDlgInitialPath)
-            ' Only polyline layers are offered. This dialog shares inputDialogPath with the cmbLay
+            ' Only polygon layers are offered. This dialog shares inputDialogPath with the cmbLay
             ' dialog, so each opens where the other was last used.
-            eFileDlg.Filter = AddressOf FilterByPolylineGeoType
+            eFileDlg.Filter = AddressOf FilterByPointGeoType
             selResult = eFileDlg.ShowDialog()
             selectedItem = eFileDlg.GeoFileItem
 
@@ -735,7 +736,7 @@ Public Class TransferAttributesPg2PlWizard
 
             layerFName = selectedItem.FullFeatureName
 
-            If (selectedItem.FileType = GeoFileType.FileGeodatabase) Then
+            If (selectedItem.FileType = GeoFileType.FileGDB) Then
                 AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(selectedItem.FullFileName)
@@ -785,7 +786,7 @@ Public Class TransferAttributesPg2PlWizard
         End If
 
         ' Only fields matching the 8148 filter are offered for display.
-        numericFieldNames = FieldService.FetchFieldNames(refLayerFileName, StringTable.Lookup(8148), False)
+        numericFieldNames = FieldService.GetFieldNamesList(refLayerFileName, StringTable.Lookup(8148), False)
 
         If numericFieldNames Is Nothing Then
             Return
@@ -811,7 +812,7 @@ Public Class TransferAttributesPg2PlWizard
         ' verify that the field type is valid
         Dim typeIdx As Integer = 0
         Dim fieldIdx As Integer = 0
-        Dim fieldType As String = FieldService.GetFieldType(refLayerFileName, fieldName, typeIdx, fieldIdx)
+        Dim fieldType As String = FieldService.GetFieldTypeName(refLayerFileName, fieldName, typeIdx, fieldIdx)
 
         ' Type 8244 fields are not added, the same exclusion LoadInputFields uses.
         If fieldType <> StringTable.Lookup(8244) Then

@@ -23,7 +23,7 @@ Public Class TransferPolylineAttributesWizard
         helpBrowser.Navigate(uri)
 
         _geoPolyFileTypes = New List(Of GeoType)
-        _geoPolyFileTypes.Add(GeoType.Polygon)
+        _geoPolyFileTypes.Add(GeoType.Polyline)
 
         _geoSqrFileTypes = New List(Of GeoType)
         _geoSqrFileTypes.Add(GeoType.Polygon)
@@ -123,7 +123,7 @@ Public Class TransferPolylineAttributesWizard
 
             ' For HySource items, the full file name itself is remembered as the next start path.
             ' For other types, its folder is remembered.
-            If fileItem.FileType = GeoFileType.HySource Then
+            If fileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
 
             Else
@@ -148,14 +148,14 @@ Public Class TransferPolylineAttributesWizard
 
     Private Function inputDialogFilter(ByVal item As Tools.FileItem) As Boolean
 
-        ' The input dialog lists only polygon items.
-        Return item.GeoItem.GeoType = GeoType.Polygon
+        ' The input dialog lists only polyline items.
+        Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     'Intended for result dialog
     Private Function filterFunc(ByVal item As Tools.FileItem) As Boolean
         ' The output dialog lists only HySource and Dbf items.
-        Return (item.GeoItem.FileType = GeoFileType.HySource) Or (item.GeoItem.FileType = GeoFileType.Dbf)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     ''' <summary>
@@ -184,7 +184,7 @@ Public Class TransferPolylineAttributesWizard
             Dim fileItem As GeoFileItem = fl.Save
 
             If Not fileItem Is Nothing Then
-                If fileItem.FileType = GeoFileType.HySource Then
+                If fileItem.FileType = GeoFileType.FileGDB Then
 
                     FilePath = fileItem.FullFeatureName
 
@@ -370,7 +370,7 @@ Public Class TransferPolylineAttributesWizard
                 Exit Sub
             Else
                 ' The units label follows the input layer whenever its path passes validation.
-                lblUnits.Text = App.LayerService.GetLayerUnits(inFileName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inFileName)
             End If
         End If
 
@@ -449,7 +449,7 @@ Public Class TransferPolylineAttributesWizard
 
             ' The start path is shared with the input layer dialog. For HySource items, the full
             ' file name is stored, and for other types, its folder.
-            If fileItem.FileType = GeoFileType.HySource Then
+            If fileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
 
             Else
@@ -498,7 +498,7 @@ Public Class TransferPolylineAttributesWizard
             Return
         End If
 
-        Dim fieldsNames As List(Of String) = App.FieldService.GetFieldNames(txt, App.StringTable.Lookup(8148), False)
+        Dim fieldsNames As List(Of String) = App.FieldService.GetFieldNamesList(txt, App.StringTable.Lookup(8148), False)
 
         If fieldsNames Is Nothing Then
             Return
@@ -525,7 +525,7 @@ Public Class TransferPolylineAttributesWizard
 
         Dim fieldIndex As Integer = 0
         Dim fieldType As Integer = 0
-        Dim msg As String = App.FieldService.CheckField(refInFileName, selectedFieldName, fieldIndex, fieldType)
+        Dim msg As String = App.FieldService.GetFieldTypeName(refInFileName, selectedFieldName, fieldIndex, fieldType)
 
         ' A row is added only when CheckField returns something other than this string table
         ' entry, which marks a duplicate field.
