@@ -17,9 +17,9 @@ Public Class AllocateWizard
         Dim helpURI As String = StringTable.Lookup(26263) + shelpdoc + StringTable.Lookup(47819)
         helpBrowser.Navigate(helpURI)
         FilterList = New List(Of GeoCore.GeoType)
-        FilterList.Add(GeoCore.GeoType.PolygonFeatureClass)
+        FilterList.Add(GeoCore.GeoType.Polygon)
         refFilterList = New List(Of GeoCore.GeoType)
-        refFilterList.Add(GeoCore.GeoType.PolygonFeatureClass)
+        refFilterList.Add(GeoCore.GeoType.Polygon)
         labMessage.Text = ""
         ' Both layer lists are filled only after the filter lists exist, because LoadLayers
         ' receives them.
@@ -83,7 +83,7 @@ Public Class AllocateWizard
             Dim l As String = fileitm.FullFeatureName
             ' For a shapefile the full file name is remembered as the next start path; for other
             ' sources, its folder.
-            If fileitm.FileType = GeoCore.GeoFileType.ESRI_Shape Then
+            If fileitm.FileType = GeoCore.GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = fileitm.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fileitm.FullFileName)
@@ -108,14 +108,14 @@ Public Class AllocateWizard
     ''' Input centers are restricted to polygon feature classes, as are the preloaded lists.
     ''' </summary>
     Private Function FilterGeo(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.PolygonFeatureClass
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     ''' <summary>
     ''' Only shapefile and file geodatabase targets are offered for the output tables.
     ''' </summary>
     Private Function filterTabularData(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.ESRI_Shape Or item.GeoItem.FileType = GeoCore.GeoFileType.ESRI_fdb
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
@@ -138,7 +138,7 @@ Public Class AllocateWizard
             If en Is Nothing Then
                 l = String.Empty
             Else
-                If en.FileType = GeoCore.GeoFileType.ESRI_Shape Then
+                If en.FileType = GeoCore.GeoFileType.Shapefile Then
                     l = en.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = en.FullFileName
                 Else
@@ -201,7 +201,7 @@ Public Class AllocateWizard
         ' Convert.ToInt16 throws OverflowException above 32767, so the count is limited to the
         ' Int16 range although it is held in an Integer. CheckFinish parses it the same way.
         Dim maxnumfac As Integer = Convert.ToInt16(Trim(txtNumFac.Text))
-        Dim lks As Boolean = chkKeepSourceSref.Checked
+        Dim lks As Boolean = Not chkKeepSourceSref.Checked
         Dim retcode As Integer = myCls.Allocate(l, rl, lf, res, maxnumfac, lll, lft, flink, shift, lks)
         ' Only a return code of zero counts as success, and only then is the output path saved.
         If retcode = 0 Then
@@ -261,7 +261,7 @@ Public Class AllocateWizard
             If en Is Nothing Then
                 l = String.Empty
             Else
-                If en.FileType = GeoCore.GeoFileType.ESRI_Shape Then
+                If en.FileType = GeoCore.GeoFileType.Shapefile Then
                     ' Unlike the aggregate output, the shapefile link path is built from the file
                     ' name and the layer name, joined by a looked-up string.
                     l = en.FullFileName + StringTable.Lookup(5310) + en.LayerName
@@ -331,9 +331,9 @@ Public Class AllocateWizard
         ' the input layer when checked and the reference layer otherwise. The tolerance is read in
         ' those units.
         If chkKeepSourceSref.Checked = True Then
-            Me.lblUnits.Text = LayerService.GetLayerUnits(tx)
+            Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(tx)
         Else
-            Me.lblUnits.Text = LayerService.GetLayerUnits(rl)
+            Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(rl)
         End If
 
         ' Non-numeric text and values of zero or less give the same message.
@@ -380,7 +380,7 @@ Public Class AllocateWizard
             fileitm = eef.GeoFileItem
             If fileitm Is Nothing Then Exit Sub
             Dim l As String = fileitm.FullFeatureName
-            If fileitm.FileType = GeoCore.GeoFileType.ESRI_Shape Then
+            If fileitm.FileType = GeoCore.GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = fileitm.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fileitm.FullFileName)
@@ -397,7 +397,7 @@ Public Class AllocateWizard
     End Sub
 
     Private Function FilterRefGeo(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.PolygonFeatureClass
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Sub cmbRefLay_TextChanged(sender As Object, e As EventArgs) Handles cmbRefLay.TextChanged
@@ -441,9 +441,9 @@ Public Class AllocateWizard
             End If
 
             If Me.chkKeepSourceSref.Checked = True Then
-                Me.lblUnits.Text = LayerService.GetLayerUnits(l)
+                Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(l)
             Else
-                Me.lblUnits.Text = LayerService.GetLayerUnits(rl)
+                Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(rl)
             End If
         Catch ex As Exception
 
@@ -463,7 +463,7 @@ Public Class AllocateWizard
         ' An empty layer name leaves both lists empty.
         If lays.Length = 0 Then Exit Sub
         Dim flds As List(Of String)
-        flds = FieldService.GetFieldNames(lays, StringTable.Lookup(8196), False)
+        flds = FieldService.GetFieldNamesList(lays, StringTable.Lookup(8196), False)
         If flds Is Nothing Then Exit Sub
         For Each item In flds
             Dim idx = Me.cmbCentersLink.Items.Add(item)
@@ -486,7 +486,7 @@ Public Class AllocateWizard
 
         If lays.Length = 0 Then Exit Sub
         Dim flds As List(Of String)
-        flds = FieldService.GetFieldNames(lays, StringTable.Lookup(8196), False)
+        flds = FieldService.GetFieldNamesList(lays, StringTable.Lookup(8196), False)
         If flds Is Nothing Then Exit Sub
         For Each item In flds
             Me.cmbDestinationLinkField.Items.Add(item)

@@ -20,8 +20,8 @@ Public Class FeatureDistanceWizard
         ' geoSet must be filled before loadDialog, which passes it to LayerService.LoadLayers.
         geoSet = New List(Of GeoCore.GeoType)
         geoSet.Add(GeoCore.GeoType.Point)
-        geoSet.Add(GeoCore.GeoType.Line)
-        geoSet.Add(GeoCore.GeoType.Area)
+        geoSet.Add(GeoCore.GeoType.Polyline)
+        geoSet.Add(GeoCore.GeoType.Polygon)
         geoSet.Add(GeoCore.GeoType.Text)
 
         labMessage.Text = ""
@@ -53,7 +53,7 @@ Public Class FeatureDistanceWizard
 
             ' A shapefile keeps its full file name as the next start path. Other types keep only
             ' their directory.
-            If geoItem.FileType = GeoFileType.ShapeFile Then
+            If geoItem.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoItem.FullFileName)
@@ -71,11 +71,11 @@ Public Class FeatureDistanceWizard
     End Sub
 
     Private Function IsInputItem(item As FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoType.Point) Or (item.GeoItem.GeoType = GeoType.Line) Or (item.GeoItem.GeoType = GeoType.Area) Or (item.GeoItem.GeoType = GeoType.Text)
+        Return (item.GeoItem.GeoType = GeoType.Point) Or (item.GeoItem.GeoType = GeoType.Polyline) Or (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Text)
     End Function
 
     Private Function IsOutputItem(item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.ShapeFile) Or (item.GeoItem.FileType = GeoFileType.TextFile)
+        Return (item.GeoItem.FileType = GeoFileType.Shapefile) Or (item.GeoItem.FileType = GeoFileType.CSV)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -103,7 +103,7 @@ Public Class FeatureDistanceWizard
 
             outItem = dlg.Save()
             If Not outItem Is Nothing Then
-                If outItem.FileType = GeoFileType.ShapeFile Then
+                If outItem.FileType = GeoFileType.Shapefile Then
                     ' A shapefile result names both the file and its layer.
                     resPath = outItem.FullFileName & StringTable.Lookup(5310) & outItem.LayerName
                     AppGlobals.Settings.outputDialogPath = outItem.FullFileName
@@ -222,7 +222,7 @@ Public Class FeatureDistanceWizard
         Else
             ' The units label is refreshed only once both input and result pass, so it always
             ' belongs to the current input dataset.
-            lblUnits.Text = LayerService.GetDatasetMeasureUnit(dataset)
+            lblUnits.Text = LayerService.GetLayerSrefLinearUnits(dataset)
             If IsNumeric(Trim(txtTolerance.Text)) Then
                 Dim value As Double = Convert.ToDouble(Trim(txtTolerance.Text))
                 If value <= 0.0 Then

@@ -24,14 +24,14 @@ Public Class NearFeatureWizard
         ' the combos are filled.
         inputTypeList = New List(Of GeoType)
         inputTypeList.Add(GeoType.Point)
-        inputTypeList.Add(GeoType.MultiPoint)
-        inputTypeList.Add(GeoType.LineString)
+        inputTypeList.Add(GeoType.Multipoint)
+        inputTypeList.Add(GeoType.Polyline)
         inputTypeList.Add(GeoType.Polygon)
 
         refTypeList = New List(Of GeoType)
         refTypeList.Add(GeoType.Point)
-        refTypeList.Add(GeoType.MultiPoint)
-        refTypeList.Add(GeoType.LineString)
+        refTypeList.Add(GeoType.Multipoint)
+        refTypeList.Add(GeoType.Polyline)
         refTypeList.Add(GeoType.Polygon)
 
         ' Clears the designer text so no message shows until the first check runs.
@@ -105,7 +105,7 @@ Public Class NearFeatureWizard
             outputFullName = outputGeoFileItem.FullFeatureName
             ' For shapefiles, the full file name becomes the next starting path. Other sources
             ' store only the containing folder.
-            If outputGeoFileItem.FileType = GeoFileType.ShapeFile Then
+            If outputGeoFileItem.FileType = GeoFileType.Shapefile Then
                 ' Shapefile
                 AppGlobals.Settings.inputDialogPath = outputGeoFileItem.FullFileName
             Else
@@ -128,16 +128,16 @@ Public Class NearFeatureWizard
     ''' </summary>
     Private Function SelectGeoTypesIDialog(ByVal item As FileItem) As Boolean
         Return item.GeoItem.GeoType = GeoType.Point Or
-               item.GeoItem.GeoType = GeoType.MultiPoint Or
-               item.GeoItem.GeoType = GeoType.LineString Or
+               item.GeoItem.GeoType = GeoType.Multipoint Or
+               item.GeoItem.GeoType = GeoType.Polyline Or
                item.GeoItem.GeoType = GeoType.Polygon
     End Function
     ''' <summary>
     ''' Output can only be a shapefile or a Pgdb.
     ''' </summary>
     Private Function SelectGeoFilesIDialog(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.ShapeFile Or
-               item.GeoItem.FileType = GeoFileType.Pgdb
+        Return item.GeoItem.FileType = GeoFileType.Shapefile Or
+               item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -160,7 +160,7 @@ Public Class NearFeatureWizard
             If Not outputGeoFileItem Is Nothing Then
                 ' Shapefile output is named by its feature name; other types use the file name and
                 ' remember only the folder.
-                If outputGeoFileItem.FileType = GeoFileType.ShapeFile Then
+                If outputGeoFileItem.FileType = GeoFileType.Shapefile Then
                     ' Shapefile
                     outputFullName = outputGeoFileItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = outputGeoFileItem.FullFileName
@@ -345,7 +345,7 @@ Public Class NearFeatureWizard
             End If
 
             outputFullName = outputGeoFileItem.FullFeatureName
-            If outputGeoFileItem.FileType = GeoFileType.ShapeFile Then
+            If outputGeoFileItem.FileType = GeoFileType.Shapefile Then
                 ' Shapefile
                 AppGlobals.Settings.inputDialogPath = outputGeoFileItem.FullFileName
             Else
@@ -367,8 +367,8 @@ Public Class NearFeatureWizard
     ''' </summary>
     Private Function SelectGeoTypesRefDialog(ByVal item As FileItem) As Boolean
         Return item.GeoItem.GeoType = GeoType.Point Or
-               item.GeoItem.GeoType = GeoType.MultiPoint Or
-               item.GeoItem.GeoType = GeoType.LineString Or
+               item.GeoItem.GeoType = GeoType.Multipoint Or
+               item.GeoItem.GeoType = GeoType.Polyline Or
                item.GeoItem.GeoType = GeoType.Polygon
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged

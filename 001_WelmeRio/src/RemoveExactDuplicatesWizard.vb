@@ -20,14 +20,14 @@ Public Class RemoveExactDuplicatesWizard
         ' The input and reference combo boxes are filled from the same four geometry types.
         _inputTypes = New List(Of GeoCore.GeoType)
         _inputTypes.Add(GeoCore.GeoType.Point)
-        _inputTypes.Add(GeoCore.GeoType.MultiPoint)
+        _inputTypes.Add(GeoCore.GeoType.Multipoint)
         _inputTypes.Add(GeoCore.GeoType.Polygon)
-        _inputTypes.Add(GeoCore.GeoType.Line)
+        _inputTypes.Add(GeoCore.GeoType.Polyline)
         _outputTypes = New List(Of GeoCore.GeoType)
         _outputTypes.Add(GeoCore.GeoType.Point)
-        _outputTypes.Add(GeoCore.GeoType.MultiPoint)
+        _outputTypes.Add(GeoCore.GeoType.Multipoint)
         _outputTypes.Add(GeoCore.GeoType.Polygon)
-        _outputTypes.Add(GeoCore.GeoType.Line)
+        _outputTypes.Add(GeoCore.GeoType.Polyline)
         ' Clears the designer placeholder text.
         labMessage.Text = ""
         _gDbType = String.Empty
@@ -90,7 +90,7 @@ Public Class RemoveExactDuplicatesWizard
             If fItem Is Nothing Then Exit Sub
 
             Dim sPath As String = fItem.FullFeatureName
-            If fItem.FileType = GeoCore.GeoFileType.ENV Then
+            If fItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fItem.FullFileName)
@@ -111,14 +111,14 @@ Public Class RemoveExactDuplicatesWizard
     ''' </summary>
     Private Function IsVectorCompatible(ByVal X As GeoCore.Tools.FileItem) As Boolean
         Return X.GeoItem.GeoType = GeoCore.GeoType.Point Or _
-        X.GeoItem.GeoType = GeoCore.GeoType.MultiPoint Or _
+        X.GeoItem.GeoType = GeoCore.GeoType.Multipoint Or _
         X.GeoItem.GeoType = GeoCore.GeoType.Polygon Or _
-        X.GeoItem.GeoType = GeoCore.GeoType.Line
+        X.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Function IsParamEqual(ByVal X As GeoCore.Tools.FileItem) As Boolean
-        Return X.GeoItem.FileType = GeoCore.GeoFileType.ENV Or _
-               X.GeoItem.FileType = GeoCore.GeoFileType.SHAPE
+        Return X.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+               X.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -140,7 +140,7 @@ Public Class RemoveExactDuplicatesWizard
                 ' For ENV the layer is a feature inside the database, and the dialog later reopens
                 ' at the database file. For other types the layer is the file itself, and the
                 ' dialog reopens at its folder.
-                If gfi.FileType = GeoCore.GeoFileType.ENV Then
+                If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                     sPath = gfi.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = gfi.FullFileName
                 Else
@@ -268,7 +268,7 @@ Public Class RemoveExactDuplicatesWizard
 
         ' The type is stored before the result check, so the reference filter already works before
         ' a result layer is chosen.
-        _gDbType = App.LayerService.GetShpType(inLay)
+        _gDbType = App.LayerService.GetLayerGeoType(inLay)
 
         Dim resLay As String = txtResult.Text
 
@@ -287,7 +287,7 @@ Public Class RemoveExactDuplicatesWizard
                 Exit Sub
             End If
 
-            Dim gDbTypeR As String = App.LayerService.GetShpType(refLay)
+            Dim gDbTypeR As String = App.LayerService.GetLayerGeoType(refLay)
             ' GetShpType strings are compared directly, so the reference must report exactly the
             ' same type string as the input.
             If gDbTypeR <> _gDbType Then
@@ -315,7 +315,7 @@ Public Class RemoveExactDuplicatesWizard
             If fItem Is Nothing Then Exit Sub
 
             Dim sPath As String = fItem.FullFeatureName
-            If fItem.FileType = GeoCore.GeoFileType.ENV Then
+            If fItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fItem.FullFileName)
@@ -343,7 +343,7 @@ Public Class RemoveExactDuplicatesWizard
         End If
 
         If _gDbType = App.ClassesDbVer100.MultiPointGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.MultiPoint
+            Return X.GeoItem.GeoType = GeoCore.GeoType.Multipoint
         End If
 
         If _gDbType = App.ClassesDbVer100.PolygonGeoType Then
@@ -351,7 +351,7 @@ Public Class RemoveExactDuplicatesWizard
         End If
 
         If _gDbType = App.ClassesDbVer100.LineGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.Line
+            Return X.GeoItem.GeoType = GeoCore.GeoType.Polyline
         End If
 
         Return False

@@ -31,15 +31,15 @@ Public Class SpatialJoinWizard
         ' These lists only control which open layers fill the combos. The browse filters
         ' FilterByViableRead and FilterByReference test the same four types directly, so changing
         ' a list does not change them.
-        m_validTargetlayers.Add(GeoType.eLayer)
-        m_validTargetlayers.Add(GeoType.ePolyline)
-        m_validTargetlayers.Add(GeoType.ePoint)
-        m_validTargetlayers.Add(GeoType.ePolygon)
+        m_validTargetlayers.Add(GeoType.Vector)
+        m_validTargetlayers.Add(GeoType.Polyline)
+        m_validTargetlayers.Add(GeoType.Point)
+        m_validTargetlayers.Add(GeoType.Polygon)
         m_validsecondlayers = New List(Of GeoType)
-        m_validsecondlayers.Add(GeoType.eLayer)
-        m_validsecondlayers.Add(GeoType.ePolyline)
-        m_validsecondlayers.Add(GeoType.ePoint)
-        m_validsecondlayers.Add(GeoType.ePolygon)
+        m_validsecondlayers.Add(GeoType.Vector)
+        m_validsecondlayers.Add(GeoType.Polyline)
+        m_validsecondlayers.Add(GeoType.Point)
+        m_validsecondlayers.Add(GeoType.Polygon)
 
         ' The designer leaves placeholder text in the label, so it is cleared here.
         labMessage.Text = ""                                'inital message to no message
@@ -114,7 +114,7 @@ Public Class SpatialJoinWizard
             Dim lnc As String = fl.FullFeatureName                                      'get layer name
             ' A vector layer keeps its own path for the next dialog, and anything else keeps its
             ' folder. The join layer browse reads and writes the same setting.
-            If fl.FileType = GeoFileType.eVectorLayer Then                              ' Set path to layer name or directory
+            If fl.FileType = GeoFileType.FileGDB Then                              ' Set path to layer name or directory
                 AppGlobals.Settings.inputDialogPath = fl.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fl.FullFileName)
@@ -136,7 +136,7 @@ Public Class SpatialJoinWizard
     ''' </summary>
     ''' <param name="fi">FileItem used in the dialog filter</param>
     Private Function FilterByViableRead(fi As Tools.FileItem) As Boolean
-        Return (fi.GeoItem.GeoType = GeoType.eLayer Or fi.GeoItem.GeoType = GeoType.ePolyline Or fi.GeoItem.GeoType = GeoType.ePoint Or fi.GeoItem.GeoType = GeoType.ePolygon)
+        Return (fi.GeoItem.GeoType = GeoType.Vector Or fi.GeoItem.GeoType = GeoType.Polyline Or fi.GeoItem.GeoType = GeoType.Point Or fi.GeoItem.GeoType = GeoType.Polygon)
     End Function
 #End Region
 #Region "Output Layer"
@@ -145,7 +145,7 @@ Public Class SpatialJoinWizard
     ''' </summary>
     ''' <param name="fi">FileItem to be saved</param>
     Private Function FilterByViableSave(fi As Tools.FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.eVectorLayer Or fi.GeoItem.FileType = GeoFileType.eFolder
+        Return fi.GeoItem.FileType = GeoFileType.FileGDB Or fi.GeoItem.FileType = GeoFileType.Folder
     End Function
     ''' <summary>
     ''' Save dialog for the output layer
@@ -169,7 +169,7 @@ Public Class SpatialJoinWizard
             If fi IsNot Nothing Then
                 ' A vector layer result uses its feature name, and a folder result uses its full
                 ' path. The remembered output path follows the same rule.
-                If fi.FileType = GeoFileType.eVectorLayer Then
+                If fi.FileType = GeoFileType.FileGDB Then
                     ln = fi.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = fi.FullFileName
                 Else
@@ -332,7 +332,7 @@ Public Class SpatialJoinWizard
         End If
         ' Units are refreshed as soon as the target layer is valid, even when later checks still
         ' fail.
-        lblUnits.Text = LayerService.GetLayerUnits(tarlay)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(tarlay)
         Dim output = txtResult.Text
         If Trim(output).Length = 0 Then
             labMessage.Text = StringTable.Lookup(45796)
@@ -389,7 +389,7 @@ Public Class SpatialJoinWizard
                 Return
             End If
             Dim vn As String = fl.FullFeatureName                                      'get layer name
-            If fl.FileType = GeoFileType.eVectorLayer Then                             ' Set path to layer name or directory
+            If fl.FileType = GeoFileType.FileGDB Then                             ' Set path to layer name or directory
                 AppGlobals.Settings.inputDialogPath = fl.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fl.FullFileName)
@@ -410,7 +410,7 @@ Public Class SpatialJoinWizard
     ''' </summary>
     ''' <param name="fi">FileItem used in the dialog filter</param>
     Private Function FilterByReference(fi As Tools.FileItem) As Boolean
-        Return (fi.GeoItem.GeoType = GeoType.eLayer Or fi.GeoItem.GeoType = GeoType.ePolyline Or fi.GeoItem.GeoType = GeoType.ePoint Or fi.GeoItem.GeoType = GeoType.ePolygon)
+        Return (fi.GeoItem.GeoType = GeoType.Vector Or fi.GeoItem.GeoType = GeoType.Polyline Or fi.GeoItem.GeoType = GeoType.Point Or fi.GeoItem.GeoType = GeoType.Polygon)
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -434,7 +434,7 @@ Public Class SpatialJoinWizard
         If lyr.Length = 0 Then
             Exit Sub
         End If
-        Dim layer As List(Of String) = FieldService.GetFieldNames(lyr, StringTable.Lookup(8148), False)
+        Dim layer As List(Of String) = FieldService.GetFieldNamesList(lyr, StringTable.Lookup(8148), False)
         If layer Is Nothing Then
             Exit Sub
         End If
@@ -455,7 +455,7 @@ Public Class SpatialJoinWizard
         ' The count taken before Rows.Add is the index of the new row. This holds only because
         ' AllowUserToAddRows is False, so there is no placeholder row.
         Dim ccmt As Integer = pFlexGrid.Rows.Count
-        Dim op As String = FieldService.GetStatisticsType(lyr, nm, 0, 0)
+        Dim op As String = FieldService.GetFieldTypeName(lyr, nm, 0, 0)
         ' check that it can be used in the trafs (by type, not uniqueness of name)
 
         If op <> StringTable.Lookup(8244) Then
@@ -499,7 +499,7 @@ Public Class SpatialJoinWizard
                     Dim fn As String = pFlexGrid.Item(0, m_row).Value.ToString
                     Dim lyr As String = cmbRefLay.Text
                     Dim nm As String = fn
-                    Dim op As String = FieldService.GetStatisticsType(lyr, nm, 0, 0)
+                    Dim op As String = FieldService.GetFieldTypeName(lyr, nm, 0, 0)
                     ' The option list sits on the same tab page as the grid, so the grid offset
                     ' plus the cell rectangle places it over the clicked cell.
                     Dim x As Integer = pFlexGrid.Left + rect.Left

@@ -26,15 +26,15 @@ Public Class SpiderAttributesWizard
         _lyr_1_allowed_types = New List(Of GeoType)
         ' These types must match lyr_1_filter. The combo list and the file dialog should offer the
         ' same geometry types.
-        _lyr_1_allowed_types.Add(GeoType.polygon)
+        _lyr_1_allowed_types.Add(GeoType.Polygon)
 
         'reference layer allowed  types
         _lyr_2_allowed_types = New List(Of GeoType)
         ' These types must match lyr_2_filter for the same reason.
-        _lyr_2_allowed_types.Add(GeoType.polygon)
-        _lyr_2_allowed_types.Add(GeoType.point)
-        _lyr_2_allowed_types.Add(GeoType.line)
-        _lyr_2_allowed_types.Add(GeoType.pixel)
+        _lyr_2_allowed_types.Add(GeoType.Polygon)
+        _lyr_2_allowed_types.Add(GeoType.Point)
+        _lyr_2_allowed_types.Add(GeoType.Polyline)
+        _lyr_2_allowed_types.Add(GeoType.Multipoint)
 
         Me.labMessage.Text = ""
         ' Errors while loading are swallowed, so a failure leaves the combo empty without any
@@ -100,7 +100,7 @@ Public Class SpiderAttributesWizard
 
             ' For an EsriFeatureClass the remembered dialog path is FullFileName itself. For other
             ' files it is the containing directory.
-            If curItem.FileType = GeoCore.GeoFileType.EsriFeatureClass Then
+            If curItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = curItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(curItem.FullFileName)
@@ -123,11 +123,11 @@ Public Class SpiderAttributesWizard
     End Sub
 
     Private Function lyr_1_filter(e As FileItem) As Boolean
-        Return (e.GeoItem.GeoType = GeoType.polygon)
+        Return (e.GeoItem.GeoType = GeoType.Polygon)
     End Function
 
     Private Function result_filter(e As FileItem) As Boolean
-        Return (e.GeoItem.FileType = GeoCore.GeoFileType.EsriFeatureClass Or e.GeoItem.FileType = GeoCore.GeoFileType.EsriShape)
+        Return (e.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or e.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -161,7 +161,7 @@ Public Class SpiderAttributesWizard
             If curItem Is Nothing Then
                 layerFile = String.Empty
             Else
-                If curItem.FileType = GeoCore.GeoFileType.EsriFeatureClass Then
+                If curItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     layerName = curItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = curItem.FullFileName
                 Else
@@ -338,9 +338,9 @@ Public Class SpiderAttributesWizard
         ' layer's CRS units, an unchecked box the reference layer's.
         ' chkKeepBaseSref_CheckedChanged repeats this rule and must stay in step with it.
         If Me.chkKeepSourceSref.Checked Then
-            Me.lblUnits.Text = App.LayerService.getCRSUnits(input_layer)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(input_layer)
         Else
-            Me.lblUnits.Text = App.LayerService.getCRSUnits(base)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(base)
         End If
 
         ' The tolerance must be numeric and strictly positive, so "0" and "-2" are both rejected.
@@ -363,7 +363,7 @@ Public Class SpiderAttributesWizard
             Exit Sub
         End If
         ' The field name is trimmed before it is checked against the layer.
-        If Not App.FieldService.FeatureClass_has_this_field(input_layer, Trim(Me.cmbCentersLink.Text)) Then
+        If Not App.FieldService.CheckFieldExistence(input_layer, Trim(Me.cmbCentersLink.Text)) Then
             Me.labMessage.Text = cNetRes.SpiderAttributesWizard_msg_sourceLinkFieldIsNotOnlayer
             Me.cmdFinish.Enabled = False
             Exit Sub
@@ -375,7 +375,7 @@ Public Class SpiderAttributesWizard
             Exit Sub
         End If
         ' The destination field is checked against the reference layer, not the input layer.
-        If Not App.FieldService.FeatureClass_has_this_field(base, Trim(Me.cmbDestinationLinkField.Text)) Then
+        If Not App.FieldService.CheckFieldExistence(base, Trim(Me.cmbDestinationLinkField.Text)) Then
             Me.labMessage.Text = cNetRes.SpiderAttributesWizard_msg_destinationLinkFieldIsNotOnlayer
             Me.cmdFinish.Enabled = False
             Exit Sub
@@ -404,7 +404,7 @@ Public Class SpiderAttributesWizard
 
 
 
-            If curItem.FileType = GeoCore.GeoFileType.EsriFeatureClass Then
+            If curItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = curItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(curItem.FullFileName)
@@ -424,10 +424,10 @@ Public Class SpiderAttributesWizard
     End Sub
 
     Private Function lyr_2_filter(e As FileItem) As Boolean
-        Return (e.GeoItem.GeoType = GeoType.polygon Or
-                e.GeoItem.GeoType = GeoType.point Or
-                e.GeoItem.GeoType = GeoType.line Or
-                e.GeoItem.GeoType = GeoType.pixel)
+        Return (e.GeoItem.GeoType = GeoType.Polygon Or
+                e.GeoItem.GeoType = GeoType.Point Or
+                e.GeoItem.GeoType = GeoType.Polyline Or
+                e.GeoItem.GeoType = GeoType.Multipoint)
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -481,9 +481,9 @@ Public Class SpiderAttributesWizard
             End If
 
             If Me.chkKeepSourceSref.Checked Then
-                Me.lblUnits.Text = App.LayerService.getCRSUnits(srcLay)
+                Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(srcLay)
             Else
-                Me.lblUnits.Text = App.LayerService.getCRSUnits(refLayer)
+                Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(refLayer)
             End If
 
         Catch ex As Exception
@@ -505,7 +505,7 @@ Public Class SpiderAttributesWizard
         If inputLayer.Length = 0 Then Exit Sub
         Dim links As List(Of String)
 
-        links = App.FieldService.loadFieldsFromLayer(inputLayer, cNetRes.common_str_NameV, False)
+        links = App.FieldService.GetFieldNamesList(inputLayer, cNetRes.common_str_NameV, False)
 
         ' A Nothing result leaves the field list empty, so controlbox keeps Execute disabled.
         If links Is Nothing Then Exit Sub
@@ -521,7 +521,7 @@ Public Class SpiderAttributesWizard
 
     End Sub
 
-    Private Sub cmbCentersLink_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbCentersLink.TextChanged
+    Private Sub cmbCentersLink_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbCentersLink.TextChanged, cmbCentersLink.SelectedIndexChanged
         controlbox()
     End Sub
 
@@ -536,7 +536,7 @@ Public Class SpiderAttributesWizard
         If inputLayer.Length = 0 Then Exit Sub
         Dim links As List(Of String)
 
-        links = App.FieldService.loadFieldsFromLayer(inputLayer, cNetRes.common_str_NameV, False)
+        links = App.FieldService.GetFieldNamesList(inputLayer, cNetRes.common_str_NameV, False)
 
         ' A Nothing result leaves the destination list empty, so controlbox keeps Execute
         ' disabled.
@@ -552,7 +552,7 @@ Public Class SpiderAttributesWizard
 
     End Sub
 
-    Private Sub cmbDestinationLinkField_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbDestinationLinkField.TextChanged
+    Private Sub cmbDestinationLinkField_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbDestinationLinkField.TextChanged, cmbDestinationLinkField.SelectedIndexChanged
         controlbox()
     End Sub
 #End Region

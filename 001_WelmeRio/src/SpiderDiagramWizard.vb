@@ -43,9 +43,9 @@ Public Class SpiderDiagramWizard
         Me._acceptedGeoTypeRefer = New List(Of GeoType)
         ' Keep this list in step with AcceptReferGeoType, which filters the reference file dialog.
         Me._acceptedGeoTypeRefer.Add(GeoType.Point)
-        Me._acceptedGeoTypeRefer.Add(GeoType.Line)
-        Me._acceptedGeoTypeRefer.Add(GeoType.Area)
-        Me._acceptedGeoTypeRefer.Add(GeoType.Composite)
+        Me._acceptedGeoTypeRefer.Add(GeoType.Polyline)
+        Me._acceptedGeoTypeRefer.Add(GeoType.Polygon)
+        Me._acceptedGeoTypeRefer.Add(GeoType.Polygon)
 
         'start with blank message label
         Me.labMessage.Text = ""
@@ -132,7 +132,7 @@ Public Class SpiderDiagramWizard
 
             ' For a Vector item the full file name itself is kept as the next start path. For
             ' every other type only its folder is kept.
-            If selectedItem.FileType = GeoFileType.Vector Then
+            If selectedItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(selectedItem.FullFileName)
@@ -165,10 +165,10 @@ Public Class SpiderDiagramWizard
 
     End Function
 
-    ' only files with FileType as GeoFileType.Vector or GeoFileType.VectorFile are filtered - for output layer
+    ' only files with FileType as GeoFileType.FileGDB or GeoFileType.Shapefile are filtered - for output layer
     Private Function AcceptGeoFileTypeVector(ByVal fileItem As Tools.FileItem) As Boolean
 
-        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.Vector) Or (fileItem.GeoItem.FileType = GeoCore.GeoFileType.VectorFile)
+        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
 
     End Function
 
@@ -203,7 +203,7 @@ Public Class SpiderDiagramWizard
             If selectedItem IsNot Nothing Then
 
                 'get the output layer name based on the geofiletype
-                If selectedItem.FileType = GeoFileType.Vector Then
+                If selectedItem.FileType = GeoFileType.FileGDB Then
                     outFullFileName = selectedItem.FullFeatureName
                     'assign the output path to the output dialog path
                     AppGlobals.Settings.outputDialogPath = selectedItem.FullFileName
@@ -413,9 +413,9 @@ Public Class SpiderDiagramWizard
         If chkKeepSourceSref.Checked Then
             ' Units come from the input layer when the computation keeps the source SRS, and from
             ' the reference layer otherwise.
-            Me.lblUnits.Text = LayerService.GetSrsUnitFromLayerName(inLayName)
+            Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inLayName)
         Else
-            Me.lblUnits.Text = LayerService.GetSrsUnitFromLayerName(refLayName)
+            Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(refLayName)
         End If
 
         'check distance tolerance
@@ -467,7 +467,7 @@ Public Class SpiderDiagramWizard
 
             selectLayerName = selectedItem.FullFeatureName
 
-            If selectedItem.FileType = GeoFileType.Vector Then
+            If selectedItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(selectedItem.FullFileName)
@@ -490,8 +490,8 @@ Public Class SpiderDiagramWizard
     Private Function AcceptReferGeoType(ByVal fileItem As Tools.FileItem) As Boolean
 
         ' This accepts the same four types as _acceptedGeoTypeRefer.
-        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.Point Or fileItem.GeoItem.GeoType = GeoCore.GeoType.Line Or _
-                fileItem.GeoItem.GeoType = GeoCore.GeoType.Area Or fileItem.GeoItem.GeoType = GeoCore.GeoType.Composite)
+        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.Point Or fileItem.GeoItem.GeoType = GeoCore.GeoType.Polyline Or _
+                fileItem.GeoItem.GeoType = GeoCore.GeoType.Polygon Or fileItem.GeoItem.GeoType = GeoCore.GeoType.Polygon)
 
     End Function
 
@@ -557,11 +557,11 @@ Public Class SpiderDiagramWizard
                 'then use inputLayerString validity
                 If Me.chkKeepSourceSref.Checked Then
 
-                    Me.lblUnits.Text = LayerService.GetSrsUnitFromLayerName(inLayName)
+                    Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inLayName)
 
                 Else
 
-                    Me.lblUnits.Text = LayerService.GetSrsUnitFromLayerName(referLayName)
+                    Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(referLayName)
 
                 End If
 
