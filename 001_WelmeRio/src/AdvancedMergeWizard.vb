@@ -16,10 +16,10 @@ Public Class AdvancedMergeWizard
 
         ' Only MultiPolygon layers are offered as input. The reference list and both file filters
         ' use the same restriction.
-        Me.inputGeoTypes.Add(GeoType.MultiPolygon)
+        Me.inputGeoTypes.Add(GeoType.Polygon)
         Me.referenceGeoTypes = New List(Of GeoType)
 
-        Me.referenceGeoTypes.Add(GeoType.MultiPolygon)
+        Me.referenceGeoTypes.Add(GeoType.Polygon)
         Me.labMessage.Text = ""
         layerInfo = String.Empty
         ' Both combos are filled once, here. Layers added later through the browse buttons are
@@ -115,7 +115,7 @@ Public Class AdvancedMergeWizard
             lc_string = lc_GeoItem.FullFeatureName
             ' For EtFod items the whole file name is remembered as the next start path. For other
             ' types only the containing folder is remembered.
-            If lc_GeoItem.FileType = GeoFileType.EtFod Then
+            If lc_GeoItem.FileType = GeoFileType.FileGDB Then
 
                 AppGlobals.Settings.inputDialogPath = lc_GeoItem.FullFileName
             Else
@@ -143,7 +143,7 @@ Public Class AdvancedMergeWizard
     End Sub
     Private Function InputLayerFilter(ByVal item As FileItem) As Boolean
 
-        If item.GeoItem.GeoType = GeoType.MultiPolygon Then Return True
+        If item.GeoItem.GeoType = GeoType.Polygon Then Return True
 
         Return False
     End Function
@@ -154,7 +154,7 @@ Public Class AdvancedMergeWizard
     ''' </summary>
     Private Function OutputFileFilter(ByVal item As FileItem) As Boolean
 
-        If (item.GeoItem.FileType = GeoFileType.EtFod Or item.GeoItem.FileType = GeoFileType.File) Then Return True
+        If (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.FileGDB) Then Return True
 
         Return False
 
@@ -179,7 +179,7 @@ Public Class AdvancedMergeWizard
             ' BuildResultPath below.
             Dim myGeoItem As GeoFileItem = myDlgOut.Save()
             If myGeoItem Is Nothing = False Then
-                If myGeoItem.FileType = GeoFileType.EtFod Then
+                If myGeoItem.FileType = GeoFileType.FileGDB Then
                     lcOutFileName = myGeoItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = myGeoItem.FullFileName
                 Else
@@ -333,7 +333,7 @@ Public Class AdvancedMergeWizard
                 Exit Sub
             End If
 
-            layerInfo = LayerService.GetLayerInfo(lc_oper)
+            layerInfo = LayerService.GetLayerGeoType(lc_oper)
 
             Dim lc_out As String = Me.txtResult.Text
 
@@ -392,7 +392,7 @@ Public Class AdvancedMergeWizard
 
             lc_string = lc_GeoItem.FullFeatureName
 
-            If lc_GeoItem.FileType = GeoFileType.EtFod Then
+            If lc_GeoItem.FileType = GeoFileType.FileGDB Then
 
                 AppGlobals.Settings.inputDialogPath = lc_GeoItem.FullFileName
             Else
@@ -419,7 +419,7 @@ Public Class AdvancedMergeWizard
 
     Private Function ReferenceLayerFilter(ByVal item As FileItem) As Boolean
 
-        If item.GeoItem.GeoType = GeoType.MultiPolygon Then Return True
+        If item.GeoItem.GeoType = GeoType.Polygon Then Return True
 
         Return False
     End Function

@@ -20,14 +20,14 @@ Public Class BatchClipWizard
         ' Layers offered for clipping are point, line, text and area layers.
         typeList = New List(Of GeoType)
         typeList.Add(GeoType.Point)
-        typeList.Add(GeoType.Line)
+        typeList.Add(GeoType.Polyline)
         typeList.Add(GeoType.Text)
-        typeList.Add(GeoType.Area)
+        typeList.Add(GeoType.Polygon)
 
 
         ' Only area layers are listed as clip layers.
         layerTypeList = New List(Of GeoType)
-        layerTypeList.Add(GeoType.Area)
+        layerTypeList.Add(GeoType.Polygon)
 
         labMessage.Text = ""
 
@@ -102,7 +102,7 @@ Public Class BatchClipWizard
             Dim strLayer As String
             strLayer = objLayer.FullFeatureName
 
-            If objLayer.FileType = GeoFileType.EtFeatureWorkspace Then
+            If objLayer.FileType = GeoFileType.Folder Then
                 AppGlobals.Settings.inputDialogPath = objLayer.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(objLayer.FullFileName)
@@ -127,14 +127,14 @@ Public Class BatchClipWizard
     ''' Filter for the layer picker in cmdSource_Click. It accepts the same four types as typeList.
     ''' </summary>
     Private Function polyFilter(obj As FileItem) As Boolean
-        Return obj.GeoItem.GeoType = GeoType.Point Or obj.GeoItem.GeoType = GeoType.Line Or obj.GeoItem.GeoType = GeoType.Text Or obj.GeoItem.GeoType = GeoType.Area
+        Return obj.GeoItem.GeoType = GeoType.Point Or obj.GeoItem.GeoType = GeoType.Polyline Or obj.GeoItem.GeoType = GeoType.Text Or obj.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     ''' <summary>
     ''' Restricts the output dialog to Esri geodatabase files.
     ''' </summary>
     Private Function filterFunc1(obj As FileItem) As Boolean
-        Return obj.GeoItem.FileType = GeoFileType.EsriGeoDatabaseFile
+        Return obj.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -192,7 +192,7 @@ Public Class BatchClipWizard
 
         ' If validation fails, no clip runs, but the result dialog is still shown and the form
         ' still closes.
-        If (Not InputValidator.IsValid()) Then
+        If (Not InputValidator.checkExtensionLicense()) Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(60986)
         Else
             Dim res As Integer
@@ -290,7 +290,7 @@ Public Class BatchClipWizard
         End If
 
         ' resolvedClipLayer is only updated once the clip layer text has passed both checks.
-        resolvedClipLayer = LayerService.ResolveLayer(strParent)
+        resolvedClipLayer = LayerService.GetDatasetFromLayer(strParent)
 
         Dim strResult As String
         strResult = txtResult.Text
@@ -329,7 +329,7 @@ Public Class BatchClipWizard
 
             Dim i As Integer
             For i = 0 To dlg1.SelectedItems.Count - 1
-                strLayer = dlg1.SelectedItems.Item(i).FullFeatureName
+                strLayer = dlg1.SelectedItems(i).FullFeatureName
                 ' A layer whose name matches the current clip layer text is not added, so it is
                 ' never clipped with itself.
                 If strLayer <> cmbLay.Text Then
@@ -342,7 +342,7 @@ Public Class BatchClipWizard
             strFileName = objGeoFile.FullFileName
             ' For a feature workspace, remember the item's own path. For any other item, remember
             ' its directory. Either way, the next dialog opens where the last pick came from.
-            If objGeoFile.FileType = GeoFileType.EtFeatureWorkspace Then
+            If objGeoFile.FileType = GeoFileType.Folder Then
                 AppGlobals.Settings.inputDialogPath = objGeoFile.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(objGeoFile.FullFileName)
@@ -359,7 +359,7 @@ Public Class BatchClipWizard
     ''' Filter for the clip layer dialog. Only area items can be picked.
     ''' </summary>
     Private Function SourceFilter(obj As FileItem) As Boolean
-        Return obj.GeoItem.GeoType = GeoType.Area
+        Return obj.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     ''' <summary>

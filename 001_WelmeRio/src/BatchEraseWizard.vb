@@ -21,15 +21,15 @@ Public Class BatchEraseWizard
 
         ' These types feed the layers-to-erase list and match the types that FilterLayers accepts.
         typesLayer = New List(Of GeoCore.GeoType)
-        typesLayer.Add(GeoCore.GeoType.Lines)
-        typesLayer.Add(GeoCore.GeoType.MultiPolygons)
-        typesLayer.Add(GeoCore.GeoType.Polygons)
-        typesLayer.Add(GeoCore.GeoType.GenericLayer)
+        typesLayer.Add(GeoCore.GeoType.Polyline)
+        typesLayer.Add(GeoCore.GeoType.Polygon)
+        typesLayer.Add(GeoCore.GeoType.Polygon)
+        typesLayer.Add(GeoCore.GeoType.Polygon)
 
         ' Only generic layers feed the erase-layer combo, the same rule FilterLayers2 applies in
         ' the dialog.
         selectLayerType = New List(Of GeoCore.GeoType)
-        selectLayerType.Add(GeoCore.GeoType.GenericLayer)
+        selectLayerType.Add(GeoCore.GeoType.Polygon)
 
         Me.labMessage.Text = ""
 
@@ -102,7 +102,7 @@ Public Class BatchEraseWizard
 
             ' For a file item the remembered input path is the file itself. For anything else it
             ' is the parent directory.
-            If geofile.FileType = GeoCore.GeoFileType.File Then
+            If geofile.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geofile.FullFileName
 
             Else
@@ -127,10 +127,10 @@ Public Class BatchEraseWizard
 
     Private Function FilterLayers(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
-        Dim res As Boolean = item.GeoItem.GeoType = GeoCore.GeoType.Lines Or
-                             item.GeoItem.GeoType = GeoCore.GeoType.MultiPolygons Or
-                             item.GeoItem.GeoType = GeoCore.GeoType.Polygons Or
-                             item.GeoItem.GeoType = GeoCore.GeoType.GenericLayer
+        Dim res As Boolean = item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or
+                             item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or
+                             item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or
+                             item.GeoItem.GeoType = GeoCore.GeoType.Polygon
 
         Return res
 
@@ -143,7 +143,7 @@ Public Class BatchEraseWizard
     Private Function Filterzippath(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
         ' Only workplace items can be picked as the output location.
-        Dim res As Boolean = item.GeoItem.FileType = GeoCore.GeoFileType.Workplace
+        Dim res As Boolean = item.GeoItem.FileType = GeoCore.GeoFileType.Folder
 
         Return res
 
@@ -394,7 +394,7 @@ Public Class BatchEraseWizard
 
             ' For a file item the remembered input path is the file itself. For anything else it
             ' is the parent directory.
-            If geofile.FileType = GeoCore.GeoFileType.File Then
+            If geofile.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geofile.FullFileName
 
             Else
@@ -408,7 +408,7 @@ Public Class BatchEraseWizard
     End Sub
 
     Private Function FilterLayers2(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Dim res As Boolean = item.GeoItem.GeoType = GeoCore.GeoType.GenericLayer
+        Dim res As Boolean = item.GeoItem.GeoType = GeoCore.GeoType.Polygon
 
         Return res
 

@@ -23,16 +23,16 @@ Public Class MergeMultiWizard
         ' Base and merge lists accept the same four types. Type agreement is enforced later by
         ' CheckInputLayers and SelectionFilter.
         _baseLayers = New List(Of GeoType)
-        _baseLayers.Add(GeoType.gtPolygon)
-        _baseLayers.Add(GeoType.gtLine)
-        _baseLayers.Add(GeoType.gtPoint)
-        _baseLayers.Add(GeoType.gtRaster)
+        _baseLayers.Add(GeoType.Polygon)
+        _baseLayers.Add(GeoType.Polyline)
+        _baseLayers.Add(GeoType.Point)
+        _baseLayers.Add(GeoType.Raster)
 
         _mergingLayers = New List(Of GeoType)
-        _mergingLayers.Add(GeoType.gtPolygon)
-        _mergingLayers.Add(GeoType.gtLine)
-        _mergingLayers.Add(GeoType.gtPoint)
-        _mergingLayers.Add(GeoType.gtRaster)
+        _mergingLayers.Add(GeoType.Polygon)
+        _mergingLayers.Add(GeoType.Polyline)
+        _mergingLayers.Add(GeoType.Point)
+        _mergingLayers.Add(GeoType.Raster)
 
         Me.labMessage.Text = ""
         _configFieldsTypeName = String.Empty
@@ -95,7 +95,7 @@ Public Class MergeMultiWizard
 
             ' For a geodatabase the next dialog opens at the database itself. For a file it opens
             ' at the containing folder.
-            If f.FileType = GeoFileType.gfGDB Then
+            If f.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = f.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(f.FullFileName)
@@ -114,11 +114,11 @@ Public Class MergeMultiWizard
     End Sub
 
     Private Function isFeatureFilter(f As GeoCore.Tools.FileItem) As Boolean
-        Return f.GeoItem.GeoType = GeoType.gtPolygon Or f.GeoItem.GeoType = GeoType.gtLine Or f.GeoItem.GeoType = GeoType.gtPoint Or f.GeoItem.GeoType = GeoType.gtRaster
+        Return f.GeoItem.GeoType = GeoType.Polygon Or f.GeoItem.GeoType = GeoType.Polyline Or f.GeoItem.GeoType = GeoType.Point Or f.GeoItem.GeoType = GeoType.Raster
     End Function
 
     Private Function isFileOrGdbFilter(f As GeoCore.Tools.FileItem) As Boolean
-        Return f.GeoItem.FileType = GeoFileType.gfGDB Or f.GeoItem.FileType = GeoFileType.gfFile
+        Return f.GeoItem.FileType = GeoFileType.FileGDB Or f.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -138,7 +138,7 @@ Public Class MergeMultiWizard
             f = dlg.Save()
 
             If f IsNot Nothing Then
-                If f.FileType = GeoFileType.gfGDB Then
+                If f.FileType = GeoFileType.FileGDB Then
                     selectedVector = f.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = f.FullFileName
                 Else
@@ -181,7 +181,7 @@ Public Class MergeMultiWizard
 
         ' When this check fails nothing is merged. The user sees that the task was aborted, and
         ' the wizard closes.
-        If InputValidator.CheckSolution() Then
+        If InputValidator.checkExtensionLicense() Then
             Dim cntr As Integer
             Dim txtStrRes As String = String.Empty
             Dim tMergeRes As Integer
@@ -259,7 +259,7 @@ Public Class MergeMultiWizard
 
             ' This is set only when the base layer is non-empty and valid. Otherwise it keeps its
             ' previous value, which SelectionFilter then goes on using.
-            _configFieldsTypeName = LayerService.GetGeoTypeName(baseLayer)
+            _configFieldsTypeName = LayerService.GetLayerGeoType(baseLayer)
 
             resLayer = Me.txtResult.Text
 
@@ -279,7 +279,7 @@ Public Class MergeMultiWizard
                             Me.cmdFinish.Enabled = False
                             Exit Sub
                         End If
-                        layRes = LayerService.GetGeoTypeName(layer)
+                        layRes = LayerService.GetLayerGeoType(layer)
                         ' Every merge layer must have the same type name as the base. The first
                         ' mismatch stops the loop and keeps Finish disabled.
                         If layRes <> _configFieldsTypeName Then
@@ -326,7 +326,7 @@ Public Class MergeMultiWizard
             Next
             selectedVector = f.FullFileName
 
-            If f.FileType = GeoFileType.gfGDB Then
+            If f.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = f.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(f.FullFileName)
@@ -341,10 +341,10 @@ Public Class MergeMultiWizard
         ' The multi-select dialog shows nothing until CheckInputLayers has read a type name from a
         ' valid base layer. A name not listed below also hides every file.
         If _configFieldsTypeName = String.Empty Then Return False
-        If _configFieldsTypeName = "Полигон" Then Return v.GeoItem.GeoType = GeoType.gtPolygon
-        If _configFieldsTypeName = "Линия" Then Return v.GeoItem.GeoType = GeoType.gtLine
-        If _configFieldsTypeName = "Точка" Then Return v.GeoItem.GeoType = GeoType.gtPoint
-        If _configFieldsTypeName = "Растр" Then Return v.GeoItem.GeoType = GeoType.gtRaster
+        If _configFieldsTypeName = "Полигон" Then Return v.GeoItem.GeoType = GeoType.Polygon
+        If _configFieldsTypeName = "Линия" Then Return v.GeoItem.GeoType = GeoType.Polyline
+        If _configFieldsTypeName = "Точка" Then Return v.GeoItem.GeoType = GeoType.Point
+        If _configFieldsTypeName = "Растр" Then Return v.GeoItem.GeoType = GeoType.Raster
         Return False
     End Function
 

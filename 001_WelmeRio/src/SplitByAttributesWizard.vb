@@ -29,8 +29,8 @@ Public Class SplitByAttributesWizard
         ' These four types match FilterInput. Keep both in step so the layer list and the browse
         ' dialog offer the same kinds of data.
         _inputTypes = New List(Of GeoType)
-        _inputTypes.Add(GeoType.MultiPoint)
-        _inputTypes.Add(GeoType.LineString)
+        _inputTypes.Add(GeoType.Multipoint)
+        _inputTypes.Add(GeoType.Polyline)
         _inputTypes.Add(GeoType.Polygon)
         _inputTypes.Add(GeoType.Table)
 
@@ -78,7 +78,7 @@ Public Class SplitByAttributesWizard
 
             ' File items remember their full file name as the next start path. Other items
             ' remember their containing directory.
-            If selectedItem.FileType = GeoFileType.File Then
+            If selectedItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(selectedItem.FullFileName)
@@ -99,8 +99,8 @@ Public Class SplitByAttributesWizard
 
     Private Function FilterInput(item As FileItem) As Boolean
         Dim res As Boolean =
-        (item.GeoItem.GeoType = GeoType.MultiPoint) Or
-        (item.GeoItem.GeoType = GeoType.LineString) Or
+        (item.GeoItem.GeoType = GeoType.Multipoint) Or
+        (item.GeoItem.GeoType = GeoType.Polyline) Or
         (item.GeoItem.GeoType = GeoType.Polygon) Or
         (item.GeoItem.GeoType = GeoType.Table)
 
@@ -109,7 +109,7 @@ Public Class SplitByAttributesWizard
 
     Private Function FilterResults(item As FileItem) As Boolean
         Dim res As Boolean = False
-        res = (item.GeoItem.FileType = GeoFileType.GeoDatabase)
+        res = (item.GeoItem.FileType = GeoFileType.FileGDB)
         Return res
     End Function
 
@@ -277,7 +277,7 @@ Public Class SplitByAttributesWizard
             Return
         End If
 
-        Dim exist As Boolean = FieldService.FieldExists(input, Trim(cmbDisFields.Text))
+        Dim exist As Boolean = FieldService.CheckFieldExistence(input, Trim(cmbDisFields.Text))
         If Not exist Then
             labMessage.Text = StringTable.Lookup(87413)
             cmdFinish.Enabled = False
@@ -301,7 +301,7 @@ Public Class SplitByAttributesWizard
         If temp.Length = 0 Then
         Else
 
-            Dim names As List(Of String) = FieldService.GetFieldNames(temp, StringTable.Lookup(8196), False)
+            Dim names As List(Of String) = FieldService.GetFieldNamesList(temp, StringTable.Lookup(8196), False)
             If names Is Nothing Then
                 Return
             End If
@@ -315,7 +315,7 @@ Public Class SplitByAttributesWizard
 
     End Sub
 
-    Private Sub cmbDisFields_TextChanged(sender As Object, e As EventArgs) Handles cmbDisFields.TextChanged
+    Private Sub cmbDisFields_TextChanged(sender As Object, e As EventArgs) Handles cmbDisFields.TextChanged, cmbDisFields.SelectedIndexChanged
         Validation()
     End Sub
 End Class

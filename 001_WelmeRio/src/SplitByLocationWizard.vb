@@ -21,14 +21,14 @@ Public Class SplitByLocationWizard
         ' Keep this list in step with InputFilterFileItem, so the preloaded layers and the browse
         ' dialog accept the same geometry types.
         inputItems = New List(Of GeoCore.GeoType)
-        inputItems.Add(GeoCore.GeoType.PointType)    'инициализируем аргумент-фильтр
-        inputItems.Add(GeoCore.GeoType.MultiPointType)    'инициализируем аргумент-фильтр
-        inputItems.Add(GeoCore.GeoType.LineType)    'инициализируем аргумент-фильтр
-        inputItems.Add(GeoCore.GeoType.PolygonType)    'инициализируем аргумент-фильтр
+        inputItems.Add(GeoCore.GeoType.Point)    'инициализируем аргумент-фильтр
+        inputItems.Add(GeoCore.GeoType.Multipoint)    'инициализируем аргумент-фильтр
+        inputItems.Add(GeoCore.GeoType.Polyline)    'инициализируем аргумент-фильтр
+        inputItems.Add(GeoCore.GeoType.Polygon)    'инициализируем аргумент-фильтр
 
         ' Zone layers are polygons only, matching InputFilterFileItem2.
         inputItems2 = New List(Of GeoCore.GeoType)
-        inputItems2.Add(GeoCore.GeoType.PolygonType)    'инициализируем аргумент-фильтр
+        inputItems2.Add(GeoCore.GeoType.Polygon)    'инициализируем аргумент-фильтр
 
 
         ' CheckValues is not run here, so Finish keeps its designer-set disabled state until one
@@ -90,7 +90,7 @@ Public Class SplitByLocationWizard
                 layerName = my_FileItem.FullFeatureName
                 ' A shapefile stores its full file name as the next start path, while other types
                 ' store their containing folder.
-                If my_FileItem.FileType = GeoFileType.ShapeFile Then
+                If my_FileItem.FileType = GeoFileType.Shapefile Then
                     App.AppGlobals.Settings.inputDialogPath = my_FileItem.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(my_FileItem.FullFileName)
@@ -109,15 +109,15 @@ Public Class SplitByLocationWizard
 
 
     Private Function InputFilterFileItem(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return ((item.GeoItem.GeoType = GeoCore.GeoType.PointType) Or (item.GeoItem.GeoType = GeoCore.GeoType.MultiPointType) Or (item.GeoItem.GeoType = GeoCore.GeoType.LineType) Or (item.GeoItem.GeoType = GeoCore.GeoType.PolygonType))
+        Return ((item.GeoItem.GeoType = GeoCore.GeoType.Point) Or (item.GeoItem.GeoType = GeoCore.GeoType.Multipoint) Or (item.GeoItem.GeoType = GeoCore.GeoType.Polyline) Or (item.GeoItem.GeoType = GeoCore.GeoType.Polygon))
     End Function
 
     Private Function InputFilterFileItem2(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return ((item.GeoItem.GeoType = GeoCore.GeoType.PolygonType))
+        Return ((item.GeoItem.GeoType = GeoCore.GeoType.Polygon))
     End Function
 
     Private Function OutputFilterFileItem(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoCore.GeoFileType.DirectoryType)
+        Return (item.GeoItem.FileType = GeoCore.GeoFileType.Folder)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -188,7 +188,7 @@ Public Class SplitByLocationWizard
         Dim intPrefixText As String = txtPrefix.Text
         Dim intFieldNames As String = cmbDisFields.Text
 
-        Dim n_res As Integer = doTool.SplitByLocation(inputName, refAreaName, outputName, intPrefixText, intFieldNames)
+        Dim n_res As Integer = doTool.SplitByLocation(inputName, refAreaName, outputName, intFieldNames, intPrefixText)
         If n_res = ResultCode.Success Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.successful_result
         Else
@@ -288,7 +288,7 @@ Public Class SplitByLocationWizard
             Else
                 Dim layerName As String
                 layerName = my_FileItem.FullFeatureName
-                If my_FileItem.FileType = GeoFileType.ShapeFile Then
+                If my_FileItem.FileType = GeoFileType.Shapefile Then
                     App.AppGlobals.Settings.inputDialogPath = my_FileItem.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(my_FileItem.FullFileName)
@@ -324,7 +324,7 @@ Public Class SplitByLocationWizard
             Return
         End If
 
-        Dim alItems As Collections.Generic.List(Of String) = App.FieldService.Get_GDB_FieldNames(refLayername, GeoType.dBase, False)
+        Dim alItems As Collections.Generic.List(Of String) = App.FieldService.GetFieldNamesList(refLayername, GeoType.Table, False)
         If alItems Is Nothing Then
             Return
         End If

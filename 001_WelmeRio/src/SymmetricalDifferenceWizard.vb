@@ -27,11 +27,11 @@ Public Class SymmetricalDifferenceWizard
 
         lstGeoItemType = New List(Of GeoType)
 
-        lstGeoItemType.Add(GeoType.Poly)
+        lstGeoItemType.Add(GeoType.Polygon)
 
         lstGeoItemRefType = New List(Of GeoType)
 
-        lstGeoItemRefType.Add(GeoType.Poly)
+        lstGeoItemRefType.Add(GeoType.Polygon)
         labMessage.Text = ""
 
         _pathResult = String.Empty
@@ -133,7 +133,7 @@ Public Class SymmetricalDifferenceWizard
 
             ' For a shapefile the full file name is kept as the next dialog path. For other types
             ' only its directory is kept.
-            If (objectItem.FileType = GeoFileType.ESRIShapefile) Then
+            If (objectItem.FileType = GeoFileType.Shapefile) Then
                 App.AppGlobals.Settings.inputDialogPath = objectItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(objectItem.FullFileName)
@@ -155,12 +155,12 @@ Public Class SymmetricalDifferenceWizard
     End Sub
 
     Private Function FilterPolyLayer(fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return fileItem.GeoItem.GeoType = GeoType.Poly
+        Return fileItem.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     Private Function FilterOutputLayer(fileItem As GeoCore.Tools.FileItem) As Boolean
         ' The output dialog offers only shapefile and GeoPackage targets.
-        Return fileItem.GeoItem.FileType = GeoFileType.ESRIShapefile Or fileItem.GeoItem.FileType = GeoFileType.GeoPackage
+        Return fileItem.GeoItem.FileType = GeoFileType.Shapefile Or fileItem.GeoItem.FileType = GeoFileType.GeoPackage
     End Function
 
     ' pulsante per il risultato
@@ -191,7 +191,7 @@ Public Class SymmetricalDifferenceWizard
 
                 ' A shapefile result is named by its feature name. Other types are named by their
                 ' file name.
-                If (geoFileItem.FileType = GeoFileType.ESRIShapefile) Then
+                If (geoFileItem.FileType = GeoFileType.Shapefile) Then
                     resultLayer = geoFileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
@@ -347,7 +347,7 @@ Public Class SymmetricalDifferenceWizard
         End If
 
         ' _pathResult is set as soon as the input path is valid, even if a later check then fails.
-        _pathResult = App.LayerService.GetOgrPath(intPath)
+        _pathResult = App.LayerService.GetDatasetFromLayer(intPath)
 
         Dim outLay As String = txtResult.Text
 
@@ -407,7 +407,7 @@ Public Class SymmetricalDifferenceWizard
 
             fLayerRef = objectItem.FullFeatureName
 
-            If (objectItem.FileType = GeoFileType.ESRIShapefile) Then
+            If (objectItem.FileType = GeoFileType.Shapefile) Then
                 App.AppGlobals.Settings.inputDialogPath = objectItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(objectItem.FullFileName)
@@ -426,7 +426,7 @@ Public Class SymmetricalDifferenceWizard
     End Sub
 
     Private Function FilterRefPolyLayer(fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return fileItem.GeoItem.GeoType = GeoType.Poly
+        Return fileItem.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged

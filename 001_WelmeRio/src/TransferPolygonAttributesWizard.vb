@@ -94,7 +94,7 @@ Public Class TransferPolygonAttributesWizard
             If pFileItem Is Nothing Then Exit Sub
             Dim layername As String = pFileItem.FullFeatureName
             ' last-used path of ValbeLix is put back into the application settings
-            If pFileItem.FileType = GeoFileType.EsriFileGdbFeatureClass Then
+            If pFileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = pFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(pFileItem.FullFileName)
@@ -120,7 +120,7 @@ Public Class TransferPolygonAttributesWizard
     Private Function fFilPolygon(ByVal pI As GeoCore.Tools.FileItem) As Boolean
         ' Result layers are filtered by storage type, either a file geodatabase feature class or a
         ' shapefile.
-        Return (pI.GeoItem.FileType = GeoFileType.EsriFileGdbFeatureClass) Or (pI.GeoItem.FileType = GeoFileType.Shapefile)
+        Return (pI.GeoItem.FileType = GeoFileType.FileGDB) Or (pI.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     'Get Result Layer by user's input
@@ -145,7 +145,7 @@ Public Class TransferPolygonAttributesWizard
             Dim pGeoFileItem As GeoFileItem = ofrmOpen.Save
             'Get the full path name of the selected layer, or text typed in File Name by the user.
             If Not (pGeoFileItem Is Nothing) Then
-                If pGeoFileItem.FileType = GeoFileType.EsriFileGdbFeatureClass Then
+                If pGeoFileItem.FileType = GeoFileType.FileGDB Then
                     strResultLayer = pGeoFileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = pGeoFileItem.FullFileName
                 Else 'shapefile
@@ -328,7 +328,7 @@ Public Class TransferPolygonAttributesWizard
             If pFileItem Is Nothing Then Exit Sub
             Dim layername As String = pFileItem.FullFeatureName
             ' last-used path of ValbeLix is put back into the application settings
-            If pFileItem.FileType = GeoFileType.EsriFileGdbFeatureClass Then
+            If pFileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = pFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(pFileItem.FullFileName)
@@ -363,7 +363,7 @@ Public Class TransferPolygonAttributesWizard
         Dim currInputLay As String = cmbRefLay.Text
         If currInputLay.Length = 0 Then Exit Sub
         Dim strInNeeds As List(Of String)
-        strInNeeds = App.FieldService.FillAttributeList(currInputLay, msHASIDSTRING, False)
+        strInNeeds = App.FieldService.GetFieldNamesList(currInputLay, msHASIDSTRING, False)
         If strInNeeds Is Nothing Then Exit Sub
         Dim objAdded As Integer
         For Each strCurAdd As String In strInNeeds
@@ -383,7 +383,7 @@ Public Class TransferPolygonAttributesWizard
             'the index of row which will be added by the displayed field has been selected
             Dim intNew As Integer = Me.pFlexGrid.Rows.Count
             'get field type of the selected display field needed for adding default conditional options
-            Dim strFieldType As String = App.FieldService.GetFieldType(currInputLay, strDispVA, 0, 0)
+            Dim strFieldType As String = App.FieldService.GetFieldTypeName(currInputLay, strDispVA, 0, 0)
 
             ' Geometry fields get no row, since only attribute values are transferred.
             If strFieldType <> msGEOFIELDSTRING Then
@@ -427,7 +427,7 @@ Public Class TransferPolygonAttributesWizard
 
                     ' The field type comes from the reference layer, looked up by the field name
                     ' in column 0 of the same row.
-                    strFldTyp = App.FieldService.GetFieldType(cmbRefLay.Text, curDisVA, 0, 0)
+                    strFldTyp = App.FieldService.GetFieldTypeName(cmbRefLay.Text, curDisVA, 0, 0)
                     ' The grid and lstOptions share TabPage1 as parent, so adding the grid's
                     ' offset to the cell rectangle places the list over the clicked cell.
                     Dim intX As Integer = Me.pFlexGrid.Left + xy.Left

@@ -28,5 +28,13 @@ Namespace Global.App
         Friend Function sa() As Boolean
             Return False
         End Function
+
+        ''' <summary>
+        ''' Whether the extension licence the batch tools ask for before a run is present: this install
+        ''' is unregistered, so it is not (BatchErase, BatchClip and MergeMulti show their refusal).
+        ''' </summary>
+        Friend Function checkExtensionLicense() As Boolean
+            Return False
+        End Function
     End Module
 End Namespace

@@ -1,0 +1,84 @@
+''' <summary>
+''' Issue 13: the transfer, merge, split, batch erase/clip, symmetrical difference and advanced merge
+''' wizards in the program: their rows, the rules they build for the engine, their checks, and Finish
+''' ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
+''' </summary>
+Public Class Wizards13Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"AdvancedMergeWizard", "BatchClipWizard", "BatchEraseWizard", "MergeMultiWizard", "SplitByAttributesWizard", "SplitByLocationWizard", "SymmetricalDifferenceWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Advanced Merge", "Batch Clip", "Batch Erase", "Merge Multi", "Split By Attributes", "Split By Location", "Symmetrical Difference"}))
+        Assert.Equal({"TransferPolygonAttributesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndFields, {"Transfer Polygon Attributes"}))
+    End Sub
+
+    <Fact>
+    Public Sub TransferRulesDefaultByFieldTypeToTheEnginesRuleWords()
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New TransferPolygonAttributesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            Assert.Equal("Select the result layer", w.labMessage.Text)
+            w.txtResult.Text = IO.Path.Combine(Dir, "transfer13.shp")
+            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbDisFields.SelectedItem = "name"
+            w.cmbDisFields.SelectedItem = "code"
+            Assert.Equal({"name=NullNot", "code=ValueEqual"},
+                         w.pFlexGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("Attributes were not transferred; the log holds the reason.", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.Equal("", App.ResultStore.ResultPath)
+    End Sub
+
+    <Fact>
+    Public Sub MergeLayersMustHaveTheBaseLayersGeometry()
+        Using w As New MergeMultiWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.lst2.Items.Add(Wizards11Tests.Roads)
+            w.txtResult.Text = IO.Path.Combine(Dir, "merged13.shp")
+            Assert.Equal("Тип объединяющего не соответствует базовому слою:" & vbCr & Wizards11Tests.Roads, w.labMessage.Text)
+            w.lst2.Items(0) = Wizards11Tests.Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "merged13b.shp")
+            Assert.True(w.cmdFinish.Enabled)
+            ' The batch tools ask for the extension licence first; this install has none.
+            Assert.Equal("Задача прервана", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BatchToolsRefuseWithoutTheExtensionLicence()
+        Wizards11Tests.SetHostLayers()
+        Using w As New BatchEraseWizard()
+            w.Show()
+            Assert.Equal({Wizards11Tests.Roads, Wizards11Tests.Parcels}, w.lst2.Items.Cast(Of String)())
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = Dir
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("The extension licence is missing: this install is unregistered.", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New BatchClipWizard()
+            w.Show()
+            w.lst2.Items.Add(Wizards11Tests.Roads)
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = Dir
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("60986", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SplitByAttributesRechecksAFieldPickedFromTheList()
+        Using w As New SplitByAttributesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = Dir
+            Assert.Equal("87370", w.labMessage.Text)
+            ' Mono raises no TextChanged for a pick from a drop-down list.
+            w.cmbDisFields.SelectedItem = "name"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
+End Class
