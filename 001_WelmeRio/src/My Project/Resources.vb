@@ -18,5 +18,44 @@ Namespace My.Resources
         Friend Const rsNoFieldForAngle As String = "Нет поля для угла кадра"
         Friend Const rsSuccessfullyFinish As String = "Выполнено успешно"
         Friend Const rsFinishedWithError As String = "Завершено с ошибкой"
+
+        ''' <summary>
+        ''' The program's own named text resources of BatchEraseWizard, SplitByLocationWizard and
+        ''' TransferPolygonAttributesWizard, in each wizard's language.
+        ''' </summary>
+        Friend Const ETToolName As String = "Batch Erase"
+        Friend Const ET_BatchErase_Msg As String = "Batch erase failed; the log holds the reason."
+
+        Friend Const it_is_need_to_define_input_lay_part_1 As String = "Сначала задайте входной слой"
+        Friend Const it_is_need_to_define_input_lay_part_2 As String = "Входной слой"
+        Friend Const choice_directory_output_layer As String = "Папка для выходных слоёв"
+        Friend Const not_exists_directory_output As String = "Папка не существует: "
+        Friend Const lawysplitter As String = "Разделение слоя по зонам"
+        Friend Const successful_result As String = "Выполнено успешно"
+        Friend Const error_execution As String = "Ошибка выполнения"
+        Friend Const input_layer_not_defined As String = "Не задан входной слой"
+        Friend Const error_base_fileName As String = "Входной слой не найден"
+        Friend Const path_output_directory_not_defined As String = "Не задана папка для выходных слоёв"
+
+        Friend Const strTitle As String = "Transfer Polygon Attributes"
+        Friend Const MsgPickInput As String = "Select the input layer"
+        Friend Const MsgInputNotExist As String = "The selected input layer does not exist"
+        Friend Const MsgSelResult As String = "Select the result layer"
+        Friend Const MsgLayerExist As String = "The layer exists and cannot be overwritten: "
+        Friend Const MsgCleanUp As String = "Attributes transferred."
+        Friend Const MsgNoCleanUp As String = "Attributes were not transferred; the log holds the reason."
+    End Module
+    Friend Module ETExceptionsMessages
+        Friend Const BuffMsg As String = "Choose the erase layer first."
+        Friend Const BuffMsgCaption As String = "Batch Erase"
+        Friend Const pathNoChooseText As String = "The folder does not exist: "
+    End Module
+
+    Friend Module TorvaRiaWinMessages
+        Friend Const ETPROCESS_SUCCESSFUL As String = "Process completed successfully."
+    End Module
+
+    Friend Module TorvaRiaWinErrorMessages
+        Friend Const noExtension As String = "The extension licence is missing: this install is unregistered."
     End Module
 End Namespace
