@@ -5,8 +5,14 @@ set -uo pipefail
 SLN=${1:-All.sln}
 LOG=$(mktemp)
 export MONO_ENV_OPTIONS=--debug
-# A random first display number keeps runs side by side from taking the same display.
-xvfb-run -a -n $((100 + RANDOM % 5000)) -s "-screen 0 1280x1024x24" dotnet test "$SLN" -c Release --no-build 2>&1 | tee "$LOG"
+# Forms need a display: a private Xvfb that picks a free display number itself (-displayfd).
+DFILE=$(mktemp)
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$DFILE" 2>/dev/null &
+XPID=$!
+for _ in $(seq 100); do [ -s "$DFILE" ] && break; sleep 0.1; done
+export DISPLAY=:$(cat "$DFILE")
+trap 'kill $XPID 2>/dev/null; rm -f "$DFILE"' EXIT
+dotnet test "$SLN" -c Release --no-build 2>&1 | tee "$LOG"
 rc=${PIPESTATUS[0]}
 read -r p f n < <(grep -E '^(Passed|Failed)! +- Failed:' "$LOG" |
   sed -E 's/.*Failed: *([0-9]+), Passed: *([0-9]+).*/\2 \1/' |
