@@ -1,4 +1,5 @@
-// Stand-in for GDAL's C# (SWIG) binding: the calls GDAL 3.6's C API lacks (Voronoi diagram; buffer with
+// Stand-in for GDAL's C# (SWIG) binding: the calls GDAL 3.6's C API lacks (Voronoi diagram; constrained Delaunay
+// triangulation, OGR_G_ConstrainedDelaunayTriangulation from GDAL 3.12; buffer with
 // end cap and single-side options, OGR_G_BufferEx from GDAL 3.10), made on Debian's GEOS (libgeos_c.so.1,
 // the library GDAL itself uses), geometries passed as WKB.
 using System;
@@ -21,6 +22,7 @@ namespace OSGeo
         [DllImport(Lib, CallingConvention = CC)] static extern void GEOSWKBWriter_destroy_r(IntPtr c, IntPtr writer);
         [DllImport(Lib, CallingConvention = CC)] static extern IntPtr GEOSWKBWriter_write_r(IntPtr c, IntPtr writer, IntPtr g, out UIntPtr size);
         [DllImport(Lib, CallingConvention = CC)] static extern IntPtr GEOSVoronoiDiagram_r(IntPtr c, IntPtr g, IntPtr env, double tolerance, int onlyEdges);
+        [DllImport(Lib, CallingConvention = CC)] static extern IntPtr GEOSConstrainedDelaunayTriangulation_r(IntPtr c, IntPtr g);
         [DllImport(Lib, CallingConvention = CC)] static extern void GEOSGeom_destroy_r(IntPtr c, IntPtr g);
         [DllImport(Lib, CallingConvention = CC)] static extern void GEOSFree_r(IntPtr c, IntPtr p);
 
@@ -40,6 +42,12 @@ namespace OSGeo
                 try { return GEOSVoronoiDiagram_r(ctx, g, env, tolerance, onlyEdges); }
                 finally { if (env != IntPtr.Zero) GEOSGeom_destroy_r(ctx, env); }
             });
+        }
+
+        /// <summary>GEOSConstrainedDelaunayTriangulation on WKB polygons; returns the triangles as WKB.</summary>
+        internal static byte[] ConstrainedDelaunay(byte[] wkb)
+        {
+            return Apply(wkb, "GEOSConstrainedDelaunayTriangulation", (reader, g) => GEOSConstrainedDelaunayTriangulation_r(ctx, g));
         }
 
         /// <summary>GEOSBufferWithParams on WKB input (endCap 1 round, 2 flat, 3 square; single-sided: a

@@ -263,8 +263,8 @@ Partial Public Class CYVOVOOutRun
                 Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
                 ' iFreedom goes in the slot after smoothness, where the Bezier version passes
-                ' smoothness again.
-                Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSmoothPolygons(pDS, sOutFName, etVecDSI.cgADSITypeName, iSmoothness, iFreedom, dDensify, dGeneralize)
+                ' smoothness again; the method name tells the worker to make a B-spline.
+                Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSmoothPolygons(pDS, sOutFName, cGeomSmoothedBySpline, iSmoothness, iFreedom, dDensify, dGeneralize)
 
                 If Not (pOutPolyDS Is Nothing) Then
                     pOutPolyDS.ActiveLayer.Dispose()
@@ -401,7 +401,7 @@ Partial Public Class CYVOVOOutRun
                 sMsg = bALG_runingSmoothPolygons
                 Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
 
-                Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSmoothPolygons(pDS, sOutFName, etVecDSI.cgADSITypeName, iSmoothness, iTension, dDensify, dGeneralize)
+                Dim pOutPolyDS As DatasetHandle = GeoprocessingTools.bSmoothPolygons(pDS, sOutFName, cGeomSmoothedByTension, iSmoothness, iTension, dDensify, dGeneralize)
 
                 If Not (pOutPolyDS Is Nothing) Then
                     pOutPolyDS.ActiveLayer.Dispose()

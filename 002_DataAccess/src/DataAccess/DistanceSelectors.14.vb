@@ -532,7 +532,7 @@ Partial Module DistanceSelectors
     ''' bSelf the layer is also the one being split, so a segment is not met by itself or its
     ''' neighbours.
     ''' </summary>
-    Private NotInheritable Class ReferenceParts14
+    Friend NotInheritable Class ReferenceParts14
         Private Structure Seg
             Friend A, B As LineParts14.Pt
             Friend Fid As Long
@@ -707,7 +707,7 @@ Partial Module DistanceSelectors
     ''' <summary>
     ''' Vertex lists of line parts and the plane geometry the workers of this file share.
     ''' </summary>
-    Private NotInheritable Class LineParts14
+    Friend NotInheritable Class LineParts14
         Friend Structure Pt
             Friend X, Y, Z As Double
             Friend Sub New(ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double)

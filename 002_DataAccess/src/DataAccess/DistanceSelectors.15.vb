@@ -236,7 +236,7 @@ Partial Module DistanceSelectors
     ''' with control points P[i] ± tangent / 3, dTension 1 the straight segments. iSteps points per
     ''' segment.
     ''' </summary>
-    Private Function SmoothBZCardinal(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal dTension As Double) As List(Of Double())
+    Friend Function SmoothBZCardinal(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal dTension As Double) As List(Of Double())
         If pts.Count < 3 Then Return pts
         Dim n As Integer = pts.Count
         Dim tangents As New List(Of Double())

@@ -1,34 +1,247 @@
 Option Strict On
 
+Imports OSGeo.OGR
+Imports MelroDor
+
 ' Workers of GeoprocessingTools that the entry points of AlneRix/CYVOVOOutRun.20.vb call.
 
 Namespace DataAccess
 Partial Module GeoprocessingTools
 
+    ' The snap polygons wizard's words: sSnapWhat "Vertex" snaps to the nearest reference vertex,
+    ' "Edge" to the nearest point of a reference edge, "EdgeInsert" as "Edge" and puts reference
+    ' vertices near an edge into it; sSnapToWhat "Vertex" (offered for line references) keeps the
+    ' snapping to the reference vertices, "OVER" leaves it to sSnapWhat.
+    Private Const SnapPolygonsToVertex20 As String = "Vertex"
+    Private Const SnapPolygonsEdgeInsert20 As String = "EdgeInsert"
+
     ''' <summary>
-    ''' Smooths the polygons; iShapeParameter is the smoothness, freedom or tension of the calling method.
+    ''' Smooths every ring of the polygons as a closed curve, by sTypeName: cGeomSmoothedBySpline a
+    ''' periodic uniform B-spline of degree iShapeParameter (the freedom) with the vertices as
+    ''' control points, cGeomSmoothedByTension a cubic curve through the vertices under tension
+    ''' iShapeParameter (1..100: 100 follows the straight edges), any other (the Bezier entry's type
+    ''' name) the Bezier curve through the vertices (tangents from the neighbours). Each edge gives
+    ''' iSmoothness curve points. dDensify above 0 densifies the rings first, dGeneralize above 0
+    ''' generalizes the result (topology kept). Attributes are kept.
     ''' </summary>
     Public Function bSmoothPolygons(ByVal pDS As DatasetHandle, ByVal sOutFName As String, ByVal sTypeName As String,
                                     ByVal iSmoothness As Integer, ByVal iShapeParameter As Integer,
                                     ByVal dDensify As Double, ByVal dGeneralize As Double) As DatasetHandle
-        Throw New NotImplementedException()
+        Return SmoothBZCopy(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
+            Function(g As Geometry) As Geometry
+                Using gIn As Geometry = g.Clone()
+                    If dDensify > 0 Then gIn.Segmentize(dDensify)
+                    Dim gOut As Geometry = PolygonRingsMap20(gIn,
+                        Function(pts As List(Of Double())) As List(Of Double())
+                            If pts.Count < 4 Then Return pts
+                            Select Case sTypeName
+                                Case cGeomSmoothedBySpline
+                                    Return SmoothPolygonsBSpline20(pts, iSmoothness, iShapeParameter)
+                                Case cGeomSmoothedByTension
+                                    Return SmoothPolygonsCardinal20(pts, iSmoothness, iShapeParameter / 100.0)
+                                Case Else
+                                    Return SmoothPolygonsCardinal20(pts, iSmoothness, 0)
+                            End Select
+                        End Function)
+                    If dGeneralize <= 0 Then Return gOut
+                    Using gOut
+                        Return gOut.SimplifyPreserveTopology(dGeneralize)
+                    End Using
+                End Using
+            End Function)
     End Function
 
     ''' <summary>
-    ''' Snaps the polygons to the reference features within dSnapTol.
+    ''' Moves the polygons' vertices to the nearest reference vertex, or point of a reference edge,
+    ''' within dSnapTol (see SnapPolygonsToVertex20); with "EdgeInsert" the reference vertices that
+    ''' lie within dSnapTol of a ring's edge are first put into it. With bSnapToZ a moved vertex
+    ''' takes the reference's Z (when it has Z). The reference is read in the input's spatial
+    ''' reference. A ring left with fewer than three corners is dropped, and a polygon whose outer
+    ''' ring is. Attributes are kept.
     ''' </summary>
     Public Function bSnapPolygons(ByVal pDS As DatasetHandle, ByVal pRefDs As DatasetHandle,
                                   ByVal sOutFName As String, ByVal dSnapTol As Double, ByVal sSnapWhat As String,
                                   ByVal sSnapToWhat As String, ByVal bSnapToZ As Boolean) As DatasetHandle
-        Throw New NotImplementedException()
+        Dim oIn As Layer = pDS.ActiveLayer
+        Dim oRefs As New ReferenceParts14(pRefDs, LineParts14.Transformation(pRefDs.ActiveLayer.GetSpatialRef(), oIn.GetSpatialRef()), False)
+        Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
+        Dim sWhat As String = Trim(sSnapWhat)
+        Dim bToEdges As Boolean = Not String.Equals(sWhat, SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase) AndAlso
+                                  Not String.Equals(Trim(sSnapToWhat), SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase)
+        Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert20, StringComparison.OrdinalIgnoreCase)
+        Dim eType As wkbGeometryType = oIn.GetGeomType()
+        If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
+        Return SmoothBZCopy(pDS, sOutFName, eType,
+            Function(g As Geometry) As Geometry
+                Using gIn As Geometry = g.Clone()
+                    If bRefZ Then gIn.Set3D(1)
+                    Return PolygonRingsMap20(gIn,
+                        Function(pts As List(Of Double())) As List(Of Double())
+                            Dim p As List(Of LineParts14.Pt) = pts.Select(Function(v) New LineParts14.Pt(v(0), v(1), v(2))).ToList()
+                            If bInsert Then p = oRefs.InsertNearVertices(p, dSnapTol, bRefZ)
+                            Dim oSnapped As New List(Of LineParts14.Pt)
+                            For Each v As LineParts14.Pt In p
+                                Dim q As LineParts14.Pt
+                                If oRefs.Nearest(v, dSnapTol, bToEdges, q) Then v = New LineParts14.Pt(q.X, q.Y, If(bRefZ, q.Z, v.Z))
+                                LineParts14.AddDistinct(oSnapped, v)
+                            Next
+                            Return oSnapped.Select(Function(v) New Double() {v.X, v.Y, v.Z, 0}).ToList()
+                        End Function)
+                End Using
+            End Function)
     End Function
 
     ''' <summary>
-    ''' Splits the polygons by the reference lines.
+    ''' Cuts every polygon by the reference lines that cross it (in the input's spatial reference):
+    ''' each piece into which the lines divide the polygon is written with the polygon's attributes;
+    ''' a polygon the lines do not divide is written as it is. Lines ending inside a polygon do not
+    ''' cut it.
     ''' </summary>
     Public Function bPartitionPolygons(ByVal pDS As DatasetHandle, ByVal pRefDs As DatasetHandle,
                                        ByVal sOutFName As String) As DatasetHandle
-        Throw New NotImplementedException()
+        Dim oRefLayer As Layer = pRefDs.ActiveLayer
+        Dim ct As OSGeo.OSR.CoordinateTransformation = LineParts14.Transformation(oRefLayer.GetSpatialRef(), pDS.ActiveLayer.GetSpatialRef())
+        Dim oLines As New List(Of Geometry)
+        oRefLayer.ResetReading()
+        Dim f As Feature = oRefLayer.GetNextFeature()
+        While f IsNot Nothing
+            If f.GetGeometryRef() IsNot Nothing AndAlso Not f.GetGeometryRef().IsEmpty() Then
+                Dim l As Geometry = f.GetGeometryRef().Clone()
+                If ct IsNot Nothing Then l.Transform(ct)
+                l.FlattenTo2D()
+                oLines.Add(l)
+            End If
+            f.Dispose()
+            f = oRefLayer.GetNextFeature()
+        End While
+        Return PolygonPiecesCopy20(pDS, sOutFName,
+            Function(g As Geometry) As List(Of Geometry)
+                Dim oCut As New Geometry(wkbGeometryType.wkbMultiLineString)
+                For Each l As Geometry In oLines
+                    If Not l.Intersects(g) Then Continue For
+                    If l.GetGeometryCount() = 0 Then oCut.AddGeometry(l)
+                    For i As Integer = 0 To l.GetGeometryCount() - 1
+                        oCut.AddGeometry(l.GetGeometryRef(i))
+                    Next
+                Next
+                If oCut.GetGeometryCount() = 0 Then Return New List(Of Geometry) From {g.Clone()}
+                Dim pieces As New List(Of Geometry)
+                ' The union nodes the outline and the lines; the faces inside the polygon are its pieces.
+                Using oOutline As Geometry = g.Boundary(), oNoded As Geometry = oOutline.Union(oCut), oFaces As Geometry = oNoded.Polygonize()
+                    For i As Integer = 0 To oFaces.GetGeometryCount() - 1
+                        Dim oFace As Geometry = oFaces.GetGeometryRef(i)
+                        Using oInside As Geometry = oFace.PointOnSurface()
+                            If oInside.Within(g) Then pieces.Add(oFace.Clone())
+                        End Using
+                    Next
+                End Using
+                oCut.Dispose()
+                Return pieces
+            End Function)
+    End Function
+
+    ''' <summary>
+    ''' Writes, for every input feature, each geometry fnPieces makes of its geometry as a feature
+    ''' with the input's attributes, into a new output of the input's geometry type and spatial
+    ''' reference (features with no geometry are not written).
+    ''' </summary>
+    Friend Function PolygonPiecesCopy20(ByVal pDS As DatasetHandle, ByVal sOutFName As String,
+                                        ByVal fnPieces As Func(Of Geometry, List(Of Geometry))) As DatasetHandle
+        Dim oIn As Layer = pDS.ActiveLayer
+        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oIn.GetGeomType(), oIn.GetSpatialRef())
+        If hOut Is Nothing Then Return Nothing
+        hOut.CopyFields(pDS)
+        oIn.ResetReading()
+        Dim f As Feature = oIn.GetNextFeature()
+        While f IsNot Nothing
+            If f.GetGeometryRef() IsNot Nothing AndAlso Not f.GetGeometryRef().IsEmpty() Then
+                For Each oPiece As Geometry In fnPieces(f.GetGeometryRef())
+                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
+                        DatasetHandle.CopyAttributes(f, o)
+                        o.SetGeometry(oPiece)
+                        hOut.ActiveLayer.CreateFeature(o)
+                    End Using
+                    oPiece.Dispose()
+                Next
+            End If
+            f.Dispose()
+            f = oIn.GetNextFeature()
+        End While
+        Return hOut
+    End Function
+
+    ''' <summary>
+    ''' The polygon or multipolygon g with every ring's vertices {x, y, z, m} (closed) mapped by
+    ''' fnRing, Z and M as g has them. A ring left with fewer than four vertices is dropped, and a
+    ''' polygon whose outer ring is dropped.
+    ''' </summary>
+    Private Function PolygonRingsMap20(ByVal g As Geometry, ByVal fnRing As Func(Of List(Of Double()), List(Of Double()))) As Geometry
+        Dim bMulti As Boolean = Ogr.GT_Flatten(g.GetGeometryType()) = wkbGeometryType.wkbMultiPolygon
+        Dim gOut As New Geometry(If(bMulti, wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbPolygon))
+        For iPoly As Integer = 0 To If(bMulti, g.GetGeometryCount() - 1, 0)
+            Dim gPoly As Geometry = If(bMulti, g.GetGeometryRef(iPoly), g)
+            Dim gNew As Geometry = If(bMulti, New Geometry(wkbGeometryType.wkbPolygon), gOut)
+            For iRing As Integer = 0 To gPoly.GetGeometryCount() - 1
+                Dim pts As List(Of Double()) = fnRing(SmoothBZParts(gPoly.GetGeometryRef(iRing))(0))
+                If pts.Count < 4 Then
+                    If iRing = 0 Then Exit For
+                    Continue For
+                End If
+                Dim r As New Geometry(wkbGeometryType.wkbLinearRing)
+                For Each p As Double() In pts
+                    r.AddPointZM(p(0), p(1), p(2), p(3))
+                Next
+                r.Set3D(g.Is3D())
+                r.SetMeasured(g.IsMeasured())
+                gNew.AddGeometryDirectly(r)
+            Next
+            If bMulti AndAlso gNew.GetGeometryCount() > 0 Then gOut.AddGeometryDirectly(gNew)
+        Next
+        Return gOut
+    End Function
+
+    ''' <summary>
+    ''' The ring as a closed curve by SmoothBZCardinal (dTension 0 the Bezier curve through the
+    ''' vertices, 1 the straight edges; iSteps points per edge): the ring is smoothed with its last
+    ''' corner before it and its second vertex after it, so that the tangents wrap round, and the
+    ''' curve of its own edges is kept.
+    ''' </summary>
+    Private Function SmoothPolygonsCardinal20(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal dTension As Double) As List(Of Double())
+        Dim n As Integer = pts.Count - 1
+        Dim padded As New List(Of Double()) From {pts(n - 1)}
+        padded.AddRange(pts)
+        padded.Add(pts(1))
+        Dim res As List(Of Double()) = SmoothBZCardinal(padded, iSteps, dTension).GetRange(iSteps, n * iSteps)
+        res.Add(res(0))
+        Return res
+    End Function
+
+    ''' <summary>
+    ''' Closed (periodic) uniform B-spline of degree iDegree (at most corners - 1) with the ring's
+    ''' vertices as control points, evaluated by de Boor at iSteps points per edge.
+    ''' </summary>
+    Private Function SmoothPolygonsBSpline20(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal iDegree As Integer) As List(Of Double())
+        Dim n As Integer = pts.Count - 1
+        Dim p As Integer = Math.Max(1, Math.Min(iDegree, n - 1))
+        Dim res As New List(Of Double())
+        For s As Integer = 0 To n * iSteps - 1
+            Dim u As Double = s / iSteps
+            Dim k As Integer = s \ iSteps
+            Dim d As New List(Of Double())
+            For j As Integer = 0 To p
+                d.Add(pts(((k - p + j) Mod n + n) Mod n))
+            Next
+            For r As Integer = 1 To p
+                For j As Integer = p To r Step -1
+                    Dim a As Double = (u - (k - p + j)) / (p + 1 - r)
+                    Dim lo As Double() = d(j - 1), hi As Double() = d(j)
+                    d(j) = {lo(0) + a * (hi(0) - lo(0)), lo(1) + a * (hi(1) - lo(1)), lo(2) + a * (hi(2) - lo(2)), lo(3) + a * (hi(3) - lo(3))}
+                Next
+            Next
+            res.Add(d(p))
+        Next
+        res.Add(res(0))
+        Return res
     End Function
 
 End Module

@@ -1,5 +1,5 @@
 // Stand-in for GDAL's C# (SWIG) binding, OSGeo.OGR.Geometry: P/Invoke over Debian's libgdal (libgdal.so.32);
-// VoronoiDiagram and Buffer with options (OGR_G_BufferEx, GDAL 3.10) go to GEOS (libgeos_c.so.1), which
+// VoronoiDiagram, ConstrainedDelaunayTriangulation and Buffer with options (OGR_G_BufferEx, GDAL 3.10) go to GEOS (libgeos_c.so.1), which
 // GDAL 3.6's C API does not expose for them.
 // Lifetimes as in SWIG: a geometry made here (New, CreateFrom*, results of operations, Clone) is owned and
 // destroyed on Dispose; one got with GetGeometryRef belongs to its feature/geometry; the *Directly calls hand
@@ -356,6 +356,17 @@ namespace OSGeo.OGR
         public Geometry VoronoiDiagram(double tolerance = 0.0, int onlyEdges = 0, Geometry envelope = null)
         {
             Geometry g = CreateFromWkb(Geos.Voronoi(ToWkb(), envelope == null ? null : envelope.ToWkb(), tolerance, onlyEdges));
+            IntPtr srs = OGR_G_GetSpatialReference(h);
+            if (g != null && srs != IntPtr.Zero) OGR_G_AssignSpatialReference(g.h, srs);
+            return g;
+        }
+
+        /// <summary>The triangles (a collection of polygons) covering this polygon or multipolygon, holes left
+        /// out, their edges following its rings, through GEOS (GDAL 3.12's OGR_G_ConstrainedDelaunayTriangulation).
+        /// Keeps this geometry's spatial reference.</summary>
+        public Geometry ConstrainedDelaunayTriangulation()
+        {
+            Geometry g = CreateFromWkb(Geos.ConstrainedDelaunay(ToWkb()));
             IntPtr srs = OGR_G_GetSpatialReference(h);
             if (g != null && srs != IntPtr.Zero) OGR_G_AssignSpatialReference(g.h, srs);
             return g;
