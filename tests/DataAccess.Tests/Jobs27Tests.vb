@@ -15,18 +15,6 @@ Public Class Jobs27Tests
         Return Path.Combine(_dir, sName)
     End Function
 
-    Private Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), eType, 0, items), "")
-    End Function
-
-    ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle, ByVal sName As String) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(P(sName))
-    End Function
-
     Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
         Return Geometry.CreateFromWkt(row(""))
     End Function
@@ -35,9 +23,9 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub SmoothPolygonsUsesTheMethodEachEntryPasses()
-        Dim hIn As DatasetHandle = Layer("sq.shp", wkbGeometryType.wkbPolygon, Square)
+        Dim hIn As DatasetHandle = OpenLayer(P("sq.shp"), wkbGeometryType.wkbPolygon, Square)
         ' Bezier: through the corners, 3 points per edge, bulging out of the square.
-        Dim row = Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bez.shp"), etVecDSI.cgADSITypeName, 3, 3, 0, 0), "bez.shp")(0)
+        Dim row = Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bez.shp"), etVecDSI.cgADSITypeName, 3, 3, 0, 0))(0)
         Dim g As Geometry = Geom(row)
         Assert.Equal("sq", row("NAME"))
         Assert.Equal(13, g.GetGeometryRef(0).GetPointCount())
@@ -45,32 +33,32 @@ Public Class Jobs27Tests
         Assert.Equal({0.0, 10.0}, {g.GetGeometryRef(0).GetX(3), g.GetGeometryRef(0).GetY(3)})
         Assert.True(g.GetArea() > 100)
         ' B-spline: inside the control polygon.
-        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bs.shp"), cGeomSmoothedBySpline, 3, 3, 0, 0), "bs.shp")(0))
+        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bs.shp"), cGeomSmoothedBySpline, 3, 3, 0, 0))(0))
         Assert.True(g.GetArea() < 100 AndAlso g.GetArea() > 50)
         ' Full tension keeps the straight edges; generalizing gives the square back.
-        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("t.shp"), cGeomSmoothedByTension, 3, 100, 0, 0), "t.shp")(0))
+        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("t.shp"), cGeomSmoothedByTension, 3, 100, 0, 0))(0))
         Assert.Equal(100, g.GetArea(), 9)
         Assert.Equal(13, g.GetGeometryRef(0).GetPointCount())
-        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("tg.shp"), cGeomSmoothedByTension, 3, 100, 0, 0.001), "tg.shp")(0))
+        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("tg.shp"), cGeomSmoothedByTension, 3, 100, 0, 0.001))(0))
         Assert.Equal(5, g.GetGeometryRef(0).GetPointCount())
         ' Densify 5 first: two edges per side, each smoothed into 3 points.
-        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bd.shp"), etVecDSI.cgADSITypeName, 3, 3, 5, 0), "bd.shp")(0))
+        g = Geom(Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bd.shp"), etVecDSI.cgADSITypeName, 3, 3, 5, 0))(0))
         hIn.Dataset.Dispose()
         Assert.Equal(25, g.GetGeometryRef(0).GetPointCount())
     End Sub
 
     <Fact>
     Public Sub SnapPolygonsMovesVerticesToTheReferenceAndInsertsItsVertices()
-        Dim hIn As DatasetHandle = Layer("in.gpkg", wkbGeometryType.wkbPolygon, Square)
-        Dim hRef As DatasetHandle = Layer("ref.gpkg", wkbGeometryType.wkbLineString, "LINESTRING(10.5 0.5,10.5 5,10.5 10.5)")
-        Dim rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P("ins.gpkg"), 1, "EdgeInsert", "OVER", False), "ins.gpkg")
+        Dim hIn As DatasetHandle = OpenLayer(P("in.gpkg"), wkbGeometryType.wkbPolygon, Square)
+        Dim hRef As DatasetHandle = OpenLayer(P("ref.gpkg"), wkbGeometryType.wkbLineString, "LINESTRING(10.5 0.5,10.5 5,10.5 10.5)")
+        Dim rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P("ins.gpkg"), 1, "EdgeInsert", "OVER", False))
         Assert.Equal("POLYGON ((0 0,10.5 0.5,10.5 5.0,10.5 10.0,0 10,0 0))", rows(0)(""))
         Assert.Equal("sq", rows(0)("NAME"))
-        rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P("edge.gpkg"), 1, "Edge", "OVER", False), "edge.gpkg")
+        rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P("edge.gpkg"), 1, "Edge", "OVER", False))
         Assert.Equal("POLYGON ((0 0,10.5 0.5,10.5 10.0,0 10,0 0))", rows(0)(""))
         ' To vertices, by either option.
         For Each opts As String() In {New String() {"Vertex", "OVER"}, New String() {"Edge", "Vertex"}}
-            rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P(opts(0) & opts(1) & ".gpkg"), 1, opts(0), opts(1), False), opts(0) & opts(1) & ".gpkg")
+            rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P(opts(0) & opts(1) & ".gpkg"), 1, opts(0), opts(1), False))
             Assert.Equal("POLYGON ((0 0,10.5 0.5,10.5 10.5,0 10,0 0))", rows(0)(""))
         Next
         hIn.Dataset.Dispose()
@@ -79,11 +67,11 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub PartitionPolygonsCutsAlongCrossingLinesOnly()
-        Dim hIn As DatasetHandle = Layer("pp.shp", wkbGeometryType.wkbPolygon,
+        Dim hIn As DatasetHandle = OpenLayer(P("pp.shp"), wkbGeometryType.wkbPolygon,
             "POLYGON((0 0,10 0,10 10,0 10,0 0),(2 2,3 2,3 3,2 3,2 2))|ID=1", "POLYGON((20 0,30 0,30 10,20 10,20 0))|ID=2")
         ' One line crosses the first polygon; the other ends inside it.
-        Dim hRef As DatasetHandle = Layer("cut.shp", wkbGeometryType.wkbLineString, "LINESTRING(5 -1,5 11)", "LINESTRING(7 -1,7 5)")
-        Dim rows = Written(GeoprocessingTools.bPartitionPolygons(hIn, hRef, P("parts.shp")), "parts.shp")
+        Dim hRef As DatasetHandle = OpenLayer(P("cut.shp"), wkbGeometryType.wkbLineString, "LINESTRING(5 -1,5 11)", "LINESTRING(7 -1,7 5)")
+        Dim rows = Written(GeoprocessingTools.bPartitionPolygons(hIn, hRef, P("parts.shp")))
         hIn.Dataset.Dispose()
         hRef.Dataset.Dispose()
         Assert.Equal({"1", "1", "2"}, rows.Select(Function(r) r("ID")).ToArray())
@@ -92,9 +80,9 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub TriangulatePolygonsCoversEachPolygonWithTrianglesInsideIt()
-        Dim hIn As DatasetHandle = Layer("l.gpkg", wkbGeometryType.wkbPolygon,
+        Dim hIn As DatasetHandle = OpenLayer(P("l.gpkg"), wkbGeometryType.wkbPolygon,
             "POLYGON((0 0,10 0,10 4,4 4,4 10,0 10,0 0))|ID=1", "POLYGON((20 0,30 0,30 10,20 10,20 0),(22 2,23 2,23 3,22 3,22 2))|ID=2")
-        Dim rows = Written(PolygonTools.bTriangulatePolygons(hIn, P("tri.gpkg")), "tri.gpkg")
+        Dim rows = Written(PolygonTools.bTriangulatePolygons(hIn, P("tri.gpkg")))
         hIn.Dataset.Dispose()
         ' n + 2 holes - 2 triangles: 4 for the L shape, 8 for the square with a hole.
         Assert.Equal(4, rows.Where(Function(r) r("ID") = "1").Count())
