@@ -277,7 +277,7 @@ Partial Module GeometryTools
     ''' by more than a ten-thousandth of the polygon's extent (cells ordered by that bound).
     ''' Nothing for a geometry without area.
     ''' </summary>
-    Private Function InscribedCircleOf(ByVal g As Geometry) As Double()
+    Friend Function InscribedCircleOf(ByVal g As Geometry) As Double()
         Dim oRings As New List(Of Double()())
         CollectInscribedRings(g, oRings)
         Dim e As New OSGeo.OGR.Envelope()

@@ -277,7 +277,7 @@ Partial Module StateCopyModule
     ''' same geometry type in oSrs, with every field, each geometry passed through change (on a
     ''' copy). Nothing when the output cannot be made.
     ''' </summary>
-    Private Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal oSrs As SpatialReference,
+    Friend Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal oSrs As SpatialReference,
                                             ByVal change As Func(Of Geometry, Geometry)) As DatasetHandle
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, dsIn.ActiveLayer.GetGeomType(), oSrs)
         If hOut Is Nothing Then Return Nothing
