@@ -19,19 +19,11 @@ Public Class Jobs25Tests
         "POLYGON((10 5,14 5,14 10,10 10,10 5))|id=3|name=s|kind=x"}
 
     Private Function Layer(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), wkbGeometryType.wkbPolygon, 0, items), "")
+        Return OpenLayer(P(sName), wkbGeometryType.wkbPolygon, items)
     End Function
 
     Private Function P(ByVal sName As String) As String
         Return Path.Combine(_dir, sName)
-    End Function
-
-    ''' <summary>Closes the worker's output as the entry point does; its rows.</summary>
-    Private Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(h.FilePath)
     End Function
 
     ''' <summary>"field area" of each row, e.g. "a 100".</summary>
@@ -99,7 +91,7 @@ Public Class Jobs25Tests
         Dim h = Layer("in.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|name=a", "POLYGON((9 0,20 0,20 10,9 10,9 0))|name=b")
         Dim rows = Written(GeoprocessingTools.General_CleanGaps(h, P("out.shp"), 0.01, True, "P"))
         Assert.Equal({"a 100", "b 100"}, Areas(rows, "name"))
-        Dim lines = DatasetHandle.OpenDataset(WriteLayer(P("l.shp"), wkbGeometryType.wkbLineString, 0, "LINESTRING(0 0,1 1)"), "")
+        Dim lines = OpenLayer(P("l.shp"), wkbGeometryType.wkbLineString, "LINESTRING(0 0,1 1)")
         Assert.Null(GeoprocessingTools.General_CleanGaps(lines, P("bad.shp"), 0, False, "P"))
     End Sub
 
