@@ -42,9 +42,9 @@ Public Class ClipWizard
 
         '   I tipi geometrici ammissibili
         Me.m_typeList = New List(Of GeoType)
-        m_typeList.Add(GeoType.Line)
-        m_typeList.Add(GeoType.Rectangle)
-        m_typeList.Add(GeoType.Circle)
+        m_typeList.Add(GeoType.Polyline)
+        m_typeList.Add(GeoType.Polygon)
+        m_typeList.Add(GeoType.Polygon)
         m_typeList.Add(GeoType.Polygon)
 
         Me.m_refTypeList = New List(Of GeoType)
@@ -112,7 +112,7 @@ Public Class ClipWizard
             dlg.SetPath(dirPath)
 
             '   Filtro sui tipi di file
-            dlg.Filter = Function(x As GeoCore.Tools.FileItem) x.GeoItem.GeoType = GeoCore.GeoType.Line Or x.GeoItem.GeoType = GeoCore.GeoType.Rectangle Or x.GeoItem.GeoType = GeoCore.GeoType.Circle Or x.GeoItem.GeoType = GeoCore.GeoType.Polygon
+            dlg.Filter = Function(x As GeoCore.Tools.FileItem) x.GeoItem.GeoType = GeoCore.GeoType.Polyline Or x.GeoItem.GeoType = GeoCore.GeoType.Polygon Or x.GeoItem.GeoType = GeoCore.GeoType.Polygon Or x.GeoItem.GeoType = GeoCore.GeoType.Polygon
 
             '   Visualizzo il dialogo
             Dim res As DialogResult = dlg.ShowDialog
@@ -124,7 +124,7 @@ Public Class ClipWizard
             Dim layName As String = geoFileItem.FullFeatureName
 
             '   Salvo il path
-            If geoFileItem.FileType = GeoCore.GeoFileType.ETFiledb5 Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 ' For an ETFiledb5 container the container file itself is remembered, so the next
                 ' dialog reopens inside it. For other types only the folder is kept.
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
@@ -169,7 +169,7 @@ Public Class ClipWizard
             dlg.SetPath(dirPath)
 
             '   Filtro sui tipi di file
-            dlg.Filter = Function(x As GeoCore.Tools.FileItem) x.GeoItem.FileType = GeoCore.GeoFileType.ETFiledb5 Or x.GeoItem.FileType = GeoCore.GeoFileType.SHP
+            dlg.Filter = Function(x As GeoCore.Tools.FileItem) x.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or x.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
 
             '   Visualizzo il dialogo
             Dim geoFileItem As GeoCore.GeoFileItem = dlg.Save()
@@ -180,7 +180,7 @@ Public Class ClipWizard
             If Not geoFileItem Is Nothing Then
                 
                 '   Salvo il path e mi occupo del layer
-                If geoFileItem.FileType = GeoCore.GeoFileType.ETFiledb5 Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' Inside an ETFiledb5 container the output is the feature name, not the file
                     ' name. For other types it is the file path.
                     path = geoFileItem.FullFeatureName
@@ -379,7 +379,7 @@ Public Class ClipWizard
 
             Dim layName As String = geoFileItem.FullFeatureName
 
-            If geoFileItem.FileType = GeoCore.GeoFileType.ETFiledb5 Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 '   Salvo il path
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else

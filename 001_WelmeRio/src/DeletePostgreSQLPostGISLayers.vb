@@ -29,8 +29,8 @@ Public Class DeletePostgreSQLPostGISLayers
         helpBrowser.Navigate(uri)
 
         m_listFileTypes = New List(Of GeoType)
-        m_listFileTypes.Add(GeoType.PointVector)
-        m_listFileTypes.Add(GeoType.Line)
+        m_listFileTypes.Add(GeoType.Point)
+        m_listFileTypes.Add(GeoType.Polyline)
         labMessage.Text = ""
         LoadConnections()
 
@@ -43,7 +43,7 @@ Public Class DeletePostgreSQLPostGISLayers
         labEndPoint.Text = VALUE_V_NULL
         updateLayerList()
         Dim listConnect As List(Of String)
-        listConnect = GetAvailableConnections(VALUE_DB_POSTGIS_POSTGRESS_NAME)
+        listConnect = GetConnectionList(VALUE_DB_POSTGIS_POSTGRESS_NAME)
 
         Try
 
@@ -64,11 +64,11 @@ Public Class DeletePostgreSQLPostGISLayers
         End Try
     End Sub
     Private Function filterVectorLayer(ByVal fileItem As FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoType.PointVector) Or _
-                (fileItem.GeoItem.GeoType = GeoType.Line)
+        Return (fileItem.GeoItem.GeoType = GeoType.Point) Or _
+                (fileItem.GeoItem.GeoType = GeoType.Polyline)
     End Function
     Private Function filterVectorPostGIS(ByVal fileItem As FileItem) As Boolean
-        Return (fileItem.GeoItem.FileType = GeoFileType.PostGIS) Or _
+        Return (fileItem.GeoItem.FileType = GeoFileType.FileGDB) Or _
                (fileItem.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
@@ -200,7 +200,7 @@ Public Class DeletePostgreSQLPostGISLayers
                 Dim text As String
                 text = cmbConnections.Items.Item(cmbConnections.SelectedIndex).ToString
                 Dim resDelete As Boolean
-                resDelete = RemoveConnection(VALUE_DB_POSTGIS_POSTGRESS_NAME, text)
+                resDelete = DeleteConnection(VALUE_DB_POSTGIS_POSTGRESS_NAME, text)
                 LoadConnections()
             End If
 
@@ -334,3 +334,20 @@ Public Class DeletePostgreSQLPostGISLayers
         listLay.Items.Clear()
     End Sub
 End Class
+
+Namespace Global.AlneRix
+    ''' <summary>
+    ''' The named constants DeletePostgreSQLPostGISLayers imports (AlneRix.CYVOVOStructures). The
+    ''' connection store is the PostGIS one the connection dialog knows (My.Resources.str15584), and
+    ''' TOKEN the separator of its saved server and database (My.Resources.str16966), one the engine
+    ''' also splits layer lists on. The rest give their own names.
+    ''' </summary>
+    Friend Module CYVOVOStructures
+        Friend ReadOnly VALUE_DB_POSTGIS_POSTGRESS_NAME As String = Global.WelmeRio.My.Resources.str15584
+        Friend Const TOKEN As String = Global.WelmeRio.My.Resources.str16966
+        Friend Const VALUE_V_NULL As String = "VALUE_V_NULL"
+        Friend Const VALUE_V_NULL_F As String = "VALUE_V_NULL_F"
+        Friend Const LAYER_DELET_POSTGRES_POSTGIS_HELP As String = "LAYER_DELET_POSTGRES_POSTGIS_HELP"
+        Friend Const VERTEX_HELP_INDEX As String = "VERTEX_HELP_INDEX"
+    End Module
+End Namespace

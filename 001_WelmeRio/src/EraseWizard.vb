@@ -18,13 +18,13 @@ Public Class EraseWizard
 
         'Definieren, welche Layer in welcher ComboBox erscheinen sollen
         lisIn = New List(Of GeoCore.GeoType)
-        lisIn.Add(GeoCore.GeoType.Point_)
-        lisIn.Add(GeoCore.GeoType.Line_)
-        lisIn.Add(GeoCore.GeoType.Text_)
-        lisIn.Add(GeoCore.GeoType.Polygon_)
+        lisIn.Add(GeoCore.GeoType.Point)
+        lisIn.Add(GeoCore.GeoType.Polyline)
+        lisIn.Add(GeoCore.GeoType.Text)
+        lisIn.Add(GeoCore.GeoType.Polygon)
 
         lisRefLay = New List(Of GeoCore.GeoType)
-        lisRefLay.Add(GeoCore.GeoType.Polygon_)
+        lisRefLay.Add(GeoCore.GeoType.Polygon)
 
         labMessage.Text = ""
         ' Items.Add leaves Text empty, so Finish stays disabled until a layer is chosen.
@@ -94,7 +94,7 @@ Public Class EraseWizard
             fullFeatureName = item.FullFeatureName
 
             'Girdpath ins Setting eintragen
-            If item.FileType = GeoCore.GeoFileType.ShapeFile_ Then
+            If item.FileType = GeoCore.GeoFileType.Shapefile Then
                 ' For a shapefile the whole file name is remembered as the start path. For any
                 ' other type only its directory is remembered.
                 App.AppGlobals.Settings.inputDialogPath = item.FullFileName
@@ -121,12 +121,12 @@ Public Class EraseWizard
 
     Private Function geoTypeFilter_Poly(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Accepts the same four types that lisIn loads into cmbLay.
-        Return item.GeoItem.GeoType = GeoCore.GeoType.Point_ Or item.GeoItem.GeoType = GeoCore.GeoType.Line_ Or
-        item.GeoItem.GeoType = GeoCore.GeoType.Text_ Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon_
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point Or item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or
+        item.GeoItem.GeoType = GeoCore.GeoType.Text Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
     Private Function geoTypeFilter_Shp(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' The output dialog lists only shapefiles and geodatabases.
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile_ Or item.GeoItem.FileType = GeoCore.GeoFileType.GDB_
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -154,7 +154,7 @@ Public Class EraseWizard
             'item wird nicht zurückgegeben (=nothing) wenn abgebrochen wird
             If Not item Is Nothing Then
                 'Filename ermitteln
-                If item.FileType = GeoCore.GeoFileType.ShapeFile_ Then
+                If item.FileType = GeoCore.GeoFileType.Shapefile Then
                     fullFeatureName = item.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = item.FullFileName
                 Else
@@ -342,7 +342,7 @@ Public Class EraseWizard
             fullFeatureName = item.FullFeatureName
 
             'Girdpath ins Setting eintragen
-            If item.FileType = GeoCore.GeoFileType.ShapeFile_ Then
+            If item.FileType = GeoCore.GeoFileType.Shapefile Then
                 ' This dialog shares inputDialogPath with the input layer dialog, so each one
                 ' opens where the other last left off.
                 App.AppGlobals.Settings.inputDialogPath = item.FullFileName
@@ -367,7 +367,7 @@ Public Class EraseWizard
 
     Private Function geoTypeFilter_RefLayer(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Matches lisRefLay, so both the list and the dialog offer polygon layers only.
-        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon_
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbRefLay.SelectedIndexChanged

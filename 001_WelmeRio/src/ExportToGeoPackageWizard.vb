@@ -18,12 +18,12 @@ Public Class ExportToGeoPackageWizard
         helpBrowser.Navigate(navString)
 
         listCandidates = New List(Of GeoType)
-        listCandidates.Add(GeoType.raster)
-        listCandidates.Add(GeoType.vector)
-        listCandidates.Add(GeoType.spatial_table)
-        listCandidates.Add(GeoType.relational_table)
+        listCandidates.Add(GeoType.Raster)
+        listCandidates.Add(GeoType.Vector)
+        listCandidates.Add(GeoType.Vector)
+        listCandidates.Add(GeoType.Table)
         lstTypes = New List(Of GeoType)
-        lstTypes.Add(GeoType.relational_table)
+        lstTypes.Add(GeoType.Table)
 
         labMessage.Text = ""
         gsOutputGeoPackage = String.Empty
@@ -53,14 +53,14 @@ Public Class ExportToGeoPackageWizard
     Private Function IsIMports(ByVal Item As FileItem) As Boolean
         ' This is the file dialog filter. It accepts the same four types that listCandidates
         ' holds.
-        Return Item.GeoItem.GeoType = GeoType.raster Or
-            Item.GeoItem.GeoType = GeoType.vector Or
-            Item.GeoItem.GeoType = GeoType.spatial_table Or
-            Item.GeoItem.GeoType = GeoType.relational_table
+        Return Item.GeoItem.GeoType = GeoType.Raster Or
+            Item.GeoItem.GeoType = GeoType.Vector Or
+            Item.GeoItem.GeoType = GeoType.Vector Or
+            Item.GeoItem.GeoType = GeoType.Table
     End Function
 
     Private Function IsPostgreSQL(ByVal Item As FileItem) As Boolean
-        Return Item.GeoItem.FileType = GeoFileType.postgis
+        Return Item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub Finisher(sender As Object, e As EventArgs) Handles cmdFinish.Click
@@ -92,15 +92,15 @@ Public Class ExportToGeoPackageWizard
             sss &= lst2.Items(j).ToString & ","
         Next
 
-        ' A return of zero counts as a failed save; any other value counts as success.
+        ' A return of zero is the engine's success; any other value is a failed save.
         ' CompletionMessage starts as the output file name from txtResult.
         Dim iiRes As Integer = ef.ExportToGeoPackage(sss, CompletionMessage)
         If iiRes = 0 Then
-            App.AppContext.MainForms.ResultDialog.labRes.Text = eng.bad_save
-        Else
-            ' On success the stored result path is cleared before the dialog is shown.
-            App.ResultStore.ResultPath = String.Empty
             App.AppContext.MainForms.ResultDialog.labRes.Text = eng.good_save
+        Else
+            ' On failure the stored result path is cleared before the dialog is shown.
+            App.ResultStore.ResultPath = String.Empty
+            App.AppContext.MainForms.ResultDialog.labRes.Text = eng.bad_save
         End If
 
         App.AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual
@@ -191,7 +191,7 @@ Public Class ExportToGeoPackageWizard
 
             ' GeoItem is the dialog's current item. For a GeoPackage the remembered input path is
             ' the file itself, not its folder; for other types it is the folder.
-            If GeoItem.FileType = GeoFileType.geopackage Then
+            If GeoItem.FileType = GeoFileType.GeoPackage Then
                 App.AppGlobals.Settings.inputDialogPath = GeoItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(GeoItem.FullFileName)
@@ -205,7 +205,7 @@ Public Class ExportToGeoPackageWizard
     End Sub
 
     Private Function IsTables(ByVal Item As FileItem) As Boolean
-        Return Item.GeoItem.GeoType = GeoType.relational_table
+        Return Item.GeoItem.GeoType = GeoType.Table
     End Function
     Private Sub Changer5(sender As Object, e As EventArgs) Handles lst2.SelectedIndexChanged
         ' Delete, up and down are enabled only while an item is selected.
@@ -297,3 +297,23 @@ Public Class ExportToGeoPackageWizard
     End Sub
 
 End Class
+
+''' <summary>
+''' The texts this wizard reads from its string modules (eng, ns): each gives its own name, but
+''' http_file, the scheme of the help page's address.
+''' </summary>
+Friend Module eng
+    Friend Const http_file As String = "file://"
+    Friend Const html As String = "html"
+    Friend Const WorkFileLogName As String = "WorkFileLogName"
+    Friend Const cant_run_no_gdal As String = "cant_run_no_gdal"
+    Friend Const bad_save As String = "bad_save"
+    Friend Const good_save As String = "good_save"
+    Friend Const no_instruction As String = "no_instruction"
+    Friend Const GeoPackage As String = "GeoPackage"
+    Friend Const export_db_path As String = "export_db_path"
+End Module
+
+Friend Module ns
+    Friend Const url_path_help_about As String = "url_path_help_about"
+End Module

@@ -22,7 +22,7 @@ Public Class ExportToPostgreSQLPostGIS
         Me.helpBrowser.Navigate(page)
 
         magTypes = New List(Of GeoCore.GeoType)
-        magTypes.Add(GeoCore.GeoType.LineString)
+        magTypes.Add(GeoCore.GeoType.Polyline)
         magTypes.Add(GeoCore.GeoType.Polygon)
         labMessage.Text = ""
 
@@ -35,7 +35,7 @@ Public Class ExportToPostgreSQLPostGIS
         SetListBoxNumLayers()
 
         Dim pbList As List(Of String)
-        pbList = ConnectionStore.ReadPbLinksList(StringTable.Lookup(9978))
+        pbList = ConnectionStore.GetConnectionList(StringTable.Lookup(9978))
 
         Try
 
@@ -58,11 +58,11 @@ Public Class ExportToPostgreSQLPostGIS
 
     Private Function filterInputs(ByVal it As GeoCore.Tools.FileItem) As Boolean
         ' Only line and polygon layers can be picked. Or evaluates both sides.
-        Return it.GeoItem.GeoType = GeoCore.GeoType.LineString Or it.GeoItem.GeoType = GeoCore.GeoType.Polygon
+        Return it.GeoItem.GeoType = GeoCore.GeoType.Polyline Or it.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Function filterShape(ByVal it As GeoCore.Tools.FileItem) As Boolean
-        Return it.GeoItem.FileType = GeoCore.GeoFileType.Shape Or it.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
+        Return it.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or it.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
     End Function
 
 
@@ -80,12 +80,11 @@ Public Class ExportToPostgreSQLPostGIS
             ' with a semicolon.
             fnPrivateFilein &= Me.lst2.Items(itIdx).ToString & ";"
         Next
-        ' A return of zero is the only case reported as an error; any other count counts as
-        ' success.
-        Dim numImported = privET.ExportLayersToPostGIS(fnPrivateFilein, pbEndPoint, pbDbs, Me.opEndPoint, Me.opPgDbs, Me.opUser, Me.opPassword)
+        ' Zero is the engine's success (text 19852); any other value is a failure (text 45502).
+        ' opEndPoint holds the port read with the connection.
+        Dim numImported = privET.ExportLayersToPostGIS(fnPrivateFilein, pbEndPoint, pbDbs, Me.opEndPoint, Me.opUser, Me.opPassword)
 
         If numImported = 0 Then
-            ' Error occurred
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
         Else
             '
@@ -181,7 +180,7 @@ Public Class ExportToPostgreSQLPostGIS
                 Dim selKeyName As String = selConnection
                 Dim selValue As String
                 Dim pwRemaining As String = StringTable.Lookup(17426)
-                selValue = ConnectionStore.GetGWLink(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
+                selValue = ConnectionStore.GetConnection(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
 
                 ' End Point, database
                 labEndPoint.Text = Split(selValue, StringTable.Lookup(10064))(0)
@@ -205,7 +204,7 @@ Public Class ExportToPostgreSQLPostGIS
             If (cmbConnections.SelectedIndex >= 0) Then ' user selected a connection
                 Dim selConnection As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
                 Dim parProduct As String = StringTable.Lookup(9978)
-                Dim end_point As Boolean = ConnectionStore.DeleteGWLink(parProduct, selConnection)
+                Dim end_point As Boolean = ConnectionStore.DeleteConnection(parProduct, selConnection)
                 setConnectionList()
 
             End If
@@ -226,7 +225,7 @@ Public Class ExportToPostgreSQLPostGIS
                 Dim parProduct As String = StringTable.Lookup(9978)
                 Dim selKeyName As String = selConnection
                 Dim pwRemaining As String = StringTable.Lookup(17426)
-                Dim pwEndPoint As String = ConnectionStore.GetGWLink(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
+                Dim pwEndPoint As String = ConnectionStore.GetConnection(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
                 Dim diaConn As New frmETAddConnection(StringTable.Lookup(9978), selConnection)
 
                 If diaConn IsNot Nothing And Not diaConn.IsDisposed Then
@@ -281,7 +280,7 @@ Public Class ExportToPostgreSQLPostGIS
                 Dim pwRemaining As String = ""
                 Dim parProduct As String = StringTable.Lookup(9978)
                 Dim selKeyName As String = selConnection
-                Dim selValue As String = ConnectionStore.GetGWLink(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
+                Dim selValue As String = ConnectionStore.GetConnection(parProduct, selKeyName, pwUser, pwPassword, pwRemaining)
                 Dim pwServer As String = Split(selValue, StringTable.Lookup(10064))(0)
                 Dim pwDbName As String = Split(selValue, StringTable.Lookup(10064))(1)
 
@@ -364,7 +363,7 @@ Public Class ExportToPostgreSQLPostGIS
 
             ' A shapefile keeps its full file name as the next dialog path, while other types keep
             ' their directory.
-            If pIn.FileType = GeoCore.GeoFileType.Shape Then
+            If pIn.FileType = GeoCore.GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = pIn.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(pIn.FullFileName)

@@ -14,13 +14,35 @@ Public Class ImportFromGeoPackageWizard
 
         _geoType2List = New List(Of GeoType)
         _geoType2List.Add(GeoType.Point)
-        _geoType2List.Add(GeoType.MultiPoint)
-        _geoType2List.Add(GeoType.Line)
+        _geoType2List.Add(GeoType.Multipoint)
+        _geoType2List.Add(GeoType.Polyline)
         _geoType2List.Add(GeoType.Polygon)
 
         labMessage.Text = ""
 
     End Sub
+
+    ' The wizard's own texts (each gives its own name) and tsa, its text lookup (hidden strings: the
+    ' key itself). gimGDBCond is the source dialog's file pattern: a GeoPackage.
+    Private Const cnHelpIEFloder As String = "cnHelpIEFloder"
+    Private Const IEWizardFinished2Help As String = "IEWizardFinished2Help"
+    Private Const varGeoTS_ProjectIEHelp As String = "varGeoTS_ProjectIEHelp"
+    Private Const varSelGeoFileTitle As String = "varSelGeoFileTitle"
+    Private Const GDBFiles As String = "GDBFiles"
+    Private Const gimGDBCond As String = "*.gpkg"
+    Private Const varDissolveNoSourceFile As String = "varDissolveNoSourceFile"
+    Private Const varDissolveNoSourceFileCap As String = "varDissolveNoSourceFileCap"
+    Private Const varSelGeoDirTitle As String = "varSelGeoDirTitle"
+    Private Const varFolderDoesntExist As String = "varFolderDoesntExist"
+    Private Const ImportGeoPackageWizardCap As String = "ImportGeoPackageWizardCap"
+    Private Const ImportWizardFinishOK As String = "ImportWizardFinishOK"
+    Private Const ImportWizardFinishError As String = "ImportWizardFinishError"
+    Private Const varFileDoesntExist As String = "varFileDoesntExist"
+    Private Const varDissolveNoResultFile As String = "varDissolveNoResultFile"
+    Private Const noFromGeoPackage As String = "noFromGeoPackage"
+    Private Shared Function tsa(ByVal key As String) As String
+        Return key
+    End Function
 
     Dim _pathHelp As String = App.AppContext.Workspace.Info.DirectoryPath & cnHelpIEFloder
 
@@ -68,11 +90,11 @@ Public Class ImportFromGeoPackageWizard
 #Region "CHOOSE LAYERS"
 
     Private Function fiGeoType(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.MultiPoint Or item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Line
+        Return item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.Multipoint Or item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     Private Function fiDirectory(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Directory
+        Return item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Folder
     End Function
 
     Private Sub OnGroupSortDialog(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -292,3 +314,8 @@ Public Class ImportFromGeoPackageWizard
     End Sub
 #End Region ' Output File
 End Class
+
+''' <summary>The quotation mark this wizard puts around its help page's path.</summary>
+Friend Module ivm
+    Friend Const Chr34 As String = """"
+End Module

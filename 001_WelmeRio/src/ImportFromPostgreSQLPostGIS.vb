@@ -28,7 +28,7 @@ Public Class ImportFromPostgreSQLPostGIS
         helpBrowser.Navigate(url)
 
         torvaRiaTypes = New List(Of GeoCore.GeoType)
-        torvaRiaTypes.Add(GeoCore.GeoType.FeatureLayer)
+        torvaRiaTypes.Add(GeoCore.GeoType.Vector)
         torvaRiaTypes.Add(GeoCore.GeoType.Table)
         ' Llena las conexiones
         labMessage.Text = ""
@@ -61,10 +61,10 @@ Public Class ImportFromPostgreSQLPostGIS
 
 #Region "Filters"
     Private Function RasterLayerByPassFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.FeatureLayer Or item.GeoItem.GeoType = GeoCore.GeoType.Table
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Vector Or item.GeoItem.GeoType = GeoCore.GeoType.Table
     End Function
     Private Function formatdbfilereportByPassFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.Text Or item.GeoItem.FileType = GeoCore.GeoFileType.Html
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.CSV Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
 #End Region
@@ -142,12 +142,13 @@ Public Class ImportFromPostgreSQLPostGIS
         Dim numLayersDone As Integer
 
         numLayersDone = etPostgis.ImportPostGISLayers(layerConnStr, DatabaseStr, layersNames, destFolder, extraSel, userSel, passwordSel)
-        ' A zero count is reported as the layers already having been imported.
+        ' Zero is the engine's success; any other value (an output that exists already, for one) is
+        ' reported as the layers already having been imported.
         If numLayersDone = 0 Then
-            App.AppContext.MainForms.ResultDialog.labRes.Text = "Las capas seleccionadas ya han sido importadas"
+            App.AppContext.MainForms.ResultDialog.labRes.Text = "Capas importadas exitosamente"
         Else
             App.ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = "Capas importadas exitosamente"
+            App.AppContext.MainForms.ResultDialog.labRes.Text = "Las capas seleccionadas ya han sido importadas"
         End If
 
         ' The result dialog opens where this window is and takes this window's owner, because this
@@ -251,7 +252,7 @@ Public Class ImportFromPostgreSQLPostGIS
                 Dim registryStr As String = String.Empty
 
 
-                registryStr = App.ConnectionStore.GetConnectionStr(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, String.Empty)
+                registryStr = App.ConnectionStore.GetConnection(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, String.Empty)
 
                 ' The stored string holds the endpoint at index 0 and the database at index 1. If
                 ' it has no separator, index 1 raises and the catch shows the message.
@@ -272,7 +273,7 @@ Public Class ImportFromPostgreSQLPostGIS
             If cmbConnections.SelectedIndex >= 0 Then
 
                 Dim itemStr As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
-                Dim responseConfirm As Boolean = App.ConnectionStore.DeleteConnectionString(CONST_STR_SUBKEY_POSTGIS, itemStr)
+                Dim responseConfirm As Boolean = App.ConnectionStore.DeleteConnection(CONST_STR_SUBKEY_POSTGIS, itemStr)
                 RefreshConnections()
             End If
         Catch ex As Exception
@@ -296,7 +297,7 @@ Public Class ImportFromPostgreSQLPostGIS
 
                 Dim registryStr As String = String.Empty
 
-                registryStr = App.ConnectionStore.GetConnectionStr(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, String.Empty)
+                registryStr = App.ConnectionStore.GetConnection(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, String.Empty)
 
                 Dim editForm As New frmETAddConnection(CONST_STR_SUBKEY_POSTGIS, itemStr)
                 If editForm IsNot Nothing And Not editForm.IsDisposed Then
@@ -346,7 +347,7 @@ Public Class ImportFromPostgreSQLPostGIS
                 Dim DB As String = String.Empty
 
 
-                registryStr = App.ConnectionStore.GetConnectionStr(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, extraStr)
+                registryStr = App.ConnectionStore.GetConnection(CONST_STR_SUBKEY_POSTGIS, itemStr, userStr, passwordStr, extraStr)
 
                 EndPoint = Split(registryStr, CONST_ARRAY_SEPARATOR)(0)
                 DB = Split(registryStr, CONST_ARRAY_SEPARATOR)(1)
@@ -400,3 +401,22 @@ Public Class ImportFromPostgreSQLPostGIS
         listLay.Items.Clear()
     End Sub
 End Class
+
+''' <summary>
+''' The named constants this wizard imports (WelmeRio.ETUT). The connection store is the PostGIS one
+''' the connection dialog knows (My.Resources.str15584), and CONST_ARRAY_SEPARATOR is the separator
+''' of its saved server and database (My.Resources.str16966), one the engine also splits layer lists
+''' on. CONST_HTTP_HEADER is the help page's scheme; the texts give their own names.
+''' </summary>
+Friend Module ETUT
+    Friend ReadOnly CONST_STR_SUBKEY_POSTGIS As String = My.Resources.str15584
+    Friend Const CONST_ARRAY_SEPARATOR As String = My.Resources.str16966
+    Friend Const CONST_HTTP_HEADER As String = "file://"
+    Friend Const CONST_SUBPATH_DOC_HELP As String = "CONST_SUBPATH_DOC_HELP"
+    Friend Const CONST_REPORTING_POSTGIS_CONVERSION As String = "CONST_REPORTING_POSTGIS_CONVERSION"
+    Friend Const strComplete As String = "strComplete"
+    Friend Const strRunning_error_source As String = "strRunning_error_source"
+    Friend Const strDbLocation As String = "strDbLocation"
+    Friend Const strChange As String = "strChange"
+    Friend Const strExclamation As String = "strExclamation"
+End Module

@@ -17,9 +17,9 @@ Public Class IntersectPolygonsWizard
 
         ' Both combos are loaded with polygon layers only, each from its own list.
         _GeoTypes1 = New List(Of GeoType)
-        _GeoTypes1.Add(GeoCore.GeoType.polygon)
+        _GeoTypes1.Add(GeoCore.GeoType.Polygon)
         _GeoTypes2 = New List(Of GeoType)
-        _GeoTypes2.Add(GeoCore.GeoType.polygon)
+        _GeoTypes2.Add(GeoCore.GeoType.Polygon)
         ' This clears the designer's placeholder text before any check writes a message.
         Me.labMessage.Text = ""
         LoadLayers()
@@ -79,7 +79,7 @@ Public Class IntersectPolygonsWizard
 
             ' Same rule as for the output: a coverage is remembered whole, and anything else by
             ' its folder.
-            If gItem.FileType = GeoFileType.Coverage Then
+            If gItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = gItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gItem.FullFileName)
@@ -98,10 +98,10 @@ Public Class IntersectPolygonsWizard
         End Try
     End Sub
     Private Function IsPolygon(ByVal item As Tools.FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoCore.GeoType.polygon)
+        Return (item.GeoItem.GeoType = GeoCore.GeoType.Polygon)
     End Function
     Private Function IsShp(ByVal item As Tools.FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.Coverage Or item.GeoItem.FileType = GeoFileType.Directory)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Folder)
     End Function
     Private Sub OpenResultDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
 
@@ -127,7 +127,7 @@ Public Class IntersectPolygonsWizard
                 ' For a coverage, the feature name is the output and the coverage itself is
                 ' remembered as the dialog path. For other types, the containing folder is
                 ' remembered.
-                If gfi.FileType = GeoFileType.Coverage Then
+                If gfi.FileType = GeoFileType.FileGDB Then
                     sFile = gfi.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = gfi.FullFileName
                 Else
@@ -291,7 +291,7 @@ Public Class IntersectPolygonsWizard
                 FeatureName = gItem.FullFeatureName
             End If
 
-            If gItem.FileType = GeoFileType.Coverage Then
+            If gItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = gItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gItem.FullFileName)
@@ -308,7 +308,7 @@ Public Class IntersectPolygonsWizard
         End Try
     End Sub
     Private Function IsPolygon1(ByVal item As Tools.FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoCore.GeoType.polygon)
+        Return (item.GeoItem.GeoType = GeoCore.GeoType.Polygon)
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
 

@@ -8,6 +8,9 @@ Public Class MergeLayersWizard
     Private inputLayerTypes As List(Of GeoType)
     Private refLayerTypes As List(Of GeoType)
     Private labResult$
+    ' The help page's address: the scheme before the page, and its anchor (unknown; its own name).
+    Private Const navigate_file As String = "file://"
+    Private Const inst_Path As String = "inst_Path"
 
     Public Sub New()
 
@@ -19,15 +22,15 @@ Public Class MergeLayersWizard
         helpBrowser.Navigate(nb)
         'Наполадим комбоБоксы
         inputLayerTypes = New List(Of GeoType)
-        inputLayerTypes.Add(GeoType.gtPoint)
-        inputLayerTypes.Add(GeoType.gtLine)
-        inputLayerTypes.Add(GeoType.gtPolygon)
-        inputLayerTypes.Add(GeoType.gtText)
+        inputLayerTypes.Add(GeoType.Point)
+        inputLayerTypes.Add(GeoType.Polyline)
+        inputLayerTypes.Add(GeoType.Polygon)
+        inputLayerTypes.Add(GeoType.Text)
         refLayerTypes = New List(Of GeoType)
-        refLayerTypes.Add(GeoType.gtPoint)
-        refLayerTypes.Add(GeoType.gtLine)
-        refLayerTypes.Add(GeoType.gtPolygon)
-        refLayerTypes.Add(GeoType.gtText)
+        refLayerTypes.Add(GeoType.Point)
+        refLayerTypes.Add(GeoType.Polyline)
+        refLayerTypes.Add(GeoType.Polygon)
+        refLayerTypes.Add(GeoType.Text)
         labMessage.Text = ""
         labResult = String.Empty
         FillWizardCombosLayers()
@@ -79,7 +82,7 @@ Public Class MergeLayersWizard
             feName = item.FullFeatureName
             ' For MapInfo tables the full file name is kept as the next start path. Other formats
             ' keep only the directory.
-            If item.FileType = GeoFileType.MapInfoTab Then
+            If item.FileType = GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = item.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(item.FullFileName)
@@ -95,14 +98,14 @@ Public Class MergeLayersWizard
         End Try
     End Sub
     Private Function IncludeVectorFiles(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoType.gtPoint) _
-            Or (item.GeoItem.GeoType = GeoType.gtLine) _
-            Or (item.GeoItem.GeoType = GeoType.gtPolygon) _
-            Or (item.GeoItem.GeoType = GeoType.gtText)
+        Return (item.GeoItem.GeoType = GeoType.Point) _
+            Or (item.GeoItem.GeoType = GeoType.Polyline) _
+            Or (item.GeoItem.GeoType = GeoType.Polygon) _
+            Or (item.GeoItem.GeoType = GeoType.Text)
     End Function
     Private Function IncludeVectorFilesAllGeoTypes(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.MapInfoTab) _
-            Or (item.GeoItem.FileType = GeoFileType.ShapeFile)
+        Return (item.GeoItem.FileType = GeoFileType.MapInfo) _
+            Or (item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
         Try
@@ -122,7 +125,7 @@ Public Class MergeLayersWizard
             If Not item1 Is Nothing Then
                 ' MapInfo output is named by its feature name. Other formats are named by the file
                 ' path.
-                If item1.FileType = GeoFileType.MapInfoTab Then
+                If item1.FileType = GeoFileType.MapInfo Then
                     feName = item1.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = item1.FullFileName
                 Else
@@ -217,7 +220,7 @@ Public Class MergeLayersWizard
         Else
             ' labResult is set only here, from the input layer. IncludeMergFiles and the type
             ' check below both depend on it.
-            labResult = LayerService.GetRussianLayerNameWithGeotype(inputLayer)
+            labResult = LayerService.GetLayerGeoType(inputLayer)
         End If
 
         Dim ouputLayer$ = txtResult.Text
@@ -239,7 +242,7 @@ Public Class MergeLayersWizard
             cmdFinish.Enabled = False
             Exit Sub
         Else
-            Dim rrq = LayerService.GetRussianLayerNameWithGeotype(inputLayer2)
+            Dim rrq = LayerService.GetLayerGeoType(inputLayer2)
             ' The two names are compared as plain strings. Any difference, including wording,
             ' blocks Finish.
             If rrq <> labResult Then
@@ -264,7 +267,7 @@ Public Class MergeLayersWizard
             Dim item = dia.GeoFileItem
             If item Is Nothing Then Exit Sub
             feName = item.FullFeatureName
-            If item.FileType = GeoFileType.MapInfoTab Then
+            If item.FileType = GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = item.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(item.FullFileName)
@@ -284,10 +287,10 @@ Public Class MergeLayersWizard
         If labResult = String.Empty Then Return False
         ' labResult must equal one of these resource strings exactly. Any other value filters out
         ' every file.
-        If labResult = RM.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.gtPoint
-        If labResult = RM.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.gtLine
-        If labResult = RM.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.gtPolygon
-        If labResult = RM.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.gtText
+        If labResult = RM.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.Point
+        If labResult = RM.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.Polyline
+        If labResult = RM.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.Polygon
+        If labResult = RM.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.Text
         Return False
     End Function
 

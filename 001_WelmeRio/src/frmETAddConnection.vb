@@ -45,7 +45,7 @@ Public Class frmETAddConnection
                 Case My.Resources.str09839
                     Dim dLayers As Dictionary(Of String, String)
                     Dim settings As App.ExportSettings = Nothing
-                    dLayers = App.LayerCatalog.GetLayers(Me.txtEndPoint.Text, Me.txtUser.Text, Me.txtPassword.Text, settings)
+                    dLayers = App.LayerCatalog.getAllLayersAndTables(Me.txtEndPoint.Text, Me.txtUser.Text, Me.txtPassword.Text, settings)
                     If Not dLayers Is Nothing Then
                         If dLayers.Count > 0 Then
                             Me.labNumberLayers.Text = dLayers.Count.ToString()
@@ -77,7 +77,7 @@ Public Class frmETAddConnection
 
                 Case My.Resources.str15584
                     Dim dLayers As Dictionary(Of Integer, String)
-                    dLayers = App.LayerCatalog.GetPGSLayers(Me.txtEndPoint.Text, Me.txtDatabase.Text, Me.txtPort.Text, Me.txtUser.Text, Me.txtPassword.Text)
+                    dLayers = App.LayerCatalog.GetPostGISLayers(Me.txtEndPoint.Text, Me.txtDatabase.Text, Me.txtPort.Text, Me.txtUser.Text, Me.txtPassword.Text)
                     If Not dLayers Is Nothing Then
                         If dLayers.Count > 0 Then
                             Me.labNumberLayers.Text = dLayers.Count.ToString()

@@ -36,5 +36,18 @@ Namespace Global.App
         Friend Function checkExtensionLicense() As Boolean
             Return False
         End Function
+
+        ''' <summary>
+        ''' Whether GDAL/OGR (libgdal) loads and has its vector drivers, which ExportToGeoPackage asks
+        ''' before a run.
+        ''' </summary>
+        Friend Function CheckGdalDll() As Boolean
+            Try
+                OSGeo.OGR.Ogr.RegisterAll()
+                Return OSGeo.OGR.Ogr.GetDriverCount() > 0
+            Catch ex As DllNotFoundException
+                Return False
+            End Try
+        End Function
     End Module
 End Namespace

@@ -150,5 +150,21 @@ Namespace Global.App
             If cut <= 0 Then Return path
             Return path.Substring(0, cut)
         End Function
+
+        ''' <summary>
+        ''' The layers of a data source file (ImportFromGeoPackage's list), each with its geometry
+        ''' field's name ("" for a table without geometry); Nothing when OGR does not open the file.
+        ''' </summary>
+        Friend Function GetLayers_Fields(ByVal dataSource As String) As Dictionary(Of String, String)
+            OGR.Ogr.RegisterAll()
+            Using ds As OGR.DataSource = OGR.Ogr.Open(dataSource.Trim().Replace("\"c, "/"c), 0)
+                If ds Is Nothing Then Return Nothing
+                Dim layers As New Dictionary(Of String, String)
+                For i As Integer = 0 To ds.GetLayerCount() - 1
+                    layers(ds.GetLayerByIndex(i).GetName()) = ds.GetLayerByIndex(i).GetGeometryColumn()
+                Next
+                Return layers
+            End Using
+        End Function
     End Module
 End Namespace

@@ -44,6 +44,21 @@ Namespace My.Resources
         Friend Const MsgLayerExist As String = "The layer exists and cannot be overwritten: "
         Friend Const MsgCleanUp As String = "Attributes transferred."
         Friend Const MsgNoCleanUp As String = "Attributes were not transferred; the log holds the reason."
+
+        ''' <summary>
+        ''' The connection dialog (frmETAddConnection) and the server wizards: the connection types
+        ''' it branches on are the stores the wizards open it with (PostGIS = StringTable entry 9978,
+        ''' ArcGIS Server = entry 9551), and a PostGIS connection keeps server and database joined by
+        ''' str16966, the separator the PostGIS wizards split it with (and join their layer lists with,
+        ''' for the engine). The other numbered texts give their own names.
+        ''' </summary>
+        Friend ReadOnly str15584 As String = Global.App.StringTable.Lookup(9978)
+        Friend ReadOnly str09839 As String = Global.App.StringTable.Lookup(9551)
+        Friend Const str16966 As String = ";"
+        Friend Const str09941 As String = "str09941"
+        Friend Const str16717 As String = "str16717"
+        Friend Const str11340 As String = "str11340"
+        Friend Const str16977 As String = "str16977"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
