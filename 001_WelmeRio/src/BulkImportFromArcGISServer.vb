@@ -18,7 +18,7 @@ Public Class BulkImportFromArcGISServer
         Dim help As String = App.StringTable.Lookup(26263) & helpFile & App.StringTable.Lookup(63213)
         helpBrowser.Navigate(help)
         GeoTypeList = New List(Of GeoType)
-        GeoTypeList.Add(GeoType.RasterCatalog)
+        GeoTypeList.Add(GeoType.Raster)
         GeoTypeList.Add(GeoType.Vector)
         labMessage.Text = ""
         RefreshConnections()
@@ -32,7 +32,7 @@ Public Class BulkImportFromArcGISServer
         cmbConnections.Items.Clear()
         labEndPoint.Text = App.StringTable.Lookup(17175)
         ResetInfoControls()
-        Dim connList As List(Of String) = App.ConnectionStore.GetListConnection(App.StringTable.Lookup(9551))
+        Dim connList As List(Of String) = App.ConnectionStore.GetConnectionList(App.StringTable.Lookup(9551))
         Try
             If connList.Count > 0 Then
 
@@ -52,14 +52,14 @@ Public Class BulkImportFromArcGISServer
     ''' True only for raster catalog and vector items.
     ''' </summary>
     Private Function IsNotGridDefinedGeoType(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoType.RasterCatalog Or item.GeoItem.GeoType = GeoType.Vector)
+        Return (item.GeoItem.GeoType = GeoType.Raster Or item.GeoItem.GeoType = GeoType.Vector)
     End Function
 
     ''' <summary>
     ''' Output filter: only folders and geodatabases can be picked.
     ''' </summary>
     Private Function IsFolderOrGeoDatabase(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.FileSystemFolder Or item.GeoItem.FileType = GeoFileType.Geodatabase)
+        Return (item.GeoItem.FileType = GeoFileType.Folder Or item.GeoItem.FileType = GeoFileType.FileGDB)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -224,7 +224,7 @@ Public Class BulkImportFromArcGISServer
                 Dim pwd As String = ""
                 ' Only the endpoint is shown here. The user and password read with it are not
                 ' kept.
-                Dim endPoint As String = App.ConnectionStore.GetDbConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
+                Dim endPoint As String = App.ConnectionStore.GetConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
                 labEndPoint.Text = endPoint
             End If
             InitializeFinishButtonStart()
@@ -237,7 +237,7 @@ Public Class BulkImportFromArcGISServer
         Try
             If (cmbConnections.SelectedIndex < 0) Then Exit Sub
             Dim nameConnection As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
-            Dim deleted As Boolean = App.ConnectionStore.DeleteDbConnection(App.StringTable.Lookup(9551), nameConnection)
+            Dim deleted As Boolean = App.ConnectionStore.DeleteConnection(App.StringTable.Lookup(9551), nameConnection)
             ' After deletion the refreshed list has no selection, so the endpoint and layers are
             ' reset.
             RefreshConnections()
@@ -253,7 +253,7 @@ Public Class BulkImportFromArcGISServer
             Dim nameConnection As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
             Dim user As String = ""
             Dim pwd As String = ""
-            Dim endPoint As String = App.ConnectionStore.GetDbConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
+            Dim endPoint As String = App.ConnectionStore.GetConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
 
             Dim dialogAdd As New frmETAddConnection(App.StringTable.Lookup(9551), nameConnection)
 
@@ -294,10 +294,10 @@ Public Class BulkImportFromArcGISServer
                 Dim nameConnection As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
                 Dim user As String = ""
                 Dim pwd As String = ""
-                Dim endPoint As String = App.ConnectionStore.GetDbConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
+                Dim endPoint As String = App.ConnectionStore.GetConnection(App.StringTable.Lookup(9551), nameConnection, user, pwd, App.StringTable.Lookup(17426))
 
                 Dim catalog As New App.ExportSettings
-                Dim catDict As Dictionary(Of String, String) = App.LayerCatalog.GetLayerDictionary(endPoint, user, pwd, catalog)
+                Dim catDict As Dictionary(Of String, String) = App.LayerCatalog.getAllLayersAndTables(endPoint, user, pwd, catalog)
                 labNumberLayers.Text = catDict.Count.ToString
                 listLay.Items.Clear()
                 If (catDict Is Nothing = False) Then
@@ -321,10 +321,10 @@ Public Class BulkImportFromArcGISServer
                 If (catalog Is Nothing = False) Then
                     labDescription.Text = catalog.FilePrefix
                     labCopiright.Text = catalog.FileSuffix
-                    labMinX.Text = catalog.Format.xMin.ToString
-                    labMinY.Text = catalog.Format.yMin.ToString
-                    labMaxX.Text = catalog.Format.xMax.ToString
-                    labMaxY.Text = catalog.Format.yMax.ToString
+                    labMinX.Text = catalog.Format.MinX.ToString
+                    labMinY.Text = catalog.Format.MinY.ToString
+                    labMaxX.Text = catalog.Format.MaxX.ToString
+                    labMaxY.Text = catalog.Format.MaxY.ToString
                 End If
             End If
             InitializeFinishButtonStart()

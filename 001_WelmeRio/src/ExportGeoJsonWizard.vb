@@ -5,6 +5,13 @@ Public Class ExportGeoJsonWizard
     ''' <summary>
     ''' Built when the form is created, so the workspace directory must already be set.
     ''' </summary>
+    ' The wizard's own texts (each gives its own name); S_GeoJsonFilter is its save dialog's filter.
+    Private Const S_HelpPath As String = "S_HelpPath"
+    Private Const S_ExportToGeoJson As String = "S_ExportToGeoJson"
+    Private Const S_SuccessCreatingGeoJsonFile As String = "S_SuccessCreatingGeoJsonFile"
+    Private Const S_HolsLay As String = "S_HolsLay"
+    Private Const S_GeoJsonFilter As String = "GeoJSON (*.geojson)|*.geojson"
+    Private Const S_SelectOutputFile As String = "S_SelectOutputFile"
     Dim mainDir As String = AppContext.Workspace.Info.DirectoryPath & S_HelpPath
     Dim shapeTypes As List(Of GeoType)
 
@@ -17,10 +24,10 @@ Public Class ExportGeoJsonWizard
         ' Same four types that IsValidTypeDataset accepts, so this list and the browse filter
         ' should change together.
         shapeTypes = New List(Of GeoType)
-        shapeTypes.Add(GeoType.gtPolyline)
-        shapeTypes.Add(GeoType.gtPoint)
-        shapeTypes.Add(GeoType.gtPolyLine3D)
-        shapeTypes.Add(GeoType.gtPoint3D)
+        shapeTypes.Add(GeoType.Polyline)
+        shapeTypes.Add(GeoType.Point)
+        shapeTypes.Add(GeoType.Polyline)
+        shapeTypes.Add(GeoType.Point)
 
         labMessage.Text = ""
 
@@ -41,7 +48,7 @@ Public Class ExportGeoJsonWizard
             layKey = vectFileItem.FullFeatureName
 
             ' For a shapefile the file itself is remembered; for other sources only its folder.
-            If vectFileItem.FileType = GeoFileType.gvShp Then AppGlobals.Settings.inputDialogPath = vectFileItem.FullFileName Else AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(vectFileItem.FullFileName)
+            If vectFileItem.FileType = GeoFileType.Shapefile Then AppGlobals.Settings.inputDialogPath = vectFileItem.FullFileName Else AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(vectFileItem.FullFileName)
             Dim curLayName = layKey
             ' Each pick adds a new entry even if the same name is already listed.
             cmbLay.Items.Add(curLayName)
@@ -54,11 +61,11 @@ Public Class ExportGeoJsonWizard
     End Sub
 
     Private Function IsValidTypeDataset(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.gtPolyline Or item.GeoItem.GeoType = GeoType.gtPoint Or item.GeoItem.GeoType = GeoType.gtPolyLine3D Or item.GeoItem.GeoType = GeoType.gtPoint3D
+        Return item.GeoItem.GeoType = GeoType.Polyline Or item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.Polyline Or item.GeoItem.GeoType = GeoType.Point
     End Function
 
     Private Function IsVolDynamicType(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.gvShp Or item.GeoItem.FileType = GeoFileType.gvOGR
+        Return item.GeoItem.FileType = GeoFileType.Shapefile Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click

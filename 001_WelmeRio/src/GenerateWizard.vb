@@ -90,15 +90,15 @@ Public Class GenerateWizard
 
     Private Function FilterGeoClass(ByVal file As FileItem) As Boolean
         ' Or evaluates all four comparisons, with no short-circuit.
-        Return file.GeoItem.GeoType = GeoType.PLOSADNOI Or
-               file.GeoItem.GeoType = GeoType.LINEYNII Or
-               file.GeoItem.GeoType = GeoType.TOCHECHNII Or
-               file.GeoItem.GeoType = GeoType.RASTROVYII
+        Return file.GeoItem.GeoType = GeoType.Polygon Or
+               file.GeoItem.GeoType = GeoType.Polyline Or
+               file.GeoItem.GeoType = GeoType.Point Or
+               file.GeoItem.GeoType = GeoType.Raster
     End Function
 
     Private Function FilterGeoClassAndLayer(ByVal file As FileItem) As Boolean
-        Return file.GeoItem.FileType = GeoFileType.LAYER Or
-            file.GeoItem.FileType = GeoFileType.TABLE
+        Return file.GeoItem.FileType = GeoFileType.FileGDB Or
+            file.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -120,7 +120,7 @@ Public Class GenerateWizard
             If Not geofileItem Is Nothing Then
                 ' For a LAYER the remembered output path is the full file name itself. For other
                 ' types it is the containing folder.
-                If geofileItem.FileType = GeoFileType.LAYER Then
+                If geofileItem.FileType = GeoFileType.FileGDB Then
                     StrResultName = geofileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geofileItem.FullFileName
                 Else
@@ -264,7 +264,7 @@ Public Class GenerateWizard
             ' The feature name is listed, not the file name.
             StrResultName = geofileItem.FullFeatureName
             ' SavePath
-            If geofileItem.FileType = GeoFileType.LAYER Then
+            If geofileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geofileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geofileItem.FullFileName)
@@ -283,10 +283,10 @@ Public Class GenerateWizard
     End Sub
 
     Private Function FilterGeoClass1(ByVal file As FileItem) As Boolean
-        Return file.GeoItem.GeoType = GeoType.PLOSADNOI Or
-               file.GeoItem.GeoType = GeoType.LINEYNII Or
-               file.GeoItem.GeoType = GeoType.TOCHECHNII Or
-               file.GeoItem.GeoType = GeoType.RASTROVYII
+        Return file.GeoItem.GeoType = GeoType.Polygon Or
+               file.GeoItem.GeoType = GeoType.Polyline Or
+               file.GeoItem.GeoType = GeoType.Point Or
+               file.GeoItem.GeoType = GeoType.Raster
 
     End Function
 

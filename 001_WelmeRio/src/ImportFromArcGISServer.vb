@@ -49,7 +49,7 @@ Public Class ImportFromArcGISServer
         Me.labEndPoint.Text = "-"
         RefreshInfoLayer()
 
-        Dim connections As List(Of String) = App.ConnectionStore.getFileSource(Common.XMLET_FILE_ERSDC)
+        Dim connections As List(Of String) = App.ConnectionStore.GetConnectionList(Common.XMLET_FILE_ERSDC)
 
         Try
             ' A Nothing list throws here and the Catch swallows it. The Finally still updates the
@@ -82,7 +82,7 @@ Public Class ImportFromArcGISServer
             If geoFileItem Is Nothing Then Return
 
             featureName = geoFileItem.FullFeatureName
-            If (geoFileItem.FileType = GeoCore.GeoFileType.SDE) Then
+            If (geoFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -109,7 +109,7 @@ Public Class ImportFromArcGISServer
     ''' The output picker lists only SDE items and directories.
     ''' </summary>
     Private Function OnFilterTypeOutput(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return fileItem.GeoItem.FileType = GeoCore.GeoFileType.SDE Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.Directory
+        Return fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.Folder
     End Function
     Private Sub cmdOutFile_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         ' ---------------------------------------------------------------------------
@@ -138,7 +138,7 @@ Public Class ImportFromArcGISServer
             If Not (geoFileItem Is Nothing) Then
                 ' For an SDE target the output is the feature name, and the container file becomes
                 ' the next start path. For files, the file's directory does.
-                If (geoFileItem.FileType = GeoCore.GeoFileType.SDE) Then
+                If (geoFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                     path = geoFileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
@@ -292,7 +292,7 @@ Public Class ImportFromArcGISServer
                 Dim userConn As String = ""
                 Dim passConn As String = ""
 
-                Dim endPointConn As String = App.ConnectionStore.getItemFileSource(Common.XMLET_FILE_ERSDC, strConnection, userConn, passConn, Common.PointConn)
+                Dim endPointConn As String = App.ConnectionStore.GetConnection(Common.XMLET_FILE_ERSDC, strConnection, userConn, passConn, Common.PointConn)
 
                 labEndPoint.Text = endPointConn
             End If
@@ -322,7 +322,7 @@ Public Class ImportFromArcGISServer
 
                 Dim user As String = ""
                 Dim pass As String = ""
-                Dim point As String = App.ConnectionStore.getItemFileSource(Common.XMLET_FILE_ERSDC, connName, user, pass, Common.PointConn)
+                Dim point As String = App.ConnectionStore.GetConnection(Common.XMLET_FILE_ERSDC, connName, user, pass, Common.PointConn)
 
                 Dim connValue As frmETAddConnection = New frmETAddConnection(Common.XMLET_FILE_ERSDC, connName)
 
@@ -371,7 +371,7 @@ Public Class ImportFromArcGISServer
                 Dim userConn As String = ""
                 Dim passConn As String = ""
 
-                Dim endPointConn As String = App.ConnectionStore.getItemFileSource(Common.XMLET_FILE_ERSDC, strConnection, userConn, passConn, Common.PointConn)
+                Dim endPointConn As String = App.ConnectionStore.GetConnection(Common.XMLET_FILE_ERSDC, strConnection, userConn, passConn, Common.PointConn)
 
                 ' Test connection
                 Dim info As App.ExportSettings = Nothing
@@ -430,10 +430,10 @@ Public Class ImportFromArcGISServer
                         Me.labZ.Text = info.Overwrite.ToString
                         Me.labM.Text = info.Compress.ToString
 
-                        Me.labMinX.Text = info.Format.xMin.ToString
-                        Me.labMinY.Text = info.Format.yMin.ToString
-                        Me.labMaxX.Text = info.Format.xMax.ToString
-                        Me.labMaxY.Text = info.Format.yMax.ToString
+                        Me.labMinX.Text = info.Format.MinX.ToString
+                        Me.labMinY.Text = info.Format.MinY.ToString
+                        Me.labMaxX.Text = info.Format.MaxX.ToString
+                        Me.labMaxY.Text = info.Format.MaxY.ToString
 
                         Dim fields As Dictionary(Of String, String) = info.ColumnAliases
                         Me.lstFields.Items.Clear()
@@ -586,3 +586,21 @@ Public Class ImportFromArcGISServer
 #End Region
 
 End Class
+
+''' <summary>
+''' The named values this wizard reads from Common: its connections are the ArcGIS Server store the
+''' connection dialog knows (My.Resources.str09839), saved with the extra value the dialog stores with
+''' them (StringTable entry 17426); DATA_FORMAT gives its own name.
+''' </summary>
+Friend Module Common
+    Friend ReadOnly XMLET_FILE_ERSDC As String = My.Resources.str09839
+    Friend ReadOnly PointConn As String = Global.App.StringTable.Lookup(17426)
+    Friend Const DATA_FORMAT As String = "DATA_FORMAT"
+End Module
+
+Namespace Global.AlneRix
+    ''' <summary>The help folder of ImportFromArcGISServer's page (its own name).</summary>
+    Friend Module CYVOVOOutMetadata
+        Friend Const subDirHelpHtml As String = "subDirHelpHtml"
+    End Module
+End Namespace

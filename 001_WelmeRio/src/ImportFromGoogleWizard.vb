@@ -29,13 +29,13 @@ Public Class ImportFromGoogleWizard
         Dim s As String = StringTable.Lookup(26263) + mHelpHtmlFile + StringTable.Lookup(67800)
         helpBrowser.Navigate(s)
 
-        Dim types() = {GeoType.ePolygon, GeoType.eLine, GeoType.ePoint, GeoType.eText}
+        Dim types() = {GeoType.Polygon, GeoType.Polyline, GeoType.Point, GeoType.Text}
         mAllShapes = New List(Of GeoType)()
         For Each tp As GeoType In types
             mAllShapes.Add(tp)
         Next
         mBMPShapes = New List(Of GeoType)()
-        mBMPShapes.Add(GeoType.eText)
+        mBMPShapes.Add(GeoType.Text)
         ' Clears the designer placeholder. No validation message appears until an input first
         ' changes, because loading layers adds items without selecting one.
         labMessage.Text = ""
@@ -98,14 +98,14 @@ Public Class ImportFromGoogleWizard
     End Sub
 
     Private Function NotZoningFilter(obj As Tools.FileItem) As Boolean
-        Return obj.GeoItem.GeoType = GeoType.ePolygon _
-         Or obj.GeoItem.GeoType = GeoType.eLine _
-         Or obj.GeoItem.GeoType = GeoType.ePoint _
-         Or obj.GeoItem.GeoType = GeoType.eText
+        Return obj.GeoItem.GeoType = GeoType.Polygon _
+         Or obj.GeoItem.GeoType = GeoType.Polyline _
+         Or obj.GeoItem.GeoType = GeoType.Point _
+         Or obj.GeoItem.GeoType = GeoType.Text
     End Function
 
     Private Function IsTabFile(obj As Tools.FileItem) As Boolean
-        Dim res As Boolean = obj.GeoItem.FileType = GeoFileType.eTab
+        Dim res As Boolean = obj.GeoItem.FileType = GeoFileType.MapInfo
         Return res
     End Function
 

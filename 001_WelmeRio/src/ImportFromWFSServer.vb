@@ -35,8 +35,8 @@ Public Class ImportFromWFSServer
         helpBrowser.Navigate(strHelpDestinationFile)
 
         aGeo = New List(Of GeoType)
-        aGeo.Add(GeoType.WFSLayerPoint)
-        aGeo.Add(GeoType.WFSLayerPolygon)
+        aGeo.Add(GeoType.Point)
+        aGeo.Add(GeoType.Polygon)
 
         labMessage.Text = ""
 
@@ -54,7 +54,7 @@ Public Class ImportFromWFSServer
 
         ClearDBOptions()
 
-        Dim aLis As List(Of String) = ConnectionStore.CreateListFromRegistry(My.Resources.WFSServerRegPath)
+        Dim aLis As List(Of String) = ConnectionStore.GetConnectionList(My.Resources.WFSServerRegPath)
         Try
             If aLis.Count > 0 Then
                 Dim strItem As String
@@ -74,11 +74,11 @@ Public Class ImportFromWFSServer
     End Sub
 
     Private Function FilterByGeoType(n As FileItem) As Boolean
-        Return (n.GeoItem.GeoType = GeoType.WFSLayerPoint) Or (n.GeoItem.GeoType = GeoType.WFSLayerPolygon)
+        Return (n.GeoItem.GeoType = GeoType.Point) Or (n.GeoItem.GeoType = GeoType.Polygon)
     End Function
 
     Private Function FilterByFileType(n As FileItem) As Boolean
-        Return (n.GeoItem.FileType = GeoFileType.torvaRiaDatabase) Or (n.GeoItem.FileType = GeoFileType.etEsriCoverage)
+        Return (n.GeoItem.FileType = GeoFileType.FileGDB) Or (n.GeoItem.FileType = GeoFileType.FileGDB)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -257,7 +257,7 @@ Public Class ImportFromWFSServer
                 strUserTemp = ""
                 strPassTemp = ""
                 ' Only the endpoint is shown; user and password are read again on connect.
-                strEndPoint = ConnectionStore.ReturnParamsFromConnectionInRegistry(My.Resources.WFSServerRegPath, strName, strUserTemp, strPassTemp, My.Resources.strWFSDefaultEndPoint)
+                strEndPoint = ConnectionStore.GetConnection(My.Resources.WFSServerRegPath, strName, strUserTemp, strPassTemp, My.Resources.strWFSDefaultEndPoint)
                 labEndPoint.Text = strEndPoint
             End If
             RefreshDBOptions()
@@ -275,7 +275,7 @@ Public Class ImportFromWFSServer
             Dim strConnectionName As String
             strConnectionName = cmbConnections.Items(cmbConnections.SelectedIndex).ToString()
             Dim bDum As Boolean
-            bDum = ConnectionStore.DeleteConnectionInRegistry(My.Resources.WFSServerRegPath, strConnectionName)
+            bDum = ConnectionStore.DeleteConnection(My.Resources.WFSServerRegPath, strConnectionName)
             LoadConnections()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly)
@@ -297,7 +297,7 @@ Public Class ImportFromWFSServer
             Dim strPassword As String
             strUser = ""
             strPassword = ""
-            strEndPoint = ConnectionStore.ReturnParamsFromConnectionInRegistry(My.Resources.WFSServerRegPath, strConnectionName, strUser, strPassword, My.Resources.strWFSDefaultEndPoint)
+            strEndPoint = ConnectionStore.GetConnection(My.Resources.WFSServerRegPath, strConnectionName, strUser, strPassword, My.Resources.strWFSDefaultEndPoint)
 
             Dim ConBD As New frmETAddConnection(My.Resources.WFSServerRegPath, strConnectionName)
             If Not (ConBD Is Nothing) And ConBD.IsDisposed = False Then
@@ -343,7 +343,7 @@ Public Class ImportFromWFSServer
                 Dim sUser As String = ""
                 Dim sPassword As String = ""
 
-                sEndPoint = ConnectionStore.ReturnParamsFromConnectionInRegistry(My.Resources.WFSServerRegPath, ConName, sUser, sPassword, My.Resources.strWFSDefaultEndPoint)
+                sEndPoint = ConnectionStore.GetConnection(My.Resources.WFSServerRegPath, ConName, sUser, sPassword, My.Resources.strWFSDefaultEndPoint)
 
                 Dim layDict As Dictionary(Of Integer, String) = LayerCatalog.ReturnServerLayersWithAttributes(sEndPoint, sUser, sPassword)
 

@@ -88,11 +88,11 @@ Public Class ImportGeoJsonWizard
     End Sub
 
     Private Function ImportFileFilter(ByVal fi As FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.gtNMapObject Or fi.GeoItem.GeoType = GeoType.gtFMapObject Or fi.GeoItem.GeoType = GeoType.gtWMapObject Or fi.GeoItem.GeoType = GeoType.gtRscTextObject
+        Return fi.GeoItem.GeoType = GeoType.Vector Or fi.GeoItem.GeoType = GeoType.Vector Or fi.GeoItem.GeoType = GeoType.Vector Or fi.GeoItem.GeoType = GeoType.Text
     End Function
 
     Private Function GeojsonFilter(ByVal fi As FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.MultipleGeoJson Or fi.GeoItem.FileType = GeoFileType.GeoJson
+        Return fi.GeoItem.FileType = GeoFileType.GeoJSON Or fi.GeoItem.FileType = GeoFileType.GeoJSON
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -117,7 +117,7 @@ Public Class ImportGeoJsonWizard
                 ' A MultipleGeoJson target is a feature inside a container. The feature name
                 ' becomes the layer path, and the container file is remembered as the next dialog
                 ' start point.
-                If geodB.FileType = GeoFileType.MultipleGeoJson Then
+                If geodB.FileType = GeoFileType.GeoJSON Then
                     saveLayPath = geodB.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = geodB.FullFileName
                 Else

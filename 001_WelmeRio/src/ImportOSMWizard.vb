@@ -88,17 +88,17 @@ Public Class ImportOSMWizard
     ''' Тип входного файла
     ''' </summary>
     Private Function avTypes(ByVal fi As GeoCore.Tools.FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.gt_Polygon Or _
-               fi.GeoItem.GeoType = GeoType.gt_PolyLine Or _
-               fi.GeoItem.GeoType = GeoType.gt_Point Or _
-               fi.GeoItem.GeoType = GeoType.gt_MultyPoint
+        Return fi.GeoItem.GeoType = GeoType.Polygon Or _
+               fi.GeoItem.GeoType = GeoType.Polyline Or _
+               fi.GeoItem.GeoType = GeoType.Point Or _
+               fi.GeoItem.GeoType = GeoType.Multipoint
     End Function
     ''' <summary>
     ''' Выходной файл шейп или OSM xml
     ''' </summary>
     Private Function IsTypeOutputFilter(ByVal fi As GeoCore.Tools.FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.ft_Shape Or _
-                fi.GeoItem.FileType = GeoFileType.ft_OSMxml
+        Return fi.GeoItem.FileType = GeoFileType.Shapefile Or _
+                fi.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
         Try
@@ -115,7 +115,7 @@ Public Class ImportOSMWizard
             If Not fioutput Is Nothing Then
                 ' For a shapefile the feature name is the target, and the full file name is kept
                 ' as the dialog path. For OSM xml only the directory is kept.
-                If fioutput.FileType = GeoFileType.ft_Shape Then
+                If fioutput.FileType = GeoFileType.Shapefile Then
                     namewithext = fioutput.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = fioutput.FullFileName
                 Else

@@ -89,7 +89,7 @@ Public Class UngenerateWizard
             myFileName = geoFileItem.FullFeatureName
 
             '' Store opened path
-            If geoFileItem.FileType = GeoCore.GeoFileType.TabFile Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -124,8 +124,8 @@ Public Class UngenerateWizard
                 Or fi.GeoItem.GeoType = GeoCore.GeoType.Raster
     End Function
     Private Function FilterTabDat(ByVal fi As GeoCore.Tools.FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoCore.GeoFileType.TabFile _
-            Or fi.GeoItem.FileType = GeoCore.GeoFileType.TextFile
+        Return fi.GeoItem.FileType = GeoCore.GeoFileType.MapInfo _
+            Or fi.GeoItem.FileType = GeoCore.GeoFileType.CSV
     End Function
 
 #Region "--   Вызов формы сохганения данных  (cmdResult_Click)  --"
@@ -329,7 +329,7 @@ Public Class UngenerateWizard
         Dim txExt As TextBox = CType(sender, TextBox)
         Dim cxObj As Char = e.KeyChar
         ' A True result marks the key handled, so the character is not entered.
-        e.Handled = App.NativeMethods.KeyPress_validateNumber(txExt, cxObj)
+        e.Handled = App.NativeMethods.FilterIntegerKeyChar(txExt, cxObj)
     End Sub
 
 

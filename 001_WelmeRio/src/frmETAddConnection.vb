@@ -75,6 +75,11 @@ Public Class frmETAddConnection
                         Me.cmdAddConnection.Enabled = False
                     End If
 
+                Case My.Resources.WFSServerRegPath
+                    Dim dLayers As Dictionary(Of Integer, String) = App.LayerCatalog.ReturnServerLayersWithAttributes(Me.txtEndPoint.Text, Me.txtUser.Text, Me.txtPassword.Text)
+                    Me.labNumberLayers.Text = If(dLayers Is Nothing, My.Resources.str16977, If(dLayers.Count > 0, dLayers.Count.ToString(), My.Resources.str11340))
+                    Me.cmdAddConnection.Enabled = dLayers IsNot Nothing AndAlso dLayers.Count > 0
+
                 Case My.Resources.str15584
                     Dim dLayers As Dictionary(Of Integer, String)
                     dLayers = App.LayerCatalog.GetPostGISLayers(Me.txtEndPoint.Text, Me.txtDatabase.Text, Me.txtPort.Text, Me.txtUser.Text, Me.txtPassword.Text)

@@ -18,10 +18,12 @@ Public Class Wizards14Tests
     End Function
 
     ''' <summary>
-    ''' Presses a wizard's Add Connection; in the dialog it opens, types the TEST_PG server as the
-    ''' connection name, searches its layers and saves it. Returns the layer count the dialog showed.
+    ''' Presses a wizard's Add Connection; in the dialog it opens, types the connection (name, end
+    ''' point, and the database fields when given), searches its layers and saves it. Returns the
+    ''' layer count the dialog showed.
     ''' </summary>
-    Friend Shared Function AddPgConnection(ByVal addButton As Button, ByVal name As String) As String
+    Friend Shared Function AddConnection(ByVal addButton As Button, ByVal name As String, ByVal endPoint As String,
+                                         Optional ByVal database As String = "", Optional ByVal port As String = "", Optional ByVal user As String = "") As String
         Dim count As String = Nothing
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
@@ -29,10 +31,10 @@ Public Class Wizards14Tests
                                    If d Is Nothing OrElse Not d.Visible Then Return
                                    t.Stop()
                                    d.txtConnectionName.Text = name
-                                   d.txtEndPoint.Text = Pg("host")
-                                   d.txtDatabase.Text = Pg("dbname")
-                                   d.txtPort.Text = Pg("port")
-                                   d.txtUser.Text = Pg("user")
+                                   d.txtEndPoint.Text = endPoint
+                                   d.txtDatabase.Text = database
+                                   d.txtPort.Text = port
+                                   d.txtUser.Text = user
                                    d.Button1.PerformClick()
                                    count = d.labNumberLayers.Text
                                    d.cmdAddConnection.PerformClick()
@@ -102,7 +104,7 @@ Public Class Wizards14Tests
     <Fact>
     Public Sub PostGISConnectionSavedByTheDialogListsTheServersTablesInTheWizards()
         Dim table As String = "w14parcels"
-        Dim name As String = "w14 " & Guid.NewGuid().ToString("N")
+        Dim name As String = "PostGIS W14 " & Guid.NewGuid().ToString("N")
         OGR.Ogr.RegisterAll()
         Using ds As OGR.DataSource = OGR.Ogr.Open("PG:" & Environment.GetEnvironmentVariable("TEST_PG"), 1)
             ds.CreateLayer(table, Nothing, OGR.wkbGeometryType.wkbPolygon, {"OVERWRITE=YES"})
@@ -110,7 +112,7 @@ Public Class Wizards14Tests
         Try
             Using w As New DeletePostgreSQLPostGISLayers()
                 w.Show()
-                Assert.NotEqual("0", AddPgConnection(w.cmdAddConnection, name))
+                Assert.NotEqual("0", AddConnection(w.cmdAddConnection, name, Pg("host"), Pg("dbname"), Pg("port"), Pg("user")))
                 ' The dialog joined server and database with the separator the wizards split it on.
                 w.cmbConnections.SelectedItem = name
                 Assert.Equal({Pg("host"), Pg("dbname")}, {w.labEndPoint.Text, w.labDatabase.Text})

@@ -6,7 +6,8 @@ Namespace Global.App
     ''' PostGIS, Oracle), one store per connection type, kept in the user's registry under
     ''' HKCU\SOFTWARE\MiviLin\VelriVan\Connections\&lt;store&gt;\&lt;name&gt; with the values EndPoint,
     ''' User, Password and Extra (what the connection dialog stores with them: the port of a
-    ''' PostGIS connection, whose EndPoint holds server and database joined by the dialog).
+    ''' PostGIS connection, whose EndPoint holds server and database joined by the dialog), and Name,
+    ''' the name as typed (Mono's registry keeps key names in lower case).
     ''' </summary>
     Friend Module ConnectionStore
         Private Const StoresKey As String = "SOFTWARE\MiviLin\VelriVan\Connections\"
@@ -15,7 +16,13 @@ Namespace Global.App
         Friend Function GetConnectionList(ByVal store As String) As List(Of String)
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(StoresKey & store)
                 If key Is Nothing Then Return New List(Of String)
-                Return key.GetSubKeyNames().OrderBy(Function(n) n, StringComparer.OrdinalIgnoreCase).ToList()
+                Dim names As New List(Of String)
+                For Each subKey As String In key.GetSubKeyNames()
+                    Using connection As RegistryKey = key.OpenSubKey(subKey)
+                        names.Add(CStr(connection.GetValue("Name", subKey)))
+                    End Using
+                Next
+                Return names.OrderBy(Function(n) n, StringComparer.OrdinalIgnoreCase).ToList()
             End Using
         End Function
 
@@ -36,6 +43,7 @@ Namespace Global.App
         ''' <summary>Saves (or replaces) the named connection of the store.</summary>
         Friend Sub SetConnection(ByVal store As String, ByVal name As String, ByVal endPoint As String, ByVal user As String, ByVal password As String, ByVal extra As String)
             Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(StoresKey & store & "\" & name)
+                key.SetValue("Name", name)
                 key.SetValue("EndPoint", endPoint)
                 key.SetValue("User", user)
                 key.SetValue("Password", password)
@@ -46,7 +54,7 @@ Namespace Global.App
         ''' <summary>Removes the named connection; False when the store has no such connection.</summary>
         Friend Function DeleteConnection(ByVal store As String, ByVal name As String) As Boolean
             Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(StoresKey & store, True)
-                If key Is Nothing OrElse Not key.GetSubKeyNames().Contains(name) Then Return False
+                If key Is Nothing OrElse key.OpenSubKey(name) Is Nothing Then Return False
                 key.DeleteSubKeyTree(name)
                 Return True
             End Using

@@ -5,8 +5,8 @@ Namespace Global.App
     ''' The layers a server offers, as the import and export wizards and their connection dialog list
     ''' them: a PostGIS or Oracle database through OGR's PostgreSQL and OCI drivers (OGR's layer
     ''' names, the ones the engine's workers take: a table of the public schema by its name, others as
-    ''' schema.table), an ArcGIS Server REST service through its JSON. Nothing when the server cannot
-    ''' be reached.
+    ''' schema.table), an ArcGIS Server REST service through its JSON, a WFS through OGR's WFS driver.
+    ''' Nothing when the server cannot be reached.
     ''' </summary>
     Friend Module LayerCatalog
 
@@ -64,6 +64,46 @@ Namespace Global.App
                 info.Format = JsonExtent(service, "fullExtent")
             End If
             Return layers
+        End Function
+
+        ''' <summary>
+        ''' A layer of an ArcGIS Server service (url?f=json of url/id): its description (FilePrefix),
+        ''' copyright (FileSuffix), geometry type (Extension), Z and M flags (Overwrite, Compress),
+        ''' extent (Format) and fields, name -> alias (ColumnAliases). Nothing when it cannot be read.
+        ''' </summary>
+        Friend Function getInfoLayer(ByVal url As String, ByVal id As Integer, ByVal user As String, ByVal password As String) As ExportSettings
+            Dim layer As Dictionary(Of String, Object) = RestJson(url.Trim().TrimEnd("/"c) & "/" & id.ToString(Globalization.CultureInfo.InvariantCulture), user, password)
+            If layer Is Nothing Then Return Nothing
+            Dim info As New ExportSettings()
+            info.FilePrefix = JsonText(layer, "description")
+            info.FileSuffix = JsonText(layer, "copyrightText")
+            info.Extension = JsonText(layer, "geometryType")
+            info.Overwrite = JsonText(layer, "hasZ") = "True"
+            info.Compress = JsonText(layer, "hasM") = "True"
+            info.Format = JsonExtent(layer, "extent")
+            info.ColumnAliases = New Dictionary(Of String, String)
+            If layer.ContainsKey("fields") AndAlso TypeOf layer("fields") Is Object() Then
+                For Each field As Dictionary(Of String, Object) In DirectCast(layer("fields"), Object())
+                    info.ColumnAliases(CStr(field("name"))) = JsonText(field, "alias")
+                Next
+            End If
+            Return info
+        End Function
+
+        ''' <summary>
+        ''' The feature types of a WFS (url: its address, with or without "WFS:"), numbered from 0, as
+        ''' OGR's WFS driver names them from the capabilities (the names the engine's import takes).
+        ''' A user name goes to the server as HTTP basic credentials.
+        ''' </summary>
+        Friend Function ReturnServerLayersWithAttributes(ByVal url As String, ByVal user As String, ByVal password As String) As Dictionary(Of Integer, String)
+            Dim source As String = url.Trim()
+            If Not source.StartsWith("WFS:", StringComparison.OrdinalIgnoreCase) Then source = "WFS:" & source
+            OSGeo.GDAL.Gdal.SetConfigOption("GDAL_HTTP_USERPWD", If(String.IsNullOrEmpty(user), Nothing, user & ":" & password))
+            Try
+                Return OgrLayers(source)
+            Finally
+                OSGeo.GDAL.Gdal.SetConfigOption("GDAL_HTTP_USERPWD", Nothing)
+            End Try
         End Function
 
         ''' <summary>The answer of a REST resource (?f=json) as a dictionary; Nothing when it fails.</summary>

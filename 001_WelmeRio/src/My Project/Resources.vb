@@ -59,6 +59,49 @@ Namespace My.Resources
         Friend Const str16717 As String = "str16717"
         Friend Const str11340 As String = "str11340"
         Friend Const str16977 As String = "str16977"
+
+        ''' <summary>
+        ''' ImportFromWFSServer: its connections are the store WFSServerRegPath (a key of the saved
+        ''' connections), strWFSDefaultEndPoint the default address it reads them with, and
+        ''' strWFileProt the scheme of its help page. The texts give their own names.
+        ''' </summary>
+        Friend Const WFSServerRegPath As String = "WFSServers"
+        Friend Const strWFSDefaultEndPoint As String = "http://127.0.0.1/wfs"
+        Friend Const strWFileProt As String = "file://"
+        Friend Const strDirName As String = "strDirName"
+        Friend Const strHTMLFileWFSServer As String = "strHTMLFileWFSServer"
+        Friend Const strLaunchImportWFSService As String = "strLaunchImportWFSService"
+        Friend Const str00024 As String = "str00024"
+        Friend Const str00028 As String = "str00028"
+        Friend Const str00147 As String = "str00147"
+        Friend Const str00209 As String = "str00209"
+        Friend Const str00414 As String = "str00414"
+        Friend Const str00475 As String = "str00475"
+        Friend Const str00476 As String = "str00476"
+
+        ''' <summary>
+        ''' ImportGeoJsonWizard: srvHtmlHelpBegin is the scheme of its help page, frmFileTypeGeoJSON
+        ''' the filter of its file dialog. Its "Coordinate system" choices (fld*Name) and texts give
+        ''' their own names.
+        ''' </summary>
+        Friend Const srvHtmlHelpBegin As String = "file://"
+        Friend Const frmFileTypeGeoJSON As String = "GeoJSON (*.geojson;*.json)|*.geojson;*.json"
+        Friend Const hbfImportGeoJson As String = "hbfImportGeoJson"
+        Friend Const fldRusName As String = "fldRusName"
+        Friend Const fldMskName As String = "fldMskName"
+        Friend Const fldNskName As String = "fldNskName"
+        Friend Const fldGSName As String = "fldGSName"
+        Friend Const frmChoiceCatalogFile As String = "frmChoiceCatalogFile"
+        Friend Const msgInfImportGeoJSON As String = "msgInfImportGeoJSON"
+        Friend Const resInfoCap As String = "resInfoCap"
+        Friend Const fdrGeoJson As String = "fdrGeoJson"
+        Friend Const msgErrorLayerCreating As String = "msgErrorLayerCreating"
+        Friend Const resProgressCap As String = "resProgressCap"
+        Friend Const rezOK As String = "rezOK"
+        Friend Const rezProblem As String = "rezProblem"
+        Friend Const msgChoiceLayer As String = "msgChoiceLayer"
+        Friend Const msgUnknowLayer As String = "msgUnknowLayer"
+        Friend Const msgUnknowLayerQEST As String = "msgUnknowLayerQEST"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."

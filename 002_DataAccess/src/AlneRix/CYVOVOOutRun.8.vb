@@ -66,7 +66,7 @@ Partial Public Class CYVOVOOutRun
                 pEnvelope = NativeMethods.ParseEnvelope(sEnvelope, StringDecoder.GetString(5708))
                 bOK = PostGisTransfer.ImportRestLayer(sURL, sInLayerName, sOutFName,
                             sWhere, pEnvelope,
-                            "", "",
+                            sUserName, sPassword,
                             True)
                 ' On success the completion text is logged under pSubName, and then the
                 ' error-message slot is cleared with an empty sub name.
@@ -129,7 +129,7 @@ Partial Public Class CYVOVOOutRun
                                              Optional ByVal sEnvelope As String = "",
                                              Optional ByVal sUserName As String = "",
                                              Optional ByVal sPassword As String = "") As Integer
-        ' sWhere is fixed as empty, so no attribute filter is applied to any layer. Unlike the
+        ' sWhere is fixed as empty, so no attribute filter is applied to any layer. As in the
         ' single-layer import, user name and password are passed through to the transfer.
         Dim pSubName As System.String = StringDecoder.GetString(61112)
         Dim sProcName As String = StringDecoder.GetString(49642)
@@ -271,7 +271,7 @@ Partial Public Class CYVOVOOutRun
                 ' The layer names are split with the same separator used elsewhere for envelopes
                 ' and catalog paths.
                 pListOfNames = UpdateRuleParser.SplitList(sInLayerList, StringDecoder.GetString(5708))
-                bOK = PostGisTransfer.ImportWfsLayers(sURL, pListOfNames, sOutWorkspaceName, "", "")
+                bOK = PostGisTransfer.ImportWfsLayers(sURL, pListOfNames, sOutWorkspaceName, sUserName, sPass)
                 If (bOK = True) Then
                     sMsg = StringDecoder.GetString(55914)
                     bRet = GeneralConstants.WriteToLogFile(sMsg,

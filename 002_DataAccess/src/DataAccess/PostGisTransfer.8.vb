@@ -71,7 +71,7 @@ Partial Module PostGisTransfer
     ''' with "WFS:") into the workspace, each under its name without namespace prefix. OGR's WFS driver
     ''' asks the server for its capabilities, the types' schemas and their features (GML). A name may be
     ''' given with or without its prefix. A layer whose output exists is not overwritten. True when
-    ''' every layer was written; the entry passes "" credentials (else sent as HTTP basic).
+    ''' every layer was written. A user name is sent as HTTP basic credentials.
     ''' </summary>
     Public Function ImportWfsLayers(ByVal sURL As String, ByVal pListOfNames As List(Of String),
                                     ByVal sOutWorkspaceName As String, ByVal sUserName As String,
