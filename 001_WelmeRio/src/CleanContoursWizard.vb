@@ -14,7 +14,7 @@ Public Class CleanContoursWizard
 
         ' Only line layers are offered in the input list.
         ltype = New List(Of GeoCore.GeoType)
-        ltype.Add(GeoCore.GeoType.gtLine)
+        ltype.Add(GeoCore.GeoType.Polyline)
         labMessage.Text = ""
 
         ' Choose layers that will be listed
@@ -33,7 +33,7 @@ Public Class CleanContoursWizard
             Dim layName As String = openItm.FullFeatureName
             ' A geodatabase is remembered as the dialog path itself. For other types the
             ' containing folder is kept.
-            If openItm.FileType = GeoCore.GeoFileType.ESRI_Geo_Database Then
+            If openItm.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = openItm.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(openItm.FullFileName)
@@ -54,14 +54,14 @@ Public Class CleanContoursWizard
     ''' The input dialog shows only line layers.
     ''' </summary>
     Private Function ApproveGeoTypeLayerPath(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.gtLine)
+        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.Polyline)
     End Function
     ''' <summary>
     ''' The output dialog accepts only geodatabases and shapefiles.
     ''' </summary>
     Private Function ApproveFileLayerPath(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return ((fileItem.GeoItem.FileType = GeoCore.GeoFileType.ESRI_Geo_Database) Or
-                (fileItem.GeoItem.FileType = GeoCore.GeoFileType.ESRI_Shape))
+        Return ((fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or
+                (fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile))
     End Function
 
     ' Cheoose Result feature class
@@ -84,10 +84,10 @@ Public Class CleanContoursWizard
             Dim isOK As Boolean
             fdGeoItem = etDialog.Save
             If fdGeoItem IsNot Nothing Then
-                If fdGeoItem.FileType = GeoCore.GeoFileType.ESRI_Geo_Database Then
-                    ' A geodatabase output is addressed as the database path, "$", then the layer
-                    ' name. Other outputs use the file path alone.
-                    LayerName = fdGeoItem.FullFileName & "$" & fdGeoItem.LayerName
+                If fdGeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' A geodatabase output is addressed as the database path, the layer sign, then the
+                    ' layer name. Other outputs use the file path alone.
+                    LayerName = fdGeoItem.FullFileName & App.AppGlobals.LayerSign & fdGeoItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = fdGeoItem.FullFileName
                 Else
                     LayerName = fdGeoItem.FullFileName
@@ -187,11 +187,11 @@ Public Class CleanContoursWizard
         End If
         ' Reached only once input and output pass, so the units beside the gap box show the input
         ' layer's measurement unit.
-        lblUnits.Text = App.LayerService.GetLayerMeasurementUnit(resString)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(resString)
 
         If cmbField.Text.Length > 0 Then
             ' The Z field must exist on the input layer, not the output.
-            fExists = App.FieldService.LayerFieldExists(resString, cmbField.Text)
+            fExists = App.FieldService.CheckFieldExistence(resString, cmbField.Text)
             If Not fExists Then
                 labMessage.Text = App.StringTable.Lookup(101895)
                 cmdFinish.Enabled = False
@@ -212,7 +212,7 @@ Public Class CleanContoursWizard
     Private Sub cmbField_Changed(sender As Object, e As EventArgs)
         CheckCondition()
     End Sub
-    Private Sub cmbField_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cmbField.TextChanged
+    Private Sub cmbField_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles cmbField.TextChanged, cmbField.SelectedIndexChanged
         CheckCondition()
     End Sub
     Private Sub getListOfLayers()
@@ -239,7 +239,7 @@ Public Class CleanContoursWizard
         cmbField.Items.Clear()
         ' Clearing the text raises TextChanged, which re-runs CheckCondition.
         cmbField.Text = ""
-        ListOfFields = App.FieldService.getLayerFields(layname, App.StringTable.Lookup(8196), False)
+        ListOfFields = App.FieldService.GetFieldNamesList(layname, App.StringTable.Lookup(8196), False)
         If ListOfFields Is Nothing Then Return
         For Each f As String In ListOfFields
             Dim index As Integer = Me.cmbField.Items.Add(f)

@@ -10,6 +10,10 @@ Public Class FlipPolylinesWizard
     ''' </summary>
     Private HelpFileName As String = AppContext.Workspace.Info.DirectoryPath & "\Flip_Polylines_Wizard.html"
     Private GeoTypes As List(Of GeoType)
+    ' The help page's address parts (named strings: each gives its own name).
+    Private Const sPAGENO As String = "sPAGENO"
+    Private Const sAMPR As String = "sAMPR"
+    Private Const sCLEAR_COMPO As String = "sCLEAR_COMPO"
 
     ''' <summary>
     ''' Общий конструктор
@@ -97,7 +101,7 @@ Public Class FlipPolylinesWizard
 
             ' Mif items remember the file itself as the next dialog path, while other types
             ' remember the folder.
-            If feature.FileType = GeoFileType.Mif Then
+            If feature.FileType = GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = feature.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(feature.FullFileName)
@@ -126,7 +130,7 @@ Public Class FlipPolylinesWizard
     Private Function IsPolylineOrTable(feature As FileItem) As Boolean
 
         ' Mif and Table files pass this filter whatever their geometry.
-        Return feature.GeoItem.FileType = GeoFileType.Mif Or feature.GeoItem.FileType = GeoFileType.Table
+        Return feature.GeoItem.FileType = GeoFileType.MapInfo Or feature.GeoItem.FileType = GeoFileType.Shapefile
 
     End Function
 
@@ -163,7 +167,7 @@ Public Class FlipPolylinesWizard
             Else
                 ' Mif items are named by feature and remember the file itself. Other types use the
                 ' file name and remember its folder.
-                If finalFeature.FileType = GeoFileType.Mif Then
+                If finalFeature.FileType = GeoFileType.MapInfo Then
                     LayerName = finalFeature.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = finalFeature.FullFileName
                 Else
@@ -363,3 +367,20 @@ Public Class FlipPolylinesWizard
     End Sub
 
 End Class
+
+Namespace Core
+    ''' <summary>
+    ''' The start positions FlipPolylinesBasedOnPoint compares with: upper-left, lower-left,
+    ''' upper-right, lower-right, east, west, south, north.
+    ''' </summary>
+    Friend Module GeoConst
+        Friend Const mit_US As String = "US"
+        Friend Const mit_LS As String = "LS"
+        Friend Const mit_UE As String = "UE"
+        Friend Const mit_LE As String = "LE"
+        Friend Const mit_E As String = "E"
+        Friend Const mit_W As String = "W"
+        Friend Const mit_S As String = "S"
+        Friend Const mit_N As String = "N"
+    End Module
+End Namespace

@@ -18,12 +18,12 @@ Public Class SnapPolylineWizard
         layPolyList = New List(Of GeoType)
         ' Only plain polylines are snapped. The reference list also accepts multipolylines, arcs
         ' and circles.
-        layPolyList.Add(GeoType.etPolyLine) 'layers for snaping polylines
+        layPolyList.Add(GeoType.Polyline) 'layers for snaping polylines
         layRefList = New List(Of GeoType)
-        layRefList.Add(GeoType.etPolyLine)
-        layRefList.Add(GeoType.etMultiPolyline)
-        layRefList.Add(GeoType.etArc)
-        layRefList.Add(GeoType.etCircle)
+        layRefList.Add(GeoType.Polyline)
+        layRefList.Add(GeoType.Polyline)
+        layRefList.Add(GeoType.Polyline)
+        layRefList.Add(GeoType.Polygon)
         labMessage.Text = ""
         FillListBoxes()
         FillRefListBoxes()
@@ -76,7 +76,7 @@ Public Class SnapPolylineWizard
             fName = fitem.FullFeatureName
             ' A named-file item stores its full file name as the next dialog path. Other items
             ' store only their directory.
-            If fitem.FileType = GeoFileType.etNamedFile Then
+            If fitem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fitem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fitem.FullFileName)
@@ -95,11 +95,11 @@ Public Class SnapPolylineWizard
     ''' Matches layPolyList, so browsed input layers have the same type as the listed ones.
     ''' </summary>
     Private Function FilterPolyline(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.etPolyLine
+        Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
     Private Function FileFilter(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.etNamedFile Or
-                item.GeoItem.FileType = GeoFileType.etESRIShape
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or
+                item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
@@ -119,7 +119,7 @@ Public Class SnapPolylineWizard
             etDialog.Filter = AddressOf FileFilter
             fitem = etDialog.Save()
             If Not fitem Is Nothing Then
-                If fitem.FileType = GeoFileType.etNamedFile Then
+                If fitem.FileType = GeoFileType.FileGDB Then
                     fName = fitem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = fitem.FullFileName
                 Else
@@ -273,9 +273,9 @@ Public Class SnapPolylineWizard
             ' The unit label follows the layer whose coordinate system the output keeps: the
             ' source layer when the box is checked, otherwise the reference layer.
             If chkKeepSourceSref.Checked Then
-                lblUnits.Text = App.LayerService.GetCoordUnitsName(layGeneralName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layGeneralName)
             Else
-                lblUnits.Text = App.LayerService.GetCoordUnitsName(layRefName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layRefName)
             End If
             ' A non-numeric, zero or negative tolerance exits early. In that case fraOptions
             ' visibility keeps its previous state.
@@ -316,7 +316,7 @@ Public Class SnapPolylineWizard
             fitem = etDialog.GeoFileItem
             If fitem Is Nothing Then Exit Sub
             fName = fitem.FullFeatureName
-            If fitem.FileType = GeoFileType.etNamedFile Then
+            If fitem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = fitem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fitem.FullFileName)
@@ -333,10 +333,10 @@ Public Class SnapPolylineWizard
     ''' Matches the types in layRefList.
     ''' </summary>
     Private Function FilterSnapLayers(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.etPolyLine Or
-            item.GeoItem.GeoType = GeoType.etCircle Or
-            item.GeoItem.GeoType = GeoType.etMultiPolyline Or
-            item.GeoItem.GeoType = GeoType.etArc
+        Return item.GeoItem.GeoType = GeoType.Polyline Or
+            item.GeoItem.GeoType = GeoType.Polygon Or
+            item.GeoItem.GeoType = GeoType.Polyline Or
+            item.GeoItem.GeoType = GeoType.Polyline
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged
 
@@ -368,9 +368,9 @@ Public Class SnapPolylineWizard
             If Not App.PathValidator.IsValidPath(layGeneralName) Then Exit Sub
             If Not App.PathValidator.IsValidPath(layRefName) Then Exit Sub
             If chkKeepSourceSref.Checked Then
-                lblUnits.Text = App.LayerService.GetCoordUnitsName(layGeneralName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layGeneralName)
             Else
-                lblUnits.Text = App.LayerService.GetCoordUnitsName(layRefName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layRefName)
             End If
         Catch
         End Try

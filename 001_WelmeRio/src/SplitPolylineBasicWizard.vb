@@ -74,7 +74,7 @@ Public Class SplitPolylineBasicWizard
             Dim newLayerName As String = geoFileItem.FullFeatureName
 
             'Save some contextual information for next time
-            If geoFileItem.FileType = GeoFileType.esriFileGDBType Then
+            If geoFileItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -97,7 +97,7 @@ Public Class SplitPolylineBasicWizard
     End Function
 
     Private Function IsLayFileOrFGDBFC(fileItem As FileItem) As Boolean
-        Return fileItem.GeoItem.FileType = GeoFileType.esriFileGDBType Or fileItem.GeoItem.FileType = GeoFileType.esriShapefileType
+        Return fileItem.GeoItem.FileType = GeoFileType.FileGDB Or fileItem.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -122,10 +122,10 @@ Public Class SplitPolylineBasicWizard
             geoFileItem = layDialog.Save()
 
             If Not geoFileItem Is Nothing Then
-                If geoFileItem.FileType = GeoFileType.esriFileGDBType Then
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
                     ' A geodatabase output is addressed as the geodatabase path, the delimiter and
                     ' the layer name.
-                    newLayerName = geoFileItem.FullFileName & fgdbOpenDelimiter & geoFileItem.LayerName
+                    newLayerName = geoFileItem.FullFileName & AppGlobals.LayerSign & geoFileItem.LayerName
                     AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
                     newLayerName = geoFileItem.FullFileName
@@ -326,7 +326,7 @@ Public Class SplitPolylineBasicWizard
                     Dim searchField As String = fieldName
                     Dim fieldSize As Integer = 0
                     Dim fieldScale As Integer = 0
-                    Dim fieldType As String = FieldService.GetFieldType(lyrName, searchField, fieldSize, fieldScale)
+                    Dim fieldType As String = FieldService.GetFieldTypeName(lyrName, searchField, fieldSize, fieldScale)
 
                     Dim Left As Integer = pFlexGrid.Left + cellRectangle.Left
                     Dim Top As Integer = pFlexGrid.Top + cellRectangle.Top
@@ -488,7 +488,7 @@ Public Class SplitPolylineBasicWizard
             Exit Sub
         End If
         'Show units
-        lblUnits.Text = LayerService.LayerMapUnits(layName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layName)
 
         'More checks
         If opAll.Checked = False Then
@@ -612,7 +612,7 @@ Public Class SplitPolylineBasicWizard
         pFlexGrid.Rows.Clear()
 
         'Get the fields
-        layerFieldNames = FieldService.GetFieldNameList(layName, vbNullString, False)
+        layerFieldNames = FieldService.GetFieldNamesList(layName, vbNullString, False)
         If layerFieldNames Is Nothing Then Exit Sub
 
         numberCntC = 0
@@ -620,7 +620,7 @@ Public Class SplitPolylineBasicWizard
         For Each fieldName As String In layerFieldNames
 
             'We can only split on number fields types
-            fieldType = FieldService.GetFieldType(layName, fieldName, numberCntD, numberCntC)
+            fieldType = FieldService.GetFieldTypeName(layName, fieldName, numberCntD, numberCntC)
             ' Only fields whose type is not OtherFieldType get a row. Doubles start as NotUsed and
             ' integers as NewValue.
             If fieldType <> cd.OtherFieldType Then
@@ -640,7 +640,7 @@ Public Class SplitPolylineBasicWizard
     Private Sub txtTol_KeyPress(sender As Object, e As KeyPressEventArgs) Handles txtTol.KeyPress
         ' Vertex and segment counts use a different key filter from the length criteria.
         If opVertices.Checked Or opSegments.Checked Then
-            e.Handled = NativeMethods.ToleranceFilterKeyPress(DirectCast(sender, TextBox), e.KeyChar)
+            e.Handled = NativeMethods.FilterKeyChar(DirectCast(sender, TextBox), e.KeyChar, False)
         Else
             e.Handled = NativeMethods.FilterKeyChar(DirectCast(sender, TextBox), e.KeyChar, False)
         End If
@@ -696,3 +696,42 @@ Public Class SplitPolylineBasicWizard
 #End Region 'Form Functions
 
 End Class
+
+''' <summary>
+''' SplitPolylineBasicWizard's help file (the program's readme, as BufferWizard names it).
+''' </summary>
+Friend Module Constants
+    Friend Const giVelriVanHelp As String = "VelriVan.xml"
+End Module
+
+''' <summary>
+''' SplitPolylineBasicWizard's field options and field kinds. The option is sent as the field's
+''' rule: Change ("<=") shares the value among the pieces by their share of the length; Copy and
+''' CopyRenamed name a partner field after "=", the two being a from-to range interpolated along
+''' the pieces; the other options copy the value to every piece. Field kinds are OGR type names
+''' as FieldService.GetFieldTypeName gives them (String fields get no row).
+''' </summary>
+Friend Module CommonData
+    Friend Const NotUsed As String = "Not used"
+    Friend Const Change As String = "<="
+    Friend Const NewValue As String = "New value"
+    Friend Const Copy As String = "Copy"
+    Friend Const CopyRenamed As String = "Copy renamed"
+    Friend Const IntegerFieldType As String = "Integer"
+    Friend Const DoubleFieldType As String = "Real"
+    Friend Const OtherFieldType As String = "String"
+    Friend Const FieldMustBePaired As String = "Choose the paired field, with the same option, for field "
+End Module
+
+''' <summary>
+''' The split criteria SplitPolylines compares with (at nodes, by vertex or segment count, into
+''' pieces of a length, into equal pieces of at least a length), and the tolerance message.
+''' </summary>
+Friend Module CYVOVOConst
+    Friend Const CritNodes As String = "nodes"
+    Friend Const CritVertices As String = "vertices"
+    Friend Const CritSegments As String = "segments"
+    Friend Const CritLengthEq As String = "length"
+    Friend Const CritLengthGT As String = "minlength"
+    Friend Const InvTolerance As String = "The tolerance must be a positive number"
+End Module

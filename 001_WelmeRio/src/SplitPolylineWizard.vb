@@ -14,19 +14,28 @@ Public Class SplitPolylineWizard
     ''' </summary>
     Private FlexGridColumn As Integer
     Private FlexGridRow As Integer
+    ''' <summary>
+    ''' The grid's two options that pair a field with a partner field (a from-to range the engine
+    ''' interpolates along the pieces; it finds the partner after the last "=" or "/" of the rule,
+    ''' so neither option holds those), and the checks' messages.
+    ''' </summary>
+    Private Const needsSplitText As String = "Needs split"
+    Private Const tooSmallText As String = "Too small"
+    Private Const parameterError As String = "The tolerance must be a positive number"
+    Private Const pairedFieldError As String = "Choose the paired field, with the same option, for field "
 
     Public Sub New()
         InitializeComponent()
         helpBrowser.Navigate("file://" & htmlPath)
 
         lineLayers = New List(Of GeoCore.GeoType)
-        lineLayers.Add(GeoCore.GeoType.LineString)
+        lineLayers.Add(GeoCore.GeoType.Polyline)
 
         refLayers = New List(Of GeoCore.GeoType)
-        refLayers.Add(GeoCore.GeoType.LineString)
+        refLayers.Add(GeoCore.GeoType.Polyline)
         refLayers.Add(GeoCore.GeoType.Polygon)
         refLayers.Add(GeoCore.GeoType.Point)
-        refLayers.Add(GeoCore.GeoType.MultiPoint)
+        refLayers.Add(GeoCore.GeoType.Multipoint)
 
 
         labMessage.Text = ""
@@ -63,7 +72,7 @@ Public Class SplitPolylineWizard
 
             ' A PostgreSQL item keeps its full connection name as the next dialog start path; file
             ' layers keep only their directory.
-            If (pGeoFileItem.FileType = GeoCore.GeoFileType.PostgreSQL) Then
+            If (pGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                 App.AppGlobals.Settings.inputDialogPath = pGeoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(pGeoFileItem.FullFileName)
@@ -82,11 +91,11 @@ Public Class SplitPolylineWizard
     End Sub
 
     Private Function isPolylineLayer(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.LineString
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Function isOutputLayer(item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.PostgreSQL Or item.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -110,10 +119,10 @@ Public Class SplitPolylineWizard
             Dim pGeoFileItem As GeoCore.GeoFileItem = pFileDialog.Save
 
             If Not pGeoFileItem Is Nothing Then
-                If (pGeoFileItem.FileType = GeoCore.GeoFileType.PostgreSQL) Then
-                    ' PostgreSQL results are written as "connection::layer"; file results use the
-                    ' full file name.
-                    pNewLayText = pGeoFileItem.FullFileName & "::" & pGeoFileItem.LayerName
+                If (pGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
+                    ' Container results are written as "container\layer" (the layer sign); file
+                    ' results use the full file name.
+                    pNewLayText = pGeoFileItem.FullFileName & App.AppGlobals.LayerSign & pGeoFileItem.LayerName
 
                     App.AppGlobals.Settings.outputDialogPath = pGeoFileItem.FullFileName
                 Else
@@ -296,7 +305,7 @@ Public Class SplitPolylineWizard
                     Dim pFieldname As String = pFlexGrid(0, FlexGridRow).Value.ToString
 
                     Dim dic_result, dic_units As Integer
-                    Dim pFieldType As String = App.FieldService.GetFieldType(cmbLay.Text, pFieldname, dic_result, dic_units)
+                    Dim pFieldType As String = App.FieldService.GetFieldTypeName(cmbLay.Text, pFieldname, dic_result, dic_units)
 
                     Dim pL As Integer = pFlexGrid.Left + pRect.Left
                     Dim pT As Integer = pFlexGrid.Top + pRect.Top
@@ -354,7 +363,7 @@ Public Class SplitPolylineWizard
                             If Not (iRow = FlexGridRow) Then
                                 dic_result = 0
                                 dic_units = 0
-                                pFieldType = App.FieldService.GetFieldType(cmbLay.Text, pCurrentFieldname, dic_result, dic_units)
+                                pFieldType = App.FieldService.GetFieldTypeName(cmbLay.Text, pCurrentFieldname, dic_result, dic_units)
 
                                 If pFieldType = "bool" Then
                                     lstFields.Items.Add(pCurrentFieldname)
@@ -473,7 +482,7 @@ Public Class SplitPolylineWizard
         Else
             ' The units shown beside the tolerance come from the input layer, not the reference
             ' layer.
-            lblUnits.Text = App.LayerService.GetLayerUnits(pLayer)
+            lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(pLayer)
         End If
 
         Dim pRefLayer As String = cmbRefLay.Text
@@ -489,7 +498,7 @@ Public Class SplitPolylineWizard
             Dim pGeoTypeName As String = App.LayerService.GetLayerGeoType(pRefLayer)
             ' The tolerance is shown and checked only for point references; other reference types
             ' hide it.
-            If pGeoTypeName = "MultiPoint" Or pGeoTypeName = "Point" Then
+            If pGeoTypeName = "Multipoint" Or pGeoTypeName = "Point" Then
                 'set tolerance 
                 labTol.Visible = True
                 txtTol.Visible = True
@@ -622,7 +631,7 @@ Public Class SplitPolylineWizard
             Exit Sub
         End If
 
-        Dim pFields As List(Of String) = App.FieldService.GetFieldNames(pInputLayer, "", False)
+        Dim pFields As List(Of String) = App.FieldService.GetFieldNamesList(pInputLayer, "", False)
         If pFields Is Nothing Then Exit Sub
 
         Dim pFieldName As String
@@ -632,7 +641,7 @@ Public Class SplitPolylineWizard
         Dim dic_result, dic_units As Integer
         ' nFieldCounter counts added rows, not fields, because unsuitable fields are skipped.
         For Each pFieldName In pFields
-            pCanSplit = App.FieldService.GetSplitFieldType(pInputLayer, pFieldName, dic_result, dic_units)
+            pCanSplit = App.FieldService.GetFieldTypeName(pInputLayer, pFieldName, dic_result, dic_units)
             If (pCanSplit <> "Not Suitable") Then
                 pFlexGrid.Rows.Add()
                 pFlexGrid(0, nFieldCounter).Value = pFieldName
@@ -684,7 +693,7 @@ Public Class SplitPolylineWizard
             pFeatureLay = pGeoFileItem.FullFeatureName
 
 
-            If (pGeoFileItem.FileType = GeoCore.GeoFileType.PostgreSQL) Then
+            If (pGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                 App.AppGlobals.Settings.inputDialogPath = pGeoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(pGeoFileItem.FullFileName)
@@ -704,7 +713,7 @@ Public Class SplitPolylineWizard
 
     Private Function isRefLayer(item As GeoCore.Tools.FileItem) As Boolean
         ' Must list the same geometry types as refLayers.
-        Return item.GeoItem.GeoType = GeoCore.GeoType.LineString Or item.GeoItem.GeoType = GeoCore.GeoType.MultiPoint Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or item.GeoItem.GeoType = GeoCore.GeoType.Point
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or item.GeoItem.GeoType = GeoCore.GeoType.Multipoint Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or item.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged

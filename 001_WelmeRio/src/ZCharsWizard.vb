@@ -70,7 +70,7 @@ Public Class ZCharsWizard
             strFeature = gItem.FullFeatureName
 
             'Preserving memory path dialog
-            If gItem.FileType = GeoFileType.Archive Then
+            If gItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = gItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gItem.FullFileName)
@@ -97,7 +97,7 @@ Public Class ZCharsWizard
         Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
     Private Function VectorOrImage(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.Archive Or item.GeoItem.FileType = GeoFileType.Driver)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -123,10 +123,10 @@ Public Class ZCharsWizard
             Dim gItemRes As GeoFileItem = ld.Save
             If Not gItemRes Is Nothing Then
                 'Start assigning path layer
-                If gItemRes.FileType = GeoFileType.Archive Then
-                    ' Inside an archive the target is the archive path, then the feature prefix,
+                If gItemRes.FileType = GeoFileType.FileGDB Then
+                    ' Inside an archive the target is the archive path, then the layer sign,
                     ' then the layer name.
-                    strResult = gItemRes.FullFileName & GeoFeature.PreFeature & gItemRes.LayerName
+                    strResult = gItemRes.FullFileName & AppGlobals.LayerSign & gItemRes.LayerName
                     'Preserving memory path dialog
                     AppGlobals.Settings.outputDialogPath = gItemRes.FullFileName
                 Else
@@ -257,7 +257,7 @@ Public Class ZCharsWizard
         'we check existing path
         If PathValidator.IsValidPath(InputL, "") = True Then
             'means is a file
-            If LayerService.IsVectorLayer(InputL) = False Then
+            If PathValidator.IsValidPath(InputL) = False Then
                 labMessage.Text = My.Resources.str00378
                 cmdFinish.Enabled = False
                 Exit Sub

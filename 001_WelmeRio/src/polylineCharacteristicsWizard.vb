@@ -15,7 +15,7 @@ Public Class PolylineCharacteristicsWizard
 
         ' Only line layers are offered in the combo.
         filterTyp = New List(Of GeoType)
-        filterTyp.Add(GeoType.onlyLine)
+        filterTyp.Add(GeoType.Polyline)
 
         labMessage.Text = ""
         Dim lSelect As Integer = cmbLin.Items.Add(App.StringTable.Lookup(13307))
@@ -43,7 +43,7 @@ Public Class PolylineCharacteristicsWizard
                 If fItem Is Nothing Then Exit Sub
                 Dim inName = fItem.FullFeatureName
                 ' A GeoPackage is remembered as the file, other formats by their folder.
-                If fItem.FileType = GeoFileType.GPKG Then
+                If fItem.FileType = GeoFileType.GeoPackage Then
                     App.AppGlobals.Settings.inputDialogPath = fItem.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fItem.FullFileName)
@@ -62,11 +62,11 @@ Public Class PolylineCharacteristicsWizard
     End Sub
 
     Private Function FilterLineFeature(fi As Tools.FileItem) As Boolean
-        Dim result As Boolean = fi.GeoItem.GeoType = GeoType.onlyLine
+        Dim result As Boolean = fi.GeoItem.GeoType = GeoType.Polyline
         Return result
     End Function
     Private Function FilterOutput(fi As Tools.FileItem) As Boolean
-        Dim result As Boolean = (fi.GeoItem.FileType = GeoFileType.GPKG Or fi.GeoItem.FileType = GeoFileType.SHPFILE)
+        Dim result As Boolean = (fi.GeoItem.FileType = GeoFileType.GeoPackage Or fi.GeoItem.FileType = GeoFileType.Shapefile)
         Return result
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -85,7 +85,7 @@ Public Class PolylineCharacteristicsWizard
                 .Filter = AddressOf FilterOutput
                 Dim fi = .Save()
                 If fi IsNot Nothing Then
-                    If fi.FileType = GeoFileType.GPKG Then
+                    If fi.FileType = GeoFileType.GeoPackage Then
                         ' A GeoPackage output is addressed as file plus separator plus layer name,
                         ' and the package file itself is remembered so the next dialog reopens
                         ' inside it.

@@ -73,6 +73,24 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' SnapPolylineWizard: the kind of a layer's coordinate system, "GEOGRAPHIC", "PROJECTED" or
+        ''' "LOCAL"; "" when it has none or the layer does not open.
+        ''' </summary>
+        Friend Function GetCoordSysTypeName(ByVal layer As String) As String
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return String.Empty
+            Try
+                Dim srs As OSR.SpatialReference = handle.Layer.GetSpatialRef()
+                If srs Is Nothing Then Return String.Empty
+                If srs.IsGeographic() <> 0 Then Return "GEOGRAPHIC"
+                If srs.IsProjected() <> 0 Then Return "PROJECTED"
+                Return "LOCAL"
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
         ''' The default fuzzy tolerance of a layer: 1/10000 of the longer side of its extent (0 when
         ''' the layer does not open).
         ''' </summary>

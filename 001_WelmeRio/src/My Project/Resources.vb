@@ -44,6 +44,17 @@ Namespace My.Resources
         Friend Const MsgLayerExist As String = "The layer exists and cannot be overwritten: "
         Friend Const MsgCleanUp As String = "Attributes transferred."
         Friend Const MsgNoCleanUp As String = "Attributes were not transferred; the log holds the reason."
+
+        ' ZCharsWizard's numbered (hidden) texts and its run name: each gives its own name.
+        Friend Const str00012 As String = "str00012"
+        Friend Const str00165 As String = "str00165"
+        Friend Const str00182 As String = "str00182"
+        Friend Const str00271 As String = "str00271"
+        Friend Const str00373 As String = "str00373"
+        Friend Const str00374 As String = "str00374"
+        Friend Const str00375 As String = "str00375"
+        Friend Const str00378 As String = "str00378"
+        Friend Const msgChezMill As String = "msgChezMill"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
