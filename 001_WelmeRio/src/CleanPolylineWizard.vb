@@ -18,7 +18,7 @@ Public Class CleanPolylineWizard
         ' The geometry list must be filled before FillLayers, which passes it to LoadLayers to
         ' pick the layers offered.
         Me.geoTypes = New List(Of GeoCore.GeoType)
-        Me.geoTypes.Add(GeoCore.GeoType.LineString)
+        Me.geoTypes.Add(GeoCore.GeoType.Polyline)
         Me.labMessage.Text = ""
         Me.FillLayers()
 
@@ -74,11 +74,11 @@ Public Class CleanPolylineWizard
     ''' Only line string layers are offered as input.
     ''' </summary>
     Private Function ClassFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.LineString
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Function AttributeFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.File
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -170,7 +170,7 @@ Public Class CleanPolylineWizard
         ' A blank or non-numeric tolerance falls back to the layer's default from tm; a numeric
         ' one is converted implicitly.
         If Not IsNumeric(Trim(Me.txtTolerance.Text)) Then
-            en = App.LayerService.tm(oInLay)
+            en = App.LayerService.GetDefaultFuzzyTolerance(oInLay)
         Else
             en = Trim(Me.txtTolerance.Text)
         End If
@@ -238,7 +238,7 @@ Public Class CleanPolylineWizard
         End If
 
         ' The units label follows the input layer only after its path has passed validation.
-        Me.lblUnits.Text = App.LayerService.ti(lay)
+        Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(lay)
 
         Dim oInlay As String = Me.txtResult.Text
         If Trim(oInlay).Length = 0 Then
@@ -365,7 +365,7 @@ Public Class CleanPolylineWizard
         Me.cmbFields.Items.Clear()
         Me.cmbFields.Text = ""
 
-        Dim fields As List(Of String) = App.FieldService.qi(lay, App.StringTable.Lookup(8183), True)
+        Dim fields As List(Of String) = App.FieldService.GetFieldNamesList(lay, App.StringTable.Lookup(8183), True)
         ' No field list leaves the combo empty and the split field blank.
         If fields Is Nothing Then Return
 
@@ -389,7 +389,7 @@ Public Class CleanPolylineWizard
             Return
         End If
 
-        Me.txtTolerance.Text = App.LayerService.tm(lay).ToString
+        Me.txtTolerance.Text = App.LayerService.GetDefaultFuzzyTolerance(lay).ToString
 
     End Sub
 

@@ -19,7 +19,7 @@ Public Class FlipPolylineZWizard
         ' Only polylines are offered. The list must be filled before FillComboBoxFromMapinfo,
         ' which reads it.
         iGeoTypes = New List(Of GeoCore.GeoType)
-        iGeoTypes.Add(GeoCore.GeoType.POLYLINE)
+        iGeoTypes.Add(GeoCore.GeoType.Polyline)
         ' Clears the designer's placeholder "Message" text.
         labMessage.Text = ""
         FillComboBoxFromMapinfo()
@@ -61,7 +61,7 @@ Public Class FlipPolylineZWizard
             tableName = lay.FullFeatureName
             ' For a TAB item the full file name is stored as the next start path; for other types
             ' only its directory is stored.
-            If lay.FileType = GeoCore.GeoFileType.TAB Then
+            If lay.FileType = GeoCore.GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = lay.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(lay.FullFileName)
@@ -78,10 +78,10 @@ Public Class FlipPolylineZWizard
         End Try
     End Sub
     Private Function IsMapinfoPolyline(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.POLYLINE
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
     Private Function IsMapinfoTable(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.TAB Or item.GeoItem.FileType = GeoCore.GeoFileType.TABLE
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.MapInfo Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
     ' Save output TAB file
     Private Sub cmdResult_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdResult.Click
@@ -98,7 +98,7 @@ Public Class FlipPolylineZWizard
             f.Filter = AddressOf IsMapinfoTable
             Dim lay As GeoCore.GeoFileItem = f.Save
             If lay IsNot Nothing Then
-                If lay.FileType = GeoCore.GeoFileType.TAB Then
+                If lay.FileType = GeoCore.GeoFileType.MapInfo Then
                     fullTableName = lay.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = lay.FullFileName
                 Else

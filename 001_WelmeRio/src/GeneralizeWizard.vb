@@ -46,7 +46,7 @@ Public Class GeneralizeWizard
 
             ' A SQLite layer lives inside its file, so the file itself is kept as the next start
             ' path. For other types the folder is kept.
-            If geoIt.FileType = GeoFileType.SQLite Then
+            If geoIt.FileType = GeoFileType.GeoPackage Then
                 AppGlobals.Settings.inputDialogPath = geoIt.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoIt.FullFileName)
@@ -71,7 +71,7 @@ Public Class GeneralizeWizard
     End Function
 
     Private Function PolygonFilter(ByVal It As FileItem) As Boolean
-        Return It.GeoItem.FileType = GeoFileType.SQLite Or It.GeoItem.FileType = GeoFileType.ShapeFile
+        Return It.GeoItem.FileType = GeoFileType.GeoPackage Or It.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -93,7 +93,7 @@ Public Class GeneralizeWizard
 
 
             If geoIt IsNot Nothing Then
-                If geoIt.FileType = GeoFileType.SQLite Then
+                If geoIt.FileType = GeoFileType.GeoPackage Then
                     ' SQLite output is addressed as the file name, a separator and the layer name.
                     ' Other types use the file name alone.
                     newLayer = geoIt.FullFileName & StringTable.Lookup(5310) & geoIt.LayerName
@@ -205,7 +205,7 @@ Public Class GeneralizeWizard
         End If
         ' Units are refreshed only after both layers are set, so lblUnits keeps its old text until
         ' then.
-        lblUnits.Text = LayerService.GetUnits(inLayer)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inLayer)
         Dim tmp As String = Trim(txtTolerance.Text)
         If Not IsNumeric(tmp) Then
             labMessage.Text = "Input positive value for tolerance"

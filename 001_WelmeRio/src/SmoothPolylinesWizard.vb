@@ -43,7 +43,7 @@ Public Class SmoothPolylinesWizard
 
             ' For a Features file the remembered path is the file itself; for other types it is
             ' the folder that holds the file.
-            If z.FileType = GeoCore.GeoFileType.Features Then
+            If z.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = z.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(z.FullFileName)
@@ -63,7 +63,7 @@ Public Class SmoothPolylinesWizard
         Return fi.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
     Private Function FFProc2(fi As GeoCore.Tools.FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoCore.GeoFileType.Features Or fi.GeoItem.FileType = GeoCore.GeoFileType.TAB
+        Return fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or fi.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
     End Function
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
         Try
@@ -84,7 +84,7 @@ Public Class SmoothPolylinesWizard
             Dim r As GeoCore.GeoFileItem = dlg.Save()
 
             If Not r Is Nothing Then
-                If r.FileType = GeoCore.GeoFileType.Features Then
+                If r.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A Features result is addressed as file name, then a separator string from
                     ' the table, then the layer name.
                     resstr = r.FullFileName + App.StringTable.Lookup(5310) + r.LayerName
@@ -239,8 +239,8 @@ Public Class SmoothPolylinesWizard
 
         ' The unit labels are filled before the result-layer check, so units show as soon as a
         ' valid input layer is chosen.
-        lblUnits.Text = App.LayerService.GetUnitsNameDescription(inputLay)
-        lblUnits1.Text = App.LayerService.GetUnitsNameDescription(inputLay)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputLay)
+        lblUnits1.Text = App.LayerService.GetLayerSrefLinearUnits(inputLay)
 
         Dim resLay As String = txtResult.Text
         If Trim(resLay).Length = 0 Then

@@ -25,10 +25,10 @@ Public Class ZMToPlainWizard
         ' These four geometry types must be filled in before initCombox runs, because LoadLayers
         ' reads them. Keep them in step with OnProcessOpenFilterItem.
         listGeoItemType = New List(Of GeoCore.GeoType)()
-        listGeoItemType.Add(GeoCore.GeoType.geoPolygon)
-        listGeoItemType.Add(GeoCore.GeoType.geoMultiPolygon)
-        listGeoItemType.Add(GeoCore.GeoType.geoLine)
-        listGeoItemType.Add(GeoCore.GeoType.geoMultiLine)
+        listGeoItemType.Add(GeoCore.GeoType.Polygon)
+        listGeoItemType.Add(GeoCore.GeoType.Polygon)
+        listGeoItemType.Add(GeoCore.GeoType.Polyline)
+        listGeoItemType.Add(GeoCore.GeoType.Polyline)
 
         ' The designer leaves placeholder text in this label, so it is cleared before the first
         ' check.
@@ -87,7 +87,7 @@ Public Class ZMToPlainWizard
             file = geoFileItem.FullFeatureName
             ' For a directory item, the directory itself is remembered. For a file, its parent
             ' folder is remembered.
-            If geoFileItem.FileType = GeoCore.GeoFileType.Directory Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.Folder Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -105,16 +105,16 @@ Public Class ZMToPlainWizard
     End Sub
 
     Private Function OnProcessOpenFilterItem(fi As GeoCore.Tools.FileItem) As Boolean
-        Return (fi.GeoItem.GeoType = GeoCore.GeoType.geoPolygon _
-               Or fi.GeoItem.GeoType = GeoCore.GeoType.geoMultiPolygon _
-               Or fi.GeoItem.GeoType = GeoCore.GeoType.geoLine _
-               Or fi.GeoItem.GeoType = GeoCore.GeoType.geoMultiLine)
+        Return (fi.GeoItem.GeoType = GeoCore.GeoType.Polygon _
+               Or fi.GeoItem.GeoType = GeoCore.GeoType.Polygon _
+               Or fi.GeoItem.GeoType = GeoCore.GeoType.Polyline _
+               Or fi.GeoItem.GeoType = GeoCore.GeoType.Polyline)
     End Function
 
     Private Function OnProcessSaveFilterItem(fi As GeoCore.Tools.FileItem) As Boolean
         ' The save dialog lists only directories and MIF files.
-        Return (fi.GeoItem.FileType = GeoCore.GeoFileType.Directory _
-               Or fi.GeoItem.FileType = GeoCore.GeoFileType.Mif)
+        Return (fi.GeoItem.FileType = GeoCore.GeoFileType.Folder _
+               Or fi.GeoItem.FileType = GeoCore.GeoFileType.MapInfo)
     End Function
 
     '//////////Выходные данные///////////////////////////////////////////////////
@@ -138,7 +138,7 @@ Public Class ZMToPlainWizard
                 Dim isValid As Boolean
                 Dim formatType As String
                 If geoFileItem IsNot Nothing Then
-                    If geoFileItem.FileType = GeoCore.GeoFileType.Directory Then
+                    If geoFileItem.FileType = GeoCore.GeoFileType.Folder Then
                         strLayFile = geoFileItem.FullFeatureName
                         App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                     Else

@@ -91,6 +91,20 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' FlipPolylineZWizard: True when the layer opens as a MapInfo table (OGR's "MapInfo File"
+        ''' driver reads it).
+        ''' </summary>
+        Friend Function IsMapInfoLayer(ByVal layer As String) As Boolean
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return False
+            Try
+                Return handle.DataSource.GetDriver().GetName() = "MapInfo File"
+            Finally
+                handle.Close()
+            End Try
+        End Function
+
+        ''' <summary>
         ''' The default fuzzy tolerance of a layer: 1/10000 of the longer side of its extent (0 when
         ''' the layer does not open).
         ''' </summary>
