@@ -37,7 +37,7 @@ Public Class Jobs28Tests
         Return {"0 0,10 0", "10 0,10 10", "10 10,0 10", "0 10,0 0"}
     End Function
 
-    Private Shared Function Rows(ByVal rs As List(Of Dictionary(Of String, String)), ByVal ParamArray fields() As String) As String()
+    Friend Shared Function Rows(ByVal rs As List(Of Dictionary(Of String, String)), ByVal ParamArray fields() As String) As String()
         Return rs.Select(Function(r) String.Join(" ", fields.Select(Function(f) If(f = "", r(""), Val(r(f)).ToString(Globalization.CultureInfo.InvariantCulture))))).ToArray()
     End Function
 

@@ -181,12 +181,12 @@ namespace GalneVio.Tests
             Assert.Equal(new[] { 3 }, new SDNLoopCheck(diamond).HasLoops());
         }
 
-        /// <summary>The three orders as the classifiers compute them (value of each edge's lower vertex).</summary>
+        /// <summary>Shreve magnitude (sources above each edge); Strahler and Topological as coded (value of each edge's lower vertex).</summary>
         [Fact]
         public void SDN_StreamOrders()
         {
             var net = Streams();
-            Assert.Equal(new[] { 1, 1, 1, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            Assert.Equal(new[] { 1, 1, 2, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
             Assert.Equal(new[] { 2, 2, 3, 3 }, new SDNStreamClassifyStrahler(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
             Assert.Equal(new[] { 1, 1, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
         }

@@ -309,7 +309,7 @@ Partial Module OdMatrixSelectors
         Return New PointD(g.GetX(0), g.GetY(0))
     End Function
 
-    Private Function RouteNetLine(ByVal points As IEnumerable(Of PointD)) As Geometry
+    Friend Function RouteNetLine(ByVal points As IEnumerable(Of PointD)) As Geometry
         Dim g As New Geometry(wkbGeometryType.wkbLineString)
         For Each p As PointD In points
             g.AddPoint_2D(p.X, p.Y)

@@ -15,13 +15,12 @@ namespace GalneVio.SDNAlgorithms
             int[] classify = new int[Network.Graph.Vertices.Count()];
             TraverseDownStreamAll((a, e, f) =>
             {
-                // Each downstream edge sets the target to source plus one. Later visits overwrite
-                // earlier ones, so the result depends on traversal order rather than summing
-                // tributaries. Sources stay at 0.
-                classify[e.Target] = classify[e.Source] + 1;
+                // The walk from each source passes every edge below it once, so each edge's
+                // upper vertex counts the sources upstream: the edge's magnitude.
+                classify[e.Source] += 1;
             });
 
-            var result = Network.Graph.Edges.Select(a => Network.GetPolylineResult(a, classify[a.Target]));
+            var result = Network.Graph.Edges.Select(a => Network.GetPolylineResult(a, classify[a.Source]));
             return result;
 
         }
