@@ -168,7 +168,7 @@ Partial Module DistanceSelectors
     ''' Extra vertices so that no segment is longer than dTolerance: each segment is cut into equal
     ''' pieces, Z and M interpolated. A tolerance of 0 or less leaves the vertices.
     ''' </summary>
-    Private Function SmoothBZDensify(ByVal pts As List(Of Double()), ByVal dTolerance As Double) As List(Of Double())
+    Friend Function SmoothBZDensify(ByVal pts As List(Of Double()), ByVal dTolerance As Double) As List(Of Double())
         If dTolerance <= 0 OrElse pts.Count < 2 Then Return pts
         Dim res As New List(Of Double()) From {pts(0)}
         For i As Integer = 1 To pts.Count - 1
@@ -187,7 +187,7 @@ Partial Module DistanceSelectors
     ''' Douglas-Peucker: the ends stay, and a vertex stays when it lies further than dTolerance from
     ''' the chord of the run it splits. A tolerance of 0 or less leaves the vertices.
     ''' </summary>
-    Private Function SmoothBZGeneralize(ByVal pts As List(Of Double()), ByVal dTolerance As Double) As List(Of Double())
+    Friend Function SmoothBZGeneralize(ByVal pts As List(Of Double()), ByVal dTolerance As Double) As List(Of Double())
         If dTolerance <= 0 OrElse pts.Count < 3 Then Return pts
         Dim keep(pts.Count - 1) As Boolean
         keep(0) = True
