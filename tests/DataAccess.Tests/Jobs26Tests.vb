@@ -20,13 +20,6 @@ Public Class Jobs26Tests
     End Function
 
     ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Function Written(ByVal h As DatasetHandle, ByVal sName As String) As List(Of Dictionary(Of String, String))
-        Assert.NotNull(h)
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(P(sName))
-    End Function
-
     Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
         Return Geometry.CreateFromWkt(row(""))
     End Function
@@ -39,7 +32,7 @@ Public Class Jobs26Tests
     Public Sub CleanPolygonsResolvesOverlapsBySortFieldAndSnapsWithinFuzzy()
         Dim hIn As DatasetHandle = Layer("c.shp", wkbGeometryType.wkbPolygon, Square(0, 0, 10, 10) & "|PRIO=2",
                                          Square(5, 0, 15, 10) & "|PRIO=1", Square(15.05, 0, 25, 10) & "|PRIO=3")
-        Dim rows = Written(GeoprocessingTools.CleanPolygonsV3(hIn, P("clean.shp"), 0.1, P("over.shp"), "PRIO", "26"), "clean.shp")
+        Dim rows = Written(GeoprocessingTools.CleanPolygonsV3(hIn, P("clean.shp"), 0.1, P("over.shp"), "PRIO", "26"))
         hIn.Dataset.Dispose()
         ' The lowest PRIO keeps the shared area; the third square's near vertices move onto the second's.
         Assert.Equal({"1", "2", "3"}, rows.Select(Function(r) r("PRIO")).ToArray())
@@ -59,7 +52,7 @@ Public Class Jobs26Tests
         Dim hIn As DatasetHandle = Layer("arcs.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 0,10 10)",
                                          "LINESTRING(10 10.05,0 10,0 0)", "LINESTRING(5 -1,5 11)")
         Dim hLabels As DatasetHandle = Layer("labels.shp", wkbGeometryType.wkbPoint, "POINT(2 5)|NAME=west")
-        Dim rows = Written(GeoprocessingTools.ConstructPolygons2(hIn, P("built.shp"), 0.1, hLabels, True, "26"), "built.shp")
+        Dim rows = Written(GeoprocessingTools.ConstructPolygons2(hIn, P("built.shp"), 0.1, hLabels, True, "26"))
         hIn.Dataset.Dispose()
         hLabels.Dataset.Dispose()
         Assert.Equal(2, rows.Count)
@@ -73,23 +66,23 @@ Public Class Jobs26Tests
         Dim hIn As DatasetHandle = Layer("r.gpkg", wkbGeometryType.wkbMultiPolygon,
             "MULTIPOLYGON(((0 0,100 0,100 10,0 10,0 0)),((0 20,100 20,100 30,0 30,0 20)))|ID=7")
         ' Inside: one feature for the polygon, the corner branches pruned.
-        Dim rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("in.gpkg"), 20, 1, "1"), "in.gpkg")
+        Dim rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("in.gpkg"), 20, 1, "1"))
         Dim g As Geometry = Geom(rows.Single())
         Assert.Equal("7", rows(0)("ID"))
         Assert.Equal(2, g.GetGeometryCount())
         Assert.InRange(g.Length(), 170, 190)
         ' Single: one feature per part.
-        rows = Written(PolygonTools.PolygonToCenterlineV3(hIn, P("parts.gpkg"), 20, 1), "parts.gpkg")
+        rows = Written(PolygonTools.PolygonToCenterlineV3(hIn, P("parts.gpkg"), 20, 1))
         Assert.Equal(2, rows.Count)
         Assert.InRange(Geom(rows(1)).Distance(Geometry.CreateFromWkt("POINT(50 25)")), 0, 0.01)
         ' Outside: the line midway between the parts, 10 wide.
-        rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("out.gpkg"), 20, 1, "2"), "out.gpkg")
+        rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("out.gpkg"), 20, 1, "2"))
         g = Geom(rows.Single())
         Assert.InRange(g.Length(), 80, 100)
         Assert.InRange(g.Distance(Geometry.CreateFromWkt("LINESTRING(0 15,100 15)")), 0, 0.01)
         Assert.InRange(g.Buffer(0.01).Intersection(Geometry.CreateFromWkt("LINESTRING(0 15,100 15)")).Length(), 80, 100)
         ' A width range the polygons are not in gives no lines.
-        rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("none.gpkg"), 5, 1, "1"), "none.gpkg")
+        rows = Written(GeoprocessingTools.CreateCenterlines(hIn, P("none.gpkg"), 5, 1, "1"))
         hIn.Dataset.Dispose()
         Assert.Empty(rows)
     End Sub
@@ -99,17 +92,17 @@ Public Class Jobs26Tests
         Dim items = {Square(0, 0, 10, 3), Square(0, 7, 10, 10), Square(0, 3.5, 3, 6.5), Square(7, 3.5, 10, 6.5), Square(12, 0, 15, 10)}
         Dim hIn As DatasetHandle = Layer("a.shp", wkbGeometryType.wkbPolygon, items)
         ' Gaps of 0.5 close, the 2 wide one stays; the 4 x 4 hole (0.0016 ha) is larger than 0.001 ha.
-        Dim rows = Written(GeoprocessingTools.AggregatePolygons(hIn, P("agg.shp"), 1, 0.001), "agg.shp")
+        Dim rows = Written(GeoprocessingTools.AggregatePolygons(hIn, P("agg.shp"), 1, 0.001))
         Assert.Equal(2, rows.Count)
         Dim g As Geometry = rows.Select(AddressOf Geom).OrderBy(Function(x) x.Area()).Last()
         Assert.Equal(2, g.GetGeometryCount())
         Assert.InRange(g.Area(), 83.5, 84.5)
-        rows = Written(GeoprocessingTools.AggregatePolygons(hIn, P("filled.shp"), 1, 0.002), "filled.shp")
+        rows = Written(GeoprocessingTools.AggregatePolygons(hIn, P("filled.shp"), 1, 0.002))
         g = rows.Select(AddressOf Geom).OrderBy(Function(x) x.Area()).Last()
         Assert.Equal(1, g.GetGeometryCount())
         Assert.InRange(g.Area(), 99.5, 100.5)
         ' A distance of 3 bridges the wide gap too.
-        Assert.Single(Written(GeoprocessingTools.AggregatePolygons(hIn, P("wide.shp"), 3, 0), "wide.shp"))
+        Assert.Single(Written(GeoprocessingTools.AggregatePolygons(hIn, P("wide.shp"), 3, 0)))
         hIn.Dataset.Dispose()
     End Sub
 
@@ -122,11 +115,11 @@ Public Class Jobs26Tests
             Next
         Next
         Dim hIn As DatasetHandle = Layer("u.shp", wkbGeometryType.wkbPoint, pts.ToArray())
-        Dim g As Geometry = Geom(Written(GeoprocessingTools.CreateConcaveHull(hIn, P("hull.shp"), 1.5), "hull.shp").Single())
+        Dim g As Geometry = Geom(Written(GeoprocessingTools.CreateConcaveHull(hIn, P("hull.shp"), 1.5)).Single())
         Assert.False(g.Contains(Geometry.CreateFromWkt("POINT(2 3)")))
         Assert.All(pts, Sub(s) Assert.True(g.Intersects(Geometry.CreateFromWkt(s))))
         ' No distance: the longest link of the points (1) is taken, the notch still left out.
-        g = Geom(Written(GeoprocessingTools.CreateConcaveHull(hIn, P("hull0.shp"), 0), "hull0.shp").Single())
+        g = Geom(Written(GeoprocessingTools.CreateConcaveHull(hIn, P("hull0.shp"), 0)).Single())
         hIn.Dataset.Dispose()
         Assert.False(g.Contains(Geometry.CreateFromWkt("POINT(2 3)")))
         ' Points in a line make no hull.
@@ -138,7 +131,7 @@ Public Class Jobs26Tests
     <Fact>
     Public Sub DensifyPolygonsCutsLongSidesAndKeepsAttributes()
         Dim hIn As DatasetHandle = Layer("d.shp", wkbGeometryType.wkbPolygon, Square(0, 0, 10, 10) & "|ID=4")
-        Dim rows = Written(GeoprocessingTools.DensifyPolygons(hIn, P("dens.shp"), 5, False), "dens.shp")
+        Dim rows = Written(GeoprocessingTools.DensifyPolygons(hIn, P("dens.shp"), 5, False))
         hIn.Dataset.Dispose()
         Assert.Equal("POLYGON ((0 0,0 5,0 10,5 10,10 10,10 5,10 0,5 0,0 0))", rows.Single()(""))
         Assert.Equal("4", rows(0)("ID"))
@@ -148,7 +141,7 @@ Public Class Jobs26Tests
     Public Sub GeneralizePolygonsDropsSmallBendsAndCollapsedHoles()
         Dim hIn As DatasetHandle = Layer("g.gpkg", wkbGeometryType.wkbPolygon,
             "POLYGON((0 0,5 0.2,10 0,10 10,0 10,0 0),(4 4,4.5 4,4.5 4.5,4 4))", "POLYGON((20 0,20.5 0,20.5 0.5,20 0))")
-        Dim rows = Written(PolygonTools.DensifyPolygonsV3(hIn, P("gen.gpkg"), 1, True), "gen.gpkg")
+        Dim rows = Written(PolygonTools.DensifyPolygonsV3(hIn, P("gen.gpkg"), 1, True))
         hIn.Dataset.Dispose()
         Assert.Equal("POLYGON ((0 0,10 0,10 10,0 10,0 0))", rows(0)(""))
         ' An outer ring smaller than the tolerance keeps its vertices.
