@@ -32,7 +32,7 @@ Public Class CreateClusterPolygonsCWizard
                 Exit Sub
             End If
             Dim fl = geoFileItem.FullFeatureName
-            If geoFileItem.FileType = GeoCore.GeoFileType.VECTOR Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 ' For vector sources the full file name is remembered, and for other types only
                 ' its folder.
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
@@ -57,7 +57,7 @@ Public Class CreateClusterPolygonsCWizard
     Private Function OutputLayerFilter(fileItem As GeoCore.Tools.FileItem) As Boolean
 
         ' Output may go to a vector file or to a memory layer.
-        Return CBool(fileItem.GeoItem.FileType = GeoCore.GeoFileType.VECTOR Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.MEMORY)
+        Return CBool(fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -80,12 +80,12 @@ Public Class CreateClusterPolygonsCWizard
                 Dim fileExist As Boolean
                 Dim ovFlag As Boolean
 
-                If geoFileItem.FileType = GeoCore.GeoFileType.VECTOR Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
 
 
                     ' Vector output is addressed as container plus layer, e.g. "out.gpkg" and
-                    ' "clusters" give "out.gpkg/clusters".
-                    res = String.Concat(geoFileItem.FullFileName, "/", geoFileItem.LayerName)
+                    ' "clusters" give "out.gpkg\clusters".
+                    res = String.Concat(geoFileItem.FullFileName, App.AppGlobals.LayerSign, geoFileItem.LayerName)
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
                     res = geoFileItem.FullFileName
@@ -220,7 +220,7 @@ Public Class CreateClusterPolygonsCWizard
 
         ' The units label is refreshed only once both layers have passed, so it can still show an
         ' earlier layer's units while the form is incomplete.
-        lblUnits.Text = App.LayerService.GetLayerUnits(inLayer)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inLayer)
 
         Dim toleranceVal As Double
         If Not (IsNumeric(Trim(txtTolerance.Text))) Then

@@ -22,7 +22,7 @@ Public Class CreateClusterPolygonsSWizard
 
     ' Only feature classes are offered at startup. The browse dialog applies the same filter
     ' through filterFiles.
-    _geoList.Add(GeoType.ObjFeatureClass)
+    _geoList.Add(GeoType.Point)
 
     labMessage.Text = ""
 
@@ -77,7 +77,7 @@ Public Class CreateClusterPolygonsSWizard
 
   Private Function filterFiles(item As GeoCore.Tools.FileItem) As Boolean
 
-    Return item.GeoItem.GeoType = GeoType.ObjFeatureClass
+    Return item.GeoItem.GeoType = GeoType.Point
 
   End Function
 
@@ -255,7 +255,7 @@ Public Class CreateClusterPolygonsSWizard
       Exit Sub
     Else
       'Set the measure unit as the cell size unit
-      lblUnits.Text = App.LayerService.GDAL_GlobalLinearUnitDesc_From_inputLayer(inputLayer)
+      lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputLayer)
     End If
 
     Dim tresh As Double

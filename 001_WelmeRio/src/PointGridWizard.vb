@@ -19,10 +19,10 @@ Public Class PointGridWizard
         ' These are the same four geometry types OkLayer accepts. Keep the two in step so
         ' preloaded and browsed layers match.
         lb_geomtypes = New List(Of GeoType)
-        lb_geomtypes.Add(GeoType.gtPoint)
-        lb_geomtypes.Add(GeoType.gtPolygon)
-        lb_geomtypes.Add(GeoType.gtLine)
-        lb_geomtypes.Add(GeoType.gtNone)
+        lb_geomtypes.Add(GeoType.Point)
+        lb_geomtypes.Add(GeoType.Polygon)
+        lb_geomtypes.Add(GeoType.Polyline)
+        lb_geomtypes.Add(GeoType.Unknown)
 
         labMessage.Text = ""
         Dim iret As Integer
@@ -52,7 +52,7 @@ Public Class PointGridWizard
             ' For pgdb the full file name is kept as the next start path. For other types only its
             ' folder is kept.
             Select Case fiLayer.FileType
-                Case GeoFileType.pgdb
+                Case GeoFileType.FileGDB
                     AppGlobals.Settings.inputDialogPath = fiLayer.FullFileName
                 Case Else
                     AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fiLayer.FullFileName)
@@ -71,11 +71,11 @@ Public Class PointGridWizard
     End Sub
 
     Private Function OkLayer(e As FileItem) As Boolean
-        Return (e.GeoItem.GeoType = GeoType.gtPoint) Or (e.GeoItem.GeoType = GeoType.gtPolygon) Or (e.GeoItem.GeoType = GeoType.gtLine) Or (e.GeoItem.GeoType = GeoType.gtNone)
+        Return (e.GeoItem.GeoType = GeoType.Point) Or (e.GeoItem.GeoType = GeoType.Polygon) Or (e.GeoItem.GeoType = GeoType.Polyline) Or (e.GeoItem.GeoType = GeoType.Unknown)
     End Function
 
     Private Function OkLayerSave(e As FileItem) As Boolean
-        Return (e.GeoItem.FileType = GeoFileType.pgdb) Or (e.GeoItem.FileType = GeoFileType.fesh)
+        Return (e.GeoItem.FileType = GeoFileType.FileGDB) Or (e.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -91,7 +91,7 @@ Public Class PointGridWizard
             fiLayer = frm.Save()
             If Not IsNothing(fiLayer) Then
                 Select Case fiLayer.FileType
-                    Case GeoFileType.pgdb
+                    Case GeoFileType.FileGDB
                         ' A pgdb target is addressed as the file name, then the 5310 lookup, then
                         ' the layer name. Other types use the file name alone.
                         sLayFile = fiLayer.FullFileName & StringTable.Lookup(5310) & fiLayer.LayerName
@@ -314,8 +314,8 @@ Public Class PointGridWizard
                 cmdFinish.Enabled = False
                 Return
             End If
-            lblUnits.Text = LayerService.GetLayerUnits(sLayName)
-            lblUnits1.Text = LayerService.GetLayerUnits(sLayName)
+            lblUnits.Text = LayerService.GetLayerSrefLinearUnits(sLayName)
+            lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(sLayName)
         Else
             ' Without a reference layer, the units fall back to the 1586 lookup for an empty or
             ' invalid name. The boxes the current mode uses must then be numeric.
@@ -327,8 +327,8 @@ Public Class PointGridWizard
                     lblUnits.Text = StringTable.Lookup(1586)
                     lblUnits1.Text = StringTable.Lookup(1586)
                 Else
-                    lblUnits.Text = LayerService.GetLayerUnits(sLayName)
-                    lblUnits1.Text = LayerService.GetLayerUnits(sLayName)
+                    lblUnits.Text = LayerService.GetLayerSrefLinearUnits(sLayName)
+                    lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(sLayName)
                 End If
             End If
 
@@ -502,7 +502,7 @@ Public Class PointGridWizard
             If Not PathValidator.IsValidPath(refLayer, StringTable.Lookup(1586)) Then doRef = False
         End If
         If doRef Then
-            Dim lyrextent As ExportFormat = LayerService.GetLayerExtent(refLayer)
+            Dim lyrextent As Extent = LayerService.GetLayerExtent(refLayer)
             If lyrextent Is Nothing Then
                 txtMinX.Text = StringTable.Lookup(7799)
                 txtMinY.Text = StringTable.Lookup(7799)
@@ -510,13 +510,13 @@ Public Class PointGridWizard
                 txtMaxY.Text = StringTable.Lookup(7799)
             Else
                 If opExtents.Checked Then
-                    txtMinX.Text = lyrextent.xmin.ToString
-                    txtMinY.Text = lyrextent.ymin.ToString
-                    txtMaxX.Text = lyrextent.xmax.ToString
-                    txtMaxY.Text = lyrextent.ymax.ToString
+                    txtMinX.Text = lyrextent.MinX.ToString
+                    txtMinY.Text = lyrextent.MinY.ToString
+                    txtMaxX.Text = lyrextent.MaxX.ToString
+                    txtMaxY.Text = lyrextent.MaxY.ToString
                 Else
-                    txtMinX.Text = lyrextent.xmin.ToString
-                    txtMinY.Text = lyrextent.ymin.ToString
+                    txtMinX.Text = lyrextent.MinX.ToString
+                    txtMinY.Text = lyrextent.MinY.ToString
                 End If
             End If
         Else

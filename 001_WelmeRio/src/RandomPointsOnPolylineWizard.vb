@@ -34,7 +34,7 @@ Public Class RandomPointsOnPolylineWizard
             Dim displayName = gfi.FullFeatureName
             ' A SpatiaLite source is remembered as the database file. Other formats are remembered
             ' by their folder.
-            If gfi.FileType = GeoFileType.SpatiaLite Then
+            If gfi.FileType = GeoFileType.GeoPackage Then
                 AppGlobals.Settings.inputDialogPath = gfi.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(gfi.FullFileName)
@@ -58,7 +58,7 @@ Public Class RandomPointsOnPolylineWizard
         Return False
     End Function
     Private Function FilterForOutputLayer(FI As FileItem) As Boolean
-        If FI.GeoItem.FileType = GeoFileType.SpatiaLite Or FI.GeoItem.FileType = GeoFileType.Shape Then
+        If FI.GeoItem.FileType = GeoFileType.GeoPackage Or FI.GeoItem.FileType = GeoFileType.Shapefile Then
             Return True
         End If
         Return False
@@ -82,7 +82,7 @@ Public Class RandomPointsOnPolylineWizard
             Dim GeoFileItem As GeoFileItem = fileDialog.Save
             Dim strResultLayer As String
             If Not GeoFileItem Is Nothing Then
-                If GeoFileItem.FileType = GeoFileType.SpatiaLite Then
+                If GeoFileItem.FileType = GeoFileType.GeoPackage Then
                     ' A SpatiaLite result is addressed as the database file, then a separator,
                     ' then the layer name. The remembered dialog path is the database file itself,
                     ' not its folder.
@@ -225,7 +225,7 @@ Public Class RandomPointsOnPolylineWizard
             cmdFinish.Enabled = False
             Return
         End If
-        lblUnits.Text = LayerService.GetLayerUnits(inputLayerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inputLayerName)
         Dim outputLayerName = txtResult.Text
         If Trim(outputLayerName).Length = 0 Then
             labMessage.Text = StringTable.Lookup(45796)
@@ -266,7 +266,7 @@ Public Class RandomPointsOnPolylineWizard
 
     End Sub
 
-    Private Sub cmbNumPointsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumPointsField.TextChanged
+    Private Sub cmbNumPointsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumPointsField.TextChanged, cmbNumPointsField.SelectedIndexChanged
         UpdateStatus()
     End Sub
 
@@ -311,7 +311,7 @@ Public Class RandomPointsOnPolylineWizard
         cmbNumPointsField.Text = ""
         cmbBoundaryField.Items.Clear()
         cmbBoundaryField.Text = ""
-        Dim listOfFields As List(Of String) = FieldService.GetFieldList(inputLayerName, StringTable.Lookup(8183), False)
+        Dim listOfFields As List(Of String) = FieldService.GetFieldNamesList(inputLayerName, StringTable.Lookup(8183), False)
         If listOfFields Is Nothing Then
             Return
         End If

@@ -21,7 +21,7 @@ Public Class VectorGridWizard
         ' Must be filled before fillLayerPath runs, because that call passes this list to
         ' LoadLayers.
         geoTypes = New List(Of GeoType)
-        geoTypes.Add(GeoType.Line)
+        geoTypes.Add(GeoType.Polyline)
         geoTypes.Add(GeoType.Polygon)
         geoTypes.Add(GeoType.Point)
         geoTypes.Add(GeoType.Raster)
@@ -52,7 +52,7 @@ Public Class VectorGridWizard
             geoFileItem = Fdlg.GeoFileItem
             ' A cancelled dialog returns no item and leaves the form unchanged.
             If geoFileItem Is Nothing Then Exit Sub Else namItem = geoFileItem.FullFeatureName
-            If geoFileItem.FileType = GeoFileType.DataBase Then
+            If geoFileItem.FileType = GeoFileType.FileGDB Then
                 ' A database is remembered as the file itself; other sources are remembered by
                 ' their folder.
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
@@ -77,7 +77,7 @@ Public Class VectorGridWizard
     ''' Raster layers pass too, matching geoTypes.
     ''' </summary>
     Private Function VectorFilter(ByVal par As FileItem) As Boolean
-        Return (par.GeoItem.GeoType = GeoType.Line) _
+        Return (par.GeoItem.GeoType = GeoType.Polyline) _
             Or (par.GeoItem.GeoType = GeoType.Polygon) _
             Or (par.GeoItem.GeoType = GeoType.Point) _
             Or (par.GeoItem.GeoType = GeoType.Raster)
@@ -87,8 +87,8 @@ Public Class VectorGridWizard
     ''' Only database or file items are offered as output targets.
     ''' </summary>
     Private Function DataSetFilter(ByVal par As FileItem) As Boolean
-        Return (par.GeoItem.FileType = GeoFileType.DataBase) _
-            Or (par.GeoItem.FileType = GeoFileType.File)
+        Return (par.GeoItem.FileType = GeoFileType.FileGDB) _
+            Or (par.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -106,10 +106,10 @@ Public Class VectorGridWizard
             geoFileItem = Fdlg.Save()
             Dim OGRfileName As String
             If geoFileItem IsNot Nothing Then
-                If geoFileItem.FileType = GeoFileType.DataBase Then
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
                     ' A database target is addressed as the file path, then LayerIndicator, then
                     ' the layer name.
-                    namItem = geoFileItem.FullFileName & LayerIndicator & geoFileItem.LayerName
+                    namItem = geoFileItem.FullFileName & App.AppGlobals.LayerSign & geoFileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
                     namItem = geoFileItem.FullFileName
@@ -298,8 +298,8 @@ Public Class VectorGridWizard
                     cmdFinish.Enabled = False
                     Exit Sub
                 Else
-                    lblUnits.Text = App.LayerService.layerXY_units(geoLayer)
-                    lblUnits1.Text = App.LayerService.layerXY_units(geoLayer)
+                    lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(geoLayer)
+                    lblUnits1.Text = App.LayerService.GetLayerSrefLinearUnits(geoLayer)
                 End If
             End If
         Else
@@ -311,8 +311,8 @@ Public Class VectorGridWizard
                     lblUnits.Text = "m"
                     lblUnits1.Text = "m"
                 Else
-                    lblUnits.Text = App.LayerService.layerXY_units(geoLayer)
-                    lblUnits1.Text = App.LayerService.layerXY_units(geoLayer)
+                    lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(geoLayer)
+                    lblUnits1.Text = App.LayerService.GetLayerSrefLinearUnits(geoLayer)
                 End If
             End If
             If opExtents.Checked Then
@@ -397,7 +397,7 @@ Public Class VectorGridWizard
         Dim t As TextBox = sender
         Dim c As Char = e.KeyChar
         If opOrigin.Checked Then
-            e.Handled = App.NativeMethods.CapturesOnlyInteger(t, c)
+            e.Handled = App.NativeMethods.FilterIntegerKeyChar(t, c)
         Else
             e.Handled = App.NativeMethods.FilterKeyChar(t, c, True)
         End If
@@ -463,7 +463,7 @@ Public Class VectorGridWizard
             If Not App.PathValidator.IsValidPath((GeoLayer), "m") Then dbexists = False
         End If
         If dbexists Then
-            Dim rec As App.ExportFormat = App.LayerService.layerExtent(GeoLayer)
+            Dim rec As App.Extent = App.LayerService.GetLayerExtent(GeoLayer)
             ' With no extent, all four fields return to 1000, including the Origin-mode counts.
             If rec Is Nothing Then
                 txtMinX.Text = "1000"
@@ -472,13 +472,13 @@ Public Class VectorGridWizard
                 txtMaxY.Text = "1000"
             Else
                 If opExtents.Checked Then
-                    txtMinX.Text = rec._min_x.ToString
-                    txtMinY.Text = rec._min_y.ToString
-                    txtMaxX.Text = rec._max_x.ToString
-                    txtMaxY.Text = rec._max_y.ToString
+                    txtMinX.Text = rec.MinX.ToString
+                    txtMinY.Text = rec.MinY.ToString
+                    txtMaxX.Text = rec.MaxX.ToString
+                    txtMaxY.Text = rec.MaxY.ToString
                 Else
-                    txtMinX.Text = rec._min_x.ToString
-                    txtMinY.Text = rec._min_y.ToString
+                    txtMinX.Text = rec.MinX.ToString
+                    txtMinY.Text = rec.MinY.ToString
                 End If
 
             End If
@@ -497,3 +497,22 @@ Public Class VectorGridWizard
 
 
 End Class
+
+''' <summary>
+''' VectorGridWizard's texts (each gives its own name) and its two grid types, sent as they are to
+''' VectorGridExtent/VectorGridOrigin: the engine makes hexagons for "HEXAGON" and rectangles for
+''' "SQUARE" (its default, as the rectangular point grid is PointGridWizard's).
+''' </summary>
+Friend Module VectorGridStrings
+    Friend Const lanImport As String = "HEXAGON"
+    Friend Const lanNewVGrid As String = "SQUARE"
+    Friend Const lanExecute As String = "lanExecute"
+    Friend Const lanCreateFile As String = "lanCreateFile"
+    Friend Const lanFinishedNoErrors As String = "lanFinishedNoErrors"
+    Friend Const lanErrorsOccurred As String = "lanErrorsOccurred"
+    Friend Const lanNeedLayer As String = "lanNeedLayer"
+    Friend Const lanNeedPositive_0 As String = "lanNeedPositive_0"
+    Friend Const lanNeedMax As String = "lanNeedMax"
+    Friend Const lanNeedMin As String = "lanNeedMin"
+    Friend Const lanLayerNotValid As String = "lanLayerNotValid"
+End Module
