@@ -56,7 +56,7 @@ Public Class CleanPointWizard
             m_layerName = m_file.FullFeatureName
             ' For a file geodatabase the geodatabase itself is remembered as the next start
             ' folder; for other files, their containing directory is.
-            If m_file.FileType = GeoFileType.FileGeodatabase Then
+            If m_file.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = m_file.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(m_file.FullFileName)
@@ -80,7 +80,7 @@ Public Class CleanPointWizard
     ''' Accepts only file geodatabase and shapefile items, whatever their geometry.
     ''' </summary>
     Private Function polygonFilter(ByVal file As FileItem) As Boolean
-        Return file.GeoItem.FileType = GeoCore.GeoFileType.FileGeodatabase _
+        Return file.GeoItem.FileType = GeoCore.GeoFileType.FileGDB _
             Or file.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
@@ -100,7 +100,7 @@ Public Class CleanPointWizard
             dlg.Filter = AddressOf polygonFilter
             m_file = dlg.Save()
             If Not m_file Is Nothing Then
-                If m_file.FileType = GeoFileType.FileGeodatabase Then
+                If m_file.FileType = GeoFileType.FileGDB Then
                     ' Inside a geodatabase the output is the geodatabase path, a separator from
                     ' the string table, and the layer name.
                     m_layerName = m_file.FullFileName & StringTable.Lookup(5310) & m_file.LayerName
@@ -276,7 +276,7 @@ Public Class CleanPointWizard
             dlg.Filter = AddressOf polygonFilter
             m_file = dlg.Save()
             If Not m_file Is Nothing Then
-                If m_file.FileType = GeoFileType.FileGeodatabase Then
+                If m_file.FileType = GeoFileType.FileGDB Then
                     m_layerName = m_file.FullFileName & StringTable.Lookup(5310) & m_file.LayerName
                     AppGlobals.Settings.outputDialogPath = m_file.FullFileName
                 Else

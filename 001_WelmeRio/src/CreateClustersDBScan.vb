@@ -18,7 +18,7 @@ Public Class CreateClustersDBScan
         inputLayers = New List(Of GeoType)
         ' Only polygon vector layers are listed, matching the polygon-only filter applied in the
         ' file dialog.
-        inputLayers.Add(GeoType.VectorPolygon)
+        inputLayers.Add(GeoType.Polygon)
 
         labMessage.Text = ""
         setComboLayers()
@@ -65,11 +65,11 @@ Public Class CreateClustersDBScan
     ''' Accepts only items whose GeoType is VectorPolygon.
     ''' </summary>
     Private Function validRaster(ByVal fileItem As FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoType.VectorPolygon)
+        Return (fileItem.GeoItem.GeoType = GeoType.Polygon)
     End Function
 
     Private Function ValidVector(ByVal fileItem As FileItem) As Boolean
-        Return (fileItem.GeoItem.FileType = GeoFileType.ShapeFile) Or (fileItem.GeoItem.FileType = GeoFileType.Junction)
+        Return (fileItem.GeoItem.FileType = GeoFileType.Shapefile) Or (fileItem.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Clik(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -91,7 +91,7 @@ Public Class CreateClustersDBScan
             outFeature = dlg.Save()
 
             If outFeature IsNot Nothing Then
-                If outFeature.FileType = GeoFileType.ShapeFile Then
+                If outFeature.FileType = GeoFileType.FileGDB Then
                     layerName = outFeature.FullFileName & App.StringTable.Lookup(5310) & outFeature.LayerName
                     App.AppGlobals.Settings.outputDialogPath = outFeature.FullFileName
                 Else
@@ -225,7 +225,7 @@ Public Class CreateClustersDBScan
         End If
 
         ' The units label is refreshed only after both the input and output fields are non-empty.
-        lblUnits.Text = App.LayerService.GetUnits(feature)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(feature)
 
         Dim Tolerance As Double
         If IsNumeric(Trim(txtTolerance.Text)) Then

@@ -50,7 +50,7 @@ Public Class DispersePointsWizard
 
             ' For MDB the database file is remembered as the start path; for other types its
             ' folder is.
-            If geoFileItem.FileType = GeoFileType.dbMDB Then
+            If geoFileItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -77,7 +77,7 @@ Public Class DispersePointsWizard
 
     Private Function filterGeoFileType(geoFileItem As Tools.FileItem) As Boolean
 
-        Return (geoFileItem.GeoItem.FileType = GeoFileType.dbMDB Or geoFileItem.GeoItem.FileType = GeoFileType.dbSHAPEFILE)
+        Return (geoFileItem.GeoItem.FileType = GeoFileType.FileGDB Or geoFileItem.GeoItem.FileType = GeoFileType.Shapefile)
 
     End Function
 
@@ -100,7 +100,7 @@ Public Class DispersePointsWizard
 
                 ' For MDB the layer name is appended to the database path, and the database file
                 ' itself is remembered as the next dialog path.
-                If geoFileItem.FileType = GeoFileType.dbMDB Then
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
                     dbName = geoFileItem.FullFileName & StringTable.Lookup(5310) & geoFileItem.LayerName
                     AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
@@ -254,7 +254,7 @@ Public Class DispersePointsWizard
         End If
 
         'Задание единиц измерения
-        lblUnits.Text = LayerService.GetLayerUnits(layerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layerName)
 
         'Проверка точности размещения
         Dim tolerance_ As Double

@@ -23,10 +23,10 @@ Public Class PointAngleAndPositionWizard
         ' -------- aggiunta del tipo di geolayer selezionabile
         '------------posizione (1 punto)
         inputLayerTypes = New List(Of GeoCore.GeoType)
-        inputLayerTypes.Add(GeoCore.GeoType.Points)
+        inputLayerTypes.Add(GeoCore.GeoType.Point)
         '-------- creazione dell'array
         refLayerTypes = New List(Of GeoCore.GeoType)
-        refLayerTypes.Add(GeoCore.GeoType.References)
+        refLayerTypes.Add(GeoCore.GeoType.Polyline)
 
         ' This clears the "message" placeholder set by the designer.
         labMessage.Text = ""
@@ -83,7 +83,7 @@ Public Class PointAngleAndPositionWizard
                 Return
             End If
             layerName = geoItem.FullFeatureName
-            If geoItem.FileType = GeoCore.GeoFileType.Geodatabase Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -101,12 +101,12 @@ Public Class PointAngleAndPositionWizard
 
     Private Function PointLayerFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' The browse dialog lists only point layers.
-        Return item.GeoItem.GeoType = GeoCore.GeoType.Points
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     Private Function OutputFileFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Only geodatabase and shapefile targets are offered for the output.
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.Geodatabase Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -129,7 +129,7 @@ Public Class PointAngleAndPositionWizard
                 ' For a geodatabase, the feature name becomes the result and the dialog remembers
                 ' the geodatabase file itself. For a shapefile, it remembers the containing
                 ' folder.
-                If geoItem.FileType = GeoCore.GeoFileType.Geodatabase Then
+                If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     resultName = geoItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geoItem.FullFileName
                 Else
@@ -255,9 +255,9 @@ Public Class PointAngleAndPositionWizard
                             ' label shows the input layer's units when its reference system is
                             ' kept, and otherwise the reference layer's units.
                             If chkKeepSourceSref.Checked Then
-                                lblUnits.Text = App.LayerService.GetLayerUnits(inputLayer)
+                                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputLayer)
                             Else
-                                lblUnits.Text = App.LayerService.GetLayerUnits(refLayer)
+                                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(refLayer)
                             End If
                             ' The tolerance must be numeric and strictly positive. For example "0"
                             ' or "-1" keeps Finish disabled, while "0.5" enables it.
@@ -296,7 +296,7 @@ Public Class PointAngleAndPositionWizard
             geoItem = dlg.GeoFileItem
             If geoItem Is Nothing Then Return
             layerName = geoItem.FullFeatureName
-            If geoItem.FileType = GeoCore.GeoFileType.Geodatabase Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -311,7 +311,7 @@ Public Class PointAngleAndPositionWizard
     End Sub
 
     Private Function ReferenceLayerFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.References
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -346,9 +346,9 @@ Public Class PointAngleAndPositionWizard
                 Return
             End If
             If chkKeepSourceSref.Checked Then
-                lblUnits.Text = App.LayerService.GetLayerUnits(inputLayer)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputLayer)
             Else
-                lblUnits.Text = App.LayerService.GetLayerUnits(refLayer)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(refLayer)
             End If
         Catch ex As Exception
         End Try

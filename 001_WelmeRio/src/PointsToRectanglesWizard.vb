@@ -16,7 +16,7 @@ Public Class PointsToRectanglesWizard
         helpBrowser.Navigate(helpFileName)
 
         gpTypes = New List(Of GeoCore.GeoType)
-        gpTypes.Add(GeoCore.GeoType.Polygons)
+        gpTypes.Add(GeoCore.GeoType.Polygon)
         labMessage.Text = ""
 
         getLayers()
@@ -45,7 +45,7 @@ Public Class PointsToRectanglesWizard
             geoName = file.FullFeatureName
             ' For Mif the remembered path is the file itself; for other types it is the file's
             ' folder.
-            If file.FileType = GeoCore.GeoFileType.Mif Then
+            If file.FileType = GeoCore.GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = file.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(file.FullFileName)
@@ -70,12 +70,12 @@ Public Class PointsToRectanglesWizard
 
     Private Function FilterLayers(ByVal file As GeoCore.Tools.FileItem) As Boolean
         ' Only polygon layers can be picked as input, matching the single type in gpTypes.
-        Return file.GeoItem.GeoType = GeoCore.GeoType.Polygons
+        Return file.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Function FilterOutput(ByVal file As GeoCore.Tools.FileItem) As Boolean
         ' The output dialog offers only Mif or Shape files.
-        Return (file.GeoItem.FileType = GeoCore.GeoFileType.Mif) Or (file.GeoItem.FileType = GeoCore.GeoFileType.Shape)
+        Return (file.GeoItem.FileType = GeoCore.GeoFileType.MapInfo) Or (file.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -94,8 +94,8 @@ Public Class PointsToRectanglesWizard
             out = fd.Save()
             Dim tmpFileName As String
             If Not out Is Nothing Then
-                If out.FileType = GeoCore.GeoFileType.Mif Then
-                    ' For Mif output the layer name is appended to the file name, and that
+                If out.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' For geodatabase output the layer name is appended to the file name, and that
                     ' combined name is what gets validated.
                     tmpFileName = out.FullFileName & StringTable.Lookup(5310) & out.LayerName
                     AppGlobals.Settings.outputDialogPath = out.FullFileName
@@ -269,8 +269,8 @@ Public Class PointsToRectanglesWizard
         End If
 
         ' Unit labels are refreshed only once the input layer path is valid.
-        lblUnits.Text = LayerService.SRSUnitToString(inL)
-        lblUnits1.Text = LayerService.SRSUnitToString(inL)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inL)
+        lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(inL)
 
         sp = txtResult.Text
         If Trim(sp).Length = 0 Then
@@ -330,13 +330,13 @@ Public Class PointsToRectanglesWizard
     End Sub
     Private Sub cmbLength_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLength.SelectedIndexChanged
     End Sub
-    Private Sub cmbLength_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLength.TextChanged
+    Private Sub cmbLength_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbLength.TextChanged, cmbLength.SelectedIndexChanged
         checkParam()
     End Sub
     Private Sub cmbAngle_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbAngle.TextChanged
         checkParam()
     End Sub
-    Private Sub cmbWidth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbWidth.TextChanged
+    Private Sub cmbWidth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbWidth.TextChanged, cmbWidth.SelectedIndexChanged
         checkParam()
     End Sub
 
@@ -382,7 +382,7 @@ Public Class PointsToRectanglesWizard
         cmbLength.Text = ""
         cmbAngle.Text = ""
         cmbWidth.Text = ""
-        geoFields = FieldService.FieldList(strLayer, StringTable.Lookup(8183), False)
+        geoFields = FieldService.GetFieldNamesList(strLayer, StringTable.Lookup(8183), False)
         If geoFields Is Nothing Then Exit Sub
         For Each gs In geoFields
             cmbLength.Items.Add(gs)

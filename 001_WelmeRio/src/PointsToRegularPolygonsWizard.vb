@@ -49,7 +49,7 @@ Public Class PointsToRegularPolygonsWizard
             Dim cmbText As String = theFileItem.FullFeatureName
             ' For a file item the full file name becomes the next start path; for other items only
             ' its directory is kept.
-            If theFileItem.FileType = GeoFileType.File Then
+            If theFileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = theFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(theFileItem.FullFileName)
@@ -73,7 +73,7 @@ Public Class PointsToRegularPolygonsWizard
     End Function
 
     Private Function IsFileOrGdb(fi As FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.File Or fi.GeoItem.FileType = GeoFileType.Gdb
+        Return fi.GeoItem.FileType = GeoFileType.FileGDB Or fi.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -95,7 +95,7 @@ Public Class PointsToRegularPolygonsWizard
             Dim fileName As String
             Dim exists, isOk As Boolean
             If theFileItem IsNot Nothing Then
-                If theFileItem.FileType = GeoFileType.File Then
+                If theFileItem.FileType = GeoFileType.FileGDB Then
                     ' For a file output, the layer name is joined to the file path with the
                     ' looked-up separator.
                     fileName = theFileItem.FullFileName + App.StringTable.Lookup(5310) + theFileItem.LayerName
@@ -248,7 +248,7 @@ Public Class PointsToRegularPolygonsWizard
         End If
 
         ' Units are read only after the layer path has passed validation.
-        lblUnits.Text = App.LayerService.SrsLinearUnits(layName)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layName)
         vectorName = txtResult.Text
         If Trim(vectorName).Length = 0 Then
             labMessage.Text = App.StringTable.Lookup(45796)
@@ -306,7 +306,7 @@ Public Class PointsToRegularPolygonsWizard
     Private Sub cmbsize_selected(sender As Object, e As EventArgs) Handles cmbSize.SelectedIndexChanged
     End Sub
 
-    Private Sub cmbsize_textchanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged
+    Private Sub cmbsize_textchanged(sender As Object, e As EventArgs) Handles cmbSize.TextChanged, cmbSize.SelectedIndexChanged
         ControlUpdate()
     End Sub
 
@@ -342,7 +342,7 @@ Public Class PointsToRegularPolygonsWizard
         cmbSize.Text = ""
         cmbAngle.Text = ""
 
-        Dim fields As List(Of String) = App.FieldService.FieldListOfGeoItem(layName, App.StringTable.Lookup(8183), False)
+        Dim fields As List(Of String) = App.FieldService.GetFieldNamesList(layName, App.StringTable.Lookup(8183), False)
         If fields Is Nothing Then
             Exit Sub
         End If
@@ -383,7 +383,7 @@ Public Class PointsToRegularPolygonsWizard
         Dim keyChar As Char = e.KeyChar
         ' Setting Handled to True discards the key; the helper decides which characters are
         ' allowed.
-        e.Handled = App.NativeMethods.IsIntNumberChar(a1, keyChar)
+        e.Handled = App.NativeMethods.FilterIntegerKeyChar(a1, keyChar)
     End Sub
 
     Private Sub txtSides_TextChanged(sender As Object, e As EventArgs) Handles txtSides.TextChanged

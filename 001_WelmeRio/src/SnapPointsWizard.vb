@@ -26,13 +26,13 @@ Public Class SnapPointsWizard
         helpBrowser.Navigate(startPageUrl)
 
         listGeoTypeSource = New List(Of GeoCore.GeoType)()
-        listGeoTypeSource.Add(GeoCore.GeoType.Line)
+        listGeoTypeSource.Add(GeoCore.GeoType.Polyline)
 
         listGeoTypeTarget = New List(Of GeoCore.GeoType)()
         listGeoTypeTarget.Add(GeoCore.GeoType.Point)
         listGeoTypeTarget.Add(GeoCore.GeoType.Polygon)
         listGeoTypeTarget.Add(GeoCore.GeoType.MultiPoint)
-        listGeoTypeTarget.Add(GeoCore.GeoType.Line)
+        listGeoTypeTarget.Add(GeoCore.GeoType.Polyline)
 
         labMessage.Text = ""
 
@@ -94,7 +94,7 @@ Public Class SnapPointsWizard
             Dim fullFeatureName As String = f.FullFeatureName
             ' For a GeoTable the full file name is remembered, so the next dialog opens inside
             ' that table. For other files only the folder is remembered.
-            If f.FileType = GeoCore.GeoFileType.GeoTable Then
+            If f.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = f.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(f.FullFileName)
@@ -113,11 +113,11 @@ Public Class SnapPointsWizard
     End Sub
 
     Private Function FilterLine(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        If item.GeoItem.GeoType = GeoCore.GeoType.Line Then Return True Else Return False
+        If item.GeoItem.GeoType = GeoCore.GeoType.Polyline Then Return True Else Return False
     End Function
 
     Private Function FilterGeoTableOrVector(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        If item.GeoItem.FileType = GeoCore.GeoFileType.GeoTable Or item.GeoItem.FileType = GeoCore.GeoFileType.GeoVector Then Return True Else Return False
+        If item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Then Return True Else Return False
     End Function
 
     ' Выбор выходного слоя
@@ -141,7 +141,7 @@ Public Class SnapPointsWizard
 
                 ' A GeoTable output is addressed by its feature name. Any other output is
                 ' addressed by its file name.
-                If f.FileType = GeoCore.GeoFileType.GeoTable Then
+                If f.FileType = GeoCore.GeoFileType.FileGDB Then
                     fullFeatureName = f.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = f.FullFileName
                 Else
@@ -309,9 +309,9 @@ Public Class SnapPointsWizard
         ' reference layer otherwise. This step runs only after both layers have passed path
         ' validation.
         If chkKeepSourceSref.Checked Then
-            Me.lblUnits.Text = App.LayerService.GetUnitsName(inputFileName)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputFileName)
         Else
-            Me.lblUnits.Text = App.LayerService.GetUnitsName(refLayerFileName)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(refLayerFileName)
         End If
 
         If IsNumeric(Trim(txtTolerance.Text)) Then
@@ -327,7 +327,7 @@ Public Class SnapPointsWizard
             Exit Sub
         End If
 
-        Dim refUnit As String = App.LayerService.GetUnitsCode(refLayerFileName)
+        Dim refUnit As String = App.LayerService.GetLayerSrefLinearUnits(refLayerFileName)
         ' The vertex options are hidden when the reference layer's units code equals either
         ' looked-up string.
         If refUnit = App.StringTable.Lookup(10046) Or refUnit = App.StringTable.Lookup(10025) Then
@@ -355,7 +355,7 @@ Public Class SnapPointsWizard
             End If
 
             Dim fullFeatureName As String = f.FullFeatureName
-            If f.FileType = GeoCore.GeoFileType.GeoTable Then
+            If f.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = f.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(f.FullFileName)
@@ -372,7 +372,7 @@ Public Class SnapPointsWizard
 
 
     Private Function FilterPointsLineOrPoly(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        If item.GeoItem.GeoType = GeoCore.GeoType.Point Or item.GeoItem.GeoType = GeoCore.GeoType.Line Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or item.GeoItem.GeoType = GeoCore.GeoType.MultiPoint Then Return True Else Return False
+        If item.GeoItem.GeoType = GeoCore.GeoType.Point Or item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or item.GeoItem.GeoType = GeoCore.GeoType.Multipoint Then Return True Else Return False
     End Function
 
     Private Sub cmbRef_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -418,9 +418,9 @@ Public Class SnapPointsWizard
             End If
 
             If chkKeepSourceSref.Checked Then
-                Me.lblUnits.Text = App.LayerService.GetUnitsName(inputFileName)
+                Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inputFileName)
             Else
-                Me.lblUnits.Text = App.LayerService.GetUnitsName(refLayerFileName)
+                Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(refLayerFileName)
             End If
 
         Catch ex As Exception

@@ -1,0 +1,155 @@
+''' <summary>
+''' Issue 32: the point tools whose entry points the engine lacked (clean, DBSCAN clusters,
+''' disperse, angle and position, rectangles, regular polygons, snap) in the program: their rows,
+''' their checks, and Finish reaching the new entry points, which answer as an unregistered install.
+''' Data: the point, line and polygon layers of Wizards11Tests.
+''' </summary>
+Public Class Wizards32Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+
+    Private Shared Function Out(ByVal sName As String) As String
+        Return IO.Path.Combine(Dir, sName & "32.shp")
+    End Function
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"CleanPointWizard", "CreateClustersDBScan", "PointAngleAndPositionWizard", "SnapPointsWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Clean Point", "Create Clusters DB Scan", "Point Angle And Position", "Snap Points"}))
+        Assert.Equal({"PointsToRectanglesWizard", "PointsToRegularPolygonsWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Points To Rectangles", "Points To Regular Polygons"}))
+        Assert.Equal({"DispersePointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndSampling, {"Disperse Points"}))
+    End Sub
+
+    <Fact>
+    Public Sub DistancesAndCountsMustBeAboveZero()
+        Using w As New CreateClustersDBScan()
+            w.Show()
+            w.LayerComboBox.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("dbscan")
+            w.txtTolerance.Text = "0"
+            Assert.Equal("48169", w.labMessage.Text)
+            w.txtTolerance.Text = "2"
+            w.txtMinPoints.Text = "0"
+            Assert.Equal("48692", w.labMessage.Text)
+        End Using
+        Using w As New DispersePointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("disperse")
+            w.txtTolerance.Text = "0"
+            Assert.Equal("91993", w.labMessage.Text)
+        End Using
+        Using w As New PointAngleAndPositionWizard()
+            w.Show()
+            w.InputLayerCombo.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("angle")
+            Assert.Equal("51033", w.labMessage.Text)
+            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.txtTolerance.Text = "0"
+            Assert.Equal("47655", w.labMessage.Text)
+        End Using
+        Using w As New SnapPointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("snap")
+            w.cmbRefLay.Text = Wizards11Tests.Roads
+            w.txtTolerance.Text = "0"
+            Assert.Equal("80744", w.labMessage.Text)
+        End Using
+        Using w As New PointsToRegularPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("regular")
+            w.txtSides.Text = "2"
+            Assert.Equal("91488", w.labMessage.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SizesPickedFromAFieldListAreRechecked()
+        ' Mono raises no TextChanged for a pick from a drop-down list.
+        Using w As New PointsToRectanglesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("rect")
+            w.txtLength.Text = "3"
+            w.chkWidth.Checked = True
+            Assert.Equal("Enter the width", w.labMessage.Text)
+            w.cmbWidth.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+            w.chkLength.Checked = True
+            Assert.Equal("Enter the length", w.labMessage.Text)
+            w.cmbLength.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+        Using w As New PointsToRegularPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("regular")
+            w.chkSize.Checked = True
+            Assert.Equal("91569", w.labMessage.Text)
+            w.cmbSize.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FinishReachesEachNewEntryPointWhichRefusesTheUnregisteredInstall()
+        Dim refusals As New List(Of String)
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New CleanPointWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("clean")
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New CreateClustersDBScan()
+            w.Show()
+            w.LayerComboBox.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = Out("dbscan")
+            w.txtTolerance.Text = "2"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New DispersePointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("disperse")
+            w.txtTolerance.Text = "1"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New PointAngleAndPositionWizard()
+            w.Show()
+            w.InputLayerCombo.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("angle")
+            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.txtTolerance.Text = "5"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New PointsToRectanglesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = Out("rect")
+            w.txtWidth.Text = "2"
+            w.txtLength.Text = "3"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New PointsToRegularPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = Out("regular")
+            w.txtSize.Text = "2"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New SnapPointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            w.txtResult.Text = Out("snap")
+            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.txtTolerance.Text = "1"
+            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.Equal(Enumerable.Repeat("45502", 7), refusals)
+        Assert.Equal("", App.ResultStore.ResultPath)
+    End Sub
+
+End Class
