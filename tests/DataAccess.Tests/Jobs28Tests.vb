@@ -22,15 +22,7 @@ Public Class Jobs28Tests
 
     ''' <summary>Links "x y,x y" two-way (">x y,x y" one way), cost = length, as the entry reads a network file.</summary>
     Private Function Net(ByVal ParamArray links() As String) As Network
-        Dim n As New Network()
-        For i As Integer = 0 To links.Length - 1
-            Dim pts() As PointD = links(i).TrimStart(">"c).Split(","c).Select(Function(p) New PointD(Val(p.Split(" "c)(0)), Val(p.Split(" "c)(1)))).ToArray()
-            Dim pl As New Polyline(pts, i)
-            n.AddEdge(n.AddVertex(New NetworkVertex(pts(0))), n.AddVertex(New NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), Not links(i).StartsWith(">"), pl)
-        Next
-        Dim sFile As String = Out(Path.GetRandomFileName() & ".net")
-        NetworkStore.WriteNetwork(n, sFile)
-        Return NetworkStore.ReadNetwork(sFile)
+        Return NetworkOf(_dir, links)
     End Function
 
     Private Shared Function Ring() As String()

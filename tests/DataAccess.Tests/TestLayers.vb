@@ -108,4 +108,20 @@ Public Module TestLayers
         Return rows
     End Function
 
+    ''' <summary>
+    ''' A network of links "x y,x y" (two-way; ">x y,x y" one way), each costing its length, written
+    ''' to a network file in sDir and read back as the entry points read it.
+    ''' </summary>
+    Friend Function NetworkOf(ByVal sDir As String, ByVal ParamArray links() As String) As GalneVio.Network
+        Dim n As New GalneVio.Network()
+        For i As Integer = 0 To links.Length - 1
+            Dim pts() As GalneVio.PointD = links(i).TrimStart(">"c).Split(","c).Select(Function(p) New GalneVio.PointD(Val(p.Split(" "c)(0)), Val(p.Split(" "c)(1)))).ToArray()
+            Dim pl As New GalneVio.Polyline(pts, i)
+            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), Not links(i).StartsWith(">"), pl)
+        Next
+        Dim sFile As String = Path.Combine(sDir, Path.GetRandomFileName() & ".net")
+        GalneVio.NetworkStore.WriteNetwork(n, sFile)
+        Return GalneVio.NetworkStore.ReadNetwork(sFile)
+    End Function
+
 End Module

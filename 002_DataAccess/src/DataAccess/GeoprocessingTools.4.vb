@@ -208,7 +208,7 @@ Partial Module GeoprocessingTools
     ''' The features of the layer that have a geometry, in reading order (kept open in oFeatures),
     ''' and the X, Y of each: the point itself, or the centroid of another geometry.
     ''' </summary>
-    Private Function ReadPointFeatures(ByVal oInDS As DatasetHandle, ByVal oFeatures As List(Of Feature)) As List(Of Double())
+    Friend Function ReadPointFeatures(ByVal oInDS As DatasetHandle, ByVal oFeatures As List(Of Feature)) As List(Of Double())
         Dim oPoints As New List(Of Double())
         oInDS.ActiveLayer.ResetReading()
         Dim f As Feature = oInDS.ActiveLayer.GetNextFeature()
