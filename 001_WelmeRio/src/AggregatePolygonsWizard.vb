@@ -54,7 +54,7 @@ Public Class AggregatePolygonsWizard
             Dim nameFC As String = efi.FullFeatureName
 
             ' Set new path to the file name in dialog settings
-            If efi.FileType = GeoFileType.OgrVector Then
+            If efi.FileType = GeoFileType.FileGDB Then
                 ' OGR vector sources are containers, so the next dialog reopens inside the file.
                 ' Other types reopen in the parent directory.
                 AppGlobals.Settings.inputDialogPath = efi.FullFileName
@@ -90,7 +90,7 @@ Public Class AggregatePolygonsWizard
     ''' </summary>
     Private Function FileNameTypeFilter(efi As FileItem) As Boolean
         ' This is filter for polygon and MapInfo layers
-        Return (efi.GeoItem.FileType = GeoFileType.OgrVector Or efi.GeoItem.FileType = GeoFileType.MapInfoFile)
+        Return (efi.GeoItem.FileType = GeoFileType.FileGDB Or efi.GeoItem.FileType = GeoFileType.MapInfo)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -121,11 +121,11 @@ Public Class AggregatePolygonsWizard
             If Not efi Is Nothing Then
                 ' Спрашиваем (в случае необходимости), можно перезаписать
                 Dim permitOverwrite As Boolean
-                If efi.FileType = GeoFileType.OgrVector Then
+                If efi.FileType = GeoFileType.FileGDB Then
                     ' For an OGR vector container, the output is addressed as file name, field
                     ' symbol and layer name. The dialog then remembers the container file itself
                     ' rather than its folder.
-                    resultName = efi.FullFileName & OgrVectorConstants.FieldSymbol & efi.LayerName
+                    resultName = efi.FullFileName & AppGlobals.LayerSign & efi.LayerName
                     ' Set new path to the file name in dialog settings
                     AppGlobals.Settings.outputDialogPath = efi.FullFileName
                 Else
@@ -229,7 +229,7 @@ Public Class AggregatePolygonsWizard
 
         ' Show units
 
-        lblUnits.Text = LayerService.GetMeasureUnits(inLaydata)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inLaydata)
         ' Both fields are expressed in the input layer's units, so the two labels always match.
         lblUnits1.Text = lblUnits.Text
         ' Output

@@ -27,7 +27,7 @@ Public Class BuildPolygonsWizard
         helpBrowser.Navigate(s)
 
         linesLayerList = New List(Of GeoType)
-        linesLayerList.Add(GeoType.Line)
+        linesLayerList.Add(GeoType.Polyline)
 
         polyLayerList = New List(Of GeoType)
         polyLayerList.Add(GeoType.Polygon)
@@ -58,7 +58,7 @@ Public Class BuildPolygonsWizard
             layFullName = geoItem.FullFeatureName
             ' For a gdb the container itself is remembered as the next start path. For other types
             ' the file's folder is remembered.
-            If geoItem.FileType = GeoFileType.Gdb Then
+            If geoItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoItem.FullFileName)
@@ -80,12 +80,12 @@ Public Class BuildPolygonsWizard
     End Sub
 
     Private Function UserFilter(ByVal info As FileItem) As Boolean
-        Return info.GeoItem.GeoType = GeoType.Line
+        Return info.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     Private Function OutputFileFilter(ByVal info As FileItem) As Boolean
         ' Only gdb and shp targets can be chosen as output.
-        Return (info.GeoItem.FileType = GeoFileType.Gdb) Or (info.GeoItem.FileType = GeoFileType.Shp)
+        Return (info.GeoItem.FileType = GeoFileType.FileGDB) Or (info.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     ''' <summary>
@@ -109,7 +109,7 @@ Public Class BuildPolygonsWizard
             Dim geoItem As GeoFileItem = dialog.Save()
             If Not (geoItem Is Nothing) Then
 
-                If geoItem.FileType = GeoFileType.Gdb Then
+                If geoItem.FileType = GeoFileType.FileGDB Then
                     ' A gdb target is addressed as the gdb file, a separator and the layer name. A
                     ' shp target is the file itself.
                     grfile = geoItem.FullFileName & StringTable.Lookup(5310) & geoItem.LayerName
@@ -182,7 +182,7 @@ Public Class BuildPolygonsWizard
         If IsNumeric(Trim(txtTolerance.Text)) Then
             fuzzyDistance = Trim(txtTolerance.Text)
         Else
-            fuzzyDistance = LayerService.GetFuzzyTolerance(sourceLayerName)
+            fuzzyDistance = LayerService.GetDefaultFuzzyTolerance(sourceLayerName)
         End If
 
         ' A blank value means no reference region. The text is passed untrimmed.
@@ -256,7 +256,7 @@ Public Class BuildPolygonsWizard
             Exit Sub
         End If
 
-        lblUnits.Text = LayerService.GetUnitsName(sourceLayerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(sourceLayerName)
 
         Dim grfile As String = txtResult.Text
         If Trim(grfile).Length = 0 Then
@@ -278,7 +278,7 @@ Public Class BuildPolygonsWizard
                 Exit Sub
             End If
 
-            Dim refGeomType As String = LayerService.GetGeometryType(refLayer)
+            Dim refGeomType As String = LayerService.GetLayerGeoType(refLayer)
             If refGeomType <> StringTable.Lookup(10046) Then
                 labMessage.Text = StringTable.Lookup(92453)
                 cmdFinish.Enabled = False
@@ -343,7 +343,7 @@ Public Class BuildPolygonsWizard
                 Exit Sub
             End If
             layFullName = geoItem.FullFeatureName
-            If geoItem.FileType = GeoFileType.Gdb Then
+            If geoItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoItem.FullFileName)
@@ -386,7 +386,7 @@ Public Class BuildPolygonsWizard
             Exit Sub
         End If
 
-        txtTolerance.Text = LayerService.GetFuzzyTolerance(sourceLayerName).ToString
+        txtTolerance.Text = LayerService.GetDefaultFuzzyTolerance(sourceLayerName).ToString
     End Sub
 
     ''' <summary>

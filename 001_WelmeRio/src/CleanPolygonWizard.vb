@@ -33,7 +33,7 @@ Public Class CleanPolygonWizard
             Dim shortf As String = Selitem.FullFeatureName
             ' A shapefile keeps its full file name as the next start path. Other types keep only
             ' their folder.
-            If Selitem.FileType = GeoCore.GeoFileType.SHP_FILE Then
+            If Selitem.FileType = GeoCore.GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = Selitem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(Selitem.FullFileName)
@@ -62,7 +62,7 @@ Public Class CleanPolygonWizard
     ''' </summary>
     Private Function filter2(ByVal itm As GeoCore.Tools.FileItem) As Boolean
 
-        Return itm.GeoItem.FileType = GeoCore.GeoFileType.SHP_FILE Or itm.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
+        Return itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
 
     End Function
 
@@ -81,8 +81,8 @@ Public Class CleanPolygonWizard
             selDia.Filter = AddressOf filter2
             Dim item As GeoCore.GeoFileItem = selDia.Save
             If Not item Is Nothing Then
-                If item.FileType = GeoCore.GeoFileType.SHP_FILE Then
-                    ' For shapefiles a separator and the layer name follow the file name. Other
+                If item.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' For a geodatabase a separator and the layer name follow the file name. Other
                     ' types use the file name alone.
                     str = item.FullFileName & App.StringTable.Lookup(5310) & item.LayerName
                     App.AppGlobals.Settings.outputDialogPath = item.FullFileName
@@ -134,7 +134,7 @@ Public Class CleanPolygonWizard
         Else
             Dim tolerance As Double
             ' проверить задан ли коэф. подгонки
-            If IsNumeric(Trim(txtTolerance.Text)) Then tolerance = CDbl(Trim(txtTolerance.Text)) Else tolerance = App.LayerService.GetDefaultTolerance(p0)
+            If IsNumeric(Trim(txtTolerance.Text)) Then tolerance = CDbl(Trim(txtTolerance.Text)) Else tolerance = App.LayerService.GetDefaultFuzzyTolerance(p0)
             Dim dupresult As String = txtDupResult.Text
             Dim Fldr As String = cmbFields.Text
 
@@ -200,7 +200,7 @@ Public Class CleanPolygonWizard
                 Exit Sub
             End If
             ' Units are refreshed only after the input path is accepted.
-            lblUnits.Text = App.LayerService.GetUnitsText(labLayName)
+            lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(labLayName)
         End If
 
         Dim outp As String = txtResult.Text
@@ -267,7 +267,7 @@ Public Class CleanPolygonWizard
         If olayname.Length = 0 Then Return
         cmbFields.Items.Clear()
         cmbFields.Text = ""
-        Dim plist = App.FieldService.GetFieldNames(olayname, App.StringTable.Lookup(8183), True)
+        Dim plist = App.FieldService.GetFieldNamesList(olayname, App.StringTable.Lookup(8183), True)
         If plist Is Nothing Then Return
         For Each it In plist
             Dim idx = cmbFields.Items.Add(it)
@@ -282,7 +282,7 @@ Public Class CleanPolygonWizard
         Dim olayname As String = cmbLay.Text
         If Trim(olayname).Length = 0 Then Return
         If Not App.PathValidator.IsValidPath(olayname, App.StringTable.Lookup(1586)) Then Return
-        Dim x0 As Double = App.LayerService.GetDefaultTolerance(olayname)
+        Dim x0 As Double = App.LayerService.GetDefaultFuzzyTolerance(olayname)
         ' ToString uses the current culture, the same one IsNumeric and CDbl read back at Finish.
         txtTolerance.Text = x0.ToString
     End Sub
@@ -308,7 +308,7 @@ Public Class CleanPolygonWizard
             selDia.Filter = AddressOf filter2
             Dim item As GeoCore.GeoFileItem = selDia.Save
             If Not item Is Nothing Then
-                If item.FileType = GeoCore.GeoFileType.SHP_FILE Then
+                If item.FileType = GeoCore.GeoFileType.FileGDB Then
                     str = item.FullFileName & App.StringTable.Lookup(5310) & item.LayerName
                     App.AppGlobals.Settings.outputDialogPath = item.FullFileName
                 Else

@@ -48,7 +48,7 @@ Public Class CreateCenterlinesWizard
 
             ' For a GDB vector the start path is the GDB itself, so the next dialog opens inside
             ' it. For other types it is the file's folder.
-            If file.FileType = GeoCore.GeoFileType.GDB_Vector Then
+            If file.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = file.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(file.FullFileName)
@@ -72,7 +72,7 @@ Public Class CreateCenterlinesWizard
 
     Private Function ReqDataLayerType(ByVal file As FileItem) As Boolean
         ' Output may only be a GDB or shapefile vector layer.
-        Return file.GeoItem.FileType = GeoCore.GeoFileType.GDB_Vector Or file.GeoItem.FileType = GeoCore.GeoFileType.SHP_Vector
+        Return file.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or file.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdOutParamFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -90,7 +90,7 @@ Public Class CreateCenterlinesWizard
             Dim newPath As String
             If Not file Is Nothing Then
 
-                If file.FileType = GeoCore.GeoFileType.GDB_Vector Then
+                If file.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' Inside a GDB the output is addressed as the GDB path plus "\" plus the layer
                     ' name.
                     newPath = file.FullFileName & "\" & file.LayerName
@@ -212,7 +212,7 @@ Public Class CreateCenterlinesWizard
         Dim checklayer As Boolean = PathValidator.IsValidPath(layname, StringTable.Lookup(1586))
         If checklayer Then
             ' Both unit labels follow the input layer's units.
-            Me.lblUnits.Text = LayerService.GetLayerUnits(layname)
+            Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layname)
         Else
             Me.labMessage.Text = StringTable.Lookup(45737)
             Me.cmdFinish.Enabled = False

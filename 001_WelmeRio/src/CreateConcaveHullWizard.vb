@@ -39,7 +39,7 @@ Public Class CreateConcaveHullWizard
         ' browsed layers agree.
         geoList = New List(Of GeoType)
         geoList.Add(GeoType.Polygon)
-        geoList.Add(GeoType.Line)
+        geoList.Add(GeoType.Polyline)
         geoList.Add(GeoType.Point)
         geoList.Add(GeoType.Multipoint)
         labMessage.Text = ""
@@ -87,7 +87,7 @@ Public Class CreateConcaveHullWizard
 
             ' A geodatabase is remembered as the start path itself. For other layer types, the
             ' folder containing the file is remembered.
-            If geoFile.FileType = GeoFileType.Gdb Then
+            If geoFile.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoFile.FullFileName
             Else
                 Dim dirN = IO.Path.GetDirectoryName(geoFile.FullFileName)
@@ -113,7 +113,7 @@ Public Class CreateConcaveHullWizard
     ''' <remarks></remarks>
     Private Function FilterGeoType(item As FileItem) As Boolean
         ' Or on Booleans does not short-circuit, so all four comparisons are evaluated.
-        Return item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Line Or item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.Multipoint
+        Return item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Polyline Or item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.Multipoint
     End Function
     ''' <summary>
     ''' Filter of output layers by file type
@@ -123,7 +123,7 @@ Public Class CreateConcaveHullWizard
     ''' <remarks></remarks>
     Private Function FilterFileType(item As FileItem) As Boolean
         ' Only geodatabase and shapefile targets can be chosen for output.
-        Return item.GeoItem.FileType = GeoFileType.Gdb Or item.GeoItem.FileType = GeoFileType.Shapefile
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     ''' <summary>
     ''' Click on OK 
@@ -132,7 +132,7 @@ Public Class CreateConcaveHullWizard
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim app As New CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim runApp As New CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim pInp As String = cmbLay.Text
         Dim pOut As String = txtResult.Text
         Dim pTolerance As Double = 0
@@ -142,7 +142,7 @@ Public Class CreateConcaveHullWizard
             pTolerance = Trim(txtTolerance.Text)
         End If
         ' 0 means success. Any other code is treated as failure and clears the stored result path.
-        Dim res As Integer = app.CreateConcaveHull(pInp, pOut, pTolerance)
+        Dim res As Integer = runApp.CreateConcaveHull(pInp, pOut, pTolerance)
         If res = 0 Then
             'New output layer
             ResultStore.SaveResultPath(pOut)
@@ -231,7 +231,7 @@ Public Class CreateConcaveHullWizard
 
                 ' A geodatabase output is addressed as database path, backslash, layer name, and
                 ' the database itself becomes the next start folder.
-                If geoFile.FileType = GeoFileType.Gdb Then
+                If geoFile.FileType = GeoFileType.FileGDB Then
                     newLayer = geoFile.FullFileName & "\" & geoFile.LayerName
                     AppGlobals.Settings.outputDialogPath = geoFile.FullFileName
                 Else
@@ -303,7 +303,7 @@ Public Class CreateConcaveHullWizard
             Exit Sub
         End If
         'Refresh the units of the input layer
-        lblUnits1.Text = LayerService.GetLayerUnits(pInLay)
+        lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(pInLay)
 
         Dim pOutLay As String = txtResult.Text
         If Trim(pOutLay).Length = 0 Then

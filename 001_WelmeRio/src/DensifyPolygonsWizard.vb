@@ -62,7 +62,7 @@ Public Class DensifyPolygonsWizard
             Dim schemeALayer As String = gItem.FullFeatureName
 
             'Memorize the path 
-            If gItem.FileType = GeoFileType.EGDB Then
+            If gItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = gItem.FullFileName 'Save directory name
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(gItem.FullFileName) 'Save file Name
@@ -90,7 +90,7 @@ Public Class DensifyPolygonsWizard
     Private Function CheckItemOutlayer(ByVal item As FileItem) As Boolean
 
         ' Results can be written only to an enterprise geodatabase or a shapefile.
-        Return (((item.GeoItem.FileType = GeoFileType.EGDB) Or (item.GeoItem.FileType = GeoFileType.ShapeFile)))
+        Return (((item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.Shapefile)))
 
     End Function
 
@@ -120,7 +120,7 @@ Public Class DensifyPolygonsWizard
             Dim fName As String
             If gItem IsNot Nothing Then
                 'Get Name
-                If gItem.FileType = GeoFileType.EGDB Then
+                If gItem.FileType = GeoFileType.FileGDB Then
                     ' A database output is addressed as database path plus layer name, e.g.
                     ' "C:\work\base" and "parcels" give "C:\work\base\parcels".
                     fName = gItem.FullFileName + "\" + gItem.LayerName
@@ -253,7 +253,7 @@ Public Class DensifyPolygonsWizard
         End If
 
         ' Units are refreshed only once both the input and result layers are set.
-        lblUnits.Text = App.LayerService.CalcUnitToLayerName(inpLayer)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inpLayer)
 
         If IsNumeric(Trim(txtTolerance.Text)) = True Then 'Check valid value 
             Dim tolerance As Double = Convert.ToDouble(Trim(txtTolerance.Text))

@@ -53,7 +53,7 @@ Public Class GeneralizePolygonsWizard
 
             ' For a coverage the full name itself is kept as the next dialog path; for other types
             ' its folder is kept.
-            If inputFileItem.FileType = GeoCore.GeoFileType.ArcInfoCoverage Then
+            If inputFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = inputFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(inputFileItem.FullFileName)
@@ -84,7 +84,7 @@ Public Class GeneralizePolygonsWizard
     Private Function ShapeFilter(item As GeoCore.Tools.FileItem) As Boolean
 
         ' Output may only be a coverage or a shape file.
-        Return ((item.GeoItem.FileType = GeoCore.GeoFileType.ArcInfoCoverage) Or (item.GeoItem.FileType = GeoCore.GeoFileType.Shape))
+        Return ((item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile))
 
     End Function
 
@@ -112,7 +112,7 @@ Public Class GeneralizePolygonsWizard
 
             If outputFileItem IsNot Nothing Then
 
-                If (outputFileItem.FileType = GeoCore.GeoFileType.ArcInfoCoverage) Then
+                If (outputFileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                     ' A coverage output is addressed as file name plus layer name, joined by the
                     ' looked-up separator.
                     layerName = outputFileItem.FullFileName & App.StringTable.Lookup(5310) & outputFileItem.LayerName
@@ -261,7 +261,7 @@ Public Class GeneralizePolygonsWizard
         End If
 
         ' Units are refreshed only once both paths have passed their checks.
-        Me.lblUnits.Text = App.LayerService.GetUnitsStr(strInputLayerName)
+        Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(strInputLayerName)
 
         ' A non-numeric tolerance and a zero or negative one get the same message; only a value
         ' above zero, such as 0.5, enables Finish.

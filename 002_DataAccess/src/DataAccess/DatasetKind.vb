@@ -88,12 +88,13 @@ Friend Module DatasetKind
 End Module
 
 ''' <summary>
-''' Dataset kinds of the polygon-building tools, as GetDatasetType answers them.
+''' Dataset kinds of the polygon-building tools, as GetDatasetType answers them; the labels are
+''' the reference region polygons BuildPolygonsWizard offers.
 ''' </summary>
 Friend NotInheritable Class RtnDatasetType
     Friend Shared ReadOnly Dataset_Type_PolygonSet As String = StringDecoder.Decode(790)
     Friend Shared ReadOnly Dataset_Type_ArcSet As String = StringDecoder.Decode(773)
-    Friend Shared ReadOnly Dataset_Type_PolygonLabel As String = StringDecoder.Decode(324)
+    Friend Shared ReadOnly Dataset_Type_PolygonLabel As String = StringDecoder.Decode(790)
     Friend Shared ReadOnly Dataset_Type_Unknown As String = String.Empty
 End Class
 
