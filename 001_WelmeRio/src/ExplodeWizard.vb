@@ -68,7 +68,7 @@ Public Class ExplodeWizard
 
          ' A File item keeps its full file name as the next dialog path; other items keep only
          ' their folder.
-         If gItem.FileType = GeoFileType.File Then
+         If gItem.FileType = GeoFileType.FileGDB Then
             App.AppGlobals.Settings.inputDialogPath = gItem.FullFileName
          Else
             App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gItem.FullFileName)
@@ -98,7 +98,7 @@ Public Class ExplodeWizard
    End Function
 
    Private Function FilterFile(e As GeoCore.Tools.FileItem) As Boolean
-      Return e.GeoItem.FileType = GeoFileType.File Or e.GeoItem.FileType = GeoFileType.DBase
+      Return e.GeoItem.FileType = GeoFileType.FileGDB Or e.GeoItem.FileType = GeoFileType.Shapefile
    End Function
 
 
@@ -125,7 +125,7 @@ Public Class ExplodeWizard
          If gItemOut IsNot Nothing Then
             ' For a File item the feature name is the layer path; otherwise the file name itself
             ' is used.
-            If gItemOut.FileType = GeoCore.GeoFileType.File Then
+            If gItemOut.FileType = GeoCore.GeoFileType.FileGDB Then
                retPath = gItemOut.FullFeatureName
                App.AppGlobals.Settings.outputDialogPath = gItemOut.FullFileName
             Else

@@ -10,7 +10,7 @@ Public Class MultipointToPointWizard
         Dim file As String = "file:///" & pathHelpFile & "MultipointToPointHelp.html"
         helpBrowser.Navigate(file)
         feaLays = New List(Of GeoType)
-        feaLays.Add(GeoType.eoFeature)
+        feaLays.Add(GeoType.Multipoint)
         labMessage.Text = ""
         fillIntoCmbLay()
     End Sub
@@ -45,7 +45,7 @@ Public Class MultipointToPointWizard
             If IsNothing(geoFile) Then Return
             Dim pathName As String = geoFile.FullFeatureName
             'запоминаем директории при нормальном завершении работы  
-            If geoFile.FileType = GeoFileType.GPKG Then
+            If geoFile.FileType = GeoFileType.GeoPackage Then
                 App.AppGlobals.Settings.inputDialogPath = geoFile.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFile.FullFileName)
@@ -62,11 +62,11 @@ Public Class MultipointToPointWizard
     End Sub
 
     Private Function filterForMultiPart(fi As Tools.FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.eoFeature
+        Return fi.GeoItem.GeoType = GeoType.Multipoint
     End Function
 
     Private Function filterForFile(item As Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.GPKG Or item.GeoItem.FileType = GeoFileType.SHP
+        Return item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -85,7 +85,7 @@ Public Class MultipointToPointWizard
             dlg.Filter = AddressOf filterForFile
             Dim geo As GeoFileItem = dlg.Save()
             If Not IsNothing(geo) Then
-                If geo.FileType = GeoFileType.GPKG Then
+                If geo.FileType = GeoFileType.GeoPackage Then
                     ' A GeoPackage output is addressed as the file path, a separator from the
                     ' string table, then the layer name. The same form is checked at 359.
                     pathName = geo.FullFileName & App.StringTable.Lookup(5310) & geo.LayerName
@@ -188,4 +188,11 @@ Public Class MultipointToPointWizard
         cmdFinish.Enabled = True
     End Sub
 
+End Class
+
+''' <summary>
+''' The XYZ export wizard MultipointToPointWizard names as its caller (NameOf) when it starts the
+''' engine. No such wizard is in the program; only its name is used.
+''' </summary>
+Friend NotInheritable Class ExportToXYZWizard
 End Class

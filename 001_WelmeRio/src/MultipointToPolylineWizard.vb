@@ -14,7 +14,7 @@ Public Class MultipointToPolylineWizard
         helpBrowser.Navigate(helpLink)
 
         listGeoTypes = New List(Of GeoCore.GeoType)
-        listGeoTypes.Add(GeoCore.GeoType.Multipoints)
+        listGeoTypes.Add(GeoCore.GeoType.Multipoint)
 
         labMessage.Text = ""
 
@@ -70,7 +70,7 @@ Public Class MultipointToPolylineWizard
 
             ' For a GDB the full file name itself is remembered as the next start path; for other
             ' types its directory is remembered.
-            If geoItem.FileType = GeoCore.GeoFileType.GDB Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoItem.FullFileName)
@@ -94,13 +94,13 @@ Public Class MultipointToPolylineWizard
     '-----------------------------------------------------
     Private Function fres1_2(f As GeoCore.Tools.FileItem) As Boolean
         ' The input dialog lists only multipoint items.
-        Return f.GeoItem.GeoType = GeoCore.GeoType.Multipoints
+        Return f.GeoItem.GeoType = GeoCore.GeoType.Multipoint
     End Function
 
     '-----------------------------------------------------
     Private Function fres2(f As GeoCore.Tools.FileItem) As Boolean
         ' The output dialog accepts only GDB or DXF targets.
-        Return f.GeoItem.FileType = GeoCore.GeoFileType.GDB Or f.GeoItem.FileType = GeoCore.GeoFileType.DXF
+        Return f.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or f.GeoItem.FileType = GeoCore.GeoFileType.DXF
     End Function
 
     '-----------------------------------------------------
@@ -127,7 +127,7 @@ Public Class MultipointToPolylineWizard
 
             If geoItem IsNot Nothing Then
 
-                If geoItem.FileType = GeoCore.GeoFileType.GDB Then
+                If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A GDB output is the database path and the layer name joined by a separator
                     ' string.
                     result = geoItem.FullFileName & App.StringTable.Lookup(5310) & geoItem.LayerName
@@ -180,10 +180,10 @@ Public Class MultipointToPolylineWizard
         ' the stored result path is cleared.
         If res = 0 Then
             App.ResultStore.SaveResultPath(outputLayer)
-            App.AppContext.MainForms.ResultDialog.labRes.Text = Lang.NameServ.labResOK
+            App.AppContext.MainForms.ResultDialog.labRes.Text = App.Lang.NameServ.labResOK
         Else
             App.ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = Lang.NameServ.labResError
+            App.AppContext.MainForms.ResultDialog.labRes.Text = App.Lang.NameServ.labResError
         End If
 
         ' The result window opens at this form's top-left corner and has the same owner.

@@ -56,7 +56,7 @@ Public Class PointsToPolylinesZMWizard
 
         ' заполним список допустипых для обработки типов слоев    
         Me.m_lstTypes = New List(Of GeoType)
-        m_lstTypes.Add(GeoType.stPoint)
+        m_lstTypes.Add(GeoType.Point)
 
         ' Clears the designer text. The message area stays empty until the first layer or result
         ' change runs checkStatus.
@@ -94,7 +94,7 @@ Public Class PointsToPolylinesZMWizard
             str = item.FullFeatureName
             ' For shapefiles FullFileName itself is kept as the next dialog path. For other types
             ' its parent directory is kept.
-            If (item.FileType = GeoCore.GeoFileType.gtShpFiles) Then
+            If (item.FileType = GeoCore.GeoFileType.Shapefile) Then
                 App.AppGlobals.Settings.inputDialogPath = item.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(item.FullFileName)
@@ -118,14 +118,14 @@ Public Class PointsToPolylinesZMWizard
     ''' Фильтр входных слоев: только точечные
     ''' </summary>
     Private Function onInputFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.stPoint
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     ''' <summary>
     ''' Фильтр выходных слоев
     ''' </summary>
     Private Function onOutputFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.gtShpFiles Or item.GeoItem.FileType = GeoCore.GeoFileType.gtMifFiles
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
     End Function
 
     'Выходной слой
@@ -147,9 +147,9 @@ Public Class PointsToPolylinesZMWizard
             If (Not item Is Nothing) Then
 
 
-                If (item.FileType = GeoCore.GeoFileType.gtShpFiles) Then
-                    ' The shapefile result is the folder plus the layer name. For example,
-                    ' "D:\out" and "roads" give "D:\out\roads".
+                If (item.FileType = GeoCore.GeoFileType.FileGDB) Then
+                    ' A geodatabase result is the container plus the layer name. For example,
+                    ' "D:\out.gdb" and "roads" give "D:\out.gdb\roads".
                     strResult = item.FullFileName & "\" & item.LayerName
                     App.AppGlobals.Settings.outputDialogPath = item.FullFileName
                 Else
@@ -205,11 +205,11 @@ Public Class PointsToPolylinesZMWizard
         Dim mid As Integer
 
         If Me.m_strName = "PointsToPolygons" Then
-            mid = objTool.PointsToPolylines(strInput, strResult, strID, strOrder, strZCoord, strMCoord, strLink)
-        ElseIf Me.m_strName = "PointsToMultipoints" Then
             mid = objTool.PointsToPolygons(strInput, strResult, strID, strOrder, strZCoord, strMCoord, strLink)
-        Else
+        ElseIf Me.m_strName = "PointsToMultipoints" Then
             mid = objTool.PointsToMultipoints(strInput, strResult, strID, strOrder, strZCoord, strMCoord, strLink)
+        Else
+            mid = objTool.PointsToPolylines(strInput, strResult, strID, strOrder, strZCoord, strMCoord, strLink)
         End If
 
         ' A return code of 0 means success. Any other value clears the stored result path.
@@ -361,7 +361,7 @@ Public Class PointsToPolylinesZMWizard
         cmbLink.Text = ""
         cmbZ.Text = ""
         cmbM.Text = ""
-        Dim lfs As List(Of String) = App.FieldService.GetNumericColumns(layname, App.StringTable.Lookup(8196), False)
+        Dim lfs As List(Of String) = App.FieldService.GetFieldNamesList(layname, App.StringTable.Lookup(8196), False)
         If lfs Is Nothing Then Exit Sub
 
         ' The leading empty item makes the link optional. cmbID gets no empty item, so an ID field
@@ -374,7 +374,7 @@ Public Class PointsToPolylinesZMWizard
 
         ' This is a second field query with another StringTable key. It feeds the order, Z and M
         ' lists. If it returns Nothing, those three lists stay empty.
-        lfs = App.FieldService.GetNumericColumns(layname, App.StringTable.Lookup(8183), False)
+        lfs = App.FieldService.GetFieldNamesList(layname, App.StringTable.Lookup(8183), False)
         If lfs Is Nothing Then Exit Sub
         Dim k As Integer = cmbOrder.Items.Add("")
         ' Z and M start with a StringTable entry instead of an empty item, so they always have a

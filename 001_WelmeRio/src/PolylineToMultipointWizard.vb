@@ -14,7 +14,7 @@ Public Class PolylineToMultipointWizard
         ' Only PolylineM layers are listed, the same type FilterMethodPolylineM accepts in the
         ' file dialog.
         lstReqGeoType = New List(Of GeoCore.GeoType)
-        lstReqGeoType.Add(GeoCore.GeoType.PolylineM)
+        lstReqGeoType.Add(GeoCore.GeoType.Polyline)
         labMessage.Text = ""
         InitGw()
     End Sub
@@ -72,13 +72,13 @@ Public Class PolylineToMultipointWizard
 
     End Sub
     Private Function FilterMethodPolylineM(ByVal gi As GeoCore.Tools.FileItem) As Boolean
-        Return gi.GeoItem.GeoType = GeoCore.GeoType.PolylineM
+        Return gi.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
     ''' <summary>
     ''' The output dialog offers only dxf and Mif targets.
     ''' </summary>
     Private Function FilterMethodAny(ByVal gi As GeoCore.Tools.FileItem) As Boolean
-        Return gi.GeoItem.FileType = GeoCore.GeoFileType.dxf Or gi.GeoItem.FileType = GeoCore.GeoFileType.Mif
+        Return gi.GeoItem.FileType = GeoCore.GeoFileType.DXF Or gi.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click

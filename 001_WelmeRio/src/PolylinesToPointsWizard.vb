@@ -15,7 +15,7 @@ Public Class PolylinesToPointsWizard
         Me.lstGeoTypes = New List(Of GeoCore.GeoType)
         ' Only GEO_REGION layers are listed, the same type the input file dialog accepts in
         ' GeoVectorFileItem.
-        Me.lstGeoTypes.Add(GeoCore.GeoType.GEO_REGION)
+        Me.lstGeoTypes.Add(GeoCore.GeoType.Polyline)
         Me.labMessage.Text = ""
 
         Call loadLayers()
@@ -65,7 +65,7 @@ Public Class PolylinesToPointsWizard
             Dim strInput As String = eGeoFileItem.FullFeatureName
             ' For NetCDF the remembered path is the file itself, since its layers live inside it;
             ' for other types it is the containing folder.
-            If eGeoFileItem.FileType = GeoCore.GeoFileType.GEO_FILE_NETCDF Then
+            If eGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = eGeoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(eGeoFileItem.FullFileName)
@@ -84,7 +84,7 @@ Public Class PolylinesToPointsWizard
 
     Private Function GeoVectorFileItem(ByVal pFI As GeoCore.Tools.FileItem) As Boolean
 
-        Return (pFI.GeoItem.GeoType = GeoCore.GeoType.GEO_REGION)
+        Return (pFI.GeoItem.GeoType = GeoCore.GeoType.Polyline)
     End Function
 
     ''' <summary>
@@ -92,7 +92,7 @@ Public Class PolylinesToPointsWizard
     ''' </summary>
     Private Function GeoOutputFileItem(ByVal pFI As GeoCore.Tools.FileItem) As Boolean
 
-        Return ((pFI.GeoItem.FileType = GeoCore.GeoFileType.GEO_FILE_NETCDF) Or (pFI.GeoItem.FileType = GeoCore.GeoFileType.GEO_MIF))
+        Return ((pFI.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (pFI.GeoItem.FileType = GeoCore.GeoFileType.MapInfo))
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -116,9 +116,9 @@ Public Class PolylinesToPointsWizard
             Dim strOutput As String
             If Not eFI Is Nothing Then
 
-                ' NetCDF output is addressed as "file:layer".
-                If eFI.FileType = GeoCore.GeoFileType.GEO_FILE_NETCDF Then
-                    strOutput = eFI.FullFileName & ":" & eFI.LayerName
+                ' A geodatabase output is addressed as "file\layer".
+                If eFI.FileType = GeoCore.GeoFileType.FileGDB Then
+                    strOutput = eFI.FullFileName & App.AppGlobals.LayerSign & eFI.LayerName
                     App.AppGlobals.Settings.outputDialogPath = eFI.FullFileName
                 Else
                     strOutput = eFI.FullFileName

@@ -20,6 +20,12 @@ Namespace Global.App
         Friend Const c3246 As String = "c3246"
         Friend Const c3260 As String = "c3260"
         Friend Const c3261 As String = "c3261"
+
+        ' MultipointToPolylineWizard's result texts (Lang.NameServ.labResOK).
+        Friend NotInheritable Class NameServ
+            Friend Const labResOK As String = "labResOK"
+            Friend Const labResError As String = "labResError"
+        End Class
     End Module
 
     Friend Module Lng

@@ -1,0 +1,85 @@
+''' <summary>
+''' Issue 23: the multipoint, polyline and point conversion wizards and Explode in the program: their
+''' rows, their checks, and Finish reaching the entry point of its mode, which answers as an
+''' unregistered install. Data: the layers of Wizards11Tests.
+''' </summary>
+Public Class Wizards23Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    ' The engine's log (and its settings) in a folder of this run.
+    Private Shared ReadOnly LogFile As String = NewLogDir()
+
+    Private Shared Function NewLogDir() As String
+        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Wizards23Tests", Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(path)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, "settings"))
+        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(path)
+        Return IO.Path.Combine(path, "VelriVan.log")
+    End Function
+
+    ''' <summary>What the engine logs while act runs.</summary>
+    Friend Shared Function Logged(ByVal act As Action) As String
+        Dim before As String = If(IO.File.Exists(LogFile), IO.File.ReadAllText(LogFile), "")
+        act()
+        Return IO.File.ReadAllText(LogFile).Substring(before.Length)
+    End Function
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"ExplodeWizard", "MultipointToPointWizard", "MultipointToPolylineWizard", "PointsToPolylinesZMWizard",
+                      "PointsToPolylinesZMWizard", "PointsToPolylinesZMWizard", "PolylinesToPointsWizard", "PolylineToMultipointWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Explode", "Multipoint To Point", "Multipoint To Polyline",
+                        "Points To Polylines ZM - Points To Polylines", "Points To Polylines ZM - Points To Polygons",
+                        "Points To Polylines ZM - Points To Multipoints", "Polyline To Multipoint", "Polylines To Points"}))
+    End Sub
+
+    <Fact>
+    Public Sub EachPointsModeAsksForAnIdAndFinishReachesTheEntryOfItsMode()
+        For Each mode In {"PointsToPolylines", "PointsToPolygons", "PointsToMultipoints"}
+            Dim log As String = Logged(
+                Sub()
+                    Using w As New PointsToPolylinesZMWizard(mode)
+                        w.Show()
+                        w.cmbLay.Text = Wizards11Tests.Wells
+                        w.txtResult.Text = IO.Path.Combine(Dir, "zm23.shp")
+                        Assert.Equal("Не задан ID точек", w.labMessage.Text)
+                        w.cmbID.SelectedItem = "code"
+                        Assert.True(w.cmdFinish.Enabled)
+                        Assert.Equal("Операция прервана из-за возникших ошибок.", Wizards11Tests.Finish(w.cmdFinish))
+                    End Using
+                End Sub)
+            Assert.Contains(mode & ": ", log)
+            Assert.Equal(1, {"PointsToPolylines: ", "PointsToPolygons: ", "PointsToMultipoints: "}.Count(Function(p) log.Contains(p)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ConvertersAskForAnInputThatOpensAndAnOutput()
+        Dim wizards As Form() = {New ExplodeWizard(), New MultipointToPointWizard(), New MultipointToPolylineWizard(),
+                                 New PolylineToMultipointWizard(), New PolylinesToPointsWizard()}
+        For Each w In wizards
+            w.Show()
+            Dim c = Function(name As String) w.Controls.Find(name, True)(0)
+            c("cmbLay").Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.False(c("cmdFinish").Enabled)
+            Assert.Contains(c("labMessage").Text, {"45737", "Input layer not found: "})
+            c("cmbLay").Text = Wizards11Tests.Roads
+            Assert.Contains(c("labMessage").Text, {"45796", "Invalid output file name:"})
+            c("txtResult").Text = IO.Path.Combine(Dir, "conv23.shp")
+            Assert.True(c("cmdFinish").Enabled)
+            w.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MultipointToPointFinishReachesTheEngineWhichRefusesTheUnregisteredInstall()
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New MultipointToPointWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "points23.shp")
+            Assert.Equal("The MultipointToPoint operation completed with errors.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.False(w.Visible)
+        End Using
+        Assert.Equal("", App.ResultStore.ResultPath)
+    End Sub
+End Class
