@@ -17,7 +17,7 @@ Public Class PointsToPointsZMWizard
         helpBrowser.Navigate(url)
 
         lFilterSupportedTypes = New List(Of GeoType)
-        lFilterSupportedTypes.Add(GeoType.OT_POINT) 'FILTER BY POINTS
+        lFilterSupportedTypes.Add(GeoType.Point) 'FILTER BY POINTS
 
         Me.labMessage.Text = ""
 
@@ -57,7 +57,7 @@ Public Class PointsToPointsZMWizard
             Dim strLayerFullName = GeoFileItem.FullFeatureName
 
             ' - Store parent directory
-            If GeoFileItem.FileType = GeoFileType.FT_INTERLACE_FILE Then
+            If GeoFileItem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = GeoFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(GeoFileItem.FullFileName)
@@ -84,7 +84,7 @@ Public Class PointsToPointsZMWizard
     ''' </summary>
     Private Function IsTab(item As FileItem) As Boolean
 
-        Return item.GeoItem.GeoType = GeoType.OT_POINT
+        Return item.GeoItem.GeoType = GeoType.Point
 
     End Function
 
@@ -93,7 +93,7 @@ Public Class PointsToPointsZMWizard
     ''' </summary>
     Private Function FilterInterAndTab(item As FileItem) As Boolean
 
-        Return item.GeoItem.FileType = GeoFileType.FT_INTERLACE_FILE Or item.GeoItem.FileType = GeoFileType.FT_TAB_FILE
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.MapInfo
 
     End Function
 
@@ -120,7 +120,7 @@ Public Class PointsToPointsZMWizard
             If fi IsNot Nothing Then
                 ' For interlace output the layer name is joined to the file path, and the file
                 ' name is stored as the next start path.
-                If fi.FileType = GeoFileType.FT_INTERLACE_FILE Then
+                If fi.FileType = GeoFileType.FileGDB Then
                     sLay = fi.FullFileName & StringTable.Lookup(5310) & fi.LayerName
                     AppGlobals.Settings.outputDialogPath = fi.FullFileName 'сохраняем имя файла
                 Else
@@ -260,7 +260,7 @@ Public Class PointsToPointsZMWizard
 
         ' The field boxes accept typed text, so each name is checked against the layer itself.
         If Me.cmbZ.Text.Length > 0 Then
-            Dim resf As Boolean = FieldService.FieldExists(sLayer, Me.cmbZ.Text)
+            Dim resf As Boolean = FieldService.CheckFieldExistence(sLayer, Me.cmbZ.Text)
             If resf = False Then
                 Me.labMessage.Text = StringTable.Lookup(57086)
                 Me.cmdFinish.Enabled = False
@@ -269,7 +269,7 @@ Public Class PointsToPointsZMWizard
         End If
 
         If Me.cmbM.Text.Length > 0 Then
-            Dim resf As Boolean = FieldService.FieldExists(sLayer, Me.cmbM.Text)
+            Dim resf As Boolean = FieldService.CheckFieldExistence(sLayer, Me.cmbM.Text)
             If resf = False Then
                 Me.labMessage.Text = StringTable.Lookup(58962)
                 Me.cmdFinish.Enabled = False
@@ -346,7 +346,7 @@ Public Class PointsToPointsZMWizard
         Me.cmbZ.Text = ""
         Me.cmbM.Text = ""
 
-        Dim lf = FieldService.FieldsForLayer(tabl, StringTable.Lookup(8183), False)
+        Dim lf = FieldService.GetFieldNamesList(tabl, StringTable.Lookup(8183), False)
 
         If lf Is Nothing Then
             Return

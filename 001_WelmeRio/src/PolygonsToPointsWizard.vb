@@ -80,7 +80,7 @@ Public Class PolygonsToPointsWizard
         Return fitem.GeoItem.GeoType = GeoType.Polygon
     End Function
     Private Function isLayerGW(fitem As Tools.FileItem) As Boolean
-        Return fitem.GeoItem.FileType = GeoFileType.GeoPackage Or fitem.GeoItem.FileType = GeoFileType.Shape
+        Return fitem.GeoItem.FileType = GeoFileType.GeoPackage Or fitem.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
@@ -144,18 +144,18 @@ Public Class PolygonsToPointsWizard
         Dim fmeth As String
         Dim rejDuplicates As Boolean = chkDuplicates.Checked
         Dim rejNegatives As Boolean = chkPos.Checked
-        ' Method codes are vertices 2, labels 1, centers 3, centers in 4. The fallback 2 matches
-        ' opVertices, the default choice.
+        ' Method codes are vertices "All Vertices", labels 1, centers "Centroids", centers in 4 (the
+        ' engine has no option for 1 and 4). The fallback matches opVertices, the default choice.
         If opVertices.Checked Then
-            fmeth = "2"
+            fmeth = "All Vertices"
         ElseIf opLabels.Checked Then
             fmeth = "1"
         ElseIf opCenters.Checked Then
-            fmeth = "3"
+            fmeth = "Centroids"
         ElseIf opCentersIn.Checked Then
             fmeth = "4"
         Else
-            fmeth = "2"
+            fmeth = "All Vertices"
         End If
         Dim l_RES As Integer = gwr.PolygonsToPoints(inPoly, outPoints, fmeth, rejDuplicates, rejNegatives, useZ, useM)
         ' Only 0 counts as success; any other code clears the stored result path.

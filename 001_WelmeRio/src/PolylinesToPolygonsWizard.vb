@@ -66,7 +66,7 @@ Public Class PolylinesToPolygonsWizard
             layerName = fI.FullFeatureName
 
             'Save the current settings
-            If fI.FileType = GeoFileType.PostGIS Then
+            If fI.FileType = GeoFileType.FileGDB Then
                 ' The PostGIS connection name is stored whole, because it has no folder to take.
                 AppGlobals.Settings.inputDialogPath = fI.FullFileName
             Else
@@ -93,8 +93,8 @@ Public Class PolylinesToPolygonsWizard
 
     Private Function FileFilterOut(ByVal item As FileItem) As Boolean
         ' The output can only be a PostGIS table or a shapefile.
-        Return (item.GeoItem.FileType = GeoFileType.PostGIS Or _
-                                    item.GeoItem.FileType = GeoFileType.Shape)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB Or _
+                                    item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdResult.Click
@@ -119,7 +119,7 @@ Public Class PolylinesToPolygonsWizard
             If Not saveItem Is Nothing Then
                 ' For PostGIS the remembered path is the connection itself. For files it is the
                 ' containing folder.
-                If saveItem.FileType = GeoFileType.PostGIS Then
+                If saveItem.FileType = GeoFileType.FileGDB Then
                     'In formato DB devo prendere il nome della tabella o della view scelta
                     layerName = saveItem.FullFileName + StringTable.Lookup(5310) + saveItem.LayerName
                     AppGlobals.Settings.outputDialogPath = saveItem.FullFileName
@@ -171,7 +171,7 @@ Public Class PolylinesToPolygonsWizard
 
         ' A return value of 0 means success; any other value is treated as failure. The tolerance
         ' is passed even when forcing is off.
-        Dim runResult As Integer = cyvovoRunner.PolylinesToPolygons(lineFC, polygonFc, forceClose, True, tolerance)
+        Dim runResult As Integer = cyvovoRunner.PolylinesToPolygons(lineFC, polygonFc, True, forceClose, tolerance)
 
         If runResult = 0 Then
             'ok, success!

@@ -19,7 +19,7 @@ Public Class ShapesToShapesZWizard
         fld_GeoTypes.Add(GeoCore.GeoType.Point)
         fld_GeoTypes.Add(GeoCore.GeoType.Polyline)
         fld_GeoTypes.Add(GeoCore.GeoType.Polygon)
-        fld_GeoTypes.Add(GeoCore.GeoType.Mpoint)
+        fld_GeoTypes.Add(GeoCore.GeoType.Multipoint)
 
         labMessage.Text = ""
 
@@ -40,7 +40,7 @@ Public Class ShapesToShapesZWizard
             Dim LayerName As String = gfi.FullFeatureName
             ' For a file geodatabase feature class the remembered path is the full file name
             ' itself; for other types it is the containing directory.
-            If gfi.FileType = GeoCore.GeoFileType.FileGeodatabaseFeatureClass Then
+            If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = gfi.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gfi.FullFileName)
@@ -69,11 +69,11 @@ Public Class ShapesToShapesZWizard
         GeomForInputLayer = (fi.GeoItem.GeoType = GeoCore.GeoType.Point) Or
                           (fi.GeoItem.GeoType = GeoCore.GeoType.Polyline) Or
                           (fi.GeoItem.GeoType = GeoCore.GeoType.Polygon) Or
-                          (fi.GeoItem.GeoType = GeoCore.GeoType.Mpoint)
+                          (fi.GeoItem.GeoType = GeoCore.GeoType.Multipoint)
 
     End Function
     Private Function FileForResult(fi As GeoCore.Tools.FileItem) As Boolean
-        FileForResult = (fi.GeoItem.FileType = GeoCore.GeoFileType.FileGeodatabaseFeatureClass) Or
+        FileForResult = (fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or
                         (fi.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
@@ -100,7 +100,7 @@ Public Class ShapesToShapesZWizard
 
             If gfi IsNot Nothing Then
 
-                If gfi.FileType = GeoCore.GeoFileType.FileGeodatabaseFeatureClass Then
+                If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A geodatabase layer path is the geodatabase path plus the layer name, e.g.
                     ' "x.gdb" + "\" + "roads" gives "x.gdb\roads".
                     outlay = gfi.FullFileName + "\" + gfi.LayerName
@@ -228,7 +228,7 @@ Public Class ShapesToShapesZWizard
         End If
         If cmbZ.Text.Length > 0 Then
             ' The field type is read from the input layer, not the result layer.
-            Dim resultAttributeTypeCorrect = FieldService.IsFloatField(lay, cmbZ.Text)
+            Dim resultAttributeTypeCorrect = FieldService.GetFieldTypeName(lay, cmbZ.Text, 0, 0) = "Real"
             If resultAttributeTypeCorrect = False Then
                 labMessage.Text = "Field must be have floating type."
                 cmdFinish.Enabled = False
@@ -290,7 +290,7 @@ Public Class ShapesToShapesZWizard
         ' cmbZ_TextChanged, so Finish is disabled until a new field is chosen.
         cmbZ.Text = ""
 
-        Dim resultAttributes As List(Of String) = FieldService.GetFieldNames(lay, StringTable.Lookup(8183), False)
+        Dim resultAttributes As List(Of String) = FieldService.GetFieldNamesList(lay, StringTable.Lookup(8183), False)
 
         If resultAttributes Is Nothing Then Exit Sub
 
