@@ -15,7 +15,7 @@ Public Class CleanGapsWizard
         helpBrowser.Navigate(URL)
         litem_list = New List(Of GeoCore.GeoType)
         ' Only multipolygon layers are listed, matching TypeFileFilter.
-        litem_list.Add(GeoCore.GeoType.EtMultiPolygon)
+        litem_list.Add(GeoCore.GeoType.Polygon)
         labMessage.Text = ""
         FillLayerList()
     End Sub
@@ -36,7 +36,7 @@ Public Class CleanGapsWizard
             item_name = file_item.FullFeatureName
             ' A geodatabase keeps its own full name as the next start path; other types keep their
             ' containing folder.
-            If file_item.FileType = GeoCore.GeoFileType.EtESRIGDB Then
+            If file_item.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = file_item.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(file_item.FullFileName)  'имя папки
@@ -53,11 +53,11 @@ Public Class CleanGapsWizard
     End Sub
 
     Private Function TypeFileFilter(ByVal item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.EtMultiPolygon
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Function TypeFileFilterWrite(ByVal item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.EtESRIGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.EtESRIShape
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -80,7 +80,7 @@ Public Class CleanGapsWizard
             Dim par As GeoCore.GeoFileItem = etFD.Save
 
             If par IsNot Nothing Then
-                If par.FileType = GeoCore.GeoFileType.EtESRIGDB Then
+                If par.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A geodatabase output is container plus layer, e.g. "x.gdb" and "roads" give
                     ' "x.gdb\roads".
                     item_name = par.FullFileName + "\" + par.LayerName
@@ -198,7 +198,7 @@ Public Class CleanGapsWizard
         Else
 
             ' The units label follows the input layer on every check that finds it valid.
-            lblUnits.Text = App.LayerService.GetLayerUnits(layname)
+            lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layname)
         End If
 
         Dim text As String = txtResult.Text

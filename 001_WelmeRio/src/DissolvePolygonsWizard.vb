@@ -60,7 +60,7 @@ Public Class DissolvePolygonsWizard
 
             ' A GeoPackage holds its layers inside the file, so the file itself becomes the next
             ' start path; for other formats the folder does.
-            If GeoFile.FileType = GeoFileType.GPKG Then
+            If GeoFile.FileType = GeoFileType.GeoPackage Then
                 AppGlobals.Settings.inputDialogPath = GeoFile.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(GeoFile.FullFileName)
@@ -87,7 +87,7 @@ Public Class DissolvePolygonsWizard
 
     Private Function is2D(item As FileItem) As Boolean
         Dim result As Boolean
-        result = ((item.GeoItem.FileType = GeoFileType.GPKG) Or (item.GeoItem.FileType = GeoFileType.Shape))
+        result = ((item.GeoItem.FileType = GeoFileType.GeoPackage) Or (item.GeoItem.FileType = GeoFileType.Shapefile))
         Return result
     End Function
 
@@ -113,10 +113,10 @@ Public Class DissolvePolygonsWizard
             Dim gf As GeoFileItem = dlg.Save()
 
             If (Not gf Is Nothing) Then
-                If gf.FileType = GeoFileType.GPKG Then
+                If gf.FileType = GeoFileType.GeoPackage Then
                     ' GeoPackage output is addressed as file plus layer, e.g.
-                    ' "D:\out.gpkg|layername=parts".
-                    finalName = gf.FullFileName + "|layername=" + gf.LayerName
+                    ' "D:\out.gpkg\parts".
+                    finalName = gf.FullFileName + AppGlobals.LayerSign + gf.LayerName
                     AppGlobals.Settings.outputDialogPath = gf.FullFileName
                 Else
                     finalName = gf.FullFileName
@@ -284,7 +284,7 @@ exitDissolve:
                     Dim rect As Rectangle = Me.pFlexGrid.GetCellDisplayRectangle(pCol, pRow, True)
                     Dim fieldName As String = Me.pFlexGrid.Rows(pRow).Cells(0).Value.ToString
 
-                    Dim fieldType = FieldService.getFieldType(cmbLay.Text, fieldName, 0, 0)
+                    Dim fieldType = FieldService.GetFieldTypeName(cmbLay.Text, fieldName, 0, 0)
 
                     Dim lengLeft As Integer = Me.pFlexGrid.Left + rect.Left
                     Dim topRight As Integer = Me.pFlexGrid.Top + rect.Top
@@ -460,7 +460,7 @@ exitDissolve:
         If geoName.Length = 0 Then Return
 
         ' If no field list comes back, the combo and grid keep their previous contents.
-        Dim geoFields As List(Of String) = FieldService.getFieldNames(geoName, StringTable.Lookup(8196), False)
+        Dim geoFields As List(Of String) = FieldService.GetFieldNamesList(geoName, StringTable.Lookup(8196), False)
         If geoFields Is Nothing Then Return
 
         cmbDisFields.Items.Clear()
@@ -482,7 +482,7 @@ exitDissolve:
                 releName = Me.cmbDisFields.Items(releRow).ToString()
                 .Rows(releRow).Cells(0).Value = releName
                 ' Set default dissolve type. Text or numeric.
-                releStat = FieldService.getFieldType(cmbLay.Text, releName, 0, 0)
+                releStat = FieldService.GetFieldTypeName(cmbLay.Text, releName, 0, 0)
 
                 ' Defaults match the first entry of each list in pFlexGrid_CellClick; unknown
                 ' types get the numeric default.

@@ -59,7 +59,7 @@ Public Class EliminatePolygonsWizard
 
             ' SQLite layers live inside the database file, so the file itself is remembered. For
             ' other types, the folder is remembered.
-            If geoItem.FileType = GeoFileType.Sqlite Then
+            If geoItem.FileType = GeoFileType.GeoPackage Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
 
@@ -89,7 +89,7 @@ Public Class EliminatePolygonsWizard
     End Function
     Private Function IsVectorFile(ByVal item As FileItem) As Boolean
         ' Only SQLite and shapefile outputs are offered.
-        Dim R = item.GeoItem.FileType = GeoFileType.Sqlite Or item.GeoItem.FileType = GeoFileType.Shape
+        Dim R = item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
         Return R
     End Function
 
@@ -114,10 +114,10 @@ Public Class EliminatePolygonsWizard
             geoItem = fileDialog.Save()
 
             If Not geoItem Is Nothing Then
-                If geoItem.FileType = GeoFileType.Sqlite Then
+                If geoItem.FileType = GeoFileType.GeoPackage Then
                     ' For SQLite, the layer path is the database file, then ModBa.gDotDelimiter,
                     ' then the layer name.
-                    layerName = geoItem.FullFileName & ModBa.gDotDelimiter & geoItem.LayerName
+                    layerName = geoItem.FullFileName & AppGlobals.LayerSign & geoItem.LayerName
                     AppGlobals.Settings.outputDialogPath = geoItem.FullFileName
                 Else
                     layerName = geoItem.FullFileName
@@ -310,7 +310,7 @@ Public Class EliminatePolygonsWizard
         ' labSQLStart holds the fixed start of the count query for the current layer.
         ' Button1_Click appends the AND token and the expression, so this must run whenever the
         ' input layer changes.
-        sql = NameOf(My.Resources.ResourceCYVOVO.Str_SelectOuter) & LayerService.GetLayerSelection(s) & NameOf(My.Resources.ResourceCYVOVO.Str_SelectMid)
+        sql = NameOf(My.Resources.ResourceCYVOVO.Str_SelectOuter) & LayerService.GetLayerName(s) & NameOf(My.Resources.ResourceCYVOVO.Str_SelectMid)
         Me.labSQLStart.Text = sql
 
 
@@ -411,7 +411,7 @@ Public Class EliminatePolygonsWizard
         Me.cmbFields.Text = ""
 
         Dim fieldList As List(Of String)
-        fieldList = FieldService.GetFieldListString(s, ModStringsFod.FieldListFilter, True)
+        fieldList = FieldService.GetFieldNamesList(s, ModStringsFod.FieldListFilter, True)
 
         If fieldList Is Nothing Then
             Exit Sub
@@ -467,8 +467,8 @@ Public Class EliminatePolygonsWizard
                 If b Then
                     ' cmdRatio_Click reads min and max back by splitting these labels at ": ", so
                     ' the label text must contain ": " just before the number.
-                    Me.labMin.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Min) & FormatNumber(min, 8)
-                    Me.labMax.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Max) & FormatNumber(max, 8)
+                    Me.labMin.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Min & FormatNumber(min, 8)
+                    Me.labMax.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Max & FormatNumber(max, 8)
                     Me.labMean.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Mean) & FormatNumber(mean, 8)
 
                 End If
@@ -494,8 +494,8 @@ Public Class EliminatePolygonsWizard
                 Dim mean As Double = 0
                 Dim b As Boolean = LayerService.GetMinMaxMeanLinearThickness(Me.cmbLay.Text, GeoConst.EliminateByCircularity, min, max, mean)
                 If b Then
-                    Me.labMin.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Min) & FormatNumber(min, 8)
-                    Me.labMax.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Max) & FormatNumber(max, 8)
+                    Me.labMin.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Min & FormatNumber(min, 8)
+                    Me.labMax.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Max & FormatNumber(max, 8)
                     Me.labMean.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Mean) & FormatNumber(mean, 8)
 
                 End If
@@ -519,7 +519,7 @@ Public Class EliminatePolygonsWizard
         sxf.Left = Me.Left
         sxf.Top = Me.Top
 
-        Dim expr As String = sxf.GetFilter()
+        Dim expr As String = sxf.GetExpressionSql()
         ' An empty filter from the builder keeps the existing expression.
         If Trim(expr).Length > 0 Then
             Me.txtExpression.Text = expr
@@ -536,7 +536,7 @@ Public Class EliminatePolygonsWizard
 
             End If
 
-            Dim layerSelection As PathValidator = PathValidator.GetLayerSelection(Me.cmbLay.Text)
+            Dim layerSelection As PathValidator = PathValidator.OpenOGRVectPath(Me.cmbLay.Text)
             If layerSelection Is Nothing Then
                 Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
                 Return
@@ -548,13 +548,13 @@ Public Class EliminatePolygonsWizard
 
             Try
                 Dim lsStruct As New PathValidator()
-                Dim layerDefn As OSGeo.OGR.FeatureDefn = layerSelection.lLayer.GetLayerDefn()
-                lsStruct.lLayer = layerSelection.lDataSource.ExecuteSQL(mysql, Nothing, "")
+                Dim layerDefn As OSGeo.OGR.FeatureDefn = layerSelection.Layer.GetLayerDefn()
+                lsStruct.Layer = layerSelection.DataSource.ExecuteSQL(mysql, Nothing, "")
                 If Not lsStruct Is Nothing Then
                     Dim i As Long
                     ' The force flag of 1 makes OGR compute the count even when it is costly,
                     ' instead of returning -1.
-                    i = lsStruct.lLayer.GetFeatureCount(1)
+                    i = lsStruct.Layer.GetFeatureCount(1)
                     If i = 0 Then
                         Me.labSelected.Text = i.ToString
                         Return
@@ -568,6 +568,8 @@ Public Class EliminatePolygonsWizard
             Catch ex As Exception
                 Dim myStringReturn As MsgBoxResult = MsgBox(ex.Message)
 
+            Finally
+                layerSelection.Close()
             End Try
 
         End Using
@@ -650,3 +652,34 @@ Public Class EliminatePolygonsWizard
         EnableCmdFinish()
     End Sub
 End Class
+
+''' <summary>
+''' The selection and elimination methods the wizard hands EliminateX, as the engine names them:
+''' feature number (attribute query) selects by attributes; linear thickness and circularity take
+''' the engine's two smallest-fraction selections (area, perimeter); the largest area and longest
+''' shared border neighbours are the engine's LargestArea and LargestCommonBorder. Merging by an
+''' attribute sends the field as the join field, which the engine takes with LargestCommonBorder
+''' (it refuses that method without one): neighbours with the same value first, then the longest
+''' shared border.
+''' </summary>
+Friend Module GeoConst
+    Friend Const EliminateByAttribute As String = "SelectByAttributes"
+    Friend Const EliminateByThickness As String = "AreaSmallestPercent"
+    Friend Const EliminateByCircularity As String = "PerimeterSmallestPercent"
+    Friend Const EliminateByArea As String = "LargestArea"
+    Friend Const EliminateByLongestBorder As String = "LargestCommonBorder"
+    Friend Const EliminateByField As String = "LargestCommonBorder"
+End Module
+
+''' <summary>
+''' The layer kinds the path checks name: the same argument the other wizards give IsValidPath
+''' (it does not change the check).
+''' </summary>
+Friend Module ModDataFod
+    Friend ReadOnly gAcceptedVectorExtensions As String = App.StringTable.Lookup(1586)
+End Module
+
+''' <summary>The field list filter: any filter but an OGR type name lists every field.</summary>
+Friend Module ModStringsFod
+    Friend Const FieldListFilter As String = "FieldListFilter"
+End Module

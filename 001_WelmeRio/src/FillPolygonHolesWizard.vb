@@ -40,7 +40,7 @@ Public Class FillPolygonHolesWizard
             Dim fullFeatureName As String = items.FullFeatureName
             ' Shape items store their full file name as the next dialog path. Other file types
             ' store only the directory.
-            If items.FileType = GeoCore.GeoFileType.Shape Then
+            If items.FileType = GeoCore.GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = items.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(items.FullFileName)
@@ -65,7 +65,7 @@ Public Class FillPolygonHolesWizard
     End Function
 
     Private Function filterOutp(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shape Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.FeatureClass)
+        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -84,8 +84,8 @@ Public Class FillPolygonHolesWizard
 
             Dim items As GeoCore.GeoFileItem = valbeLix.Save()
             If items IsNot Nothing Then
-                If items.FileType = GeoCore.GeoFileType.Shape Then
-                    ' Shape output is addressed as the file name, a looked-up separator and the
+                If items.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' Geodatabase output is addressed as the file name, a looked-up separator and the
                     ' layer name.
                     outLayer = items.FullFileName & App.StringTable.Lookup(5310) & items.LayerName
                     App.AppGlobals.Settings.outputDialogPath = items.FullFileName
@@ -186,7 +186,7 @@ Public Class FillPolygonHolesWizard
             cmdFinish.Enabled = False
             Return
         End If
-        lblUnits.Text = App.LayerService.GetLinearUnit(layName)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layName)
 
         Dim outLayer As String = txtResult.Text
         If Trim(outLayer).Length = 0 Then

@@ -45,7 +45,7 @@ Public Class GetAdjacentPolygonsWizard
 
             ' For a shapefile the full file name is remembered as the dialog path. For other types
             ' only the containing directory is kept.
-            If c.FileType = GeoFileType.Shape Then
+            If c.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = c.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(c.FullFileName)
@@ -80,8 +80,8 @@ Public Class GetAdjacentPolygonsWizard
     '************************************************************************* 
     Private Function lfCopyFilter(ByVal fItem As FileItem) As Boolean
         ' The save dialog offers only shapefile and MIF outputs.
-        If (fItem.GeoItem.FileType = GeoFileType.Shape) Or
-           (fItem.GeoItem.FileType = GeoFileType.MIF) Then
+        If (fItem.GeoItem.FileType = GeoFileType.Shapefile) Or
+           (fItem.GeoItem.FileType = GeoFileType.MapInfo) Then
 
             Return True
         Else
@@ -113,8 +113,8 @@ Public Class GetAdjacentPolygonsWizard
             Result = fd.Save()
             If Not Result Is Nothing Then
 
-                If Result.FileType = GeoFileType.Shape Then
-                    ' For a shapefile the layer name is appended to the file path, with a
+                If Result.FileType = GeoFileType.FileGDB Then
+                    ' For a geodatabase the layer name is appended to the file path, with a
                     ' separator from the string table.
                     fInpName = Result.FullFileName + StringTable.Lookup(5310) + Result.LayerName
                     AppGlobals.Settings.outputDialogPath = Result.FullFileName
@@ -331,7 +331,7 @@ Public Class GetAdjacentPolygonsWizard
         cmbFields.Text = String.Empty
 
         Dim n As List(Of String)
-        n = FieldService.GetLayerFields(layName, StringTable.Lookup(8196), True)
+        n = FieldService.GetFieldNamesList(layName, StringTable.Lookup(8196), True)
         ' With no field list the combo stays empty, and the user can only type a field name.
         If n Is Nothing Then Return
 

@@ -15,7 +15,7 @@ Public Class PolygonCharacteristicsWizard
         types = New List(Of GeoCore.GeoType)
         ' SetListLayers reads types, so the list must be filled before that call at the end of the
         ' constructor.
-        types.Add(GeoCore.GeoType.Integral)
+        types.Add(GeoCore.GeoType.Polygon)
 
         ' The designer text "message" is cleared so no warning shows until CheckInput runs.
         labMessage.Text = String.Empty
@@ -60,7 +60,7 @@ Public Class PolygonCharacteristicsWizard
             layName = objItem.FullFeatureName
             ' A vector item remembers its full file name for the next dialog; any other type
             ' remembers only its folder.
-            If objItem.FileType = GeoCore.GeoFileType.Vector Then
+            If objItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = objItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(objItem.FullFileName)
@@ -85,13 +85,13 @@ Public Class PolygonCharacteristicsWizard
     ''' types.
     ''' </summary>
     Private Function flt(ByVal itemF As GeoCore.Tools.FileItem) As Boolean
-        Return (itemF.GeoItem.GeoType = GeoCore.GeoType.Integral)
+        Return (itemF.GeoItem.GeoType = GeoCore.GeoType.Polygon)
     End Function
     ''' <summary>
     ''' The save dialog accepts either vector or raster targets.
     ''' </summary>
     Private Function flt2(ByVal itemF As GeoCore.Tools.FileItem) As Boolean
-        Return (itemF.GeoItem.FileType = GeoCore.GeoFileType.Vector Or itemF.GeoItem.FileType = GeoCore.GeoFileType.Raster)
+        Return (itemF.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or itemF.GeoItem.FileType = GeoCore.GeoFileType.Raster)
     End Function
 
     Private Sub cmdInputResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -114,7 +114,7 @@ Public Class PolygonCharacteristicsWizard
             objItem = fd.Save()
 
             If objItem IsNot Nothing Then
-                If objItem.FileType = GeoCore.GeoFileType.Vector Then
+                If objItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A vector result path is the file name, a separator and the layer name.
                     str = objItem.FullFileName + StringTable.Lookup(5310) + objItem.LayerName
 

@@ -58,7 +58,7 @@ Public Class PolygonToPolylineAdvancedWizard
             ' --- Получаем полное имя слоя
             Dim layName As String = selectedItem.FullFeatureName
             ' Запоминаем каталог для следующего прохода диалога
-            If selectedItem.FileType = GeoCore.GeoFileType.Shape Then
+            If selectedItem.FileType = GeoCore.GeoFileType.Shapefile Then
                 ' A shapefile item keeps its full file name as the next dialog path, while other
                 ' types keep only the containing directory.
                 App.AppGlobals.Settings.inputDialogPath = selectedItem.FullFileName
@@ -90,7 +90,7 @@ Public Class PolygonToPolylineAdvancedWizard
 
     Private Function Layer_UWFilter(item As GeoCore.Tools.FileItem) As Boolean
         ' The save dialogs list only shapefiles and geobase layers.
-        If item.GeoItem.FileType = GeoCore.GeoFileType.Shape Or item.GeoItem.FileType = GeoCore.GeoFileType.GeoBase Then
+        If item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
             Return True
         Else
             Return False
@@ -118,8 +118,8 @@ Public Class PolygonToPolylineAdvancedWizard
             Dim layName As String
             ' --- Если произошел выбор
             If selectedItem IsNot Nothing Then
-                If selectedItem.FileType = GeoCore.GeoFileType.Shape Then
-                    ' For a shapefile the layer is addressed as file name, a separator from the
+                If selectedItem.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' For a geodatabase the layer is addressed as file name, a separator from the
                     ' string table, then layer name. Other types use the file name alone.
                     layName = selectedItem.FullFileName + App.StringTable.Lookup(5310) + selectedItem.LayerName
                     ' Запоминаем каталог для следующего прохода диалога
@@ -189,7 +189,7 @@ Public Class PolygonToPolylineAdvancedWizard
         If IsNumeric(Trim(txtTolerance.Text)) Then
             stratch = CDbl(Trim(txtTolerance.Text))
         Else
-            stratch = App.LayerService.GetTolerance(polygonsLayer)
+            stratch = App.LayerService.GetDefaultFuzzyTolerance(polygonsLayer)
         End If
         ' Добавляемое поле
         Dim appendedField As String = cmbFields.Text
@@ -271,7 +271,7 @@ Public Class PolygonToPolylineAdvancedWizard
         ' GetTolerance is called only for a path that passes validation.
         If Not App.PathValidator.IsValidPath(selectedLayerName, App.StringTable.Lookup(1586)) Then Return
         ' Get systen tolerance
-        txtTolerance.Text = App.LayerService.GetTolerance(selectedLayerName).ToString()
+        txtTolerance.Text = App.LayerService.GetDefaultFuzzyTolerance(selectedLayerName).ToString()
     End Sub
 
     ''' <summary>
@@ -323,7 +323,7 @@ Public Class PolygonToPolylineAdvancedWizard
             Dim layName As String
             ' --- Если произошел выбор
             If selectedItem IsNot Nothing Then
-                If selectedItem.FileType = GeoCore.GeoFileType.Shape Then
+                If selectedItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     layName = selectedItem.FullFileName + App.StringTable.Lookup(5310) + selectedItem.LayerName
                     ' Запоминаем каталог для следующего прохода диалога
                     App.AppGlobals.Settings.outputDialogPath = selectedItem.FullFileName
@@ -378,7 +378,7 @@ Public Class PolygonToPolylineAdvancedWizard
         End If
         ' The units label is refreshed only after the input path passes the check, so an invalid
         ' name keeps the previous units.
-        lblUnits.Text = App.LayerService.GetUnitsName(nam)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(nam)
         Dim res As String = txtResult.Text
         If Trim(res).Length = 0 Then
             labMessage.Text = App.StringTable.Lookup(45796)
@@ -403,7 +403,7 @@ Public Class PolygonToPolylineAdvancedWizard
         ' Clear fields combobox
         cmbFields.Items.Clear()
         cmbFields.Text = ""
-        Dim fieldList As List(Of String) = App.FieldService.GetFieldNames(layName, App.StringTable.Lookup(8196), True)
+        Dim fieldList As List(Of String) = App.FieldService.GetFieldNamesList(layName, App.StringTable.Lookup(8196), True)
         If fieldList Is Nothing Then Return
         For Each fld As String In fieldList
             cmbFields.Items.Add(fld)

@@ -182,5 +182,56 @@ Namespace Global.App
             If cut <= 0 Then Return path
             Return path.Substring(0, cut)
         End Function
+
+        ''' <summary>
+        ''' EliminatepolygonsWizard: the smallest, largest and mean measure of the layer's polygons,
+        ''' their circularity (4 pi area / perimeter squared) for GeoConst.EliminateByCircularity, else
+        ''' their linear thickness (2 area / perimeter). False when the layer does not open or holds
+        ''' no polygon with a perimeter.
+        ''' </summary>
+        Friend Function GetMinMaxMeanLinearThickness(ByVal layer As String, ByVal method As String, ByRef min As Double, ByRef max As Double, ByRef mean As Double) As Boolean
+            Dim values As List(Of Double) = PolygonMeasures(layer, method)
+            If values Is Nothing OrElse values.Count = 0 Then Return False
+            min = values.Min()
+            max = values.Max()
+            mean = values.Average()
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' EliminatepolygonsWizard: how many polygons have a measure (as GetMinMaxMeanLinearThickness)
+        ''' up to the threshold.
+        ''' </summary>
+        Friend Function GetSelectedCountLinearThickness(ByVal layer As String, ByVal method As String, ByVal threshold As Double) As Integer
+            Dim values As List(Of Double) = PolygonMeasures(layer, method)
+            If values Is Nothing Then Return 0
+            Return values.Where(Function(v) v <= threshold).Count()
+        End Function
+
+        Private Function PolygonMeasures(ByVal layer As String, ByVal method As String) As List(Of Double)
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return Nothing
+            Dim values As New List(Of Double)
+            Try
+                handle.Layer.ResetReading()
+                Dim f As OGR.Feature = handle.Layer.GetNextFeature()
+                While f IsNot Nothing
+                    Dim g As OGR.Geometry = f.GetGeometryRef()
+                    Dim perimeter As Double = If(g Is Nothing, 0, g.Boundary().Length())
+                    If perimeter > 0 Then
+                        If method = GeoConst.EliminateByCircularity Then
+                            values.Add(4 * Math.PI * g.Area() / (perimeter * perimeter))
+                        Else
+                            values.Add(2 * g.Area() / perimeter)
+                        End If
+                    End If
+                    f.Dispose()
+                    f = handle.Layer.GetNextFeature()
+                End While
+            Finally
+                handle.Close()
+            End Try
+            Return values
+        End Function
     End Module
 End Namespace

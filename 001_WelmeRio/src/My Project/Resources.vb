@@ -69,4 +69,34 @@ Namespace My.Resources
     Friend Module TorvaRiaWinErrorMessages
         Friend Const noExtension As String = "The extension licence is missing: this install is unregistered."
     End Module
+
+    ''' <summary>
+    ''' EliminatepolygonsWizard's texts. The wizard shows most through NameOf (their names); read as
+    ''' values are the message box title and the Min/Max labels, which it reads back after ": ".
+    ''' </summary>
+    Friend Module ResourceCYVOVO
+        Friend Const Str_Information As String = "Information"
+        Friend Const Str_AND As String = "Str_AND"
+        Friend Const Str_CannotOverwrite As String = "Str_CannotOverwrite"
+        Friend Const Str_EliminateX As String = "Str_EliminateX"
+        Friend Const Str_Eliminate_FieldRequired As String = "Str_Eliminate_FieldRequired"
+        Friend Const Str_Eliminate_FieldsRequired As String = "Str_Eliminate_FieldsRequired"
+        Friend Const Str_Eliminate_InputRequired As String = "Str_Eliminate_InputRequired"
+        Friend Const Str_Eliminate_InputRequiredWrongName As String = "Str_Eliminate_InputRequiredWrongName"
+        Friend Const Str_Eliminate_Max As String = "Max: "
+        Friend Const Str_Eliminate_Mean As String = "Str_Eliminate_Mean"
+        Friend Const Str_Eliminate_MeanName As String = "Str_Eliminate_MeanName"
+        Friend Const Str_Eliminate_MeanThickness As String = "Str_Eliminate_MeanThickness"
+        Friend Const Str_Eliminate_Min As String = "Min: "
+        Friend Const Str_Eliminate_OutputRequired As String = "Str_Eliminate_OutputRequired"
+        Friend Const Str_Eliminate_SelectInputLayer As String = "Str_Eliminate_SelectInputLayer"
+        Friend Const Str_Eliminate_SelectionMissing As String = "Str_Eliminate_SelectionMissing"
+        Friend Const Str_Eliminate_SelectionMissingAlt As String = "Str_Eliminate_SelectionMissingAlt"
+        Friend Const Str_Eliminate_ValueTooBig As String = "Str_Eliminate_ValueTooBig"
+        Friend Const Str_Eliminate_ValueTooLow As String = "Str_Eliminate_ValueTooLow"
+        Friend Const Str_SelectMid As String = "Str_SelectMid"
+        Friend Const Str_SelectOuter As String = "Str_SelectOuter"
+        Friend Const Str_SuccessfulOperation As String = "Str_SuccessfulOperation"
+        Friend Const Str_SuccessfulOperation_result_empty As String = "Str_SuccessfulOperation_result_empty"
+    End Module
 End Namespace

@@ -1,0 +1,84 @@
+Imports OSGeo
+
+''' <summary>
+''' Issue 25: the eliminate, adjacency, advanced polygons to polylines, characteristics, clean gaps,
+''' fill holes and dissolve wizards in the program: their rows, their checks, and Finish reaching the
+''' engine, which answers as an unregistered install.
+''' </summary>
+Public Class Wizards25Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    ' Two squares side by side, 2 x 2 (thickness 2 area / perimeter = 1) and 4 x 4 (thickness 2).
+    Private Shared ReadOnly Squares As String = MakeGpkg() & "\sq"
+
+    Private Shared Function MakeGpkg() As String
+        IO.Directory.CreateDirectory(Dir)
+        Dim path As String = IO.Path.Combine(Dir, "sq25.gpkg")
+        If IO.File.Exists(path) Then IO.File.Delete(path)
+        OGR.Ogr.RegisterAll()
+        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
+        Dim lyr As OGR.Layer = ds.CreateLayer("sq", Nothing, OGR.wkbGeometryType.wkbPolygon, Nothing)
+        lyr.CreateField(New OGR.FieldDefn("code", OGR.FieldType.OFTInteger), 1)
+        For Each wkt In {"POLYGON ((0 0,2 0,2 2,0 2,0 0))", "POLYGON ((2 0,6 0,6 4,2 4,2 0))"}
+            Dim f As New OGR.Feature(lyr.GetLayerDefn())
+            f.SetField("code", 1)
+            f.SetGeometry(OGR.Geometry.CreateFromWkt(wkt))
+            lyr.CreateFeature(f)
+        Next
+        ds.Dispose()
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"CleanGapsWizard", "FillPolygonHolesWizard", "GetAdjacentPolygonsWizard", "PolygonCharacteristicsWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Clean Gaps", "Fill Polygon Holes", "Get Adjacent Polygons", "Polygon Characteristics"}))
+        Assert.Equal({"PolygonToPolylineAdvancedWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Polygon To Polyline Advanced"}))
+        Assert.Equal({"DissolvePolygonsWizard", "EliminatePolygonsWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Dissolve Polygons", "Eliminate Polygons"}))
+    End Sub
+
+    <Fact>
+    Public Sub PolygonToolsAskForAnInputThatOpensAndAnOutputAndTakeTheLayersTolerance()
+        Dim wizards As Form() = {New GetAdjacentPolygonsWizard(), New PolygonToPolylineAdvancedWizard(), New PolygonCharacteristicsWizard(),
+                                 New CleanGapsWizard(), New FillPolygonHolesWizard(), New DissolvePolygonsWizard()}
+        For Each w In wizards
+            w.Show()
+            Dim c = Function(name As String) w.Controls.Find(name, True)(0)
+            c("cmbLay").Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.False(c("cmdFinish").Enabled)
+            c("cmbLay").Text = Wizards11Tests.Parcels
+            Assert.False(c("cmdFinish").Enabled)
+            c("txtResult").Text = IO.Path.Combine(Dir, "poly25.shp")
+            Assert.True(c("cmdFinish").Enabled)
+            ' Picking the layer puts its default tolerance (longer extent side / 10000) in the box.
+            If TypeOf w Is PolygonToPolylineAdvancedWizard OrElse TypeOf w Is CleanGapsWizard Then Assert.Equal(0.0004, CDbl(c("txtTolerance").Text), 9)
+            w.Dispose()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EliminateNeedsASelectionAndAFieldToMergeByAndFinishReachesTheEngine()
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New EliminatePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Squares
+            w.txtResult.Text = IO.Path.Combine(Dir, "elim25.shp")
+            Assert.Equal("Str_Eliminate_SelectionMissing", w.labMessage.Text)
+            ' Linear thickness shows the layer's range and proposes 1.2 x the thinnest.
+            w.opThickness.PerformClick()
+            Assert.Equal("Str_Eliminate_SelectionMissingAlt", w.labMessage.Text)
+            Assert.Equal({"Min: 1", "Max: 2", "1.2"}, {w.labMin.Text.TrimEnd("0"c, "."c), w.labMax.Text.TrimEnd("0"c, "."c), w.txtRatio.Text.TrimEnd("0"c)})
+            ' Counting reads the range back from the labels: the 2 x 2 square is up to 1.5 thick.
+            w.txtRatio.Text = "1.5"
+            w.cmdRatio.PerformClick()
+            Assert.Equal("1", w.labSelected.Text)
+            Assert.True(w.cmdFinish.Enabled)
+            w.opField.PerformClick()
+            Assert.Equal("Str_Eliminate_FieldRequired", w.labMessage.Text)
+            w.cmbFields.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("Str_SuccessfulOperation", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.Equal("", App.ResultStore.ResultPath)
+    End Sub
+End Class
