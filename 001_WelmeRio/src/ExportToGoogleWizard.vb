@@ -14,10 +14,10 @@ Public Class ExportToGoogleWizard
         Dim helpUrl As String = StringTable.Lookup(26263) + helpFile + StringTable.Lookup(69455)
         helpBrowser.Navigate(helpUrl)
         ValidGeoTypes = New List(Of GeoCore.GeoType)
-        ValidGeoTypes.Add(GeoCore.GeoType.GeoPoint)
-        ValidGeoTypes.Add(GeoCore.GeoType.GeoLine)
-        ValidGeoTypes.Add(GeoCore.GeoType.GeoPolygon)
-        ValidGeoTypes.Add(GeoCore.GeoType.GeoMultiPoint)
+        ValidGeoTypes.Add(GeoCore.GeoType.Point)
+        ValidGeoTypes.Add(GeoCore.GeoType.Polyline)
+        ValidGeoTypes.Add(GeoCore.GeoType.Polygon)
+        ValidGeoTypes.Add(GeoCore.GeoType.Multipoint)
         labMessage.Text = ""
         ' 101 entries, 0 to 100. cmbTransp is a DropDownList, so the Text assignment below works
         ' only because "0" is one of them.
@@ -90,7 +90,7 @@ Public Class ExportToGoogleWizard
             inputDlg.SetPath(InputPath)
             ' This filter must list the same geometry types as ValidGeoTypes, or the browse dialog
             ' and the layer combo would offer different layers.
-            inputDlg.Filter = Function(x As GeoCore.Tools.FileItem) (x.GeoItem.GeoType = GeoCore.GeoType.GeoPoint Or x.GeoItem.GeoType = GeoCore.GeoType.GeoLine Or x.GeoItem.GeoType = GeoCore.GeoType.GeoPolygon Or x.GeoItem.GeoType = GeoCore.GeoType.GeoMultiPoint)
+            inputDlg.Filter = Function(x As GeoCore.Tools.FileItem) (x.GeoItem.GeoType = GeoCore.GeoType.Point Or x.GeoItem.GeoType = GeoCore.GeoType.Polyline Or x.GeoItem.GeoType = GeoCore.GeoType.Polygon Or x.GeoItem.GeoType = GeoCore.GeoType.Multipoint)
 
             ' A cancelled dialog is detected by GeoFileItem being Nothing; the dialog result
             ' itself is not checked.
@@ -100,7 +100,7 @@ Public Class ExportToGoogleWizard
             InputLayerName = fileItem.FullFeatureName
             ' For a database, the remembered path is the database file itself, because its layers
             ' live inside it. For other files it is their folder.
-            If fileItem.FileType = GeoCore.GeoFileType.DB Then
+            If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fileItem.FullFileName)
@@ -187,7 +187,7 @@ Public Class ExportToGoogleWizard
             If cmbZ.Text.Length > 0 Then
                 ' The Z field is passed only if it exists in the layer; otherwise ZField stays
                 ' empty.
-                If FieldService.CheckField(layerName, cmbZ.Text) Then
+                If FieldService.CheckFieldExistence(layerName, cmbZ.Text) Then
                     ZField = cmbZ.Text
                 End If
             End If
@@ -302,7 +302,7 @@ Public Class ExportToGoogleWizard
 
         ' A label field is required; leaving it empty keeps Finish disabled.
         If cmbLabelField.Text.Length > 0 Then
-            If Not FieldService.CheckField(InputName, cmbLabelField.Text) Then
+            If Not FieldService.CheckFieldExistence(InputName, cmbLabelField.Text) Then
                 labMessage.Text = StringTable.Lookup(69193)
                 cmdFinish.Enabled = False
                 Exit Sub
@@ -316,7 +316,7 @@ Public Class ExportToGoogleWizard
         If opZ.Checked Then
         ElseIf opField.Checked Then
             If cmbZ.Text.Length > 0 Then
-                If Not FieldService.CheckField(InputName, cmbZ.Text) Then
+                If Not FieldService.CheckFieldExistence(InputName, cmbZ.Text) Then
                     labMessage.Text = StringTable.Lookup(69311)
                     cmdFinish.Enabled = False
                     Exit Sub
@@ -348,11 +348,11 @@ Public Class ExportToGoogleWizard
     Private Sub cmbZ_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbZ.SelectedIndexChanged
     End Sub
 
-    Private Sub cmbLabelField_TextChanged(sender As Object, e As EventArgs) Handles cmbLabelField.TextChanged
+    Private Sub cmbLabelField_TextChanged(sender As Object, e As EventArgs) Handles cmbLabelField.TextChanged, cmbLabelField.SelectedIndexChanged
         FillOkButton()
     End Sub
 
-    Private Sub cmbZ_TextChanged(sender As Object, e As EventArgs) Handles cmbZ.TextChanged
+    Private Sub cmbZ_TextChanged(sender As Object, e As EventArgs) Handles cmbZ.TextChanged, cmbZ.SelectedIndexChanged
         FillOkButton()
     End Sub
     Private Sub FillCmbLayers()
@@ -385,7 +385,7 @@ Public Class ExportToGoogleWizard
         cmbLabelField.Text = ""
         cmbZ.Text = ""
         Dim List1 As List(Of String)
-        List1 = FieldService.RetFieldList(InputName, StringTable.Lookup(8196), False)
+        List1 = FieldService.GetFieldNamesList(InputName, StringTable.Lookup(8196), False)
         ' If the first list is Nothing, the Z field list is left empty too.
         If List1 Is Nothing Then
             Exit Sub
@@ -395,7 +395,7 @@ Public Class ExportToGoogleWizard
             Next
         End If
 
-        List1 = FieldService.RetFieldList(InputName, StringTable.Lookup(8183), False)
+        List1 = FieldService.GetFieldNamesList(InputName, StringTable.Lookup(8183), False)
         If List1 Is Nothing Then
             Exit Sub
         Else
@@ -521,7 +521,7 @@ Public Class ExportToGoogleWizard
         Dim KeyChar As Char = e.KeyChar
         ' The precision box accepts only integer keys, unlike the line width and the constant
         ' height.
-        e.Handled = NativeMethods.FilterIntKeyChar(tb, KeyChar)
+        e.Handled = NativeMethods.FilterIntegerKeyChar(tb, KeyChar)
     End Sub
 
     ''' <summary>

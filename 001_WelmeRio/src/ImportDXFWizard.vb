@@ -74,7 +74,7 @@ Public Class ImportDXFWizard
     ''' </summary>
     Private Function DataSetFilter(ByVal file As FileItem) As Boolean
         If (file.GeoItem.GeoType = GeoType.Polygon Or
-            file.GeoItem.GeoType = GeoType.Line Or
+            file.GeoItem.GeoType = GeoType.Polyline Or
             file.GeoItem.GeoType = GeoType.Point Or
             file.GeoItem.GeoType = GeoType.Multipoint) Then
             Return True
@@ -87,8 +87,8 @@ Public Class ImportDXFWizard
     ''' Only file geodatabases and GeoPackages are offered as outputs.
     ''' </summary>
     Private Function OutFileFilter(ByVal file As FileItem) As Boolean
-        If (file.GeoItem.FileType = GeoFileType.File_FileGeoDatabase Or
-            file.GeoItem.FileType = GeoFileType.File_GeoPackage) Then
+        If (file.GeoItem.FileType = GeoFileType.FileGDB Or
+            file.GeoItem.FileType = GeoFileType.GeoPackage) Then
             Return True
         Else
             Return False
@@ -114,7 +114,7 @@ Public Class ImportDXFWizard
                 ' A file geodatabase writes the feature inside it, so the name is the feature path
                 ' and the next dialog reopens inside the database. A GeoPackage is written as a
                 ' whole file, so its containing folder is remembered instead.
-                If geoFileItem.FileType = GeoFileType.File_FileGeoDatabase Then
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
                     fileName = geoFileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
@@ -223,3 +223,27 @@ Public Class ImportDXFWizard
 
 
 End Class
+
+''' <summary>
+''' The named texts and values ImportDXFWizard reads. The messages and the licence source give their
+''' own names as text, as hidden strings give their keys; the help page scheme and the open dialog's
+''' filter are the values those controls need.
+''' </summary>
+Friend Module StrConstants
+    Friend Const PATH_HELP As String = "PATH_HELP"
+    Friend Const HTML_FILE_SCHEME As String = "file://"
+    Friend Const HTML_FILE_NAME As String = "HTML_FILE_NAME"
+    Friend Const MSG_OPEN_DXF_FILE As String = "MSG_OPEN_DXF_FILE"
+    Friend Const MSG_DXF_FILTER As String = "DXF (*.dxf)|*.dxf"
+    Friend Const EEMiddleName As String = "EEMiddleName"
+    Friend Const CONV_END_CONV_INFO As String = "CONV_END_CONV_INFO"
+    Friend Const CONV_END_CONV_FAIL As String = "CONV_END_CONV_FAIL"
+    Friend Const WARN_INPUT_DATANAME As String = "WARN_INPUT_DATANAME"
+    Friend Const WARN_INPUT_DATANAME2 As String = "WARN_INPUT_DATANAME2"
+    Friend Const WARN_INPUT_RESULTFNAME As String = "WARN_INPUT_RESULTFNAME"
+End Module
+
+Friend Module ErrMessages
+    Friend Const BOX_NOT_FILLED_INPUT_FIELDS As String = "BOX_NOT_FILLED_INPUT_FIELDS"
+    Friend Const E_DATA_ALREADY_EXIST As String = "E_DATA_ALREADY_EXIST"
+End Module

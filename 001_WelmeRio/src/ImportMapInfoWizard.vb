@@ -70,7 +70,7 @@ Public Class ImportMapInfoWizard
   End Sub
 
   Private Function checkGeoItemType(ByVal item As GeoCore.Tools.FileItem) As Boolean
-    If item.GeoItem.GeoType = GeoCore.GeoType.EtPolygon Or item.GeoItem.GeoType = GeoCore.GeoType.etLine Or item.GeoItem.GeoType = GeoCore.GeoType.EtPoint Or item.GeoItem.GeoType = GeoCore.GeoType.etText Then
+    If item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or item.GeoItem.GeoType = GeoCore.GeoType.Point Or item.GeoItem.GeoType = GeoCore.GeoType.Text Then
       Return True
     Else
       Return False
@@ -79,7 +79,7 @@ Public Class ImportMapInfoWizard
 
 
   Private Function checkGeoItem(ByVal item As GeoCore.Tools.FileItem) As Boolean
-    If item.GeoItem.FileType = GeoCore.GeoFileType.TorvaRiaTab Or item.GeoItem.FileType = GeoCore.GeoFileType.Spal Then
+    If item.GeoItem.FileType = GeoCore.GeoFileType.MapInfo Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
       Return True
     Else
       Return False
@@ -102,7 +102,7 @@ Public Class ImportMapInfoWizard
       If Not res Is Nothing Then
         ' For TorvaRiaTab the feature name becomes the result and the full file name is remembered.
         ' Other types remember only the folder.
-        If res.FileType = GeoCore.GeoFileType.TorvaRiaTab Then
+        If res.FileType = GeoCore.GeoFileType.MapInfo Then
           lcResult = res.FullFeatureName
           AppGlobals.Settings.outputDialogPath = res.FullFileName
         Else

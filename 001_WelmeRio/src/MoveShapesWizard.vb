@@ -47,7 +47,7 @@ Public Class MoveShapesWizard
             Dim layerName As String = geo.FullFeatureName
 
             ' For Ntab the remembered dialog path is the file itself, for other types its folder.
-            If geo.FileType = GeoCore.GeoFileType.Ntab Then
+            If geo.FileType = GeoCore.GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = geo.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geo.FullFileName)
@@ -77,7 +77,7 @@ Public Class MoveShapesWizard
     End Function
 
     Private Function ResultLayerFilter(ByVal fi As GeoCore.Tools.FileItem) As Boolean
-        ResultLayerFilter = (fi.GeoItem.FileType = GeoCore.GeoFileType.Ntab Or fi.GeoItem.FileType = GeoCore.GeoFileType.Sxf)
+        ResultLayerFilter = (fi.GeoItem.FileType = GeoCore.GeoFileType.MapInfo Or fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
     End Function
 #End Region
 
@@ -98,8 +98,8 @@ Public Class MoveShapesWizard
 
             Dim layerName As String
             If geo IsNot Nothing Then
-                ' Ntab outputs are named by feature name, other types by file name.
-                If geo.FileType = GeoCore.GeoFileType.Ntab Then
+                ' Geodatabase outputs are named by feature name (the layer inside), other types by file name.
+                If geo.FileType = GeoCore.GeoFileType.FileGDB Then
                     layerName = geo.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = geo.FullFileName
                 Else
@@ -211,7 +211,7 @@ Public Class MoveShapesWizard
             Exit Sub
         End If
 
-        lblUnits.Text = App.LayerService.GetCoordUnitsAbbr(resultName)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(resultName)
 
         inputName = txtResult.Text
         If Trim(inputName).Length = 0 Then

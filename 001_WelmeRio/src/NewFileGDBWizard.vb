@@ -15,7 +15,7 @@ Public Class NewFileGDBWizard
     End Sub
 
     Private Function IsFileGDBItem(value As GeoCore.Tools.FileItem) As Boolean
-        Return value.GeoItem.FileType = GeoFileType.GeoDatabase
+        Return value.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -127,10 +127,10 @@ Public Class NewFileGDBWizard
             ' Anything from the first ".gdb" onward is dropped, then ".gdb" is added back. For
             ' example, "roads.GDB.old" gives pos 5 and becomes folder\roads.gdb, while "roads"
             ' also becomes folder\roads.gdb.
-            resF = rs + "\" + Strings.Left(fOut, pos) + ".gdb"
+            resF = rs + IO.Path.DirectorySeparatorChar + Strings.Left(fOut, pos) + ".gdb"
 
         Else
-            resF = rs + "\" + fOut + ".gdb"
+            resF = rs + IO.Path.DirectorySeparatorChar + fOut + ".gdb"
         End If
         ' An existing target directory blocks creation.
         Dim B As Boolean = IO.Directory.Exists(resF)

@@ -19,18 +19,18 @@ Public Class ProjectLayerWizard
         inputTypes = New List(Of GeoType)
         ' This holds the same four types as IsGeoFileItem. Keep them in step so that listed layers
         ' and browsed files match.
-        inputTypes.Add(GeoType.Line_Or_Polygon)
-        inputTypes.Add(GeoType.Line)
+        inputTypes.Add(GeoType.Vector)
+        inputTypes.Add(GeoType.Polyline)
         inputTypes.Add(GeoType.Polygon)
         inputTypes.Add(GeoType.Point)
 
         ' This holds the same types as inputTypes in a different order, and the order is passed to
         ' LoadLayers.
         refTypes = New List(Of GeoType)
-        refTypes.Add(GeoType.Line)
+        refTypes.Add(GeoType.Polyline)
         refTypes.Add(GeoType.Polygon)
         refTypes.Add(GeoType.Point)
-        refTypes.Add(GeoType.Line_Or_Polygon)
+        refTypes.Add(GeoType.Vector)
 
         ' The designer sets the placeholder text "Message", so it is cleared here.
         labMessage.Text = ""
@@ -98,7 +98,7 @@ Public Class ProjectLayerWizard
             Dim inputFeature As String = geoFileItem.FullFeatureName
             ' For a shapefile the full file name is kept as the next dialog path. For other types
             ' only the directory is kept.
-            If geoFileItem.FileType = GeoFileType.ESRI_ShapeFile Then
+            If geoFileItem.FileType = GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -118,8 +118,8 @@ Public Class ProjectLayerWizard
     End Sub
 
     Private Function IsGeoFileItem(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoType.Line) Or _
-                (fileItem.GeoItem.GeoType = GeoType.Line_Or_Polygon) Or _
+        Return (fileItem.GeoItem.GeoType = GeoType.Polyline) Or _
+                (fileItem.GeoItem.GeoType = GeoType.Vector) Or _
                 (fileItem.GeoItem.GeoType = GeoType.Polygon) Or _
                 (fileItem.GeoItem.GeoType = GeoType.Point)
     End Function
@@ -128,7 +128,7 @@ Public Class ProjectLayerWizard
     ''' Only shapefiles and ASCII grids are offered as save targets.
     ''' </summary>
     Private Function IsWritableFile(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.FileType = GeoFileType.ESRI_ShapeFile Or fileItem.GeoItem.FileType = GeoFileType.Ascii_Grid)
+        Return (fileItem.GeoItem.FileType = GeoFileType.Shapefile Or fileItem.GeoItem.FileType = GeoFileType.Raster)
     End Function
 
     ''' <summary> Нажатие кнопки сохранения конечного файла </summary>
@@ -152,7 +152,7 @@ Public Class ProjectLayerWizard
             If Not outputFileItem Is Nothing Then
                 ' This follows the same rule as the input dialog. A shapefile gives the feature
                 ' name as the result, and other types give the file name.
-                If outputFileItem.FileType = GeoFileType.ESRI_ShapeFile Then
+                If outputFileItem.FileType = GeoFileType.Shapefile Then
                     resFile = outputFileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = outputFileItem.FullFileName
                 Else
@@ -326,7 +326,7 @@ Public Class ProjectLayerWizard
             If geoFileItem Is Nothing Then Return
 
             Dim inputFeature As String = geoFileItem.FullFeatureName
-            If geoFileItem.FileType = GeoFileType.ESRI_ShapeFile Then
+            If geoFileItem.FileType = GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -346,8 +346,8 @@ Public Class ProjectLayerWizard
     ''' This holds the same type set as IsGeoFileItem.
     ''' </summary>
     Private Function IsRefGeoFileItem(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoType.Line) Or _
-                (fileItem.GeoItem.GeoType = GeoType.Line_Or_Polygon) Or _
+        Return (fileItem.GeoItem.GeoType = GeoType.Polyline) Or _
+                (fileItem.GeoItem.GeoType = GeoType.Vector) Or _
                 (fileItem.GeoItem.GeoType = GeoType.Polygon) Or _
                 (fileItem.GeoItem.GeoType = GeoType.Point)
     End Function
@@ -360,3 +360,19 @@ Public Class ProjectLayerWizard
         CheckValues()
     End Sub
 End Class
+
+''' <summary>
+''' The named texts ProjectLayerWizard reads: each gives its own name as text, as hidden strings give
+''' their keys. SHAPE_STR is the path check's second argument, which the check ignores.
+''' </summary>
+Friend Module NativeProperties
+    Friend Const SHAPE_STR As String = ".shp"
+    Friend Const RES_LAY_IS_NOTGOOD_STR As String = "RES_LAY_IS_NOTGOOD_STR"
+    Friend Const _outObjMesOk As String = "_outObjMesOk"
+    Friend Const _outWrongOperation As String = "_outWrongOperation"
+    Friend Const _warnInputLayerIsNull As String = "_warnInputLayerIsNull"
+    Friend Const _warnInputLayerIsWrong As String = "_warnInputLayerIsWrong"
+    Friend Const _warnOutputLayerIsNull As String = "_warnOutputLayerIsNull"
+    Friend Const _warnRefLayerIsNull As String = "_warnRefLayerIsNull"
+    Friend Const _warnRefLayerIsWrong As String = "_warnRefLayerIsWrong"
+End Module

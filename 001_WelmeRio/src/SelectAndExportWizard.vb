@@ -13,9 +13,9 @@ Public Class SelectAndExportWizard
 
         inLayerList = New List(Of GeoCore.GeoType)
         inLayerList.Add(GeoType.Polygon)
-        inLayerList.Add(GeoType.LineString)
+        inLayerList.Add(GeoType.Polyline)
         inLayerList.Add(GeoType.Point)
-        inLayerList.Add(GeoType.MultiPoint)
+        inLayerList.Add(GeoType.Multipoint)
 
 
         ' This clears the designer's placeholder text.
@@ -99,9 +99,9 @@ Public Class SelectAndExportWizard
     ''' </summary>
     Private Function FilterVectorData(fileItem As Tools.FileItem) As Boolean
         FilterVectorData = fileItem.GeoItem.GeoType = GeoType.Polygon Or
-         fileItem.GeoItem.GeoType = GeoType.LineString Or
+         fileItem.GeoItem.GeoType = GeoType.Polyline Or
          fileItem.GeoItem.GeoType = GeoType.Point Or
-         fileItem.GeoItem.GeoType = GeoType.MultiPoint
+         fileItem.GeoItem.GeoType = GeoType.Multipoint
     End Function
 
     ''' <summary>
@@ -109,7 +109,7 @@ Public Class SelectAndExportWizard
     ''' </summary>
     Private Function FilterFileType(fileItem As Tools.FileItem) As Boolean
         FilterFileType = fileItem.GeoItem.FileType = GeoCore.GeoFileType.GeoPackage Or
-            fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shape
+            fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     ''' <summary>
@@ -276,7 +276,7 @@ Public Class SelectAndExportWizard
         End If
 
         'первоначальная загрузка условия SQL в форму
-        Dim labelText As String = App.StringTable.Lookup(1913) & App.LayerService.getLayerNameFromTABFileName(inputLayer) & App.StringTable.Lookup(18441)
+        Dim labelText As String = App.StringTable.Lookup(1913) & App.LayerService.GetLayerName(inputLayer) & App.StringTable.Lookup(18441)
         Me.labSQLStart.Text = labelText
         cmdExpression.Enabled = True
         txtExpression.Enabled = True

@@ -31,11 +31,11 @@ Public Class ShapefileToZipWizard
         ' Only line and polygon types, 2D and 3D, are offered from the workspace. Other geometry
         ' types never appear in the list.
         mGeoTypes = New List(Of GeoCore.GeoType)
-        mGeoTypes.Add(GeoCore.GeoType.Line)
-        mGeoTypes.Add(GeoCore.GeoType.Line3D)
+        mGeoTypes.Add(GeoCore.GeoType.Polyline)
+        mGeoTypes.Add(GeoCore.GeoType.Polyline)
 
         mGeoTypes.Add(GeoCore.GeoType.Polygon)
-        mGeoTypes.Add(GeoCore.GeoType.Polygon3D)
+        mGeoTypes.Add(GeoCore.GeoType.Polygon)
 
         'labMessage хранит в себе сообщение при нехватке аргументов
         labMessage.Text = ""
@@ -82,7 +82,7 @@ Public Class ShapefileToZipWizard
             sLayerName = geoFileItem.FullFeatureName
             ' For a shapefile the full file name is remembered as the next dialog path. Other
             ' types remember only their directory.
-            If geoFileItem.FileType = GeoCore.GeoFileType.ShapeFile Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -100,7 +100,7 @@ Public Class ShapefileToZipWizard
 
     Private Function FilterShapefile(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' The file dialog shows only items of type VectorFile.
-        Return (item.GeoItem.FileType = GeoCore.GeoFileType.VectorFile)
+        Return (item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click

@@ -40,4 +40,11 @@ Namespace Global.App
         Friend Const mp650 As String = "mp650"
         Friend Const mp651 As String = "mp651"
     End Module
+
+    ' ImportMapInfoWizard's hidden strings (help folder, result texts).
+    Friend Module vrc
+        Friend Const dpulsX As String = "dpulsX"
+        Friend Const lrc As String = "lrc"
+        Friend Const lrci As String = "lrci"
+    End Module
 End Namespace

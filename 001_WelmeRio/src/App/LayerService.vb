@@ -116,6 +116,28 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' ProjectLayerWizard: the input can be projected to the reference layer's coordinate system
+        ''' when both layers open and each has a spatial reference; otherwise errorText tells which.
+        ''' </summary>
+        Friend Function CheckMatchOutLayName(ByVal layer As String, ByVal reference As String, ByRef errorText As String) As Boolean
+            For Each path As String In {layer, reference}
+                Dim handle As PathValidator = PathValidator.OpenOGRVectPath(path)
+                If handle Is Nothing Then
+                    errorText = "The layer does not open: " & path
+                    Return False
+                End If
+                Dim hasSrs As Boolean = handle.Layer.GetSpatialRef() IsNot Nothing
+                handle.Close()
+                If Not hasSrs Then
+                    errorText = "The layer has no coordinate system: " & path
+                    Return False
+                End If
+            Next
+            errorText = String.Empty
+            Return True
+        End Function
+
+        ''' <summary>
         ''' The layer's extent, named after the layer; Nothing when the layer does not open.
         ''' </summary>
         Friend Function GetLayerExtent(ByVal layer As String) As Extent
