@@ -14,8 +14,8 @@ Public Class CogoInverseWizard
         'intialize the layTypeList
         layTypeList = New List(Of GeoCore.GeoType)
         ' These are the same two types that geoLayerTypeFilter accepts in the browse dialog.
-        layTypeList.Add(GeoCore.GeoType.XYLine)
-        layTypeList.Add(GeoCore.GeoType.XYArc)
+        layTypeList.Add(GeoCore.GeoType.Polyline)
+        layTypeList.Add(GeoCore.GeoType.Polyline)
 
         'Add items to the option controls
         Dim lineIndex As Int32 = cmbLin.Items.Add("Default")
@@ -62,7 +62,7 @@ Public Class CogoInverseWizard
             Dim lFullName As String = cInFileItem.FullFeatureName
             ' The remembered start folder depends on the type: a GDBFC item keeps its FullFileName
             ' whole, and any other type keeps the parent directory of its file.
-            App.AppGlobals.Settings.inputDialogPath = If(cInFileItem.FileType = GeoCore.GeoFileType.GDBFC, cInFileItem.FullFileName, System.IO.Path.GetDirectoryName(cInFileItem.FullFileName))
+            App.AppGlobals.Settings.inputDialogPath = If(cInFileItem.FileType = GeoCore.GeoFileType.FileGDB, cInFileItem.FullFileName, System.IO.Path.GetDirectoryName(cInFileItem.FullFileName))
 
             ' The browsed layer is appended at the end and selected, and the TextChanged handler
             ' then re-checks Finish.
@@ -77,11 +77,11 @@ Public Class CogoInverseWizard
         End Try
     End Sub
     Private Function geoLayerTypeFilter(ByVal fItem As GeoCore.Tools.FileItem) As Boolean
-        Return fItem.GeoItem.GeoType = GeoCore.GeoType.XYLine Or fItem.GeoItem.GeoType = GeoCore.GeoType.XYArc
+        Return fItem.GeoItem.GeoType = GeoCore.GeoType.Polyline Or fItem.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
     Private Function saveFileFilter(ByVal fItem As GeoCore.Tools.FileItem) As Boolean
         ' A result can only be saved as a GDBFC or a SHP item.
-        Return fItem.GeoItem.FileType = GeoCore.GeoFileType.GDBFC Or fItem.GeoItem.FileType = GeoCore.GeoFileType.SHP
+        Return fItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or fItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -108,8 +108,8 @@ Public Class CogoInverseWizard
                 ' A GDBFC result is addressed as container plus layer name, e.g. "C:\d\a.gdb" &
                 ' "\" & "roads" gives "C:\d\a.gdb\roads". A shapefile result is addressed by its
                 ' file name alone.
-                layerFullName = If(outItem.FileType = GeoCore.GeoFileType.GDBFC, outItem.FullFileName & "\" & outItem.LayerName, outItem.FullFileName)
-                App.AppGlobals.Settings.outputDialogPath = If(outItem.FileType = GeoCore.GeoFileType.GDBFC, outItem.FullFileName, System.IO.Path.GetDirectoryName(outItem.FullFileName))
+                layerFullName = If(outItem.FileType = GeoCore.GeoFileType.FileGDB, outItem.FullFileName & "\" & outItem.LayerName, outItem.FullFileName)
+                App.AppGlobals.Settings.outputDialogPath = If(outItem.FileType = GeoCore.GeoFileType.FileGDB, outItem.FullFileName, System.IO.Path.GetDirectoryName(outItem.FullFileName))
                 pathValid = App.PathValidator.IsValidPath(layerFullName, App.StringTable.Lookup(1586))
                 If pathValid Then
                     layerValid = App.LayerService.IsLayerFileValid(layerFullName)
@@ -190,8 +190,8 @@ Public Class CogoInverseWizard
         End If
 
         'Set line and arc density
-        Dim linDensity As Integer = CInt(cmbLin.Text)
-        Dim angDensity As Integer = CInt(cmbAng.Text)
+        Dim linDensity As Integer = If(cmbLin.Text = "Default", 2, CInt(cmbLin.Text)) ' "Default": the entry's own 2
+        Dim angDensity As Integer = If(cmbAng.Text = "Default", 2, CInt(cmbAng.Text))
 
         'Create fields options
         Dim addInverseXY As Boolean = chkXY.Checked

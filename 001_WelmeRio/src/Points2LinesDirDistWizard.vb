@@ -96,8 +96,8 @@ Public Class Points2LinesDirDistWizard
             Dim layName As String
             If layFile IsNot Nothing Then
                 If layFile.FileType = GeoCore.GeoFileType.MapInfo Then
-                    ' A MapInfo output is named as file and layer joined by "|".
-                    layName = String.Concat(layFile.FullFileName, "|", layFile.LayerName)
+                    ' A MapInfo output is named as file and layer joined by the container separator.
+                    layName = String.Concat(layFile.FullFileName, App.AppGlobals.LayerSign, layFile.LayerName)
                     App.AppGlobals.Settings.outputDialogPath = layFile.FullFileName
                 Else
                     layName = layFile.FullFileName
@@ -309,7 +309,7 @@ Public Class Points2LinesDirDistWizard
 
         ' Only numeric fields are offered, and the same list feeds both the azimuth and distance
         ' combos.
-        Dim sFldList As List(Of String) = App.FieldService.GetFieldNames(pointLayer, "Numeric", False)
+        Dim sFldList As List(Of String) = App.FieldService.GetFieldNamesList(pointLayer, "Numeric", False)
         If sFldList Is Nothing Then Return
         For Each sFld As String In sFldList
             Dim idx As Integer = Me.cmbDist.Items.Add(sFld)

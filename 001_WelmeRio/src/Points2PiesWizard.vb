@@ -33,7 +33,7 @@ Public Class Points2PiesWizard
             Dim fName As String = fi.FullFeatureName
             ' A table-type layer lives inside a database file, so the dialog path keeps the full
             ' file name rather than its folder.
-            If fi.FileType = GeoFileType.Table Then
+            If fi.FileType = GeoFileType.FileGDB Then
                 ' Lay is table (dBase, mdb, sqlLite,...) Set features table as input directory
                 AppGlobals.Settings.inputDialogPath = fi.FullFileName
             Else
@@ -55,7 +55,7 @@ Public Class Points2PiesWizard
     End Function
 
     Private Function IsFileLayer(ByVal f As Tools.FileItem) As Boolean
-        Return f.GeoItem.FileType = GeoFileType.Table Or f.GeoItem.FileType = GeoFileType.Shape
+        Return f.GeoItem.FileType = GeoFileType.FileGDB Or f.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -72,10 +72,10 @@ Public Class Points2PiesWizard
             Dim fi As GeoFileItem = outFD.Save
             Dim fName As String
             If fi IsNot Nothing Then
-                If fi.FileType = GeoFileType.Table Then
+                If fi.FileType = GeoFileType.FileGDB Then
                     ' Table outputs are named as the database file, the separator, then the layer
                     ' name. Other outputs use the file path alone.
-                    fName = fi.FullFileName & TABLENAME_SEPARATOR & fi.LayerName
+                    fName = fi.FullFileName & AppGlobals.LayerSign & fi.LayerName
                     AppGlobals.Settings.outputDialogPath = fi.FullFileName
                 Else
                     fName = fi.FullFileName
@@ -307,7 +307,7 @@ Public Class Points2PiesWizard
         cmbDir.Text = ""
         ' The same numeric field list fills all three combos. If it is Nothing they stay empty and
         ' Finish cannot be enabled.
-        lType = FieldService.GetLayFieldsName(layName, numericFields, False)
+        lType = FieldService.GetFieldNamesList(layName, numericFields, False)
         If lType Is Nothing Then Exit Sub
         For Each s As String In lType
             ' Add resut  to list of available texts
@@ -337,3 +337,14 @@ Public Class Points2PiesWizard
     End Sub
 
 End Class
+
+''' <summary>
+''' The bare names Points2PiesWizard reads: the help page parts give their own names as text, as
+''' hidden strings give their keys; numericFields is FieldService's filter word for numeric fields.
+''' </summary>
+Friend Module Points2PiesNames
+    Friend Const ETGAPPHELPFILENAME As String = "ETGAPPHELPFILENAME"
+    Friend Const htmStartTag As String = "htmStartTag"
+    Friend Const htmEndTag As String = "htmEndTag"
+    Friend Const numericFields As String = "Numeric"
+End Module

@@ -56,7 +56,7 @@ Public Class PointsOnPolylinesWizard
             sLayName = geofi.FullFeatureName
             ' Oracle layers have no folder, so the full name is kept as the next dialog start
             ' point.
-            If geofi.FileType = GeoFileType.Oracle_Spatial_ Then
+            If geofi.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geofi.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geofi.FullFileName)
@@ -81,7 +81,7 @@ Public Class PointsOnPolylinesWizard
 
     Private Function isResultLayer(ByVal item As FileItem) As Boolean
         ' Only Oracle or shapefile targets can be chosen as output.
-        Return (item.GeoItem.FileType = GeoFileType.Oracle_Spatial_ Or item.GeoItem.FileType = GeoFileType.Shape)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -102,7 +102,7 @@ Public Class PointsOnPolylinesWizard
             geofi = fi.Save
             Dim firstPart As String
             If geofi IsNot Nothing Then
-                If geofi.FileType = GeoFileType.Oracle_Spatial_ Then
+                If geofi.FileType = GeoFileType.FileGDB Then
                     firstPart = geofi.FullFileName & StringTable.Lookup(5310) & geofi.LayerName
                     AppGlobals.Settings.outputDialogPath = geofi.FullFileName
                 Else
@@ -250,7 +250,7 @@ Public Class PointsOnPolylinesWizard
         End If
 
         ' Units are refreshed only once both layers are set.
-        lblUnits.Text = LayerService.GetTolCrsUnits(layerName)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layerName)
 
         If IsNumeric(Trim(txtStationDist.Text)) Then
             Dim sDist As Double = Convert.ToDouble(Trim(txtStationDist.Text))

@@ -37,15 +37,15 @@ Public Class RotateShapesWizard
         geoTypes = New List(Of GeoType)
         ' Keep this list in step with pFilterLayers so the combo and the file dialog offer the
         ' same layer types.
-        geoTypes.Add(GeoType.POLYGON)
-        geoTypes.Add(GeoType.POLYLINE)
-        geoTypes.Add(GeoType.REGION)
-        geoTypes.Add(GeoType.POINT)
+        geoTypes.Add(GeoType.Polygon)
+        geoTypes.Add(GeoType.Polyline)
+        geoTypes.Add(GeoType.Polygon)
+        geoTypes.Add(GeoType.Point)
 
         'Список поддерживаемых типов ссылочных слоев
         refTypes = New List(Of GeoType)
         ' Keep this in step with pFilterReference.
-        refTypes.Add(GeoType.POINT)
+        refTypes.Add(GeoType.Point)
 
         labMessage.Text = ""
 
@@ -96,7 +96,7 @@ Public Class RotateShapesWizard
 
             ' For a MapInfo TAB item the full file name is stored as the next dialog path. For
             ' other types only its folder is stored.
-            If it.FileType = GeoFileType.MAPINFO_TAB Then
+            If it.FileType = GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = it.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(it.FullFileName)
@@ -116,16 +116,16 @@ Public Class RotateShapesWizard
     End Sub
 
     Private Function pFilterLayers(fi As FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.POLYGON Or _
-            fi.GeoItem.GeoType = GeoType.POLYLINE Or _
-            fi.GeoItem.GeoType = GeoType.REGION Or _
-            fi.GeoItem.GeoType = GeoType.POINT
+        Return fi.GeoItem.GeoType = GeoType.Polygon Or _
+            fi.GeoItem.GeoType = GeoType.Polyline Or _
+            fi.GeoItem.GeoType = GeoType.Polygon Or _
+            fi.GeoItem.GeoType = GeoType.Point
     End Function
 
 
     Private Function ptFilterResult(fi As FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.MAPINFO_TAB Or _
-            fi.GeoItem.FileType = GeoFileType.ESRISHAPE
+        Return fi.GeoItem.FileType = GeoFileType.MapInfo Or _
+            fi.GeoItem.FileType = GeoFileType.Shapefile
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
@@ -148,7 +148,7 @@ Public Class RotateShapesWizard
             If it Is Nothing Then
                 fn = String.Empty
             Else
-                If it.FileType = GeoFileType.MAPINFO_TAB Then
+                If it.FileType = GeoFileType.MapInfo Then
                     fn = it.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = it.FullFileName
                 Else
@@ -356,7 +356,7 @@ Public Class RotateShapesWizard
 
             ln = it.FullFeatureName ' начальное значение
 
-            If it.FileType = GeoFileType.MAPINFO_TAB Then
+            If it.FileType = GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = it.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(it.FullFileName)
@@ -373,7 +373,7 @@ Public Class RotateShapesWizard
     End Sub
 
     Private Function pFilterReference(fi As FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.POINT
+        Return fi.GeoItem.GeoType = GeoType.Point
     End Function
 
     Private Sub FillRefLayer()
@@ -394,3 +394,28 @@ Public Class RotateShapesWizard
         End Try
     End Sub
 End Class
+
+''' <summary>
+''' The named texts RotateShapesWizard reads. TransStr and ScaleStr are the mode words the main
+''' window's rows pass (rotate: "Transform", scale: "Scale"); TabFileExtension is the path check's
+''' second argument, which the check ignores; every other member gives its own name as text, as
+''' hidden strings give their keys.
+''' </summary>
+Friend Module EtStrings
+    Friend Const TransStr As String = "Transform"
+    Friend Const ScaleStr As String = "Scale"
+    Friend Const TabFileExtension As String = ".tab"
+    Friend Const LayerInNotDefinedString As String = "LayerInNotDefinedString"
+    Friend Const AttentionString As String = "AttentionString"
+    Friend Const CannotDeleteFileString As String = "CannotDeleteFileString"
+    Friend Const OutProgCaption As String = "OutProgCaption"
+    Friend Const OkStr As String = "OkStr"
+    Friend Const ErrorStr As String = "ErrorStr"
+    Friend Const NoInputLayerError As String = "NoInputLayerError"
+    Friend Const NoInputLayerExistError As String = "NoInputLayerExistError"
+    Friend Const NoOutputLayerError As String = "NoOutputLayerError"
+    Friend Const NoDeltaTransXError As String = "NoDeltaTransXError"
+    Friend Const NoDeltaScaleError As String = "NoDeltaScaleError"
+    Friend Const ZeroDeltaErrors As String = "ZeroDeltaErrors"
+    Friend Const NoOrientationError As String = "NoOrientationError"
+End Module

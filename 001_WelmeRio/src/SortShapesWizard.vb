@@ -29,9 +29,9 @@ Public Class SortShapesWizard
         iGeoTypes = New List(Of GeoCore.GeoType)
         ' LoadLayers uses this list to choose which layers go into cmbLay.
         iGeoTypes.Add(GeoCore.GeoType.Point)
-        iGeoTypes.Add(GeoCore.GeoType.PolyLine)
+        iGeoTypes.Add(GeoCore.GeoType.Polyline)
         iGeoTypes.Add(GeoCore.GeoType.Polygon)
-        iGeoTypes.Add(GeoCore.GeoType.Annotation)
+        iGeoTypes.Add(GeoCore.GeoType.Text)
         labMessage.Text = ""
         fillInputLayers()
     End Sub
@@ -60,7 +60,7 @@ Public Class SortShapesWizard
             ' Полное имя слоя
             sName = fileName.FullFeatureName
             ' Если выбран слой или шейп-файл
-            If fileName.FileType = GeoCore.GeoFileType.Shape Then
+            If fileName.FileType = GeoCore.GeoFileType.Shapefile Then
                 ' For a Shape item the full name is stored as the dialog path; other items store
                 ' their directory.
                 AppGlobals.Settings.inputDialogPath = fileName.FullFileName
@@ -83,12 +83,12 @@ Public Class SortShapesWizard
 
     Private Function filterPolygon(ByVal Args As GeoCore.Tools.FileItem) As Boolean
         ' Accepts the same four geometry types as iGeoTypes.
-        Return Args.GeoItem.GeoType = GeoCore.GeoType.Point Or Args.GeoItem.GeoType = GeoCore.GeoType.PolyLine Or Args.GeoItem.GeoType = GeoCore.GeoType.Annotation Or Args.GeoItem.GeoType = GeoCore.GeoType.Polygon
+        Return Args.GeoItem.GeoType = GeoCore.GeoType.Point Or Args.GeoItem.GeoType = GeoCore.GeoType.Polyline Or Args.GeoItem.GeoType = GeoCore.GeoType.Text Or Args.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Function filterRaster(ByVal Args As GeoCore.Tools.FileItem) As Boolean
         ' Only Shape or File items are offered as output targets.
-        Return Args.GeoItem.FileType = GeoCore.GeoFileType.Shape Or Args.GeoItem.FileType = GeoCore.GeoFileType.File
+        Return Args.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or Args.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
 
     ' Определяет выходной шейп-файл
@@ -113,8 +113,8 @@ Public Class SortShapesWizard
             fileName = etDialog.Save()
             ' Если файл выбран
             If Not fileName Is Nothing Then
-                If fileName.FileType = GeoCore.GeoFileType.Shape Then
-                    ' For a Shape item the layer name is joined to its path.
+                If fileName.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' For a geodatabase item the layer name is joined to its path.
                     sName = fileName.FullFileName & "\" & fileName.LayerName
                     AppGlobals.Settings.outputDialogPath = fileName.FullFileName
                 Else
@@ -272,7 +272,7 @@ Public Class SortShapesWizard
 
                     Dim j As Integer = 0
                     Dim k As Integer = 0
-                    Dim sMode As String = FieldService.GetFeaturesMode(sLayer, sF, j, k)
+                    Dim sMode As String = FieldService.GetFieldTypeName(sLayer, sF, j, k)
                     ' lstOptions and pFlexGrid share panDissolve, so the grid offset turns the
                     ' cell rectangle into panel coordinates and the list drops over the cell.
                     Dim iLeft As Integer = pFlexGrid.Left + rRectangle.Left
@@ -473,7 +473,7 @@ Public Class SortShapesWizard
         If layName.Length = 0 Then
             Exit Sub
         End If
-        Dim fieldList As List(Of String) = FieldService.GetFields(layName, StringTable.Lookup(8196), False)
+        Dim fieldList As List(Of String) = FieldService.GetFieldNamesList(layName, StringTable.Lookup(8196), False)
         ' On Nothing the earlier field list is kept, since Clear runs only after this check.
         If fieldList Is Nothing Then
             Exit Sub

@@ -15,7 +15,7 @@ Public Class StationLinesWizard
 
     g_myGeoTypes = New List(Of GeoCore.GeoType)
     ' Only line layers are listed, because stations are laid along line features.
-    g_myGeoTypes.Add(GeoCore.GeoType.Line)
+    g_myGeoTypes.Add(GeoCore.GeoType.Polyline)
     labMessage.Text = ""
     initializeForm()
 
@@ -37,7 +37,7 @@ Public Class StationLinesWizard
       '
       Dim fileLayerName As String = fileItem.FullFeatureName
       '
-      If fileItem.FileType = GeoCore.GeoFileType.MdbFile Then
+      If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
         App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
       Else
         App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fileItem.FullFileName)
@@ -58,7 +58,7 @@ Public Class StationLinesWizard
   ''' </summary>
   Private Function isGeoTypeToFilter(ByVal element As GeoCore.Tools.FileItem) As Boolean
 
-    Return (element.GeoItem.GeoType = GeoCore.GeoType.Line)
+    Return (element.GeoItem.GeoType = GeoCore.GeoType.Polyline)
 
   End Function
   ''' <summary>
@@ -66,7 +66,7 @@ Public Class StationLinesWizard
   ''' </summary>
   Private Function isShapeFileToFilter(ByVal element As GeoCore.Tools.FileItem) As Boolean
 
-    Return (element.GeoItem.FileType = GeoCore.GeoFileType.MdbFile) Or element.GeoItem.FileType = GeoCore.GeoFileType.ShpFile
+    Return (element.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or element.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
 
   End Function
   '
@@ -92,9 +92,9 @@ Public Class StationLinesWizard
       If Not (fileItem Is Nothing) Then
         '
         Select Case fileItem.FileType
-          Case GeoCore.GeoFileType.MdbFile
+          Case GeoCore.GeoFileType.FileGDB
             ' An MDB result is named as the file, then the MDB separator, then the layer name.
-            inputFullName = fileItem.FullFileName & App.AppGlobals.FileSeparatorMDB & fileItem.LayerName
+            inputFullName = fileItem.FullFileName & App.AppGlobals.LayerSign & fileItem.LayerName
             App.AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
           Case Else
             inputFullName = fileItem.FullFileName
@@ -241,8 +241,8 @@ Public Class StationLinesWizard
       Else
         ' Both unit labels follow the input layer, so the spacing and the length are entered in
         ' its units.
-        lblUnits.Text = App.LayerService.ReturnWorkingLayerUnit(layerName)
-        lblUnits1.Text = App.LayerService.ReturnWorkingLayerUnit(layerName)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layerName)
+        lblUnits1.Text = App.LayerService.GetLayerSrefLinearUnits(layerName)
         '
         Dim resultLayerFileName As String = txtResult.Text
 
@@ -272,7 +272,7 @@ Public Class StationLinesWizard
             Exit Sub
           End If
         ElseIf opLen1.Checked Then
-          If Not App.LayerService.CheckDistance(layerName) Then
+          If Not App.LayerService.CheckAreaForDefaultDistance(layerName) Then
             labMessage.Text = "the default distance is too large!!!"
             cmdFinish.Enabled = False
             Exit Sub

@@ -47,4 +47,12 @@ Namespace Global.App
         Friend Const lrc As String = "lrc"
         Friend Const lrci As String = "lrci"
     End Module
+
+    ' Points2PiesWizard's hidden result texts (g.m.res_ok).
+    Friend Module g
+        Friend Class m
+            Friend Const res_ok As String = "res_ok"
+            Friend Const res_er As String = "res_er"
+        End Class
+    End Module
 End Namespace

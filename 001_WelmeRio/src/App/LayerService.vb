@@ -138,6 +138,16 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' StationLinesWizard: the station lines' default length (the engine's "BBOX" and "Unlimit")
+        ''' is the diagonal of the layer's extent, so it must be above zero; False when the layer does
+        ''' not open.
+        ''' </summary>
+        Friend Function CheckAreaForDefaultDistance(ByVal layer As String) As Boolean
+            Dim ext As Extent = GetLayerExtent(layer)
+            Return ext IsNot Nothing AndAlso Math.Sqrt((ext.MaxX - ext.MinX) ^ 2 + (ext.MaxY - ext.MinY) ^ 2) > 0
+        End Function
+
+        ''' <summary>
         ''' The layer's extent, named after the layer; Nothing when the layer does not open.
         ''' </summary>
         Friend Function GetLayerExtent(ByVal layer As String) As Extent
