@@ -24,10 +24,10 @@ Public Class CopyFieldsWizard
         ' These are the geometry types loaded into both layer lists. They match the types accepted
         ' by LayerAndFeatureFilter.
         inptTypes = New List(Of GeoType)
-        inptTypes.Add(GeoType.etPolygon)
-        inptTypes.Add(GeoType.etPolyline)
-        inptTypes.Add(GeoType.etAnnotation)
-        inptTypes.Add(GeoType.etPoint)
+        inptTypes.Add(GeoType.Polygon)
+        inptTypes.Add(GeoType.Polyline)
+        inptTypes.Add(GeoType.Text)
+        inptTypes.Add(GeoType.Point)
 
         labMessage.Text = ""
         ' This runs after InitializeComponent, so the combo boxes already exist.
@@ -65,7 +65,7 @@ Public Class CopyFieldsWizard
             Dim phName As String = item.FullFeatureName
             ' For SDE feature classes the full name is remembered as the dialog path. For other
             ' items only the containing directory is kept.
-            If item.FileType = GeoCore.GeoFileType.etSdeFeatureClass Then
+            If item.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = item.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(item.FullFileName)
@@ -85,15 +85,15 @@ Public Class CopyFieldsWizard
         End Try
     End Sub
     Private Function LayerAndFeatureFilter(ByVal item As FileItem) As Boolean
-        LayerAndFeatureFilter = (item.GeoItem.GeoType = GeoType.etPolygon Or item.GeoItem.GeoType = GeoType.etPolyline _
-                                 Or item.GeoItem.GeoType = GeoType.etPoint Or item.GeoItem.GeoType = GeoType.etAnnotation)
+        LayerAndFeatureFilter = (item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Polyline _
+                                 Or item.GeoItem.GeoType = GeoType.Point Or item.GeoItem.GeoType = GeoType.Text)
     End Function
 
     ''' <summary>
     ''' Outputs are limited to SDE feature classes and shapefiles.
     ''' </summary>
     Private Function OutLayerFilter(ByVal item As FileItem) As Boolean
-        OutLayerFilter = (item.GeoItem.FileType = GeoFileType.etSdeFeatureClass Or item.GeoItem.FileType = GeoFileType.etSHPFile)
+        OutLayerFilter = (item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As System.EventArgs) Handles cmdResult.Click
@@ -112,7 +112,7 @@ Public Class CopyFieldsWizard
 
             Dim Filename As String
             If item IsNot Nothing Then
-                If item.FileType = GeoFileType.etSdeFeatureClass Then
+                If item.FileType = GeoFileType.FileGDB Then
                     Filename = item.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = item.FullFileName
                 Else
@@ -287,7 +287,7 @@ Public Class CopyFieldsWizard
 
         If refTable.Length = 0 Then Exit Sub
 
-        fieldsList = FieldService.GetInputFieldsList(refTable, StringTable.Lookup(8148), False)
+        fieldsList = FieldService.GetFieldNamesList(refTable, StringTable.Lookup(8148), False)
         If fieldsList Is Nothing Then Exit Sub
         ' The list is cleared only once a field list has been obtained. An empty reference name or
         ' a Nothing result keeps the previous fields.
@@ -311,7 +311,7 @@ Public Class CopyFieldsWizard
             Dim item As GeoFileItem = dlg.GeoFileItem
             If item Is Nothing Then Exit Sub
             Dim phName As String = item.FullFeatureName
-            If item.FileType = GeoCore.GeoFileType.etSdeFeatureClass Then
+            If item.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = item.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(item.FullFileName)

@@ -9,7 +9,7 @@ Public Class FeaturesToBoundingCirclesWizard
     ''' <summary>
     ''' The help page path is built once per form instance from the workspace directory.
     ''' </summary>
-    Dim helpWwwFileName As String = AppContext.Workspace.Info.DirectoryPath + "/apps/" + "FeaturesToBoundingCircles.htm"
+    Dim helpWwwFileName As String = App.AppContext.Workspace.Info.DirectoryPath + "/apps/" + "FeaturesToBoundingCircles.htm"
 
     Private listInputTypes As List(Of GeoCore.GeoType)
 
@@ -24,9 +24,9 @@ Public Class FeaturesToBoundingCirclesWizard
         ' These types decide which layers fillCmbLay offers and must match the types accepted by
         ' addLayerFilter.
         listInputTypes = New List(Of GeoCore.GeoType)
-        listInputTypes.Add(GeoCore.GeoType.POLYGON)
-        listInputTypes.Add(GeoCore.GeoType.MULTIPOLYGON)
-        listInputTypes.Add(GeoCore.GeoType.POINT)
+        listInputTypes.Add(GeoCore.GeoType.Polygon)
+        listInputTypes.Add(GeoCore.GeoType.Polygon)
+        listInputTypes.Add(GeoCore.GeoType.Point)
         labMessage.Text = ""
         fillCmbLay()
 
@@ -50,7 +50,7 @@ Public Class FeaturesToBoundingCirclesWizard
 
             ' For a layer file the next dialog opens inside that file; for any other type it opens
             ' in the containing folder.
-            If geoItem.FileType = GeoCore.GeoFileType.LayerFile Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -69,8 +69,8 @@ Public Class FeaturesToBoundingCirclesWizard
         End Try
     End Sub
     Private Function addLayerFilter(ByVal file As FileItem) As Boolean
-        Return file.GeoItem.GeoType = GeoCore.GeoType.POLYGON Or
-                file.GeoItem.GeoType = GeoCore.GeoType.MULTIPOLYGON Or file.GeoItem.GeoType = GeoCore.GeoType.POINT
+        Return file.GeoItem.GeoType = GeoCore.GeoType.Polygon Or
+                file.GeoItem.GeoType = GeoCore.GeoType.Polygon Or file.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     ''' <summary>
@@ -78,7 +78,7 @@ Public Class FeaturesToBoundingCirclesWizard
     ''' non-layer-file item as a MIF path.
     ''' </summary>
     Private Function layerType(ByVal file As FileItem) As Boolean
-        Return file.GeoItem.FileType = GeoCore.GeoFileType.LayerFile Or file.GeoItem.FileType = GeoCore.GeoFileType.MifFileType
+        Return file.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or file.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -101,7 +101,7 @@ Public Class FeaturesToBoundingCirclesWizard
             Dim isOk As Boolean
             If Not geoItem Is Nothing Then
 
-                If geoItem.FileType = GeoCore.GeoFileType.LayerFile Then
+                If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A layer inside a layer file is addressed as container path, backslash, layer
                     ' name, for example "C:\data\roads" and "main" give "C:\data\roads\main".
                     tmpFileName = geoItem.FullFileName + "\" + geoItem.LayerName
@@ -143,15 +143,15 @@ Public Class FeaturesToBoundingCirclesWizard
         ' wizard closes.
         If Not InputValidator.CheckLayerSelection(tInText, error1, "") Then
 
-            AppContext.MainForms.ResultDialog.labRes.Text = error1
+            App.AppContext.MainForms.ResultDialog.labRes.Text = error1
 
             ' The result dialog opens at the wizard's corner and takes the wizard's owner, because
             ' the wizard closes right after it.
-            AppContext.MainForms.ResultDialog.StartPosition = Windows.Forms.FormStartPosition.Manual
-            AppContext.MainForms.ResultDialog.Left = Me.Left
-            AppContext.MainForms.ResultDialog.Top = Me.Top
-            AppContext.MainForms.ResultDialog.Owner = Owner
-            AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.StartPosition = Windows.Forms.FormStartPosition.Manual
+            App.AppContext.MainForms.ResultDialog.Left = Me.Left
+            App.AppContext.MainForms.ResultDialog.Top = Me.Top
+            App.AppContext.MainForms.ResultDialog.Owner = Owner
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Finalize()
         Else
@@ -164,17 +164,17 @@ Public Class FeaturesToBoundingCirclesWizard
             If appRes = 0 Then
 
                 ResultStore.SaveResultPath(tResText)
-                AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
+                App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
             Else
                 ResultStore.ResultPath = ""
-                AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(45502)
+                App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(45502)
             End If
 
-            AppContext.MainForms.ResultDialog.StartPosition = Windows.Forms.FormStartPosition.Manual
-            AppContext.MainForms.ResultDialog.Left = Me.Left
-            AppContext.MainForms.ResultDialog.Top = Me.Top
-            AppContext.MainForms.ResultDialog.Owner = Owner
-            Dim result As Windows.Forms.DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.StartPosition = Windows.Forms.FormStartPosition.Manual
+            App.AppContext.MainForms.ResultDialog.Left = Me.Left
+            App.AppContext.MainForms.ResultDialog.Top = Me.Top
+            App.AppContext.MainForms.ResultDialog.Owner = Owner
+            Dim result As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Finalize()
         End If

@@ -22,7 +22,7 @@ Public Class FeaturesToBoundingRectanglesWizard
         geoTypes = New Generic.List(Of GeoType)
         ' These are the same three types FilterGeoItem accepts; keep the two in step.
         geoTypes.Add(GeoType.Polygon)
-        geoTypes.Add(GeoType.Line)
+        geoTypes.Add(GeoType.Polyline)
         geoTypes.Add(GeoType.Point)
 
         'Обнуляем сообщение
@@ -50,7 +50,7 @@ Public Class FeaturesToBoundingRectanglesWizard
             Dim fullName As String = sg1.FullFeatureName
 
             ' Получение пути к папке или к gdb, чтобы сохранить для последующего использования
-            If sg1.FileType = GeoFileType.GeoDatabase Then
+            If sg1.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = sg1.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(sg1.FullFileName)
@@ -71,7 +71,7 @@ Public Class FeaturesToBoundingRectanglesWizard
 
     Private Function FilterGeoItem(ByVal f As FileItem) As Boolean
         Select Case f.GeoItem.GeoType
-            Case GeoType.Polygon, GeoType.Line, GeoType.Point
+            Case GeoType.Polygon, GeoType.Polyline, GeoType.Point
                 Return True
             Case Else
                 Return False
@@ -83,7 +83,7 @@ Public Class FeaturesToBoundingRectanglesWizard
     ''' </summary>
     Private Function FilterTabFileItem(ByVal f As FileItem) As Boolean
         Select Case f.GeoItem.FileType
-            Case GeoFileType.GeoDatabase, GeoFileType.MapInfoTab
+            Case GeoFileType.FileGDB, GeoFileType.MapInfo
                 Return True
             Case Else
                 Return False
@@ -112,10 +112,10 @@ Public Class FeaturesToBoundingRectanglesWizard
             ' fullName ends up empty when the save dialog is cancelled or the chosen layer is
             ' rejected. Either way it is still passed to BuildResultPath.
             If Not (fileItem Is Nothing) Then
-                If fileItem.FileType = GeoFileType.GeoDatabase Then
-                    ' A geodatabase output is named as the database path, then SLASH_SUBSTITUTE,
+                If fileItem.FileType = GeoFileType.FileGDB Then
+                    ' A geodatabase output is named as the database path, then the container separator,
                     ' then the layer name.
-                    fullName = fileItem.FullFileName & SLASH_SUBSTITUTE & fileItem.LayerName
+                    fullName = fileItem.FullFileName & AppGlobals.LayerSign & fileItem.LayerName
                     AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
                     fullName = fileItem.FullFileName
@@ -286,3 +286,21 @@ Public Class FeaturesToBoundingRectanglesWizard
         CheckGui()
     End Sub
 End Class
+
+''' <summary>
+''' The bare names FeaturesToBoundingRectanglesWizard reads (help page parts, messages, the licence
+''' source): each gives its own name as text, as hidden strings give their keys.
+''' </summary>
+Friend Module BoundingRectanglesNames
+    Friend Const ETG_HELP_PATH As String = "ETG_HELP_PATH"
+    Friend Const HELP_HEADER As String = "HELP_HEADER"
+    Friend Const HELP_FEATURES_TO_BOUNDING_RECTANGLES As String = "HELP_FEATURES_TO_BOUNDING_RECTANGLES"
+    Friend Const GW_GROUP_SELECT_MESSAGE As String = "GW_GROUP_SELECT_MESSAGE"
+    Friend Const GW_NO_GEOFEATURE As String = "GW_NO_GEOFEATURE"
+    Friend Const GW_PROC_COMPLETED As String = "GW_PROC_COMPLETED"
+    Friend Const GW_MUST_ENTER_POLYLAYER As String = "GW_MUST_ENTER_POLYLAYER"
+    Friend Const GW_NEED_OVERWRITE_POLYLAYER As String = "GW_NEED_OVERWRITE_POLYLAYER"
+    Friend Const GW_MUST_ENTER_OUTPUT_FILE As String = "GW_MUST_ENTER_OUTPUT_FILE"
+    Friend Const ETG_OUTPUT_CREATED As String = "ETG_OUTPUT_CREATED"
+    Friend Const ETG_WAS_ERROR As String = "ETG_WAS_ERROR"
+End Module

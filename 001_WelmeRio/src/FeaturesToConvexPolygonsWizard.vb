@@ -28,9 +28,9 @@ Public Class FeaturesToConvexPolygonsWizard
         snTypes = New List(Of GeoType)
         ' These three types must match onFileDialogFilter, so the preloaded list and the browse
         ' dialog offer the same kinds of layers.
-        snTypes.Add(GeoType.gtMultiPolygon)
-        snTypes.Add(GeoType.gtMultiPoint)
-        snTypes.Add(GeoType.gtMultiLine)
+        snTypes.Add(GeoType.Polygon)
+        snTypes.Add(GeoType.Multipoint)
+        snTypes.Add(GeoType.Polyline)
         labMessage.Text = ""
         ' Проверка заполнения списка входных слоев и задание выбранного по умолчанию слоя
 
@@ -55,7 +55,7 @@ Public Class FeaturesToConvexPolygonsWizard
 
             ' A directory item is remembered as it is; for a file, its parent folder is
             ' remembered, so the next dialog opens beside it.
-            If geofile.FileType = GeoFileType.gptDirectory Then
+            If geofile.FileType = GeoFileType.Folder Then
                 App.AppGlobals.Settings.inputDialogPath = geofile.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geofile.FullFileName)
@@ -82,8 +82,8 @@ Public Class FeaturesToConvexPolygonsWizard
     ''' <remarks>Пропускает слои полигонов, точек и линий.</remarks>
     Private Function onFileDialogFilter(ByVal item As FileItem) As Boolean
         ' Uses Or, not OrElse, so GeoType is read for all three comparisons.
-        Return item.GeoItem.GeoType = GeoType.gtMultiPolygon Or item.GeoItem.GeoType = GeoType.gtMultiPoint Or _
-        item.GeoItem.GeoType = GeoType.gtMultiLine
+        Return item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Multipoint Or _
+        item.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     ''' <summary>Функция фильтрации файлов в диалоге выбора выходного слоя</summary>
@@ -91,7 +91,7 @@ Public Class FeaturesToConvexPolygonsWizard
     ''' <returns>True - файл проходит фильтр</returns>
     ''' <remarks>Пропускает папки и shape-файлы.</remarks>
     Private Function onOutputFileDialogFilter(ByVal item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.gptDirectory Or item.GeoItem.FileType = GeoFileType.gptShape
+        Return item.GeoItem.FileType = GeoFileType.Folder Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     ''' <summary>Выбор файла выходных данных</summary>
@@ -109,7 +109,7 @@ Public Class FeaturesToConvexPolygonsWizard
             Dim buffer As GeoFileItem = fileItem.Save()
             Dim fullLayerName As String
             If buffer IsNot Nothing Then
-                If buffer.FileType = GeoFileType.gptDirectory Then
+                If buffer.FileType = GeoFileType.Folder Then
                     ' For a directory, the layer name typed in the save dialog is joined to the
                     ' folder to form the result path.
                     fullLayerName = buffer.FullFileName + "\" + buffer.LayerName

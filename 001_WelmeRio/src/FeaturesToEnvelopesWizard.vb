@@ -18,8 +18,8 @@ Public Class FeaturesToEnvelopesWizard
         ' Keep this list in step with validInputFileOrLayer so that listed and browsed layers
         ' accept the same geometry types.
         _validGeoType = New List(Of GeoType)
-        _validGeoType.Add(GeoType.Line)
-        _validGeoType.Add(GeoType.PairPolygon)
+        _validGeoType.Add(GeoType.Polyline)
+        _validGeoType.Add(GeoType.Polygon)
         _validGeoType.Add(GeoType.Polygon)
 
         ' Clears the placeholder text set in the designer.
@@ -49,7 +49,7 @@ Public Class FeaturesToEnvelopesWizard
 
             ' A shapefile item keeps its FullFileName as the start path. Other types keep only the
             ' containing directory.
-            If fileItem.FileType = GeoFileType.SHAPE Then
+            If fileItem.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fileItem.FullFileName)
@@ -73,11 +73,11 @@ Public Class FeaturesToEnvelopesWizard
 
 
     Private Function validInputFileOrLayer(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.Line Or item.GeoItem.GeoType = GeoType.PairPolygon Or item.GeoItem.GeoType = GeoType.Polygon
+        Return item.GeoItem.GeoType = GeoType.Polyline Or item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     Private Function validOutputFile(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.SHAPE Or item.GeoItem.FileType = GeoFileType.EGDB
+        Return item.GeoItem.FileType = GeoFileType.Shapefile Or item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -97,9 +97,9 @@ Public Class FeaturesToEnvelopesWizard
 
             Dim path As String
             If fileItem IsNot Nothing Then
-                If fileItem.FileType = GeoFileType.SHAPE Then
-                    ' For shapefiles, FullFileName is used as a folder and the layer name is
-                    ' appended to it. The folder itself is remembered for the next dialog.
+                If fileItem.FileType = GeoFileType.FileGDB Then
+                    ' For a geodatabase, FullFileName is the container and the layer name is
+                    ' appended to it. The container itself is remembered for the next dialog.
                     path = fileItem.FullFileName & "\" & fileItem.LayerName
                     AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
@@ -218,7 +218,7 @@ Public Class FeaturesToEnvelopesWizard
                     labMessage.Text = "Result is not specified!"
                     cmdFinish.Enabled = False
                 Else
-                    lblUnits.Text = LayerService.GetLayerUnits(path)
+                    lblUnits.Text = LayerService.GetLayerSrefLinearUnits(path)
                     labMessage.Text = ""
                     cmdFinish.Enabled = True
                 End If

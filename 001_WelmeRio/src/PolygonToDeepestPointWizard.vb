@@ -9,7 +9,7 @@ Public Class PolygonToDeepestPointWizard
         Dim url As String = "file:///" + pd + App.StringTable.Lookup(78393)
         helpBrowser.Navigate(url)
         inLayerType = New List(Of GeoCore.GeoType)
-        inLayerType.Add(GeoCore.GeoType.gtPolygon)
+        inLayerType.Add(GeoCore.GeoType.Polygon)
         ' Clears the designer placeholder so no message shows until a check fails.
         Me.labMessage.Text = ""
         Call fillLayerCmb()
@@ -54,7 +54,7 @@ Public Class PolygonToDeepestPointWizard
             Dim layName As String = sItemModel.FullFeatureName
             ' For a layer inside a vector container the container file itself is remembered; for
             ' any other file, only its folder.
-            If sItemModel.FileType = GeoCore.GeoFileType.gftVectorLayer Then
+            If sItemModel.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = sItemModel.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName((sItemModel.FullFileName))
@@ -71,11 +71,11 @@ Public Class PolygonToDeepestPointWizard
     End Sub
 #Region "Фильтры"
     Private Function filterPolygon(ByVal DialogItem As GeoCore.Tools.FileItem) As Boolean
-        Return DialogItem.GeoItem.GeoType = GeoCore.GeoType.gtPolygon
+        Return DialogItem.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
     Private Function filterVectorPolygon(ByVal DialogItem As GeoCore.Tools.FileItem) As Boolean
-        Return DialogItem.GeoItem.FileType = GeoCore.GeoFileType.gftVectorLayer Or _
-               DialogItem.GeoItem.FileType = GeoCore.GeoFileType.gftShape
+        Return DialogItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+               DialogItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 #End Region
 #End Region
@@ -96,9 +96,9 @@ Public Class PolygonToDeepestPointWizard
             Dim fs, resText As String
             Dim val, ex As Boolean
             If Not (FileResult Is Nothing) Then
-                If FileResult.FileType = GeoCore.GeoFileType.gftVectorLayer Then
-                    ' A layer inside a container file is encoded as "file;layer".
-                    fs = FileResult.FullFileName + ";" + FileResult.LayerName
+                If FileResult.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' A layer inside a container file is encoded as file, separator, layer.
+                    fs = FileResult.FullFileName + App.AppGlobals.LayerSign + FileResult.LayerName
                     App.AppGlobals.Settings.outputDialogPath = FileResult.FullFileName
                 Else
                     fs = FileResult.FullFileName

@@ -16,7 +16,7 @@ Public Class PolygonToMaxInscribedWizard
 
         ' Default values
         routines = New List(Of GeoCore.GeoType)
-        routines.Add(GeoCore.GeoType.POLYGON)
+        routines.Add(GeoCore.GeoType.Polygon)
         labMessage.Text = ""
 
         ' routines must be set first, so only polygon layers are listed.
@@ -58,7 +58,7 @@ Public Class PolygonToMaxInscribedWizard
             er = geoFileItem.FullFeatureName
             ' For a shapefile the full file name becomes the next start path; for other types the
             ' containing folder does.
-            If geoFileItem.FileType = GeoCore.GeoFileType.ESRI_Shapefile Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -79,7 +79,7 @@ Public Class PolygonToMaxInscribedWizard
 
     Private Function FilterFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.GeoType = GeoCore.GeoType.POLYGON, True, False)
+        Dim f = If(itm.GeoItem.GeoType = GeoCore.GeoType.Polygon, True, False)
         Return f
     End Function
 
@@ -88,7 +88,7 @@ Public Class PolygonToMaxInscribedWizard
     ''' </summary>
     Private Function FilterFilesFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.FileType = GeoCore.GeoFileType.ESRI_Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.ESRI_FileGDB, True, False)
+        Dim f = If(itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.FileGDB, True, False)
         Return f
     End Function
 
@@ -111,8 +111,8 @@ Public Class PolygonToMaxInscribedWizard
 
             Dim geoFileItem = dlg.Save
             If geoFileItem IsNot Nothing Then
-                If geoFileItem.FileType = GeoCore.GeoFileType.ESRI_Shapefile Then
-                    ' A shapefile output joins the file name and layer name with a separator from
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' A geodatabase output joins the file name and layer name with a separator from
                     ' the string table. Other types use the file name alone.
                     er = geoFileItem.FullFileName + App.StringTable.Lookup(5310) + geoFileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName

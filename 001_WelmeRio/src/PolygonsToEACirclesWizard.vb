@@ -66,7 +66,7 @@ Public Class PolygonsToEACirclesWizard
             End If
             Dim inputLayerName As String = geoFileItem.FullFeatureName
             ' A Dgn item is remembered by its file path, other types by their folder.
-            If geoFileItem.FileType = GeoCore.GeoFileType.Dgn Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.DXF Then
                 AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -90,8 +90,8 @@ Public Class PolygonsToEACirclesWizard
     ''' Output may only be a Dgn or ArcView file.
     ''' </summary>
     Private Function fcFilterRasterAndOle(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoCore.GeoFileType.Dgn Or _
-                item.GeoItem.FileType = GeoCore.GeoFileType.ArcView)
+        Return (item.GeoItem.FileType = GeoCore.GeoFileType.DXF Or _
+                item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -108,7 +108,7 @@ Public Class PolygonsToEACirclesWizard
             fileDialog.Filter = AddressOf fcFilterRasterAndOle
             Dim geoFileItem As GeoCore.GeoFileItem = fileDialog.Save()
             If Not geoFileItem Is Nothing Then
-                If geoFileItem.FileType = GeoCore.GeoFileType.Dgn Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.DXF Then
                     ' Dgn output names the layer inside the file: the file path, a separator, then
                     ' the layer name.
                     outputFileName = geoFileItem.FullFileName & StringTable.Lookup(5310) & geoFileItem.LayerName
