@@ -2,6 +2,7 @@ Imports System.IO
 Imports AlneRix
 Imports DataAccess
 Imports OSGeo.OGR
+Imports Xunit
 
 ''' <summary>
 ''' Small layers for the engine's tests, written and read back through the engine's own dataset
@@ -64,6 +65,22 @@ Public Module TestLayers
         Return sPath
     End Function
 
+    ''' <summary>Writes a layer as WriteLayer does (no SRS) and opens it as the entry points open their inputs.</summary>
+    Friend Function OpenLayer(ByVal sPath As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
+        Return DatasetHandle.OpenDataset(WriteLayer(sPath, eType, 0, items), "")
+    End Function
+
+    ''' <summary>
+    ''' The features a worker wrote: its handle closed as the entry points close it (layer, then
+    ''' dataset), then read back.
+    ''' </summary>
+    Friend Function Written(ByVal h As DatasetHandle) As List(Of Dictionary(Of String, String))
+        Assert.NotNull(h)
+        h.ActiveLayer.Dispose()
+        h.Dataset.Dispose()
+        Return ReadLayer(h.OutputName)
+    End Function
+
     ''' <summary>
     ''' The features of a layer in reading order: each a dictionary of its field values as text,
     ''' with the geometry's ISO WKT under the key "".
@@ -89,6 +106,22 @@ Public Module TestLayers
         End While
         h.Dataset.Dispose()
         Return rows
+    End Function
+
+    ''' <summary>
+    ''' A network of links "x y,x y" (two-way; ">x y,x y" one way), each costing its length, written
+    ''' to a network file in sDir and read back as the entry points read it.
+    ''' </summary>
+    Friend Function NetworkOf(ByVal sDir As String, ByVal ParamArray links() As String) As GalneVio.Network
+        Dim n As New GalneVio.Network()
+        For i As Integer = 0 To links.Length - 1
+            Dim pts() As GalneVio.PointD = links(i).TrimStart(">"c).Split(","c).Select(Function(p) New GalneVio.PointD(Val(p.Split(" "c)(0)), Val(p.Split(" "c)(1)))).ToArray()
+            Dim pl As New GalneVio.Polyline(pts, i)
+            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), Not links(i).StartsWith(">"), pl)
+        Next
+        Dim sFile As String = Path.Combine(sDir, Path.GetRandomFileName() & ".net")
+        GalneVio.NetworkStore.WriteNetwork(n, sFile)
+        Return GalneVio.NetworkStore.ReadNetwork(sFile)
     End Function
 
 End Module
