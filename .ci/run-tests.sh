@@ -12,7 +12,8 @@ XPID=$!
 for _ in $(seq 100); do [ -s "$DFILE" ] && break; sleep 0.1; done
 export DISPLAY=:$(cat "$DFILE")
 trap 'kill $XPID 2>/dev/null; rm -f "$DFILE"' EXIT
-dotnet test "$SLN" -c Release --no-build 2>&1 | tee "$LOG"
+# One test assembly at a time: the form tests then never meet on the display at once.
+dotnet test "$SLN" -c Release --no-build -m:1 2>&1 | tee "$LOG"
 rc=${PIPESTATUS[0]}
 read -r p f n < <(grep -E '^(Passed|Failed)! +- Failed:' "$LOG" |
   sed -E 's/.*Failed: *([0-9]+), Passed: *([0-9]+).*/\2 \1/' |

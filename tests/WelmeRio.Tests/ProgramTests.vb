@@ -7,7 +7,8 @@ Imports OSGeo
 ''' BufferWizard's checks, the saved window settings, and the App services they rest on.
 ''' </summary>
 Public Class ProgramTests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    ' One folder per test run, so runs side by side never share their files.
+    Friend Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests", Guid.NewGuid().ToString("N"))
     ' A GeoPackage (a container) holding a polygon layer "parcels" with a text and a real field.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Parcels As String = Gpkg & "\parcels"

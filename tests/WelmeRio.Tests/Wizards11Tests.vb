@@ -6,7 +6,7 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards11Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with a point, a line and a polygon layer, each with a text field "name".
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Wells As String = Gpkg & "\wells"

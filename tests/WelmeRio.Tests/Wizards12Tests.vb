@@ -4,7 +4,7 @@
 ''' unregistered install. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards12Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()

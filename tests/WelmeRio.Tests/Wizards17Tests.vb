@@ -6,7 +6,7 @@ Imports OSGeo
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards17Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with a line layer and a point layer holding numeric dir, dist, ang and a text name.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"

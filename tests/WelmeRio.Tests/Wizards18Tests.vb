@@ -6,7 +6,7 @@ Imports OSGeo
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards18Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with two polygon layers: parcels (name) and zones (code, area).
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Parcels As String = Gpkg & "\parcels"

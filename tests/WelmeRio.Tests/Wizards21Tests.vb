@@ -7,7 +7,7 @@ Imports OSGeo
 ''' licence refusal.
 ''' </summary>
 Public Class Wizards21Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' Lines (metres, fields len, code, name, fr, to), the same in degrees, and multipoints.
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Lines As String = Gpkg & "\lines"

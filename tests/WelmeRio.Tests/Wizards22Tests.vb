@@ -6,7 +6,7 @@ Imports OSGeo
 ''' Wizards21Tests.
 ''' </summary>
 Public Class Wizards22Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()

@@ -6,7 +6,7 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards8Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with routes (lines), calibration points, parcels and an event table, all keyed by rid.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"

@@ -5,7 +5,7 @@ Imports OSGeo
 ''' rows, the angle sources they hand the engine, their checks, and Finish reaching the engine.
 ''' </summary>
 Public Class Wizards9Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage holding one polygon (0 0)-(100 50) with an integer field n.
     Private Shared ReadOnly Parcels As String = MakeGpkg() & "\parcels"
 

@@ -55,6 +55,17 @@ Namespace My.Resources
         Friend Const str00375 As String = "str00375"
         Friend Const str00378 As String = "str00378"
         Friend Const msgChezMill As String = "msgChezMill"
+
+        ''' <summary>
+        ''' The named text resources Points2PiesWizard reads; each gives its own name as text, as hidden
+        ''' strings give their keys.
+        ''' </summary>
+        Friend Const selectSourceLayer As String = "selectSourceLayer"
+        Friend Const errorHeader As String = "errorHeader"
+        Friend Const cannotDeleteFile As String = "cannotDeleteFile"
+        Friend Const layerNotSelected As String = "layerNotSelected"
+        Friend Const layerNotExists As String = "layerNotExists"
+        Friend Const resultFileNotDefined As String = "resultFileNotDefined"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
