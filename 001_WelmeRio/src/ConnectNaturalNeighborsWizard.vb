@@ -4,7 +4,7 @@ Imports App
 Imports GeoCore
 
 ''' <summary>
-''' Wizard that links neighbouring polygons of one input layer into a GeoPackage or MapInfo output.
+''' Wizard that links natural neighbour points of one input layer into a GeoPackage or MapInfo output.
 ''' Finish stays disabled until CheckFieldsNTol accepts every field.
 ''' </summary>
 Public Class ConnectNaturalNeighborsWizard
@@ -23,8 +23,8 @@ Public Class ConnectNaturalNeighborsWizard
 
         ' initialize global data
         srcLayTypes = New List(Of GeoType)
-        ' Only polygon layers are offered in the input list.
-        srcLayTypes.Add(GeoType.etPolygonType)
+        ' Only point layers are offered in the input list.
+        srcLayTypes.Add(GeoType.Point)
         labMessage.Text = ""
         ' Runs after srcLayTypes is filled because it passes that list to LoadLayers. No item is
         ' selected, so Finish stays disabled as set in the designer.
@@ -48,7 +48,7 @@ Public Class ConnectNaturalNeighborsWizard
             Dim lname As String = fileItem.FullFeatureName
 
             'Set navigation values
-            If fileItem.FileType = GeoFileType.etGpkg Then
+            If fileItem.FileType = GeoFileType.GeoPackage Then
                 ' A GeoPackage holds its layers inside the file, so the next dialog reopens the
                 ' file itself rather than its folder.
                 AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
@@ -68,10 +68,10 @@ Public Class ConnectNaturalNeighborsWizard
         End Try
     End Sub
     ''' <summary>
-    ''' Falls through to the Boolean default of False, so only polygon items are listed.
+    ''' Falls through to the Boolean default of False, so only point items are listed.
     ''' </summary>
     Private Function GeoTypeFilter(ftm As Tools.FileItem) As Boolean
-        If ftm.GeoItem.GeoType = GeoType.etPolygonType Then
+        If ftm.GeoItem.GeoType = GeoType.Point Then
             Return True
         End If
     End Function
@@ -80,7 +80,7 @@ Public Class ConnectNaturalNeighborsWizard
     ''' Falls through to False for any type other than GeoPackage or MapInfo.
     ''' </summary>
     Private Function GPKGandMFilter(ft As Tools.FileItem) As Boolean
-        If ft.GeoItem.FileType = GeoFileType.etGpkg Or ft.GeoItem.FileType = GeoFileType.etMapInfo Then
+        If ft.GeoItem.FileType = GeoFileType.GeoPackage Or ft.GeoItem.FileType = GeoFileType.MapInfo Then
             Return True
         End If
     End Function
@@ -111,7 +111,7 @@ Public Class ConnectNaturalNeighborsWizard
 
             If resFile IsNot Nothing Then
 
-                If resFile.FileType = GeoFileType.etGpkg Then
+                If resFile.FileType = GeoFileType.GeoPackage Then
                     ' The GeoPackage output names both the file and the layer inside it.
                     outputstr = resFile.FullFileName & StringTable.Lookup(5310) & resFile.LayerName 'Formats file path to puts in text file
                     AppGlobals.Settings.outputDialogPath = resFile.FullFileName
@@ -251,7 +251,7 @@ Public Class ConnectNaturalNeighborsWizard
         End If
 
         '==== Check for empty out fields => lblUnits is the last edit field so set output Units now
-        Me.lblUnits.Text = LayerService.GetLayerUnitsUi(layName)
+        Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(layName)
 
         '==== Check for tolerance
         Dim layToler As Double

@@ -1,6 +1,9 @@
 Public Class SubdividePolygonsWizard
 
     Dim workingDirectoryManifold As String
+    ' The result texts (named strings, not decoded: each gives its own name).
+    Private Const rs0 As String = "rs0"
+    Private Const dns As String = "dns"
     Dim geoTypes As List(Of GeoCore.GeoType)
 
     ''' <summary>
@@ -48,7 +51,7 @@ Public Class SubdividePolygonsWizard
 
             ' For this file type the dialog path remembers the file itself; for others it
             ' remembers the containing directory.
-            If geoFileItem.FileType = GeoCore.GeoFileType.PlainInWGS84 Then
+            If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -75,7 +78,7 @@ Public Class SubdividePolygonsWizard
     ''' Output may only be written to these two file types.
     ''' </summary>
     Private Function SaveFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.PlainInWGS84 Or item.GeoItem.FileType = GeoCore.GeoFileType.ShapefileInESRI
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
 
@@ -99,10 +102,10 @@ Public Class SubdividePolygonsWizard
             geoFileItem = dialog.Save
 
             If Not geoFileItem Is Nothing Then
-                If geoFileItem.FileType = GeoCore.GeoFileType.PlainInWGS84 Then
-                    ' The layer sits inside the file. For example, FullFileName "C:\d\p" and
-                    ' LayerName "roads" give "C:\d\p.ege\roads".
-                    layerName = geoFileItem.FullFileName & ".ege\" & geoFileItem.LayerName
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' The layer sits inside the file. For example, FullFileName "C:\d\p.gdb" and
+                    ' LayerName "roads" give "C:\d\p.gdb\roads".
+                    layerName = geoFileItem.FullFileName & App.AppGlobals.LayerSign & geoFileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else
                     layerName = geoFileItem.FullFileName
@@ -145,7 +148,7 @@ Public Class SubdividePolygonsWizard
 
         ' On a failed check the error is shown in the result dialog and the wizard closes instead
         ' of returning to the form.
-        If Not App.InputValidator.CheckLayerSelection(normLayerName, errorMessage, workingDirectoryManifold & "Common.gst") Then
+        If Not App.InputValidator.CheckLayerSelection(normLayerName, errorMessage) Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = errorMessage
             App.AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
@@ -282,7 +285,7 @@ Public Class SubdividePolygonsWizard
     Private Sub cmbNumSubdivisionsField_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumSubdivisionsField.SelectedIndexChanged
     End Sub
 
-    Private Sub cmbNumSubdivisionsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumSubdivisionsField.TextChanged
+    Private Sub cmbNumSubdivisionsField_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbNumSubdivisionsField.TextChanged, cmbNumSubdivisionsField.SelectedIndexChanged
         SetControls()
     End Sub
 
@@ -329,7 +332,7 @@ Public Class SubdividePolygonsWizard
             cmbNumSubdivisionsField.Text = ""
 
             geoLayerName = str
-            dataFields = App.FieldService.GetDataFields(geoLayerName, errorMessage, False)
+            dataFields = App.FieldService.GetFieldNamesList(geoLayerName, "", False)
 
             ' With no field list, both boxes stay empty after the clear above.
             If dataFields Is Nothing Then
@@ -361,7 +364,7 @@ Public Class SubdividePolygonsWizard
         Dim c As Char = e.KeyChar
         ' Setting Handled to True drops the key, so the helper decides which characters reach the
         ' box.
-        e.Handled = App.NativeMethods.IsNotUnsignedDoubleDigit(tb, c)
+        e.Handled = App.NativeMethods.FilterKeyChar(tb, c, False)
     End Sub
 
 

@@ -1,0 +1,63 @@
+''' <summary>
+''' Issue 31: the subdivide polygons and connect natural neighbours wizards in the program: their
+''' rows, the layers they offer, their checks, and Finish reaching the engine, which answers as an
+''' unregistered install. Layers: Wizards11Tests' GeoPackage (wells, roads, parcels; fields name, code).
+''' </summary>
+Public Class Wizards31Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+
+    <Fact>
+    Public Sub RowsOpenTheirWizardsWhichOfferPointsToConnectAndPolygonsToSubdivide()
+        Assert.Equal({"ConnectNaturalNeighborsWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndPoints, {"Connect Natural Neighbors"}))
+        Assert.Equal({"SubdividePolygonsWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndPolygons, {"Subdivide Polygons"}))
+        Wizards11Tests.SetHostLayers()
+        ' ConnectNaturalNeighbors refuses any input but points.
+        Using w As New ConnectNaturalNeighborsWizard()
+            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
+        End Using
+        Using w As New SubdividePolygonsWizard()
+            Assert.Equal({Wizards11Tests.Parcels}, w.cmbLay.Items.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SubdivideAsksForAPositiveCountOrAPickedCountField()
+        Using w As New SubdividePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            Assert.Equal({"name", "code"}, w.cmbNumSubdivisionsField.Items.Cast(Of String)())
+            Assert.Equal("Please initialize output dataset name", w.labMessage.Text)
+            w.txtResult.Text = IO.Path.Combine(Dir, "sub31.shp")
+            Assert.True(w.cmdFinish.Enabled)
+            w.txtNumSubdivisions.Text = "0"
+            Assert.Equal("The number of subdivisions must be positive", w.labMessage.Text)
+            w.chkNumField.Checked = True
+            Assert.Equal("The number of subdivisions fields is empty", w.labMessage.Text)
+            w.cmbNumSubdivisionsField.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FinishReachesTheEngineWhichRefusesTheUnregisteredInstall()
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New SubdividePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "sub31.shp")
+            ' The engine's failure text, not the input check's (which once got a settings file as reference layer).
+            Assert.Equal("dns", Wizards8Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.Equal("", App.ResultStore.ResultPath)
+        Using w As New ConnectNaturalNeighborsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "nn31.shp")
+            w.txtTolerance.Text = "0"
+            Assert.Equal("45845", w.labMessage.Text)
+            w.txtTolerance.Text = "2.5"
+            Assert.Equal("45502", Wizards8Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "sub31.shp")) OrElse IO.File.Exists(IO.Path.Combine(Dir, "nn31.shp")))
+    End Sub
+End Class
