@@ -4,12 +4,12 @@
 ''' unregistered install. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards23Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' The engine's log (and its settings) in a folder of this run.
     Private Shared ReadOnly LogFile As String = NewLogDir()
 
     Private Shared Function NewLogDir() As String
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "Wizards23Tests", Guid.NewGuid().ToString("N"))
+        Dim path As String = IO.Path.Combine(Dir, "engine23")
         IO.Directory.CreateDirectory(path)
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, "settings"))
         Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(path)

@@ -6,7 +6,7 @@ Imports OSGeo
 ''' answers as an unregistered install.
 ''' </summary>
 Public Class Wizards24Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A point layer with a real field z and an integer field code.
     Private Shared ReadOnly Pts As String = MakeGpkg() & "\pts"
 

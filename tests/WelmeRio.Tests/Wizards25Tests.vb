@@ -6,7 +6,7 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards25Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' Two squares side by side, 2 x 2 (thickness 2 area / perimeter = 1) and 4 x 4 (thickness 2).
     Private Shared ReadOnly Squares As String = MakeGpkg() & "\sq"
 

@@ -46,4 +46,19 @@ Namespace Global.App
         Friend Const mp650 As String = "mp650"
         Friend Const mp651 As String = "mp651"
     End Module
+
+    ' ImportMapInfoWizard's hidden strings (help folder, result texts).
+    Friend Module vrc
+        Friend Const dpulsX As String = "dpulsX"
+        Friend Const lrc As String = "lrc"
+        Friend Const lrci As String = "lrci"
+    End Module
+
+    ' Points2PiesWizard's hidden result texts (g.m.res_ok).
+    Friend Module g
+        Friend Class m
+            Friend Const res_ok As String = "res_ok"
+            Friend Const res_er As String = "res_er"
+        End Class
+    End Module
 End Namespace
