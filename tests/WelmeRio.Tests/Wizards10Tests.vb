@@ -1,20 +1,10 @@
-Imports OSGeo
-
 ''' <summary>
 ''' Issue 10: the random points on polylines, point grid, vector grid and cluster polygon wizards in
 ''' the program: their rows, their checks, the grid types and extents they hand the engine, and
 ''' Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards10Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
-
-    Private Shared Function Out(ByVal name As String) As String
-        Dim path As String = IO.Path.Combine(IO.Directory.CreateDirectory(Dir).FullName, name)
-        For Each f In IO.Directory.GetFiles(Dir, IO.Path.GetFileNameWithoutExtension(name) & ".*")
-            IO.File.Delete(f)
-        Next
-        Return path
-    End Function
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -33,7 +23,7 @@ Public Class Wizards10Tests
             ' Each type reaches the worker as a word it knows: hexagons have six sides, squares four.
             For Each t In {"HEXAGON", "SQUARE"}
                 w.cmbGridType.Text = t
-                Dim h = DataAccess.FeatureGenerator.CreateVectorGrid(Out("vgrid10.shp"), w.cmbGridType.Text, 0, 0, 1, 1, 4, 2, Nothing)
+                Dim h = DataAccess.FeatureGenerator.CreateVectorGrid(IO.Path.Combine(Dir, "vgrid10" & t & ".shp"), w.cmbGridType.Text, 0, 0, 1, 1, 4, 2, Nothing)
                 Assert.Equal(If(t = "HEXAGON", 7, 5), h.ActiveLayer.GetNextFeature().GetGeometryRef().GetGeometryRef(0).GetPointCount())
                 h.Dataset.Dispose()
             Next

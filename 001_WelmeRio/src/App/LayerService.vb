@@ -148,6 +148,38 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' ProjectLayerWizard: the input can be projected to the reference layer's coordinate system
+        ''' when both layers open and each has a spatial reference; otherwise errorText tells which.
+        ''' </summary>
+        Friend Function CheckMatchOutLayName(ByVal layer As String, ByVal reference As String, ByRef errorText As String) As Boolean
+            For Each path As String In {layer, reference}
+                Dim handle As PathValidator = PathValidator.OpenOGRVectPath(path)
+                If handle Is Nothing Then
+                    errorText = "The layer does not open: " & path
+                    Return False
+                End If
+                Dim hasSrs As Boolean = handle.Layer.GetSpatialRef() IsNot Nothing
+                handle.Close()
+                If Not hasSrs Then
+                    errorText = "The layer has no coordinate system: " & path
+                    Return False
+                End If
+            Next
+            errorText = String.Empty
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' StationLinesWizard: the station lines' default length (the engine's "BBOX" and "Unlimit")
+        ''' is the diagonal of the layer's extent, so it must be above zero; False when the layer does
+        ''' not open.
+        ''' </summary>
+        Friend Function CheckAreaForDefaultDistance(ByVal layer As String) As Boolean
+            Dim ext As Extent = GetLayerExtent(layer)
+            Return ext IsNot Nothing AndAlso Math.Sqrt((ext.MaxX - ext.MinX) ^ 2 + (ext.MaxY - ext.MinY) ^ 2) > 0
+        End Function
+
+        ''' <summary>
         ''' The layer's extent, named after the layer; Nothing when the layer does not open.
         ''' </summary>
         Friend Function GetLayerExtent(ByVal layer As String) As Extent
@@ -181,6 +213,57 @@ Namespace Global.App
             Dim cut As Integer = path.LastIndexOfAny(New Char() {"\"c, "/"c})
             If cut <= 0 Then Return path
             Return path.Substring(0, cut)
+        End Function
+
+        ''' <summary>
+        ''' EliminatepolygonsWizard: the smallest, largest and mean measure of the layer's polygons,
+        ''' their circularity (4 pi area / perimeter squared) for GeoConst.EliminateByCircularity, else
+        ''' their linear thickness (2 area / perimeter). False when the layer does not open or holds
+        ''' no polygon with a perimeter.
+        ''' </summary>
+        Friend Function GetMinMaxMeanLinearThickness(ByVal layer As String, ByVal method As String, ByRef min As Double, ByRef max As Double, ByRef mean As Double) As Boolean
+            Dim values As List(Of Double) = PolygonMeasures(layer, method)
+            If values Is Nothing OrElse values.Count = 0 Then Return False
+            min = values.Min()
+            max = values.Max()
+            mean = values.Average()
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' EliminatepolygonsWizard: how many polygons have a measure (as GetMinMaxMeanLinearThickness)
+        ''' up to the threshold.
+        ''' </summary>
+        Friend Function GetSelectedCountLinearThickness(ByVal layer As String, ByVal method As String, ByVal threshold As Double) As Integer
+            Dim values As List(Of Double) = PolygonMeasures(layer, method)
+            If values Is Nothing Then Return 0
+            Return values.Where(Function(v) v <= threshold).Count()
+        End Function
+
+        Private Function PolygonMeasures(ByVal layer As String, ByVal method As String) As List(Of Double)
+            Dim handle As PathValidator = PathValidator.OpenOGRVectPath(layer)
+            If handle Is Nothing Then Return Nothing
+            Dim values As New List(Of Double)
+            Try
+                handle.Layer.ResetReading()
+                Dim f As OGR.Feature = handle.Layer.GetNextFeature()
+                While f IsNot Nothing
+                    Dim g As OGR.Geometry = f.GetGeometryRef()
+                    Dim perimeter As Double = If(g Is Nothing, 0, g.Boundary().Length())
+                    If perimeter > 0 Then
+                        If method = GeoConst.EliminateByCircularity Then
+                            values.Add(4 * Math.PI * g.Area() / (perimeter * perimeter))
+                        Else
+                            values.Add(2 * g.Area() / perimeter)
+                        End If
+                    End If
+                    f.Dispose()
+                    f = handle.Layer.GetNextFeature()
+                End While
+            Finally
+                handle.Close()
+            End Try
+            Return values
         End Function
     End Module
 End Namespace
