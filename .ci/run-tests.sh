@@ -5,13 +5,13 @@ set -uo pipefail
 SLN=${1:-All.sln}
 LOG=$(mktemp)
 export MONO_ENV_OPTIONS=--debug
-# Forms need a display: a private Xvfb that picks a free display number itself (-displayfd).
-DFILE=$(mktemp)
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$DFILE" 2>/dev/null &
+# Forms need a display: a private Xvfb on a free display number of its own.
+for _ in $(seq 50); do d=$((1000 + RANDOM % 9000)); [ -e /tmp/.X$d-lock ] || [ -e /tmp/.X11-unix/X$d ] || break; done
+Xvfb :$d -screen 0 1280x1024x24 -nolisten tcp 2>"${XVFB_LOG:-/dev/null}" &
 XPID=$!
-for _ in $(seq 100); do [ -s "$DFILE" ] && break; sleep 0.1; done
-export DISPLAY=:$(cat "$DFILE")
-trap 'kill $XPID 2>/dev/null; rm -f "$DFILE"' EXIT
+for _ in $(seq 100); do [ -S /tmp/.X11-unix/X$d ] && break; sleep 0.1; done
+export DISPLAY=:$d
+trap 'kill $XPID 2>/dev/null' EXIT
 # One test assembly at a time: the form tests then never meet on the display at once.
 dotnet test "$SLN" -c Release --no-build -m:1 2>&1 | tee "$LOG"
 rc=${PIPESTATUS[0]}

@@ -6,18 +6,15 @@
 Public Class Wizards23Tests
     Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' The engine's log (and its settings) in a folder of this run.
-    Private Shared ReadOnly LogFile As String = NewLogDir()
-
-    Private Shared Function NewLogDir() As String
-        Dim path As String = IO.Path.Combine(Dir, "engine23")
-        IO.Directory.CreateDirectory(path)
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, "settings"))
-        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(path)
-        Return IO.Path.Combine(path, "VelriVan.log")
-    End Function
+    Private Shared ReadOnly LogDir As String = IO.Path.Combine(Dir, "engine23")
+    Private Shared ReadOnly LogFile As String = IO.Path.Combine(LogDir, "VelriVan.log")
 
     ''' <summary>What the engine logs while act runs.</summary>
     Friend Shared Function Logged(ByVal act As Action) As String
+        ' Other tests point the engine elsewhere, so it is pointed here for each action.
+        IO.Directory.CreateDirectory(LogDir)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(LogDir, "settings"))
+        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(LogDir)
         Dim before As String = If(IO.File.Exists(LogFile), IO.File.ReadAllText(LogFile), "")
         act()
         Return IO.File.ReadAllText(LogFile).Substring(before.Length)
