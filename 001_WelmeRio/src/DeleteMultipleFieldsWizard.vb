@@ -56,7 +56,7 @@ Public Class DeleteMultipleFieldsWizard
             layName = gf.FullFeatureName
 
             ' Saves the folder so the next browse starts there.
-            If gf.FileType = GeoFileType.Directory Then
+            If gf.FileType = GeoFileType.Folder Then
                 AppGlobals.Settings.inputDialogPath = gf.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gf.FullFileName)
@@ -79,7 +79,7 @@ Public Class DeleteMultipleFieldsWizard
     End Function
 
     Private Function DirectoryAndTabFilter(geoFileItem As GeoCore.Tools.FileItem) As Boolean
-        Return geoFileItem.GeoItem.FileType = GeoFileType.Directory Or geoFileItem.GeoItem.FileType = GeoFileType.Tab
+        Return geoFileItem.GeoItem.FileType = GeoFileType.Folder Or geoFileItem.GeoItem.FileType = GeoFileType.MapInfo
     End Function
 
 
@@ -101,7 +101,7 @@ Public Class DeleteMultipleFieldsWizard
             If Not gf Is Nothing Then
                 ' For a directory the layer name comes from the feature name. For a file it is the
                 ' file path itself.
-                If gf.FileType = GeoFileType.Directory Then
+                If gf.FileType = GeoFileType.Folder Then
 
 
                     newLayerName = gf.FullFeatureName
@@ -240,7 +240,7 @@ Public Class DeleteMultipleFieldsWizard
         Dim lName As String = LayerCombo.Text
         If lName.Length = 0 Then Return
 
-        Dim sList As List(Of String) = FieldService.GetFieldNames(lName, StringTable.Lookup(8148), False)
+        Dim sList As List(Of String) = FieldService.GetFieldNamesList(lName, StringTable.Lookup(8148), False)
         ' When no names come back, the previous field list is kept rather than cleared.
         If sList Is Nothing Then Return
         lstFields.Items.Clear()

@@ -21,10 +21,10 @@ Public Class OrderFieldsWizard
         Dim url As String = "file:///" & htmlPath & My.Resources.ResOrderFieldsWizard.FILE_HELP_CATEGORY_HTML
         helpBrowser.Navigate(url)
         featTypes = New List(Of GeoType)
-        featTypes.Add(GeoType.GeoTP_Point)
-        featTypes.Add(GeoType.GeoTP_Route)
-        featTypes.Add(GeoType.GeoTP_Line)
-        featTypes.Add(GeoType.GeoTP_Polygon)
+        featTypes.Add(GeoType.Point)
+        featTypes.Add(GeoType.Polyline)
+        featTypes.Add(GeoType.Polyline)
+        featTypes.Add(GeoType.Polygon)
         labMessage.Text = ""
         Me.loadLayers()
     End Sub
@@ -44,7 +44,7 @@ Public Class OrderFieldsWizard
             Dim layName As String = gfi.FullFeatureName
             ' An ES item's full name is remembered as it is. For other types, only the containing
             ' folder is remembered for the next dialog.
-            If gfi.FileType = GeoCore.GeoFileType.GeoFTP_ES Then
+            If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = gfi.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(gfi.FullFileName)
@@ -61,14 +61,14 @@ Public Class OrderFieldsWizard
     Private Function IsFeatTypeCorrect(ByVal fi As Tools.FileItem) As Boolean
         ' This is the same set of four types as featTypes, so browsing offers the same kinds of
         ' layer as the preloaded list.
-        Return fi.GeoItem.GeoType = GeoType.GeoTP_Point Or _
-               fi.GeoItem.GeoType = GeoType.GeoTP_Route Or _
-               fi.GeoItem.GeoType = GeoType.GeoTP_Line Or _
-               fi.GeoItem.GeoType = GeoType.GeoTP_Polygon
+        Return fi.GeoItem.GeoType = GeoType.Point Or _
+               fi.GeoItem.GeoType = GeoType.Polyline Or _
+               fi.GeoItem.GeoType = GeoType.Polyline Or _
+               fi.GeoItem.GeoType = GeoType.Polygon
     End Function
     Private Function IsAShapeFile(fi As Tools.FileItem) As Boolean
-        Dim b As Boolean = (fi.GeoItem.FileType = GeoFileType.GeoFTP_ES) Or _
-                           (fi.GeoItem.FileType = GeoFileType.GeoFTP_SHP)
+        Dim b As Boolean = (fi.GeoItem.FileType = GeoFileType.FileGDB) Or _
+                           (fi.GeoItem.FileType = GeoFileType.Shapefile)
         Return b
     End Function
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -90,7 +90,7 @@ Public Class OrderFieldsWizard
             efd.Filter = New Predicate(Of Tools.FileItem)(AddressOf IsAShapeFile)
             gfi = efd.Save()
             If Not gfi Is Nothing Then
-                If gfi.FileType = GeoFileType.GeoFTP_ES Then
+                If gfi.FileType = GeoFileType.FileGDB Then
                     ' For an ES item, the shapefile path is the container path plus the layer
                     ' name.
                     pathSHPName = gfi.FullFileName & "\" & gfi.LayerName
@@ -291,7 +291,7 @@ Public Class OrderFieldsWizard
     Private Sub loadFields()
         Dim layName As String = cmbLay.Text
         If layName.Length = 0 Then Return
-        Dim listOfFields As List(Of String) = FieldService.GetFields(layName, StringTable.Lookup(8148), False)
+        Dim listOfFields As List(Of String) = FieldService.GetFieldNamesList(layName, StringTable.Lookup(8148), False)
         ' On Nothing the combo keeps its previous fields.
         If listOfFields Is Nothing Then Return
         cmbDisFields.Items.Clear()

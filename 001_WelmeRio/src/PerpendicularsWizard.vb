@@ -24,10 +24,10 @@ Public Class PerpendicularsWizard
         Me.helpBrowser.Navigate(href)
 
         lstLayersOutput = New List(Of GeoType)
-        lstLayersOutput.Add(GeoCore.GeoType.eLineString)
+        lstLayersOutput.Add(GeoCore.GeoType.Polyline)
 
         lstLayersReference = New List(Of GeoType)
-        lstLayersReference.Add(GeoCore.GeoType.ePolygon)
+        lstLayersReference.Add(GeoCore.GeoType.Polygon)
 
         ' The designer text "Message" is cleared until VerifyDialogs sets a message.
         labMessage.Text = ""
@@ -98,7 +98,7 @@ Public Class PerpendicularsWizard
 
             ' For a layer inside a container, the container file becomes the next start path.
             ' Otherwise its folder does.
-            If finfo.FileType = GeoFileType.Layer Then
+            If finfo.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = finfo.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(finfo.FullFileName)
@@ -121,11 +121,11 @@ Public Class PerpendicularsWizard
     ''' Only line layers are accepted, matching lstLayersOutput, which fills cmbLay.
     ''' </summary>
     Private Function FilterByGeoType(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.eLineString
+        Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     Private Function FilterByGeoTypePolyOrFile(item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.Layer) Or (item.GeoItem.FileType = GeoFileType.File)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.FileGDB)
     End Function
     
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -148,7 +148,7 @@ Public Class PerpendicularsWizard
             Dim finfo As GeoFileItem = fDialog.Save()
 
             If finfo IsNot Nothing Then
-                If finfo.FileType = GeoCore.GeoFileType.Layer Then
+                If finfo.FileType = GeoCore.GeoFileType.FileGDB Then
 
                     layerName = finfo.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = finfo.FullFileName
@@ -303,9 +303,9 @@ Public Class PerpendicularsWizard
         ' bad. A checked box takes the units from the source layer, an unchecked one from the
         ' reference layer.
         If chkKeepSourceSref.Checked Then
-            Me.lblUnits.Text = App.LayerService.EtGetLyrCS(lay1)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(lay1)
         Else
-            Me.lblUnits.Text = App.LayerService.EtGetLyrCS(lay3)
+            Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(lay3)
         End If
 
         'Проверка длины отрезка
@@ -345,7 +345,7 @@ Public Class PerpendicularsWizard
 
             Dim layerName As String = finfo.FullFeatureName
 
-            If finfo.FileType = GeoFileType.Layer Then
+            If finfo.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = finfo.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(finfo.FullFileName)
@@ -364,7 +364,7 @@ Public Class PerpendicularsWizard
     ''' Only polygon layers are accepted, matching lstLayersReference, which fills cmbRefLay.
     ''' </summary>
     Private Function FilterByGeoTypeMulti_G(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.ePolygon
+        Return item.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged
@@ -411,10 +411,10 @@ Public Class PerpendicularsWizard
             End If
 
             If chkKeepSourceSref.Checked Then
-                Dim unit1 = App.LayerService.EtGetLyrCS(lay1)
+                Dim unit1 = App.LayerService.GetLayerSrefLinearUnits(lay1)
                 Me.lblUnits.Text = unit1
             Else
-                Dim unit2 = App.LayerService.EtGetLyrCS(lay3)
+                Dim unit2 = App.LayerService.GetLayerSrefLinearUnits(lay3)
                 Me.lblUnits.Text = unit2
             End If
 

@@ -21,7 +21,7 @@ Public Class PointIntersectionWizard
         m_outGeoTypes.Add(GeoType.Polygon)
         m_refGeoTypes = New List(Of GeoType)
         m_refGeoTypes.Add(GeoType.Polygon)
-        m_refGeoTypes.Add(GeoType.Line)
+        m_refGeoTypes.Add(GeoType.Polyline)
         ' This clears the placeholder text set in the designer.
         labMessage.Text = ""
 
@@ -77,7 +77,7 @@ Public Class PointIntersectionWizard
             If fitem Is Nothing Then Exit Sub
             modName = fitem.FullFeatureName
             'se il path é di un modello torno indietro alla directory
-            If fitem.FileType = GeoFileType.EtfModel Then
+            If fitem.FileType = GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = fitem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fitem.FullFileName)
@@ -102,7 +102,7 @@ Public Class PointIntersectionWizard
     ''' Only model or shape files can be chosen as output.
     ''' </summary>
     Private Function FilterFinalLayer(item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.EtfModel) Or (item.GeoItem.FileType = GeoFileType.Shape)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
     Private Sub CmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
         'visualizza dialogo "salva come" per stabilire la directory 
@@ -122,7 +122,7 @@ Public Class PointIntersectionWizard
             ' BuildResultPath, and its result replaces txtResult.
             Dim fileItem As GeoFileItem = saveDial.Save()
             If Not fileItem Is Nothing Then
-                If fileItem.FileType = GeoFileType.EtfModel Then
+                If fileItem.FileType = GeoFileType.FileGDB Then
                     modName = fileItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
@@ -245,7 +245,7 @@ Public Class PointIntersectionWizard
             If Not fitem Is Nothing Then
                 modName = fitem.FullFeatureName
                 'se il path é di un modello torno indietro alla directory
-                If fitem.FileType = GeoFileType.EtfModel Then
+                If fitem.FileType = GeoFileType.FileGDB Then
                     AppGlobals.Settings.inputDialogPath = fitem.FullFileName
                 Else
                     AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fitem.FullFileName)
@@ -264,7 +264,7 @@ Public Class PointIntersectionWizard
     ''' This accepts polygons and lines, matching m_refGeoTypes.
     ''' </summary>
     Private Function FilterRefGeoPointOrLine(item As FileItem) As Boolean
-        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Line)
+        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
         Return ris
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged

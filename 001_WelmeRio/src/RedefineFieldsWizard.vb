@@ -24,10 +24,10 @@ Public Class RedefineFieldsWizard
         '
         iList = New List(Of GeoCore.GeoType)
 
-        iList.Add(GeoCore.GeoType.gtPoint)
-        iList.Add(GeoCore.GeoType.gtLine)
-        iList.Add(GeoCore.GeoType.gtPolygon)
-        iList.Add(GeoCore.GeoType.gtRaster)
+        iList.Add(GeoCore.GeoType.Point)
+        iList.Add(GeoCore.GeoType.Polyline)
+        iList.Add(GeoCore.GeoType.Polygon)
+        iList.Add(GeoCore.GeoType.Raster)
 
         ' Clears the designer's placeholder text.
         labMessage.Text = ""
@@ -52,7 +52,7 @@ Public Class RedefineFieldsWizard
             fullLayerName = dialog.GeoFileItem.FullFeatureName
             ' Сохранение в реестре папки ввода
 
-            If dialog.GeoFileItem.FileType = GeoCore.GeoFileType.Sxf Then
+            If dialog.GeoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 ' For SXF the file itself is stored as the next starting path. For other types its
                 ' folder is stored.
                 App.AppGlobals.Settings.inputDialogPath = dialog.GeoFileItem.FullFileName
@@ -74,18 +74,18 @@ Public Class RedefineFieldsWizard
     ''' Accepts the same four geometry types as iList, including gtRaster.
     ''' </summary>
     Private Function IsVector(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.gtPolygon Or _
-            item.GeoItem.GeoType = GeoCore.GeoType.gtPoint Or _
-            item.GeoItem.GeoType = GeoCore.GeoType.gtLine Or _
-        item.GeoItem.GeoType = GeoCore.GeoType.gtRaster
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or _
+            item.GeoItem.GeoType = GeoCore.GeoType.Point Or _
+            item.GeoItem.GeoType = GeoCore.GeoType.Polyline Or _
+        item.GeoItem.GeoType = GeoCore.GeoType.Raster
     End Function
 
     ''' <summary>
     ''' The output dialog offers SXF and shapefile items only.
     ''' </summary>
     Private Function IsSxfFile(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.Sxf Or _
-            item.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+            item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -116,7 +116,7 @@ Public Class RedefineFieldsWizard
             If Not fileItem Is Nothing Then
                 ' Задаем результирующее имя файла
 
-                If fileItem.FileType = GeoCore.GeoFileType.Sxf Then
+                If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' For SXF output, the layer name is appended to the file name after
                     ' Lookup(5310). Other types use the file name alone.
                     fullOutputFileName = fileItem.FullFileName & App.StringTable.Lookup(5310) & fileItem.LayerName
@@ -439,7 +439,7 @@ Public Class RedefineFieldsWizard
             Exit Sub
         End If
 
-        Dim attrList As List(Of String) = App.FieldService.GetListFields(inputFile, App.StringTable.Lookup(8148), False)
+        Dim attrList As List(Of String) = App.FieldService.GetFieldNamesList(inputFile, App.StringTable.Lookup(8148), False)
 
         Dim haz As String
 
@@ -453,7 +453,7 @@ Public Class RedefineFieldsWizard
 
         For Each attrT As String In attrList
 
-            haz = App.FieldService.GetAttrType(inputFile, attrT, iR, iPR)
+            haz = App.FieldService.GetFieldTypeName(inputFile, attrT, iR, iPR)
 
 
             ' Fields of type Lookup(8244) are left out. j counts only the rows added, and the grid
@@ -555,7 +555,7 @@ Public Class RedefineFieldsWizard
                     Dim ld As Integer = 0
                     Dim pd As Integer = 0
                     Dim j As Integer
-                    sd = App.FieldService.GetFieldType(fullText, oldField, ld, pd)
+                    sd = App.FieldService.GetFieldTypeName(fullText, oldField, ld, pd)
                     Dim i As Integer = pFlexGrid.Left + cellRect.Left
                     Dim z As Integer = pFlexGrid.Top + cellRect.Top
                     Dim cellWidth As Integer = pFlexGrid.Item(x, y).Size.Width

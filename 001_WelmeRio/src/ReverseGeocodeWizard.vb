@@ -15,6 +15,8 @@ Public Class ReverseGeocodeWizard
     Private strPath As String = App.AppContext.Workspace.Info.DirectoryPath & "\Help\VelriVan.html"
     Private ptInLayerList As List(Of GeoType)
     Private ptRefLayerList As List(Of GeoType)
+    ' The copy-field list's separator, one the entry's field list parser splits on.
+    Private Const f_delimeter As String = vbNullChar
 
     Public Sub New()
         Dim strURISting As String
@@ -30,7 +32,7 @@ Public Class ReverseGeocodeWizard
         'populate point reference layers
         ptRefLayerList = New List(Of GeoType)
         ' Only reference layers are offered as the match target.
-        ptRefLayerList.Add(GeoType.Reference)
+        ptRefLayerList.Add(GeoType.Polyline)
         labMessage.Text = ""
         ' populate comboboxes with layers loaded
         PopolaLayer()
@@ -95,7 +97,7 @@ Public Class ReverseGeocodeWizard
             strOutName = torvaRiaItem.FullFeatureName
             ' For shapefiles the full file name is remembered for the next dialog. For other types
             ' only the directory is remembered.
-            If torvaRiaItem.FileType = GeoFileType.Shape Then
+            If torvaRiaItem.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = torvaRiaItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(torvaRiaItem.FullFileName)
@@ -121,7 +123,7 @@ Public Class ReverseGeocodeWizard
 
     Private Function FilterOutputLayers(ByVal etItem As FileItem) As Boolean
         'limit file selection in dialog box to shapefiles, sqlite
-        Return etItem.GeoItem.FileType = GeoFileType.Shape Or etItem.GeoItem.FileType = GeoFileType.Sqlite
+        Return etItem.GeoItem.FileType = GeoFileType.Shapefile Or etItem.GeoItem.FileType = GeoFileType.GeoPackage
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -139,7 +141,7 @@ Public Class ReverseGeocodeWizard
             fd.Filter = AddressOf FilterOutputLayers
             Dim torvaRiaItem As GeoFileItem = fd.Save()
             If torvaRiaItem IsNot Nothing Then
-                If torvaRiaItem.FileType = GeoFileType.Shape Then
+                If torvaRiaItem.FileType = GeoFileType.Shapefile Then
                     strOutName = torvaRiaItem.FullFeatureName
                     AppGlobals.Settings.outputDialogPath = torvaRiaItem.FullFileName
                 Else
@@ -325,9 +327,9 @@ Public Class ReverseGeocodeWizard
         ' The tolerance units follow the layer whose coordinate system the result uses. With the
         ' box checked that is the input layer, otherwise the reference layer.
         If chkKeepSourceSref.Checked = True Then
-            lblUnits.Text = LayerService.GetLayerUnits(strLayIn)
+            lblUnits.Text = LayerService.GetLayerSrefLinearUnits(strLayIn)
         Else
-            lblUnits.Text = LayerService.GetLayerUnits(strRefLay)
+            lblUnits.Text = LayerService.GetLayerSrefLinearUnits(strRefLay)
         End If
         ' Zero or negative values, such as "0" or "-5", keep Finish disabled just like non-numeric
         ' text.
@@ -366,10 +368,10 @@ Public Class ReverseGeocodeWizard
         If strLayer.Length = 0 Then Exit Sub
         Dim coll As List(Of String)
         ' coll fills the copy list and colString fills the four coordinate combos.
-        coll = FieldService.GetFieldListToLoad(strLayer, f_delimeter & f_delimeter, False)
+        coll = FieldService.GetFieldNamesList(strLayer, f_delimeter & f_delimeter, False)
         If coll Is Nothing Then Exit Sub
         Dim colString As List(Of String)
-        colString = FieldService.GetFieldListToLoad(strLayer, f_delimeter & f_delimeter, False)
+        colString = FieldService.GetFieldNamesList(strLayer, f_delimeter & f_delimeter, False)
         If colString Is Nothing Then
         Else
             ' This step is reached only when both field lists were returned.
@@ -407,7 +409,7 @@ Public Class ReverseGeocodeWizard
             torvaRiaItem = fd.GeoFileItem
             If torvaRiaItem Is Nothing Then Exit Sub
             strOutName = torvaRiaItem.FullFeatureName
-            If torvaRiaItem.FileType = GeoFileType.Shape Then
+            If torvaRiaItem.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = torvaRiaItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(torvaRiaItem.FullFileName)
@@ -428,7 +430,7 @@ Public Class ReverseGeocodeWizard
 
     Private Function FilterRefLayers(ByVal etItem As FileItem) As Boolean
         ' This limits the dialog to reference layers, matching the list in cmbRefLay.
-        Return etItem.GeoItem.GeoType = GeoType.Reference
+        Return etItem.GeoItem.GeoType = GeoType.Polyline
     End Function
 
 
@@ -535,7 +537,7 @@ Public Class ReverseGeocodeWizard
             PopulateFields()
             Exit Sub
         End If
-        coll = FieldService.GetFieldListToLoad(strLayer, f_delimeter & f_delimeter, False)
+        coll = FieldService.GetFieldNamesList(strLayer, f_delimeter & f_delimeter, False)
         If coll Is Nothing Then Exit Sub
         lstFields.Items.Clear()
         For Each fld As String In coll
@@ -564,9 +566,9 @@ Public Class ReverseGeocodeWizard
                 Exit Sub
             End If
             If chkKeepSourceSref.Checked = True Then
-                lblUnits.Text = LayerService.GetLayerUnits(strLayer)
+                lblUnits.Text = LayerService.GetLayerSrefLinearUnits(strLayer)
             Else
-                lblUnits.Text = LayerService.GetLayerUnits(strLayer2)
+                lblUnits.Text = LayerService.GetLayerSrefLinearUnits(strLayer2)
             End If
 
         Catch ex As Exception

@@ -74,6 +74,24 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' RedefineFieldsWizard: a typed field name made usable. Characters other than letters, digits
+        ''' and "_" become "_", and a name already taken (usedNames in upper case, or one of the
+        ''' ";"-separated fields of the output) gets "_1", "_2" ... appended.
+        ''' </summary>
+        Friend Function ReplaceSymbols(ByVal name As String, ByVal usedNames As List(Of String), ByVal outputFields As String) As String
+            Dim clean As String = New String(name.Select(Function(c) If(Char.IsLetterOrDigit(c) OrElse c = "_"c, c, "_"c)).ToArray())
+            Dim taken As New List(Of String)(usedNames)
+            taken.AddRange(If(outputFields, "").ToUpper().Split(";"c))
+            Dim result As String = clean
+            Dim n As Integer = 0
+            While clean.Length > 0 AndAlso taken.Contains(result.ToUpper())
+                n += 1
+                result = clean & "_" & n
+            End While
+            Return result
+        End Function
+
+        ''' <summary>
         ''' The result text of a route event run that did not return 0 (DissolveEventsWizard); the
         ''' engine logs the reason.
         ''' </summary>

@@ -150,5 +150,14 @@ Namespace Global.App
             If cut <= 0 Then Return path
             Return path.Substring(0, cut)
         End Function
+
+        ''' <summary>
+        ''' RedefineFieldsWizard: the field names of a layer joined by ";", "" when it does not open.
+        ''' </summary>
+        Friend Function GetFields(ByVal layer As String) As String
+            Dim names As List(Of String) = FieldService.GetFieldNamesList(layer, "", False)
+            If names Is Nothing Then Return String.Empty
+            Return String.Join(";", names)
+        End Function
     End Module
 End Namespace

@@ -44,6 +44,38 @@ Namespace My.Resources
         Friend Const MsgLayerExist As String = "The layer exists and cannot be overwritten: "
         Friend Const MsgCleanUp As String = "Attributes transferred."
         Friend Const MsgNoCleanUp As String = "Attributes were not transferred; the log holds the reason."
+
+        ''' <summary>
+        ''' The named texts of ReverseGeocodeWizard and PointIntersectionWizard: each gives its own name,
+        ''' as hidden strings give their keys; strHFILE is the scheme of the help page's address.
+        ''' </summary>
+        Friend Const ErrMsg18 As String = "ErrMsg18"
+        Friend Const ErrMsg21 As String = "ErrMsg21"
+        Friend Const ErrMsg31 As String = "ErrMsg31"
+        Friend Const ErrMsg33 As String = "ErrMsg33"
+        Friend Const ErrMsg34 As String = "ErrMsg34"
+        Friend Const ErrMsg35 As String = "ErrMsg35"
+        Friend Const ErrMsg36 As String = "ErrMsg36"
+        Friend Const InfoMsg11 As String = "InfoMsg11"
+        Friend Const InfoMsg12 As String = "InfoMsg12"
+        Friend Const InfoMsg17 As String = "InfoMsg17"
+        Friend Const InfoMsg32 As String = "InfoMsg32"
+        Friend Const ReverseOption1 As String = "ReverseOption1"
+        Friend Const ReverseOption2 As String = "ReverseOption2"
+        Friend Const ReverseOption3 As String = "ReverseOption3"
+        Friend Const ReverseOption4 As String = "ReverseOption4"
+        Friend Const ReverseOption5 As String = "ReverseOption5"
+        Friend Const ReverseOption6 As String = "ReverseOption6"
+        Friend Const UsrHlpDir_PointIntersectionWizard As String = "UsrHlpDir_PointIntersectionWizard"
+        Friend Const UsrHlpHtml_Lico As String = "UsrHlpHtml_Lico"
+        Friend Const strCHOOSEONEINPUTLAYER As String = "strCHOOSEONEINPUTLAYER"
+        Friend Const strCHOOSEONEOUTPUTLAYER As String = "strCHOOSEONEOUTPUTLAYER"
+        Friend Const strINPUTBADNAME As String = "strINPUTBADNAME"
+        Friend Const strNOTALLOWED As String = "strNOTALLOWED"
+        Friend Const strLYROK As String = "strLYROK"
+        Friend Const strLYRNOTOK As String = "strLYRNOTOK"
+        Friend Const oTestGW As String = "oTestGW"
+        Friend Const strHFILE As String = "file:///"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
@@ -57,5 +89,28 @@ Namespace My.Resources
 
     Friend Module TorvaRiaWinErrorMessages
         Friend Const noExtension As String = "The extension licence is missing: this install is unregistered."
+    End Module
+    ' OrderFieldsWizard's named resource groups; each text gives its own name.
+    Friend Module ResOrderFieldsWizard
+        Friend Const OrderFieldsWizardPath As String = "OrderFieldsWizardPath"
+        Friend Const FILE_HELP_CATEGORY_HTML As String = "FILE_HELP_CATEGORY_HTML"
+    End Module
+    Friend Module ResWizardMessage
+        Friend Const MSG_WZ_MISSING_INPUT_miss As String = "MSG_WZ_MISSING_INPUT_miss"
+        Friend Const MSG_SDSW_LAYER_NOT_PRESENT As String = "MSG_SDSW_LAYER_NOT_PRESENT"
+        Friend Const MSG_WZ_INPUT_EMPTY_miss As String = "MSG_WZ_INPUT_EMPTY_miss"
+        Friend Const MSG_WZ_INPUT_INEXISTENT_miss As String = "MSG_WZ_INPUT_INEXISTENT_miss"
+        Friend Const MSG_WZ_OUTPUT_EMPTY_miss As String = "MSG_WZ_OUTPUT_EMPTY_miss"
+        Friend Const MSG_dissolveFieldsEmpty_WZ As String = "MSG_dissolveFieldsEmpty_WZ"
+    End Module
+    Friend Module ResMain
+        Friend Const Waiting As String = "Waiting"
+    End Module
+    Friend Module ResCommandName
+        Friend Const ORDER_FIELDS As String = "ORDER_FIELDS"
+    End Module
+    Friend Module ResModalBox
+        Friend Const OPERATION_COMPLETE_successfully As String = "OPERATION_COMPLETE_successfully"
+        Friend Const ERROR_OCCURRED_DURING_OPERATION_occurred As String = "ERROR_OCCURRED_DURING_OPERATION_occurred"
     End Module
 End Namespace
