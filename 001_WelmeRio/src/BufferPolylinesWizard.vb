@@ -50,7 +50,7 @@ Public Class BufferPolylinesWizard
 
             ' An ETFile is a container, so its full file name is remembered as the dialog path.
             ' For other types only the directory is kept.
-            If Result.FileType = GeoCore.GeoFileType.ETFile Then
+            If Result.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = Result.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(Result.FullFileName)
@@ -73,7 +73,7 @@ Public Class BufferPolylinesWizard
 
     Private Function OutputFilter(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Output may only be an ETFile or a GDBFile.
-        Return (item.GeoItem.FileType = GeoCore.GeoFileType.ETFile) Or (item.GeoItem.FileType = GeoCore.GeoFileType.GDBFile)
+        Return (item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -99,7 +99,7 @@ Public Class BufferPolylinesWizard
             Result = frm.Save()
 
             If Not Result Is Nothing Then
-                If Result.FileType = GeoCore.GeoFileType.ETFile Then
+                If Result.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' For an ETFile the output name is the container path and the layer name
                     ' joined by a separator.
                     Name = Result.FullFileName & App.StringTable.Lookup(5310) & Result.LayerName
@@ -315,7 +315,7 @@ cmdFinish_Click_Error:
                     Dim sFieldName As String = NameField
                     Dim iFieldLength As Integer = 0
                     Dim iFieldPrecision As Integer = 0
-                    Dim sinputFieldtype As String = App.FieldService.GetFieldType(sLayer, sFieldName, iFieldLength, iFieldPrecision)
+                    Dim sinputFieldtype As String = App.FieldService.GetFieldTypeName(sLayer, sFieldName, iFieldLength, iFieldPrecision)
 
                     ' Both offsets are relative to panDissolve, the parent shared by pFlexGrid and
                     ' lstOptions, so the popup lands over the clicked cell.
@@ -395,7 +395,7 @@ cmdFinish_Click_Error:
         End If
 
         ' Units are read only after the input path has passed validation.
-        Me.lblUnits.Text = App.LayerService.GetUnits(strLayer)
+        Me.lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(strLayer)
 
         Dim strResult As String = Me.txtResult.Text
         If Trim(strResult).Length = 0 Then
@@ -415,7 +415,7 @@ cmdFinish_Click_Error:
         ' both filled in the field name is not verified here.
         If (Me.txtBufferDistance.Text.Length = 0) Then
             If Me.cmbFields.Text.Length > 0 Then
-                If Not App.FieldService.FieldExists(strLayer, Me.cmbFields.Text) Then
+                If Not App.FieldService.CheckFieldExistence(strLayer, Me.cmbFields.Text) Then
                     labMessage.Text = App.StringTable.Lookup(55204)
                     cmdFinish.Enabled = False
                     Exit Sub
@@ -433,7 +433,7 @@ cmdFinish_Click_Error:
 
     End Sub
 
-    Private Sub cmbFields_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFields.TextChanged
+    Private Sub cmbFields_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbFields.TextChanged, cmbFields.SelectedIndexChanged
         verLay()
     End Sub
 
@@ -535,13 +535,13 @@ cmdFinish_Click_Error:
 
         ' Distance-field candidates are fields of the same type that gets arrStringOLD in
         ' pFlexGrid_CellClick.
-        coll = App.FieldService.GetFieldsByType(strLay, App.StringTable.Lookup(8183), False)
+        coll = App.FieldService.GetFieldNamesList(strLay, App.StringTable.Lookup(8183), False)
         If coll Is Nothing Then Exit Sub
         For Each str1 In coll
             Me.cmbFields.Items.Add(str1)
         Next
 
-        coll = App.FieldService.GetFieldsByType(strLay, App.StringTable.Lookup(8196), False)
+        coll = App.FieldService.GetFieldNamesList(strLay, App.StringTable.Lookup(8196), False)
         ' If this lookup returns Nothing, cmbDisFields and the grid keep their previous contents.
         If coll Is Nothing Then Exit Sub
 
@@ -559,7 +559,7 @@ cmdFinish_Click_Error:
                 Str2 = Me.cmbDisFields.Items(i).ToString
                 .Rows(i).Cells(0).Value = Str2
 
-                Dim FieldType = App.FieldService.GetFieldType(Me.cmbLay.Text, Str2, 0, 0)
+                Dim FieldType = App.FieldService.GetFieldTypeName(Me.cmbLay.Text, Str2, 0, 0)
                 If FieldType = App.StringTable.Lookup(8170) Then
                     .Rows(i).Cells(1).Value = App.StringTable.Lookup(52241)
                 Else

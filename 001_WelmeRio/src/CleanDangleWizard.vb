@@ -8,7 +8,7 @@ Public Class CleanDangleWizard
     Dim sHelpFilePath As String = App.AppContext.Workspace.Info.DirectoryPath & "Help\EnvironmentTools\WizardControls\cleanDangleWizard.htm"
 
     ''' <summary>
-    ''' Only polygon layers are offered as input.
+    ''' Only line layers are offered as input.
     ''' </summary>
     Private m_availGeoTypes As List(Of GeoCore.GeoType)
     Public Sub New()
@@ -20,8 +20,8 @@ Public Class CleanDangleWizard
 
         'Define what layers should be displayed in which comboxes
         m_availGeoTypes = New List(Of GeoType)
-        'Polygon Layers
-        m_availGeoTypes.Add(GeoType.Polygon)
+        'Line Layers
+        m_availGeoTypes.Add(GeoType.Polyline)
         labMessage.Text = ""
         fillCombos()
     End Sub
@@ -43,7 +43,7 @@ Public Class CleanDangleWizard
 
             ' A geodatabase is remembered as the next starting location itself. Other files are
             ' remembered by their containing folder.
-            If sFileItem.FileType = GeoCore.GeoFileType.FileGeodatabase Then
+            If sFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = sFileItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(sFileItem.FullFileName)
@@ -64,16 +64,16 @@ Public Class CleanDangleWizard
     End Sub
 
     ''' <summary>
-    ''' The input dialog lists only polygon items.
+    ''' The input dialog lists only line items.
     ''' </summary>
     Private Function LayerPolygonFilter(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.Polygon
+        Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
     ''' <summary>
     ''' The output is limited to a file geodatabase or a shapefile.
     ''' </summary>
     Private Function FileOrGDBlayerFilter(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.FileGeodatabase Or item.GeoItem.FileType = GeoFileType.ShapeFile
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -100,7 +100,7 @@ Public Class CleanDangleWizard
             If fileItem Is Nothing Then
                 sLayer = String.Empty
             Else
-                If fileItem.FileType = GeoCore.GeoFileType.FileGeodatabase Then
+                If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' For a geodatabase, the layer name is joined to the geodatabase path with a
                     ' separator from the string table.
                     sLayer = fileItem.FullFileName & StringTable.Lookup(5310) & fileItem.LayerName
@@ -172,7 +172,7 @@ Public Class CleanDangleWizard
         If IsNumeric(Trim$(txtTolerance.Text)) Then
             dFuzzyResolution = Trim$(txtTolerance.Text)
         Else
-            dFuzzyResolution = LayerService.GetFuzzyToleranceDefault(strInputFullFeatureName)
+            dFuzzyResolution = LayerService.GetDefaultFuzzyTolerance(strInputFullFeatureName)
         End If
         Dim bChkNearest As Boolean = chkNearest.Checked
 
@@ -247,8 +247,8 @@ Public Class CleanDangleWizard
             Exit Sub
         End If
         'Update units
-        Me.lblUnits.Text = LayerService.GetSRUnits(sLayer)
-        Me.lblUnits1.Text = LayerService.GetSRUnits(sLayer)
+        Me.lblUnits.Text = LayerService.GetLayerSrefLinearUnits(sLayer)
+        Me.lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(sLayer)
 
         Dim sResultLayer As String = txtResult.Text
         If Trim$(sResultLayer).Length = 0 Then
@@ -307,7 +307,7 @@ Public Class CleanDangleWizard
         If bValidShapfileNameInput = False Then
             Exit Sub
         End If
-        txtTolerance.Text = LayerService.GetFuzzyToleranceDefault(sLayer).ToString
+        txtTolerance.Text = LayerService.GetDefaultFuzzyTolerance(sLayer).ToString
     End Sub
 
     Private Sub cmbResetFuzzy_Click(sender As Object, e As EventArgs) Handles cmbResetFuzzy.Click

@@ -23,7 +23,7 @@ Public Class CleanPseudoWizard
         Dim DocStr As String = StringTable.Lookup(26263) + myHelpFile + StringTable.Lookup(103481)
         helpBrowser.Navigate(DocStr)
         myGeoType = New List(Of GeoType)
-        myGeoType.Add(GeoType.PolyLayer)
+        myGeoType.Add(GeoType.Polyline)
         labMessage.Text = ""
         LoadInpLayers()
     End Sub
@@ -74,7 +74,7 @@ Public Class CleanPseudoWizard
     ''' </summary>
     Private Function FilterCovFolders(ByVal eItem As GeoCore.Tools.FileItem) As Boolean
 
-        Return eItem.GeoItem.GeoType = GeoType.PolyLayer
+        Return eItem.GeoItem.GeoType = GeoType.Polyline
 
     End Function
 
@@ -84,7 +84,7 @@ Public Class CleanPseudoWizard
     Private Function FilterAllCoverages(ByVal eItem As GeoCore.Tools.FileItem) As Boolean
 
         Return eItem.GeoItem.FileType = GeoFileType.Shapefile Or
-            eItem.GeoItem.FileType = GeoFileType.Coverage
+            eItem.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     '===========================================================================================
@@ -112,8 +112,8 @@ Public Class CleanPseudoWizard
 
             Dim GeoItem As GeoCore.GeoFileItem = frmOpen.Save
             If GeoItem IsNot Nothing Then
-                If GeoItem.FileType = GeoFileType.Shapefile Then
-                    ' A shapefile output adds the separator and layer name to the file name; other
+                If GeoItem.FileType = GeoFileType.FileGDB Then
+                    ' A geodatabase output adds the separator and layer name to the file name; other
                     ' types use the file name as is.
                     outStr = GeoItem.FullFileName & StringTable.Lookup(5310) & GeoItem.LayerName
                     AppGlobals.Settings.outputDialogPath = GeoItem.FullFileName
@@ -315,7 +315,7 @@ Public Class CleanPseudoWizard
 
                     Dim fieldLength As Integer = 0
                     Dim fieldPrecision As Integer = 0
-                    Dim ft As String = FieldService.GetFieldType(cmbLay.Text, FieldName, fieldLength, fieldPrecision)
+                    Dim ft As String = FieldService.GetFieldTypeName(cmbLay.Text, FieldName, fieldLength, fieldPrecision)
 
                     ' The lists sit in panDissolve alongside the grid, so the grid's offset plus
                     ' the cell rectangle places the list over the clicked cell.
@@ -365,7 +365,7 @@ Public Class CleanPseudoWizard
                             Else
                                 Dim fieldLength As Integer = 0
                                 Dim fieldPrecision As Integer = 0
-                                Dim ft As String = FieldService.GetFieldType(cmbLay.Text, rName, fieldLength, fieldPrecision)
+                                Dim ft As String = FieldService.GetFieldTypeName(cmbLay.Text, rName, fieldLength, fieldPrecision)
                                 If ft = StringTable.Lookup(8183) Then
                                     lstFields.Items.Add(rName)
                                 End If
@@ -630,7 +630,7 @@ Public Class CleanPseudoWizard
         If layName.Length = 0 Then Exit Sub
 
         ' If no field list comes back, the combo and grid keep their previous contents.
-        Dim vList As List(Of String) = FieldService.GetPolyLayerFields(layName, StringTable.Lookup(8196), False)
+        Dim vList As List(Of String) = FieldService.GetFieldNamesList(layName, StringTable.Lookup(8196), False)
         If vList Is Nothing Then
             Exit Sub
         End If
@@ -658,7 +658,7 @@ Public Class CleanPseudoWizard
                 .Rows(r).Cells(0).Value = fName
                 Dim fieldLength As Integer = 0
                 Dim fieldPrecision As Integer = 0
-                Dim hField As String = FieldService.GetFieldType(cmbLay.Text, fName, fieldLength, fieldPrecision)
+                Dim hField As String = FieldService.GetFieldTypeName(cmbLay.Text, fName, fieldLength, fieldPrecision)
                 If hField = StringTable.Lookup(8170) Then
 
                     .Rows(r).Cells(1).Value = StringTable.Lookup(52241)

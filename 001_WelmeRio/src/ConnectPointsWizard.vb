@@ -22,7 +22,7 @@ Public Class ConnectPointsWizard
         helpBrowser.Navigate(helper)
 
         inputValid = New List(Of GeoType)
-        inputValid.Add(GeoType.Points)
+        inputValid.Add(GeoType.Point)
 
         ' This clears the designer placeholder text "Message".
         labMessage.Text = ""
@@ -76,11 +76,11 @@ Public Class ConnectPointsWizard
 
     Private Function IsPointsFileItem(ByVal fo As GeoCore.Tools.FileItem) As Boolean
         ' The input dialog shows only point items.
-        Return fo.GeoItem.GeoType = GeoType.Points
+        Return fo.GeoItem.GeoType = GeoType.Point
     End Function
     Private Function IsFileOrDir(ByVal fo As GeoCore.Tools.FileItem) As Boolean
         ' The output dialog offers shapefiles and directories.
-        Return fo.GeoItem.FileType = GeoFileType.Shapefile Or fo.GeoItem.FileType = GeoFileType.Directory
+        Return fo.GeoItem.FileType = GeoFileType.Shapefile Or fo.GeoItem.FileType = GeoFileType.Folder
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -100,10 +100,10 @@ Public Class ConnectPointsWizard
             Dim fi As GeoFileItem = fod.Save
 
             If Not fi Is Nothing Then
-                If fi.FileType = GeoFileType.Shapefile Then
-                    ' Shapefile output is addressed as "file:layer". Other output types use the
+                If fi.FileType = GeoFileType.FileGDB Then
+                    ' Geodatabase output is addressed as "file\layer". Other output types use the
                     ' file name alone.
-                    retStr = fi.FullFileName & ":" & fi.LayerName
+                    retStr = fi.FullFileName & App.AppGlobals.LayerSign & fi.LayerName
                     App.AppGlobals.Settings.outputDialogPath = fi.FullFileName
                 Else
                     retStr = fi.FullFileName
@@ -252,7 +252,7 @@ Public Class ConnectPointsWizard
         Else
 
             ' The units label is refreshed only once both input and result pass.
-            lblUnits.Text = App.LayerService.GetSpatialReferenceUnit(input)
+            lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(input)
 
             labMessage.Text = ""
             Me.cmdFinish.Enabled = True

@@ -16,10 +16,10 @@ Public Class ExportNodesWizard
         Dim websp As String = StringTable.Lookup(26263) & WizForm & StringTable.Lookup(103730)
         helpBrowser.Navigate(websp)
 
-        ' Only layers of GeoType.ArcEditor are offered, which matches the IsVector filter on the
+        ' Only layers of GeoType.Polyline are offered, which matches the IsVector filter on the
         ' input dialog.
         LinesGeoTypes = New List(Of GeoType)
-        LinesGeoTypes.Add(GeoType.ArcEditor)
+        LinesGeoTypes.Add(GeoType.Polyline)
         ' Clears the designer placeholder text until CheckInput sets a message.
         labMessage.Text = ""
 
@@ -42,7 +42,7 @@ Public Class ExportNodesWizard
             Dim resName As String = gfl.FullFeatureName
             ' For shape files the full file name is kept as the next dialog path. For other types
             ' only the containing directory is kept.
-            If gfl.FileType = GeoFileType.Shape Then AppGlobals.Settings.inputDialogPath = gfl.FullFileName Else AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(gfl.FullFileName)
+            If gfl.FileType = GeoFileType.Shapefile Then AppGlobals.Settings.inputDialogPath = gfl.FullFileName Else AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(gfl.FullFileName)
 
 
             ' Selecting the new item changes cmbLay.Text, which raises TextChanged and so reloads
@@ -57,11 +57,11 @@ Public Class ExportNodesWizard
     End Sub
 
     Private Function IsVector(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVector = efil.GeoItem.GeoType = GeoCore.GeoType.ArcEditor
+        IsVector = efil.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
     Private Function IsVectorOrServices(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVectorOrServices = efil.GeoItem.FileType = GeoCore.GeoFileType.Shape Or efil.GeoItem.FileType = GeoCore.GeoFileType.DB2
+        IsVectorOrServices = efil.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or efil.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -80,7 +80,7 @@ Public Class ExportNodesWizard
                 Dim gfl As GeoFileItem = etfdia.Save()
 
                 If Not gfl Is Nothing Then
-                    If gfl.FileType = GeoFileType.Shape Then
+                    If gfl.FileType = GeoFileType.Shapefile Then
                         resName = gfl.FullFeatureName
                         AppGlobals.Settings.outputDialogPath = gfl.FullFileName
                     Else
@@ -251,7 +251,7 @@ Public Class ExportNodesWizard
         cmbFields.Items.Clear()
         cmbFields.Text = ""
 
-        Dim fs As List(Of String) = FieldService.GetFieldList(checkName, StringTable.Lookup(8196), True)
+        Dim fs As List(Of String) = FieldService.GetFieldNamesList(checkName, StringTable.Lookup(8196), True)
         If fs Is Nothing Then Exit Sub
 
         For Each item As String In fs

@@ -42,7 +42,7 @@ Public Class RenodeWizard
                 Dim openedLayerFullName As String = geoFileItem.FullFeatureName
                 ' For AscBlocks the remembered path is the file itself, which holds the layers.
                 ' For other types it is the containing folder.
-                If geoFileItem.FileType = GeoCore.GeoFileType.AscBlocks Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -71,7 +71,7 @@ Public Class RenodeWizard
     ''' Outputs may only be AscBlocks or Shape files.
     ''' </summary>
     Private Function FilterOutLayerFunction(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return fileItem.GeoItem.FileType = GeoCore.GeoFileType.AscBlocks Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shape
+        Return fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or fileItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
 
@@ -96,7 +96,7 @@ Public Class RenodeWizard
 
 
             If Not (geoFileItem Is Nothing) Then
-                If geoFileItem.FileType = GeoCore.GeoFileType.AscBlocks Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' An AscBlocks output is addressed as file, separator and layer name, one
                     ' string.
                     layerName = geoFileItem.FullFileName + App.StringTable.Lookup(5310) + geoFileItem.LayerName
@@ -166,10 +166,10 @@ Public Class RenodeWizard
             Exit Sub
         End If
         Dim nodeLayerName As String = Me.txtLinkResult.Text
-        ' A return of zero counts as failure. Only the point layer path is stored as the result,
+        ' A return of zero counts as success. Only the point layer path is stored as the result,
         ' never the link layer.
         Dim nodesCount As Integer = etgwoutRun.RenodePolylines(parentLayerName, pointLayer, nodeLayerName)
-        If Not (nodesCount = 0) Then
+        If nodesCount = 0 Then
             App.ResultStore.SaveResultPath(pointLayer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = App.StringTable.Lookup(19852)
 
@@ -304,7 +304,7 @@ Public Class RenodeWizard
 
 
             If Not (geoFileItem Is Nothing) Then
-                If geoFileItem.FileType = GeoCore.GeoFileType.AscBlocks Then
+                If geoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     layerName = geoFileItem.FullFileName + App.StringTable.Lookup(5310) + geoFileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
                 Else

@@ -21,7 +21,7 @@ Public Class SelectAndFlipWizard
         inGeoTypes = New List(Of GeoCore.GeoType)
         ' Only TAB files are offered. The same list is passed to LoadLayers and matches the
         ' ZZClass input filter.
-        inGeoTypes.Add(GeoCore.GeoType.TABFile)
+        inGeoTypes.Add(GeoCore.GeoType.Polyline)
 
         'настраиваем форму
 
@@ -100,7 +100,7 @@ Public Class SelectAndFlipWizard
             FileNameToOpen = LGeofileItem.FullFeatureName
             ' For an SDE feature dataset the full name is remembered as the next start path. For a
             ' file its directory is remembered.
-            If LGeofileItem.FileType = GeoCore.GeoFileType.SdeFeatureDataset Then
+            If LGeofileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = LGeofileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(LGeofileItem.FullFileName)
@@ -126,7 +126,7 @@ ExitSub:
     Private Function ZZClass(ByVal p1 As GeoCore.Tools.FileItem) As Boolean
         Dim res As Boolean
 
-        res = p1.GeoItem.GeoType() = GeoCore.GeoType.TABFile
+        res = p1.GeoItem.GeoType() = GeoCore.GeoType.Polyline
 
         ZZClass = res
     End Function
@@ -138,8 +138,8 @@ ExitSub:
     Private Function ZZClass2(ByVal p1 As GeoCore.Tools.FileItem) As Boolean
         Dim res As Boolean
 
-        res = p1.GeoItem.FileType = GeoCore.GeoFileType.SdeFeatureDataset Or _
-         p1.GeoItem.FileType = GeoCore.GeoFileType.TabFile
+        res = p1.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+         p1.GeoItem.FileType = GeoCore.GeoFileType.MapInfo
 
         ZZClass2 = res
     End Function
@@ -175,7 +175,7 @@ ExitSub:
             If LGeofileItem IsNot Nothing Then
 
                 ' SDE targets are named by their feature name, files by their full file name.
-                If LGeofileItem.FileType = GeoCore.GeoFileType.SdeFeatureDataset Then
+                If LGeofileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     FileNameToOpen = LGeofileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = LGeofileItem.FullFileName
                 Else
@@ -314,7 +314,7 @@ ExitSub:
 
         ' The label shows the fixed query prefix for the bare table name. txtExpression holds only
         ' the condition that follows it.
-        Dim SelectStart = "SELECT * FROM " & App.LayerService.GetNameNoDirectory(inputDSName) & " WHERE ("
+        Dim SelectStart = "SELECT * FROM " & App.LayerService.GetLayerName(inputDSName) & " WHERE ("
         labSQLStart.Text = SelectStart
         cmdExpression.Enabled = True
         txtExpression.Enabled = True
@@ -344,7 +344,7 @@ ExitSub:
         fw.Top = Me.Top
 
 
-        Dim inQuery As String = fw.GetQuery()
+        Dim inQuery As String = fw.GetExpressionSql()
 
         ' A blank query keeps the previous expression.
         If Trim(inQuery).Length > 0 Then

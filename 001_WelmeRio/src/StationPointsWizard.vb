@@ -22,9 +22,10 @@ Public Class StationPointsWizard
 
         helpBrowser.Navigate(url)
 
-        ' Only point layers are offered, both in the combo and through LoadLayers.
+        ' Only line layers are offered (the stations are placed along lines), both in the combo
+        ' and through LoadLayers.
         _geoTypes = New List(Of GeoType)
-        _geoTypes.Add(GeoType.point)
+        _geoTypes.Add(GeoType.Polyline)
 
         ' Clears the designer's placeholder text before anything is validated.
         labMessage.Text = ""
@@ -39,7 +40,7 @@ Public Class StationPointsWizard
             Dim strKeepPath As String = Global.App.AppGlobals.Settings.inputDialogPath
             myDlg.SetPath(strKeepPath)
 
-            ' The browse dialog lists only point datasets.
+            ' The browse dialog lists only line datasets.
             myDlg.Filter = AddressOf CheckInputDataSetTypeGeo
 
             Dim result As DialogResult = myDlg.ShowDialog()
@@ -53,7 +54,7 @@ Public Class StationPointsWizard
 
             ' A geodatabase feature class keeps its full file name as the next start path. Other
             ' types keep only their containing folder.
-            If geoFileItem.FileType = GeoFileType.FileGDB_Fc Then
+            If geoFileItem.FileType = GeoFileType.FileGDB Then
                 Global.App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 Global.App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -76,11 +77,11 @@ Public Class StationPointsWizard
     End Sub
 
     Private Function CheckInputDataSetTypeGeo(fileItem As FileItem) As Boolean
-        Return fileItem.GeoItem.GeoType = GeoType.point
+        Return fileItem.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     Private Function CheckOutputDataSetType(fileItem As FileItem) As Boolean
-        Return fileItem.GeoItem.FileType = GeoFileType.FileGDB_Fc Or fileItem.GeoItem.FileType = GeoFileType.Shapefile
+        Return fileItem.GeoItem.FileType = GeoFileType.FileGDB Or fileItem.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
 
@@ -105,9 +106,9 @@ Public Class StationPointsWizard
 
             If geoFileItem IsNot Nothing Then
 
-                If geoFileItem.FileType = GeoFileType.FileGDB_Fc Then
-                    ' Geodatabase outputs are addressed as "file:layer".
-                    layerName = geoFileItem.FullFileName + ":" + geoFileItem.LayerName
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
+                    ' Geodatabase outputs are addressed as "file\layer".
+                    layerName = geoFileItem.FullFileName + Global.App.AppGlobals.LayerSign + geoFileItem.LayerName
                     Global.App.AppGlobals.Settings.outputDialogPath = geoFileItem.FullFileName
 
                 Else
@@ -223,7 +224,7 @@ Public Class StationPointsWizard
         End If
 
 
-        lblUnits.Text = Global.App.LayerService.GetUnitName(selectedLayer)
+        lblUnits.Text = Global.App.LayerService.GetLayerSrefLinearUnits(selectedLayer)
 
         labMessage.Text = ""
         cmdFinish.Enabled = True

@@ -1,0 +1,101 @@
+''' <summary>
+''' Issue 20: the connect points, station points, select and flip, clean dangles and pseudo nodes,
+''' buffer polylines, renode and export nodes wizards in the program: their rows, the layers they
+''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
+''' </summary>
+Public Class Wizards20Tests
+    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"ConnectPointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Connect Points"}))
+        Assert.Equal({"BufferPolylinesWizard", "CleanDangleWizard", "CleanPseudoWizard", "RenodeWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Buffer Polylines", "Clean Dangle", "Clean Pseudo", "Renode"}))
+        Assert.Equal({"StationPointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndLinRef, {"Station Points"}))
+        Assert.Equal({"ExportNodesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndInout, {"Export Nodes"}))
+    End Sub
+
+    <Fact>
+    Public Sub StationPointsAndCleanDanglesOfferTheLineLayersTheirEntriesTake()
+        Wizards11Tests.SetHostLayers()
+        Using w As New StationPointsWizard()
+            Assert.Equal({Wizards11Tests.Roads}, w.cmbLay.Items.Cast(Of String)())
+        End Using
+        Using w As New CleanDangleWizard()
+            Assert.Equal({Wizards11Tests.Roads}, w.LayerComboBox.Items.Cast(Of String)())
+            w.Show()
+            w.LayerComboBox.Text = Wizards11Tests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "dangles20.shp")
+            w.txtDangleTol.Text = "0"
+            Assert.Equal("97977", w.labMessage.Text)
+            w.txtDangleTol.Text = "1"
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New ConnectPointsWizard()
+            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenodeReadsTheEnginesNonZeroAnswerAsAFailure()
+        App.ResultStore.ResultPath = "earlier"
+        Using w As New RenodeWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "nodes20.shp")
+            Assert.Equal("103321", w.labMessage.Text)
+            w.txtLinkResult.Text = IO.Path.Combine(Dir, "pieces20.shp")
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Assert.Equal("", App.ResultStore.ResultPath)
+    End Sub
+
+    <Fact>
+    Public Sub BufferPolylinesNeedsADistanceOrAFieldPickedFromTheList()
+        Using w As New BufferPolylinesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "buffer20.shp")
+            w.txtBufferDistance.Text = ""
+            Assert.Equal("55103", w.labMessage.Text)
+            ' Mono raises no TextChanged for a pick from a drop-down list.
+            w.cmbFields.SelectedItem = "code"
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PointAndNodeWizardsReachTheEngine()
+        Using w As New ConnectPointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "connected20.shp")
+            Assert.Equal("There were nearly points found to make connection with given input layer. Please choose different input layer and adjust geo search distance. ", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New StationPointsWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "stations20.shp")
+            w.txtTolerance.Text = "2"
+            Assert.StartsWith("Unable to get the uniform spaced station points", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New CleanPseudoWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "pseudo20.shp")
+            w.cmbDisFields.SelectedItem = "name"
+            Assert.Equal({"name"}, w.lst2.Items.Cast(Of String)())
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New ExportNodesWizard()
+            w.Show()
+            w.cmbLay.Text = Wizards11Tests.Roads
+            Assert.Equal("45796", w.labMessage.Text)
+            w.txtResult.Text = IO.Path.Combine(Dir, "nodes20b.shp")
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+End Class
