@@ -4,7 +4,7 @@
 ''' and Finish ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards19Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>The engine's run log as its Log screen shows it.</summary>
     Friend Shared Function EngineLog() As String

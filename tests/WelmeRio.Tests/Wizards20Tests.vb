@@ -4,7 +4,7 @@
 ''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards20Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -12,6 +12,7 @@ Public Class Wizards20Tests
         Assert.Equal({"BufferPolylinesWizard", "CleanDangleWizard", "CleanPseudoWizard", "RenodeWizard"},
                      Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Buffer Polylines", "Clean Dangle", "Clean Pseudo", "Renode"}))
         Assert.Equal({"StationPointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndLinRef, {"Station Points"}))
+        Assert.Equal({"SelectAndFlipWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndBasic, {"Select And Flip"}))
         Assert.Equal({"ExportNodesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndInout, {"Export Nodes"}))
     End Sub
 
@@ -63,6 +64,22 @@ Public Class Wizards20Tests
             ' Mono raises no TextChanged for a pick from a drop-down list.
             w.cmbFields.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectAndFlipShowsTheQueryOfTheInputLayer()
+        Using w As New SelectAndFlipWizard()
+            w.Show()
+            w.cmbLay.Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.False(w.txtExpression.Enabled)
+            w.cmbLay.Text = Wizards11Tests.Roads
+            Assert.Equal("SELECT * FROM roads WHERE (", w.labSQLStart.Text)
+            Assert.True(w.txtExpression.Enabled)
+            Assert.False(w.cmdFinish.Enabled)
+            w.txtResult.Text = IO.Path.Combine(Dir, "flipped20.shp")
+            w.txtExpression.Text = "code = 1"
             Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
         End Using
     End Sub
