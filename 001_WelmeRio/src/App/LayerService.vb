@@ -216,6 +216,15 @@ Namespace Global.App
         End Function
 
         ''' <summary>
+        ''' RedefineFieldsWizard: the field names of a layer joined by ";", "" when it does not open.
+        ''' </summary>
+        Friend Function GetFields(ByVal layer As String) As String
+            Dim names As List(Of String) = FieldService.GetFieldNamesList(layer, "", False)
+            If names Is Nothing Then Return String.Empty
+            Return String.Join(";", names)
+        End Function
+
+        ''' <summary>
         ''' EliminatepolygonsWizard: the smallest, largest and mean measure of the layer's polygons,
         ''' their circularity (4 pi area / perimeter squared) for GeoConst.EliminateByCircularity, else
         ''' their linear thickness (2 area / perimeter). False when the layer does not open or holds
