@@ -25,7 +25,7 @@ Public Class CreateBidirectionalNetworkWizard
 
         ' This must be set before working_FillCmbLay, which passes it to LayerService.LoadLayers;
         ' only line layers are offered.
-        InputGeoTypes = New List(Of GeoType) From {GeoType.Line}
+        InputGeoTypes = New List(Of GeoType) From {GeoType.Polyline}
 
         labMessage.Text = ""
 
@@ -68,7 +68,7 @@ Public Class CreateBidirectionalNetworkWizard
             Dim index As Int32 = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
 
-            ComboBoxHelper.working_FillCoboboxWithFieldNames(cmbDirectionField, cmbLay.Text, "Geo_Level")
+            ComboBoxHelper.FillDirectionsField(cmbDirectionField, cmbLay.Text, "Geo_Level")
             ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromLevelField, cmbLay.Text)
             ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbToLevelField, cmbLay.Text)
             ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromToCostsField, cmbLay.Text)
@@ -88,7 +88,7 @@ Public Class CreateBidirectionalNetworkWizard
     ''' </summary>
     Private Function working_FilterGeoItemGeoTypes(ByVal item As Tools.FileItem) As Boolean
 
-        Return item.GeoItem.GeoType = GeoType.Line
+        Return item.GeoItem.GeoType = GeoType.Polyline
 
     End Function
 
@@ -99,7 +99,7 @@ Public Class CreateBidirectionalNetworkWizard
     ''' <param name="item">Items stored in the file-system-tree .</param>
     Private Function working_FilterGeoItemFileTypes(ByVal item As Tools.FileItem) As Boolean
 
-        Return item.GeoItem.FileType = GeoFileType.CSV Or item.GeoItem.FileType = GeoFileType.GeoDatabase
+        Return item.GeoItem.FileType = GeoFileType.CSV Or item.GeoItem.FileType = GeoFileType.FileGDB
 
     End Function
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -181,7 +181,7 @@ Public Class CreateBidirectionalNetworkWizard
     ''' </summary>
     Private Sub cmbLay_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbLay.TextChanged
 
-        ComboBoxHelper.working_FillCoboboxWithFieldNames(cmbDirectionField, cmbLay.Text, "Geo_Level")
+        ComboBoxHelper.FillDirectionsField(cmbDirectionField, cmbLay.Text, "Geo_Level")
         ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromLevelField, cmbLay.Text)
         ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbToLevelField, cmbLay.Text)
         ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromToCostsField, cmbLay.Text)
@@ -252,6 +252,15 @@ Public Class CreateBidirectionalNetworkWizard
     End Sub
 
     Private InputGeoTypes As List(Of GeoType)
+
+    ' The wizard's texts (plain: each name says its text).
+    Private Const TR_ChooseInputLayerFirst As String = "Choose the input layer first"
+    Private Const TR_Error As String = "Error"
+    Private Const TR_CreateBidirectionalNetworkWizard As String = "Create Bidirectional Network"
+    Private Const TR_ProcessCompletedSuccessfully As String = "Process completed successfully"
+    Private Const TR_ProcessNotCompletedSuccessfully As String = "Process not completed successfully"
+    Private Const TR_EnterALayerNameForTheLine As String = "Enter a layer name for the line"
+    Private Const TR_EnterResultFolderAndFileName As String = "Enter result folder and file name"
 
 #End Region
 

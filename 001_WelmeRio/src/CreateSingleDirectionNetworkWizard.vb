@@ -4,7 +4,7 @@ Imports AlneRix
 Imports App
 
 ''' <summary>
-''' Wizard form that gathers an input line layer, an output shapefile path and four field names,
+''' Wizard form that gathers an input line layer, an output network file path and four field names,
 ''' then builds a one-way network from them and reports the outcome in the shared result dialog.
 ''' </summary>
 Public Class CreateSingleDirectionNetworkWizard
@@ -25,7 +25,7 @@ Public Class CreateSingleDirectionNetworkWizard
         ' Must be filled before LayersLoadCmbLay, which passes this list to LoadLayers as the type
         ' filter.
         allowedGeoTypes = New List(Of GeoType)()
-        allowedGeoTypes.Add(GeoType.LINE)
+        allowedGeoTypes.Add(GeoType.Polyline)
         ' Clears the designer's placeholder text.
         labMessage.Text = ""
         LayersLoadCmbLay()
@@ -45,13 +45,13 @@ Public Class CreateSingleDirectionNetworkWizard
             If rsItm Is Nothing Then Return
             Dim rsName As String = rsItm.FullFeatureName
             ' A shapefile's own path is remembered as the next start point. Any other source
-            ' remembers its folder and proposes a sibling .shp, e.g. C:\data\roads.tab gives
-            ' C:\data\roads.shp.
-            If rsItm.FileType = GeoFileType.ESRIShape Then
+            ' remembers its folder and proposes a sibling network file, e.g. C:\data\roads.tab gives
+            ' C:\data\roads.mdb.
+            If rsItm.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = rsItm.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(rsItm.FullFileName)
-                txtResult.Text = IO.Path.ChangeExtension(rsItm.FullFileName, ".shp")
+                txtResult.Text = IO.Path.ChangeExtension(rsItm.FullFileName, ".mdb")
             End If
 
             cmbLay.Items.Add(rsName)
@@ -61,10 +61,10 @@ Public Class CreateSingleDirectionNetworkWizard
             cmbLay.SelectedIndex = num
 
 
-            ComboBoxHelper.LayersLoadCmbField(cmbCostsField, cmbLay.Text)
-            ComboBoxHelper.LayersLoadCmbField(cmbFromLevelField, cmbLay.Text)
-            ComboBoxHelper.LayersLoadCmbField(cmbToLevelField, cmbLay.Text)
-            ComboBoxHelper.LayersLoadCmbDirectionFieldField(cmbDirField, cmbLay.Text, DirectionDefault)
+            ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbCostsField, cmbLay.Text)
+            ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromLevelField, cmbLay.Text)
+            ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbToLevelField, cmbLay.Text)
+            ComboBoxHelper.FillDirectionsField(cmbDirField, cmbLay.Text, DirectionDefault)
             CheckReady()
 
         Catch ex As Exception
@@ -76,11 +76,11 @@ Public Class CreateSingleDirectionNetworkWizard
     ''' Keeps only line features visible in the file dialog.
     ''' </summary>
     Private Function onlyLinesFilter(ByVal fi As FileItem) As Boolean
-        Return (fi.GeoItem.GeoType = GeoType.LINE)
+        Return (fi.GeoItem.GeoType = GeoType.Polyline)
     End Function
 
     Private Function onlyFCandFileGDB(ByVal fi As FileItem) As Boolean
-        Return (fi.GeoItem.FileType = GeoFileType.ESRIShape) Or (fi.GeoItem.FileType = GeoFileType.FileGDBFeatureClass)
+        Return (fi.GeoItem.FileType = GeoFileType.Shapefile) Or (fi.GeoItem.FileType = GeoFileType.FileGDB)
     End Function
 
 
@@ -96,8 +96,8 @@ Public Class CreateSingleDirectionNetworkWizard
 
             Dim path As String = AppGlobals.Settings.outputDialogPath
             Dim sfd As New SaveFileDialog() With {
-                .Filter = "Shape files (*.shp)|*.shp|All files (*.*)|*.*",
-                .DefaultExt = ".shp",
+                .Filter = "Network (*.mdb)|*.mdb|All files (*.*)|*.*",
+                .DefaultExt = ".mdb",
                 .CheckPathExists = True,
                 .InitialDirectory = path,
                 .FilterIndex = 0,
@@ -144,10 +144,10 @@ Public Class CreateSingleDirectionNetworkWizard
         Dim res As Integer = ow.BuildSingleDirectionalNetwork(inLayer, outLayer, dirLayer, fromLayer, toLayer, costField)
         ' Only 0 counts as success; on any other code the stored result path is cleared.
         If (res = 0) Then
-            App.AppContext.MainForms.ResultDialog.labRes.Text = rm.GetString("text_process_complete")
+            App.AppContext.MainForms.ResultDialog.labRes.Text = StringLoader.GetString("text_process_complete")
         Else
             ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = rm.GetString("text_error")
+            App.AppContext.MainForms.ResultDialog.labRes.Text = StringLoader.GetString("text_error")
         End If
 
         ' Shows the result dialog over the wizard's top-left corner and under the same owner.
@@ -174,11 +174,11 @@ Public Class CreateSingleDirectionNetworkWizard
     End Sub
 
     Private Sub cmbLay_TextChanged(sender As Object, e As EventArgs) Handles cmbLay.TextChanged
-        ComboBoxHelper.LayersLoadCmbField(cmbCostsField, cmbLay.Text)
-        ComboBoxHelper.LayersLoadCmbField(cmbFromLevelField, cmbLay.Text)
-        ComboBoxHelper.LayersLoadCmbField(cmbToLevelField, cmbLay.Text)
+        ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbCostsField, cmbLay.Text)
+        ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbFromLevelField, cmbLay.Text)
+        ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbToLevelField, cmbLay.Text)
 
-        ComboBoxHelper.LayersLoadCmbDirectionFieldField(cmbDirField, cmbLay.Text, DirectionDefault)
+        ComboBoxHelper.FillDirectionsField(cmbDirField, cmbLay.Text, DirectionDefault)
         CheckReady()
 
     End Sub
@@ -197,13 +197,13 @@ Public Class CreateSingleDirectionNetworkWizard
         Dim lName As String = cmbLay.Text
 
         If (Trim(lName).Length = 0) Then
-            labMessage.Text = rm.GetString("text_select_layer")
+            labMessage.Text = StringLoader.GetString("text_select_layer")
             cmdFinish.Enabled = False
         Else
             Dim layerName As String = lName
-            Dim lineType As String = GeoType.LINE.ToString()
+            Dim lineType As String = GeoType.Polyline.ToString()
             If (Not PathValidator.IsValidPath(layerName, lineType)) Then
-                labMessage.Text = rm.GetString("text_layer_without_route")
+                labMessage.Text = StringLoader.GetString("text_layer_without_route")
                 cmdFinish.Enabled = False
             Else
                 labMessage.Text = ""
@@ -213,6 +213,9 @@ Public Class CreateSingleDirectionNetworkWizard
     End Sub
 
     Private allowedGeoTypes As List(Of GeoType)
+
+    ' The first entry of the direction field list: no field (every line two-way).
+    Private Const DirectionDefault As String = "DirectionDefault"
 
     Private Sub LayersLoadCmbLay()
         Dim found As Collection = New Collection()

@@ -19,7 +19,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
         helpBrowser.Navigate(startProfile)
 
         allowedLayerTypes = New List(Of GeoCore.GeoType)
-        allowedLayerTypes.Add(GeoCore.GeoType.Contour)
+        allowedLayerTypes.Add(GeoCore.GeoType.Polygon)
         allowedRefLayerTypes = New List(Of GeoCore.GeoType)
         allowedRefLayerTypes.Add(GeoCore.GeoType.Polyline)
 
@@ -93,7 +93,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
             ' Выставляем текущую директорию для FileDialog
             Dim iPath As String = App.AppGlobals.Settings.inputDialogPath
             FileDialog.SetPath(iPath)
-            ' Accepts only Contour layers, the same type as allowedLayerTypes; keep the two in
+            ' Accepts only polygon layers, the same type as allowedLayerTypes; keep the two in
             ' step.
             FileDialog.Filter = AddressOf AcceptableLayers
             Dim Results As DialogResult = FileDialog.ShowDialog()
@@ -106,7 +106,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
             ' For Cadastre items the file itself is remembered as the next start path; for other
             ' types, its folder is.
-            If tmpGeoItem.FileType = GeoCore.GeoFileType.Cadastre Then
+            If tmpGeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = tmpGeoItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(tmpGeoItem.FullFileName)
@@ -130,7 +130,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
     Private Function AcceptableLayers(ByVal acc As GeoCore.Tools.FileItem) As Boolean
 
-        If acc.GeoItem.GeoType = GeoCore.GeoType.Contour Then
+        If acc.GeoItem.GeoType = GeoCore.GeoType.Polygon Then
             Return True
         Else
             Return False
@@ -143,7 +143,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
     ''' </summary>
     Private Function AcceptableOutputLayers(ByVal acc As GeoCore.Tools.FileItem) As Boolean
 
-        If acc.GeoItem.FileType = GeoCore.GeoFileType.Cadastre _
+        If acc.GeoItem.FileType = GeoCore.GeoFileType.FileGDB _
             Or acc.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile Then
             Return True
         Else
@@ -181,7 +181,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
             If tmpGeoItem IsNot Nothing Then
 
-                If tmpGeoItem.FileType = GeoCore.GeoFileType.Cadastre Then
+                If tmpGeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
 
                     tmpShortLayerName = tmpGeoItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = tmpGeoItem.FullFileName
@@ -389,7 +389,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
             tmpLayerName = tmpGeoItem.FullFeatureName
 
-            If tmpGeoItem.FileType = GeoCore.GeoFileType.Cadastre Then
+            If tmpGeoItem.FileType = GeoCore.GeoFileType.FileGDB Then
 
                 App.AppGlobals.Settings.inputDialogPath = tmpGeoItem.FullFileName
             Else

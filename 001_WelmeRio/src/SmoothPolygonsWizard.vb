@@ -49,7 +49,7 @@ Public Class SmoothPolygonsWizard
             fileName = fi.FullFeatureName
             ' A shapefile keeps its full file name as the next start path. Other types keep only
             ' the folder.
-            If fi.FileType = GeoFileType.ESRIShapefile Then
+            If fi.FileType = GeoFileType.Shapefile Then
                 AppGlobals.Settings.inputDialogPath = fi.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fi.FullFileName)
@@ -63,17 +63,17 @@ Public Class SmoothPolygonsWizard
         End Try
     End Sub
     Private Function LayerFileFilter(item As FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Bezier
+        Return item.GeoItem.GeoType = GeoType.Polygon Or item.GeoItem.GeoType = GeoType.Polygon
     End Function
     Private Function OutputFileFilter(item As FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoFileType.ESRIShapefile Or item.GeoItem.FileType = GeoFileType.GeoMediaTable
+        Return item.GeoItem.FileType = GeoFileType.Shapefile Or item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As System.EventArgs) Handles cmdResult.Click
         Try
             ' The output can be chosen only after an input layer is named.
             If Me.cmbLay.Text = String.Empty Then
-                MsgBox("Input layer is not specified", vbOKOnly, caption:="Attention")
+                MsgBox("Input layer is not specified", vbOKOnly, Title:="Attention")
                 Exit Sub
             End If
             Dim dlg = New ValbeLix
@@ -84,9 +84,9 @@ Public Class SmoothPolygonsWizard
             Dim fileName As String
             Dim checksResult As Boolean
             If fi IsNot Nothing Then
-                ' Shapefile output is passed as "file|layer". Other types use the file name alone.
-                If fi.FileType = GeoFileType.ESRIShapefile Then
-                    fileName = fi.FullFileName & "|" & fi.LayerName
+                ' Geodatabase output is passed as "file\layer". Other types use the file name alone.
+                If fi.FileType = GeoFileType.FileGDB Then
+                    fileName = fi.FullFileName & AppGlobals.LayerSign & fi.LayerName
                     AppGlobals.Settings.outputDialogPath = fi.FullFileName
                 Else
                     fileName = fi.FullFileName
@@ -230,8 +230,8 @@ Public Class SmoothPolygonsWizard
             cmdFinish.Enabled = False
             Exit Sub
         End If
-        lblUnits.Text = LayerService.GetUnitName(inputLayer)
-        lblUnits1.Text = LayerService.GetUnitName(inputLayer)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(inputLayer)
+        lblUnits1.Text = LayerService.GetLayerSrefLinearUnits(inputLayer)
         Dim outputLayer As String = Me.txtResult.Text
         If Trim(outputLayer).Length = 0 Then
             labMessage.Text = "Specify output file name"

@@ -27,10 +27,10 @@ Public Class SnapPolygonsWizard
         MandatoryLayerType.Add(GeoType.polygon)
 
         MandatoryRefLayerType = New List(Of GeoType)
-        MandatoryRefLayerType.Add(GeoType.line)
+        MandatoryRefLayerType.Add(GeoType.Polyline)
         MandatoryRefLayerType.Add(GeoType.polygon)
-        MandatoryRefLayerType.Add(GeoType.multiline)
-        MandatoryRefLayerType.Add(GeoType.multipolygon)
+        MandatoryRefLayerType.Add(GeoType.Polyline)
+        MandatoryRefLayerType.Add(GeoType.Polygon)
 
         labMessage.Text = ""
 
@@ -76,7 +76,7 @@ Public Class SnapPolygonsWizard
             FullFeatureName = geotFileItem.FullFeatureName
             ' For shapefiles the dialog remembers the file itself; for other formats it remembers
             ' the containing folder.
-            If geotFileItem.FileType = GeoFileType.ESRIShape Then
+            If geotFileItem.FileType = GeoFileType.Shapefile Then
                 App.AppGlobals.Settings.inputDialogPath = geotFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geotFileItem.FullFileName)
@@ -104,7 +104,7 @@ Public Class SnapPolygonsWizard
     ''' Output can only be written to a shapefile or SQLite file.
     ''' </summary>
     Private Function onlyFileFilter(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.ESRIShape) Or (item.GeoItem.FileType = GeoFileType.SQLite)
+        Return (item.GeoItem.FileType = GeoFileType.Shapefile) Or (item.GeoItem.FileType = GeoFileType.GeoPackage)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -129,7 +129,7 @@ Public Class SnapPolygonsWizard
 
             ' Result is an existing file. Set output layer and path
             If Not QGItem Is Nothing Then
-                If QGItem.FileType = GeoFileType.ESRIShape Then
+                If QGItem.FileType = GeoFileType.Shapefile Then
                     FullOLN = QGItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = QGItem.FullFileName
                 Else
@@ -295,7 +295,7 @@ Public Class SnapPolygonsWizard
 
         ' The units label follows the input layer and is refreshed only once both layer paths pass
         ' validation.
-        lblUnits.Text = App.LayerService.SufLayerUnits(layer)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(layer)
 
 
         ' Check Tolerance
@@ -314,11 +314,11 @@ Public Class SnapPolygonsWizard
         End If
 
         ' LayerGeoType returns a string, so it is compared with the enum member names.
-        type = App.LayerService.LayerGeoType(cmbRefLay.Text)
+        type = App.LayerService.GetLayerGeoType(cmbRefLay.Text)
 
         ' Polygon and multipolygon references hide the snapped-feature options; line references
         ' show them. This runs only when every check above passes.
-        If type = GeoType.polygon.ToString Or type = GeoType.multipolygon.ToString Then
+        If type = GeoType.polygon.ToString Or type = GeoType.Polygon.ToString Then
             fraOptions.Visible = False
         Else
             fraOptions.Visible = True
@@ -345,7 +345,7 @@ Public Class SnapPolygonsWizard
 
             ' Set full featcure name
             FullFeatureName = geotFileItem.FullFeatureName
-            If geotFileItem.FileType = GeoFileType.ESRIShape Then
+            If geotFileItem.FileType = GeoFileType.Shapefile Then
                 ' The same remembered path is shared with the input layer browser.
                 App.AppGlobals.Settings.inputDialogPath = geotFileItem.FullFileName
             Else
@@ -368,8 +368,8 @@ Public Class SnapPolygonsWizard
     ''' The same four geometry types as MandatoryRefLayerType.
     ''' </summary>
     Private Function onlyRefFilter(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoType.line) Or (item.GeoItem.GeoType = GeoType.multipolygon) Or
-                (item.GeoItem.GeoType = GeoType.polygon) Or (item.GeoItem.GeoType = GeoType.multiline)
+        Return (item.GeoItem.GeoType = GeoType.Polyline) Or (item.GeoItem.GeoType = GeoType.Polygon) Or
+                (item.GeoItem.GeoType = GeoType.polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRefLay.SelectedIndexChanged
 

@@ -52,7 +52,7 @@ Public Class TriangulatePolygonsWizard
         Return item.GeoItem.GeoType = GeoType.polygon
     End Function
     Private Function Shapes(item As FileItem) As Boolean
-        Return (item.GeoItem.FileType = GeoFileType.shapefile) Or (item.GeoItem.FileType = GeoFileType.mapinfoFile)
+        Return (item.GeoItem.FileType = GeoFileType.shapefile) Or (item.GeoItem.FileType = GeoFileType.MapInfo)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -71,8 +71,8 @@ Public Class TriangulatePolygonsWizard
             Dim savedItem = saveDialog.Save()
 
             If Not savedItem Is Nothing Then
-                If savedItem.FileType = GeoFileType.shapefile Then
-                    ' Shapefile results carry the layer name after FileItem.FilePartSeparator.
+                If savedItem.FileType = GeoFileType.FileGDB Then
+                    ' Geodatabase results carry the layer name after FileItem.FilePartSeparator.
                     strCBl = savedItem.FullFileName & FileItem.FilePartSeparator & savedItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = savedItem.FullFileName
                 Else

@@ -66,6 +66,18 @@ Namespace My.Resources
         Friend Const layerNotSelected As String = "layerNotSelected"
         Friend Const layerNotExists As String = "layerNotExists"
         Friend Const resultFileNotDefined As String = "resultFileNotDefined"
+
+        ' SnapPolygonsWizard's named texts (plain: each name says its text).
+        Friend Const MsgNoLayerSelected As String = "No input layer selected"
+        Friend Const Exception As String = "Error"
+        Friend Const saveCanceled As String = "Saving cancelled, the layer cannot be written: "
+        Friend Const msgReturnOk As String = "Polygons snapped successfully"
+        Friend Const reEx As String = "Snapping failed; the log holds the reason"
+        Friend Const warnSelectLayer As String = "Select the input layer"
+        Friend Const layerNoValid As String = "The input layer is not valid"
+        Friend Const NoRefLayerSelected As String = "Select the reference layer"
+        Friend Const refLayerNoValid As String = "The reference layer is not valid"
+        Friend Const warnInsertToleranceValue As String = "Enter a tolerance greater than zero"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."

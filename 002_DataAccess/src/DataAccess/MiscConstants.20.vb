@@ -31,7 +31,7 @@ Partial Module MiscConstants
     ''' <summary>
     ''' The road network of the line shapefile sIn (GalneVio reads the .shp and its .dbf), written as
     ''' a GalneVio network file sOut. Per line: the direction field's "&lt;FT&gt;", "&lt;TF&gt;" or
-    ''' "&lt;Block&gt;" make it one-way or blocked, any other value (or no field) two-way; the
+    ''' "&lt;Block&gt;" make it one-way or blocked, any other value (or no such field) two-way; the
     ''' from-to and to-from costs come from their fields, or are NetworkParams' AConst and BConst
     ''' (1) with no field or value; the end vertices take the levels of the level fields (1 with no
     ''' field or value), so lines meet only where ends of the same level coincide. The field names
@@ -43,7 +43,7 @@ Partial Module MiscConstants
         Dim sShp As String = sIn.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar)
         Dim oDefaults As New NetworkParams()
         Dim ValueOf = Function(oRecord As DBFReader, sField As String) As Object
-                          If String.IsNullOrWhiteSpace(sField) Then Return Nothing
+                          If String.IsNullOrWhiteSpace(sField) OrElse oRecord.GetFieldIndex(sField) < 0 Then Return Nothing
                           Dim v As Object = oRecord.GetValue(sField)
                           Return If(IsDBNull(v), Nothing, v)
                       End Function

@@ -1,0 +1,135 @@
+Imports DataAccess
+Imports OSGeo
+
+''' <summary>
+''' Issue 27: the smooth, snap, partition and triangulate polygon wizards and the two network
+''' builders in the program: their rows, the layers they offer, their checks, the values they hand
+''' the engine, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
+''' line shapefile (the network builders read shapefiles).
+''' </summary>
+Public Class Wizards27Tests
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
+    Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
+    Private Shared ReadOnly Parcels As String = Wizards11Tests.Parcels
+
+    ''' <summary>Two lines meeting at (10 0), fields cost (real) and dir (text).</summary>
+    Friend Shared Function RoadShapefile(ByVal name As String) As String
+        IO.Directory.CreateDirectory(Dir)
+        Dim path As String = IO.Path.Combine(Dir, name & ".shp")
+        OGR.Ogr.RegisterAll()
+        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("ESRI Shapefile").CreateDataSource(path, Nothing)
+        Dim lyr As OGR.Layer = ds.CreateLayer(name, Nothing, OGR.wkbGeometryType.wkbLineString, Nothing)
+        lyr.CreateField(New OGR.FieldDefn("cost", OGR.FieldType.OFTReal), 1)
+        lyr.CreateField(New OGR.FieldDefn("dir", OGR.FieldType.OFTString), 1)
+        For Each t In {Tuple.Create("LINESTRING (0 0,10 0)", 2.0, "<FT>"), Tuple.Create("LINESTRING (10 0,10 10)", 3.0, "")}
+            Dim f As New OGR.Feature(lyr.GetLayerDefn())
+            f.SetField("cost", t.Item2)
+            f.SetField("dir", t.Item3)
+            f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item1))
+            lyr.CreateFeature(f)
+        Next
+        ds.Dispose()
+        Return path
+    End Function
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"SmoothPolygonsWizard", "SnapPolygonsWizard", "TriangulatePolygonsWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Smooth Polygons", "Snap Polygons", "Triangulate Polygons"}))
+        Assert.Equal({"PartitionPolygonsWithPolylinesWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Partition Polygons With Polylines"}))
+        Assert.Equal({"CreateBidirectionalNetworkWizard", "CreateSingleDirectionNetworkWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Create Bidirectional Network", "Create Single Direction Network"}))
+    End Sub
+
+    <Fact>
+    Public Sub PartitionOffersPolygonsToCutWithLines()
+        ' PartitionPolygonsWithPolylines(polygons, lines, out): the entry takes polygons as input.
+        Wizards11Tests.SetHostLayers()
+        Using w As New PartitionPolygonsWithPolylinesWizard()
+            w.Show()
+            Assert.Equal({Parcels}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({Roads}, w.cmbRefLay.Items.Cast(Of String)())
+            w.cmbLay.Text = Parcels
+            Assert.Equal("96398", w.labMessage.Text)
+            w.cmbRefLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "part27.shp")
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SmoothSnapAndTriangulateCheckTheirInputs()
+        Using w As New SmoothPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "smooth27.shp")
+            w.chkDensify.Checked = True
+            w.txtDensify.Text = "0"
+            Assert.Equal("Densification parameter is not valid", w.labMessage.Text)
+            w.txtDensify.Text = "1"
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("Program runtime error", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New SnapPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = " "
+            Assert.Equal("Select the input layer", w.labMessage.Text)
+            w.cmbLay.Text = Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "snap27.shp")
+            w.cmbRefLay.Text = Roads
+            w.txtTolerance.Text = "0"
+            Assert.Equal("Enter a tolerance greater than zero", w.labMessage.Text)
+            w.txtTolerance.Text = "1"
+            ' Line references show the snapped-feature options, polygon references hide them.
+            Assert.True(w.fraOptions.Visible)
+            w.cmbRefLay.Text = Parcels
+            Assert.False(w.fraOptions.Visible)
+            Assert.Equal("Snapping failed; the log holds the reason", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New TriangulatePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = IO.Path.Combine(Dir, "none27.shp")
+            Assert.Equal("Неправильные атрибуты входного слоя", w.labMessage.Text)
+            w.cmbLay.Text = Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "tri27.shp")
+            Assert.StartsWith("Построение сетки триангуляции завершилось неуспешно.", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NetworkBuildersHandTheirDefaultDirectionItemToAWorkerThatReadsItAsNoField()
+        Dim shp As String = RoadShapefile("roads27")
+        Using w As New CreateSingleDirectionNetworkWizard()
+            w.Show()
+            w.cmbLay.Text = " "
+            Assert.Equal("text_select_layer", w.labMessage.Text)
+            w.cmbLay.Text = shp
+            Assert.Equal({"DirectionDefault", "cost", "dir"}, w.cmbDirField.Items.Cast(Of String)())
+            w.cmbCostsField.Text = "cost"
+            ' As BuildSingleDirectionalNetwork passes them: the default direction item is no field,
+            ' so both lines are two-way.
+            Dim net As String = IO.Path.Combine(Dir, "single27.mdb")
+            Assert.Equal(0, MiscConstants.CalculateSingleDirectionalNetworkCosts(shp, net, w.cmbCostsField.Text,
+                         w.cmbFromLevelField.Text, w.cmbToLevelField.Text, w.cmbDirField.Text))
+            Assert.Equal(4, GalneVio.NetworkStore.ReadNetwork(net).Graph.EdgeCount)
+            w.txtResult.Text = IO.Path.Combine(Dir, "single27b.mdb")
+            Assert.Equal("text_error", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New CreateBidirectionalNetworkWizard()
+            w.Show()
+            w.cmbLay.Text = " "
+            Assert.Equal("Enter a layer name for the line", w.labMessage.Text)
+            w.cmbLay.Text = shp
+            Assert.Equal("Geo_Level", w.cmbDirectionField.Text)
+            Dim net As String = IO.Path.Combine(Dir, "bidir27.mdb")
+            Assert.Equal(0, MiscConstants.CalculateNetworkCosts(shp, net, w.cmbDirectionField.Text, "", "", "cost", "cost"))
+            Assert.Equal(4, GalneVio.NetworkStore.ReadNetwork(net).Graph.EdgeCount)
+            ' The direction field itself makes the first line one-way.
+            Assert.Equal(0, MiscConstants.CalculateNetworkCosts(shp, net & "2", "dir", "", "", "cost", "cost"))
+            Assert.Equal(3, GalneVio.NetworkStore.ReadNetwork(net & "2").Graph.EdgeCount)
+            w.txtResult.Text = net & "3"
+            Assert.Equal("Process not completed successfully", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+End Class
