@@ -34,7 +34,7 @@ Public Class AllocateOnNetworkWizard
         RefLay = New List(Of GeoCore.GeoType)
         RefLay.Add(GeoCore.GeoType.Polyline)
         barrierLay = New List(Of GeoCore.GeoType)
-        barrierLay.Add(GeoCore.GeoType.Polyline)
+        barrierLay.Add(GeoCore.GeoType.Point)
 
         ' Clear message 
         labMessage.Text = ""
@@ -124,7 +124,7 @@ Public Class AllocateOnNetworkWizard
 #Region "File Filters"
 
     ''' <summary>
-    ''' Only polyline items pass this filter. The barrier dialog reuses it.
+    ''' Only polyline items pass this filter.
     ''' </summary>
     Private Function CheckLayFile(ByVal item As GeoCore.Tools.FileItem) As Boolean
         Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
@@ -132,7 +132,7 @@ Public Class AllocateOnNetworkWizard
 
     Private Function CheckOutFile(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Output may only be a MapInfo file or a shapefile.
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.MapInfoFile Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.MapInfo Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Function CheckRefLayFile(ByVal item As GeoCore.Tools.FileItem) As Boolean
@@ -160,7 +160,7 @@ Public Class AllocateOnNetworkWizard
             If fileItem Is Nothing Then Exit Sub
             layerName = fileItem.FullFeatureName
             'Remember this folder
-            If fileItem.FileType = GeoCore.GeoFileType.MapInfoFile Then
+            If fileItem.FileType = GeoCore.GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
@@ -199,7 +199,7 @@ Public Class AllocateOnNetworkWizard
             Dim fileItem As GeoCore.GeoFileItem = fd.Save()
             ' Is Nothing = False means a file was chosen.
             If fileItem Is Nothing = False Then
-                If fileItem.FileType = GeoCore.GeoFileType.MapInfoFile Then
+                If fileItem.FileType = GeoCore.GeoFileType.MapInfo Then
                     layerName = fileItem.FullFeatureName
                     App.AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
@@ -327,10 +327,10 @@ Public Class AllocateOnNetworkWizard
             fd.Filter = AddressOf CheckOutFile
             Dim fileItem As GeoCore.GeoFileItem = fd.Save()
             If fileItem Is Nothing = False Then
-                If fileItem.FileType = GeoCore.GeoFileType.MapInfoFile Then
-                    ' For MapInfo, the link output is built as file name, colon, layer name, while
-                    ' the result output above uses FullFeatureName.
-                    layerName = fileItem.FullFileName & ":" & fileItem.LayerName
+                If fileItem.FileType = GeoCore.GeoFileType.FileGDB Then
+                    ' For a geodatabase, the link output is built as file name, separator, layer name,
+                    ' while the result output above uses FullFeatureName.
+                    layerName = fileItem.FullFileName & App.AppGlobals.LayerSign & fileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = fileItem.FullFileName
                 Else
                     layerName = fileItem.FullFileName
@@ -460,7 +460,7 @@ Public Class AllocateOnNetworkWizard
             If fileItem Is Nothing Then Exit Sub
             layerName = fileItem.FullFeatureName
             'Remember this folder
-            If fileItem.FileType = GeoCore.GeoFileType.MapInfoFile Then
+            If fileItem.FileType = GeoCore.GeoFileType.MapInfo Then
                 App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
@@ -571,11 +571,11 @@ Public Class AllocateOnNetworkWizard
             Dim FullFeatureName As String
             ' Set the FileDialog to point to the default input data directory 
             Dim inputFolder As String = App.AppGlobals.Settings.inputDialogPath
-            Dim my_filter As String = "VelriVan network (*.xml)|*.xml|"
+            Dim my_filter As String = "VelriVan network (*.mdb)|*.mdb"
             Dim myOpenFileDialogA As New OpenFileDialog()
 
             myOpenFileDialogA.Filter = my_filter
-            myOpenFileDialogA.DefaultExt = ".xml"
+            myOpenFileDialogA.DefaultExt = ".mdb"
             myOpenFileDialogA.CheckPathExists = True
             myOpenFileDialogA.CheckFileExists = True
             myOpenFileDialogA.InitialDirectory = inputFolder
@@ -614,13 +614,13 @@ Public Class AllocateOnNetworkWizard
                 ' Set the FileDialog to point to the default input data directory 
                 Dim inputFolder As String = App.AppGlobals.Settings.inputDialogPath
                 fd.SetPath(inputFolder)
-                fd.Filter = AddressOf CheckLayFile
+                fd.Filter = Function(item) item.GeoItem.GeoType = GeoCore.GeoType.Point
                 fd.ShowDialog()
                 Dim fileItem As GeoCore.GeoFileItem = fd.GeoFileItem
                 If fileItem Is Nothing Then Exit Sub
                 layerName = fileItem.FullFeatureName
                 'Remember this folder
-                If fileItem.FileType = GeoCore.GeoFileType.MapInfoFile Then
+                If fileItem.FileType = GeoCore.GeoFileType.MapInfo Then
                     App.AppGlobals.Settings.inputDialogPath = fileItem.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)

@@ -21,13 +21,13 @@ Public Class ClosestFacilityWizard
         locLayers = New List(Of GeoCore.GeoType)
         ' Origin, destination and barrier lists all accept point layers only, matching
         ' Filter_EtPointLayer in the file dialogs.
-        locLayers.Add(GeoCore.GeoType.GPOINT)
+        locLayers.Add(GeoCore.GeoType.Point)
         'Destination layers
         geolocLayers = New List(Of GeoCore.GeoType)
-        geolocLayers.Add(GeoCore.GeoType.GPOINT)
+        geolocLayers.Add(GeoCore.GeoType.Point)
         'Barrier layers
         geoBarrLayers = New List(Of GeoCore.GeoType)
-        geoBarrLayers.Add(GeoCore.GeoType.GPOINT)
+        geoBarrLayers.Add(GeoCore.GeoType.Point)
         labMessage.Text = ""
         ' The lists are filled after InitializeComponent and after the message is cleared. Adding
         ' items sets no text, so Run stays disabled until the user picks.
@@ -62,7 +62,7 @@ Public Class ClosestFacilityWizard
             ClassType = etgeoitem.FullFeatureName
 
             'Save last Input Directory
-            If etgeoitem.FileType = GeoCore.GeoFileType.RowInTable Then
+            If etgeoitem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = etgeoitem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(etgeoitem.FullFileName)
@@ -82,7 +82,7 @@ Public Class ClosestFacilityWizard
     End Sub
 
     Private Function Filter_EtPointLayer(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.GPOINT)
+        Return (fileItem.GeoItem.GeoType = GeoCore.GeoType.Point)
 
     End Function
 
@@ -91,8 +91,8 @@ Public Class ClosestFacilityWizard
     ''' Output can go to a row in a table or to a file geodatabase.
     ''' </summary>
     Private Function Filter_Output(ByVal fileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.RowInTable Or _
-                fileItem.GeoItem.FileType = GeoCore.GeoFileType.File_FileGDB)
+        Return (fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+                fileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
 
     End Function
 
@@ -129,7 +129,7 @@ Public Class ClosestFacilityWizard
             Dim etgeoitem As GeoCore.GeoFileItem = filedia.Save()
 
             If Not etgeoitem Is Nothing Then
-                If etgeoitem.FileType = GeoCore.GeoFileType.RowInTable Then
+                If etgeoitem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A table row target is addressed as container file, separator and layer name.
                     ' Other targets use the file name alone.
                     ClassType = etgeoitem.FullFileName + StringTable.Lookup(5310) + etgeoitem.LayerName
@@ -468,7 +468,7 @@ Public Class ClosestFacilityWizard
             ClassType = etgeoitem.FullFeatureName
 
             'Save last Input Directory
-            If etgeoitem.FileType = GeoCore.GeoFileType.RowInTable Then
+            If etgeoitem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = etgeoitem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(etgeoitem.FullFileName)
@@ -509,7 +509,7 @@ Public Class ClosestFacilityWizard
             ClassType = etgeoitem.FullFeatureName
 
             'Save last Input Directory
-            If etgeoitem.FileType = GeoCore.GeoFileType.RowInTable Then
+            If etgeoitem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = etgeoitem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(etgeoitem.FullFileName)
@@ -523,7 +523,7 @@ Public Class ClosestFacilityWizard
             Me.cmbBarrier.SelectedIndex = pos
 
             'update Direction list box
-            ComboBoxHelper.FillDirection(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+            ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
             updateNextButton()
         Catch ex As Exception
             Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly, Nothing)
@@ -534,6 +534,6 @@ Public Class ClosestFacilityWizard
     Private Sub cmbBarrier_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbBarrier.TextChanged
         ' The direction choices depend on the barrier layer. They are rebuilt on every text
         ' change, including typing.
-        ComboBoxHelper.FillDirection(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
     End Sub
 End Class

@@ -139,7 +139,7 @@ Public Class ODMatrixWizard
 
             ' A FileGDB is remembered whole so the next dialog opens inside it; other formats
             ' remember their parent folder.
-            If geoFileLayer.FileType = GeoCore.GeoFileType.ESRI_FileGDB Then
+            If geoFileLayer.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileLayer.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileLayer.FullFileName)
@@ -168,7 +168,7 @@ Public Class ODMatrixWizard
     ''' Output may only be a FileGDB or a MapInfo TAB.
     ''' </summary>
     Private Function FilterMethod2(ByVal f As FileItem) As Boolean
-        Return ((f.GeoItem.FileType = GeoCore.GeoFileType.ESRI_FileGDB) Or (f.GeoItem.FileType = GeoCore.GeoFileType.Mapinfo_TAB))
+        Return ((f.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (f.GeoItem.FileType = GeoCore.GeoFileType.MapInfo))
     End Function
 
     Private Sub Close_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -321,7 +321,7 @@ Public Class ODMatrixWizard
             Dim geoFileLayer As GeoCore.GeoFileItem = etFileDia.Save()
             Dim resValid As Boolean
             If geoFileLayer IsNot Nothing Then
-                If geoFileLayer.FileType = GeoCore.GeoFileType.ESRI_FileGDB Then
+                If geoFileLayer.FileType = GeoCore.GeoFileType.FileGDB Then
                     layName = geoFileLayer.FullFileName + App.StringTable.Lookup(5310) + geoFileLayer.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoFileLayer.FullFileName
                 Else
@@ -445,7 +445,7 @@ Public Class ODMatrixWizard
                 layName = geoFileLayer.FullFeatureName
             End If
 
-            If geoFileLayer.FileType = GeoCore.GeoFileType.ESRI_FileGDB Then
+            If geoFileLayer.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileLayer.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileLayer.FullFileName)
@@ -490,7 +490,7 @@ Public Class ODMatrixWizard
                 layName = geoFileLayer.FullFeatureName
             End If
 
-            If geoFileLayer.FileType = GeoCore.GeoFileType.ESRI_FileGDB Then
+            If geoFileLayer.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileLayer.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileLayer.FullFileName)
@@ -502,7 +502,7 @@ Public Class ODMatrixWizard
             Me.cmbBarrier.SelectedIndex = index
             ' Setting SelectedIndex above already raises cmbBarrier_TextChanged, which makes this
             ' same call.
-            App.ComboBoxHelper.cmb_LayerDefault(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+            App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
             CheckForm()
         Catch ex As Exception
             Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
@@ -514,7 +514,7 @@ Public Class ODMatrixWizard
     ''' the box.
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
-        App.ComboBoxHelper.cmb_LayerDefault(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+        App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
     End Sub
 
 

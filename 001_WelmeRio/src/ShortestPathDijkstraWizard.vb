@@ -31,12 +31,12 @@ Public Class ShortestPathDijkstraWizard
         Dim MMurl$ = "<!DOCTYPE HTML><html><head><base href=""" & startDir & """ /></head><body>"
         helpBrowser.Navigate(MMurl)
 
-        ' Both the start-location list and the barrier list only offer line layers.
+        ' Both the start-location list and the barrier list only offer point layers.
         cmbInputLayerType = New List(Of GeoType)
-        cmbInputLayerType.Add(GeoType.Line)
+        cmbInputLayerType.Add(GeoType.Point)
 
         cmbInputNetworkType = New List(Of GeoType)
-        cmbInputNetworkType.Add(GeoType.Line)
+        cmbInputNetworkType.Add(GeoType.Point)
 
         labMessage.Text = ""
 
@@ -63,8 +63,8 @@ Public Class ShortestPathDijkstraWizard
             Dim inpdir$ = AppGlobals.Settings.inputDialogPath
             fSelected.SetPath(inpdir)
 
-            'Line layers only
-            fSelected.Filter = Function(x) x.GeoItem.GeoType = GeoType.Line
+            'Point layers only
+            fSelected.Filter = Function(x) x.GeoItem.GeoType = GeoType.Point
 
             Dim resDialog As DialogResult = fSelected.ShowDialog()
             Dim geoItem = fSelected.GeoFileItem
@@ -75,7 +75,7 @@ Public Class ShortestPathDijkstraWizard
             ss = geoItem.FullFeatureName
             ' For a database source the database path itself is remembered; otherwise the
             ' containing folder is.
-            If geoItem.FileType = GeoCore.GeoFileType.Dbms Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -88,7 +88,7 @@ Public Class ShortestPathDijkstraWizard
 
             ' Called directly because selecting an entry with the same text as before raises no
             ' TextChanged.
-            ComboBoxHelper.FillFieldCombo(cmbSortField, cmbLay.Text)
+            ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbSortField, cmbLay.Text)
 
             Call CheckParam()
 
@@ -113,16 +113,16 @@ Public Class ShortestPathDijkstraWizard
             Dim outdir$ = AppGlobals.Settings.outputDialogPath
             fSelected.SetPath(outdir)
 
-            fSelected.Filter = Function(x) x.GeoItem.FileType = GeoFileType.Dbms Or x.GeoItem.FileType = GeoFileType.SHP
+            fSelected.Filter = Function(x) x.GeoItem.FileType = GeoFileType.FileGDB Or x.GeoItem.FileType = GeoFileType.Shapefile
 
             Dim res As GeoCore.GeoFileItem = fSelected.Save()
 
             If Not res Is Nothing Then
 
-                If res.FileType = GeoCore.GeoFileType.Dbms Then
+                If res.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A database result is addressed as database path plus layer name, e.g.
                     ' "C:\gis\net.sqlite\route".
-                    ss = res.FullFileName & "\" & res.LayerName
+                    ss = res.FullFileName & AppGlobals.LayerSign & res.LayerName
                     AppGlobals.Settings.outputDialogPath = res.FullFileName
 
                 Else
@@ -233,7 +233,7 @@ Public Class ShortestPathDijkstraWizard
     ''' </summary>
     Private Sub cmbLay_TextChanged(sender As Object, e As EventArgs) Handles cmbLay.TextChanged
 
-        ComboBoxHelper.FillFieldCombo(cmbSortField, cmbLay.Text)
+        ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbSortField, cmbLay.Text)
         Call CheckParam()
 
     End Sub
@@ -345,7 +345,7 @@ Public Class ShortestPathDijkstraWizard
             Dim path As String = AppGlobals.Settings.inputDialogPath
 
             Dim open As New OpenFileDialog With {.Filter = StringTable.Lookup(80821),
-                                                 .DefaultExt = ".shp",
+                                                 .DefaultExt = ".mdb",
                                                  .CheckPathExists = True,
                                                  .CheckFileExists = True,
                                                  .InitialDirectory = path,
@@ -394,8 +394,8 @@ Public Class ShortestPathDijkstraWizard
             Dim inpdir$ = AppGlobals.Settings.inputDialogPath
             FSelected.SetPath(inpdir)
 
-            'Line layers only
-            FSelected.Filter = Function(x) x.GeoItem.GeoType = GeoType.Line
+            'Point layers only
+            FSelected.Filter = Function(x) x.GeoItem.GeoType = GeoType.Point
 
             FSelected.ShowDialog()
             Dim geoItem = FSelected.GeoFileItem
@@ -403,7 +403,7 @@ Public Class ShortestPathDijkstraWizard
             If geoItem Is Nothing Then Exit Sub
 
             ss = geoItem.FullFeatureName
-            If geoItem.FileType = GeoCore.GeoFileType.Dbms Then
+            If geoItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 AppGlobals.Settings.inputDialogPath = geoItem.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoItem.FullFileName)
@@ -415,7 +415,7 @@ Public Class ShortestPathDijkstraWizard
             cmbBarrier.SelectedIndex = a
 
             ' Repeated here because selecting an entry with unchanged text raises no TextChanged.
-            ComboBoxHelper.FillDirExpressionCombo(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+            ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
 
             Call CheckParam()
 
@@ -429,7 +429,7 @@ Public Class ShortestPathDijkstraWizard
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
 
-        ComboBoxHelper.FillDirExpressionCombo(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
 
     End Sub
 End Class

@@ -2,6 +2,7 @@ Imports System.IO
 
 
 Public Class TravelingSalesmanWizard
+    Private Const g_VelriVanAssistantCaption As String = "VelriVan Assistant"
 
 #Region " Variables "
 
@@ -138,7 +139,7 @@ Public Class TravelingSalesmanWizard
     Private Function FilterFunc2(oItem As GeoCore.Tools.FileItem) As Boolean
 
         ' Get Layer type
-        FilterFunc2 = oItem.GeoItem.FileType = GeoCore.GeoFileType.FileGdb Or oItem.GeoItem.FileType = GeoCore.GeoFileType.Shape
+        FilterFunc2 = oItem.GeoItem.FileType = GeoCore.GeoFileType.FileGdb Or oItem.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
 
     End Function
 
@@ -163,10 +164,10 @@ Public Class TravelingSalesmanWizard
                 If oGeoFileItem IsNot Nothing Then
 
                     If oGeoFileItem.FileType = GeoCore.GeoFileType.FileGdb Then
-                        ' For a file geodatabase the output is the geodatabase path plus "/" plus
-                        ' the layer name, e.g. "C:\data\trip.gdb" and "route" give
-                        ' "C:\data\trip.gdb/route".
-                        strResult = oGeoFileItem.FullFileName & "/" & oGeoFileItem.LayerName
+                        ' For a file geodatabase the output is the geodatabase path plus the layer
+                        ' separator plus the layer name, e.g. "C:\data\trip.gdb" and "route" give
+                        ' "C:\data\trip.gdb\route".
+                        strResult = oGeoFileItem.FullFileName & App.AppGlobals.LayerSign & oGeoFileItem.LayerName
                         ' A geodatabase is a folder, so the geodatabase path itself is remembered
                         ' as the next start location.
                         App.AppGlobals.Settings.outputDialogPath = oGeoFileItem.FullFileName
@@ -554,8 +555,8 @@ Public Class TravelingSalesmanWizard
             ' Carico la shape con le geometrie da sorvegliare        
             ' - - - - - - - - - - - - - - - - - - - - - - - - - - - -    
             Dim odlg As New OpenFileDialog With {
-            .Filter = "Polygon Shapefiles (*.shp*)|*.SHP*",
-            .DefaultExt = "shp",
+            .Filter = "Network (*.mdb)|*.mdb",
+            .DefaultExt = "mdb",
             .CheckPathExists = True,
             .CheckFileExists = True,
             .InitialDirectory = strSelectedDirectory,
@@ -681,7 +682,7 @@ Public Class TravelingSalesmanWizard
                 ' - - - - - - - - - - - - - - - - -
                 ' Read fields in selected layer    |
                 ' - - - - - - - - - - - - - - - - -
-                App.ComboBoxHelper.FillCmbFields(cmbBarrierDirection, cmbBarrier.Text, "integer")
+                App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, "integer")
 
                 ' cmbBarrier_TextChanged does not validate, so validation is triggered here.
                 MessageBox()
@@ -702,7 +703,7 @@ Public Class TravelingSalesmanWizard
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
 
-        App.ComboBoxHelper.FillCmbFields(cmbBarrierDirection, cmbBarrier.Text, "integer")
+        App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, "integer")
 
     End Sub
 

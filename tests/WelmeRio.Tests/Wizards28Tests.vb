@@ -1,0 +1,127 @@
+Imports DataAccess
+
+''' <summary>
+''' Issue 28: the shortest path, travelling salesman, OD matrix, allocation and closest facility
+''' wizards in the program: their rows, the layers they offer, the network file they pick, their
+''' checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
+''' network built from Wizards27Tests' road shapefile.
+''' </summary>
+Public Class Wizards28Tests
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
+    Private Shared ReadOnly Wells As String = Wizards11Tests.Wells
+    Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
+    Private Shared ReadOnly Net As String = MakeNetwork()
+
+    Private Shared Function MakeNetwork() As String
+        Dim path As String = IO.Path.Combine(Dir, "roads28.mdb")
+        Assert.Equal(0, MiscConstants.CalculateNetworkCosts(Wizards27Tests.RoadShapefile("roads28"), path, "dir", "", "", "cost", "cost"))
+        Return path
+    End Function
+
+    ''' <summary>Clicks the button and closes the window it opens; returns that window's title.</summary>
+    Private Shared Function OpenedWindow(ByVal owner As Form, ByVal button As Button) As String
+        Dim title As String = Nothing
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If f IsNot owner AndAlso f.Visible AndAlso f.Modal Then title = f.Text : f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            button.PerformClick()
+        End Using
+        Return title
+    End Function
+
+    <Fact>
+    Public Sub RowsOpenTheirWizards()
+        Assert.Equal({"AllocateOnNetworkWizard", "ClosestFacilityWizard", "ODMatrixWizard", "ShortestPathDijkstraWizard", "TravelingSalesmanWizard"},
+                     Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Allocate On Network", "Closest Facility", "OD Matrix", "Shortest Path Dijkstra", "Traveling Salesman"}))
+    End Sub
+
+    <Fact>
+    Public Sub ShortestPathTakesPointStopsAndBarriers()
+        ' ShortestPath accepts only point layers for the stops and the barriers.
+        Wizards11Tests.SetHostLayers()
+        Using w As New ShortestPathDijkstraWizard()
+            w.Show()
+            Assert.Equal({Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            w.txtInputNetwork.Text = Net
+            w.cmbLay.Text = Wells
+            Assert.Equal("82371", w.labMessage.Text)
+            w.txtTolerance.Text = "1"
+            w.cmbBarrier.Text = Wells
+            Assert.Equal("59400", w.cmbBarrierDirection.Text)
+            w.txtResult.Text = IO.Path.Combine(Dir, "path28.shp")
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AllocationOpensItsNetworkPickerAndTakesPointBarriers()
+        Wizards11Tests.SetHostLayers()
+        Using w As New AllocateOnNetworkWizard()
+            w.Show()
+            Assert.Equal({Roads}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            ' The network picker opens (its filter was not one a file dialog accepts).
+            Assert.Equal("Select Networks Dataset", OpenedWindow(w, w.cmdInputNetwork))
+            w.txtInputNetwork.Text = Net
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "fac28.shp")
+            w.cmbRefLay.Text = Roads
+            w.txtSnapTol.Text = "0"
+            w.txtNumFac.Text = "1"
+            Assert.Equal("Snapping tolerance must be a positive number", w.labMessage.Text)
+            w.txtSnapTol.Text = "1"
+            w.txtNumFac.Text = "0"
+            Assert.Equal("You need to have at least one facility allocated", w.labMessage.Text)
+            w.txtNumFac.Text = "1"
+            w.txtLinkResult.Text = IO.Path.Combine(Dir, "links28.shp")
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SalesmanODMatrixAndClosestFacilityCheckAndFinish()
+        Wizards11Tests.SetHostLayers()
+        Using w As New TravelingSalesmanWizard()
+            w.Show()
+            Assert.Equal({Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            w.txtInputNetwork.Text = Net
+            w.cmbOriginLay.Text = Wells
+            w.cmbDestinationLay.Text = Wells
+            Assert.Equal("Insert an output layer.", w.labMessage.Text)
+            ' Direction values are text ("<FT>" ...): every field is offered after the default entry.
+            w.cmbBarrier.Text = Wells
+            Assert.Equal({"integer", "name", "code"}, w.cmbBarrierDirection.Items.Cast(Of String)())
+            w.txtResult.Text = IO.Path.Combine(Dir, "tsp28.shp")
+            w.txtTolerance.Text = "1"
+            Assert.Equal("An error in the process occurred, check the following notes.", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New ODMatrixWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            Assert.Equal("82139", w.labMessage.Text)
+            w.cmbDestinationLay.Text = Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "od28.shp")
+            w.cmbOriginLay.Text = Wells
+            Assert.Equal("82371", w.labMessage.Text)
+            w.txtTolerance.Text = "1"
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+        Using w As New ClosestFacilityWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            w.cmbDestinationLay.Text = Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "cf28.gdb") & "\closest"
+            w.txtTolerance.Text = "1"
+            w.txtFacilities.Text = "0"
+            w.cmbOriginLay.Text = Wells
+            Assert.Equal("82487", w.labMessage.Text)
+            w.txtFacilities.Text = "1"
+            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+        End Using
+    End Sub
+End Class
