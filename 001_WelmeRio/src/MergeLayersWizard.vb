@@ -112,7 +112,7 @@ Public Class MergeLayersWizard
             ' The input layer must be chosen first, because validation compares the result against
             ' it.
             If cmbLay.Text = String.Empty Then
-                Dim meBox1 = MsgBox(RM.GetString("errOpenInputLayer"), , RM.GetString("errTitleInsufficientData"))
+                Dim meBox1 = MsgBox(StringLoader.GetString("errOpenInputLayer"), , StringLoader.GetString("errTitleInsufficientData"))
                 Exit Sub
             End If
 
@@ -138,7 +138,7 @@ Public Class MergeLayersWizard
                 If checkRezZ Then
                     Dim checkRez As Boolean = LayerService.IsLayerFileValid(feName)
                     If Not checkRez Then
-                        MsgBox(RM.GetString("msgRecordExists") & feName)
+                        MsgBox(StringLoader.GetString("msgRecordExists") & feName)
                         feName = String.Empty
                     End If
                 End If
@@ -155,7 +155,7 @@ Public Class MergeLayersWizard
     End Sub
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim run As New CYVOVOOutRun(True, RM.GetString("processing"))
+        Dim run As New CYVOVOOutRun(True, StringLoader.GetString("processing"))
         Dim inputLayer$ = cmbLay.Text
         Dim layToAddIn$ = cmbRefLay.Text
         Dim resultLayer = txtResult.Text
@@ -165,10 +165,10 @@ Public Class MergeLayersWizard
         ' added to the workspace.
         If res = 0 Then
             ResultStore.SaveResultPath(resultLayer)
-            App.AppContext.MainForms.ResultDialog.labRes.Text = RM.GetString("messageOperComplete0")
+            App.AppContext.MainForms.ResultDialog.labRes.Text = StringLoader.GetString("messageOperComplete0")
         Else
             ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = RM.GetString("messageOperComplete1")
+            App.AppContext.MainForms.ResultDialog.labRes.Text = StringLoader.GetString("messageOperComplete1")
         End If
         ' The result dialog opens at the wizard's position and belongs to the wizard's owner. It
         ' is modal, so the wizard closes only after the user dismisses it.
@@ -208,13 +208,13 @@ Public Class MergeLayersWizard
         Dim inputLayer$ = cmbLay.Text
         Dim tLenInput = Trim$(inputLayer).Length
         If tLenInput = 0 Then
-            labMessage.Text = RM.GetString("errNoInputLayerDesign")
+            labMessage.Text = StringLoader.GetString("errNoInputLayerDesign")
             cmdFinish.Enabled = False
             Exit Sub
         End If
 
         If Not PathValidator.IsValidPath(inputLayer, ".tab") Then
-            labMessage.Text = RM.GetString("errGroupOutputLayerExists1")
+            labMessage.Text = StringLoader.GetString("errGroupOutputLayerExists1")
             cmdFinish.Enabled = False
             Exit Sub
         Else
@@ -226,19 +226,19 @@ Public Class MergeLayersWizard
         Dim ouputLayer$ = txtResult.Text
         Dim tLenOutput = Trim$(ouputLayer).Length
         If tLenOutput = 0 Then
-            labMessage.Text = RM.GetString("errNoResultMap")
+            labMessage.Text = StringLoader.GetString("errNoResultMap")
             cmdFinish.Enabled = False
             Exit Sub
         End If
         Dim inputLayer2$ = cmbRefLay.Text
         Dim tLenInput22 = Trim$(cmbRefLay.Text).Length
         If tLenInput22 = 0 Then
-            labMessage.Text = RM.GetString("errNoresultLayerDesign")
+            labMessage.Text = StringLoader.GetString("errNoresultLayerDesign")
             cmdFinish.Enabled = False
             Exit Sub
         End If
         If Not PathValidator.IsValidPath(inputLayer2, ".tab") Then
-            labMessage.Text = RM.GetString("errNoresultLayerExists1")
+            labMessage.Text = StringLoader.GetString("errNoresultLayerExists1")
             cmdFinish.Enabled = False
             Exit Sub
         Else
@@ -246,7 +246,7 @@ Public Class MergeLayersWizard
             ' The two names are compared as plain strings. Any difference, including wording,
             ' blocks Finish.
             If rrq <> labResult Then
-                labMessage.Text = RM.GetString("errLayerTypeDiff")
+                labMessage.Text = StringLoader.GetString("errLayerTypeDiff")
                 cmdFinish.Enabled = False
                 Exit Sub
             End If
@@ -287,10 +287,10 @@ Public Class MergeLayersWizard
         If labResult = String.Empty Then Return False
         ' labResult must equal one of these resource strings exactly. Any other value filters out
         ' every file.
-        If labResult = RM.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.Point
-        If labResult = RM.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.Polyline
-        If labResult = RM.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.Polygon
-        If labResult = RM.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.Text
+        If labResult = StringLoader.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.Point
+        If labResult = StringLoader.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.Polyline
+        If labResult = StringLoader.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.Polygon
+        If labResult = StringLoader.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.Text
         Return False
     End Function
 

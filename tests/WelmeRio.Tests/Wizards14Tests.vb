@@ -7,7 +7,7 @@ Imports OSGeo
 ''' licence refusal. Layers: those of Wizards11Tests.
 ''' </summary>
 Public Class Wizards14Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>A part of the TEST_PG connection ("host=... port=... dbname=... user=...").</summary>
     Private Shared Function Pg(ByVal key As String) As String

@@ -5,7 +5,7 @@
 ''' licence refusal. Layers: those of Wizards11Tests, also served by the stand-in.
 ''' </summary>
 Public Class Wizards15Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
+    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>The stand-in service on 127.0.0.1, serving the layers wells, roads and parcels.</summary>
     Private Shared Function Serve() As Global.GisServer.GisServer

@@ -20,6 +20,12 @@ Namespace Global.App
         Friend Const c3246 As String = "c3246"
         Friend Const c3260 As String = "c3260"
         Friend Const c3261 As String = "c3261"
+
+        ' MultipointToPolylineWizard's result texts (Lang.NameServ.labResOK).
+        Friend NotInheritable Class NameServ
+            Friend Const labResOK As String = "labResOK"
+            Friend Const labResError As String = "labResError"
+        End Class
     End Module
 
     Friend Module Lng
@@ -39,5 +45,20 @@ Namespace Global.App
         Friend Const mp62 As String = "mp62"
         Friend Const mp650 As String = "mp650"
         Friend Const mp651 As String = "mp651"
+    End Module
+
+    ' ImportMapInfoWizard's hidden strings (help folder, result texts).
+    Friend Module vrc
+        Friend Const dpulsX As String = "dpulsX"
+        Friend Const lrc As String = "lrc"
+        Friend Const lrci As String = "lrci"
+    End Module
+
+    ' Points2PiesWizard's hidden result texts (g.m.res_ok).
+    Friend Module g
+        Friend Class m
+            Friend Const res_ok As String = "res_ok"
+            Friend Const res_er As String = "res_er"
+        End Class
     End Module
 End Namespace
