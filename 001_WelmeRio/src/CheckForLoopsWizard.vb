@@ -16,13 +16,13 @@ Public Class CheckForLoopsWizard
         helpBrowser.Navigate(url)
 
         lstGeoType = New List(Of GeoType)
-        lstGeoType.Add(GeoType.Network)
+        lstGeoType.Add(GeoType.Polyline)
 
         labMessage.Text = ""
     End Sub
 
     Private Function FilterInput(ByVal fi As FileItem) As Boolean
-        Return (fi.GeoItem.GeoType = GeoType.Network)
+        Return (fi.GeoItem.GeoType = GeoType.Polyline)
     End Function
 
 
@@ -31,7 +31,7 @@ Public Class CheckForLoopsWizard
     ''' The output dialog lists only file geodatabase feature classes and shapefiles.
     ''' </summary>
     Private Function FilterOutput(ByVal fi As FileItem) As Boolean
-        Return (fi.GeoItem.FileType = GeoFileType.FgdbClass) Or (fi.GeoItem.FileType = GeoFileType.Shape)
+        Return (fi.GeoItem.FileType = GeoFileType.FileGDB) Or (fi.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
 
@@ -54,11 +54,11 @@ Public Class CheckForLoopsWizard
             Dim fi As GeoFileItem = fScript.Save()
 
             If fi IsNot Nothing Then
-                If fi.FileType = GeoFileType.FgdbClass Then
+                If fi.FileType = GeoFileType.FileGDB Then
                     ' A geodatabase feature class is named as the geodatabase path and the layer
-                    ' name joined by a backspace character, and the geodatabase path itself is
+                    ' name joined by the layer separator, and the geodatabase path itself is
                     ' kept as the next start folder.
-                    outputName = fi.FullFileName & vbBack & fi.LayerName
+                    outputName = fi.FullFileName & AppGlobals.LayerSign & fi.LayerName
                     AppGlobals.Settings.outputDialogPath = fi.FullFileName
                 Else
                     outputName = fi.FullFileName
@@ -67,7 +67,7 @@ Public Class CheckForLoopsWizard
 
                 ' Layer validity is only tested for names the path check accepts; a rejected layer
                 ' clears the name so no result path is built from it.
-                If PathValidator.IsValidPath(outputName, ET_SEP) Then
+                If PathValidator.IsValidPath(outputName, AppGlobals.LayerSign) Then
                     Dim test As Boolean = LayerService.IsLayerFileValid(outputName)
                     If test = False Then
                         Dim mb = MsgBox(StringTable.Lookup(45431) & outputName)
@@ -185,3 +185,18 @@ Public Class CheckForLoopsWizard
 
 
 End Class
+
+''' <summary>
+''' CheckForLoopsWizard's bare names: the run's source name (also the help page's folder part) gives
+''' its own name as text, as the hidden strings do; the failure text is the one the other stream
+''' network wizards show (StringTable entry 45502).
+''' </summary>
+Friend Module CheckForLoopsNames
+    Friend Const sAppOutX As String = "sAppOutX"
+End Module
+
+Friend Module eh
+    Friend Function GetErrorMessage() As String
+        Return App.StringTable.Lookup(45502)
+    End Function
+End Module

@@ -35,8 +35,8 @@ Public Class ClassifyStreamWizard
     ''' </summary>
     Private Function IsVectorFile(Item As FileItem) As Boolean
 
-        Return Item.GeoItem.FileType = GeoFileType.ArcBinInterFile _
-          Or Item.GeoItem.FileType = GeoFileType.Shape
+        Return Item.GeoItem.FileType = GeoFileType.FileGDB _
+          Or Item.GeoItem.FileType = GeoFileType.Shapefile
 
     End Function
 
@@ -63,7 +63,7 @@ Public Class ClassifyStreamWizard
                     ' and the layer name, and the container itself is remembered as the next start
                     ' folder.
                     Select Case True
-                        Case fItem.FileType = GeoFileType.ArcBinInterFile
+                        Case fItem.FileType = GeoFileType.FileGDB
                             fullPathToFile = fItem.FullFileName & StringTable.Lookup(5310) & fItem.LayerName
                             AppGlobals.Settings.outputDialogPath = fItem.FullFileName
                         Case Else

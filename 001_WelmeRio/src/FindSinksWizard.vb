@@ -10,6 +10,7 @@ Public Class FindSinksWizard
     ''' </summary>
     Dim helpfile As String = App.AppContext.Workspace.Info.DirectoryPath & App.StringTable.Lookup(44614)
     Dim listOfGeoTypesToOpen As List(Of GeoType)
+    Dim openWizResults As Boolean
 
 #Region " Constructor "
 
@@ -21,7 +22,7 @@ Public Class FindSinksWizard
         helpBrowser.Navigate(uriString)
         listOfGeoTypesToOpen = New List(Of GeoType)
         ' Stream is the only entry; no other GeoType is added here.
-        listOfGeoTypesToOpen.Add(GeoType.Stream)
+        listOfGeoTypesToOpen.Add(GeoType.Polyline)
         labMessage.Text = ""
     End Sub
 
@@ -30,10 +31,10 @@ Public Class FindSinksWizard
 #Region " Filters "
 
     Private Function flt_HasLayers(ByVal fi As FileItem) As Boolean
-        Return fi.GeoItem.GeoType = GeoType.Layer
+        Return fi.GeoItem.GeoType = GeoType.Vector
     End Function
     Private Function flt_IsMapFile(ByVal fi As FileItem) As Boolean
-        Return fi.GeoItem.FileType = GeoFileType.ShapeFile Or fi.GeoItem.FileType = GeoFileType.MapFile
+        Return fi.GeoItem.FileType = GeoFileType.Shapefile Or fi.GeoItem.FileType = GeoFileType.MapInfo
     End Function
 
 #End Region
@@ -53,11 +54,11 @@ Public Class FindSinksWizard
             Dim selLayer As GeoFileItem = etChooser1.Save
             Dim res1 As String
             If (Not selLayer Is Nothing) Then
-                ' A shapefile result is passed on as "file|layer", and the full file name is
+                ' A geodatabase result is passed on as "file\layer", and the full file name is
                 ' remembered as the next dialog path. Other types keep only the file name and
                 ' remember its directory.
-                If selLayer.FileType = GeoFileType.ShapeFile Then
-                    res1 = selLayer.FullFileName & "|" & selLayer.LayerName
+                If selLayer.FileType = GeoFileType.FileGDB Then
+                    res1 = selLayer.FullFileName & App.AppGlobals.LayerSign & selLayer.LayerName
                     App.AppGlobals.Settings.outputDialogPath = selLayer.FullFileName
                 Else
                     res1 = selLayer.FullFileName

@@ -14,7 +14,7 @@ Public Class FindSourcesWizard
         helpBrowser.Navigate(App.StringTable.Lookup(26263) & WC_html & App.StringTable.Lookup(83923)) 'показываем страницу html в браузере
         ' Only polylines are listed as processable geometry.
         g_GeoTypes = New List(Of GeoCore.GeoType)
-        g_GeoTypes.Add(GeoCore.GeoType.gtPolyline)
+        g_GeoTypes.Add(GeoCore.GeoType.Polyline)
         Me.labMessage.Text = "" ' очищаем текст
     End Sub
 
@@ -28,11 +28,11 @@ Public Class FindSourcesWizard
 
 #Region "Вспомогательные ф-ии"
     Private Function sdoIsPolylineFunc(ByVal FileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (FileItem.GeoItem.GeoType = GeoCore.GeoType.gtPoint)
+        Return (FileItem.GeoItem.GeoType = GeoCore.GeoType.Point)
     End Function
 
     Private Function sdoIsMdbOrFGDBFunc(ByVal FileItem As GeoCore.Tools.FileItem) As Boolean
-        Return (FileItem.GeoItem.FileType = GeoCore.GeoFileType.MDBFile Or FileItem.GeoItem.FileType = GeoCore.GeoFileType.FGDBFile)
+        Return (FileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or FileItem.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
     End Function
 
 #End Region
@@ -64,7 +64,7 @@ Public Class FindSourcesWizard
             ' For an MDB the target is the file plus a layer name, and the remembered folder is
             ' the MDB file itself. For other types it is the containing directory.
             If (Not FileItem Is Nothing) Then
-                If (FileItem.FileType = GeoCore.GeoFileType.MDBFile) Then
+                If (FileItem.FileType = GeoCore.GeoFileType.FileGDB) Then
                     pszFileName = FileItem.FullFileName & App.StringTable.Lookup(5310) & FileItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = FileItem.FullFileName
                 Else : pszFileName = FileItem.FullFileName

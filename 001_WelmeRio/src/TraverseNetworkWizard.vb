@@ -17,11 +17,11 @@ Public Class TraverseNetworkWizard
         Dim url = "file://" & g_helpPath & "#sfcTraverse"
         helpBrowser.Navigate(url)
 
-        ' Both the end-nodes list and the barrier list accept only line layers.
+        ' Both the end-nodes list and the barrier list accept only point layers (the engine reads points).
         g_geometryTypeInputNetwork = New List(Of GeoCore.GeoType)
-        g_geometryTypeInputNetwork.Add(GeoCore.GeoType.Line)
+        g_geometryTypeInputNetwork.Add(GeoCore.GeoType.Point)
         g_geometryTypeArc = New List(Of GeoCore.GeoType)
-        g_geometryTypeArc.Add(GeoCore.GeoType.Line)
+        g_geometryTypeArc.Add(GeoCore.GeoType.Point)
 
         ' This clears the placeholder "Message" text set in the designer.
         labMessage.Text = ""
@@ -54,7 +54,7 @@ Public Class TraverseNetworkWizard
 
                 ' For a shapefile the full file name is kept as the next dialog path. For other
                 ' sources the containing directory is kept.
-                If (fi.FileType = GeoCore.GeoFileType.ESRIShapefile) Then
+                If (fi.FileType = GeoCore.GeoFileType.Shapefile) Then
                     App.AppGlobals.Settings.inputDialogPath = fi.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fi.FullFileName)
@@ -74,12 +74,12 @@ Public Class TraverseNetworkWizard
         End If
     End Sub
     Private Function validateFileTypeArcLayer(fi As GeoCore.Tools.FileItem) As Boolean
-        Dim ret As Boolean = fi.GeoItem.GeoType = GeoCore.GeoType.Line
+        Dim ret As Boolean = fi.GeoItem.GeoType = GeoCore.GeoType.Point
         Return ret
     End Function
     Private Function validateFileTypeArc(fi As GeoCore.Tools.FileItem) As Boolean
         ' Only shapefile or file geodatabase targets are offered for output.
-        Dim ret As Boolean = (fi.GeoItem.FileType = GeoCore.GeoFileType.ESRIShapefile Or fi.GeoItem.FileType = GeoCore.GeoFileType.FileGeoDatabase)
+        Dim ret As Boolean = (fi.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
         Return ret
     End Function
     Private Sub btnResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -95,10 +95,10 @@ Public Class TraverseNetworkWizard
                 geoFileDialog.Filter = AddressOf validateFileTypeArc
                 Dim gfi As GeoCore.GeoFileItem = geoFileDialog.Save()
                 If (Not gfi Is Nothing) Then
-                    If (gfi.FileType = GeoCore.GeoFileType.ESRIShapefile) Then
-                        ' A shapefile output is addressed as "file:layer". Other formats use the
+                    If (gfi.FileType = GeoCore.GeoFileType.FileGDB) Then
+                        ' A geodatabase output is addressed as "file\layer". Other formats use the
                         ' file name alone.
-                        strOutFile = gfi.FullFileName & ":" & gfi.LayerName
+                        strOutFile = gfi.FullFileName & App.AppGlobals.LayerSign & gfi.LayerName
                         App.AppGlobals.Settings.outputDialogPath = gfi.FullFileName
                     Else
                         strOutFile = gfi.FullFileName
@@ -316,7 +316,7 @@ Public Class TraverseNetworkWizard
                 If fi Is Nothing Then Return
                 Dim ds = fi.FullFeatureName
 
-                If (fi.FileType = GeoCore.GeoFileType.ESRIShapefile) Then
+                If (fi.FileType = GeoCore.GeoFileType.Shapefile) Then
                     App.AppGlobals.Settings.inputDialogPath = fi.FullFileName
                 Else
                     App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fi.FullFileName)

@@ -30,11 +30,11 @@ Public Class UnreachableLinksWizard
 
         ' Создаем список для фильтрации по типу слоя 
         lRefGeoType = New List(Of GeoType)
-        ' Both lists admit only line layers, the same rule the file picker filter applies.
-        lRefGeoType.Add(GeoType.line)
+        ' Both lists admit only point layers (the engine reads points and point barriers), the same rule the file picker filter applies.
+        lRefGeoType.Add(GeoType.Point)
 
         lBarrierGeoType = New List(Of GeoType)
-        lBarrierGeoType.Add(GeoType.line)
+        lBarrierGeoType.Add(GeoType.Point)
 
 
         ' Adding items to the combos does not change their text, so no check runs here and Finish
@@ -78,7 +78,7 @@ Public Class UnreachableLinksWizard
             fileName = fobj.FullFeatureName
             ' A multi-directory TAB item is remembered whole; every other type remembers only its
             ' containing directory.
-            If fobj.FileType = GeoFileType.MapInfoTabMultiDir Then
+            If fobj.FileType = GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = fobj.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fobj.FullFileName)
@@ -96,12 +96,12 @@ Public Class UnreachableLinksWizard
     End Sub
     '
     Private Function filterEntDialogByGeoType(ByVal fi As GeoCore.Tools.FileItem) As Boolean
-        filterEntDialogByGeoType = (fi.GeoItem.GeoType = GeoType.line)
+        filterEntDialogByGeoType = (fi.GeoItem.GeoType = GeoType.Point)
     End Function
     '
     Private Function filterEntDialogByFileType(ByVal fi As GeoCore.Tools.FileItem) As Boolean
         ' Output is restricted to MapInfo TAB, single or multi-directory.
-        filterEntDialogByFileType = (fi.GeoItem.FileType = GeoFileType.MapInfoTabMultiDir) Or (fi.GeoItem.FileType = GeoFileType.MapInfoTab)
+        filterEntDialogByFileType = (fi.GeoItem.FileType = GeoFileType.MapInfo) Or (fi.GeoItem.FileType = GeoFileType.MapInfo)
     End Function
 
     '
@@ -125,7 +125,7 @@ Public Class UnreachableLinksWizard
             Dim fileTranspRoutes = cefd.Save
             If Not fileTranspRoutes Is Nothing Then
                 '
-                If fileTranspRoutes.FileType = GeoFileType.MapInfoTabMultiDir Then
+                If fileTranspRoutes.FileType = GeoFileType.MapInfo Then
                     ' For multi-directory output the result path is the item path joined with its
                     ' layer name.
                     resultFileName = fileTranspRoutes.FullFileName & StringTable.Lookup(5310) & fileTranspRoutes.LayerName
@@ -384,7 +384,7 @@ Public Class UnreachableLinksWizard
             If fobj Is Nothing Then Exit Sub
 
             fileBarrierName = fobj.FullFeatureName
-            If fobj.FileType = GeoFileType.MapInfoTabMultiDir Then
+            If fobj.FileType = GeoFileType.MapInfo Then
                 AppGlobals.Settings.inputDialogPath = fobj.FullFileName
             Else
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fobj.FullFileName)
@@ -395,7 +395,7 @@ Public Class UnreachableLinksWizard
             ' Changing the selection raises TextChanged, which also rebuilds the direction list,
             ' so this call runs a second time on the same text.
             cmbBarrier.SelectedIndex = npos
-            ComboBoxHelper.fillBarrierDir(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+            ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
             checkAnalysisData()
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -403,7 +403,7 @@ Public Class UnreachableLinksWizard
     End Sub
 
     Private Sub cmbBarrier_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbBarrier.TextChanged
-        ComboBoxHelper.fillBarrierDir(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
     End Sub
 #End Region
 

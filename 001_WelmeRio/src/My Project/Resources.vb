@@ -66,6 +66,9 @@ Namespace My.Resources
         Friend Const layerNotSelected As String = "layerNotSelected"
         Friend Const layerNotExists As String = "layerNotExists"
         Friend Const resultFileNotDefined As String = "resultFileNotDefined"
+
+        ' CheckForLoopsWizard's success text gives its own name.
+        Friend Const ResultSDNLoops As String = "ResultSDNLoops"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
