@@ -7,7 +7,8 @@
 Public Class Wizards29Tests
     Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' The engine's log (and its settings) in a folder of this run.
-    Private Shared ReadOnly LogFile As String = NewLogDir()
+    Private Shared ReadOnly LogDir As String = NewLogDir()
+    Private Shared ReadOnly LogFile As String = IO.Path.Combine(LogDir, "VelriVan.log")
     ' A stream network (links point downstream) and a road network through (1 1), where the wells point lies.
     Friend Shared ReadOnly Streams As String = NetFile(GalneVio.NetworkType.SDN, "0 10,1 1", "1 1,5 0")
     Friend Shared ReadOnly RoadNet As String = NetFile(GalneVio.NetworkType.Road, "0 1,1 1", "1 1,5 1")
@@ -16,12 +17,12 @@ Public Class Wizards29Tests
         Dim path As String = IO.Path.Combine(Dir, "engine29")
         IO.Directory.CreateDirectory(path)
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, "settings"))
-        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(path)
-        Return IO.Path.Combine(path, "VelriVan.log")
+        Return path
     End Function
 
-    ''' <summary>What the engine logs while act runs.</summary>
+    ''' <summary>What the engine logs while act runs (its temp folder set here again: other tests move it).</summary>
     Friend Shared Function Logged(ByVal act As Action) As String
+        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(LogDir)
         Dim before As String = If(IO.File.Exists(LogFile), IO.File.ReadAllText(LogFile), "")
         act()
         Return IO.File.ReadAllText(LogFile).Substring(before.Length)
