@@ -16,9 +16,9 @@ Public Class BufferPointsNoOverlapsWizard
 
 
         etOrigTypes = New List(Of GeoCore.GeoType)
-        ' Populate and the IsArea dialog filter both limit input to Area layers. Keep the two in
-        ' step.
-        etOrigTypes.Add(GeoCore.GeoType.Area)
+        ' Populate and the IsArea dialog filter both limit input to point layers (the entry reads
+        ' points). Keep the two in step.
+        etOrigTypes.Add(GeoCore.GeoType.Point)
 
         labMessage.Text = ""
         ' This must run after etOrigTypes is filled, because Populate reads it.
@@ -47,7 +47,7 @@ Public Class BufferPointsNoOverlapsWizard
 
             ' For a coverage, the remembered path is the coverage itself. Otherwise it is the
             ' file's folder.
-            If gfi.FileType = GeoCore.GeoFileType.Coverage Then
+            If gfi.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = gfi.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(gfi.FullFileName)
@@ -67,12 +67,12 @@ Public Class BufferPointsNoOverlapsWizard
     End Sub
 
     Private Function IsArea(ByVal aGeo As GeoCore.Tools.FileItem) As Boolean
-        Return aGeo.GeoItem.GeoType = GeoCore.GeoType.Area
+        Return aGeo.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     Private Function IsConv(ByVal aGeo As GeoCore.Tools.FileItem) As Boolean
 
-        Return (aGeo.GeoItem.FileType = GeoCore.GeoFileType.Coverage) Or (aGeo.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile)
+        Return (aGeo.GeoItem.FileType = GeoCore.GeoFileType.FileGDB) Or (aGeo.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
 
     End Function
 
@@ -96,7 +96,7 @@ Public Class BufferPointsNoOverlapsWizard
             Dim theGF As GeoCore.GeoFileItem = etDialog.Save()
             If theGF IsNot Nothing Then
 
-                If theGF.FileType = GeoCore.GeoFileType.Coverage Then
+                If theGF.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A coverage output path is the coverage folder plus the layer name.
                     theLayerName = theGF.FullFileName & "\" & theGF.LayerName
                     App.AppGlobals.Settings.outputDialogPath = theGF.FullFileName
@@ -235,7 +235,7 @@ Public Class BufferPointsNoOverlapsWizard
             Else
                 ' The units label follows the input layer, so the distance is read in that layer's
                 ' units.
-                lblUnits.Text = App.LayerService.GetUnitsName(inName)
+                lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inName)
             End If
         End If
 

@@ -92,7 +92,7 @@ Public Class BufferPolygonsNoOverlapsWizard
             ' A cancelled dialog or an invalid layer file leaves outShape empty. It still goes
             ' through BuildResultPath.
             If Not geoItem Is Nothing Then
-                If geoItem.FileType = GeoFileType.ShapeFile Then
+                If geoItem.FileType = GeoFileType.FileGDB Then
                     outShape = geoItem.FullFileName & StringTable.Lookup(5310) & geoItem.LayerName
                     AppGlobals.Settings.outputDialogPath = geoItem.FullFileName
                 Else
@@ -224,7 +224,7 @@ Public Class BufferPolygonsNoOverlapsWizard
         End If
 
         ' The units label is refreshed only after the layer path passes validation.
-        lblUnits.Text = LayerService.FileUnits(cmbTxt)
+        lblUnits.Text = LayerService.GetLayerSrefLinearUnits(cmbTxt)
 
         Dim resTxt As String = txtResult.Text
         If Trim(resTxt).Length = 0 Then
@@ -260,7 +260,7 @@ Public Class BufferPolygonsNoOverlapsWizard
 
     End Sub
 
-    Private Sub cmbPgIDField_TextChanged( sender As Object,  e As EventArgs) Handles cmbPgIDField.TextChanged
+    Private Sub cmbPgIDField_TextChanged( sender As Object,  e As EventArgs) Handles cmbPgIDField.TextChanged, cmbPgIDField.SelectedIndexChanged
         CheckInputs()
     End Sub
 
@@ -297,7 +297,7 @@ Public Class BufferPolygonsNoOverlapsWizard
         ' new one.
         cmbPgIDField.Items.Clear()
         cmbPgIDField.Text = ""
-        Dim fildlist As List(Of String) = FieldService.GetTableFieldsByType(tabName, StringTable.Lookup(8196), False)
+        Dim fildlist As List(Of String) = FieldService.GetFieldNamesList(tabName, StringTable.Lookup(8196), False)
         If fildlist Is Nothing Then Exit Sub
         For Each fld As String In fildlist
             Dim ind As Integer = cmbPgIDField.Items.Add(fld)

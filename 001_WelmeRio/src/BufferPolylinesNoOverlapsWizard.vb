@@ -15,7 +15,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         Dim thisHTML As String = "file://" & helpPath & "\BuffNOV.html"
         helpBrowser.Navigate(thisHTML)
         validsGeoTypes = New List(Of GeoType)
-        validsGeoTypes.Add(GeoType.Line)
+        validsGeoTypes.Add(GeoType.Polyline)
 
         ' set up labels
         labMessage.Text = ""
@@ -46,7 +46,7 @@ Public Class BufferPolylinesNoOverlapsWizard
             layName = geoFileItem.FullFeatureName
             ' A file geodatabase is remembered as itself, since the next dialog opens inside it;
             ' other layers remember their containing folder.
-            If geoFileItem.FileType = GeoFileType.FileGeodatabase Then
+            If geoFileItem.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = geoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
@@ -71,13 +71,13 @@ Public Class BufferPolylinesNoOverlapsWizard
     ''' <returns></returns>
     Private Function myFilter(ByVal ifi As FileItem) As Boolean
         ' Only line layers can be picked as input.
-        Return ifi.GeoItem.GeoType = GeoType.Line
+        Return ifi.GeoItem.GeoType = GeoType.Polyline
     End Function
 
     Private Function mySaveFilter(ByVal ifi As FileItem) As Boolean
         ' Outputs can only go to a file geodatabase or shapefiles.
-        Return ifi.GeoItem.FileType = GeoFileType.FileGeodatabase Or _
-            ifi.GeoItem.FileType = GeoFileType.EtShapeFiles
+        Return ifi.GeoItem.FileType = GeoFileType.FileGDB Or _
+            ifi.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -97,7 +97,7 @@ Public Class BufferPolylinesNoOverlapsWizard
             msg.Filter = AddressOf mySaveFilter
             geoFileItem = msg.Save
             If geoFileItem IsNot Nothing Then
-                If geoFileItem.FileType = GeoFileType.FileGeodatabase Then
+                If geoFileItem.FileType = GeoFileType.FileGDB Then
                     ' A geodatabase output is addressed as the geodatabase path plus "\" plus the
                     ' layer name.
                     thisLayer = geoFileItem.FullFileName & "\" & geoFileItem.LayerName
@@ -244,7 +244,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         End If
 
         ' Units are shown only once the input path passes validation.
-        lblUnits.Text = App.LayerService.GetOutputLayerUnits(inLay)
+        lblUnits.Text = App.LayerService.GetLayerSrefLinearUnits(inLay)
 
         ' check result layer for something
         msg = txtResult.Text
@@ -278,7 +278,7 @@ Public Class BufferPolylinesNoOverlapsWizard
             End If
         Else
             ' There is a buffer distance field shown in combobox. Is there a valid buffer distance value in each row?
-            Dim ok As Boolean = App.FieldService.ValidMinDistanceField(inLay, cmbBufferField.Text)
+            Dim ok As Boolean = App.FieldService.CheckFieldExistence(inLay, cmbBufferField.Text)
             If Not ok Then
                 labMessage.Text = "Value of buffer distance field must be greater than zero in every row!"
                 cmdFinish.Enabled = False
@@ -298,7 +298,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         cmdFinish.Enabled = True                            ' everything looks good, let cmdFinish finish
     End Sub
 
-    Private Sub cmbPgIDField_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbPgIDField.TextChanged
+    Private Sub cmbPgIDField_TextChanged(sender As System.Object, e As System.EventArgs) Handles cmbPgIDField.TextChanged, cmbPgIDField.SelectedIndexChanged
         setControls()
     End Sub
 
@@ -338,7 +338,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         ' Clearing the text drops any field name from the previous layer before the new list is
         ' filled.
         cmbPgIDField.Text = ""
-        Dim lists As List(Of String) = App.FieldService.FieldsOfTypeInLayer(lay, "ftGUID", False)
+        Dim lists As List(Of String) = App.FieldService.GetFieldNamesList(lay, "ftGUID", False)
         If lists Is Nothing Then Exit Sub
         For Each item As String In lists
             cmbPgIDField.Items.Add(item)
@@ -349,7 +349,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         ' Same reset for the distance field, so setControls does not validate a field from another
         ' layer.
         cmbBufferField.Text = ""
-        Dim minDistlists As List(Of String) = App.FieldService.FieldsOfTypeInLayer(lay, "ftDouble", False)
+        Dim minDistlists As List(Of String) = App.FieldService.GetFieldNamesList(lay, "ftDouble", False)
         If minDistlists Is Nothing Then Exit Sub
         For Each minDistField As String In minDistlists
             Dim thisB As Integer = cmbBufferField.Items.Add(minDistField)

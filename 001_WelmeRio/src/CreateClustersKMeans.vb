@@ -47,7 +47,7 @@ Public Class CreateClustersKMeans
             strLayer = getPointLayer.FullFeatureName
             ' The start path is stored the same way as in the output dialogs: the whole connection
             ' for PostGIS, and the folder otherwise.
-            If getPointLayer.FileType = GeoFileType.PostGIS Then
+            If getPointLayer.FileType = GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = getPointLayer.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(getPointLayer.FullFileName)
@@ -75,7 +75,7 @@ Public Class CreateClustersKMeans
     Private Function FileFilter(FileItem As GeoCore.Tools.FileItem) As Boolean
         Dim geoItem As GeoCore.GeoFileItem = FileItem.GeoItem
         ' Output dialogs offer only PostGIS or shapefile targets.
-        Return geoItem.FileType = GeoFileType.PostGIS Or geoItem.FileType = GeoFileType.ShapeFile
+        Return geoItem.FileType = GeoFileType.FileGDB Or geoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -98,10 +98,10 @@ Public Class CreateClustersKMeans
             dialog.Filter = AddressOf FileFilter
             Dim geoItem As GeoCore.GeoFileItem = dialog.Save()
             If geoItem IsNot Nothing Then
-                If geoItem.FileType = GeoFileType.PostGIS Then
-                    ' A PostGIS target is passed on as "connection:layer", while a file target is
+                If geoItem.FileType = GeoFileType.FileGDB Then
+                    ' A geodatabase target is passed on as "container\layer", while a file target is
                     ' passed as its full path.
-                    filePath = geoItem.FullFileName & ":" & geoItem.LayerName
+                    filePath = geoItem.FullFileName & App.AppGlobals.LayerSign & geoItem.LayerName
                     ' PostGIS stores the whole connection as the next start path. File types store
                     ' the folder.
                     App.AppGlobals.Settings.outputDialogPath = geoItem.FullFileName
@@ -304,8 +304,8 @@ Public Class CreateClustersKMeans
             dialog.Filter = AddressOf FileFilter
             Dim geoItem As GeoCore.GeoFileItem = dialog.Save()
             If geoItem IsNot Nothing Then
-                If geoItem.FileType = GeoFileType.PostGIS Then
-                    filePath = geoItem.FullFileName & ":" & geoItem.LayerName
+                If geoItem.FileType = GeoFileType.FileGDB Then
+                    filePath = geoItem.FullFileName & App.AppGlobals.LayerSign & geoItem.LayerName
                     App.AppGlobals.Settings.outputDialogPath = geoItem.FullFileName
                 Else
                     filePath = geoItem.FullFileName
@@ -338,7 +338,7 @@ Public Class CreateClustersKMeans
         Dim textbox As TextBox = CType(sender, TextBox)
         Dim keyChar As Char = e.KeyChar
         ' Setting e.Handled to True drops the key, so the box never receives it.
-        e.Handled = App.NativeMethods.FilterNumericKey(textbox, keyChar)
+        e.Handled = App.NativeMethods.FilterKeyChar(textbox, keyChar, False)
     End Sub
 
     Private Sub txtLayerCode_TextChanged(sender As Object, e As EventArgs)

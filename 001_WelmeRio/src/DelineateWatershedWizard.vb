@@ -22,7 +22,7 @@ Public Class DelineateWatershedWizard
         ' The type list must be filled before LoadBarrierItems, which loads only layers of the
         ' listed types into the barrier combo.
         barrierTypes = New List(Of GeoType)
-        barrierTypes.Add(GeoType.FlowDirection)
+        barrierTypes.Add(GeoType.Point)
         LoadBarrierItems()
 
         labMessage.Text = ""
@@ -48,11 +48,11 @@ Public Class DelineateWatershedWizard
     End Sub
 
     ''' <summary>
-    ''' The barrier dialog filter accepts only FlowDirection items, the same type preloaded into the
-    ''' combo.
+    ''' The barrier dialog filter accepts only point items (the entry reads point barriers), the same
+    ''' type preloaded into the combo.
     ''' </summary>
     Private Function fpPoly(ByVal item As FileItem) As Boolean
-        Return (item.GeoItem.GeoType = GeoType.FlowDirection)
+        Return (item.GeoItem.GeoType = GeoType.Point)
 
     End Function
 
@@ -62,7 +62,7 @@ Public Class DelineateWatershedWizard
     ''' </summary>
     Private Function psFileItem(ByVal item As FileItem) As Boolean
 
-        Return ((item.GeoItem.FileType = GeoFileType.FileGdb) Or (item.GeoItem.FileType = GeoFileType.RasterBand))
+        Return ((item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.Raster))
 
     End Function
 

@@ -63,7 +63,7 @@ Public Class PolygonOuterBoundariesWizard
             ' A feature item keeps its full name as the next start path. Plain files keep only
             ' their folder.
             Select Case gfItem.FileType
-                Case GeoFileType.Feature
+                Case GeoFileType.FileGDB
                     App.AppGlobals.Settings.inputDialogPath = gfItem.FullFileName
                 Case Else
                     App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(gfItem.FullFileName)
@@ -95,7 +95,7 @@ Public Class PolygonOuterBoundariesWizard
     '----------------------------------------------------------------------------------------------
     Private Function OutputLayerFilter(ByVal item As FileItem) As Boolean
         '--------------------------------------------------
-        Return item.GeoItem.FileType = GeoFileType.Feature Or item.GeoItem.FileType = GeoFileType.Shape
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.Shapefile
 
         '--------------------------------------------------
     End Function
@@ -128,7 +128,7 @@ Public Class PolygonOuterBoundariesWizard
 
             If Not savedItem Is Nothing Then
 
-                If savedItem.FileType = GeoFileType.Feature Then
+                If savedItem.FileType = GeoFileType.FileGDB Then
                     ' Feature items build the dataset name as container plus layer, so "parent"
                     ' and "roads" give "parent\roads".
                     dsName = savedItem.FullFileName & "\" & savedItem.LayerName

@@ -14,9 +14,9 @@ Public Class ServiceAreaWizard
         ' Both recent-layer lists ask only for point layers. These must be set before LoadInputMru
         ' and LoadBarriMru run, because both pass them to LoadLayers.
         m_startMruName = New List(Of GeoCore.GeoType)
-        m_startMruName.Add(GeoCore.GeoType.PointGeoType)
+        m_startMruName.Add(GeoCore.GeoType.Point)
         m_barriMruName = New List(Of GeoCore.GeoType)
-        m_barriMruName.Add(GeoCore.GeoType.PointGeoType)
+        m_barriMruName.Add(GeoCore.GeoType.Point)
 
 
         labMessage.Text = ""
@@ -45,7 +45,7 @@ Public Class ServiceAreaWizard
 
             ' For a file database the database itself is remembered as the next start path,
             ' otherwise the containing folder.
-            If theGeoFileItem.FileType = GeoCore.GeoFileType.FileDatabase Then
+            If theGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = theGeoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(theGeoFileItem.FullFileName)
@@ -59,7 +59,7 @@ Public Class ServiceAreaWizard
             cmbLay.SelectedIndex = i
             ' Cutoff fields are refilled for the newly selected layer before settings are
             ' rechecked.
-            App.ComboBoxHelper.FillFieldNames(cmbCutoffField, cmbLay.Text)
+            App.ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbCutoffField, cmbLay.Text)
             CheckSettings()
         Catch ex As Exception
             Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
@@ -67,11 +67,11 @@ Public Class ServiceAreaWizard
     End Sub
 
     Private Function IsStartItem(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.GeoType = GeoCore.GeoType.PointGeoType
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     Private Function IsOutputItem(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileDatabase Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -87,7 +87,7 @@ Public Class ServiceAreaWizard
             Dlg.Filter = AddressOf IsOutputItem
             Dim layerItem As GeoCore.GeoFileItem = Dlg.Save()
             If layerItem IsNot Nothing Then
-                If layerItem.FileType = GeoCore.GeoFileType.FileDatabase Then
+                If layerItem.FileType = GeoCore.GeoFileType.FileGDB Then
                     ' A layer inside a file database is addressed as the database path, a
                     ' separator, then the layer name.
                     Layer = layerItem.FullFileName & App.StringTable.Lookup(5310) & layerItem.LayerName
@@ -168,7 +168,7 @@ Public Class ServiceAreaWizard
     End Sub
 
     Private Sub cmbLay_TextChanged(sender As Object, e As EventArgs) Handles cmbLay.TextChanged
-        App.ComboBoxHelper.FillFieldNames(cmbCutoffField, cmbLay.Text)
+        App.ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbCutoffField, cmbLay.Text)
         CheckSettings()
     End Sub
 
@@ -310,7 +310,7 @@ Public Class ServiceAreaWizard
             If theGeoFileItem Is Nothing Then Exit Sub
             Dim LyrName As String = theGeoFileItem.FullFeatureName
 
-            If theGeoFileItem.FileType = GeoCore.GeoFileType.FileDatabase Then
+            If theGeoFileItem.FileType = GeoCore.GeoFileType.FileGDB Then
                 App.AppGlobals.Settings.inputDialogPath = theGeoFileItem.FullFileName
             Else
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(theGeoFileItem.FullFileName)
@@ -320,7 +320,7 @@ Public Class ServiceAreaWizard
 
             Dim i As Integer = cmbBarrier.Items.Count - 1
             cmbBarrier.SelectedIndex = i
-            App.ComboBoxHelper.FillDirections(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+            App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
             CheckSettings()
         Catch ex As Exception
             Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
@@ -329,6 +329,6 @@ Public Class ServiceAreaWizard
 
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
         ' The direction list is rebuilt for every barrier text change, including typed text.
-        App.ComboBoxHelper.FillDirections(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+        App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
     End Sub
 End Class
