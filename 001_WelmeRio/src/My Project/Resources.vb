@@ -45,6 +45,38 @@ Namespace My.Resources
         Friend Const MsgCleanUp As String = "Attributes transferred."
         Friend Const MsgNoCleanUp As String = "Attributes were not transferred; the log holds the reason."
 
+        ''' <summary>
+        ''' The named texts of ReverseGeocodeWizard and PointIntersectionWizard: each gives its own name,
+        ''' as hidden strings give their keys; strHFILE is the scheme of the help page's address.
+        ''' </summary>
+        Friend Const ErrMsg18 As String = "ErrMsg18"
+        Friend Const ErrMsg21 As String = "ErrMsg21"
+        Friend Const ErrMsg31 As String = "ErrMsg31"
+        Friend Const ErrMsg33 As String = "ErrMsg33"
+        Friend Const ErrMsg34 As String = "ErrMsg34"
+        Friend Const ErrMsg35 As String = "ErrMsg35"
+        Friend Const ErrMsg36 As String = "ErrMsg36"
+        Friend Const InfoMsg11 As String = "InfoMsg11"
+        Friend Const InfoMsg12 As String = "InfoMsg12"
+        Friend Const InfoMsg17 As String = "InfoMsg17"
+        Friend Const InfoMsg32 As String = "InfoMsg32"
+        Friend Const ReverseOption1 As String = "ReverseOption1"
+        Friend Const ReverseOption2 As String = "ReverseOption2"
+        Friend Const ReverseOption3 As String = "ReverseOption3"
+        Friend Const ReverseOption4 As String = "ReverseOption4"
+        Friend Const ReverseOption5 As String = "ReverseOption5"
+        Friend Const ReverseOption6 As String = "ReverseOption6"
+        Friend Const UsrHlpDir_PointIntersectionWizard As String = "UsrHlpDir_PointIntersectionWizard"
+        Friend Const UsrHlpHtml_Lico As String = "UsrHlpHtml_Lico"
+        Friend Const strCHOOSEONEINPUTLAYER As String = "strCHOOSEONEINPUTLAYER"
+        Friend Const strCHOOSEONEOUTPUTLAYER As String = "strCHOOSEONEOUTPUTLAYER"
+        Friend Const strINPUTBADNAME As String = "strINPUTBADNAME"
+        Friend Const strNOTALLOWED As String = "strNOTALLOWED"
+        Friend Const strLYROK As String = "strLYROK"
+        Friend Const strLYRNOTOK As String = "strLYRNOTOK"
+        Friend Const oTestGW As String = "oTestGW"
+        Friend Const strHFILE As String = "file:///"
+
         ' ZCharsWizard's numbered (hidden) texts and its run name: each gives its own name.
         Friend Const str00012 As String = "str00012"
         Friend Const str00165 As String = "str00165"
@@ -67,6 +99,18 @@ Namespace My.Resources
         Friend Const layerNotExists As String = "layerNotExists"
         Friend Const resultFileNotDefined As String = "resultFileNotDefined"
 
+        ' SnapPolygonsWizard's named texts (plain: each name says its text).
+        Friend Const MsgNoLayerSelected As String = "No input layer selected"
+        Friend Const Exception As String = "Error"
+        Friend Const saveCanceled As String = "Saving cancelled, the layer cannot be written: "
+        Friend Const msgReturnOk As String = "Polygons snapped successfully"
+        Friend Const reEx As String = "Snapping failed; the log holds the reason"
+        Friend Const warnSelectLayer As String = "Select the input layer"
+        Friend Const layerNoValid As String = "The input layer is not valid"
+        Friend Const NoRefLayerSelected As String = "Select the reference layer"
+        Friend Const refLayerNoValid As String = "The reference layer is not valid"
+        Friend Const warnInsertToleranceValue As String = "Enter a tolerance greater than zero"
+
         ' CheckForLoopsWizard's success text gives its own name.
         Friend Const ResultSDNLoops As String = "ResultSDNLoops"
     End Module
@@ -82,5 +126,58 @@ Namespace My.Resources
 
     Friend Module TorvaRiaWinErrorMessages
         Friend Const noExtension As String = "The extension licence is missing: this install is unregistered."
+    End Module
+    ' OrderFieldsWizard's named resource groups; each text gives its own name.
+    Friend Module ResOrderFieldsWizard
+        Friend Const OrderFieldsWizardPath As String = "OrderFieldsWizardPath"
+        Friend Const FILE_HELP_CATEGORY_HTML As String = "FILE_HELP_CATEGORY_HTML"
+    End Module
+    Friend Module ResWizardMessage
+        Friend Const MSG_WZ_MISSING_INPUT_miss As String = "MSG_WZ_MISSING_INPUT_miss"
+        Friend Const MSG_SDSW_LAYER_NOT_PRESENT As String = "MSG_SDSW_LAYER_NOT_PRESENT"
+        Friend Const MSG_WZ_INPUT_EMPTY_miss As String = "MSG_WZ_INPUT_EMPTY_miss"
+        Friend Const MSG_WZ_INPUT_INEXISTENT_miss As String = "MSG_WZ_INPUT_INEXISTENT_miss"
+        Friend Const MSG_WZ_OUTPUT_EMPTY_miss As String = "MSG_WZ_OUTPUT_EMPTY_miss"
+        Friend Const MSG_dissolveFieldsEmpty_WZ As String = "MSG_dissolveFieldsEmpty_WZ"
+    End Module
+    Friend Module ResMain
+        Friend Const Waiting As String = "Waiting"
+    End Module
+    Friend Module ResCommandName
+        Friend Const ORDER_FIELDS As String = "ORDER_FIELDS"
+    End Module
+    Friend Module ResModalBox
+        Friend Const OPERATION_COMPLETE_successfully As String = "OPERATION_COMPLETE_successfully"
+        Friend Const ERROR_OCCURRED_DURING_OPERATION_occurred As String = "ERROR_OCCURRED_DURING_OPERATION_occurred"
+    End Module
+
+    ''' <summary>
+    ''' EliminatepolygonsWizard's texts. The wizard shows most through NameOf (their names); read as
+    ''' values are the message box title and the Min/Max labels, which it reads back after ": ".
+    ''' </summary>
+    Friend Module ResourceCYVOVO
+        Friend Const Str_Information As String = "Information"
+        Friend Const Str_AND As String = "Str_AND"
+        Friend Const Str_CannotOverwrite As String = "Str_CannotOverwrite"
+        Friend Const Str_EliminateX As String = "Str_EliminateX"
+        Friend Const Str_Eliminate_FieldRequired As String = "Str_Eliminate_FieldRequired"
+        Friend Const Str_Eliminate_FieldsRequired As String = "Str_Eliminate_FieldsRequired"
+        Friend Const Str_Eliminate_InputRequired As String = "Str_Eliminate_InputRequired"
+        Friend Const Str_Eliminate_InputRequiredWrongName As String = "Str_Eliminate_InputRequiredWrongName"
+        Friend Const Str_Eliminate_Max As String = "Max: "
+        Friend Const Str_Eliminate_Mean As String = "Str_Eliminate_Mean"
+        Friend Const Str_Eliminate_MeanName As String = "Str_Eliminate_MeanName"
+        Friend Const Str_Eliminate_MeanThickness As String = "Str_Eliminate_MeanThickness"
+        Friend Const Str_Eliminate_Min As String = "Min: "
+        Friend Const Str_Eliminate_OutputRequired As String = "Str_Eliminate_OutputRequired"
+        Friend Const Str_Eliminate_SelectInputLayer As String = "Str_Eliminate_SelectInputLayer"
+        Friend Const Str_Eliminate_SelectionMissing As String = "Str_Eliminate_SelectionMissing"
+        Friend Const Str_Eliminate_SelectionMissingAlt As String = "Str_Eliminate_SelectionMissingAlt"
+        Friend Const Str_Eliminate_ValueTooBig As String = "Str_Eliminate_ValueTooBig"
+        Friend Const Str_Eliminate_ValueTooLow As String = "Str_Eliminate_ValueTooLow"
+        Friend Const Str_SelectMid As String = "Str_SelectMid"
+        Friend Const Str_SelectOuter As String = "Str_SelectOuter"
+        Friend Const Str_SuccessfulOperation As String = "Str_SuccessfulOperation"
+        Friend Const Str_SuccessfulOperation_result_empty As String = "Str_SuccessfulOperation_result_empty"
     End Module
 End Namespace
