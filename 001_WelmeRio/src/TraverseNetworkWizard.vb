@@ -262,10 +262,10 @@ Public Class TraverseNetworkWizard
         Try
             Dim tmpFile As String
             Dim defaultDialogPath As String = App.AppGlobals.Settings.inputDialogPath
-            ' Only shapefiles can be chosen as the network.
+            ' Only network files (*.mdb, as the network builders write them) can be chosen as the network.
             Dim openFileDialog1 As New OpenFileDialog With {
-                .Filter = "Shapefiles (*.Shp)|*.shp",
-                .DefaultExt = ".shp",
+                .Filter = "Network (*.mdb)|*.mdb",
+                .DefaultExt = ".mdb",
                 .CheckPathExists = True,
                 .CheckFileExists = True,
                 .InitialDirectory = defaultDialogPath,

@@ -2,41 +2,30 @@
 ''' Issue 29: the network wizards of CYVOVOOutRun.22 (unreachable links; on stream networks sinks,
 ''' sources, loops, traverse, classify) in the program: their rows, the layers they offer, their
 ''' checks, and Finish reaching each entry point, which answers as an unregistered install.
-''' Data: the layers of Wizards11Tests and a network file written as the network builders write it.
+''' Data: the layers of Wizards11Tests, a road network built by the road network builder's worker and
+''' a stream network written to the same network file (no builder makes stream networks).
 ''' </summary>
 Public Class Wizards29Tests
     Private Shared ReadOnly Dir As String = ProgramTests.Dir
-    ' The engine's log (and its settings) in a folder of this run.
-    Private Shared ReadOnly LogDir As String = NewLogDir()
-    Private Shared ReadOnly LogFile As String = IO.Path.Combine(LogDir, "VelriVan.log")
-    ' A stream network (links point downstream) and a road network through (1 1), where the wells point lies.
-    Friend Shared ReadOnly Streams As String = NetFile(GalneVio.NetworkType.SDN, "0 10,1 1", "1 1,5 0")
-    Friend Shared ReadOnly RoadNet As String = NetFile(GalneVio.NetworkType.Road, "0 1,1 1", "1 1,5 1")
+    ' Links (0 10)-(1 1)-(5 0) pointing downstream; the wells point lies at (1 1).
+    Friend Shared ReadOnly Streams As String = StreamNet("0 10,1 1", "1 1,5 0")
+    Friend Shared ReadOnly RoadNet As String = RoadNetwork()
 
-    Private Shared Function NewLogDir() As String
-        Dim path As String = IO.Path.Combine(Dir, "engine29")
-        IO.Directory.CreateDirectory(path)
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", IO.Path.Combine(path, "settings"))
+    Private Shared Function RoadNetwork() As String
+        Dim path As String = IO.Path.Combine(Dir, "roads29.mdb")
+        Assert.Equal(0, DataAccess.MiscConstants.CalculateNetworkCosts(Wizards27Tests.RoadShapefile("roads29"), path, "dir", "", "", "cost", "cost"))
         Return path
     End Function
 
-    ''' <summary>What the engine logs while act runs (its temp folder set here again: other tests move it).</summary>
-    Friend Shared Function Logged(ByVal act As Action) As String
-        Call New AlneRix.CYVOVOOutRun(False).SetTempFolder(LogDir)
-        Dim before As String = If(IO.File.Exists(LogFile), IO.File.ReadAllText(LogFile), "")
-        act()
-        Return IO.File.ReadAllText(LogFile).Substring(before.Length)
-    End Function
-
-    Private Shared Function NetFile(ByVal eType As GalneVio.NetworkType, ByVal ParamArray links() As String) As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim n As New GalneVio.Network(New GalneVio.NetworkParams With {.NetworkType = eType})
+    Private Shared Function StreamNet(ByVal ParamArray links() As String) As String
+        Dim n As New GalneVio.Network(New GalneVio.NetworkParams With {.NetworkType = GalneVio.NetworkType.SDN})
         For i As Integer = 0 To links.Length - 1
             Dim pts() As GalneVio.PointD = links(i).Split(","c).Select(Function(p) New GalneVio.PointD(Val(p.Split(" "c)(0)), Val(p.Split(" "c)(1)))).ToArray()
             Dim pl As New GalneVio.Polyline(pts, i)
-            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), eType = GalneVio.NetworkType.Road, pl)
+            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), False, pl)
         Next
-        Dim sFile As String = IO.Path.Combine(Dir, eType.ToString() & "29.net")
+        IO.Directory.CreateDirectory(Dir)
+        Dim sFile As String = IO.Path.Combine(Dir, "streams29.mdb")
         GalneVio.NetworkStore.WriteNetwork(n, sFile)
         Return sFile
     End Function
@@ -103,7 +92,7 @@ Public Class Wizards29Tests
         ' Each entry logs its refusal (36796) under its own name (IdentifyUnreachableLinks 71287,
         ' SDNTraverseNetwork 71622, SDNFindSinks 71389, SDNFindSources 71504, SDNCheckForLoops 71558,
         ' SDNClassifyStreams 71785) once the network, its type and the points pass.
-        Dim log As String = Logged(
+        Dim log As String = Wizards23Tests.Logged(
             Sub()
                 Using w As New UnreachableLinksWizard()
                     w.Show()

@@ -93,7 +93,7 @@ Public Class Wizards30Tests
         ' ServiceArea 72028, PolygonOuterBoundaries 2595, BufferPolygonsNoOverlaps 72127,
         ' BufferPolylinesNoOverlaps 72259, BufferPointsNoOverlaps 72389, ClusterPointsKMeans 72523).
         Dim shown As New List(Of String)
-        Dim log As String = Wizards29Tests.Logged(
+        Dim log As String = Wizards23Tests.Logged(
             Sub()
                 Using w As New DelineateWatershedWizard()
                     w.Show()
