@@ -168,6 +168,9 @@ Namespace My.Resources
         Friend Const NoRefLayerSelected As String = "Select the reference layer"
         Friend Const refLayerNoValid As String = "The reference layer is not valid"
         Friend Const warnInsertToleranceValue As String = "Enter a tolerance greater than zero"
+
+        ' CheckForLoopsWizard's success text gives its own name.
+        Friend Const ResultSDNLoops As String = "ResultSDNLoops"
     End Module
     Friend Module ETExceptionsMessages
         Friend Const BuffMsg As String = "Choose the erase layer first."
