@@ -103,15 +103,14 @@ Public Class Jobs27Tests
 
     Private Shared Function Edges(ByVal sNetwork As String) As String
         Dim net As GalneVio.Network = GalneVio.NetworkStore.ReadNetwork(sNetwork)
-        Assert.Equal(GalneVio.NetworkType.Road, net.Params.NetworkType)
-        Return net.Vertices.Count() & ": " & String.Join(" ", net.Graph.Edges.Select(Function(e) e.ToString()).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Return If(net.Params.NetworkType = GalneVio.NetworkType.SDN, "SDN ", "Road ") & net.Vertices.Count() & ": " & String.Join(" ", net.Graph.Edges.Select(Function(e) e.ToString()).OrderBy(Function(s) s, StringComparer.Ordinal))
     End Function
 
     <Fact>
     Public Sub BuildBidirectionalNetworkWritesCostsPerDirection()
         Dim sRoads As String = Roads()
         Assert.Equal(0, MiscConstants.CalculateNetworkCosts(sRoads, P("roads.mdb"), "DIR", "FL", "TL", "FT", "TF"))
-        Assert.Equal("6: 0->1:2 0->3:50 1->2:3 2->1:30 4->5:6 5->4:60", Edges(P("roads.mdb")))
+        Assert.Equal("Road 6: 0->1:2 0->3:50 1->2:3 2->1:30 4->5:6 5->4:60", Edges(P("roads.mdb")))
         Assert.Equal("FT", GalneVio.NetworkStore.ReadNetwork(P("roads.mdb")).Params.FromToCost)
     End Sub
 
@@ -119,10 +118,11 @@ Public Class Jobs27Tests
     Public Sub BuildSingleDirectionNetworkUsesOneCostAndDefaultsForMissingFields()
         Dim sRoads As String = Roads()
         Assert.Equal(0, MiscConstants.CalculateSingleDirectionalNetworkCosts(sRoads, P("one.net"), "FT", "FL", "TL", "DIR"))
-        Assert.Equal("6: 0->1:2 0->3:5 1->2:3 2->1:3 4->5:6 5->4:6", Edges(P("one.net")))
+        ' A stream network, which the stream tools take.
+        Assert.Equal("SDN 6: 0->1:2 0->3:5 1->2:3 2->1:3 4->5:6 5->4:6", Edges(P("one.net")))
         ' No fields: every line two-way at cost 1, all ends on one level.
         Assert.Equal(0, MiscConstants.CalculateSingleDirectionalNetworkCosts(sRoads, P("plain.net"), "", "", "", ""))
-        Assert.Equal("5: 0->1:1 0->3:1 1->0:1 1->2:1 1->4:1 2->1:1 2->3:1 3->0:1 3->2:1 4->1:1", Edges(P("plain.net")))
+        Assert.Equal("SDN 5: 0->1:1 0->3:1 1->0:1 1->2:1 1->4:1 2->1:1 2->3:1 3->0:1 3->2:1 4->1:1", Edges(P("plain.net")))
     End Sub
 
 End Class

@@ -14,22 +14,23 @@ Partial Module MiscConstants
                                           ByVal directionField As String, ByVal fromLevelField As String,
                                           ByVal toLevelField As String, ByVal FromToCostField As String,
                                           ByVal ToFromCostField As String) As Integer
-        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, FromToCostField, ToFromCostField)
+        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, FromToCostField, ToFromCostField, NetworkType.Road)
     End Function
 
     ''' <summary>
     ''' Builds a single-direction network from the line shapefile into sOutFName; 0 means success.
-    ''' One cost field serves both ways a line may be travelled (see BuildRoadNetwork20).
+    ''' One cost field serves both ways a line may be travelled (see BuildRoadNetwork20). It is a
+    ''' stream (SDN) network, the kind the stream tools of CYVOVOOutRun.22/.23 take.
     ''' </summary>
     Public Function CalculateSingleDirectionalNetworkCosts(ByVal sInDatasetName As String, ByVal sOutFName As String,
                                                            ByVal CostField As String, ByVal fromLevelField As String,
                                                            ByVal toLevelField As String,
                                                            ByVal directionField As String) As Integer
-        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, CostField, CostField)
+        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, CostField, CostField, NetworkType.SDN)
     End Function
 
     ''' <summary>
-    ''' The road network of the line shapefile sIn (GalneVio reads the .shp and its .dbf), written as
+    ''' The network (of type eType) of the line shapefile sIn (GalneVio reads the .shp and its .dbf), written as
     ''' a GalneVio network file sOut. Per line: the direction field's "&lt;FT&gt;", "&lt;TF&gt;" or
     ''' "&lt;Block&gt;" make it one-way or blocked, any other value (or no such field) two-way; the
     ''' from-to and to-from costs come from their fields, or are NetworkParams' AConst and BConst
@@ -39,7 +40,7 @@ Partial Module MiscConstants
     ''' </summary>
     Private Function BuildRoadNetwork20(ByVal sIn As String, ByVal sOut As String, ByVal sDirection As String,
                                         ByVal sFromLevel As String, ByVal sToLevel As String,
-                                        ByVal sFromToCost As String, ByVal sToFromCost As String) As Integer
+                                        ByVal sFromToCost As String, ByVal sToFromCost As String, ByVal eType As NetworkType) As Integer
         Dim sShp As String = sIn.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar)
         Dim oDefaults As New NetworkParams()
         Dim ValueOf = Function(oRecord As DBFReader, sField As String) As Object
@@ -60,7 +61,7 @@ Partial Module MiscConstants
                     .ToNodeLevel = If(oTo Is Nothing, oDefaults.NetworkBLevel, CInt(oTo))}
             End Function)
         With net.Params
-            .NetworkType = NetworkType.Road
+            .NetworkType = eType
             .DataSourceFullPath = sShp
             .Direction = sDirection
             .FromNodeLevel = sFromLevel
