@@ -13,20 +13,20 @@ Imports Xunit
 ''' use. Each test gets its own folder, which also holds the engine's settings, log and history.
 ''' </summary>
 Public Class EngineTests
-    Private ReadOnly _dir As String = NewFolder()
+    Inherits FolderTests
 
     Private Function Log() As String
         Return ReadLog(_dir)
     End Function
 
     Private Function WriteSquare(ByVal sName As String) As String
-        Return WriteLayer(Path.Combine(_dir, sName), wkbGeometryType.wkbPolygon, 0, "POLYGON((0 0,10 0,10 10,0 10,0 0))")
+        Return WriteLayer(P(sName), wkbGeometryType.wkbPolygon, 0, "POLYGON((0 0,10 0,10 10,0 10,0 0))")
     End Function
 
     <Fact>
     Public Sub WizardCallIsRefusedByTheLicenceAndWritesNothing()
         Dim sIn As String = WriteSquare("squares.shp")
-        Dim sOut As String = Path.Combine(_dir, "squaresZ.shp")
+        Dim sOut As String = P("squaresZ.shp")
         Dim ret As Integer = New CYVOVOOutRun(True, "23134").ShapeToShapeZ(sIn, sOut, "", False)
         Assert.Equal(1, ret)
         Assert.Contains("ERROR: Fixed license not found.  ShapeToShapeZ", Log())
@@ -47,7 +47,7 @@ Public Class EngineTests
     <Fact>
     Public Sub OpensShapefilesAndGeoPackageLayersAndAnswersExistence()
         Dim sShp As String = WriteSquare("squares.shp")
-        Dim sGpkg As String = Path.Combine(_dir, "data.gpkg")
+        Dim sGpkg As String = P("data.gpkg")
         WriteSquare("data.gpkg\squares")
 
         Dim h As DatasetHandle = DatasetHandle.OpenDataset(sShp, "")
@@ -59,7 +59,7 @@ Public Class EngineTests
         Assert.Equal(10.0, h.GetExtent().Width())
         h.Dataset.Dispose()
 
-        Assert.Null(DatasetHandle.OpenDataset(Path.Combine(_dir, "missing.shp"), ""))
+        Assert.Null(DatasetHandle.OpenDataset(P("missing.shp"), ""))
         Assert.Null(DatasetHandle.OpenDataset(sGpkg & "\missing", ""))
         Assert.True(DatasetHandle.OutputExists(sShp))
         Assert.True(DatasetHandle.OutputExists(sGpkg & "\squares"))
@@ -71,7 +71,7 @@ Public Class EngineTests
     Public Sub RunRecordsAreListedByTheResultsDialog()
         GeneralConstants.WriteTransactionLogEntry("ConvexHull", "in.shp", "out.shp", CStr(True), "", "")
         GeneralConstants.WriteTransactionLogEntry("Buffer Polygons", "a.gpkg\x", "b.shp", CStr(False), "", "c.shp")
-        Dim sHistory As String = Path.Combine(_dir, "CYVOVO_History.xml")
+        Dim sHistory As String = P("CYVOVO_History.xml")
         Using frm As New GarteMex.EtHistoryViewForm(sHistory)
             Dim tree As TreeView = frm.Controls.OfType(Of TreeView)().Single()
             Assert.Equal(2, tree.Nodes.Count)

@@ -9,19 +9,11 @@ Imports Xunit
 ''' erase, symmetrical difference and advanced merge.
 ''' </summary>
 Public Class Jobs13Tests
-    Private ReadOnly _dir As String = NewFolder()
+    Inherits FolderTests
 
     Private Const SquareA As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))"
     Private Const SquareB As String = "POLYGON((10 0,20 0,20 10,10 10,10 0))"
     Private Const SquareMid As String = "POLYGON((5 0,15 0,15 10,5 10,5 0))"
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Poly(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), wkbGeometryType.wkbPolygon, 0, items), "")
-    End Function
 
     ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
     Private Shared Function Area(ByVal row As Dictionary(Of String, String)) As Double
@@ -85,8 +77,8 @@ Public Class Jobs13Tests
 
     <Fact>
     Public Sub SplitByLocationCutsTheInputByEachZoneValue()
-        Dim lines As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("lines.shp"), wkbGeometryType.wkbLineString, 0,
-            "LINESTRING(0 5,20 5)|id=1", "LINESTRING(1 1,5 1)|id=2", "LINESTRING(30 1,35 1)|id=3"), "")
+        Dim lines As DatasetHandle = Layer("lines.shp", wkbGeometryType.wkbLineString,
+            "LINESTRING(0 5,20 5)|id=1", "LINESTRING(1 1,5 1)|id=2", "LINESTRING(30 1,35 1)|id=3")
         Dim zones As DatasetHandle = Poly("zones.shp", SquareA & "|zone=A", SquareB & "|zone=B")
         Directory.CreateDirectory(P("out"))
         Assert.True(DuplicateRemovalTool.CSplitByLocation(lines, zones, P("out"), "zone", "p_"))
@@ -110,8 +102,8 @@ Public Class Jobs13Tests
 
     <Fact>
     Public Sub SplitByAttributesWritesALayerPerValueIntoTheGeodatabase()
-        Dim pts As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("ws.gdb\pts"), wkbGeometryType.wkbPoint, 0,
-            "POINT(1 1)|kind=a/1", "POINT(2 2)|kind=b", "POINT(3 3)|kind=a/1"), "")
+        Dim pts As DatasetHandle = Layer("ws.gdb\pts", wkbGeometryType.wkbPoint,
+            "POINT(1 1)|kind=a/1", "POINT(2 2)|kind=b", "POINT(3 3)|kind=a/1")
         Assert.True(DuplicateRemovalTool.CSplitByAttributes(pts, P("ws.gdb"), "kind", "k_"))
         pts.Dataset.Dispose()
         Assert.Equal({"POINT (1 1)", "POINT (3 3)"}, ReadLayer(P("ws.gdb\k_a_1")).Select(Function(r) r("")))

@@ -9,19 +9,11 @@ Imports Xunit
 ''' TEST_PG names) and GeoPackage export/import.
 ''' </summary>
 Public Class Jobs14Tests
-    Private ReadOnly _dir As String = NewFolder()
+    Inherits FolderTests
 
     Private Const SquareA As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))"
     Private Const SquareMid As String = "POLYGON((5 0,15 0,15 10,5 10,5 0))"
     Private Const SquareLeft As String = "POLYGON((-10 0,0 0,0 10,-10 10,-10 0))"
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Poly(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), wkbGeometryType.wkbPolygon, 0, items), "")
-    End Function
 
     ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
     ''' <summary>"WKT-type area" of each row, e.g. "MULTIPOLYGON 50".</summary>
@@ -59,7 +51,7 @@ Public Class Jobs14Tests
         Assert.Equal({"MULTIPOLYGON 100", "MULTIPOLYGON 100"}, Shapes(rows))
         rows = Written(DuplicateRemovalTool.MergeLayers(pIn, pMrg, P("o.gpkg\own"), False, "", "", True))
         Assert.False(rows(1).ContainsKey("extra"))
-        Dim lines As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("l.shp"), wkbGeometryType.wkbLineString, 0, "LINESTRING(0 0,1 1)"), "")
+        Dim lines As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,1 1)")
         Assert.Null(DuplicateRemovalTool.MergeLayers(pIn, lines, P("bad.shp"), True, "", "", True))
         Assert.False(File.Exists(P("bad.shp")))
     End Sub
@@ -81,10 +73,10 @@ Public Class Jobs14Tests
     <Fact>
     Public Sub LinesAndOtherKindsAreClippedAndErased()
         Dim pClip As DatasetHandle = Poly("clip.shp", SquareA)
-        Dim lines As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("l.shp"), wkbGeometryType.wkbLineString, 0, "LINESTRING(-5 5,15 5)|id=1"), "")
+        Dim lines As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING(-5 5,15 5)|id=1")
         Assert.Equal("MULTILINESTRING ((0 5,10 5))", Written(GeoprocessingTools.ClipLinesWithTopology(lines, pClip, P("o.gpkg\lc"))).Single()(""))
         Assert.Equal("MULTILINESTRING ((-5 5,0 5),(10 5,15 5))", Written(GeoprocessingTools.EraseLinesWithTopology(lines, pClip, P("o.gpkg\le"))).Single()(""))
-        Dim pts As DatasetHandle = DatasetHandle.OpenDataset(WriteLayer(P("p.shp"), wkbGeometryType.wkbPoint, 0, "POINT(1 1)|id=1", "POINT(20 20)|id=2"), "")
+        Dim pts As DatasetHandle = Layer("p.shp", wkbGeometryType.wkbPoint, "POINT(1 1)|id=1", "POINT(20 20)|id=2")
         Assert.Equal("1", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pc.shp"), True, "ClipSingle", MelroDor.MelroDor.gs3122)).Single()("id"))
         Assert.Equal("2", Written(DuplicateRemovalTool.OverlayLines(pts, pClip, P("pe.shp"), False, "EraseSingle", MelroDor.MelroDor.gs13821)).Single()("id"))
     End Sub

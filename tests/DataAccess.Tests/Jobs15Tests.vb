@@ -10,15 +10,7 @@ Imports Xunit
 ''' 127.0.0.1), GML, OSM, GeoJSON, GENERATE text and KML.
 ''' </summary>
 Public Class Jobs15Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Open(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), eType, 4326, items), "")
-    End Function
+    Inherits FolderTests
 
     Private Function Rows(ByVal sName As String) As String
         Return String.Join(" | ", ReadLayer(P(sName)).Select(Function(r) String.Join(" ", r.OrderBy(Function(kv) kv.Key).Select(Function(kv) kv.Value))))
@@ -69,7 +61,7 @@ Public Class Jobs15Tests
 
     <Fact>
     Public Sub GmlAndGeoJsonAreWrittenByExtension()
-        Dim h As DatasetHandle = Open("in.shp", wkbGeometryType.wkbPoint, "POINT(1 2)|name=x")
+        Dim h As DatasetHandle = Layer("in.shp", wkbGeometryType.wkbPoint, 4326, "POINT(1 2)|name=x")
         Assert.True(FormatConverter.ToGml(h, P("out.gml")))
         Assert.True(FormatConverter.ToGeoJson(h, P("out.geojson")))
         Assert.Equal("POINT (1 2) out.0 x", Rows("out.gml"))
@@ -96,7 +88,7 @@ Public Class Jobs15Tests
 
     <Fact>
     Public Sub OsmIsWrittenAndReadBackByGeometryType()
-        Dim h As DatasetHandle = Open("parcels.shp", wkbGeometryType.wkbPolygon,
+        Dim h As DatasetHandle = Layer("parcels.shp", wkbGeometryType.wkbPolygon, 4326,
                                       "POLYGON((10 10,10 11,11 11,11 10,10 10),(10.2 10.2,10.4 10.2,10.4 10.4,10.2 10.4,10.2 10.2))|name=holed",
                                       "POLYGON((12 10,12 11,13 11,13 10,12 10))|name=plain")
         Assert.True(FormatConverter.ToOsm(h, P("parcels.osm"), "All"))
@@ -124,7 +116,7 @@ Public Class Jobs15Tests
 
     <Fact>
     Public Sub UngenerateWritesTheFormatThatGenerateReadsBack()
-        Dim h As DatasetHandle = Open("lines.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,1 1.5)|name=a b", "LINESTRING(2 2,3 3)|name=")
+        Dim h As DatasetHandle = Layer("lines.shp", wkbGeometryType.wkbLineString, 4326, "LINESTRING(0 0,1 1.5)|name=a b", "LINESTRING(2 2,3 3)|name=")
         Assert.True(GenerateConverter.WriteGenerate(h, P("lines.txt"), StringDecoder.GetString(35417), True, False, 1))
         Assert.Equal("ID,name" & vbCrLf & "1,""a b""" & vbCrLf & "0.0,0.0" & vbCrLf & "1.0,1.5" & vbCrLf & "END" & vbCrLf &
                      "2,""""" & vbCrLf & "2.0,2.0" & vbCrLf & "3.0,3.0" & vbCrLf & "END" & vbCrLf & "END" & vbCrLf, File.ReadAllText(P("lines.txt")).Replace(Environment.NewLine, vbCrLf))

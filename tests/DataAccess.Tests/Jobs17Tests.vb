@@ -8,15 +8,7 @@ Imports Xunit
 ''' station lines along lines, pies and lines from points), called as their entry points call them.
 ''' </summary>
 Public Class Jobs17Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(Path.Combine(_dir, sName), eType, 0, items), "")
-    End Function
-
-    Private Function Output(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
+    Inherits FolderTests
 
     Private Sub AssertSameShape(ByVal sExpected As String, ByVal sActual As String)
         Assert.Equal(0.0, Geometry.CreateFromWkt(sActual).SymDifference(Geometry.CreateFromWkt(sExpected)).Area(), 9)
@@ -30,18 +22,18 @@ Public Class Jobs17Tests
     <Fact>
     Public Sub ScaleShapesScalesAboutTheOriginOrTheReferencePoint()
         Dim h As DatasetHandle = Layer("sq.shp", wkbGeometryType.wkbPolygon, "POLYGON ((1 1,2 1,2 2,1 2,1 1))|name=a")
-        Dim rows = Written(StateCopyModule.ScaleShapes(h, Output("scaled.shp"), 2, 3, Nothing, 1, 1))
+        Dim rows = Written(StateCopyModule.ScaleShapes(h, P("scaled.shp"), 2, 3, Nothing, 1, 1))
         AssertSameShape("POLYGON ((1 1,3 1,3 4,1 4,1 1))", rows(0)(""))
         Assert.Equal("a", rows(0)("name"))
         Dim oRef As DatasetHandle = Layer("ref.shp", wkbGeometryType.wkbPoint, "POINT (2 2)")
-        rows = Written(StateCopyModule.ScaleShapes(h, Output("byref.shp"), 2, 2, oRef, 0, 0))
+        rows = Written(StateCopyModule.ScaleShapes(h, P("byref.shp"), 2, 2, oRef, 0, 0))
         AssertSameShape("POLYGON ((0 0,2 0,2 2,0 2,0 0))", rows(0)(""))
     End Sub
 
     <Fact>
     Public Sub RotateShapesTurnsCounterClockwiseAboutTheOrigin()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (2 1,3 1)")
-        Dim rows = Written(StateCopyModule.RotateShapes(h, Output("rot.shp"), 90, Nothing, 1, 1))
+        Dim rows = Written(StateCopyModule.RotateShapes(h, P("rot.shp"), 90, Nothing, 1, 1))
         Dim g As Geometry = Geometry.CreateFromWkt(rows(0)(""))
         AssertPoint(1, 2, g, 0)
         AssertPoint(1, 3, g, 1)
@@ -54,7 +46,7 @@ Public Class Jobs17Tests
         ' The wizard's flat "field;mode;" list, parsed as the entry point parses it.
         Dim fields = UpdateRuleParser.FieldsListToDictionary(h, "kind;Ascending;size;Descending;nothere;Ascending;", StringDecoder.Decode(5708))
         Assert.Equal({"kind", "size"}, fields.Keys)
-        Dim rows = Written(StateCopyModule.SortShapes(h, Output("sorted.shp"), fields, "ETG_OBJECTID_SORTED"))
+        Dim rows = Written(StateCopyModule.SortShapes(h, P("sorted.shp"), fields, "ETG_OBJECTID_SORTED"))
         Assert.Equal({"POINT (2 0)", "POINT (1 0)", "POINT (3 0)", "POINT (0 0)"}, rows.Select(Function(r) r("")))
         Assert.Equal({"1", "2", "3", "4"}, rows.Select(Function(r) r("ETG_OBJECT")))
     End Sub
@@ -62,7 +54,7 @@ Public Class Jobs17Tests
     <Fact>
     Public Sub CogoInverseWritesEachSegmentWithItsDistanceDirectionAndEnds()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,0 10,10 10.006)|id=7")
-        Dim rows = Written(GeometryTools.CogoInverse(h, Output("cogo.shp"), True, False, "North", "Degree", 2, 2))
+        Dim rows = Written(GeometryTools.CogoInverse(h, P("cogo.shp"), True, False, "North", "Degree", 2, 2))
         Assert.Equal({"LINESTRING (0 0,0 10)", "LINESTRING (0 10,10.0 10.006)"}, rows.Select(Function(r) r("")))
         Assert.Equal({"10.00", "10.00"}, rows.Select(Function(r) r("DISTANCE")))
         Assert.Equal({"0.00", "89.97"}, rows.Select(Function(r) r("DIRECTION")))
@@ -73,43 +65,43 @@ Public Class Jobs17Tests
     Public Sub CogoInverseReadsEveryDirectionTypeAndUnitOfTheWizard()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,1 -1)")
         Dim dir = Function(sType As String, sUnits As String, sName As String) _
-            Written(GeometryTools.CogoInverse(h, Output(sName), False, False, sType, sUnits, 2, 1))(0)("DIRECTION")
+            Written(GeometryTools.CogoInverse(h, P(sName), False, False, sType, sUnits, 2, 1))(0)("DIRECTION")
         Assert.Equal("S 45-00-00.0 E", dir("North", "Quadrant", "q.shp"))
         Assert.Equal("225-00-00.0", dir("West", "Normal", "dms.shp"))
         Assert.Equal("5600.0", dir("South", "Mils", "mil.shp"))
         Assert.Equal("50.0", dir("East", "Grad", "grad.shp"))
-        Assert.Null(GeometryTools.CogoInverse(h, Output("bad.shp"), False, False, "Up", "Degree", 2, 2))
-        Assert.Null(GeometryTools.CogoInverse(h, Output("bad2.shp"), False, False, "North", "Furlong", 2, 2))
+        Assert.Null(GeometryTools.CogoInverse(h, P("bad.shp"), False, False, "Up", "Degree", 2, 2))
+        Assert.Null(GeometryTools.CogoInverse(h, P("bad2.shp"), False, False, "North", "Furlong", 2, 2))
     End Sub
 
     <Fact>
     Public Sub PointsAlongPolylinesPlacesAPointAtTheShareOfTheLengthOffsetToTheSide()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,4 0,4 6)|id=3")
-        Dim rows = Written(GeometryTools.PointsAlongPolylines(h, Output("left.shp"), 0.25, "Left", 2))
+        Dim rows = Written(GeometryTools.PointsAlongPolylines(h, P("left.shp"), 0.25, "Left", 2))
         Assert.Equal("POINT (2.5 2.0)", rows(0)(""))
         Assert.Equal("3", rows(0)("id"))
-        Assert.Equal("POINT (6.0 3.5)", Written(GeometryTools.PointsAlongPolylines(h, Output("right.shp"), 0.75, "Right", 2))(0)(""))
-        Assert.Equal("POINT (4 6)", Written(GeometryTools.PointsAlongPolylines(h, Output("none.shp"), 1, "None", 2))(0)(""))
+        Assert.Equal("POINT (6.0 3.5)", Written(GeometryTools.PointsAlongPolylines(h, P("right.shp"), 0.75, "Right", 2))(0)(""))
+        Assert.Equal("POINT (4 6)", Written(GeometryTools.PointsAlongPolylines(h, P("none.shp"), 1, "None", 2))(0)(""))
     End Sub
 
     <Fact>
     Public Sub CreateStationLinesDrawsSquareLinesAtEachStation()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0)|id=1")
-        Dim rows = Written(GeometryTools.CreateStationLines(h, Output("st.shp"), 5, "Right", "Custom", 2))
+        Dim rows = Written(GeometryTools.CreateStationLines(h, P("st.shp"), 5, "Right", "Custom", 2))
         Assert.Equal({"LINESTRING (0 0,0 -2)", "LINESTRING (5 0,5 -2)", "LINESTRING (10 0,10 -2)"}, rows.Select(Function(r) r("")))
         Assert.Equal({0.0, 5.0, 10.0}, rows.Select(Function(r) Val(r("STATION"))))
-        rows = Written(GeometryTools.CreateStationLines(h, Output("across.shp"), 10, "None", "Custom", 2))
+        rows = Written(GeometryTools.CreateStationLines(h, P("across.shp"), 10, "None", "Custom", 2))
         Assert.Equal("LINESTRING (0 1,0 -1)", rows(0)(""))
-        Assert.Null(GeometryTools.CreateStationLines(h, Output("zero.shp"), 0, "Right", "Custom", 2))
+        Assert.Null(GeometryTools.CreateStationLines(h, P("zero.shp"), 0, "Right", "Custom", 2))
     End Sub
 
     <Fact>
     Public Sub CreateStationLinesReachesAcrossTheExtentOrStopsAtItsBox()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,6 0)", "LINESTRING (0 8,6 8)")
         ' The extent's diagonal is 10.
-        Dim rows = Written(GeometryTools.CreateStationLines(h, Output("unl.shp"), 3, "Left", "Unlimit", 0))
+        Dim rows = Written(GeometryTools.CreateStationLines(h, P("unl.shp"), 3, "Left", "Unlimit", 0))
         Assert.Equal("LINESTRING (3 0,3 10)", rows(1)(""))
-        rows = Written(GeometryTools.CreateStationLines(h, Output("box.shp"), 3, "Left", "BBOX", 0))
+        rows = Written(GeometryTools.CreateStationLines(h, P("box.shp"), 3, "Left", "BBOX", 0))
         Assert.Equal("LINESTRING (3 0,3 8)", rows(1)(""))
     End Sub
 
@@ -117,24 +109,24 @@ Public Class Jobs17Tests
     Public Sub PointsToPieSegmentsDrawsASectorAroundTheDirection()
         Dim h As DatasetHandle = Layer("p.shp", wkbGeometryType.wkbPoint, "POINT (0 0)|az=90.0|r=10.0|w=90.0|id=1", "POINT (5 5)|az=0.0|r=0.0|w=90.0|id=2")
         ' The entry point hands on the distance field before the direction field.
-        Dim rows = Written(GeometryTools.PointsToPieSegments(h, Output("pies.shp"), "r", "az", "w", "Азим", "deg"))
+        Dim rows = Written(GeometryTools.PointsToPieSegments(h, P("pies.shp"), "r", "az", "w", "Азим", "deg"))
         Assert.Single(rows)
         Dim g As Geometry = Geometry.CreateFromWkt(rows(0)(""))
         Assert.Equal(Math.PI * 100 / 4, g.Area(), 1)
         Assert.True(g.Contains(Geometry.CreateFromWkt("POINT (9 0)")))
         Assert.False(g.Contains(Geometry.CreateFromWkt("POINT (5 6)")))
-        Assert.Null(GeometryTools.PointsToPieSegments(h, Output("nofield.shp"), "r", "az", "nothere", "Азим", "deg"))
+        Assert.Null(GeometryTools.PointsToPieSegments(h, P("nofield.shp"), "r", "az", "nothere", "Азим", "deg"))
     End Sub
 
     <Fact>
     Public Sub LinesFromPointDirDistFollowsTheDirectionTypeAndUnit()
         Dim h As DatasetHandle = Layer("p.shp", wkbGeometryType.wkbPoint, "POINT (1 1)|az=30.0|d=2.0|id=4")
-        Dim rows = Written(GeometryTools.LinesFromPointDirDist(h, Output("polar.shp"), "d", "az", "Arcs up to", "DECDEG"))
+        Dim rows = Written(GeometryTools.LinesFromPointDirDist(h, P("polar.shp"), "d", "az", "Arcs up to", "DECDEG"))
         Dim g As Geometry = Geometry.CreateFromWkt(rows(0)(""))
         AssertPoint(1 + Math.Sqrt(3), 2, g, 1)
         Assert.Equal("4", rows(0)("id"))
         ' DMS is a packed D.MMSS number: 30.0000 is 30 degrees; south azimuth turns it round.
-        g = Geometry.CreateFromWkt(Written(GeometryTools.LinesFromPointDirDist(h, Output("south.shp"), "d", "az", "ЮА", "'.'."))(0)(""))
+        g = Geometry.CreateFromWkt(Written(GeometryTools.LinesFromPointDirDist(h, P("south.shp"), "d", "az", "ЮА", "'.'."))(0)(""))
         AssertPoint(0, 1 - Math.Sqrt(3), g, 1)
     End Sub
 

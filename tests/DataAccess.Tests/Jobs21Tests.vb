@@ -8,21 +8,21 @@ Imports Xunit
 ''' licence gate: contour gaps, split and snap polylines, Z and line characteristics, flip by point.
 ''' </summary>
 Public Class Jobs21Tests
-    Private ReadOnly _dir As String = NewFolder()
+    Inherits FolderTests
     Private _n As Integer
 
-    Private Function Layer(ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
+    Private Function Input(ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
         _n += 1
-        Return DatasetHandle.OpenDataset(WriteLayer(Path.Combine(_dir, "in" & _n & ".shp"), eType, 0, items), "")
+        Return Layer("in" & _n & ".shp", eType, items)
     End Function
 
     Private Function Lines(ByVal ParamArray items() As String) As DatasetHandle
-        Return Layer(wkbGeometryType.wkbLineString, items)
+        Return Input(wkbGeometryType.wkbLineString, items)
     End Function
 
     Private Function Out() As String
         _n += 1
-        Return Path.Combine(_dir, "out" & _n & ".shp")
+        Return P("out" & _n & ".shp")
     End Function
 
     ''' <summary>The output's geometries as WKT, whole numbers without the ".0" GDAL may write.</summary>
@@ -57,7 +57,7 @@ Public Class Jobs21Tests
     <Fact>
     Public Sub SplitWithFeaturesCutsAtPointsWithinTheTolerance()
         Dim h As DatasetHandle = Lines("LINESTRING (0 0,10 0)")
-        Dim hRef As DatasetHandle = Layer(wkbGeometryType.wkbPoint, "POINT (3 0.2)", "POINT (6 2)")
+        Dim hRef As DatasetHandle = Input(wkbGeometryType.wkbPoint, "POINT (3 0.2)", "POINT (6 2)")
         Assert.Equal({"LINESTRING (0 0,3 0)", "LINESTRING (3 0,10 0)"},
                      Wkts(DistanceSelectors.SplitPolylinesWithFeatures(h, hRef, Out(), 0.5, Nothing)))
     End Sub
@@ -75,7 +75,7 @@ Public Class Jobs21Tests
     <Fact>
     Public Sub SnapEdgesTakesInReferenceVerticesAndSnapToZTakesTheirZ()
         Dim h As DatasetHandle = Lines("LINESTRING (0 0.2,10 0.2)")
-        Dim hRef As DatasetHandle = Layer(wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 5,5 0.4 9,10 0 15)")
+        Dim hRef As DatasetHandle = Input(wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 5,5 0.4 9,10 0 15)")
         Assert.Equal({"LINESTRING Z (0 0 5,5 0.4 9,10 0 15)"},
                      Wkts(DistanceSelectors.SnapPolylinesToLines(h, hRef, Out(), 0.5, "SnapPolylines.err", "ClosureProblems.shp", "edges", "vertices", True, True)))
     End Sub
@@ -83,7 +83,7 @@ Public Class Jobs21Tests
     <Fact>
     Public Sub SnapToPointsDropsLinesThatCollapse()
         Dim h As DatasetHandle = Lines("LINESTRING (0 0,10 0)", "LINESTRING (20 0,20.1 0)")
-        Dim hRef As DatasetHandle = Layer(wkbGeometryType.wkbPoint, "POINT (10 0.3)", "POINT (20 0.2)")
+        Dim hRef As DatasetHandle = Input(wkbGeometryType.wkbPoint, "POINT (10 0.3)", "POINT (20 0.2)")
         Assert.Equal({"LINESTRING (0 0,10 0.3)"},
                      Wkts(DistanceSelectors.SnapPolylinesToFeatures(h, hRef, Out(), 0.5, "SnapPolylines.err", "ClosureProblems.shp", "vertices", False, True)))
     End Sub
@@ -109,7 +109,7 @@ Public Class Jobs21Tests
 
     <Fact>
     Public Sub PolylineZCharacteristicsGivesZRangeAndDirectionOrNodata()
-        Dim h As DatasetHandle = Layer(wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 5.123,10 10 7.456,20 0 1)|id=1", "LINESTRING Z (0 0 1,5 5 2,0 0 1)|id=2")
+        Dim h As DatasetHandle = Input(wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 5.123,10 10 7.456,20 0 1)|id=1", "LINESTRING Z (0 0 1,5 5 2,0 0 1)|id=2")
         Dim rows = Written(DistanceSelectors.PolylineZCharacteristics(h, Out(), 2, 1, -9))
         Assert.Equal({"1", "7.46", "90", "2"}, {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}.Select(Function(k) CDbl(rows(0)(k)).ToString()))
         Assert.Equal({"1", "2", "-9", "-9"}, {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}.Select(Function(k) CDbl(rows(1)(k)).ToString()))

@@ -9,24 +9,11 @@ Imports Xunit
 ''' polylines and ZM to plain, called as their entry points call them behind the licence gate.
 ''' </summary>
 Public Class Jobs22Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Lines(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), eType, 0, items), "")
-    End Function
-
-    ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
-        Return Geometry.CreateFromWkt(row(""))
-    End Function
+    Inherits FolderTests
 
     <Fact>
     Public Sub FlipPolylinesZReversesLinesAgainstTheChosenSlope()
-        Dim hIn As DatasetHandle = Lines("z.gpkg", wkbGeometryType.wkbLineString25D,
+        Dim hIn As DatasetHandle = Layer("z.gpkg", wkbGeometryType.wkbLineString25D,
             "LINESTRING Z (0 0 1,5 0 2,10 0 5)|NAME=up", "LINESTRING Z (0 5 5,10 5 1)|NAME=down")
         Dim rows = Written(DistanceSelectors.FlipPolylinesZ(hIn, P("down.gpkg"), True))
         Assert.Equal("LINESTRING Z (10 0 5,5 0 2,0 0 1)", rows(0)(""))
@@ -40,7 +27,7 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub GeneralizeDropsVerticesWithinTheDeviationAndKeepsZ()
-        Dim hIn As DatasetHandle = Lines("g.gpkg", wkbGeometryType.wkbLineString25D,
+        Dim hIn As DatasetHandle = Layer("g.gpkg", wkbGeometryType.wkbLineString25D,
             "LINESTRING Z (0 0 1,5 0.5 2,10 0 3,20 5 4)|ID=7")
         Dim rows = Written(DistanceSelectors.GenerDensifyPolylinesSmoothBZ(hIn, P("gen.gpkg"), 1, True))
         hIn.Dataset.Dispose()
@@ -50,7 +37,7 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub DensifyCutsSegmentsLongerThanTheToleranceAndInterpolatesZ()
-        Dim hIn As DatasetHandle = Lines("d.gpkg", wkbGeometryType.wkbMultiLineString25D,
+        Dim hIn As DatasetHandle = Layer("d.gpkg", wkbGeometryType.wkbMultiLineString25D,
             "MULTILINESTRING Z ((0 0 0,10 0 10),(0 5 0,2 5 0))")
         Dim rows = Written(DistanceSelectors.GenerDensifyPolylinesSmoothBZ(hIn, P("dens.gpkg"), 3, False))
         hIn.Dataset.Dispose()
@@ -59,7 +46,7 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub SmoothBezierPassesThroughTheDensifiedVertices()
-        Dim hIn As DatasetHandle = Lines("b.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 10,20 0)")
+        Dim hIn As DatasetHandle = Layer("b.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 10,20 0)")
         Dim g As Geometry = Geom(Written(DistanceSelectors.InterpolatePolylinesZ(hIn, P("bez.shp"), cGeomSmoothedByBezier, 3, 3, 0, 0))(0))
         Assert.Equal(7, g.GetPointCount())
         Assert.Equal({10.0, 10.0}, {g.GetX(3), g.GetY(3)})
@@ -73,7 +60,7 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub SmoothBSplineApproximatesTheVerticesAndKeepsTheEnds()
-        Dim hIn As DatasetHandle = Lines("s.gpkg", wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 0,10 10 10,20 0 0)")
+        Dim hIn As DatasetHandle = Layer("s.gpkg", wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 0,10 10 10,20 0 0)")
         ' Three vertices allow degree 2 at most, whatever degree is asked.
         Dim g As Geometry = Geom(Written(DistanceSelectors.InterpolatePolylinesZ(hIn, P("bs.gpkg"), cGeomSmoothedBySpline, 2, 5, 0, 0))(0))
         hIn.Dataset.Dispose()
@@ -85,7 +72,7 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub SmoothTSplineAtFullTensionFollowsTheSegmentsAndGeneralizesBack()
-        Dim hIn As DatasetHandle = Lines("t.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 10,20 0)")
+        Dim hIn As DatasetHandle = Layer("t.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 10,20 0)")
         Dim g As Geometry = Geom(Written(DistanceSelectors.InterpolatePolylinesZ(hIn, P("t1.shp"), cGeomSmoothedByTension, 4, 100, 0, 0))(0))
         Assert.Equal(9, g.GetPointCount())
         For i As Integer = 0 To 8
@@ -98,7 +85,7 @@ Public Class Jobs22Tests
 
     ''' <summary>Two crossing lines, a reversed copy of the first, and a line overlapping the second's end.</summary>
     Private Function CleanInput(ByVal sName As String) As DatasetHandle
-        Return Lines(sName, wkbGeometryType.wkbLineString,
+        Return Layer(sName, wkbGeometryType.wkbLineString,
             "LINESTRING(0 0,10 10)|NAME=a|LEVEL=1", "LINESTRING(0 10,10 0)|NAME=b|LEVEL=2",
             "LINESTRING(10 10,0 0)|NAME=c|LEVEL=1", "LINESTRING(8 2,15 -5)|NAME=d|LEVEL=2")
     End Function
@@ -129,7 +116,7 @@ Public Class Jobs22Tests
         Assert.False(File.Exists(P("none.shp")))
         hIn.Dataset.Dispose()
         ' An end 0.1 short of the other line is joined to it at a fuzzy tolerance of 0.2.
-        hIn = Lines("f.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 0)|NAME=a", "LINESTRING(5 0.1,5 5)|NAME=b")
+        hIn = Layer("f.shp", wkbGeometryType.wkbLineString, "LINESTRING(0 0,10 0)|NAME=a", "LINESTRING(5 0.1,5 5)|NAME=b")
         rows = Written(GeoprocessingTools.CleanPolylinesRMerge(hIn, P("fz.shp"), 0.2, "", "", cGeomRMergedLayer))
         hIn.Dataset.Dispose()
         Assert.Equal({"LINESTRING (0 0,5.0 0.1)", "LINESTRING (5.0 0.1,10 0)", "LINESTRING (5.0 0.1,5 5)"}, rows.Select(Function(r) r("")).ToArray())
@@ -137,12 +124,12 @@ Public Class Jobs22Tests
 
     <Fact>
     Public Sub ShapeZMToShapeWritesPlainGeometriesOfAnyType()
-        Dim hIn As DatasetHandle = Lines("zm.gpkg", wkbGeometryType.wkbLineStringZM, "LINESTRING ZM (0 0 1 2,3 4 5 6)|NAME=x")
+        Dim hIn As DatasetHandle = Layer("zm.gpkg", wkbGeometryType.wkbLineStringZM, "LINESTRING ZM (0 0 1 2,3 4 5 6)|NAME=x")
         Dim rows = Written(StateCopyModule.Convert3DTo2DShape(hIn, P("plain.shp"), cGeomFixM, cNetZMShpFolder))
         hIn.Dataset.Dispose()
         Assert.Equal("LINESTRING (0 0,3 4)", rows(0)(""))
         Assert.Equal("x", rows(0)("NAME"))
-        hIn = Lines("pz.gpkg", wkbGeometryType.wkbPoint25D, "POINT Z (1 2 3)")
+        hIn = Layer("pz.gpkg", wkbGeometryType.wkbPoint25D, "POINT Z (1 2 3)")
         Dim h As DatasetHandle = StateCopyModule.Convert3DTo2DShape(hIn, P("p.gpkg"), cGeomFixM, cNetZMShpFolder)
         Assert.Equal(wkbGeometryType.wkbPoint, h.ActiveLayer.GetGeomType())
         Assert.Equal("POINT (1 2)", Written(h)(0)(""))

@@ -11,38 +11,30 @@ Imports Xunit
 ''' polygons, Eliminate; and the engine's public settings and licence calls.
 ''' </summary>
 Public Class Jobs24Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function Out(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(Out(sName), eType, 0, items), "")
-    End Function
+    Inherits FolderTests
 
     Private Const Holed As String = "POLYGON ((0 0,0 10,10 10,10 0,0 0),(2 2,8 2,8 8,2 8,2 2))"
 
     <Fact>
     Public Sub ShapeToShapeZTakesZFromTheFieldAndAddsM()
         Dim dsIn As DatasetHandle = Layer("poly.shp", wkbGeometryType.wkbPolygon, "POLYGON ((0 0,0 1,1 1,0 0))|h=5.5|name=a")
-        Dim rows = Written(GeometryConverter.ConvertToShapeZ(dsIn, Out("polyz.shp"), "h", True))
+        Dim rows = Written(GeometryConverter.ConvertToShapeZ(dsIn, P("polyz.shp"), "h", True))
         Assert.Equal("POLYGON ZM ((0 0 5.5 0,0 1 5.5 0,1 1 5.5 0,0 0 5.5 0)) a", rows.Single()("") & " " & rows(0)("name"))
-        Assert.Null(GeometryConverter.ConvertToShapeZ(dsIn, Out("x.shp"), "nope", False))
+        Assert.Null(GeometryConverter.ConvertToShapeZ(dsIn, P("x.shp"), "nope", False))
     End Sub
 
     <Fact>
     Public Sub PointsToPointsZMTakesMFromTheFieldAndKeepsThePointsZWithoutAZField()
         Dim dsIn As DatasetHandle = Layer("p.shp", wkbGeometryType.wkbPoint25D, "POINT Z (1 2 7)|m=3")
-        Assert.Equal("POINT ZM (1 2 7 3)", Written(GeometryConverter.ConvertPointsToZM(dsIn, Out("pzm.shp"), "", "", "m")).Single()(""))
-        Assert.Null(GeometryConverter.ConvertPointsToZM(dsIn, Out("x.shp"), "", "nope", ""))
+        Assert.Equal("POINT ZM (1 2 7 3)", Written(GeometryConverter.ConvertPointsToZM(dsIn, P("pzm.shp"), "", "", "m")).Single()(""))
+        Assert.Null(GeometryConverter.ConvertPointsToZM(dsIn, P("x.shp"), "", "nope", ""))
     End Sub
 
     <Fact>
     Public Sub PolygonsToPolylinesWritesEveryRingAndDropsZUnlessKept()
         Dim dsIn As DatasetHandle = Layer("pz.shp", wkbGeometryType.wkbPolygon25D,
             "POLYGON Z ((0 0 1,0 10 1,10 10 1,10 0 1,0 0 1),(2 2 1,8 2 1,8 8 1,2 8 1,2 2 1))|name=a", "POLYGON Z ((20 0 1,20 1 1,21 1 1,20 0 1))|name=b")
-        Dim rows = Written(GeometryConverter.ConvertPolygonsToPolylines(dsIn, Out("pl.shp"), False, False))
+        Dim rows = Written(GeometryConverter.ConvertPolygonsToPolylines(dsIn, P("pl.shp"), False, False))
         Assert.Equal({"MULTILINESTRING ((0 0,0 10,10 10,10 0,0 0),(2 2,8 2,8 8,2 8,2 2)) a", "LINESTRING (20 0,20 1,21 1,20 0) b"},
                      rows.Select(Function(r) r("") & " " & r("name")))
     End Sub
@@ -50,13 +42,13 @@ Public Class Jobs24Tests
     <Fact>
     Public Sub PolygonsToPointsNumbersHoleVerticesInThePolygonDropsDuplicatesAndTakesCentroids()
         Dim dsIn As DatasetHandle = Layer("holed.shp", wkbGeometryType.wkbPolygon, Holed & "|name=a", Holed & "|name=b")
-        Dim rows = Written(GeometryConverter.ConvertPolygonsToPoints(dsIn, Out("in.shp"), "Interior Vertices", True, "\PolygonsToPoints.etp", "\ProcessInfo.xml", True, False, False))
+        Dim rows = Written(GeometryConverter.ConvertPolygonsToPoints(dsIn, P("in.shp"), "Interior Vertices", True, "\PolygonsToPoints.etp", "\ProcessInfo.xml", True, False, False))
         Assert.Equal({"POINT (2 2) 5 a", "POINT (8 2) 6 a", "POINT (8 8) 7 a", "POINT (2 8) 8 a"},
                      rows.Select(Function(r) r("") & " " & r("POSITION") & " " & r("name")))
-        rows = Written(GeometryConverter.ConvertPolygonsToPoints(dsIn, Out("c.shp"), "centroids", False, "\PolygonsToPoints.etp", "\ProcessInfo.xml", False, False, False))
+        rows = Written(GeometryConverter.ConvertPolygonsToPoints(dsIn, P("c.shp"), "centroids", False, "\PolygonsToPoints.etp", "\ProcessInfo.xml", False, False, False))
         Assert.Equal({"POINT (5 5)", "POINT (5 5)"}, rows.Select(Function(r) r("")))
         ' The wizard's option codes are not the engine's options.
-        Assert.Null(GeometryConverter.ConvertPolygonsToPoints(dsIn, Out("x.shp"), "1", False, "", "", False, False, False))
+        Assert.Null(GeometryConverter.ConvertPolygonsToPoints(dsIn, P("x.shp"), "1", False, "", "", False, False, False))
     End Sub
 
     <Fact>
@@ -65,11 +57,11 @@ Public Class Jobs24Tests
             "LINESTRING (0 0,0 1,1 1,0 0)|name=closed", "LINESTRING (5 5,5 6,6 6)|name=chain", "LINESTRING (5 5,6 6)|name=piece",
             "LINESTRING (10 10,10 11,11 11,10.5 10)|name=gap")
         ' The entry's defaults: chains, no forced closure.
-        Dim rows = Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, Out("a.shp"), True, False, 0))
+        Dim rows = Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, P("a.shp"), True, False, 0))
         Assert.Equal({"POLYGON ((0 0,0 1,1 1,0 0)) closed", "POLYGON ((5 5,5 6,6 6,5 5)) chain"}, rows.Select(Function(r) r("") & " " & r("name")))
-        Assert.Equal({"closed", "chain", "gap"}, Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, Out("b.shp"), True, True, 1)).Select(Function(r) r("name")))
+        Assert.Equal({"closed", "chain", "gap"}, Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, P("b.shp"), True, True, 1)).Select(Function(r) r("name")))
         ' What the wizard sends with "Force closing" unchecked: its checkbox lands in bUsePolylineChains.
-        Assert.Equal({"closed"}, Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, Out("c.shp"), False, True, 0)).Select(Function(r) r("name")))
+        Assert.Equal({"closed"}, Written(GeometryConverter.ConvertPolylinesToPolygons(dsIn, P("c.shp"), False, True, 0)).Select(Function(r) r("name")))
     End Sub
 
     <Fact>
@@ -77,11 +69,11 @@ Public Class Jobs24Tests
         Dim dsIn As DatasetHandle = Layer("parcels.shp", wkbGeometryType.wkbPolygon,
             "POLYGON ((0 0,0 10,10 10,10 0,0 0))|name=a|kind=y", "POLYGON ((10 0,10 10,20 10,20 0,10 0))|name=b|kind=x",
             "POLYGON ((7 10,7 11,11 11,11 10,7 10))|name=c|kind=x")
-        Dim rows = Written(GeoprocessingTools.EliminatePolygons(dsIn, Out("size.shp"), "Area", "SizeBased", "5", 0, "", ""))
+        Dim rows = Written(GeoprocessingTools.EliminatePolygons(dsIn, P("size.shp"), "Area", "SizeBased", "5", 0, "", ""))
         Assert.Equal({"a 104", "b 100"}, rows.Select(Function(r) r("name") & " " & Geometry.CreateFromWkt(r("")).Area()))
-        rows = Written(GeoprocessingTools.EliminatePolygons(dsIn, Out("attr.shp"), "Area", "AttributeBased", "name = 'c'", 0, "kind", ""))
+        rows = Written(GeoprocessingTools.EliminatePolygons(dsIn, P("attr.shp"), "Area", "AttributeBased", "name = 'c'", 0, "kind", ""))
         Assert.Equal({"a 100", "b 104"}, rows.Select(Function(r) r("name") & " " & Geometry.CreateFromWkt(r("")).Area()))
-        Assert.Null(GeoprocessingTools.EliminatePolygons(dsIn, Out("x.shp"), "Area", "SizeBased", "small", 0, "", ""))
+        Assert.Null(GeoprocessingTools.EliminatePolygons(dsIn, P("x.shp"), "Area", "SizeBased", "small", 0, "", ""))
     End Sub
 
     <Fact>
@@ -98,7 +90,7 @@ Public Class Jobs24Tests
     <Fact>
     Public Sub LicenceCallsKeepAnsweringAsAnUnregisteredInstall()
         Dim engine As New CYVOVOOutRun(False)
-        Dim sKey As String = Out("key.lic")
+        Dim sKey As String = P("key.lic")
         File.WriteAllText(sKey, "ABCD-EFGH" & vbLf & "IJKL")
         Dim shown As String = Nothing
         Dim ret As Integer

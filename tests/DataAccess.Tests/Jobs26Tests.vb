@@ -9,20 +9,7 @@ Imports Xunit
 ''' the licence gate.
 ''' </summary>
 Public Class Jobs26Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), eType, 0, items), "")
-    End Function
-
-    ''' <summary>Closes a worker's output as its entry point does and reads it back.</summary>
-    Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
-        Return Geometry.CreateFromWkt(row(""))
-    End Function
+    Inherits FolderTests
 
     Private Shared Function Square(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As String
         Return String.Format(Globalization.CultureInfo.InvariantCulture, "POLYGON(({0} {1},{2} {1},{2} {3},{0} {3},{0} {1}))", x0, y0, x1, y1)

@@ -9,21 +9,13 @@ Imports Xunit
 ''' and the two network builders, called as their entry points call them behind the licence gate.
 ''' </summary>
 Public Class Jobs27Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
-        Return Geometry.CreateFromWkt(row(""))
-    End Function
+    Inherits FolderTests
 
     Private Const Square As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))|NAME=sq"
 
     <Fact>
     Public Sub SmoothPolygonsUsesTheMethodEachEntryPasses()
-        Dim hIn As DatasetHandle = OpenLayer(P("sq.shp"), wkbGeometryType.wkbPolygon, Square)
+        Dim hIn As DatasetHandle = Layer("sq.shp", wkbGeometryType.wkbPolygon, Square)
         ' Bezier: through the corners, 3 points per edge, bulging out of the square.
         Dim row = Written(GeoprocessingTools.bSmoothPolygons(hIn, P("bez.shp"), etVecDSI.cgADSITypeName, 3, 3, 0, 0))(0)
         Dim g As Geometry = Geom(row)
@@ -49,8 +41,8 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub SnapPolygonsMovesVerticesToTheReferenceAndInsertsItsVertices()
-        Dim hIn As DatasetHandle = OpenLayer(P("in.gpkg"), wkbGeometryType.wkbPolygon, Square)
-        Dim hRef As DatasetHandle = OpenLayer(P("ref.gpkg"), wkbGeometryType.wkbLineString, "LINESTRING(10.5 0.5,10.5 5,10.5 10.5)")
+        Dim hIn As DatasetHandle = Layer("in.gpkg", wkbGeometryType.wkbPolygon, Square)
+        Dim hRef As DatasetHandle = Layer("ref.gpkg", wkbGeometryType.wkbLineString, "LINESTRING(10.5 0.5,10.5 5,10.5 10.5)")
         Dim rows = Written(GeoprocessingTools.bSnapPolygons(hIn, hRef, P("ins.gpkg"), 1, "EdgeInsert", "OVER", False))
         Assert.Equal("POLYGON ((0 0,10.5 0.5,10.5 5.0,10.5 10.0,0 10,0 0))", rows(0)(""))
         Assert.Equal("sq", rows(0)("NAME"))
@@ -67,10 +59,10 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub PartitionPolygonsCutsAlongCrossingLinesOnly()
-        Dim hIn As DatasetHandle = OpenLayer(P("pp.shp"), wkbGeometryType.wkbPolygon,
+        Dim hIn As DatasetHandle = Layer("pp.shp", wkbGeometryType.wkbPolygon,
             "POLYGON((0 0,10 0,10 10,0 10,0 0),(2 2,3 2,3 3,2 3,2 2))|ID=1", "POLYGON((20 0,30 0,30 10,20 10,20 0))|ID=2")
         ' One line crosses the first polygon; the other ends inside it.
-        Dim hRef As DatasetHandle = OpenLayer(P("cut.shp"), wkbGeometryType.wkbLineString, "LINESTRING(5 -1,5 11)", "LINESTRING(7 -1,7 5)")
+        Dim hRef As DatasetHandle = Layer("cut.shp", wkbGeometryType.wkbLineString, "LINESTRING(5 -1,5 11)", "LINESTRING(7 -1,7 5)")
         Dim rows = Written(GeoprocessingTools.bPartitionPolygons(hIn, hRef, P("parts.shp")))
         hIn.Dataset.Dispose()
         hRef.Dataset.Dispose()
@@ -80,7 +72,7 @@ Public Class Jobs27Tests
 
     <Fact>
     Public Sub TriangulatePolygonsCoversEachPolygonWithTrianglesInsideIt()
-        Dim hIn As DatasetHandle = OpenLayer(P("l.gpkg"), wkbGeometryType.wkbPolygon,
+        Dim hIn As DatasetHandle = Layer("l.gpkg", wkbGeometryType.wkbPolygon,
             "POLYGON((0 0,10 0,10 4,4 4,4 10,0 10,0 0))|ID=1", "POLYGON((20 0,30 0,30 10,20 10,20 0),(22 2,23 2,23 3,22 3,22 2))|ID=2")
         Dim rows = Written(PolygonTools.bTriangulatePolygons(hIn, P("tri.gpkg")))
         hIn.Dataset.Dispose()

@@ -8,19 +8,7 @@ Imports Xunit
 ''' position, rectangles, regular polygons, snap), called as their entry points call them.
 ''' </summary>
 Public Class Jobs32Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Points(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
-        Return OpenLayer(P(sName), wkbGeometryType.wkbPoint, items)
-    End Function
-
-    Private Shared Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
-        Return Geometry.CreateFromWkt(row(""))
-    End Function
+    Inherits FolderTests
 
     ''' <summary>"x y" of a row's vertex i, rounded to 4 decimals.</summary>
     Private Shared Function XY(ByVal row As Dictionary(Of String, String), Optional ByVal i As Integer = 0) As String
@@ -116,7 +104,7 @@ Public Class Jobs32Tests
     <Fact>
     Public Sub SnapPointsMovesPointsOntoTheNearestVertexOrEdgeWithinTheDistance()
         Dim hIn = Points("in.shp", "POINT(3 0.4)|id=1", "POINT(0.2 0.1)|id=2", "POINT(5 5)|id=3")
-        Dim hRef = DatasetHandle.OpenDataset(WriteLayer(P("ref.shp"), wkbGeometryType.wkbLineString25D, 0, "LINESTRING Z (0 0 0,10 0 10)"), "")
+        Dim hRef = Layer("ref.shp", wkbGeometryType.wkbLineString25D, "LINESTRING Z (0 0 0,10 0 10)")
         Dim rows = Written(KeyValueSelectors.SnapPointFeatures(hIn, hRef, P("ve.shp"), 0.5, "ve", False, True))
         Assert.Equal({"3 0", "0.2 0", "5 5"}, rows.Select(Function(r) XY(r)))
         rows = Written(KeyValueSelectors.SnapPointFeatures(hIn, hRef, P("v1.shp"), 0.5, "v1", False, True))

@@ -9,23 +9,15 @@ Imports Xunit
 ''' to (10 10) at measure 20.
 ''' </summary>
 Public Class Jobs8Tests
-    Private ReadOnly _dir As String = NewFolder()
-
-    Private Function P(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Open(ByVal sPath As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(P(sPath), eType, 0, items), "")
-    End Function
+    Inherits FolderTests
 
     ''' <summary>An event table (no geometry) in a GeoPackage.</summary>
     Private Function Events(ByVal sName As String, ByVal ParamArray rows() As String) As DatasetHandle
-        Return Open("events.gpkg\" & sName, wkbGeometryType.wkbNone, rows.Select(Function(r) "POINT EMPTY|" & r).ToArray())
+        Return Layer("events.gpkg\" & sName, wkbGeometryType.wkbNone, rows.Select(Function(r) "POINT EMPTY|" & r).ToArray())
     End Function
 
     Private Function Route() As DatasetHandle
-        Return Open("routes.shp", wkbGeometryType.wkbLineStringM, "LINESTRING M (0 0 0,10 0 10,10 10 20)|RID=1")
+        Return Layer("routes.shp", wkbGeometryType.wkbLineStringM, "LINESTRING M (0 0 0,10 0 10,10 10 20)|RID=1")
     End Function
 
     ''' <summary>Closes the worker's output and reads the named values of each row, "" the geometry.</summary>
@@ -62,43 +54,43 @@ Public Class Jobs8Tests
 
     <Fact>
     Public Sub LocatePointsKeepsThoseWithinTheTolerance()
-        Dim pts As DatasetHandle = Open("pts.shp", wkbGeometryType.wkbPoint, "POINT (5 1)|NAME=near", "POINT (11 15)|NAME=far", "POINT (12 8)|NAME=side")
+        Dim pts As DatasetHandle = Layer("pts.shp", wkbGeometryType.wkbPoint, "POINT (5 1)|NAME=near", "POINT (11 15)|NAME=far", "POINT (12 8)|NAME=side")
         Dim h As DatasetHandle = RouteToolFactory.LocatePointsAlongRoutes(pts, Route(), P("out.gpkg\located"), "RID", CSng(2), False, True, "LocateFeaturesAlongRoutes", "supplimentary_message")
         Assert.Equal({"POINT M (5 0 5) 1 5 near", "POINT M (10 8 18) 1 18 side"}, Rows(h, "out.gpkg\located", "", "RID", "MEAS", "NAME"))
     End Sub
 
     <Fact>
     Public Sub LocateLinesGivesTheStretchAlongTheRouteButNotACrossing()
-        Dim lines As DatasetHandle = Open("lines.shp", wkbGeometryType.wkbLineString, "LINESTRING (2 0.5,8 0.5)|NAME=along", "LINESTRING (5 -3,5 3)|NAME=across")
+        Dim lines As DatasetHandle = Layer("lines.shp", wkbGeometryType.wkbLineString, "LINESTRING (2 0.5,8 0.5)|NAME=along", "LINESTRING (5 -3,5 3)|NAME=across")
         Dim h As DatasetHandle = RouteToolFactory.LocateLinesAlongRoutes(lines, Route(), P("out.gpkg\l"), "RID", 1.0, True, False, "LocateFeaturesAlongRoutes", "supplimentary_message")
         Assert.Equal({"1 2 8"}, Rows(h, "out.gpkg\l", "RID", "FMEAS", "TMEAS"))
     End Sub
 
     <Fact>
     Public Sub LocatePolygonsGivesTheRouteStretchInside()
-        Dim polys As DatasetHandle = Open("polys.shp", wkbGeometryType.wkbPolygon, "POLYGON ((8 -1,12 -1,12 4,8 4,8 -1))|NAME=p")
+        Dim polys As DatasetHandle = Layer("polys.shp", wkbGeometryType.wkbPolygon, "POLYGON ((8 -1,12 -1,12 4,8 4,8 -1))|NAME=p")
         Dim h As DatasetHandle = RouteToolFactory.LocatePolyAlongRoutes(polys, Route(), P("out.gpkg\inside"), "RID", False, True, "LocateFeaturesAlongRoutes", "supplimentary_message")
         Assert.Equal({"LINESTRING M (8 0 8,10 0 10,10 4 14) 1 8 14 p"}, Rows(h, "out.gpkg\inside", "", "RID", "FMEAS", "TMEAS", "NAME"))
     End Sub
 
     <Fact>
     Public Sub CalibrateInterpolatesBetweenAndExtrapolatesOnlyWhereAsked()
-        Dim oRoute As DatasetHandle = Open("plain.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0,20 0,30 0)|RID=1")
-        Dim pts As DatasetHandle = Open("cal.shp", wkbGeometryType.wkbPoint, "POINT (10 1)|RID=1|MV=150", "POINT (20 0)|RID=1|MV=200", "POINT (25 0)|RID=2|MV=999")
+        Dim oRoute As DatasetHandle = Layer("plain.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0,20 0,30 0)|RID=1")
+        Dim pts As DatasetHandle = Layer("cal.shp", wkbGeometryType.wkbPoint, "POINT (10 1)|RID=1|MV=150", "POINT (20 0)|RID=1|MV=200", "POINT (25 0)|RID=2|MV=999")
         Dim h As DatasetHandle = RouteToolFactory.CalibrateRoute(oRoute, pts, P("cal_out.shp"), "RID", "RID", 2.0, False, "MV", True, True, True, False, True)
         Assert.Equal({"LINESTRING M (0 0 100,10 0 150,20 0 200,30 0 30) 1"}, Rows(h, "cal_out.shp", "", "RID"))
     End Sub
 
     <Fact>
     Public Sub CreateRoutesFromCoordinatesJoinsLinesFromTheCornerAndMeasuresGaps()
-        Dim lines As DatasetHandle = Open("parts.shp", wkbGeometryType.wkbLineString, "LINESTRING (10 0,20 0)|ID=1", "LINESTRING (0 0,10 0)|ID=1", "LINESTRING (5 5,0 5)|ID=2", "LINESTRING (8 5,12 5)|ID=2")
+        Dim lines As DatasetHandle = Layer("parts.shp", wkbGeometryType.wkbLineString, "LINESTRING (10 0,20 0)|ID=1", "LINESTRING (0 0,10 0)|ID=1", "LINESTRING (5 5,0 5)|ID=2", "LINESTRING (8 5,12 5)|ID=2")
         Dim h As DatasetHandle = RouteToolFactory.CreateRoutesFromCoordinates(lines, P("routes_c.shp"), "ID", "ll", False, "", 1000)
         Assert.Equal({"LINESTRING M (0 0 0,10 0 10,20 0 20) 1", "MULTILINESTRING M ((0 5 0,5 5 5),(8 5 8,12 5 12)) 2"}, Rows(h, "routes_c.shp", "", "ID"))
     End Sub
 
     <Fact>
     Public Sub CreateRoutesFromMeasuresTakesTheFromAndToFields()
-        Dim lines As DatasetHandle = Open("parts.shp", wkbGeometryType.wkbLineString, "LINESTRING (10 0,20 0)|ID=1|MF=150|MT=200", "LINESTRING (0 0,10 0)|ID=1|MF=100|MT=150")
+        Dim lines As DatasetHandle = Layer("parts.shp", wkbGeometryType.wkbLineString, "LINESTRING (10 0,20 0)|ID=1|MF=150|MT=200", "LINESTRING (0 0,10 0)|ID=1|MF=100|MT=150")
         Dim h As DatasetHandle = RouteToolFactory.CreateRoutesFromMeasures(lines, P("routes_m.shp"), "ID", "MF", "MT")
         Assert.Equal({"LINESTRING M (0 0 100,10 0 150,20 0 200) 1"}, Rows(h, "routes_m.shp", "", "ID"))
     End Sub

@@ -8,23 +8,11 @@ Imports Xunit
 ''' and points in polygons), called with the arguments their entry points pass behind the gate.
 ''' </summary>
 Public Class Jobs9Tests
-    Private ReadOnly _dir As String = NewFolder()
+    Inherits FolderTests
 
-    Private Function Out(ByVal sName As String) As String
-        Return Path.Combine(_dir, sName)
-    End Function
-
-    Private Function Polygons(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(Out(sName), wkbGeometryType.wkbPolygon, 0, items), "")
-    End Function
-
-    ''' <summary>Closes the worker's output as the entry point does and reads its geometries back.</summary>
-    Private Shared Function Written(ByVal h As DatasetHandle) As List(Of Geometry)
-        Assert.NotNull(h)
-        Dim sPath As String = h.OutputName
-        h.ActiveLayer.Dispose()
-        h.Dataset.Dispose()
-        Return ReadLayer(sPath).Select(Function(r) Geometry.CreateFromWkt(r(""))).ToList()
+    ''' <summary>The geometries a worker wrote (see Written).</summary>
+    Private Shared Function Shapes(ByVal h As DatasetHandle) As List(Of Geometry)
+        Return Written(h).Select(AddressOf Geom).ToList()
     End Function
 
     Private Shared Function Envelope(ByVal g As Geometry) As OSGeo.OGR.Envelope
@@ -43,7 +31,7 @@ Public Class Jobs9Tests
 
     <Fact>
     Public Sub TilesFromExtentCoverTheExtent()
-        Dim tiles = Written(FeatureGenerator.CreateTilesFromExtent(Out("tiles.shp"), New DataAccess.Envelope(0, 10, 0, 10),
+        Dim tiles = Shapes(FeatureGenerator.CreateTilesFromExtent(P("tiles.shp"), New DataAccess.Envelope(0, 10, 0, 10),
                                                                    "sqtile", "Бок", 5, "sizeside", Nothing))
         Assert.Equal(4, tiles.Count)
         Assert.All(tiles, Sub(g) Assert.Equal(25.0, g.Area(), 6))
@@ -52,7 +40,7 @@ Public Class Jobs9Tests
 
     <Fact>
     Public Sub TilesFromOriginLayColumnsAndRowsFromTheLowerLeft()
-        Dim tiles = Written(FeatureGenerator.CreateTilesFromOrigin(Out("hex.shp"), "hextile", 100, 200, 3, 2, "Угол", 2, Nothing))
+        Dim tiles = Shapes(FeatureGenerator.CreateTilesFromOrigin(P("hex.shp"), "hextile", 100, 200, 3, 2, "Угол", 2, Nothing))
         Assert.Equal(6, tiles.Count)
         ' Standing on a corner: two sides high, two apothems wide.
         Assert.All(tiles, Sub(g) Assert.Equal(4.0, Envelope(g).MaxY - Envelope(g).MinY, 6))
@@ -68,7 +56,7 @@ Public Class Jobs9Tests
             Dim iSides As Integer = If(sType = "sqtile", 4, If(sType = "hextile", 6, 3))
             Dim dArea As Double = iSides * 9 / (4 * Math.Tan(Math.PI / iSides))
             For Each sOrientation As String In {"Бок", "Угол"}
-                Dim tiles = Written(FeatureGenerator.CreateTilesFromOrigin(Out(sType & sOrientation.Length & Guid.NewGuid().ToString("N") & ".shp"),
+                Dim tiles = Shapes(FeatureGenerator.CreateTilesFromOrigin(P(sType & sOrientation.Length & Guid.NewGuid().ToString("N") & ".shp"),
                                                                            sType, 0, 0, 4, 3, sOrientation, 3, Nothing))
                 Assert.Equal(12, tiles.Count)
                 Assert.All(tiles, Sub(g) Assert.Equal(dArea, g.Area(), 6))
@@ -84,68 +72,68 @@ Public Class Jobs9Tests
     Public Sub TileSizeIsTheSideOrTheDistanceFromTheCentreToASideOrCorner()
         ' A 10 x 10 extent holds one square of side 10: 5 to its sides, 5 * sqrt 2 to its corners.
         Dim ext As New DataAccess.Envelope(0, 10, 0, 10)
-        Dim one = Written(FeatureGenerator.CreateTilesFromExtent(Out("a.shp"), ext, "SQTILE", "Бок", 5, "sizearea", Nothing))
+        Dim one = Shapes(FeatureGenerator.CreateTilesFromExtent(P("a.shp"), ext, "SQTILE", "Бок", 5, "sizearea", Nothing))
         Assert.Equal(100.0, one.Single().Area(), 6)
-        one = Written(FeatureGenerator.CreateTilesFromExtent(Out("d.shp"), ext, "sqtile", "Бок", 5 * Math.Sqrt(2), "sizediameter", Nothing))
+        one = Shapes(FeatureGenerator.CreateTilesFromExtent(P("d.shp"), ext, "sqtile", "Бок", 5 * Math.Sqrt(2), "sizediameter", Nothing))
         Assert.Equal(100.0, one.Single().Area(), 6)
 
-        Assert.Null(FeatureGenerator.CreateTilesFromExtent(Out("x.shp"), ext, "circle", "Бок", 5, "sizeside", Nothing))
-        Assert.Null(FeatureGenerator.CreateTilesFromOrigin(Out("y.shp"), "sqtile", 0, 0, 0, 3, "Бок", 5, Nothing))
-        Assert.False(File.Exists(Out("x.shp")) OrElse File.Exists(Out("y.shp")))
+        Assert.Null(FeatureGenerator.CreateTilesFromExtent(P("x.shp"), ext, "circle", "Бок", 5, "sizeside", Nothing))
+        Assert.Null(FeatureGenerator.CreateTilesFromOrigin(P("y.shp"), "sqtile", 0, 0, 0, 3, "Бок", 5, Nothing))
+        Assert.False(File.Exists(P("x.shp")) OrElse File.Exists(P("y.shp")))
     End Sub
 
     <Fact>
     Public Sub SquareGridsInPolygonsCoverEachPolygonWithItsAttributes()
-        Dim hIn = Polygons("tri.shp", "POLYGON((0 0,10 0,0 10,0 0))|name=a")
-        Dim h = FeatureGenerator.CreateSquareGridsInPolygons(hIn, Out("grid.shp"), "", 2, "68701", 0, "", False)
+        Dim hIn = Poly("tri.shp", "POLYGON((0 0,10 0,0 10,0 0))|name=a")
+        Dim h = FeatureGenerator.CreateSquareGridsInPolygons(hIn, P("grid.shp"), "", 2, "68701", 0, "", False)
         Dim sPath As String = h.OutputName
-        Dim cells = Written(h)
+        Dim cells = Shapes(h)
         Assert.Equal(15, cells.Count)
         Assert.All(ReadLayer(sPath), Sub(r) Assert.Equal("a", r("name")))
-        cells = Written(FeatureGenerator.CreateSquareGridsInPolygons(hIn, Out("inner.shp"), "", 2, "68701", 0, "", True))
+        cells = Shapes(FeatureGenerator.CreateSquareGridsInPolygons(hIn, P("inner.shp"), "", 2, "68701", 0, "", True))
         Assert.Equal(10, cells.Count)
     End Sub
 
     <Fact>
     Public Sub GridAngleFollowsTheLongestHullSideOrTheSmallestEnclosingRectangle()
         ' A 20 x 5 rectangle along (4, 3): sixteen 2.5 cells fit inside once the grid turns with it.
-        Dim hIn = Polygons("rect.shp", "POLYGON((0 0,16 12,13 16,-3 4,0 0))")
+        Dim hIn = Poly("rect.shp", "POLYGON((0 0,16 12,13 16,-3 4,0 0))")
         For Each sFrom As String In {"106141", "106118"}
-            Assert.Equal(16, Written(FeatureGenerator.CreateSquareGridsInPolygons(hIn, Out(sFrom & ".shp"), "", 2.5, sFrom, 0, "", True)).Count)
+            Assert.Equal(16, Shapes(FeatureGenerator.CreateSquareGridsInPolygons(hIn, P(sFrom & ".shp"), "", 2.5, sFrom, 0, "", True)).Count)
         Next
-        Assert.True(Written(FeatureGenerator.CreateSquareGridsInPolygons(hIn, Out("fixed.shp"), "", 2.5, "68701", 0, "", True)).Count < 16)
+        Assert.True(Shapes(FeatureGenerator.CreateSquareGridsInPolygons(hIn, P("fixed.shp"), "", 2.5, "68701", 0, "", True)).Count < 16)
     End Sub
 
     <Fact>
     Public Sub PointGridsInPolygonsTakeSpacingAndAngleFromFields()
-        Dim hIn = Polygons("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|step=5.0|ang=45.0")
-        Dim pts = Written(FeatureGenerator.CreatePointsGridInPolygons(hIn, Out("pts.shp"), "step", 0, "106099", 0, "ang"))
+        Dim hIn = Poly("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|step=5.0|ang=45.0")
+        Dim pts = Shapes(FeatureGenerator.CreatePointsGridInPolygons(hIn, P("pts.shp"), "step", 0, "106099", 0, "ang"))
         Assert.Equal(5, pts.Count)
         Assert.Contains(pts, Function(p) Math.Abs(p.GetX() - 5) < 0.000001 AndAlso Math.Abs(p.GetY() - 5) < 0.000001)
     End Sub
 
     <Fact>
     Public Sub NamedFieldMissingFromTheInputWritesNothing()
-        Dim hIn = Polygons("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|step=5.0")
-        Assert.Null(FeatureGenerator.CreatePointsGridInPolygons(hIn, Out("p.shp"), "nosuch", 0, "68701", 0, ""))
-        Assert.Null(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, Out("r.shp"), "", 3, 0, 0, "", "nosuch", 100000))
-        Assert.False(File.Exists(Out("p.shp")) OrElse File.Exists(Out("r.shp")))
+        Dim hIn = Poly("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|step=5.0")
+        Assert.Null(FeatureGenerator.CreatePointsGridInPolygons(hIn, P("p.shp"), "nosuch", 0, "68701", 0, ""))
+        Assert.Null(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, P("r.shp"), "", 3, 0, 0, "", "nosuch", 100000))
+        Assert.False(File.Exists(P("p.shp")) OrElse File.Exists(P("r.shp")))
     End Sub
 
     <Fact>
     Public Sub UniformPointsInPolygonsKeepAwayFromTheBoundary()
-        Dim hIn = Polygons("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))")
-        Dim pts = Written(FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, Out("u.shp"), "", 4, "68701", 0, "", 1))
+        Dim hIn = Poly("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))")
+        Dim pts = Shapes(FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, P("u.shp"), "", 4, "68701", 0, "", 1))
         Dim xy = pts.Select(Function(p) Math.Round(p.GetX(), 6) & " " & Math.Round(p.GetY(), 6)).OrderBy(Function(s) s)
         Assert.Equal({"3 3", "3 7", "7 3", "7 7"}, xy)
     End Sub
 
     <Fact>
     Public Sub UniformPointsTakeTheirNumberFromTheField()
-        Dim hIn = Polygons("two.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|n=5", "POLYGON((20 0,30 0,30 10,20 10,20 0))|n=1")
-        Dim h = FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, Out("u.shp"), "n", 0, "68701", 0, "", 0)
+        Dim hIn = Poly("two.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|n=5", "POLYGON((20 0,30 0,30 10,20 10,20 0))|n=1")
+        Dim h = FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, P("u.shp"), "n", 0, "68701", 0, "", 0)
         Dim sPath As String = h.OutputName
-        Written(h)
+        Shapes(h)
         Dim counts = ReadLayer(sPath).GroupBy(Function(r) r("n")).ToDictionary(Function(g) g.Key, Function(g) g.Count())
         Assert.Equal(5, counts("5"))
         Assert.Equal(1, counts("1"))
@@ -153,8 +141,8 @@ Public Class Jobs9Tests
 
     <Fact>
     Public Sub RandomPointsInPolygonsKeepTheirSpacings()
-        Dim hIn = Polygons("two.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))", "POLYGON((20 0,30 0,30 10,20 10,20 0))")
-        Dim pts = Written(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, Out("r.shp"), "", 10, 1.5, 1, "", "", 100000))
+        Dim hIn = Poly("two.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))", "POLYGON((20 0,30 0,30 10,20 10,20 0))")
+        Dim pts = Shapes(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, P("r.shp"), "", 10, 1.5, 1, "", "", 100000))
         Assert.Equal(20, pts.Count)
         For Each p As Geometry In pts
             Dim x As Double = p.GetX() Mod 20
@@ -167,8 +155,8 @@ Public Class Jobs9Tests
     <Fact>
     Public Sub RandomPointsTakeSpacingsFromFieldsAndStopWhenTriesRunOut()
         ' 4 from the boundary leaves a 2 x 2 square, where points 1.5 apart fit at most four times.
-        Dim hIn = Polygons("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|b=4.0|d=1.5")
-        Dim pts = Written(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, Out("r.shp"), "", 50, 0, 0, "d", "b", 2000))
+        Dim hIn = Poly("sq.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|b=4.0|d=1.5")
+        Dim pts = Shapes(FeatureGenerator.CreatePointsRandomlyInPolygons(hIn, P("r.shp"), "", 50, 0, 0, "d", "b", 2000))
         Assert.InRange(pts.Count, 1, 4)
         Assert.All(pts, Sub(p) Assert.InRange(p.GetX(), 4.0, 6.0))
         Assert.All(pts, Sub(p) Assert.InRange(p.GetY(), 4.0, 6.0))

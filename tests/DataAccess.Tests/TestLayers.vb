@@ -65,11 +65,6 @@ Public Module TestLayers
         Return sPath
     End Function
 
-    ''' <summary>Writes a layer as WriteLayer does (no SRS) and opens it as the entry points open their inputs.</summary>
-    Friend Function OpenLayer(ByVal sPath As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
-        Return DatasetHandle.OpenDataset(WriteLayer(sPath, eType, 0, items), "")
-    End Function
-
     ''' <summary>
     ''' The features a worker wrote: its handle closed as the entry points close it (layer, then
     ''' dataset), then read back.
@@ -108,20 +103,75 @@ Public Module TestLayers
         Return rows
     End Function
 
+    ''' <summary>The geometry of a row ReadLayer read.</summary>
+    Friend Function Geom(ByVal row As Dictionary(Of String, String)) As Geometry
+        Return Geometry.CreateFromWkt(row(""))
+    End Function
+
+    ''' <summary>"field field ..." of each row (see Cell).</summary>
+    Friend Function Rows(ByVal rs As List(Of Dictionary(Of String, String)), ByVal ParamArray fields() As String) As String()
+        Return rs.Select(Function(r) String.Join(" ", fields.Select(Function(f) Cell(r, f)))).ToArray()
+    End Function
+
+    ''' <summary>A field's value as a number, "" the geometry's WKT; "minx"/"maxx"/"miny"/"maxy"/"area" the geometry's extent and area.</summary>
+    Friend Function Cell(ByVal r As Dictionary(Of String, String), ByVal f As String) As String
+        If r.ContainsKey(f) Then Return If(f = "", r(f), Val(r(f)).ToString(Globalization.CultureInfo.InvariantCulture))
+        Dim g As Geometry = Geom(r)
+        Dim e As New OSGeo.OGR.Envelope()
+        g.GetEnvelope(e)
+        Dim v As Double = If(f = "minx", e.MinX, If(f = "maxx", e.MaxX, If(f = "miny", e.MinY, If(f = "maxy", e.MaxY, g.Area()))))
+        Return Math.Round(v, 2).ToString(Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+End Module
+
+''' <summary>A test class with a folder of its own (NewFolder), and its layers and networks written there.</summary>
+Public MustInherit Class FolderTests
+    Protected ReadOnly _dir As String = NewFolder()
+
+    ''' <summary>A file in the folder.</summary>
+    Protected Function P(ByVal sName As String) As String
+        Return Path.Combine(_dir, sName)
+    End Function
+
+    ''' <summary>A layer written in the folder as WriteLayer writes it, opened as the entry points open their inputs.</summary>
+    Private Protected Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal iEpsg As Integer, ByVal ParamArray items() As String) As DatasetHandle
+        Return DatasetHandle.OpenDataset(WriteLayer(P(sName), eType, iEpsg, items), "")
+    End Function
+
+    ''' <summary>A layer without an SRS.</summary>
+    Private Protected Function Layer(ByVal sName As String, ByVal eType As wkbGeometryType, ByVal ParamArray items() As String) As DatasetHandle
+        Return Layer(sName, eType, 0, items)
+    End Function
+
+    Private Protected Function Points(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
+        Return Layer(sName, wkbGeometryType.wkbPoint, items)
+    End Function
+
+    Private Protected Function Poly(ByVal sName As String, ByVal ParamArray items() As String) As DatasetHandle
+        Return Layer(sName, wkbGeometryType.wkbPolygon, items)
+    End Function
+
     ''' <summary>
-    ''' A network of links "x y,x y" (two-way; ">x y,x y" one way), each costing its length, written
-    ''' to a network file in sDir and read back as the entry points read it.
+    ''' A road network of links "x y,x y" (two-way; ">x y,x y" one way), each costing its length, written
+    ''' to a network file in the folder and read back as the entry points read it.
     ''' </summary>
-    Friend Function NetworkOf(ByVal sDir As String, ByVal ParamArray links() As String) As GalneVio.Network
-        Dim n As New GalneVio.Network()
+    Protected Function Net(ByVal ParamArray links() As String) As GalneVio.Network
+        Return Net(GalneVio.NetworkType.Road, links)
+    End Function
+
+    ''' <summary>Net of the given type; on a stream network every link runs one way, downstream.</summary>
+    Protected Function Net(ByVal eType As GalneVio.NetworkType, ByVal ParamArray links() As String) As GalneVio.Network
+        Dim n As New GalneVio.Network(New GalneVio.NetworkParams With {.NetworkType = eType})
         For i As Integer = 0 To links.Length - 1
-            Dim pts() As GalneVio.PointD = links(i).TrimStart(">"c).Split(","c).Select(Function(p) New GalneVio.PointD(Val(p.Split(" "c)(0)), Val(p.Split(" "c)(1)))).ToArray()
+            Dim pts() As GalneVio.PointD = links(i).TrimStart(">"c).Split(","c).Select(Function(s) New GalneVio.PointD(Val(s.Split(" "c)(0)), Val(s.Split(" "c)(1)))).ToArray()
             Dim pl As New GalneVio.Polyline(pts, i)
-            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(), Not links(i).StartsWith(">"), pl)
+            n.AddEdge(n.AddVertex(New GalneVio.NetworkVertex(pts(0))), n.AddVertex(New GalneVio.NetworkVertex(pts(pts.Length - 1))), pl.GetLength(),
+                      eType = GalneVio.NetworkType.Road AndAlso Not links(i).StartsWith(">"), pl)
         Next
-        Dim sFile As String = Path.Combine(sDir, Path.GetRandomFileName() & ".net")
+        Dim sFile As String = P(Path.GetRandomFileName() & ".net")
         GalneVio.NetworkStore.WriteNetwork(n, sFile)
         Return GalneVio.NetworkStore.ReadNetwork(sFile)
     End Function
 
-End Module
+End Class
