@@ -7,35 +7,10 @@ Imports OSGeo
 ''' BufferWizard's checks, the saved window settings, and the App services they rest on.
 ''' </summary>
 Public Class ProgramTests
-    ' One folder per test run, so runs side by side never share their files.
-    Friend Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests", Guid.NewGuid().ToString("N"))
     ' A GeoPackage (a container) holding a polygon layer "parcels" with a text and a real field.
-    Private Shared ReadOnly Gpkg As String = MakeGpkg()
+    Private Shared ReadOnly Gpkg As String = AddLayer("city.gpkg", "parcels", OGR.wkbGeometryType.wkbPolygon, 32633, "name:String width:Real",
+                                                      "POLYGON ((0 0,10 0,10 10,0 10,0 0))|a|2.5")
     Private Shared ReadOnly Parcels As String = Gpkg & "\parcels"
-
-    Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "city.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
-        Dim srs As New OSR.SpatialReference("")
-        srs.ImportFromEPSG(32633)
-        Dim lyr As OGR.Layer = ds.CreateLayer("parcels", srs, OGR.wkbGeometryType.wkbPolygon, Nothing)
-        lyr.CreateField(New OGR.FieldDefn("name", OGR.FieldType.OFTString), 1)
-        lyr.CreateField(New OGR.FieldDefn("width", OGR.FieldType.OFTReal), 1)
-        Dim f As New OGR.Feature(lyr.GetLayerDefn())
-        f.SetField("name", "a")
-        f.SetField("width", 2.5)
-        f.SetGeometry(OGR.Geometry.CreateFromWkt("POLYGON ((0 0,10 0,10 10,0 10,0 0))"))
-        lyr.CreateFeature(f)
-        ds.Dispose()
-        Return path
-    End Function
-
-    Private Shared Function RowNames(main As App.MainForm) As List(Of String)
-        Return main.dgvWizards.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-    End Function
 
     <Fact>
     Public Sub MainWindowOpensWithItsBandsAndEveryWizardRow()

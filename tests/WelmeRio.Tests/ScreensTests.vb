@@ -107,21 +107,8 @@ Public Class ScreensTests
 
     <Fact>
     Public Sub QueryBuilderReportsAWrongExpressionCountsARightOneAndHandsItBack()
-        Dim shp As String = IO.Path.Combine(Dir, "towns.shp")
-        OGR.Ogr.RegisterAll()
-        Using ds As OGR.DataSource = OGR.Ogr.GetDriverByName("ESRI Shapefile").CreateDataSource(shp, Nothing)
-            Dim lyr As OGR.Layer = ds.CreateLayer("towns", Nothing, OGR.wkbGeometryType.wkbPoint, Nothing)
-            lyr.CreateField(New OGR.FieldDefn("name", OGR.FieldType.OFTString), 1)
-            lyr.CreateField(New OGR.FieldDefn("pop", OGR.FieldType.OFTInteger), 1)
-            For Each town In {"c|25", "a|5", "b|15", "b|15"}
-                Using f As New OGR.Feature(lyr.GetLayerDefn())
-                    f.SetField("name", town.Split("|"c)(0))
-                    f.SetField("pop", CInt(town.Split("|"c)(1)))
-                    f.SetGeometry(OGR.Geometry.CreateFromWkt("POINT (1 2)"))
-                    lyr.CreateFeature(f)
-                End Using
-            Next
-        End Using
+        Dim shp As String = AddLayer(IO.Path.Combine(Dir, "towns.shp"), "towns", OGR.wkbGeometryType.wkbPoint, 0, "name:String pop:Integer",
+                                     "POINT (1 2)|c|25", "POINT (1 2)|a|5", "POINT (1 2)|b|15", "POINT (1 2)|b|15")
         Dim builder As New App.QueryBuilderForm(shp)
         Dim expression As String = Nothing
         WhenShown(Of App.QueryBuilderForm)(Sub() expression = builder.GetExpressionSql(),

@@ -4,14 +4,13 @@
 ''' Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards10Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CreateClusterPolygonsCWizard", "CreateClusterPolygonsSWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Create Cluster Polygons C", "Create Cluster Polygons S"}))
+                     OpenRows(Function(m) m.bndPoints, {"Create Cluster Polygons C", "Create Cluster Polygons S"}))
         Assert.Equal({"PointGridWizard", "RandomPointsOnPolylineWizard", "VectorGridWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndSampling, {"Point Grid", "Random Points On Polyline", "Vector Grid"}))
+                     OpenRows(Function(m) m.bndSampling, {"Point Grid", "Random Points On Polyline", "Vector Grid"}))
     End Sub
 
     <Fact>
@@ -34,7 +33,7 @@ Public Class Wizards10Tests
             w.txtSizeX.Text = "0"
             Assert.Equal("lanNeedPositive_0", w.labMessage.Text)
             w.txtSizeX.Text = "1"
-            Assert.Equal("lanErrorsOccurred", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("lanErrorsOccurred", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -52,7 +51,7 @@ Public Class Wizards10Tests
             w.txtMaxX.Text = "0"
             Assert.Equal("104191", w.labMessage.Text)
             w.txtMaxX.Text = "3"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -67,7 +66,7 @@ Public Class Wizards10Tests
             ' Picking from the drop-down list reruns the checks (Mono raises no TextChanged for it).
             w.cmbNumPointsField.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -81,7 +80,7 @@ Public Class Wizards10Tests
             Assert.Equal("48169", w.labMessage.Text)
             w.txtTolerance.Text = "2"
             w.opConcaveA.Checked = True
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New CreateClusterPolygonsSWizard()
             w.Show()
@@ -90,7 +89,7 @@ Public Class Wizards10Tests
             w.txtTolerance.Text = "-1"
             Assert.Equal("Cluster tolerance must be > 0", w.labMessage.Text)
             w.txtTolerance.Text = "2"
-            Assert.Equal("Task did not complete due to some errors", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Task did not complete due to some errors", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

@@ -6,7 +6,6 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards11Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with a point, a line and a polygon layer, each with a text field "name".
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Wells As String = Gpkg & "\wells"
@@ -14,63 +13,18 @@ Public Class Wizards11Tests
     Friend Shared ReadOnly Parcels As String = Gpkg & "\parcels"
 
     Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "w11.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
         For Each t In {Tuple.Create("wells", OGR.wkbGeometryType.wkbPoint, "POINT (1 1)"),
                        Tuple.Create("roads", OGR.wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0)"),
                        Tuple.Create("parcels", OGR.wkbGeometryType.wkbPolygon, "POLYGON ((0 0,4 0,4 4,0 0))")}
-            Dim lyr As OGR.Layer = ds.CreateLayer(t.Item1, Nothing, t.Item2, Nothing)
-            lyr.CreateField(New OGR.FieldDefn("name", OGR.FieldType.OFTString), 1)
-            lyr.CreateField(New OGR.FieldDefn("code", OGR.FieldType.OFTInteger), 1)
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("name", t.Item1)
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item3))
-            lyr.CreateFeature(f)
+            AddLayer("w11.gpkg", t.Item1, t.Item2, 0, "name:String code:Integer", t.Item3 & "|" & t.Item1)
         Next
-        ds.Dispose()
-        Return path
+        Return IO.Path.Combine(Dir, "w11.gpkg")
     End Function
 
     Friend Shared Sub SetHostLayers()
         App.ResultStore.ri("Wells|0|FileGDB|Point|" & Wells & "*Roads|1|FileGDB|Polyline|" & Roads &
                            "*Parcels|2|FileGDB|Polygon|" & Parcels)
     End Sub
-
-    ''' <summary>Clicks Finish and returns the text the wizard shows in ResultDialog (closed by a timer).</summary>
-    Friend Shared Function Finish(ByVal finishButton As Button) As String
-        Dim text As String = Nothing
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   Dim d = App.AppContext.MainForms.ResultDialog
-                                   If d.Visible Then text = d.labRes.Text : d.Close()
-                               End Sub
-            t.Start()
-            finishButton.PerformClick()
-        End Using
-        Return text
-    End Function
-
-    ''' <summary>Opens each named row of a band and returns the class names of the wizards shown.</summary>
-    Friend Shared Function OpenRows(ByVal band As Func(Of App.MainForm, Button), ByVal rows As String()) As String()
-        Using main As New App.MainForm()
-            main.Show()
-            band(main).PerformClick()
-            Dim names = main.dgvWizards.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-            For Each row In rows
-                main.dgvWizards.ClearSelection()
-                main.dgvWizards.Rows(names.IndexOf(row)).Selected = True
-                main.btnGo.PerformClick()
-            Next
-            Dim shown = main.OwnedForms.Select(Function(f) f.GetType().Name).OrderBy(Function(n) n).ToArray()
-            For Each f In main.OwnedForms
-                f.Close()
-            Next
-            Return shown
-        End Using
-    End Function
 
     <Fact>
     Public Sub RowsOpenTheirWizards()

@@ -4,16 +4,15 @@
 ''' unregistered install. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards12Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"FeatureDistanceWizard", "NearFeatureWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Feature Distance", "Near Feature"}))
+                     OpenRows(Function(m) m.bndPoints, {"Feature Distance", "Near Feature"}))
         Assert.Equal({"AllocateWizard", "SpiderAttributesWizard", "SpiderDiagramWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndAllocation, {"Allocate", "Spider Attributes", "Spider Diagram"}))
-        Assert.Equal({"SpatialJoinWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Spatial Join"}))
-        Assert.Equal({"RemoveExactDuplicatesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndBasic, {"Remove Exact Duplicates"}))
+                     OpenRows(Function(m) m.bndAllocation, {"Allocate", "Spider Attributes", "Spider Diagram"}))
+        Assert.Equal({"SpatialJoinWizard"}, OpenRows(Function(m) m.bndGeoproc, {"Spatial Join"}))
+        Assert.Equal({"RemoveExactDuplicatesWizard"}, OpenRows(Function(m) m.bndBasic, {"Remove Exact Duplicates"}))
     End Sub
 
     <Fact>
@@ -29,7 +28,7 @@ Public Class Wizards12Tests
             Assert.False(w.cmdFinish.Enabled)
             w.cmbRefLay.Text = Wizards11Tests.Roads
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("удаление точных дубликатов не выполнено, см. файл сообщений", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("удаление точных дубликатов не выполнено, см. файл сообщений", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub

@@ -4,13 +4,12 @@
 ''' ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards13Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"AdvancedMergeWizard", "BatchClipWizard", "BatchEraseWizard", "MergeMultiWizard", "SplitByAttributesWizard", "SplitByLocationWizard", "SymmetricalDifferenceWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Advanced Merge", "Batch Clip", "Batch Erase", "Merge Multi", "Split By Attributes", "Split By Location", "Symmetrical Difference"}))
-        Assert.Equal({"TransferPolygonAttributesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndFields, {"Transfer Polygon Attributes"}))
+                     OpenRows(Function(m) m.bndGeoproc, {"Advanced Merge", "Batch Clip", "Batch Erase", "Merge Multi", "Split By Attributes", "Split By Location", "Symmetrical Difference"}))
+        Assert.Equal({"TransferPolygonAttributesWizard"}, OpenRows(Function(m) m.bndFields, {"Transfer Polygon Attributes"}))
     End Sub
 
     <Fact>
@@ -27,7 +26,7 @@ Public Class Wizards13Tests
             Assert.Equal({"name=NullNot", "code=ValueEqual"},
                          w.pFlexGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value & "=" & r.Cells(1).Value))
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("Attributes were not transferred; the log holds the reason.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Attributes were not transferred; the log holds the reason.", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
@@ -44,7 +43,7 @@ Public Class Wizards13Tests
             w.txtResult.Text = IO.Path.Combine(Dir, "merged13b.shp")
             Assert.True(w.cmdFinish.Enabled)
             ' The batch tools ask for the extension licence first; this install has none.
-            Assert.Equal("Задача прервана", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Задача прервана", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -57,7 +56,7 @@ Public Class Wizards13Tests
             w.cmbLay.Text = Wizards11Tests.Parcels
             w.txtResult.Text = Dir
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("The extension licence is missing: this install is unregistered.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("The extension licence is missing: this install is unregistered.", Finish(w.cmdFinish))
         End Using
         Using w As New BatchClipWizard()
             w.Show()
@@ -65,7 +64,7 @@ Public Class Wizards13Tests
             w.cmbLay.Text = Wizards11Tests.Parcels
             w.txtResult.Text = Dir
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("60986", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("60986", Finish(w.cmdFinish))
         End Using
     End Sub
 

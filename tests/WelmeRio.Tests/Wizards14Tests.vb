@@ -7,7 +7,6 @@ Imports OSGeo
 ''' licence refusal. Layers: those of Wizards11Tests.
 ''' </summary>
 Public Class Wizards14Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>A part of the TEST_PG connection ("host=... port=... dbname=... user=...").</summary>
     Private Shared Function Pg(ByVal key As String) As String
@@ -49,9 +48,9 @@ Public Class Wizards14Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"ClipWizard", "EraseWizard", "IntersectPolygonsWizard", "MergeLayersWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Clip", "Erase", "Intersect Polygons", "Merge Layers"}))
+                     OpenRows(Function(m) m.bndGeoproc, {"Clip", "Erase", "Intersect Polygons", "Merge Layers"}))
         Assert.Equal({"DeletePostgreSQLPostGISLayers", "ExportToGeoPackageWizard", "ExportToPostgreSQLPostGIS", "ImportFromGeoPackageWizard", "ImportFromPostgreSQLPostGIS"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndInout, {"Delete Postgre SQL Post GIS Layers", "Export To Geo Package", "Export To Postgre SQL Post GIS", "Import From Geo Package", "Import From Postgre SQL Post GIS"}))
+                     OpenRows(Function(m) m.bndInout, {"Delete Postgre SQL Post GIS Layers", "Export To Geo Package", "Export To Postgre SQL Post GIS", "Import From Geo Package", "Import From Postgre SQL Post GIS"}))
     End Sub
 
     <Fact>
@@ -65,7 +64,7 @@ Public Class Wizards14Tests
             w.txtResult.Text = IO.Path.Combine(Dir, "intersect14.shp")
             Assert.Equal("87134", w.labMessage.Text)
             w.cmbRefLay.Text = Wizards11Tests.Parcels
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New EraseWizard()
             Overlay(w, w.cmbLay, w.txtResult, w.cmbRefLay, w.cmdFinish, "45502")
@@ -83,7 +82,7 @@ Public Class Wizards14Tests
         cmbRefLay.Text = Wizards11Tests.Parcels
         Assert.True(cmdFinish.Enabled)
         App.ResultStore.ResultPath = "earlier"
-        Assert.Equal(refusal, Wizards11Tests.Finish(cmdFinish))
+        Assert.Equal(refusal, Finish(cmdFinish))
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
 
@@ -97,7 +96,7 @@ Public Class Wizards14Tests
             Assert.Equal("errLayerTypeDiff", w.labMessage.Text)
             w.cmbRefLay.Text = Wizards11Tests.Parcels
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("messageOperComplete1", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("messageOperComplete1", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -120,7 +119,7 @@ Public Class Wizards14Tests
                 Assert.Contains(table, w.listLay.Items.Cast(Of String)())
                 w.listLay.SelectedItem = table
                 Assert.True(w.cmdFinish.Enabled)
-                Assert.Equal("Errors exist. View Error Log.", Wizards11Tests.Finish(w.cmdFinish))
+                Assert.Equal("Errors exist. View Error Log.", Finish(w.cmdFinish))
             End Using
             App.ResultStore.ResultPath = "earlier"
             Using w As New ImportFromPostgreSQLPostGIS()
@@ -131,7 +130,7 @@ Public Class Wizards14Tests
                 Assert.Equal("Falta definir la carpeta de destino", w.labMessage.Text)
                 w.txtResult.Text = Dir
                 ' The engine's non-zero answer is the failure: the result path goes.
-                Assert.Equal("Las capas seleccionadas ya han sido importadas", Wizards11Tests.Finish(w.cmdFinish))
+                Assert.Equal("Las capas seleccionadas ya han sido importadas", Finish(w.cmdFinish))
                 Assert.Equal("", App.ResultStore.ResultPath)
             End Using
             Using w As New ExportToPostgreSQLPostGIS()
@@ -163,7 +162,7 @@ Public Class Wizards14Tests
             Assert.Equal({"wells geom", "roads geom", "parcels geom"},
                          w.pFlexGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value & " " & r.Cells(1).Value))
             w.txtResult.Text = Dir
-            Assert.Equal("ImportWizardFinishError", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("ImportWizardFinishError", Finish(w.cmdFinish))
         End Using
         App.ResultStore.ResultPath = "earlier"
         Using w As New ExportToGeoPackageWizard()
@@ -172,7 +171,7 @@ Public Class Wizards14Tests
             w.txtResult.Text = IO.Path.Combine(Dir, "export14.gpkg")
             w.lst2.SelectedIndex = 0
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("bad_save", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("bad_save", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub

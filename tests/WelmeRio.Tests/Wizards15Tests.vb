@@ -5,7 +5,6 @@
 ''' licence refusal. Layers: those of Wizards11Tests, also served by the stand-in.
 ''' </summary>
 Public Class Wizards15Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>The stand-in service on 127.0.0.1, serving the layers wells, roads and parcels.</summary>
     Private Shared Function Serve() As Global.GisServer.GisServer
@@ -18,7 +17,7 @@ Public Class Wizards15Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"BulkImportFromArcGISServer", "ExportGeoJsonWizard", "GenerateWizard", "ImportFromArcGISServer", "ImportFromGoogleWizard", "ImportFromWFSServer", "ImportGeoJsonWizard", "ImportOSMWizard", "UngenerateWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndInout, {"Bulk Import From Arc GIS Server", "Export Geo Json", "Generate", "Import From Arc GIS Server", "Import From Google", "Import From WFS Server", "Import Geo Json", "Import OSM", "Ungenerate"}))
+                     OpenRows(Function(m) m.bndInout, {"Bulk Import From Arc GIS Server", "Export Geo Json", "Generate", "Import From Arc GIS Server", "Import From Google", "Import From WFS Server", "Import Geo Json", "Import OSM", "Ungenerate"}))
     End Sub
 
     <Fact>
@@ -38,7 +37,7 @@ Public Class Wizards15Tests
                     Assert.Equal({"OBJECTID", "name", "code"}, w.lstFields.Items.Cast(Of String)())
                     Assert.Equal("Select an Output File...", w.labMessage.Text)
                     w.txtResult.Text = IO.Path.Combine(Dir, "rest15.shp")
-                    Assert.Equal("Error execute...", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("Error execute...", Finish(w.cmdFinish))
                 End Using
                 ' Both wizards keep their connections in the one ArcGIS Server store.
                 Using w As New BulkImportFromArcGISServer()
@@ -48,7 +47,7 @@ Public Class Wizards15Tests
                     Assert.Equal({"wells", "roads", "parcels"}, w.listLay.Items.Cast(Of String)())
                     w.listLay.SelectedItem = "parcels"
                     w.txtResult.Text = Dir
-                    Assert.StartsWith("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.StartsWith("45502", Finish(w.cmdFinish))
                 End Using
             Finally
                 App.ConnectionStore.DeleteConnection(App.StringTable.Lookup(9551), name)
@@ -71,7 +70,7 @@ Public Class Wizards15Tests
                     w.listLay.SelectedItem = "roads"
                     Assert.Equal("str00476", w.labMessage.Text)
                     w.txtResult.Text = Dir
-                    Assert.Equal("str00147", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("str00147", Finish(w.cmdFinish))
                 End Using
             Finally
                 App.ConnectionStore.DeleteConnection(Global.WelmeRio.My.Resources.WFSServerRegPath, name)
@@ -104,7 +103,7 @@ Public Class Wizards15Tests
             Assert.Equal("Укажите тип GeoClass-слоев", w.labMessage.Text)
             w.cmbType.SelectedItem = "Polyline"
             Assert.True(w.chkClose.Visible)
-            Assert.Equal("При домоделировании в операциях возникли ошибки.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("При домоделировании в операциях возникли ошибки.", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -118,7 +117,7 @@ Public Class Wizards15Tests
         txtResult.Text = IO.Path.Combine(Dir, "converted15.txt")
         Assert.True(cmdFinish.Enabled)
         App.ResultStore.ResultPath = "earlier"
-        Assert.Equal(refusal, Wizards11Tests.Finish(cmdFinish))
+        Assert.Equal(refusal, Finish(cmdFinish))
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
 End Class

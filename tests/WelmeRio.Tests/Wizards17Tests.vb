@@ -6,43 +6,28 @@ Imports OSGeo
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards17Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with a line layer and a point layer holding numeric dir, dist, ang and a text name.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"
     Private Shared ReadOnly Wells As String = Gpkg & "\wells"
 
     Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "cogo17.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
         For Each t In {Tuple.Create("roads", OGR.wkbGeometryType.wkbLineString, "LINESTRING (0 0,100 0,100 50)"),
                        Tuple.Create("wells", OGR.wkbGeometryType.wkbPoint, "POINT (5 5)")}
-            Dim lyr As OGR.Layer = ds.CreateLayer(t.Item1, Nothing, t.Item2, Nothing)
-            lyr.CreateField(New OGR.FieldDefn("name", OGR.FieldType.OFTString), 1)
-            For Each n In {"dir", "dist", "ang"}
-                lyr.CreateField(New OGR.FieldDefn(n, OGR.FieldType.OFTReal), 1)
-            Next
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("name", "a")
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item3))
-            lyr.CreateFeature(f)
+            AddLayer("cogo17.gpkg", t.Item1, t.Item2, 0, "name:String dir:Real dist:Real ang:Real", t.Item3 & "|a")
         Next
-        ds.Dispose()
-        Return path
+        Return IO.Path.Combine(Dir, "cogo17.gpkg")
     End Function
 
     <Fact>
     Public Sub RowsOpenTheirWizardsTheRotateWizardInBothModes()
         Assert.Equal({"RotateShapesWizard", "RotateShapesWizard", "SortShapesWizard"},
-                     Wizards8Tests.OpenRows(Function(m) m.bndBasic, {"Rotate Shapes - Transform", "Rotate Shapes - Scale", "Sort Shapes"}))
-        Assert.Equal({"CogoInverseWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndMisc, {"Cogo Inverse"}))
-        Assert.Equal({"PointsOnPolylinesWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndPolylines, {"Points On Polylines"}))
-        Assert.Equal({"StationLinesWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndLinRef, {"Station Lines"}))
+                     OpenRows(Function(m) m.bndBasic, {"Rotate Shapes - Transform", "Rotate Shapes - Scale", "Sort Shapes"}))
+        Assert.Equal({"CogoInverseWizard"}, OpenRows(Function(m) m.bndMisc, {"Cogo Inverse"}))
+        Assert.Equal({"PointsOnPolylinesWizard"}, OpenRows(Function(m) m.bndPolylines, {"Points On Polylines"}))
+        Assert.Equal({"StationLinesWizard"}, OpenRows(Function(m) m.bndLinRef, {"Station Lines"}))
         Assert.Equal({"Points2LinesDirDistWizard", "Points2PiesWizard"},
-                     Wizards8Tests.OpenRows(Function(m) m.bndPoints, {"Points2 Lines Dir Dist", "Points2 Pies"}))
+                     OpenRows(Function(m) m.bndPoints, {"Points2 Lines Dir Dist", "Points2 Pies"}))
     End Sub
 
     <Fact>
@@ -56,7 +41,7 @@ Public Class Wizards17Tests
             Assert.Equal("NoDeltaTransXError", w.labMessage.Text)
             w.txtDX.Text = "30"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("ErrorStr", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("ErrorStr", Finish(w.cmdFinish))
         End Using
         Using w As New RotateShapesWizard("Scale")
             w.Show()
@@ -83,7 +68,7 @@ Public Class Wizards17Tests
             Assert.Equal("Result Layer is not provided", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "cogo17.shp")
             Assert.Equal("Default", w.cmbLin.Text)
-            Assert.Equal("Layer process failed.", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("Layer process failed.", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -98,7 +83,7 @@ Public Class Wizards17Tests
             w.txtStationDist.Text = "10"
             w.opLen1.PerformClick()
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("Impossible to create the layer", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("Impossible to create the layer", Finish(w.cmdFinish))
         End Using
         Using w As New PointsOnPolylinesWizard()
             w.Show()
@@ -122,7 +107,7 @@ Public Class Wizards17Tests
             w.cmbDist.SelectedItem = "dist"
             Assert.Equal("Поле Области земель не выбрано", w.labMessage.Text)
             w.AngleCombo.SelectedItem = "ang"
-            Assert.Equal("res_er", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("res_er", Finish(w.cmdFinish))
         End Using
         Using w As New Points2LinesDirDistWizard()
             w.Show()
@@ -131,7 +116,7 @@ Public Class Wizards17Tests
             w.cmbDir.SelectedItem = "dir"
             Assert.Equal("77649", w.labMessage.Text)
             w.cmbDist.SelectedItem = "dist"
-            Assert.Equal("45502", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

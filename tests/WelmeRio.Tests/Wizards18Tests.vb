@@ -6,38 +6,23 @@ Imports OSGeo
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards18Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with two polygon layers: parcels (name) and zones (code, area).
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Parcels As String = Gpkg & "\parcels"
     Private Shared ReadOnly Zones As String = Gpkg & "\zones"
 
     Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "shapes18.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
-        For Each t In {Tuple.Create("parcels", {"name"}), Tuple.Create("zones", {"code", "area"})}
-            Dim lyr As OGR.Layer = ds.CreateLayer(t.Item1, Nothing, OGR.wkbGeometryType.wkbPolygon, Nothing)
-            For Each n In t.Item2
-                lyr.CreateField(New OGR.FieldDefn(n, OGR.FieldType.OFTString), 1)
-            Next
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetGeometry(OGR.Geometry.CreateFromWkt("POLYGON ((0 0,10 0,10 10,0 10,0 0))"))
-            lyr.CreateFeature(f)
-        Next
-        ds.Dispose()
-        Return path
+        AddLayer("shapes18.gpkg", "parcels", OGR.wkbGeometryType.wkbPolygon, 0, "name:String", "POLYGON ((0 0,10 0,10 10,0 10,0 0))")
+        Return AddLayer("shapes18.gpkg", "zones", OGR.wkbGeometryType.wkbPolygon, 0, "code:String area:String", "POLYGON ((0 0,10 0,10 10,0 10,0 0))")
     End Function
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"FeaturesToBoundingCirclesWizard", "FeaturesToBoundingRectanglesWizard", "FeaturesToConvexPolygonsWizard", "FeaturesToEnvelopesWizard"},
-                     Wizards8Tests.OpenRows(Function(m) m.bndConvert, {"Features To Bounding Circles", "Features To Bounding Rectangles", "Features To Convex Polygons", "Features To Envelopes"}))
+                     OpenRows(Function(m) m.bndConvert, {"Features To Bounding Circles", "Features To Bounding Rectangles", "Features To Convex Polygons", "Features To Envelopes"}))
         Assert.Equal({"PolygonToDeepestPointWizard", "PolygonToMaxInscribedWizard", "PolygonsToEACirclesWizard"},
-                     Wizards8Tests.OpenRows(Function(m) m.bndPolygons, {"Polygon To Deepest Point", "Polygon To Max Inscribed", "Polygons To EA Circles"}).OrderBy(Function(n) n, StringComparer.Ordinal))
-        Assert.Equal({"CopyFieldsWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndFields, {"Copy Fields"}))
+                     OpenRows(Function(m) m.bndPolygons, {"Polygon To Deepest Point", "Polygon To Max Inscribed", "Polygons To EA Circles"}).OrderBy(Function(n) n, StringComparer.Ordinal))
+        Assert.Equal({"CopyFieldsWizard"}, OpenRows(Function(m) m.bndFields, {"Copy Fields"}))
     End Sub
 
     <Fact>
@@ -53,7 +38,7 @@ Public Class Wizards18Tests
             Assert.Equal({"code", "area"}, w.lstFields.Items.Cast(Of String)())
             w.lstFields.SelectedItems.Add("area")
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -63,14 +48,14 @@ Public Class Wizards18Tests
             w.Show()
             w.cmbLay.Text = Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "circles18.shp")
-            Assert.Equal("45502", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New FeaturesToBoundingRectanglesWizard()
             w.Show()
             w.cmbLay.Text = Parcels
             Assert.Equal("GW_MUST_ENTER_OUTPUT_FILE", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "rectangles18.shp")
-            Assert.Equal("ETG_WAS_ERROR", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("ETG_WAS_ERROR", Finish(w.cmdFinish))
         End Using
         Using w As New FeaturesToEnvelopesWizard()
             w.Show()
@@ -78,7 +63,7 @@ Public Class Wizards18Tests
             Assert.Equal("Input data is not a valid feature class", w.labMessage.Text)
             w.cmbLay.Text = Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "envelopes18.shp")
-            Assert.Equal("Features to Envelopes wizard is not run!", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("Features to Envelopes wizard is not run!", Finish(w.cmdFinish))
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "envelopes18.shp")))
     End Sub

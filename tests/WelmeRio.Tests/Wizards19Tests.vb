@@ -4,7 +4,6 @@
 ''' and Finish ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards19Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     ''' <summary>The engine's run log as its Log screen shows it.</summary>
     Friend Shared Function EngineLog() As String
@@ -17,10 +16,10 @@ Public Class Wizards19Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"DeleteMultipleFieldsWizard", "OrderFieldsWizard", "RedefineFieldsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndFields, {"Delete Multiple Fields", "Order Fields", "Redefine Fields"}))
-        Assert.Equal({"PerpendicularsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Perpendiculars"}))
-        Assert.Equal({"PointIntersectionWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Point Intersection"}))
-        Assert.Equal({"ReverseGeocodeWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndMisc, {"Reverse Geocode"}))
+                     OpenRows(Function(m) m.bndFields, {"Delete Multiple Fields", "Order Fields", "Redefine Fields"}))
+        Assert.Equal({"PerpendicularsWizard"}, OpenRows(Function(m) m.bndPolylines, {"Perpendiculars"}))
+        Assert.Equal({"PointIntersectionWizard"}, OpenRows(Function(m) m.bndGeoproc, {"Point Intersection"}))
+        Assert.Equal({"ReverseGeocodeWizard"}, OpenRows(Function(m) m.bndMisc, {"Reverse Geocode"}))
     End Sub
 
     <Fact>
@@ -36,7 +35,7 @@ Public Class Wizards19Tests
             w.cmbDisFields.SelectedItem = "name"
             Assert.Equal({"code", "name"}, w.lst2.Items.Cast(Of String)())
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("ERROR_OCCURRED_DURING_OPERATION_occurred", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("ERROR_OCCURRED_DURING_OPERATION_occurred", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -55,7 +54,7 @@ Public Class Wizards19Tests
             w.pFlexGrid.Item(1, 1).Value = "ROAD_NAME"
             w.txtResult.Text &= " "
             Assert.Equal({"road_name", "ROAD_NAME_1"}, w.pFlexGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value)))
-            Assert.Equal(" Произошли ошибки при слиянии", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal(" Произошли ошибки при слиянии", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -68,7 +67,7 @@ Public Class Wizards19Tests
             Assert.Equal("select one or more field names", w.labMessage.Text)
             w.lstFields.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -88,7 +87,7 @@ Public Class Wizards19Tests
                 w.txtTolerance.Text = "5"
                 If kind.Item1 = 0 Then w.opTyp2.PerformClick() Else w.opTyp3.PerformClick()
                 Assert.True(w.cmdFinish.Enabled)
-                Assert.Equal("ErrMsg21", Wizards11Tests.Finish(w.cmdFinish))
+                Assert.Equal("ErrMsg21", Finish(w.cmdFinish))
             End Using
             Assert.Contains(kind.Item2, EngineLog().Substring(before))
         Next
@@ -105,7 +104,7 @@ Public Class Wizards19Tests
             Assert.Equal("47655", w.labMessage.Text)
             w.txtTolerance.Text = "2"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New PointIntersectionWizard()
             w.Show()
@@ -115,7 +114,7 @@ Public Class Wizards19Tests
             Assert.Equal("strINPUTBADNAME", w.labMessage.Text)
             w.cmbRefLay.Text = Wizards11Tests.Roads
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("strLYRNOTOK", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("strLYRNOTOK", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

@@ -4,16 +4,15 @@
 ''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards20Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
-        Assert.Equal({"ConnectPointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Connect Points"}))
+        Assert.Equal({"ConnectPointsWizard"}, OpenRows(Function(m) m.bndPoints, {"Connect Points"}))
         Assert.Equal({"BufferPolylinesWizard", "CleanDangleWizard", "CleanPseudoWizard", "RenodeWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Buffer Polylines", "Clean Dangle", "Clean Pseudo", "Renode"}))
-        Assert.Equal({"StationPointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndLinRef, {"Station Points"}))
-        Assert.Equal({"SelectAndFlipWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndBasic, {"Select And Flip"}))
-        Assert.Equal({"ExportNodesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndInout, {"Export Nodes"}))
+                     OpenRows(Function(m) m.bndPolylines, {"Buffer Polylines", "Clean Dangle", "Clean Pseudo", "Renode"}))
+        Assert.Equal({"StationPointsWizard"}, OpenRows(Function(m) m.bndLinRef, {"Station Points"}))
+        Assert.Equal({"SelectAndFlipWizard"}, OpenRows(Function(m) m.bndBasic, {"Select And Flip"}))
+        Assert.Equal({"ExportNodesWizard"}, OpenRows(Function(m) m.bndInout, {"Export Nodes"}))
     End Sub
 
     <Fact>
@@ -31,7 +30,7 @@ Public Class Wizards20Tests
             Assert.Equal("97977", w.labMessage.Text)
             w.txtDangleTol.Text = "1"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New ConnectPointsWizard()
             Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
@@ -48,7 +47,7 @@ Public Class Wizards20Tests
             Assert.Equal("103321", w.labMessage.Text)
             w.txtLinkResult.Text = IO.Path.Combine(Dir, "pieces20.shp")
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
@@ -64,7 +63,7 @@ Public Class Wizards20Tests
             ' Mono raises no TextChanged for a pick from a drop-down list.
             w.cmbFields.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -80,7 +79,7 @@ Public Class Wizards20Tests
             Assert.False(w.cmdFinish.Enabled)
             w.txtResult.Text = IO.Path.Combine(Dir, "flipped20.shp")
             w.txtExpression.Text = "code = 1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -90,14 +89,14 @@ Public Class Wizards20Tests
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "connected20.shp")
-            Assert.Equal("There were nearly points found to make connection with given input layer. Please choose different input layer and adjust geo search distance. ", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("There were nearly points found to make connection with given input layer. Please choose different input layer and adjust geo search distance. ", Finish(w.cmdFinish))
         End Using
         Using w As New StationPointsWizard()
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "stations20.shp")
             w.txtTolerance.Text = "2"
-            Assert.StartsWith("Unable to get the uniform spaced station points", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.StartsWith("Unable to get the uniform spaced station points", Finish(w.cmdFinish))
         End Using
         Using w As New CleanPseudoWizard()
             w.Show()
@@ -105,14 +104,14 @@ Public Class Wizards20Tests
             w.txtResult.Text = IO.Path.Combine(Dir, "pseudo20.shp")
             w.cmbDisFields.SelectedItem = "name"
             Assert.Equal({"name"}, w.lst2.Items.Cast(Of String)())
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New ExportNodesWizard()
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Roads
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "nodes20b.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

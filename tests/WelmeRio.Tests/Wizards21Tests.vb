@@ -7,7 +7,6 @@ Imports OSGeo
 ''' licence refusal.
 ''' </summary>
 Public Class Wizards21Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' Lines (metres, fields len, code, name, fr, to), the same in degrees, and multipoints.
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Lines As String = Gpkg & "\lines"
@@ -15,31 +14,12 @@ Public Class Wizards21Tests
     Private Shared ReadOnly MPoints As String = Gpkg & "\mpoints"
 
     Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "w21.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
         For Each t In {Tuple.Create("lines", 3857, OGR.wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0,20 0,30 0)"),
                        Tuple.Create("geolines", 4326, OGR.wkbGeometryType.wkbLineString, "LINESTRING (0 0,1 1)"),
                        Tuple.Create("mpoints", 3857, OGR.wkbGeometryType.wkbMultiPoint, "MULTIPOINT (5 0,15 0)")}
-            Dim srs As New OSR.SpatialReference("")
-            srs.ImportFromEPSG(t.Item2)
-            Dim lyr As OGR.Layer = ds.CreateLayer(t.Item1, srs, t.Item3, Nothing)
-            For Each fd In {Tuple.Create("len", OGR.FieldType.OFTReal), Tuple.Create("code", OGR.FieldType.OFTInteger),
-                            Tuple.Create("name", OGR.FieldType.OFTString), Tuple.Create("fr", OGR.FieldType.OFTReal),
-                            Tuple.Create("to", OGR.FieldType.OFTReal)}
-                lyr.CreateField(New OGR.FieldDefn(fd.Item1, fd.Item2), 1)
-            Next
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("len", 30.0)
-            f.SetField("fr", 0.0)
-            f.SetField("to", 300.0)
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item4))
-            lyr.CreateFeature(f)
+            AddLayer("w21.gpkg", t.Item1, t.Item3, t.Item2, "len:Real code:Integer name:String fr:Real to:Real", t.Item4 & "|30|||0|300")
         Next
-        ds.Dispose()
-        Return path
+        Return IO.Path.Combine(Dir, "w21.gpkg")
     End Function
 
     ''' <summary>The lines of an output layer as WKT and the values of the named (numeric) fields.</summary>
@@ -69,7 +49,7 @@ Public Class Wizards21Tests
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CleanContoursWizard", "FlipPolylinesWizard", "PolylineCharacteristicsWizard", "SnapPolylineWizard",
                       "SplitPolylineBasicWizard", "SplitPolylineWizard", "ZCharsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Clean Contours", "Flip Polylines", "Polyline Characteristics",
+                     OpenRows(Function(m) m.bndPolylines, {"Clean Contours", "Flip Polylines", "Polyline Characteristics",
                                              "Snap Polyline", "Split Polyline Basic", "Split Polyline", "Z Chars"}))
     End Sub
 
@@ -86,7 +66,7 @@ Public Class Wizards21Tests
             w.cmbField.SelectedItem = "len"
             Assert.True(w.cmdFinish.Enabled)
             w.txtTolerance.Text = "1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
@@ -152,15 +132,7 @@ Public Class Wizards21Tests
     <Fact>
     Public Sub FlipPositionsAreTheEnginesStartPositions()
         ' Two lines drawn in opposite directions start at the same end once flipped to a known position.
-        Dim sIn As String = Out("flipin21.shp")
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("ESRI Shapefile").CreateDataSource(sIn, Nothing)
-        Dim lyr As OGR.Layer = ds.CreateLayer("flipin21", Nothing, OGR.wkbGeometryType.wkbLineString, Nothing)
-        For Each wkt In {"LINESTRING (0 0,10 5)", "LINESTRING (10 5,0 0)"}
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(wkt))
-            lyr.CreateFeature(f)
-        Next
-        ds.Dispose()
+        Dim sIn As String = AddLayer("flipin21.shp", "flipin21", OGR.wkbGeometryType.wkbLineString, 0, "", "LINESTRING (0 0,10 5)", "LINESTRING (10 5,0 0)")
         Dim h As DatasetHandle = DatasetHandle.OpenDataset(sIn, "")
         For Each pos In {Core.GeoConst.mit_US, Core.GeoConst.mit_LS, Core.GeoConst.mit_UE, Core.GeoConst.mit_LE,
                          Core.GeoConst.mit_E, Core.GeoConst.mit_W, Core.GeoConst.mit_S, Core.GeoConst.mit_N}
@@ -180,13 +152,13 @@ Public Class Wizards21Tests
             w.cmbLay.Text = Lines
             Assert.Equal("str00375", w.labMessage.Text)
             w.txtResult.Text = Out("zchars21.shp")
-            Assert.Equal("str00271", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("str00271", Finish(w.cmdFinish))
         End Using
         Using w As New PolylineCharacteristicsWizard()
             w.Show()
             w.cmbLay.Text = Lines
             w.txtResult.Text = Out("chars21.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New FlipPolylinesWizard()
             w.Show()
@@ -194,7 +166,7 @@ Public Class Wizards21Tests
             Assert.Equal("Result layer is not defined", w.labMessage.Text)
             w.txtResult.Text = Out("flip21.shp")
             w.opStart3.Checked = True
-            Assert.Equal("Error occured while execution", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Error occured while execution", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

@@ -6,24 +6,17 @@ Imports OSGeo
 ''' Wizards21Tests.
 ''' </summary>
 Public Class Wizards22Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CleanPolylineWizard", "FlipPolylineZWizard", "GeneralizeWizard", "SmoothPolylinesWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolylines, {"Clean Polyline", "Flip Polyline Z", "Generalize", "Smooth Polylines"}))
-        Assert.Equal({"ZMToPlainWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"ZM To Plain"}))
+                     OpenRows(Function(m) m.bndPolylines, {"Clean Polyline", "Flip Polyline Z", "Generalize", "Smooth Polylines"}))
+        Assert.Equal({"ZMToPlainWizard"}, OpenRows(Function(m) m.bndConvert, {"ZM To Plain"}))
     End Sub
 
     <Fact>
     Public Sub FlipByZTakesOnlyMapInfoTables()
-        Dim tab As String = IO.Path.Combine(Dir, "flipz22.tab")
-        If IO.File.Exists(tab) Then OGR.Ogr.GetDriverByName("MapInfo File").DeleteDataSource(tab)
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("MapInfo File").CreateDataSource(tab, Nothing)
-        Dim f As New OGR.Feature(ds.CreateLayer("flipz22", Nothing, OGR.wkbGeometryType.wkbLineString, Nothing).GetLayerDefn())
-        f.SetGeometry(OGR.Geometry.CreateFromWkt("LINESTRING (0 0 1,10 0 5)"))
-        ds.GetLayerByIndex(0).CreateFeature(f)
-        ds.Dispose()
+        Dim tab As String = AddLayer("flipz22.tab", "flipz22", OGR.wkbGeometryType.wkbLineString, 0, "", "LINESTRING (0 0 1,10 0 5)")
         App.ResultStore.ResultPath = "earlier"
         Using w As New FlipPolylineZWizard()
             w.Show()
@@ -33,7 +26,7 @@ Public Class Wizards22Tests
             Assert.Equal("msgSaveFileError", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "flipz22out.tab")
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("msgOperNotCompleted", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("msgOperNotCompleted", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
@@ -47,7 +40,7 @@ Public Class Wizards22Tests
             w.txtTolerance.Text = "0"
             Assert.Equal("Input positive value for tolerance", w.labMessage.Text)
             w.txtTolerance.Text = "1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New SmoothPolylinesWizard()
             w.Show()
@@ -63,7 +56,7 @@ Public Class Wizards22Tests
             w.txtGeneralize.Text = "0.5"
             w.opT.PerformClick()
             Assert.Equal("10", w.cmbPar2.Text)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -76,14 +69,14 @@ Public Class Wizards22Tests
             Assert.Equal(0.003, CDbl(w.txtTolerance.Text), 9)
             Assert.Equal({"len", "code", "name", "fr", "to"}, w.cmbFields.Items.Cast(Of String)())
             w.txtResult.Text = IO.Path.Combine(Dir, "clean22.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New ZMToPlainWizard()
             w.Show()
             w.cmbLay.Text = Wizards21Tests.Lines
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "plain22.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

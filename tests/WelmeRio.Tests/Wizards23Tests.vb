@@ -4,7 +4,6 @@
 ''' unregistered install. Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards23Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' The engine's log (and its settings) in a folder of this run.
     Private Shared ReadOnly LogDir As String = IO.Path.Combine(Dir, "engine23")
     Private Shared ReadOnly LogFile As String = IO.Path.Combine(LogDir, "VelriVan.log")
@@ -24,7 +23,7 @@ Public Class Wizards23Tests
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"ExplodeWizard", "MultipointToPointWizard", "MultipointToPolylineWizard", "PointsToPolylinesZMWizard",
                       "PointsToPolylinesZMWizard", "PointsToPolylinesZMWizard", "PolylinesToPointsWizard", "PolylineToMultipointWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Explode", "Multipoint To Point", "Multipoint To Polyline",
+                     OpenRows(Function(m) m.bndConvert, {"Explode", "Multipoint To Point", "Multipoint To Polyline",
                         "Points To Polylines ZM - Points To Polylines", "Points To Polylines ZM - Points To Polygons",
                         "Points To Polylines ZM - Points To Multipoints", "Polyline To Multipoint", "Polylines To Points"}))
     End Sub
@@ -41,7 +40,7 @@ Public Class Wizards23Tests
                         Assert.Equal("Не задан ID точек", w.labMessage.Text)
                         w.cmbID.SelectedItem = "code"
                         Assert.True(w.cmdFinish.Enabled)
-                        Assert.Equal("Операция прервана из-за возникших ошибок.", Wizards11Tests.Finish(w.cmdFinish))
+                        Assert.Equal("Операция прервана из-за возникших ошибок.", Finish(w.cmdFinish))
                     End Using
                 End Sub)
             Assert.Contains(mode & ": ", log)
@@ -74,7 +73,7 @@ Public Class Wizards23Tests
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "points23.shp")
-            Assert.Equal("The MultipointToPoint operation completed with errors.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("The MultipointToPoint operation completed with errors.", Finish(w.cmdFinish))
             Assert.False(w.Visible)
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)

@@ -6,31 +6,13 @@ Imports OSGeo
 ''' answers as an unregistered install.
 ''' </summary>
 Public Class Wizards24Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A point layer with a real field z and an integer field code.
-    Private Shared ReadOnly Pts As String = MakeGpkg() & "\pts"
-
-    Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "z24.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
-        Dim lyr As OGR.Layer = ds.CreateLayer("pts", Nothing, OGR.wkbGeometryType.wkbPoint, Nothing)
-        lyr.CreateField(New OGR.FieldDefn("z", OGR.FieldType.OFTReal), 1)
-        lyr.CreateField(New OGR.FieldDefn("code", OGR.FieldType.OFTInteger), 1)
-        Dim f As New OGR.Feature(lyr.GetLayerDefn())
-        f.SetField("z", 2.5)
-        f.SetGeometry(OGR.Geometry.CreateFromWkt("POINT (1 1)"))
-        lyr.CreateFeature(f)
-        ds.Dispose()
-        Return path
-    End Function
+    Private Shared ReadOnly Pts As String = AddLayer("z24.gpkg", "pts", OGR.wkbGeometryType.wkbPoint, 0, "z:Real code:Integer", "POINT (1 1)|2.5") & "\pts"
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"PointsToPointsZMWizard", "PolygonsToPointsWizard", "PolylinesToPolygonsWizard", "ShapesToShapesZWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Points To Points ZM", "Polygons To Points", "Polylines To Polygons", "Shapes To Shapes Z"}))
+                     OpenRows(Function(m) m.bndConvert, {"Points To Points ZM", "Polygons To Points", "Polylines To Polygons", "Shapes To Shapes Z"}))
     End Sub
 
     <Fact>
@@ -69,7 +51,7 @@ Public Class Wizards24Tests
                         w.cmbLay.Text = Wizards11Tests.Parcels
                         w.txtResult.Text = IO.Path.Combine(Dir, "pp24.shp")
                         CType(w.Controls.Find(opt, True)(0), RadioButton).Checked = True
-                        Assert.Equal("ERROR!", Wizards11Tests.Finish(w.cmdFinish))
+                        Assert.Equal("ERROR!", Finish(w.cmdFinish))
                     End Using
                 End Sub)
             ' Labels has no engine option; the other two reach the licence check.
@@ -94,7 +76,7 @@ Public Class Wizards24Tests
             Assert.Equal("Insert a number value to have a tolerance distance", w.labMessage.Text)
             w.txtTolerance.Text = "0.5"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal(" Polygon layer not created, Check inputs and Retry ", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal(" Polygon layer not created, Check inputs and Retry ", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub

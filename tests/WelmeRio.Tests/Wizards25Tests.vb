@@ -6,35 +6,17 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards25Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' Two squares side by side, 2 x 2 (thickness 2 area / perimeter = 1) and 4 x 4 (thickness 2).
-    Private Shared ReadOnly Squares As String = MakeGpkg() & "\sq"
-
-    Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "sq25.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
-        Dim lyr As OGR.Layer = ds.CreateLayer("sq", Nothing, OGR.wkbGeometryType.wkbPolygon, Nothing)
-        lyr.CreateField(New OGR.FieldDefn("code", OGR.FieldType.OFTInteger), 1)
-        For Each wkt In {"POLYGON ((0 0,2 0,2 2,0 2,0 0))", "POLYGON ((2 0,6 0,6 4,2 4,2 0))"}
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("code", 1)
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(wkt))
-            lyr.CreateFeature(f)
-        Next
-        ds.Dispose()
-        Return path
-    End Function
+    Private Shared ReadOnly Squares As String = AddLayer("sq25.gpkg", "sq", OGR.wkbGeometryType.wkbPolygon, 0, "code:Integer",
+                                                         "POLYGON ((0 0,2 0,2 2,0 2,0 0))|1", "POLYGON ((2 0,6 0,6 4,2 4,2 0))|1") & "\sq"
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CleanGapsWizard", "FillPolygonHolesWizard", "GetAdjacentPolygonsWizard", "PolygonCharacteristicsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Clean Gaps", "Fill Polygon Holes", "Get Adjacent Polygons", "Polygon Characteristics"}))
-        Assert.Equal({"PolygonToPolylineAdvancedWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Polygon To Polyline Advanced"}))
+                     OpenRows(Function(m) m.bndPolygons, {"Clean Gaps", "Fill Polygon Holes", "Get Adjacent Polygons", "Polygon Characteristics"}))
+        Assert.Equal({"PolygonToPolylineAdvancedWizard"}, OpenRows(Function(m) m.bndConvert, {"Polygon To Polyline Advanced"}))
         Assert.Equal({"DissolvePolygonsWizard", "EliminatePolygonsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Dissolve Polygons", "Eliminate Polygons"}))
+                     OpenRows(Function(m) m.bndGeoproc, {"Dissolve Polygons", "Eliminate Polygons"}))
     End Sub
 
     <Fact>
@@ -77,7 +59,7 @@ Public Class Wizards25Tests
             Assert.Equal("Str_Eliminate_FieldRequired", w.labMessage.Text)
             w.cmbFields.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("Str_SuccessfulOperation", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Str_SuccessfulOperation", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub

@@ -4,13 +4,12 @@
 ''' Data: the layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards26Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"AggregatePolygonsWizard", "BuildPolygonsWizard", "CleanPolygonWizard", "CreateCenterlinesWizard", "DensifyPolygonsWizard", "GeneralizePolygonsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Aggregate Polygons", "Build Polygons", "Clean Polygon", "Create Centerlines", "Densify Polygons", "Generalize Polygons"}))
-        Assert.Equal({"CreateConcaveHullWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Create Concave Hull"}))
+                     OpenRows(Function(m) m.bndPolygons, {"Aggregate Polygons", "Build Polygons", "Clean Polygon", "Create Centerlines", "Densify Polygons", "Generalize Polygons"}))
+        Assert.Equal({"CreateConcaveHullWizard"}, OpenRows(Function(m) m.bndPoints, {"Create Concave Hull"}))
     End Sub
 
     <Fact>
@@ -23,7 +22,7 @@ Public Class Wizards26Tests
             Assert.Equal({"name", "code"}, w.cmbFields.Items.Cast(Of String)())
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "clean26.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -41,7 +40,7 @@ Public Class Wizards26Tests
             w.cmbRefLay.Text = IO.Path.Combine(Dir, "none26.shp")
             Assert.Equal("92394", w.labMessage.Text)
             w.cmbRefLay.Text = ""
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -58,7 +57,7 @@ Public Class Wizards26Tests
             w.chkSingle.Checked = True
             w.opOut.Checked = True
             Assert.False(w.chkSingle.Checked Or w.chkSingle.Enabled)
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -71,7 +70,7 @@ Public Class Wizards26Tests
             Assert.Equal("TolLessAllValue", w.labMessage.Text)
             w.txtTolerance.Text = "2"
             w.txtMaxArea.Text = "1"
-            Assert.Equal("OperationFail", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("OperationFail", Finish(w.cmdFinish))
         End Using
         ' Its result texts reach the program's result dialog (not the engine object named app).
         Using w As New CreateConcaveHullWizard()
@@ -81,7 +80,7 @@ Public Class Wizards26Tests
             w.txtTolerance.Text = "0"
             Assert.Equal("Point tolerance must be and positive", w.labMessage.Text)
             w.txtTolerance.Text = "2"
-            Assert.StartsWith("Errors occurred", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.StartsWith("Errors occurred", Finish(w.cmdFinish))
         End Using
         Using w As New DensifyPolygonsWizard()
             w.Show()
@@ -90,7 +89,7 @@ Public Class Wizards26Tests
             w.txtTolerance.Text = "-1"
             Assert.Equal("Некорректное значение величины отклонения", w.labMessage.Text)
             w.txtTolerance.Text = "1"
-            Assert.StartsWith("Error GeoValid", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.StartsWith("Error GeoValid", Finish(w.cmdFinish))
         End Using
         Using w As New GeneralizePolygonsWizard()
             w.Show()
@@ -99,7 +98,7 @@ Public Class Wizards26Tests
             w.txtTolerance.Text = "0"
             Assert.Equal("96144", w.labMessage.Text)
             w.txtTolerance.Text = "1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

@@ -8,38 +8,22 @@ Imports OSGeo
 ''' line shapefile (the network builders read shapefiles).
 ''' </summary>
 Public Class Wizards27Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
     Private Shared ReadOnly Parcels As String = Wizards11Tests.Parcels
 
     ''' <summary>Two lines meeting at (10 0), fields cost (real) and dir (text).</summary>
     Friend Shared Function RoadShapefile(ByVal name As String) As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, name & ".shp")
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("ESRI Shapefile").CreateDataSource(path, Nothing)
-        Dim lyr As OGR.Layer = ds.CreateLayer(name, Nothing, OGR.wkbGeometryType.wkbLineString, Nothing)
-        lyr.CreateField(New OGR.FieldDefn("cost", OGR.FieldType.OFTReal), 1)
-        lyr.CreateField(New OGR.FieldDefn("dir", OGR.FieldType.OFTString), 1)
-        For Each t In {Tuple.Create("LINESTRING (0 0,10 0)", 2.0, "<FT>"), Tuple.Create("LINESTRING (10 0,10 10)", 3.0, "")}
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("cost", t.Item2)
-            f.SetField("dir", t.Item3)
-            f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item1))
-            lyr.CreateFeature(f)
-        Next
-        ds.Dispose()
-        Return path
+        Return AddLayer(name & ".shp", name, OGR.wkbGeometryType.wkbLineString, 0, "cost:Real dir:String", "LINESTRING (0 0,10 0)|2|<FT>", "LINESTRING (10 0,10 10)|3|")
     End Function
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"SmoothPolygonsWizard", "SnapPolygonsWizard", "TriangulatePolygonsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Smooth Polygons", "Snap Polygons", "Triangulate Polygons"}))
+                     OpenRows(Function(m) m.bndPolygons, {"Smooth Polygons", "Snap Polygons", "Triangulate Polygons"}))
         Assert.Equal({"PartitionPolygonsWithPolylinesWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Partition Polygons With Polylines"}))
+                     OpenRows(Function(m) m.bndGeoproc, {"Partition Polygons With Polylines"}))
         Assert.Equal({"CreateBidirectionalNetworkWizard", "CreateSingleDirectionNetworkWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Create Bidirectional Network", "Create Single Direction Network"}))
+                     OpenRows(Function(m) m.bndNetwork, {"Create Bidirectional Network", "Create Single Direction Network"}))
     End Sub
 
     <Fact>
@@ -54,7 +38,7 @@ Public Class Wizards27Tests
             Assert.Equal("96398", w.labMessage.Text)
             w.cmbRefLay.Text = Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "part27.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -69,7 +53,7 @@ Public Class Wizards27Tests
             Assert.Equal("Densification parameter is not valid", w.labMessage.Text)
             w.txtDensify.Text = "1"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("Program runtime error", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Program runtime error", Finish(w.cmdFinish))
         End Using
         Using w As New SnapPolygonsWizard()
             w.Show()
@@ -85,7 +69,7 @@ Public Class Wizards27Tests
             Assert.True(w.fraOptions.Visible)
             w.cmbRefLay.Text = Parcels
             Assert.False(w.fraOptions.Visible)
-            Assert.Equal("Snapping failed; the log holds the reason", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Snapping failed; the log holds the reason", Finish(w.cmdFinish))
         End Using
         Using w As New TriangulatePolygonsWizard()
             w.Show()
@@ -93,7 +77,7 @@ Public Class Wizards27Tests
             Assert.Equal("Неправильные атрибуты входного слоя", w.labMessage.Text)
             w.cmbLay.Text = Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "tri27.shp")
-            Assert.StartsWith("Построение сетки триангуляции завершилось неуспешно.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.StartsWith("Построение сетки триангуляции завершилось неуспешно.", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -114,7 +98,7 @@ Public Class Wizards27Tests
                          w.cmbFromLevelField.Text, w.cmbToLevelField.Text, w.cmbDirField.Text))
             Assert.Equal(4, GalneVio.NetworkStore.ReadNetwork(net).Graph.EdgeCount)
             w.txtResult.Text = IO.Path.Combine(Dir, "single27b.mdb")
-            Assert.Equal("text_error", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("text_error", Finish(w.cmdFinish))
         End Using
         Using w As New CreateBidirectionalNetworkWizard()
             w.Show()
@@ -129,7 +113,7 @@ Public Class Wizards27Tests
             Assert.Equal(0, MiscConstants.CalculateNetworkCosts(shp, net & "2", "dir", "", "", "cost", "cost"))
             Assert.Equal(3, GalneVio.NetworkStore.ReadNetwork(net & "2").Graph.EdgeCount)
             w.txtResult.Text = net & "3"
-            Assert.Equal("Process not completed successfully", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("Process not completed successfully", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

@@ -7,7 +7,6 @@ Imports DataAccess
 ''' network built from Wizards27Tests' road shapefile.
 ''' </summary>
 Public Class Wizards28Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     Private Shared ReadOnly Wells As String = Wizards11Tests.Wells
     Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
     Private Shared ReadOnly Net As String = MakeNetwork()
@@ -36,7 +35,7 @@ Public Class Wizards28Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"AllocateOnNetworkWizard", "ClosestFacilityWizard", "ODMatrixWizard", "ShortestPathDijkstraWizard", "TravelingSalesmanWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Allocate On Network", "Closest Facility", "OD Matrix", "Shortest Path Dijkstra", "Traveling Salesman"}))
+                     OpenRows(Function(m) m.bndNetwork, {"Allocate On Network", "Closest Facility", "OD Matrix", "Shortest Path Dijkstra", "Traveling Salesman"}))
     End Sub
 
     <Fact>
@@ -54,7 +53,7 @@ Public Class Wizards28Tests
             w.cmbBarrier.Text = Wells
             Assert.Equal("59400", w.cmbBarrierDirection.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "path28.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -79,7 +78,7 @@ Public Class Wizards28Tests
             Assert.Equal("You need to have at least one facility allocated", w.labMessage.Text)
             w.txtNumFac.Text = "1"
             w.txtLinkResult.Text = IO.Path.Combine(Dir, "links28.shp")
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 
@@ -98,7 +97,7 @@ Public Class Wizards28Tests
             Assert.Equal({"integer", "name", "code"}, w.cmbBarrierDirection.Items.Cast(Of String)())
             w.txtResult.Text = IO.Path.Combine(Dir, "tsp28.shp")
             w.txtTolerance.Text = "1"
-            Assert.Equal("An error in the process occurred, check the following notes.", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("An error in the process occurred, check the following notes.", Finish(w.cmdFinish))
         End Using
         Using w As New ODMatrixWizard()
             w.Show()
@@ -109,7 +108,7 @@ Public Class Wizards28Tests
             w.cmbOriginLay.Text = Wells
             Assert.Equal("82371", w.labMessage.Text)
             w.txtTolerance.Text = "1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New ClosestFacilityWizard()
             w.Show()
@@ -121,7 +120,7 @@ Public Class Wizards28Tests
             w.cmbOriginLay.Text = Wells
             Assert.Equal("82487", w.labMessage.Text)
             w.txtFacilities.Text = "1"
-            Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
 End Class

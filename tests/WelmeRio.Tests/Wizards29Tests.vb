@@ -6,7 +6,6 @@
 ''' a stream network written to the same network file (no builder makes stream networks).
 ''' </summary>
 Public Class Wizards29Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' Links (0 10)-(1 1)-(5 0) pointing downstream; the wells point lies at (1 1).
     Friend Shared ReadOnly Streams As String = StreamNet("0 10,1 1", "1 1,5 0")
     Friend Shared ReadOnly RoadNet As String = RoadNetwork()
@@ -37,7 +36,7 @@ Public Class Wizards29Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CheckForLoopsWizard", "ClassifyStreamWizard", "FindSinksWizard", "FindSourcesWizard", "TraverseNetworkWizard", "UnreachableLinksWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Check For Loops", "Classify Stream", "Find Sinks", "Find Sources", "Traverse Network", "Unreachable Links"}))
+                     OpenRows(Function(m) m.bndNetwork, {"Check For Loops", "Classify Stream", "Find Sinks", "Find Sources", "Traverse Network", "Unreachable Links"}))
     End Sub
 
     <Fact>
@@ -100,7 +99,7 @@ Public Class Wizards29Tests
                     w.cmbLay.Text = Wizards11Tests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("unreach")
-                    Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("45502", Finish(w.cmdFinish))
                 End Using
                 Using w As New TraverseNetworkWizard()
                     w.Show()
@@ -108,7 +107,7 @@ Public Class Wizards29Tests
                     w.cmbLay.Text = Wizards11Tests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("traverse")
-                    Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("45502", Finish(w.cmdFinish))
                 End Using
                 Using w As New FindSinksWizard()
                     w.Show()
@@ -116,25 +115,25 @@ Public Class Wizards29Tests
                     Assert.False(w.cmdFinish.Enabled)
                     w.txtInputNetwork.Text = Streams
                     w.txtResult.Text = Out("sinks")
-                    Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("45502", Finish(w.cmdFinish))
                 End Using
                 Using w As New FindSourcesWizard()
                     w.Show()
                     w.txtInputNetwork.Text = Streams
                     w.txtResult.Text = Out("sources")
-                    Assert.Equal("Проверьте правильность входных данных и повторите попытку запуска программы.", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("Проверьте правильность входных данных и повторите попытку запуска программы.", Finish(w.cmdFinish))
                 End Using
                 Using w As New CheckForLoopsWizard()
                     w.Show()
                     w.txtInputNetwork.Text = Streams
                     w.txtResult.Text = Out("loops")
-                    Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("45502", Finish(w.cmdFinish))
                 End Using
                 Using w As New ClassifyStreamWizard()
                     w.Show()
                     w.txtInputNetwork.Text = Streams
                     w.txtResult.Text = Out("classify")
-                    Assert.Equal("45502", Wizards11Tests.Finish(w.cmdFinish))
+                    Assert.Equal("45502", Finish(w.cmdFinish))
                 End Using
             End Sub)
         Dim refusedBy = log.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("36796")).Select(Function(l) l.Split({"  "}, StringSplitOptions.None)(1))

@@ -5,7 +5,6 @@
 ''' Data: the layers of Wizards11Tests and the network files of Wizards29Tests.
 ''' </summary>
 Public Class Wizards30Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
 
     Private Shared Function Out(ByVal sName As String) As String
         Return IO.Path.Combine(Dir, sName & "30.shp")
@@ -13,11 +12,11 @@ Public Class Wizards30Tests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
-        Assert.Equal({"DelineateWatershedWizard", "ServiceAreaWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndNetwork, {"Delineate Watershed", "Service Area"}))
-        Assert.Equal({"PolygonOuterBoundariesWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndPolygons, {"Polygon Outer Boundaries"}))
+        Assert.Equal({"DelineateWatershedWizard", "ServiceAreaWizard"}, OpenRows(Function(m) m.bndNetwork, {"Delineate Watershed", "Service Area"}))
+        Assert.Equal({"PolygonOuterBoundariesWizard"}, OpenRows(Function(m) m.bndPolygons, {"Polygon Outer Boundaries"}))
         Assert.Equal({"BufferPointsNoOverlapsWizard", "BufferPolygonsNoOverlapsWizard", "BufferPolylinesNoOverlapsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndGeoproc, {"Buffer Points No Overlaps", "Buffer Polygons No Overlaps", "Buffer Polylines No Overlaps"}))
-        Assert.Equal({"CreateClustersKMeans"}, Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Create Clusters K Means"}))
+                     OpenRows(Function(m) m.bndGeoproc, {"Buffer Points No Overlaps", "Buffer Polygons No Overlaps", "Buffer Polylines No Overlaps"}))
+        Assert.Equal({"CreateClustersKMeans"}, OpenRows(Function(m) m.bndPoints, {"Create Clusters K Means"}))
     End Sub
 
     <Fact>
@@ -100,7 +99,7 @@ Public Class Wizards30Tests
                     w.txtResult.Text = Out("catch")
                     w.txtOutSinks.Text = Out("outlets")
                     w.txtInputNetwork.Text = Wizards29Tests.Streams
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New ServiceAreaWizard()
                     w.Show()
@@ -108,13 +107,13 @@ Public Class Wizards30Tests
                     w.cmbLay.Text = Wizards11Tests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("service")
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New PolygonOuterBoundariesWizard()
                     w.Show()
                     w.LayerCombo.Text = Wizards11Tests.Parcels
                     w.txtResult.Text = Out("outer")
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New BufferPolygonsNoOverlapsWizard()
                     w.Show()
@@ -122,7 +121,7 @@ Public Class Wizards30Tests
                     w.txtResult.Text = Out("bufpg")
                     w.txtBufferDist.Text = "2"
                     w.cmbPgIDField.SelectedItem = "code"
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New BufferPolylinesNoOverlapsWizard()
                     w.Show()
@@ -130,21 +129,21 @@ Public Class Wizards30Tests
                     w.txtResult.Text = Out("bufpl")
                     w.txtBufferDist.Text = "2"
                     w.cmbPgIDField.SelectedItem = "code"
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New BufferPointsNoOverlapsWizard()
                     w.Show()
                     w.cmbLay.Text = Wizards11Tests.Wells
                     w.txtResult.Text = Out("bufpt")
                     w.txtBufferDist.Text = "2"
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New CreateClustersKMeans()
                     w.Show()
                     w.cmbLay.Text = Wizards11Tests.Wells
                     w.txtResult.Text = Out("kmeans")
                     w.txtTolerance.Text = "3"
-                    shown.Add(Wizards11Tests.Finish(w.cmdFinish))
+                    shown.Add(Finish(w.cmdFinish))
                 End Using
             End Sub)
         Assert.Equal({"The process has failed", "45502", "Find Outer Boundaries of Polygons Failed!", "45502", "Failed to create output",

@@ -4,12 +4,11 @@
 ''' unregistered install. Layers: Wizards11Tests' GeoPackage (wells, roads, parcels; fields name, code).
 ''' </summary>
 Public Class Wizards31Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
 
     <Fact>
     Public Sub RowsOpenTheirWizardsWhichOfferPointsToConnectAndPolygonsToSubdivide()
-        Assert.Equal({"ConnectNaturalNeighborsWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndPoints, {"Connect Natural Neighbors"}))
-        Assert.Equal({"SubdividePolygonsWizard"}, Wizards8Tests.OpenRows(Function(m) m.bndPolygons, {"Subdivide Polygons"}))
+        Assert.Equal({"ConnectNaturalNeighborsWizard"}, OpenRows(Function(m) m.bndPoints, {"Connect Natural Neighbors"}))
+        Assert.Equal({"SubdividePolygonsWizard"}, OpenRows(Function(m) m.bndPolygons, {"Subdivide Polygons"}))
         Wizards11Tests.SetHostLayers()
         ' ConnectNaturalNeighbors refuses any input but points.
         Using w As New ConnectNaturalNeighborsWizard()
@@ -46,7 +45,7 @@ Public Class Wizards31Tests
             w.cmbLay.Text = Wizards11Tests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "sub31.shp")
             ' The engine's failure text, not the input check's (which once got a settings file as reference layer).
-            Assert.Equal("dns", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("dns", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
         Using w As New ConnectNaturalNeighborsWizard()
@@ -56,7 +55,7 @@ Public Class Wizards31Tests
             w.txtTolerance.Text = "0"
             Assert.Equal("45845", w.labMessage.Text)
             w.txtTolerance.Text = "2.5"
-            Assert.Equal("45502", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "sub31.shp")) OrElse IO.File.Exists(IO.Path.Combine(Dir, "nn31.shp")))
     End Sub

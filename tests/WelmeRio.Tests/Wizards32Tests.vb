@@ -5,7 +5,6 @@
 ''' Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>
 Public Class Wizards32Tests
-    Private Shared ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WelmeRioTests")
 
     Private Shared Function Out(ByVal sName As String) As String
         Return IO.Path.Combine(Dir, sName & "32.shp")
@@ -14,10 +13,10 @@ Public Class Wizards32Tests
     <Fact>
     Public Sub RowsOpenTheirWizards()
         Assert.Equal({"CleanPointWizard", "CreateClustersDBScan", "PointAngleAndPositionWizard", "SnapPointsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndPoints, {"Clean Point", "Create Clusters DB Scan", "Point Angle And Position", "Snap Points"}))
+                     OpenRows(Function(m) m.bndPoints, {"Clean Point", "Create Clusters DB Scan", "Point Angle And Position", "Snap Points"}))
         Assert.Equal({"PointsToRectanglesWizard", "PointsToRegularPolygonsWizard"},
-                     Wizards11Tests.OpenRows(Function(m) m.bndConvert, {"Points To Rectangles", "Points To Regular Polygons"}))
-        Assert.Equal({"DispersePointsWizard"}, Wizards11Tests.OpenRows(Function(m) m.bndSampling, {"Disperse Points"}))
+                     OpenRows(Function(m) m.bndConvert, {"Points To Rectangles", "Points To Regular Polygons"}))
+        Assert.Equal({"DispersePointsWizard"}, OpenRows(Function(m) m.bndSampling, {"Disperse Points"}))
     End Sub
 
     <Fact>
@@ -101,21 +100,21 @@ Public Class Wizards32Tests
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Wells
             w.txtResult.Text = Out("clean")
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New CreateClustersDBScan()
             w.Show()
             w.LayerComboBox.Text = Wizards11Tests.Parcels
             w.txtResult.Text = Out("dbscan")
             w.txtTolerance.Text = "2"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New DispersePointsWizard()
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Wells
             w.txtResult.Text = Out("disperse")
             w.txtTolerance.Text = "1"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New PointAngleAndPositionWizard()
             w.Show()
@@ -123,7 +122,7 @@ Public Class Wizards32Tests
             w.txtResult.Text = Out("angle")
             w.cmbRefLay.Text = Wizards11Tests.Wells
             w.txtTolerance.Text = "5"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New PointsToRectanglesWizard()
             w.Show()
@@ -131,14 +130,14 @@ Public Class Wizards32Tests
             w.txtResult.Text = Out("rect")
             w.txtWidth.Text = "2"
             w.txtLength.Text = "3"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New PointsToRegularPolygonsWizard()
             w.Show()
             w.cmbLay.Text = Wizards11Tests.Wells
             w.txtResult.Text = Out("regular")
             w.txtSize.Text = "2"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New SnapPointsWizard()
             w.Show()
@@ -146,7 +145,7 @@ Public Class Wizards32Tests
             w.txtResult.Text = Out("snap")
             w.cmbRefLay.Text = Wizards11Tests.Wells
             w.txtTolerance.Text = "1"
-            refusals.Add(Wizards11Tests.Finish(w.cmdFinish))
+            refusals.Add(Finish(w.cmdFinish))
         End Using
         Assert.Equal(Enumerable.Repeat("45502", 7), refusals)
         Assert.Equal("", App.ResultStore.ResultPath)

@@ -6,7 +6,6 @@ Imports OSGeo
 ''' engine, which answers as an unregistered install.
 ''' </summary>
 Public Class Wizards8Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage with routes (lines), calibration points, parcels and an event table, all keyed by rid.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"
@@ -15,61 +14,13 @@ Public Class Wizards8Tests
     Private Shared ReadOnly Events As String = Gpkg & "\events"
 
     Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "lr8.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
         For Each t In {Tuple.Create("roads", OGR.wkbGeometryType.wkbLineString, "LINESTRING (0 0,10 0)"),
                        Tuple.Create("wells", OGR.wkbGeometryType.wkbPoint, "POINT (5 0)"),
                        Tuple.Create("parcels", OGR.wkbGeometryType.wkbPolygon, "POLYGON ((0 0,1 0,1 1,0 0))"),
                        Tuple.Create("events", OGR.wkbGeometryType.wkbNone, "")}
-            Dim lyr As OGR.Layer = ds.CreateLayer(t.Item1, Nothing, t.Item2, Nothing)
-            lyr.CreateField(New OGR.FieldDefn("rid", OGR.FieldType.OFTString), 1)
-            lyr.CreateField(New OGR.FieldDefn("mfrom", OGR.FieldType.OFTReal), 1)
-            lyr.CreateField(New OGR.FieldDefn("mto", OGR.FieldType.OFTReal), 1)
-            Dim f As New OGR.Feature(lyr.GetLayerDefn())
-            f.SetField("rid", "1")
-            f.SetField("mfrom", 0.0)
-            f.SetField("mto", 10.0)
-            If t.Item3.Length > 0 Then f.SetGeometry(OGR.Geometry.CreateFromWkt(t.Item3))
-            lyr.CreateFeature(f)
+            AddLayer("lr8.gpkg", t.Item1, t.Item2, 0, "rid:String mfrom:Real mto:Real", t.Item3 & "|1|0|10")
         Next
-        ds.Dispose()
-        Return path
-    End Function
-
-    ''' <summary>Clicks Finish and returns the text the wizard shows in ResultDialog (closed by a timer).</summary>
-    Friend Shared Function Finish(ByVal finishButton As Button) As String
-        Dim text As String = Nothing
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   Dim d = App.AppContext.MainForms.ResultDialog
-                                   If d.Visible Then text = d.labRes.Text : d.Close()
-                               End Sub
-            t.Start()
-            finishButton.PerformClick()
-        End Using
-        Return text
-    End Function
-
-    ''' <summary>Opens each named row of a band with Go and returns the class names of the opened wizards.</summary>
-    Friend Shared Function OpenRows(ByVal band As Func(Of App.MainForm, Button), ByVal rows() As String) As String()
-        Using main As New App.MainForm()
-            main.Show()
-            band(main).PerformClick()
-            Dim names = main.dgvWizards.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
-            For Each row In rows
-                main.dgvWizards.ClearSelection()
-                main.dgvWizards.Rows(names.IndexOf(row)).Selected = True
-                main.btnGo.PerformClick()
-            Next
-            Dim opened = main.OwnedForms.Select(Function(f) f.GetType().Name).OrderBy(Function(n) n).ToArray()
-            For Each f In main.OwnedForms
-                f.Close()
-            Next
-            Return opened
-        End Using
+        Return IO.Path.Combine(Dir, "lr8.gpkg")
     End Function
 
     <Fact>

@@ -5,30 +5,14 @@ Imports OSGeo
 ''' rows, the angle sources they hand the engine, their checks, and Finish reaching the engine.
 ''' </summary>
 Public Class Wizards9Tests
-    Private Shared ReadOnly Dir As String = ProgramTests.Dir
     ' A GeoPackage holding one polygon (0 0)-(100 50) with an integer field n.
-    Private Shared ReadOnly Parcels As String = MakeGpkg() & "\parcels"
-
-    Private Shared Function MakeGpkg() As String
-        IO.Directory.CreateDirectory(Dir)
-        Dim path As String = IO.Path.Combine(Dir, "grid9.gpkg")
-        If IO.File.Exists(path) Then IO.File.Delete(path)
-        OGR.Ogr.RegisterAll()
-        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GPKG").CreateDataSource(path, Nothing)
-        Dim lyr As OGR.Layer = ds.CreateLayer("parcels", Nothing, OGR.wkbGeometryType.wkbPolygon, Nothing)
-        lyr.CreateField(New OGR.FieldDefn("n", OGR.FieldType.OFTInteger), 1)
-        Dim f As New OGR.Feature(lyr.GetLayerDefn())
-        f.SetField("n", 4)
-        f.SetGeometry(OGR.Geometry.CreateFromWkt("POLYGON ((0 0,100 0,100 50,0 50,0 0))"))
-        lyr.CreateFeature(f)
-        ds.Dispose()
-        Return path
-    End Function
+    Private Shared ReadOnly Parcels As String = AddLayer("grid9.gpkg", "parcels", OGR.wkbGeometryType.wkbPolygon, 0, "n:Integer",
+                                                         "POLYGON ((0 0,100 0,100 50,0 50,0 0))|4") & "\parcels"
 
     <Fact>
     Public Sub SamplingRowsOpenTheirWizards()
         Assert.Equal({"CreateTilesWizard", "PointGridsInPolygonsWizard", "RandomPointsInPolygonsWizard", "SquareGridsInPolygonsWizard", "UniformPointsInPolygonsWizard"},
-                     Wizards8Tests.OpenRows(Function(m) m.bndSampling, {"Create Tiles", "Point Grids In Polygons", "Random Points In Polygons", "Square Grids In Polygons", "Uniform Points In Polygons"}))
+                     OpenRows(Function(m) m.bndSampling, {"Create Tiles", "Point Grids In Polygons", "Random Points In Polygons", "Square Grids In Polygons", "Uniform Points In Polygons"}))
     End Sub
 
     <Fact>
@@ -88,7 +72,7 @@ Public Class Wizards9Tests
             w.txtSizeX.Text = "10"
             w.txtResult.Text = IO.Path.Combine(Dir, "tiles9.shp")
             w.cmbLay.Text = Parcels
-            Assert.Equal("errproc", Wizards8Tests.Finish(w.cmdFinish))
+            Assert.Equal("errproc", Finish(w.cmdFinish))
             Assert.False(w.Visible)
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "tiles9.shp")))
