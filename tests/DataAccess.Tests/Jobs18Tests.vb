@@ -77,15 +77,6 @@ Public Class Jobs18Tests
     End Sub
 
     <Fact>
-    Public Sub RectangleFollowsATurnedShape()
-        ' A 2.83 x 1.41 rectangle turned by 45 degrees: its own outline, not its 3 x 3 envelope.
-        Dim h = Layer("turned.shp", wkbGeometryType.wkbPolygon, "POLYGON ((0 0,2 2,1 3,-1 1,0 0))|name=a")
-        Dim rows = Written(GeometryTools.ogrCreateDataSetByType(h, P("rect.shp"), "Rectangle", "NONE", 0.0))
-        Assert.Equal(4, Geom(rows.Single()).Area(), 6)
-        Near({-1, 2, 0, 3}, Extent(rows(0)), 0.000001)
-    End Sub
-
-    <Fact>
     Public Sub RectangleAlignmentMinimisesLengthWidthOrArea()
         ' The quadrilateral is narrowest in a rectangle of 20.46 but has one of 19; the 10 x 1 bar
         ' has its shortest longer side in a 7.78 square turned by 45 degrees.

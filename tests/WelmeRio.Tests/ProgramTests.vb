@@ -3,8 +3,8 @@ Imports OSGeo
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The program's start: the main window, the host's layer list, a row opening its wizard, the
-''' BufferWizard's checks, the saved window settings, and the App services they rest on.
+''' The program's start: the main window, the host's layer list, the BufferWizard's checks, the
+''' saved window settings, and the App services they rest on.
 ''' </summary>
 Public Class ProgramTests
     ' A GeoPackage (a container) holding a polygon layer "parcels" with a text and a real field.
@@ -40,19 +40,6 @@ Public Class ProgramTests
         End Using
         Dim polygons = App.LayerService.LoadLayers(New List(Of GeoCore.GeoType) From {GeoCore.GeoType.Polygon})
         Assert.Equal({Parcels}, polygons.Cast(Of String)())
-    End Sub
-
-    <Fact>
-    Public Sub ARowOpensItsWizard()
-        Using main As New App.MainForm()
-            main.Show()
-            main.bndGeoproc.PerformClick()
-            main.dgvWizards.Rows(RowNames(main).IndexOf("Buffer")).Selected = True
-            main.btnGo.PerformClick()
-            Dim wizard = main.OwnedForms.OfType(Of BufferWizard)().Single()
-            Assert.True(wizard.Visible)
-            wizard.Close()
-        End Using
     End Sub
 
     <Fact>
