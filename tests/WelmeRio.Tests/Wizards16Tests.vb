@@ -15,7 +15,7 @@ Public Class Wizards16Tests
         Assert.Equal({"ExportToGoogleWizard", "ImportDXFWizard", "ImportMapInfoWizard", "NewFileGDBWizard", "ShapefileToZipWizard"},
                      OpenRows(Function(m) m.bndInout, {"Export To Google", "Import DXF", "Import Map Info", "New File GDB", "Shapefile To Zip"}))
         Assert.Equal({"MoveShapesWizard", "ProjectLayerWizard"}, OpenRows(Function(m) m.bndBasic, {"Move Shapes", "Project Layer"}))
-        Assert.Equal({"SelectAndExportWizard"}, OpenRows(Function(m) m.bndGeoproc, {"Select And Export"}))
+        Assert.Equal({"BufferWizard", "SelectAndExportWizard"}, OpenRows(Function(m) m.bndGeoproc, {"Buffer", "Select And Export"}))
     End Sub
 
     <Fact>
