@@ -16,7 +16,7 @@ Partial Module DistanceSelectors
     ''' </summary>
     Public Function FlipPolylinesZ(ByVal pInTL As DatasetHandle, ByVal sOutFName As String,
                                    ByVal bDownSlope As Boolean) As DatasetHandle
-        Return SmoothBZCopy(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(), pInTL.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Dim parts As List(Of List(Of Double())) = SmoothBZParts(g)
                 If parts.Count = 0 OrElse parts(0).Count = 0 Then Return g.Clone()
@@ -40,7 +40,7 @@ Partial Module DistanceSelectors
     ''' </summary>
     Public Function GenerDensifyPolylinesSmoothBZ(ByVal pInTL As DatasetHandle, ByVal sOutFName As String,
                                                   ByVal dTolerance As Double, ByVal bGeneralize As Boolean) As DatasetHandle
-        Return SmoothBZCopy(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(), pInTL.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Dim parts As New List(Of List(Of Double()))
                 For Each p As List(Of Double()) In SmoothBZParts(g)
@@ -63,7 +63,7 @@ Partial Module DistanceSelectors
                                           ByVal sSmoothMethod As String, ByVal iSmoothness As Integer,
                                           ByVal iShapeParameter As Integer, ByVal dDensify As Double,
                                           ByVal dGeneralize As Double) As DatasetHandle
-        Return SmoothBZCopy(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pInTL, sOutFName, pInTL.ActiveLayer.GetGeomType(), pInTL.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Dim parts As New List(Of List(Of Double()))
                 For Each p As List(Of Double()) In SmoothBZParts(g)
@@ -80,34 +80,6 @@ Partial Module DistanceSelectors
                 Next
                 Return SmoothBZBuild(g, parts)
             End Function)
-    End Function
-
-    ''' <summary>
-    ''' Writes every input feature with its attributes and its geometry mapped by fnMap (null
-    ''' geometries stay null) into a new output of geometry type eType and the input's SRS.
-    ''' </summary>
-    Friend Function SmoothBZCopy(ByVal pInTL As DatasetHandle, ByVal sOutFName As String, ByVal eType As wkbGeometryType,
-                                 ByVal fnMap As Func(Of Geometry, Geometry)) As DatasetHandle
-        Dim oLayer As Layer = pInTL.ActiveLayer
-        Dim oOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oLayer.GetSpatialRef())
-        If oOut Is Nothing Then Return Nothing
-        oOut.CopyFields(pInTL)
-        oLayer.ResetReading()
-        Dim f As Feature = oLayer.GetNextFeature()
-        While f IsNot Nothing
-            Using fOut As New Feature(oOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(f, fOut)
-                If f.GetGeometryRef() IsNot Nothing Then
-                    Using g As Geometry = fnMap(f.GetGeometryRef())
-                        fOut.SetGeometry(g)
-                    End Using
-                End If
-                oOut.ActiveLayer.CreateFeature(fOut)
-            End Using
-            f.Dispose()
-            f = oLayer.GetNextFeature()
-        End While
-        Return oOut
     End Function
 
     ''' <summary>

@@ -27,7 +27,7 @@ Partial Module GeoprocessingTools
     Public Function bSmoothPolygons(ByVal pDS As DatasetHandle, ByVal sOutFName As String, ByVal sTypeName As String,
                                     ByVal iSmoothness As Integer, ByVal iShapeParameter As Integer,
                                     ByVal dDensify As Double, ByVal dGeneralize As Double) As DatasetHandle
-        Return SmoothBZCopy(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(), pDS.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If dDensify > 0 Then gIn.Segmentize(dDensify)
@@ -71,7 +71,7 @@ Partial Module GeoprocessingTools
         Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert20, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
         If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
-        Return SmoothBZCopy(pDS, sOutFName, eType,
+        Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, eType, pDS.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If bRefZ Then gIn.Set3D(1)

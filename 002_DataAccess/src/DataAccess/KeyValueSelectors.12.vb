@@ -37,13 +37,13 @@ Partial Module KeyValueSelectors
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
         AttributeTransferTool.AddListedFields(hOut, refFeatLay, aAdditionalFieldList)
-        Dim iFid As Integer = ReferenceLineTools.AddField(hOut, "NEAR_FID", FieldType.OFTInteger)
-        Dim iDist As Integer = ReferenceLineTools.AddField(hOut, "NEAR_DIST", FieldType.OFTReal)
-        Dim iSide As Integer = ReferenceLineTools.AddField(hOut, "SIDE", FieldType.OFTString)
-        Dim iAddr As Integer = If(sRanges Is Nothing, -1, ReferenceLineTools.AddField(hOut, "ADDR_NUM", FieldType.OFTInteger))
+        Dim iFid As Integer = LineParts14.AddField(hOut, "NEAR_FID", FieldType.OFTInteger)
+        Dim iDist As Integer = LineParts14.AddField(hOut, "NEAR_DIST", FieldType.OFTReal)
+        Dim iSide As Integer = LineParts14.AddField(hOut, "SIDE", FieldType.OFTString)
+        Dim iAddr As Integer = If(sRanges Is Nothing, -1, LineParts14.AddField(hOut, "ADDR_NUM", FieldType.OFTInteger))
 
         Dim oStreets As New ReferenceLineTools(refFeatLay, oRefSrs)
-        Dim ct As CoordinateTransformation = ReferenceLineTools.Transformation(oSrcSrs, oRefSrs)
+        Dim ct As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oRefSrs)
         srcFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = srcFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -104,11 +104,11 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbLineString, If(bKeepSourceSref, oSrcSrs, oRefSrs))
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = ReferenceLineTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
 
         Dim oLines As New ReferenceLineTools(refFeatLay, oRefSrs)
-        Dim ct As CoordinateTransformation = ReferenceLineTools.Transformation(oSrcSrs, oRefSrs)
-        Dim ctBack As CoordinateTransformation = If(bKeepSourceSref, ReferenceLineTools.Transformation(oRefSrs, oSrcSrs), Nothing)
+        Dim ct As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oRefSrs)
+        Dim ctBack As CoordinateTransformation = If(bKeepSourceSref, LineParts14.Transformation(oRefSrs, oSrcSrs), Nothing)
         srcFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = srcFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -151,10 +151,10 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, oSrs)
         If hOut Is Nothing Then Return Nothing
         If bTransferSourceAttributes Then hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = ReferenceLineTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
 
         ' The reference features in the input's spatial reference, with their envelopes.
-        Dim ct As CoordinateTransformation = ReferenceLineTools.Transformation(refFeatLay.ActiveLayer.GetSpatialRef(), oSrs)
+        Dim ct As CoordinateTransformation = LineParts14.Transformation(refFeatLay.ActiveLayer.GetSpatialRef(), oSrs)
         Dim oRefs As New List(Of Tuple(Of Integer, Geometry, OSGeo.OGR.Envelope))
         refFeatLay.ActiveLayer.ResetReading()
         Dim r As Feature = refFeatLay.ActiveLayer.GetNextFeature()
@@ -212,7 +212,7 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, srcFeatLay.ActiveLayer.GetGeomType(), oSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = ReferenceLineTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
         Dim hLinks As DatasetHandle = Nothing
         Dim iLinkLink As Integer = -1
         If Not String.IsNullOrWhiteSpace(sOutLinkName) Then
@@ -221,7 +221,7 @@ Partial Module KeyValueSelectors
                 GeneralConstants.WriteToLogFile("Could not create the link layer " & sOutLinkName & ". " & NativeMethods.GetLastErrorMessage(), sOption, False)
             Else
                 hLinks.CopyFields(srcFeatLay)
-                iLinkLink = ReferenceLineTools.AddField(hLinks, sOutIDLinkFieldName, FieldType.OFTInteger)
+                iLinkLink = LineParts14.AddField(hLinks, sOutIDLinkFieldName, FieldType.OFTInteger)
             End If
         End If
 
@@ -315,7 +315,7 @@ Partial Module KeyValueSelectors
         ''' Reads the segments of every part of h's features (polygon rings too), in oSrs.
         ''' </summary>
         Friend Sub New(ByVal h As DatasetHandle, ByVal oSrs As SpatialReference)
-            Dim ct As CoordinateTransformation = Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
+            Dim ct As CoordinateTransformation = LineParts14.Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
             h.ActiveLayer.ResetReading()
             Dim f As Feature = h.ActiveLayer.GetNextFeature()
             While f IsNot Nothing
@@ -423,18 +423,6 @@ Partial Module KeyValueSelectors
             Dim g As Geometry = f.GetGeometryRef().Clone()
             If ct IsNot Nothing Then g.Transform(ct)
             Return g
-        End Function
-
-        ''' <summary>A transformation from a to b, or Nothing when either is missing or they are the same.</summary>
-        Friend Shared Function Transformation(ByVal a As SpatialReference, ByVal b As SpatialReference) As CoordinateTransformation
-            If a Is Nothing OrElse b Is Nothing OrElse a.IsSame(b) <> 0 Then Return Nothing
-            Return New CoordinateTransformation(a, b)
-        End Function
-
-        ''' <summary>Adds a field to the output and returns its index.</summary>
-        Friend Shared Function AddField(ByVal h As DatasetHandle, ByVal sName As String, ByVal eType As FieldType) As Integer
-            h.ActiveLayer.CreateField(New FieldDefn(sName, eType), 1)
-            Return h.ActiveLayer.GetLayerDefn().GetFieldCount() - 1
         End Function
 
     End Class

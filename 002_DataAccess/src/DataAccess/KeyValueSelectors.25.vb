@@ -82,7 +82,7 @@ Partial Module KeyValueSelectors
             hOut = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, ds.ActiveLayer.GetSpatialRef())
             If hOut Is Nothing Then Return Nothing
             hOut.CopyFields(ds)
-            Dim iField As Integer = ReferenceLineTools.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
+            Dim iField As Integer = LineParts14.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
             Dim k As Integer = 0
             ForEachPoint25(ds, Sub(f, p)
                                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = PointGeometry25(p)
@@ -175,7 +175,7 @@ Partial Module KeyValueSelectors
         Dim oTree As New KdTree(Of Integer)(2)
         Dim refPts As New List(Of Double())
         Dim refFids As New List(Of Long)
-        Dim ctRef As CoordinateTransformation = ReferenceLineTools.Transformation(oRefSrs, oOutSrs)
+        Dim ctRef As CoordinateTransformation = LineParts14.Transformation(oRefSrs, oOutSrs)
         refFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = refFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -193,10 +193,10 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iFid As Integer = ReferenceLineTools.AddField(hOut, "REF_FID", FieldType.OFTInteger)
-        Dim iDist As Integer = ReferenceLineTools.AddField(hOut, "DISTANCE", FieldType.OFTReal)
-        Dim iAngle As Integer = ReferenceLineTools.AddField(hOut, "ANGLE", FieldType.OFTReal)
-        Dim ctSrc As CoordinateTransformation = ReferenceLineTools.Transformation(oSrcSrs, oOutSrs)
+        Dim iFid As Integer = LineParts14.AddField(hOut, "REF_FID", FieldType.OFTInteger)
+        Dim iDist As Integer = LineParts14.AddField(hOut, "DISTANCE", FieldType.OFTReal)
+        Dim iAngle As Integer = LineParts14.AddField(hOut, "ANGLE", FieldType.OFTReal)
+        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
         ForEachPoint25(srcFeatLay, Sub(src, p)
                                        Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = PointGeometry25(p)
                                            If ctSrc IsNot Nothing Then g.Transform(ctSrc)

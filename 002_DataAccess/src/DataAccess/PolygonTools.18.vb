@@ -64,7 +64,7 @@ Partial Module PolygonTools
     ''' </summary>
     Public Function General_FillPolygonHoles(ByVal ogDSInVect As DatasetHandle, ByVal sOutFName As String,
                                              ByVal dAreaTol As Double, ByVal sOption As String) As DatasetHandle
-        Return StateCopyModule.CopyWithGeometryChange(ogDSInVect, sOutFName, ogDSInVect.ActiveLayer.GetSpatialRef(),
+        Return StateCopyModule.CopyWithGeometryChange(ogDSInVect, sOutFName, ogDSInVect.ActiveLayer.GetGeomType(), ogDSInVect.ActiveLayer.GetSpatialRef(),
             Function(g)
                 FillHoles18(g, dAreaTol)
                 Return g

@@ -66,7 +66,7 @@ Partial Module PolygonTools
     ''' </summary>
     Public Function DensifyPolygonsV3(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                       ByVal dTolerance As Double, ByVal bGeneralize As Boolean) As DatasetHandle
-        Return DistanceSelectors.SmoothBZCopy(pInDataset, sOutFName, pInDataset.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pInDataset, sOutFName, pInDataset.ActiveLayer.GetGeomType(), pInDataset.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) DensifyPolygon19(g, dTolerance, bGeneralize))
     End Function
 

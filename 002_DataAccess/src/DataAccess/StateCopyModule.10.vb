@@ -141,27 +141,11 @@ Partial Module StateCopyModule
     ''' matrix (x' = M11 x + M12 y + M13, y' = M21 x + M22 y + M23; Z and M kept).
     ''' </summary>
     Private Function AffineShapesCopy(ByVal ETInData As DatasetHandle, ByVal sOutFName As String, ByVal t As AffineParameters) As DatasetHandle
-        Dim oLayer As Layer = ETInData.ActiveLayer
-        Dim oOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oLayer.GetGeomType(), oLayer.GetSpatialRef())
-        If oOut Is Nothing Then Return Nothing
-        oOut.CopyFields(ETInData)
-        oLayer.ResetReading()
-        Dim f As Feature = oLayer.GetNextFeature()
-        While f IsNot Nothing
-            Using fOut As New Feature(oOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(f, fOut)
-                If f.GetGeometryRef() IsNot Nothing Then
-                    Using g As Geometry = f.GetGeometryRef().Clone()
-                        AffineShapesVertices(g, t)
-                        fOut.SetGeometry(g)
-                    End Using
-                End If
-                oOut.ActiveLayer.CreateFeature(fOut)
-            End Using
-            f.Dispose()
-            f = oLayer.GetNextFeature()
-        End While
-        Return oOut
+        Return CopyWithGeometryChange(ETInData, sOutFName, ETInData.ActiveLayer.GetGeomType(), ETInData.ActiveLayer.GetSpatialRef(),
+            Function(g)
+                AffineShapesVertices(g, t)
+                Return g
+            End Function)
     End Function
 
     Private Sub AffineShapesVertices(ByVal g As Geometry, ByVal t As AffineParameters)

@@ -15,7 +15,7 @@ Partial Module StateCopyModule
     Public Function Convert3DTo2DShape(ByVal pInTL As DatasetHandle, ByVal sOutFName As String, ByVal sFixM As String,
                                        ByVal sZMShpFolder As String) As DatasetHandle
         Dim eType As wkbGeometryType = CType((CInt(pInTL.ActiveLayer.GetGeomType()) And &H7FFFFFFF) Mod 1000, wkbGeometryType)
-        Return DistanceSelectors.SmoothBZCopy(pInTL, sOutFName, eType,
+        Return CopyWithGeometryChange(pInTL, sOutFName, eType, pInTL.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Dim gPlain As Geometry = g.Clone()
                 gPlain.FlattenTo2D()

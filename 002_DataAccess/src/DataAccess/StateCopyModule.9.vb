@@ -70,7 +70,7 @@ Partial Module StateCopyModule
                                    ByVal bOption As Boolean) As DatasetHandle
         dsIn.ActiveLayer.SetAttributeFilter(If(String.IsNullOrWhiteSpace(sSQLExpression), Nothing, sSQLExpression))
         Try
-            Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetSpatialRef(), Function(g) g)
+            Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), dsIn.ActiveLayer.GetSpatialRef(), Function(g) g)
         Finally
             dsIn.ActiveLayer.SetAttributeFilter(Nothing)
         End Try
@@ -86,7 +86,7 @@ Partial Module StateCopyModule
         Dim oTo As SpatialReference = dsRef.ActiveLayer.GetSpatialRef()
         If oFrom Is Nothing OrElse oTo Is Nothing Then Return Nothing
         Dim ct As New CoordinateTransformation(oFrom, oTo)
-        Return CopyWithGeometryChange(dsIn, sOutFName, oTo,
+        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), oTo,
             Function(g)
                 g.Transform(ct)
                 Return g
@@ -243,7 +243,7 @@ Partial Module StateCopyModule
     ''' </summary>
     Public Function MoveFeatures(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal sOption As String,
                                  ByVal dDeltaX As Double, ByVal dDeltaY As Double) As DatasetHandle
-        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetSpatialRef(),
+        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), dsIn.ActiveLayer.GetSpatialRef(),
             Function(g)
                 MoveGeometry(g, dDeltaX, dDeltaY)
                 Return g
@@ -273,13 +273,13 @@ Partial Module StateCopyModule
     End Sub
 
     ''' <summary>
-    ''' Writes the features the layer reads (its attribute filter applies) to a new output of the
-    ''' same geometry type in oSrs, with every field, each geometry passed through change (on a
-    ''' copy). Nothing when the output cannot be made.
+    ''' Writes the features the layer reads (its attribute filter applies) to a new output of
+    ''' geometry type eType in oSrs, with every field, each geometry passed through change (on a
+    ''' copy; null geometries stay null). Nothing when the output cannot be made.
     ''' </summary>
-    Friend Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal oSrs As SpatialReference,
-                                            ByVal change As Func(Of Geometry, Geometry)) As DatasetHandle
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, dsIn.ActiveLayer.GetGeomType(), oSrs)
+    Friend Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal eType As wkbGeometryType,
+                                            ByVal oSrs As SpatialReference, ByVal change As Func(Of Geometry, Geometry)) As DatasetHandle
+        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(dsIn)
         dsIn.ActiveLayer.ResetReading()
@@ -288,7 +288,11 @@ Partial Module StateCopyModule
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 DatasetHandle.CopyAttributes(f, o)
                 Dim g As Geometry = f.GetGeometryRef()
-                If g IsNot Nothing Then o.SetGeometry(change(g.Clone()))
+                If g IsNot Nothing Then
+                    Using gOut As Geometry = change(g.Clone())
+                        o.SetGeometry(gOut)
+                    End Using
+                End If
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
             f.Dispose()
