@@ -480,7 +480,7 @@ Partial Module DistanceSelectors
     ''' partial module can name their own helpers freely: the linear parts of a layer as vertex
     ''' lists, their nodes, cutting them where they cross, writing lines and polygons.
     ''' </summary>
-    Private NotInheritable Class PolylineNodeTools
+    Friend NotInheritable Class PolylineNodeTools
 
         ''' <summary>Places closer than this are one node where no tolerance is given.</summary>
         Friend Const Eps As Double = 0.000000001

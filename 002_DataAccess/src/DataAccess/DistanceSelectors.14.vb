@@ -247,7 +247,7 @@ Partial Module DistanceSelectors
     Public Function PolylineZCharacteristics(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
                                              ByVal iLinearPrecision As Integer, ByVal iAngularPrecision As Integer,
                                              ByVal dNodata As Double) As DatasetHandle
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         For Each sField As String In {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}
             LineParts14.AddField(hOut, sField, FieldType.OFTReal)
@@ -274,7 +274,7 @@ Partial Module DistanceSelectors
     ''' </summary>
     Public Function PolylineCharacteristics(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
                                             ByVal iPrecision As Integer, ByVal bCalculateFract As Boolean) As DatasetHandle
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         LineParts14.AddField(hOut, "LENGTH", FieldType.OFTReal)
         LineParts14.AddField(hOut, "VERTICES", FieldType.OFTInteger)
@@ -320,7 +320,7 @@ Partial Module DistanceSelectors
             Case FlipStartSouth : Score = Function(p) -p.Y
             Case FlipStartNorth : Score = Function(p) p.Y
         End Select
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         Dim b3D As Boolean = LineParts14.HasZ(apInDataset.ActiveLayer.GetGeomType())
         WriteCopiedLines14(apInDataset, hOut,
@@ -346,7 +346,7 @@ Partial Module DistanceSelectors
                                         ByVal dictColMapRecs As Dictionary(Of String, String),
                                         ByVal Places As Func(Of Feature, Integer, List(Of LineParts14.Pt), List(Of Double))) As DatasetHandle
         Dim oIn As Layer = apInDataset.ActiveLayer
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         Dim b3D As Boolean = LineParts14.HasZ(oIn.GetGeomType())
         Dim oRules As New SplitFieldRules14(oIn.GetLayerDefn(), dictColMapRecs)
@@ -433,16 +433,6 @@ Partial Module DistanceSelectors
             f.Dispose()
             f = oIn.GetNextFeature()
         End While
-        Return hOut
-    End Function
-
-    ''' <summary>
-    ''' The output for a copy of the input's lines: same geometry type and spatial reference, and
-    ''' the input's fields.
-    ''' </summary>
-    Private Function CopyLines14(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String) As DatasetHandle
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, apInDataset.ActiveLayer.GetGeomType(), apInDataset.ActiveLayer.GetSpatialRef())
-        If hOut IsNot Nothing Then hOut.CopyFields(apInDataset)
         Return hOut
     End Function
 

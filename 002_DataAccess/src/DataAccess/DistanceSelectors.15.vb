@@ -119,9 +119,13 @@ Partial Module DistanceSelectors
         Return g
     End Function
 
-    ''' <summary>A line of the vertices {x, y, z, m}, with Z (bZ) and M (bM) or without.</summary>
-    Friend Function SmoothBZLine(ByVal pts As List(Of Double()), ByVal bZ As Boolean, ByVal bM As Boolean) As Geometry
-        Dim l As New Geometry(wkbGeometryType.wkbLineString)
+    ''' <summary>
+    ''' A line (or, with eType, a linear ring) of the vertices {x, y, z, m}, with Z (bZ) and M (bM)
+    ''' or without.
+    ''' </summary>
+    Friend Function SmoothBZLine(ByVal pts As List(Of Double()), ByVal bZ As Boolean, ByVal bM As Boolean,
+                                 Optional ByVal eType As wkbGeometryType = wkbGeometryType.wkbLineString) As Geometry
+        Dim l As New Geometry(eType)
         For Each p As Double() In pts
             If bZ AndAlso bM Then
                 l.AddPointZM(p(0), p(1), p(2), p(3))

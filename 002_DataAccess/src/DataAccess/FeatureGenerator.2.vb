@@ -403,7 +403,7 @@ Partial Module FeatureGenerator
     ''' Index of the named field of the input layer (-1 when the name is empty); False when a named
     ''' field is missing.
     ''' </summary>
-    Private Function InPolygonField(ByVal pInDataset As DatasetHandle, ByVal sField As String, ByRef iField As Integer) As Boolean
+    Friend Function InPolygonField(ByVal pInDataset As DatasetHandle, ByVal sField As String, ByRef iField As Integer) As Boolean
         iField = -1
         If String.IsNullOrWhiteSpace(sField) Then Return True
         iField = pInDataset.ActiveLayer.GetLayerDefn().GetFieldIndex(Trim(sField))
@@ -413,14 +413,17 @@ Partial Module FeatureGenerator
     ''' <summary>
     ''' The output layer in the input's spatial reference, with the input's fields.
     ''' </summary>
-    Private Function InPolygonOutput(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
+    Friend Function InPolygonOutput(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                      ByVal eType As wkbGeometryType) As DatasetHandle
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, pInDataset.ActiveLayer.GetSpatialRef())
         If hOut IsNot Nothing Then hOut.CopyFields(pInDataset)
         Return hOut
     End Function
 
-    Private Iterator Function InPolygonFeatures(ByVal pInDataset As DatasetHandle) As IEnumerable(Of Feature)
+    ''' <summary>
+    ''' The features of a layer in reading order, each released when the next is read.
+    ''' </summary>
+    Friend Iterator Function InPolygonFeatures(ByVal pInDataset As DatasetHandle) As IEnumerable(Of Feature)
         pInDataset.ActiveLayer.ResetReading()
         Dim f As Feature = pInDataset.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -480,7 +483,7 @@ Partial Module FeatureGenerator
         Return g
     End Function
 
-    Private Function PointAt(ByVal p As Double()) As Geometry
+    Friend Function PointAt(ByVal p As Double()) As Geometry
         Dim g As New Geometry(wkbGeometryType.wkbPoint)
         g.AddPoint_2D(p(0), p(1))
         Return g

@@ -37,7 +37,7 @@ Partial Module GeometryTools
         If bZattrib Then names.AddRange({"Z_START", "Z_END", "M_START", "M_END"})
         Dim extra As Integer() = names.Select(Function(s) CogoField(oOut, s, FieldType.OFTReal, iLin)).ToArray()
 
-        For Each f As Feature In LineToolFeatures(ETInData)
+        For Each f As Feature In FeatureGenerator.InPolygonFeatures(ETInData)
             For Each part As List(Of Double()) In LineToolParts(f.GetGeometryRef())
                 For i As Integer = 0 To part.Count - 2
                     Dim a As Double() = part(i), b As Double() = part(i + 1)
@@ -83,7 +83,7 @@ Partial Module GeometryTools
         Dim oOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, ETInData.ActiveLayer.GetSpatialRef())
         If oOut Is Nothing Then Return Nothing
         oOut.CopyFields(ETInData)
-        For Each f As Feature In LineToolFeatures(ETInData)
+        For Each f As Feature In FeatureGenerator.InPolygonFeatures(ETInData)
             Dim parts As List(Of List(Of Double())) = LineToolParts(f.GetGeometryRef())
             Dim p As Double() = StationAlongLine(parts, dAlong * LineToolLength(parts))
             If p Is Nothing Then Continue For
@@ -126,7 +126,7 @@ Partial Module GeometryTools
         If oOut Is Nothing Then Return Nothing
         oOut.CopyFields(ETInData)
         Dim iStation As Integer = CogoField(oOut, "STATION", FieldType.OFTReal, -1)
-        For Each f As Feature In LineToolFeatures(ETInData)
+        For Each f As Feature In FeatureGenerator.InPolygonFeatures(ETInData)
             Dim parts As List(Of List(Of Double())) = LineToolParts(f.GetGeometryRef())
             Dim dTotal As Double = LineToolLength(parts)
             Dim n As Integer = 0
@@ -230,7 +230,7 @@ Partial Module GeometryTools
         Dim oOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, ETInData.ActiveLayer.GetSpatialRef())
         If oOut Is Nothing Then Return Nothing
         oOut.CopyFields(ETInData)
-        For Each f As Feature In LineToolFeatures(ETInData)
+        For Each f As Feature In FeatureGenerator.InPolygonFeatures(ETInData)
             Dim g As Geometry = f.GetGeometryRef()
             While g IsNot Nothing AndAlso g.GetGeometryCount() > 0
                 g = g.GetGeometryRef(0)
@@ -371,19 +371,6 @@ Partial Module GeometryTools
             Case "RIGHT" : Return -1
             Case Else : Return 0
         End Select
-    End Function
-
-    ''' <summary>
-    ''' The features of a layer in reading order, each released when the next is read.
-    ''' </summary>
-    Private Iterator Function LineToolFeatures(ByVal h As DatasetHandle) As IEnumerable(Of Feature)
-        h.ActiveLayer.ResetReading()
-        Dim f As Feature = h.ActiveLayer.GetNextFeature()
-        While f IsNot Nothing
-            Yield f
-            f.Dispose()
-            f = h.ActiveLayer.GetNextFeature()
-        End While
     End Function
 
     ''' <summary>

@@ -190,12 +190,12 @@ Partial Module GeoprocessingTools
         End If
         Dim all As New Geometry(wkbGeometryType.wkbMultiPolygon)
         For Each p As Polygon18 In polys.Where(Function(q) q.Shape IsNot Nothing)
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 all.AddGeometry(part)
             Next
         Next
         Dim gaps As New List(Of Polygon18)
-        For Each part As Geometry In PolygonParts18(all.UnionCascaded())
+        For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(all.UnionCascaded())
             For k As Integer = 1 To part.GetGeometryCount() - 1
                 Dim gap As New Geometry(wkbGeometryType.wkbPolygon)
                 gap.AddGeometry(part.GetGeometryRef(k))
@@ -291,22 +291,6 @@ Partial Module GeoprocessingTools
     End Function
 
     ''' <summary>
-    ''' The polygons of a polygon or multi-polygon (borrowed from g).
-    ''' </summary>
-    Private Function PolygonParts18(ByVal g As Geometry) As List(Of Geometry)
-        Dim parts As New List(Of Geometry)
-        If g Is Nothing OrElse g.IsEmpty() Then Return parts
-        If Ogr.GT_Flatten(g.GetGeometryType()) = wkbGeometryType.wkbPolygon Then
-            parts.Add(g)
-        Else
-            For i As Integer = 0 To g.GetGeometryCount() - 1
-                parts.AddRange(PolygonParts18(g.GetGeometryRef(i)))
-            Next
-        End If
-        Return parts
-    End Function
-
-    ''' <summary>
     ''' Moves every vertex onto the first vertex met before it that lies within dTol (vertices are
     ''' visited polygon by polygon, ring by ring).
     ''' </summary>
@@ -330,7 +314,7 @@ Partial Module GeoprocessingTools
                 Return New Double() {x, y}
             End Function
         For Each p As Polygon18 In polys
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = part.GetGeometryRef(r)
                     For k As Integer = 0 To ring.GetPointCount() - 1
@@ -353,7 +337,7 @@ Partial Module GeoprocessingTools
         If dFuzzy > 0 Then SnapVertices18(polys, dFuzzy)
         Dim lines As New Geometry(wkbGeometryType.wkbMultiLineString)
         For Each p As Polygon18 In polys
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = Ogr.ForceToLineString(part.GetGeometryRef(r).Clone())
                     ring.FlattenTo2D()

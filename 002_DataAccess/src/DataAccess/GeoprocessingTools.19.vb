@@ -58,7 +58,7 @@ Partial Module GeoprocessingTools
                 For r As Integer = 0 To oParts.GetGeometryRef(i).GetGeometryCount() - 1
                     Dim pts As List(Of Double()) = DistanceSelectors.SmoothBZParts(oParts.GetGeometryRef(i).GetGeometryRef(r))(0)
                     If dFuzzy > 0 Then SnapVertices19(pts, grid, dFuzzy)
-                    oPoly.AddGeometryDirectly(PolygonTools.Ring19(pts, False, False))
+                    oPoly.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(pts, False, False, wkbGeometryType.wkbLinearRing))
                 Next
                 oSnapped.AddGeometryDirectly(oPoly)
             Next

@@ -150,10 +150,7 @@ Partial Module GeoprocessingTools
             f = oLayer.GetNextFeature()
         End While
 
-        Dim oTree As New KdTree(Of Integer)(2)
-        For i As Integer = 0 To pts.Count - 1
-            oTree.Insert(pts(i), i)
-        Next
+        Dim oTree As KdTree(Of Integer) = BuildPointTree(pts)
         Dim root(pts.Count - 1) As Integer
         For i As Integer = 0 To pts.Count - 1
             root(i) = i

@@ -230,7 +230,7 @@ Partial Module GeoprocessingTools
     ''' <summary>
     ''' A 2D KdTree of the points, each under its index.
     ''' </summary>
-    Private Function BuildPointTree(ByVal oPoints As List(Of Double())) As KdTree(Of Integer)
+    Friend Function BuildPointTree(ByVal oPoints As List(Of Double())) As KdTree(Of Integer)
         Dim oTree As New KdTree(Of Integer)(2)
         For i As Integer = 0 To oPoints.Count - 1
             oTree.Insert(oPoints(i), i)

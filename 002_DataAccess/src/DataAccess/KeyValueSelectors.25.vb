@@ -37,10 +37,7 @@ Partial Module KeyValueSelectors
         If dTol <= 0 OrElse iMinPoints < 1 Then Return Nothing
         Dim pts As New List(Of Double())
         ForEachPoint25(ds, Sub(f, p) pts.Add(p))
-        Dim oTree As New KdTree(Of Integer)(2)
-        For i As Integer = 0 To pts.Count - 1
-            oTree.Insert(pts(i), i)
-        Next
+        Dim oTree As KdTree(Of Integer) = GeoprocessingTools.BuildPointTree(pts)
         ' The tree finds points closer than its radius, so a pair exactly dTol apart needs a hair more.
         Dim Neighbours As Func(Of Integer, List(Of Integer)) =
             Function(i)
@@ -85,7 +82,7 @@ Partial Module KeyValueSelectors
             Dim iField As Integer = LineParts14.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
             Dim k As Integer = 0
             ForEachPoint25(ds, Sub(f, p)
-                                   Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = PointGeometry25(p)
+                                   Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
                                        DatasetHandle.CopyAttributes(f, o)
                                        o.SetField(iField, iCluster(k))
                                        o.SetGeometry(g)
@@ -100,7 +97,7 @@ Partial Module KeyValueSelectors
         For c As Integer = 1 To nClusters
             Using oPoints As New Geometry(wkbGeometryType.wkbMultiPoint)
                 For i As Integer = 0 To pts.Count - 1
-                    If iCluster(i) = c Then oPoints.AddGeometryDirectly(PointGeometry25(pts(i)))
+                    If iCluster(i) = c Then oPoints.AddGeometryDirectly(FeatureGenerator.PointAt(pts(i)))
                 Next
                 Using oHull As Geometry = oPoints.ConvexHull()
                     GeoprocessingTools.WriteClusterPolygon(hOut, hOut.ActiveLayer.GetLayerDefn(), c - 1, oPoints.GetGeometryCount(), oHull.Buffer(dTol / 2))
@@ -198,7 +195,7 @@ Partial Module KeyValueSelectors
         Dim iAngle As Integer = LineParts14.AddField(hOut, "ANGLE", FieldType.OFTReal)
         Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
         ForEachPoint25(srcFeatLay, Sub(src, p)
-                                       Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = PointGeometry25(p)
+                                       Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
                                            If ctSrc IsNot Nothing Then g.Transform(ctSrc)
                                            DatasetHandle.CopyAttributes(src, o)
                                            o.SetGeometry(g)
@@ -232,8 +229,8 @@ Partial Module KeyValueSelectors
                                               ByVal dLength As Double, ByVal sLengthField As String,
                                               ByVal dAngle As Double, ByVal sAngleField As String) As DatasetHandle
         Dim iWidth, iLength, iAngle As Integer
-        If Not ShapeFieldIndex25(ds, sWidthField, iWidth) OrElse Not ShapeFieldIndex25(ds, sLengthField, iLength) OrElse
-           Not ShapeFieldIndex25(ds, sAngleField, iAngle) Then Return Nothing
+        If Not FeatureGenerator.InPolygonField(ds, sWidthField, iWidth) OrElse Not FeatureGenerator.InPolygonField(ds, sLengthField, iLength) OrElse
+           Not FeatureGenerator.InPolygonField(ds, sAngleField, iAngle) Then Return Nothing
         Dim dX0, dY0 As Double
         Select Case Trim(sLocation).ToUpperInvariant()
             Case "LB" : dX0 = 0 : dY0 = 0
@@ -266,7 +263,7 @@ Partial Module KeyValueSelectors
                                                    ByVal dAngle As Double, ByVal sAngleField As String) As DatasetHandle
         If iSides < 3 Then Return Nothing
         Dim iSize, iAngle As Integer
-        If Not ShapeFieldIndex25(ds, sSizeField, iSize) OrElse Not ShapeFieldIndex25(ds, sAngleField, iAngle) Then Return Nothing
+        If Not FeatureGenerator.InPolygonField(ds, sSizeField, iSize) OrElse Not FeatureGenerator.InPolygonField(ds, sAngleField, iAngle) Then Return Nothing
         Dim dHalf As Double = Math.PI / iSides
         ' The circumradius for a size of 1.
         Dim dRadius As Double = 1 / (2 * Math.Sin(dHalf))
@@ -370,12 +367,6 @@ Partial Module KeyValueSelectors
         End While
     End Sub
 
-    Private Function PointGeometry25(ByVal p As Double()) As Geometry
-        Dim g As New Geometry(wkbGeometryType.wkbPoint)
-        g.AddPoint_2D(p(0), p(1))
-        Return g
-    End Function
-
     ''' <summary>
     ''' The polygon output of the shape workers: for each feature's point, the polygon Shape makes
     ''' (none when it gives Nothing), with the feature's fields.
@@ -408,14 +399,6 @@ Partial Module KeyValueSelectors
         Dim oPoly As New Geometry(wkbGeometryType.wkbPolygon)
         oPoly.AddGeometryDirectly(oRing)
         Return oPoly
-    End Function
-
-    ''' <summary>The index of a named field (-1 for no name); False when the layer has no such field.</summary>
-    Private Function ShapeFieldIndex25(ByVal ds As DatasetHandle, ByVal sField As String, ByRef iField As Integer) As Boolean
-        iField = -1
-        If String.IsNullOrWhiteSpace(sField) Then Return True
-        iField = ds.ActiveLayer.GetLayerDefn().GetFieldIndex(Trim(sField))
-        Return iField >= 0
     End Function
 
     ''' <summary>The feature's value of field iField, or dValue when there is no field.</summary>

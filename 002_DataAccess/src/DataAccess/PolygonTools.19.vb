@@ -86,7 +86,7 @@ Partial Module PolygonTools
                 If i > 0 Then Continue For
                 res = pts
             End If
-            o.AddGeometryDirectly(Ring19(res, g.Is3D() <> 0, g.IsMeasured() <> 0))
+            o.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(res, g.Is3D() <> 0, g.IsMeasured() <> 0, wkbGeometryType.wkbLinearRing))
         Next
         Return o
     End Function
@@ -117,23 +117,6 @@ Partial Module PolygonTools
             Next
         Next
     End Sub
-
-    ''' <summary>A linear ring of the vertices {x, y, z, m}, with Z (bZ) and M (bM) or without.</summary>
-    Friend Function Ring19(ByVal pts As List(Of Double()), ByVal bZ As Boolean, ByVal bM As Boolean) As Geometry
-        Dim r As New Geometry(wkbGeometryType.wkbLinearRing)
-        For Each p As Double() In pts
-            If bZ AndAlso bM Then
-                r.AddPointZM(p(0), p(1), p(2), p(3))
-            ElseIf bZ Then
-                r.AddPoint(p(0), p(1), p(2))
-            ElseIf bM Then
-                r.AddPointM(p(0), p(1), p(3))
-            Else
-                r.AddPoint_2D(p(0), p(1))
-            End If
-        Next
-        Return r
-    End Function
 
     ''' <summary>Adds the polygons of g (a polygon, multipolygon or collection) to the multipolygon oTarget.</summary>
     Friend Sub CollectPolygons19(ByVal oTarget As Geometry, ByVal g As Geometry)
