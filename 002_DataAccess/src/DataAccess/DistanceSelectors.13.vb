@@ -16,21 +16,12 @@ Partial Module DistanceSelectors
     Public Function SelectAndFlip(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                   ByVal sSQLExpression As String, ByVal sAlias As String, ByVal sCategory As String) As DatasetHandle
         Dim oLayer As Layer = pInDataset.ActiveLayer
-        Dim oFlip As New HashSet(Of Long)
+        Dim oFlip As HashSet(Of Long)
         Try
-            oLayer.SetAttributeFilter(sSQLExpression)
-            oLayer.ResetReading()
-            Dim f As Feature = oLayer.GetNextFeature()
-            While f IsNot Nothing
-                oFlip.Add(f.GetFID())
-                f.Dispose()
-                f = oLayer.GetNextFeature()
-            End While
+            oFlip = StateCopyModule.FilteredFids(oLayer, sSQLExpression)
         Catch ex As ApplicationException
             GeneralConstants.WriteToLogFile(sCategory & " " & ex.Message, sAlias, False)
             Return Nothing
-        Finally
-            oLayer.SetAttributeFilter(Nothing)
         End Try
 
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oLayer.GetGeomType(), oLayer.GetSpatialRef())
@@ -230,11 +221,7 @@ Partial Module DistanceSelectors
                 Dim k As Integer = iPartOf(iFeature)
                 Dim oMembers As List(Of Integer) = If(k >= 0, oGroups(findRoot(k)), Nothing)
                 If oMembers Is Nothing OrElse oMembers.Count = 1 Then
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        o.SetGeometry(oFeatures(iFeature).GetGeometryRef())
-                        DatasetHandle.CopyAttributes(oFeatures(iFeature), o)
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, oFeatures(iFeature).GetGeometryRef(), oFeatures(iFeature))
                     Continue For
                 End If
                 If oMembers(0) <> k Then Continue For
@@ -307,29 +294,20 @@ Partial Module DistanceSelectors
                                     ByVal bDissolve As Boolean, ByVal sDissolveFields As String,
                                     ByVal sStatisticsFields As String, ByVal bCreateMultipart As Boolean) As DatasetHandle
         Dim oLayer As Layer = pInDataset.ActiveLayer
-        Dim oDefn As FeatureDefn = oLayer.GetLayerDefn()
         Dim iDistance As Integer = If(String.IsNullOrWhiteSpace(sBufferField), -1, oLayer.FindFieldIndex(sBufferField.Trim(), 0))
         Dim sSide As String = LCase(Trim(If(sSideOption, "")))
         Dim dSign As Double = If(sSide = StringDecoder.Decode(78713), -1, 1)
         Dim oOptions As String() = If(sSide = StringDecoder.Decode(78739) OrElse sSide = StringDecoder.Decode(78713),
                                       {"SINGLE_SIDED=YES"}, {"ENDCAP_STYLE=" & If(bEndOption, "FLAT", "ROUND")})
         Dim oDissolve As List(Of String) = UpdateRuleParser.ParseFieldList(pInDataset, sDissolveFields, StringDecoder.Decode(5274))
-        ' Each statistic: its source field, its rule's name and the output field's name.
-        Dim oStatistics As New List(Of Tuple(Of Integer, String, String))
-        For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
-            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
-            Dim iField As Integer = oLayer.FindFieldIndex(parts(0).Trim(), 0)
-            Dim sRule As String = If(parts.Length > 1, StateCopyModule.BufferStatisticName(parts(1).Trim()), Nothing)
-            If iField >= 0 AndAlso sRule IsNot Nothing Then oStatistics.Add(Tuple.Create(iField, sRule, sRule & "_" & oDefn.GetFieldDefn(iField).GetName()))
-        Next
+        Dim oStatistics As List(Of Tuple(Of Integer, String, String)) = StateCopyModule.BufferStatistics(oLayer, sStatisticsFields)
 
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, If(bCreateMultipart, wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbPolygon), oLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         If bDissolve Then
             AttributeTransferTool.AddListedFields(hOut, pInDataset, oDissolve)
             For Each s As Tuple(Of Integer, String, String) In oStatistics
-                Dim eType As FieldType = If(s.Item2 = "COUNT", FieldType.OFTInteger, If(s.Item2 = "MEAN" OrElse s.Item2 = "SUM", FieldType.OFTReal, oDefn.GetFieldDefn(s.Item1).GetFieldType()))
-                hOut.ActiveLayer.CreateField(New FieldDefn(s.Item3, eType), 1)
+                StateCopyModule.AddBufferStatisticField(hOut, oLayer, s)
             Next
         Else
             hOut.CopyFields(pInDataset)

@@ -129,11 +129,7 @@ Partial Module DistanceSelectors
         Next
         joined.Sort(Function(a, b) a.Item1.CompareTo(b.Item1))
         For Each j As Tuple(Of Integer, List(Of LineParts14.Pt)) In joined
-            Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(owners(j.Item1), o)
-                o.SetGeometry(LineParts14.MakeLine(j.Item2, b3D))
-                hOut.ActiveLayer.CreateFeature(o)
-            End Using
+            FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeLine(j.Item2, b3D), owners(j.Item1))
         Next
         For Each o As Feature In owners.Distinct()
             o.Dispose()
@@ -423,11 +419,7 @@ Partial Module DistanceSelectors
                 If parts.Count = 0 Then
                     GeneralConstants.WriteToLogFile("FID " & f.GetFID() & NativeMethods.GetNewLine(), sErrorMsgsFName, True)
                 Else
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        DatasetHandle.CopyAttributes(f, o)
-                        o.SetGeometry(LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0))
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0), f)
                 End If
             End If
             f.Dispose()

@@ -158,11 +158,7 @@ Partial Module DuplicateRemovalTool
                     Dim g As Geometry = f.GetGeometryRef()
                     Dim gCut As Geometry = PartsOfDimension(g.Intersection(kv.Value), g.GetDimension())
                     If gCut IsNot Nothing Then
-                        Using fOut As New Feature(h.ActiveLayer.GetLayerDefn())
-                            fOut.SetGeometry(gCut)
-                            DatasetHandle.CopyAttributes(f, fOut)
-                            h.ActiveLayer.CreateFeature(fOut)
-                        End Using
+                        FeatureGenerator.WriteGeneratedFeature(h, gCut, f)
                     End If
                     f.Dispose()
                     f = pInLayer.GetNextFeature()

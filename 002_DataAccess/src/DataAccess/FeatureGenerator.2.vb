@@ -492,7 +492,7 @@ Partial Module FeatureGenerator
     ''' <summary>
     ''' Writes one feature with the geometry and, when fSource is given, its attributes.
     ''' </summary>
-    Private Sub WriteGeneratedFeature(ByVal hOut As DatasetHandle, ByVal g As Geometry, ByVal fSource As Feature)
+    Friend Sub WriteGeneratedFeature(ByVal hOut As DatasetHandle, ByVal g As Geometry, ByVal fSource As Feature)
         Using fNew As New Feature(hOut.ActiveLayer.GetLayerDefn())
             fNew.SetGeometry(g)
             If fSource IsNot Nothing Then DatasetHandle.CopyAttributes(fSource, fNew)

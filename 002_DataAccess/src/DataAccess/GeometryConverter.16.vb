@@ -123,11 +123,7 @@ Partial Module GeometryConverter
                 shape.AddGeometry(vertices)
                 shape.CloseRings()
             End If
-            Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(points(0), o)
-                o.SetGeometry(shape)
-                hOut.ActiveLayer.CreateFeature(o)
-            End Using
+            FeatureGenerator.WriteGeneratedFeature(hOut, shape, points(0))
         Next
         For Each sKey As String In keys
             For Each p As Feature In groups(sKey)
@@ -291,11 +287,7 @@ Partial Module GeometryConverter
         While f IsNot Nothing
             If f.GetGeometryRef() IsNot Nothing Then
                 For Each g As Geometry In convert(f.GetGeometryRef(), bZ, bM)
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        DatasetHandle.CopyAttributes(f, o)
-                        o.SetGeometry(g)
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
                 Next
             End If
             f.Dispose()

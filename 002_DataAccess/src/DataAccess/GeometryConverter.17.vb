@@ -226,11 +226,7 @@ Partial Module GeometryConverter
                 If ring.GetPointCount() < 4 Then Continue For
                 Dim poly As New Geometry(wkbGeometryType.wkbPolygon)
                 poly.AddGeometry(ring)
-                Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    DatasetHandle.CopyAttributes(features(piece.Item2), o)
-                    o.SetGeometry(poly)
-                    hOut.ActiveLayer.CreateFeature(o)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(hOut, poly, features(piece.Item2))
             Next
         End If
         For Each f In features
@@ -293,11 +289,7 @@ Partial Module GeometryConverter
         Dim f As Feature = lyr.GetNextFeature()
         While f IsNot Nothing
             If f.GetGeometryRef() IsNot Nothing Then
-                Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    DatasetHandle.CopyAttributes(f, o)
-                    o.SetGeometry(convert(f))
-                    hOut.ActiveLayer.CreateFeature(o)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(hOut, convert(f), f)
             End If
             f.Dispose()
             f = lyr.GetNextFeature()

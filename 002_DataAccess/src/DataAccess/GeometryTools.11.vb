@@ -98,11 +98,7 @@ Partial Module GeometryTools
             Dim oShape As Geometry = If(g Is Nothing OrElse g.IsEmpty(), Nothing, oMake(g))
             If oShape IsNot Nothing AndAlso Not oShape.IsEmpty() Then
                 oShape.FlattenTo2D()
-                Using o As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
-                    o.SetGeometry(oShape)
-                    DatasetHandle.CopyAttributes(f, o)
-                    oOutDS.ActiveLayer.CreateFeature(o)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(oOutDS, oShape, f)
             End If
             If oShape IsNot Nothing Then oShape.Dispose()
             f.Dispose()

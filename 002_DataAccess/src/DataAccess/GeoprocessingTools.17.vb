@@ -36,21 +36,7 @@ Partial Module GeoprocessingTools
                 Return Nothing
         End Select
 
-        Dim selectedFids As New HashSet(Of Long)
-        If sEliminationMethod <> "SizeBased" Then
-            lyr.SetAttributeFilter(sExpression)
-            Try
-                lyr.ResetReading()
-                Dim fSel As Feature = lyr.GetNextFeature()
-                While fSel IsNot Nothing
-                    selectedFids.Add(fSel.GetFID())
-                    fSel.Dispose()
-                    fSel = lyr.GetNextFeature()
-                End While
-            Finally
-                lyr.SetAttributeFilter(Nothing)
-            End Try
-        End If
+        Dim selectedFids As HashSet(Of Long) = If(sEliminationMethod <> "SizeBased", StateCopyModule.FilteredFids(lyr, sExpression), New HashSet(Of Long))
 
         Dim features As New List(Of Feature)
         Dim shapes As New List(Of Geometry)
@@ -94,11 +80,7 @@ Partial Module GeoprocessingTools
             hOut.CopyFields(pFC)
             For k As Integer = 0 To features.Count - 1
                 If removed.Contains(k) Then Continue For
-                Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    DatasetHandle.CopyAttributes(features(k), o)
-                    o.SetGeometry(shapes(k))
-                    hOut.ActiveLayer.CreateFeature(o)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(hOut, shapes(k), features(k))
             Next
         End If
         For Each f In features

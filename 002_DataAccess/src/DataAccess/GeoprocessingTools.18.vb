@@ -47,21 +47,12 @@ Partial Module GeoprocessingTools
         Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
         Dim selected As New List(Of Polygon18)
         If sSelectionMethod = s_SELECT_BY_ATTRIBUTES Then
-            Dim fids As New HashSet(Of Long)
+            Dim fids As HashSet(Of Long)
             Try
-                lyr.SetAttributeFilter(sExpression)
-                lyr.ResetReading()
-                Dim f As Feature = lyr.GetNextFeature()
-                While f IsNot Nothing
-                    fids.Add(f.GetFID())
-                    f.Dispose()
-                    f = lyr.GetNextFeature()
-                End While
+                fids = StateCopyModule.FilteredFids(lyr, sExpression)
             Catch ex As ApplicationException
                 GeneralConstants.WriteToLogFile(ERR_NOEXPRESSION & " " & ex.Message, "General_EliminateGapOrIsland", False)
                 Return Nothing
-            Finally
-                lyr.SetAttributeFilter(Nothing)
             End Try
             selected = polys.Where(Function(p) fids.Contains(p.Feature.GetFID())).ToList()
         Else
@@ -237,11 +228,7 @@ Partial Module GeoprocessingTools
         hOut.CopyFields(h)
         For Each p As Polygon18 In polys
             If p.Feature Is Nothing OrElse p.Shape Is Nothing Then Continue For
-            Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(p.Feature, o)
-                o.SetGeometry(p.Shape)
-                hOut.ActiveLayer.CreateFeature(o)
-            End Using
+            FeatureGenerator.WriteGeneratedFeature(hOut, p.Shape, p.Feature)
         Next
         Return hOut
     End Function

@@ -342,11 +342,7 @@ Partial Module GeoprocessingTools
     End Sub
 
     Private Sub WritePolygon19(ByVal hOut As DatasetHandle, ByVal fFrom As Feature, ByVal oParts As Geometry)
-        Using fOut As New Feature(hOut.ActiveLayer.GetLayerDefn())
-            DatasetHandle.CopyAttributes(fFrom, fOut)
-            fOut.SetGeometry(If(oParts.GetGeometryCount() = 1, oParts.GetGeometryRef(0), oParts))
-            hOut.ActiveLayer.CreateFeature(fOut)
-        End Using
+        FeatureGenerator.WriteGeneratedFeature(hOut, If(oParts.GetGeometryCount() = 1, oParts.GetGeometryRef(0), oParts), fFrom)
     End Sub
 
 End Module

@@ -156,11 +156,7 @@ Partial Module GeoprocessingTools
         While f IsNot Nothing
             If f.GetGeometryRef() IsNot Nothing AndAlso Not f.GetGeometryRef().IsEmpty() Then
                 For Each oPiece As Geometry In fnPieces(f.GetGeometryRef())
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        DatasetHandle.CopyAttributes(f, o)
-                        o.SetGeometry(oPiece)
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, oPiece, f)
                     oPiece.Dispose()
                 Next
             End If

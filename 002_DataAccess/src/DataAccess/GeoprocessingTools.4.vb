@@ -118,7 +118,7 @@ Partial Module GeoprocessingTools
                 For Each k As Integer In oChain
                     oLine.AddPoint_2D(oPoints(k)(0), oPoints(k)(1))
                 Next
-                WriteGeometry(oOutDS, oLine)
+                FeatureGenerator.WriteGeneratedFeature(oOutDS, oLine, Nothing)
             End Using
         Next
         Return oOutDS
@@ -171,11 +171,7 @@ Partial Module GeoprocessingTools
             If bAttributes Then oOutDS.CopyFields(oInDS)
             For i As Integer = 0 To oPoints.Count - 1
                 If oCellOf(i) Is Nothing Then Continue For
-                Using f As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
-                    f.SetGeometry(oCellOf(i))
-                    If bAttributes Then DatasetHandle.CopyAttributes(oFeatures(i), f)
-                    oOutDS.ActiveLayer.CreateFeature(f)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(oOutDS, oCellOf(i), If(bAttributes, oFeatures(i), Nothing))
             Next
         End If
         DisposeAll(oFeatures)
@@ -200,7 +196,7 @@ Partial Module GeoprocessingTools
         End Using
         If oHull Is Nothing OrElse oHull.Area() <= 0 Then Return Nothing
         Dim oOutDS As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPolygon, oInDS.ActiveLayer.GetSpatialRef())
-        If oOutDS IsNot Nothing Then WriteGeometry(oOutDS, oHull)
+        If oOutDS IsNot Nothing Then FeatureGenerator.WriteGeneratedFeature(oOutDS, oHull, Nothing)
         Return oOutDS
     End Function
 
@@ -239,19 +235,10 @@ Partial Module GeoprocessingTools
     End Function
 
     Private Sub WriteVector(ByVal oOutDS As DatasetHandle, ByVal oFrom As Feature, ByVal p As Double(), ByVal q As Double())
-        Using oLine As New Geometry(wkbGeometryType.wkbLineString), f As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
+        Using oLine As New Geometry(wkbGeometryType.wkbLineString)
             oLine.AddPoint_2D(p(0), p(1))
             oLine.AddPoint_2D(q(0), q(1))
-            f.SetGeometry(oLine)
-            DatasetHandle.CopyAttributes(oFrom, f)
-            oOutDS.ActiveLayer.CreateFeature(f)
-        End Using
-    End Sub
-
-    Private Sub WriteGeometry(ByVal oOutDS As DatasetHandle, ByVal g As Geometry)
-        Using f As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
-            f.SetGeometry(g)
-            oOutDS.ActiveLayer.CreateFeature(f)
+            FeatureGenerator.WriteGeneratedFeature(oOutDS, oLine, oFrom)
         End Using
     End Sub
 

@@ -234,11 +234,7 @@ Partial Module GeoprocessingTools2
     Private Sub NoOverlapWrite(ByVal oOutDS As DatasetHandle, ByVal g As Geometry, ByVal oSource As Feature)
         Dim oPolygons As New Geometry(wkbGeometryType.wkbMultiPolygon)
         NoOverlapAddParts(g, oPolygons)
-        Using f As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
-            f.SetGeometry(If(oPolygons.GetGeometryCount() = 1, oPolygons.GetGeometryRef(0), oPolygons))
-            If oSource IsNot Nothing Then DatasetHandle.CopyAttributes(oSource, f)
-            oOutDS.ActiveLayer.CreateFeature(f)
-        End Using
+        FeatureGenerator.WriteGeneratedFeature(oOutDS, If(oPolygons.GetGeometryCount() = 1, oPolygons.GetGeometryRef(0), oPolygons), oSource)
     End Sub
 
 End Module

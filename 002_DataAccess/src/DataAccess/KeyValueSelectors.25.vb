@@ -379,11 +379,7 @@ Partial Module KeyValueSelectors
         ForEachPoint25(ds, Sub(f, p)
                                Dim g As Geometry = Shape(f, p)
                                If g Is Nothing Then Return
-                               Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                                   DatasetHandle.CopyAttributes(f, o)
-                                   o.SetGeometry(g)
-                                   hOut.ActiveLayer.CreateFeature(o)
-                               End Using
+                               FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
                                g.Dispose()
                            End Sub)
         Return hOut

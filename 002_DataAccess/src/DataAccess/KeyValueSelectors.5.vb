@@ -57,11 +57,7 @@ Partial Module KeyValueSelectors
             Dim g As Geometry = f.GetGeometryRef()
             If g Is Nothing OrElse Not isSeen(g) Then
                 If g IsNot Nothing AndAlso pReferenceDS Is Nothing Then remember(g)
-                Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    o.SetGeometry(g)
-                    DatasetHandle.CopyAttributes(f, o)
-                    hOut.ActiveLayer.CreateFeature(o)
-                End Using
+                FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
             End If
             f.Dispose()
             f = pSourceDS.ActiveLayer.GetNextFeature()

@@ -146,15 +146,8 @@ Partial Module StateCopyModule
             For Each sField As String In dissolveFields
                 hOut.ActiveLayer.CreateField(lyr.GetLayerDefn().GetFieldDefn(lyr.FindFieldIndex(sField, 1)), 1)
             Next
-            For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
-                Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
-                Dim iField As Integer = lyr.FindFieldIndex(parts(0).Trim(), 0)
-                Dim sRule As String = If(parts.Length > 1, BufferStatisticName(parts(1).Trim()), Nothing)
-                If iField < 0 OrElse sRule Is Nothing Then Continue For
-                Dim oSource As FieldDefn = lyr.GetLayerDefn().GetFieldDefn(iField)
-                Dim eType As FieldType = If(sRule = "COUNT", FieldType.OFTInteger, If(sRule = "MEAN" OrElse sRule = "SUM", FieldType.OFTReal, oSource.GetFieldType()))
-                hOut.ActiveLayer.CreateField(New FieldDefn(sRule & "_" & oSource.GetName(), eType), 1)
-                stats.Add(Tuple.Create(iField, sRule, hOut.ActiveLayer.GetLayerDefn().GetFieldCount() - 1))
+            For Each s As Tuple(Of Integer, String, String) In BufferStatistics(lyr, sStatisticsFields)
+                stats.Add(Tuple.Create(s.Item1, s.Item2, AddBufferStatisticField(hOut, lyr, s)))
             Next
         Else
             hOut.CopyFields(dsIn)
@@ -205,6 +198,32 @@ Partial Module StateCopyModule
             Next
         Next
         Return hOut
+    End Function
+
+    ''' <summary>
+    ''' The statistics entries "field(7802)rule(5274)..." that name a field of lyr and a known rule
+    ''' (BufferStatisticName): the source field's index, the rule's name and the output field's
+    ''' name (rule_field).
+    ''' </summary>
+    Friend Function BufferStatistics(ByVal lyr As Layer, ByVal sStatisticsFields As String) As List(Of Tuple(Of Integer, String, String))
+        Dim stats As New List(Of Tuple(Of Integer, String, String))
+        For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
+            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
+            Dim iField As Integer = lyr.FindFieldIndex(parts(0).Trim(), 0)
+            Dim sRule As String = If(parts.Length > 1, BufferStatisticName(parts(1).Trim()), Nothing)
+            If iField >= 0 AndAlso sRule IsNot Nothing Then stats.Add(Tuple.Create(iField, sRule, sRule & "_" & lyr.GetLayerDefn().GetFieldDefn(iField).GetName()))
+        Next
+        Return stats
+    End Function
+
+    ''' <summary>
+    ''' Adds the output field of a statistic (BufferStatistics) and returns its index: an integer
+    ''' for COUNT, a real for MEAN and SUM, else the source field's type.
+    ''' </summary>
+    Friend Function AddBufferStatisticField(ByVal hOut As DatasetHandle, ByVal lyr As Layer, ByVal s As Tuple(Of Integer, String, String)) As Integer
+        Dim eType As FieldType = If(s.Item2 = "COUNT", FieldType.OFTInteger, If(s.Item2 = "MEAN" OrElse s.Item2 = "SUM", FieldType.OFTReal, lyr.GetLayerDefn().GetFieldDefn(s.Item1).GetFieldType()))
+        hOut.ActiveLayer.CreateField(New FieldDefn(s.Item3, eType), 1)
+        Return hOut.ActiveLayer.GetLayerDefn().GetFieldCount() - 1
     End Function
 
     ''' <summary>
@@ -271,6 +290,27 @@ Partial Module StateCopyModule
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The FIDs of the features that match the attribute filter sExpression (OGR SQL); the layer's
+    ''' filter is cleared after. An invalid filter throws OGR's error.
+    ''' </summary>
+    Friend Function FilteredFids(ByVal lyr As Layer, ByVal sExpression As String) As HashSet(Of Long)
+        Dim fids As New HashSet(Of Long)
+        Try
+            lyr.SetAttributeFilter(sExpression)
+            lyr.ResetReading()
+            Dim f As Feature = lyr.GetNextFeature()
+            While f IsNot Nothing
+                fids.Add(f.GetFID())
+                f.Dispose()
+                f = lyr.GetNextFeature()
+            End While
+        Finally
+            lyr.SetAttributeFilter(Nothing)
+        End Try
+        Return fids
+    End Function
 
     ''' <summary>
     ''' Writes the features the layer reads (its attribute filter applies) to a new output of
