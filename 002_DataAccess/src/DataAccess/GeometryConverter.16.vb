@@ -270,8 +270,8 @@ Partial Module GeometryConverter
     ''' <summary>
     ''' Writes, for each input feature with a geometry, the geometries convert makes of it (given
     ''' whether Z and M are kept), each with the feature's attributes, to a new output of the base
-    ''' type eBase. Z and M are kept when asked and the input layer has them. Nothing when the
-    ''' output cannot be made.
+    ''' type eBase (ConvertEachFeatureByRecord). Z and M are kept when asked and the input layer has
+    ''' them. Nothing when the output cannot be made.
     ''' </summary>
     Friend Function ConvertEachFeature(ByVal ipInDst As DatasetHandle, ByVal sOutFName As String, ByVal eBase As wkbGeometryType,
                                         ByVal bKeepZ As Boolean, ByVal bKeepM As Boolean,
@@ -279,21 +279,8 @@ Partial Module GeometryConverter
         Dim lyr As Layer = ipInDst.ActiveLayer
         Dim bZ As Boolean = bKeepZ AndAlso Ogr.GT_HasZ(lyr.GetGeomType()) <> 0
         Dim bM As Boolean = bKeepM AndAlso Ogr.GT_HasM(lyr.GetGeomType()) <> 0
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, Ogr.GT_SetModifier(eBase, If(bZ, 1, 0), If(bM, 1, 0)), lyr.GetSpatialRef())
-        If hOut Is Nothing Then Return Nothing
-        hOut.CopyFields(ipInDst)
-        lyr.ResetReading()
-        Dim f As Feature = lyr.GetNextFeature()
-        While f IsNot Nothing
-            If f.GetGeometryRef() IsNot Nothing Then
-                For Each g As Geometry In convert(f.GetGeometryRef(), bZ, bM)
-                    FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
-                Next
-            End If
-            f.Dispose()
-            f = lyr.GetNextFeature()
-        End While
-        Return hOut
+        Return ConvertEachFeatureByRecord(ipInDst, sOutFName, Ogr.GT_SetModifier(eBase, If(bZ, 1, 0), If(bM, 1, 0)),
+                                          Function(f) convert(f.GetGeometryRef(), bZ, bM))
     End Function
 
     ''' <summary>

@@ -23,7 +23,7 @@ Partial Module GeometryConverter
                 g.Set3D(1)
                 g.SetMeasured(If(bM, 1, 0))
                 ShapeZSetVertices(g, f.GetFieldAsDouble(iZ), bM)
-                Return g
+                Return {g}
             End Function)
     End Function
 
@@ -62,7 +62,7 @@ Partial Module GeometryConverter
                 Dim p As Geometry = f.GetGeometryRef()
                 Dim g As New Geometry(wkbGeometryType.wkbPointZM)
                 g.AddPointZM(p.GetX(0), p.GetY(0), If(iZ >= 0, f.GetFieldAsDouble(iZ), p.GetZ(0)), If(iM >= 0, f.GetFieldAsDouble(iM), p.GetM(0)))
-                Return g
+                Return {g}
             End Function)
     End Function
 
@@ -275,12 +275,12 @@ Partial Module GeometryConverter
     End Function
 
     ''' <summary>
-    ''' Writes for each input feature with a geometry the geometry convert makes of it, with the
-    ''' feature's attributes, to a new output of the type eOut. Nothing when the output cannot be
-    ''' made.
+    ''' Writes for each input feature with a geometry the geometries convert makes of it (none, one
+    ''' or more; each released once written), with the feature's attributes, to a new output of the
+    ''' type eOut in the input's spatial reference. Nothing when the output cannot be made.
     ''' </summary>
-    Private Function ConvertEachFeatureByRecord(ByVal pFC As DatasetHandle, ByVal sOutFName As String, ByVal eOut As wkbGeometryType,
-                                            ByVal convert As Func(Of Feature, Geometry)) As DatasetHandle
+    Friend Function ConvertEachFeatureByRecord(ByVal pFC As DatasetHandle, ByVal sOutFName As String, ByVal eOut As wkbGeometryType,
+                                               ByVal convert As Func(Of Feature, IEnumerable(Of Geometry))) As DatasetHandle
         Dim lyr As Layer = pFC.ActiveLayer
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eOut, lyr.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
@@ -289,7 +289,10 @@ Partial Module GeometryConverter
         Dim f As Feature = lyr.GetNextFeature()
         While f IsNot Nothing
             If f.GetGeometryRef() IsNot Nothing Then
-                FeatureGenerator.WriteGeneratedFeature(hOut, convert(f), f)
+                For Each g As Geometry In convert(f)
+                    FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
+                    g.Dispose()
+                Next
             End If
             f.Dispose()
             f = lyr.GetNextFeature()

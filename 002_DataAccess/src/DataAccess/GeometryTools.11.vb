@@ -88,23 +88,17 @@ Partial Module GeometryTools
     ''' </summary>
     Private Function WriteShapePerFeature(ByVal inDs As DatasetHandle, ByVal sOutFName As String, ByVal eType As wkbGeometryType,
                                           ByVal oMake As Func(Of Geometry, Geometry)) As DatasetHandle
-        Dim oOutDS As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, inDs.ActiveLayer.GetSpatialRef())
-        If oOutDS Is Nothing Then Return Nothing
-        oOutDS.CopyFields(inDs)
-        inDs.ActiveLayer.ResetReading()
-        Dim f As Feature = inDs.ActiveLayer.GetNextFeature()
-        While f IsNot Nothing
-            Dim g As Geometry = f.GetGeometryRef()
-            Dim oShape As Geometry = If(g Is Nothing OrElse g.IsEmpty(), Nothing, oMake(g))
-            If oShape IsNot Nothing AndAlso Not oShape.IsEmpty() Then
-                oShape.FlattenTo2D()
-                FeatureGenerator.WriteGeneratedFeature(oOutDS, oShape, f)
-            End If
-            If oShape IsNot Nothing Then oShape.Dispose()
-            f.Dispose()
-            f = inDs.ActiveLayer.GetNextFeature()
-        End While
-        Return oOutDS
+        Return GeometryConverter.ConvertEachFeatureByRecord(inDs, sOutFName, eType,
+            Function(f)
+                Dim g As Geometry = f.GetGeometryRef()
+                Dim oShape As Geometry = If(g.IsEmpty(), Nothing, oMake(g))
+                If oShape IsNot Nothing AndAlso Not oShape.IsEmpty() Then
+                    oShape.FlattenTo2D()
+                    Return {oShape}
+                End If
+                If oShape IsNot Nothing Then oShape.Dispose()
+                Return New Geometry() {}
+            End Function)
     End Function
 
     ''' <summary>

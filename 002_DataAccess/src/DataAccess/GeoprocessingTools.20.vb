@@ -147,23 +147,8 @@ Partial Module GeoprocessingTools
     ''' </summary>
     Friend Function PolygonPiecesCopy20(ByVal pDS As DatasetHandle, ByVal sOutFName As String,
                                         ByVal fnPieces As Func(Of Geometry, List(Of Geometry))) As DatasetHandle
-        Dim oIn As Layer = pDS.ActiveLayer
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oIn.GetGeomType(), oIn.GetSpatialRef())
-        If hOut Is Nothing Then Return Nothing
-        hOut.CopyFields(pDS)
-        oIn.ResetReading()
-        Dim f As Feature = oIn.GetNextFeature()
-        While f IsNot Nothing
-            If f.GetGeometryRef() IsNot Nothing AndAlso Not f.GetGeometryRef().IsEmpty() Then
-                For Each oPiece As Geometry In fnPieces(f.GetGeometryRef())
-                    FeatureGenerator.WriteGeneratedFeature(hOut, oPiece, f)
-                    oPiece.Dispose()
-                Next
-            End If
-            f.Dispose()
-            f = oIn.GetNextFeature()
-        End While
-        Return hOut
+        Return GeometryConverter.ConvertEachFeatureByRecord(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
+            Function(f) If(f.GetGeometryRef().IsEmpty(), New List(Of Geometry), fnPieces(f.GetGeometryRef())))
     End Function
 
     ''' <summary>
