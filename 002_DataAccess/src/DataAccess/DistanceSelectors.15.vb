@@ -202,7 +202,7 @@ Partial Module DistanceSelectors
         Return Math.Sqrt((a(0) + t * dx - p(0)) ^ 2 + (a(1) + t * dy - p(1)) ^ 2)
     End Function
 
-    Private Function SmoothBZLerp(ByVal a As Double(), ByVal b As Double(), ByVal t As Double) As Double()
+    Friend Function SmoothBZLerp(ByVal a As Double(), ByVal b As Double(), ByVal t As Double) As Double()
         Return {a(0) + t * (b(0) - a(0)), a(1) + t * (b(1) - a(1)), a(2) + t * (b(2) - a(2)), a(3) + t * (b(3) - a(3))}
     End Function
 

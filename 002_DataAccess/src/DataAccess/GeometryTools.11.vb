@@ -332,14 +332,13 @@ Partial Module GeometryTools
     Private Function DepthInRings(ByVal x As Double, ByVal y As Double, ByVal oRings As List(Of Double()())) As Double
         Dim bInside As Boolean = False
         Dim dMin As Double = Double.MaxValue
+        Dim p As Double() = {x, y}
         For Each r As Double()() In oRings
             For i As Integer = 0 To r.Length - 1
                 Dim a As Double() = r(i), b As Double() = r((i + r.Length - 1) Mod r.Length)
                 If (a(1) > y) <> (b(1) > y) AndAlso x < (b(0) - a(0)) * (y - a(1)) / (b(1) - a(1)) + a(0) Then bInside = Not bInside
-                Dim dx As Double = b(0) - a(0), dy As Double = b(1) - a(1)
-                Dim t As Double = 0
-                If dx <> 0 OrElse dy <> 0 Then t = Math.Max(0, Math.Min(1, ((x - a(0)) * dx + (y - a(1)) * dy) / (dx * dx + dy * dy)))
-                dMin = Math.Min(dMin, Math.Sqrt((a(0) + t * dx - x) ^ 2 + (a(1) + t * dy - y) ^ 2))
+                Dim t As Double
+                dMin = Math.Min(dMin, DistanceSelectors.SmoothBZSegmentDistance(p, a, b, t))
             Next
         Next
         Return If(bInside, dMin, -dMin)

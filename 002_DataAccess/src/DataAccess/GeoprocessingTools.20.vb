@@ -215,8 +215,7 @@ Partial Module GeoprocessingTools
             For r As Integer = 1 To p
                 For j As Integer = p To r Step -1
                     Dim a As Double = (u - (k - p + j)) / (p + 1 - r)
-                    Dim lo As Double() = d(j - 1), hi As Double() = d(j)
-                    d(j) = {lo(0) + a * (hi(0) - lo(0)), lo(1) + a * (hi(1) - lo(1)), lo(2) + a * (hi(2) - lo(2)), lo(3) + a * (hi(3) - lo(3))}
+                    d(j) = SmoothBZLerp(d(j - 1), d(j), a)
                 Next
             Next
             res.Add(d(p))
