@@ -104,7 +104,7 @@ Partial Module AttributeTransferTool
     ''' <summary>
     ''' The X, Y of every vertex of a geometry and of its parts (rings, members).
     ''' </summary>
-    Private Function Vertices(ByVal g As Geometry) As List(Of Double())
+    Friend Function Vertices(ByVal g As Geometry) As List(Of Double())
         Dim oList As New List(Of Double())
         If g Is Nothing Then Return oList
         If g.GetGeometryCount() > 0 Then

@@ -126,26 +126,12 @@ Partial Module GeometryTools
     End Function
 
     ''' <summary>
-    ''' The vertices of g, or of its parts and rings, added to oPoints.
-    ''' </summary>
-    Private Sub CollectShapeVertices(ByVal g As Geometry, ByVal oPoints As List(Of Double()))
-        For i As Integer = 0 To g.GetGeometryCount() - 1
-            CollectShapeVertices(g.GetGeometryRef(i), oPoints)
-        Next
-        For i As Integer = 0 To g.GetPointCount() - 1
-            oPoints.Add(New Double() {g.GetX(i), g.GetY(i)})
-        Next
-    End Sub
-
-    ''' <summary>
     ''' The vertices of the convex hull of g (the last repeats the first when the hull is a polygon).
     ''' </summary>
     Private Function HullPointsOf(ByVal g As Geometry) As List(Of Double())
-        Dim oPoints As New List(Of Double())
         Using h As Geometry = g.ConvexHull()
-            CollectShapeVertices(h, oPoints)
+            Return AttributeTransferTool.Vertices(h)
         End Using
-        Return oPoints
     End Function
 
     ''' <summary>
@@ -315,8 +301,7 @@ Partial Module GeometryTools
     ''' </summary>
     Private Sub CollectInscribedRings(ByVal g As Geometry, ByVal oRings As List(Of Double()()))
         If g.GetGeometryCount() = 0 Then
-            Dim r As New List(Of Double())
-            CollectShapeVertices(g, r)
+            Dim r As List(Of Double()) = AttributeTransferTool.Vertices(g)
             If r.Count > 1 Then oRings.Add(r.ToArray())
             Return
         End If
