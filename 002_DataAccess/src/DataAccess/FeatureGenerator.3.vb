@@ -274,17 +274,10 @@ Partial Module FeatureGenerator
     End Function
 
     ''' <summary>
-    ''' A polygon with one ring through the given corners (closed here).
+    ''' A polygon with one ring through the given corners (closed by RingPolygon).
     ''' </summary>
     Private Function GridCellPolygon(ByVal xs As Double(), ByVal ys As Double()) As Geometry
-        Dim oRing As New Geometry(wkbGeometryType.wkbLinearRing)
-        For k As Integer = 0 To xs.Length - 1
-            oRing.AddPoint_2D(xs(k), ys(k))
-        Next
-        oRing.AddPoint_2D(xs(0), ys(0))
-        Dim oPoly As New Geometry(wkbGeometryType.wkbPolygon)
-        oPoly.AddGeometryDirectly(oRing)
-        Return oPoly
+        Return RingPolygon(xs.Select(Function(x, k) New Double() {x, ys(k)}).ToList())
     End Function
 
 End Module

@@ -284,11 +284,8 @@ Partial Module GeoprocessingTools
         oOut.CopyFields(pInTL)
         For Each pc As CleanRMergePiece In pieces
             Dim gIn As Geometry = feats(pc.Line.Owner).GetGeometryRef()
-            Using fOut As New Feature(oOut.ActiveLayer.GetLayerDefn()),
-                  g As Geometry = DistanceSelectors.SmoothBZLine(pc.Points, gIn.Is3D() <> 0, gIn.IsMeasured() <> 0)
-                DatasetHandle.CopyAttributes(feats(pc.Line.Owner), fOut)
-                fOut.SetGeometry(g)
-                oOut.ActiveLayer.CreateFeature(fOut)
+            Using g As Geometry = DistanceSelectors.SmoothBZLine(pc.Points, gIn.Is3D() <> 0, gIn.IsMeasured() <> 0)
+                FeatureGenerator.WriteGeneratedFeature(oOut, g, feats(pc.Line.Owner))
             End Using
         Next
         Return oOut
