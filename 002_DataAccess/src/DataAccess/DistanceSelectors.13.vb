@@ -258,7 +258,7 @@ Partial Module DistanceSelectors
                 End If
                 Dim oMerged As List(Of Feature) = oChain.Select(Function(m) oFeatures(oParts(m).Feature)).ToList()
                 Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    o.SetGeometryDirectly(PolylineNodeTools.LineOf(oCoords, oParts(k).Is3D))
+                    o.SetGeometryDirectly(SmoothBZLine(oCoords, oParts(k).Is3D, False))
                     DatasetHandle.CopyAttributes(oMerged(0), o)
                     For Each oRule As KeyValuePair(Of String, String) In dictUpdateRules
                         Dim sRule As String = StateCopyModule.BufferStatisticName(PolylineNodeTools.RuleName(oRule.Value))
@@ -383,7 +383,7 @@ Partial Module DistanceSelectors
             Dim oIndex As New PolylineNodeTools.NodeIndex(0)
             For Each p As PolylineNodeTools.LinePart In oPieces
                 Using o As New Feature(hLinks.ActiveLayer.GetLayerDefn())
-                    o.SetGeometryDirectly(PolylineNodeTools.LineOf(p.Coords, p.Is3D))
+                    o.SetGeometryDirectly(SmoothBZLine(p.Coords, p.Is3D, False))
                     DatasetHandle.CopyAttributes(oFeatures(p.Feature), o)
                     o.SetField("FNODE", oIndex.NodeOf(p.Coords(0)) + 1)
                     o.SetField("TNODE", oIndex.NodeOf(p.Coords(p.Coords.Count - 1)) + 1)
@@ -549,7 +549,7 @@ Partial Module DistanceSelectors
         ''' part's own z there.
         ''' </summary>
         Friend Shared Function SplitAtCrossings(ByVal oParts As List(Of LinePart)) As List(Of LinePart)
-            Dim oLines As List(Of Geometry) = oParts.Select(Function(p) LineOf(p.Coords, False)).ToList()
+            Dim oLines As List(Of Geometry) = oParts.Select(Function(p) SmoothBZLine(p.Coords, False, False)).ToList()
             Dim oBoxes As New List(Of OSGeo.OGR.Envelope)
             For Each g As Geometry In oLines
                 Dim e As New OSGeo.OGR.Envelope()
@@ -651,21 +651,13 @@ Partial Module DistanceSelectors
             Return d
         End Function
 
-        Friend Shared Function LineOf(ByVal oCoords As IEnumerable(Of Double()), ByVal b3D As Boolean) As Geometry
-            Dim g As New Geometry(wkbGeometryType.wkbLineString)
-            For Each p As Double() In oCoords
-                If b3D Then g.AddPoint(p(0), p(1), p(2)) Else g.AddPoint_2D(p(0), p(1))
-            Next
-            Return g
-        End Function
-
         ''' <summary>Writes oLines (if any) as one feature with oSource's fields: a line, or a multiline.</summary>
         Friend Shared Sub WriteLines(ByVal hOut As DatasetHandle, ByVal oSource As Feature, ByVal oLines As List(Of List(Of Double())), ByVal b3D As Boolean)
             If oLines.Count = 0 Then Return
-            Dim g As Geometry = LineOf(oLines(0), b3D)
+            Dim g As Geometry = SmoothBZLine(oLines(0), b3D, False)
             If oLines.Count > 1 Then
                 g = New Geometry(wkbGeometryType.wkbMultiLineString)
-                oLines.ForEach(Sub(l) g.AddGeometryDirectly(LineOf(l, b3D)))
+                oLines.ForEach(Sub(l) g.AddGeometryDirectly(SmoothBZLine(l, b3D, False)))
             End If
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 o.SetGeometryDirectly(g)

@@ -123,7 +123,7 @@ Partial Module DistanceSelectors
     ''' A line (or, with eType, a linear ring) of the vertices {x, y, z, m}, with Z (bZ) and M (bM)
     ''' or without.
     ''' </summary>
-    Friend Function SmoothBZLine(ByVal pts As List(Of Double()), ByVal bZ As Boolean, ByVal bM As Boolean,
+    Friend Function SmoothBZLine(ByVal pts As IEnumerable(Of Double()), ByVal bZ As Boolean, ByVal bM As Boolean,
                                  Optional ByVal eType As wkbGeometryType = wkbGeometryType.wkbLineString) As Geometry
         Dim l As New Geometry(eType)
         For Each p As Double() In pts

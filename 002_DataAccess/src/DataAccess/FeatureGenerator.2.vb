@@ -366,7 +366,7 @@ Partial Module FeatureGenerator
     ''' <summary>
     ''' {uMin, uMax, vMin, vMax} of the points in the frame turned by a radians.
     ''' </summary>
-    Private Function TurnedBox(ByVal pts As List(Of Double()), ByVal a As Double) As Double()
+    Friend Function TurnedBox(ByVal pts As List(Of Double()), ByVal a As Double) As Double()
         Dim box() As Double = {Double.MaxValue, Double.MinValue, Double.MaxValue, Double.MinValue}
         For Each p As Double() In pts
             Dim u As Double = p(0) * Math.Cos(a) + p(1) * Math.Sin(a)

@@ -236,12 +236,7 @@ Partial Module GeometryTools
     ''' height in w and h.
     ''' </summary>
     Private Function RectangleExtent(ByVal p As List(Of Double()), ByVal a As Double, ByRef w As Double, ByRef h As Double) As Double()
-        Dim e As Double() = {Double.MaxValue, Double.MinValue, Double.MaxValue, Double.MinValue}
-        For Each q As Double() In p
-            Dim u As Double = q(0) * Math.Cos(a) + q(1) * Math.Sin(a)
-            Dim v As Double = -q(0) * Math.Sin(a) + q(1) * Math.Cos(a)
-            e = {Math.Min(e(0), u), Math.Max(e(1), u), Math.Min(e(2), v), Math.Max(e(3), v)}
-        Next
+        Dim e As Double() = FeatureGenerator.TurnedBox(p, a)
         w = e(1) - e(0)
         h = e(3) - e(2)
         Return e

@@ -87,7 +87,7 @@ Partial Module GeoprocessingTools
             If a.Left < 0 OrElse a.Right < 0 Then Continue For
             Dim iKey As Long = CLng(Math.Min(a.Left, a.Right)) * polys.Count + Math.Max(a.Left, a.Right)
             If Not pairs.ContainsKey(iKey) Then pairs(iKey) = New Geometry(wkbGeometryType.wkbMultiLineString)
-            pairs(iKey).AddGeometryDirectly(ArcLine18(a))
+            pairs(iKey).AddGeometryDirectly(DistanceSelectors.SmoothBZLine(a.Points, False, False))
         Next
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbMultiLineString, ogDSInVect.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
@@ -147,7 +147,7 @@ Partial Module GeoprocessingTools
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 If a.Left >= 0 Then SetLink18(o, 0, polys(a.Left), iLink)
                 If a.Right >= 0 Then SetLink18(o, 1, polys(a.Right), iLink)
-                o.SetGeometry(ArcLine18(a))
+                o.SetGeometry(DistanceSelectors.SmoothBZLine(a.Points, False, False))
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
         Next
@@ -415,14 +415,6 @@ Partial Module GeoprocessingTools
             result.Add(joined)
         Next
         Return result
-    End Function
-
-    Private Function ArcLine18(ByVal a As Arc18) As Geometry
-        Dim g As New Geometry(wkbGeometryType.wkbLineString)
-        For Each p As Double() In a.Points
-            g.AddPoint_2D(p(0), p(1))
-        Next
-        Return g
     End Function
 
     ''' <summary>
