@@ -95,7 +95,11 @@ Partial Module AttributeTransferTool
         Next
     End Sub
 
-    Private Function OutputFieldIndex(ByVal oDefn As FeatureDefn, ByVal sField As String) As Integer
+    ''' <summary>
+    ''' The index of field sField in oDefn, or of that name cut to 10 characters (as a shapefile
+    ''' stores it); -1 when neither is there.
+    ''' </summary>
+    Friend Function OutputFieldIndex(ByVal oDefn As FeatureDefn, ByVal sField As String) As Integer
         Dim j As Integer = oDefn.GetFieldIndex(sField)
         If j < 0 AndAlso sField.Length > 10 Then j = oDefn.GetFieldIndex(sField.Substring(0, 10))
         Return j

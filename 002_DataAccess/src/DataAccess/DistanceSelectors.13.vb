@@ -263,8 +263,7 @@ Partial Module DistanceSelectors
                     For Each oRule As KeyValuePair(Of String, String) In dictUpdateRules
                         Dim sRule As String = StateCopyModule.BufferStatisticName(PolylineNodeTools.RuleName(oRule.Value))
                         Dim iSource As Integer = oMerged(0).GetFieldIndex(oRule.Key)
-                        Dim iTarget As Integer = o.GetFieldIndex(oRule.Key)
-                        If iTarget < 0 AndAlso oRule.Key.Length > 10 Then iTarget = o.GetFieldIndex(oRule.Key.Substring(0, 10))
+                        Dim iTarget As Integer = AttributeTransferTool.OutputFieldIndex(o.GetDefnRef(), oRule.Key)
                         If sRule Is Nothing OrElse iTarget < 0 Then Continue For
                         StateCopyModule.SetBufferStatistic(o, iTarget, sRule, oMerged.Where(Function(m) m.IsFieldSetAndNotNull(iSource)).ToList(), iSource)
                     Next

@@ -347,8 +347,7 @@ Partial Module DuplicateRemovalTool
     ''' </summary>
     Private Sub TransferValue(ByVal fSrc As Feature, ByVal sField As String, ByVal sRule As String, ByVal fOut As Feature)
         Dim iSrc As Integer = fSrc.GetFieldIndex(sField)
-        Dim iOut As Integer = fOut.GetFieldIndex(sField)
-        If iOut < 0 AndAlso sField.Length > 10 Then iOut = fOut.GetFieldIndex(sField.Substring(0, 10))
+        Dim iOut As Integer = AttributeTransferTool.OutputFieldIndex(fOut.GetDefnRef(), sField)
         If iSrc < 0 OrElse iOut < 0 Then Return
         Dim bSrcNull As Boolean = Not fSrc.IsFieldSetAndNotNull(iSrc) OrElse fSrc.GetFieldAsString(iSrc).Length = 0
         If String.Equals(sRule, TransferRuleNullNot, StringComparison.OrdinalIgnoreCase) AndAlso bSrcNull Then Return

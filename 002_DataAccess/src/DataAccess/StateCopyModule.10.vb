@@ -74,8 +74,7 @@ Partial Module StateCopyModule
         If oOut IsNot Nothing Then
             oOut.CopyFields(ETInData)
             Dim oOutDefn As FeatureDefn = oOut.ActiveLayer.GetLayerDefn()
-            Dim iID As Integer = oOutDefn.GetFieldIndex(sSortShapesID)
-            If iID < 0 AndAlso sSortShapesID.Length > 10 Then iID = oOutDefn.GetFieldIndex(sSortShapesID.Substring(0, 10))
+            Dim iID As Integer = AttributeTransferTool.OutputFieldIndex(oOutDefn, sSortShapesID)
             If iID < 0 Then
                 oOut.ActiveLayer.CreateField(New FieldDefn(sSortShapesID, FieldType.OFTInteger), 1)
                 iID = oOut.ActiveLayer.GetLayerDefn().GetFieldCount() - 1
