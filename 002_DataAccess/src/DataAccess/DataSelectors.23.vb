@@ -64,11 +64,9 @@ Partial Module DataSelectors
         If hSinks Is Nothing Then Return Nothing
         hSinks.ActiveLayer.CreateField(New FieldDefn("CATCH_ID", FieldType.OFTInteger), 1)
         For Each s As KeyValuePair(Of Integer, Object) In sinks
-            Using oOut As New Feature(hSinks.ActiveLayer.GetLayerDefn()), oPoint As New Geometry(wkbGeometryType.wkbPoint)
+            Using oPoint As New Geometry(wkbGeometryType.wkbPoint)
                 oPoint.AddPoint_2D(dsNet.GetVertexAt(s.Key).Point.X, dsNet.GetVertexAt(s.Key).Point.Y)
-                oOut.SetGeometry(oPoint)
-                oOut.SetField("CATCH_ID", CInt(s.Value))
-                hSinks.ActiveLayer.CreateFeature(oOut)
+                RouteNetWrite(hSinks, oPoint, "CATCH_ID", CInt(s.Value))
             End Using
         Next
         hSinks.ActiveLayer.Dispose()
@@ -78,14 +76,8 @@ Partial Module DataSelectors
         hOut.ActiveLayer.CreateField(New FieldDefn("LINK_ID", FieldType.OFTInteger), 1)
         hOut.ActiveLayer.CreateField(New FieldDefn("CATCH_ID", FieldType.OFTInteger), 1)
         For Each c As KeyValuePair(Of Polyline, Object) In catchments.OrderBy(Function(x) x.Key.DataIndex)
-            Using oOut As New Feature(hOut.ActiveLayer.GetLayerDefn()), oLine As New Geometry(wkbGeometryType.wkbLineString)
-                For Each p As PointD In c.Key.Points
-                    oLine.AddPoint_2D(p.X, p.Y)
-                Next
-                oOut.SetGeometry(oLine)
-                oOut.SetField("LINK_ID", c.Key.DataIndex)
-                oOut.SetField("CATCH_ID", CInt(c.Value))
-                hOut.ActiveLayer.CreateFeature(oOut)
+            Using oLine As Geometry = RouteNetLine(c.Key.Points)
+                RouteNetWrite(hOut, oLine, "LINK_ID", c.Key.DataIndex, "CATCH_ID", CInt(c.Value))
             End Using
         Next
         Return hOut
