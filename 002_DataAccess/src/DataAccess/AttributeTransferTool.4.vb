@@ -95,7 +95,11 @@ Partial Module AttributeTransferTool
         Next
     End Sub
 
-    Private Function OutputFieldIndex(ByVal oDefn As FeatureDefn, ByVal sField As String) As Integer
+    ''' <summary>
+    ''' The index of field sField in oDefn, or of that name cut to 10 characters (as a shapefile
+    ''' stores it); -1 when neither is there.
+    ''' </summary>
+    Friend Function OutputFieldIndex(ByVal oDefn As FeatureDefn, ByVal sField As String) As Integer
         Dim j As Integer = oDefn.GetFieldIndex(sField)
         If j < 0 AndAlso sField.Length > 10 Then j = oDefn.GetFieldIndex(sField.Substring(0, 10))
         Return j
@@ -104,7 +108,7 @@ Partial Module AttributeTransferTool
     ''' <summary>
     ''' The X, Y of every vertex of a geometry and of its parts (rings, members).
     ''' </summary>
-    Private Function Vertices(ByVal g As Geometry) As List(Of Double())
+    Friend Function Vertices(ByVal g As Geometry) As List(Of Double())
         Dim oList As New List(Of Double())
         If g Is Nothing Then Return oList
         If g.GetGeometryCount() > 0 Then

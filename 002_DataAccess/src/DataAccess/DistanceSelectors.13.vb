@@ -16,21 +16,12 @@ Partial Module DistanceSelectors
     Public Function SelectAndFlip(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                   ByVal sSQLExpression As String, ByVal sAlias As String, ByVal sCategory As String) As DatasetHandle
         Dim oLayer As Layer = pInDataset.ActiveLayer
-        Dim oFlip As New HashSet(Of Long)
+        Dim oFlip As HashSet(Of Long)
         Try
-            oLayer.SetAttributeFilter(sSQLExpression)
-            oLayer.ResetReading()
-            Dim f As Feature = oLayer.GetNextFeature()
-            While f IsNot Nothing
-                oFlip.Add(f.GetFID())
-                f.Dispose()
-                f = oLayer.GetNextFeature()
-            End While
+            oFlip = StateCopyModule.FilteredFids(oLayer, sSQLExpression)
         Catch ex As ApplicationException
             GeneralConstants.WriteToLogFile(sCategory & " " & ex.Message, sAlias, False)
             Return Nothing
-        Finally
-            oLayer.SetAttributeFilter(Nothing)
         End Try
 
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oLayer.GetGeomType(), oLayer.GetSpatialRef())
@@ -230,11 +221,7 @@ Partial Module DistanceSelectors
                 Dim k As Integer = iPartOf(iFeature)
                 Dim oMembers As List(Of Integer) = If(k >= 0, oGroups(findRoot(k)), Nothing)
                 If oMembers Is Nothing OrElse oMembers.Count = 1 Then
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        o.SetGeometry(oFeatures(iFeature).GetGeometryRef())
-                        DatasetHandle.CopyAttributes(oFeatures(iFeature), o)
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, oFeatures(iFeature).GetGeometryRef(), oFeatures(iFeature))
                     Continue For
                 End If
                 If oMembers(0) <> k Then Continue For
@@ -271,13 +258,12 @@ Partial Module DistanceSelectors
                 End If
                 Dim oMerged As List(Of Feature) = oChain.Select(Function(m) oFeatures(oParts(m).Feature)).ToList()
                 Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    o.SetGeometryDirectly(PolylineNodeTools.LineOf(oCoords, oParts(k).Is3D))
+                    o.SetGeometryDirectly(SmoothBZLine(oCoords, oParts(k).Is3D, False))
                     DatasetHandle.CopyAttributes(oMerged(0), o)
                     For Each oRule As KeyValuePair(Of String, String) In dictUpdateRules
                         Dim sRule As String = StateCopyModule.BufferStatisticName(PolylineNodeTools.RuleName(oRule.Value))
                         Dim iSource As Integer = oMerged(0).GetFieldIndex(oRule.Key)
-                        Dim iTarget As Integer = o.GetFieldIndex(oRule.Key)
-                        If iTarget < 0 AndAlso oRule.Key.Length > 10 Then iTarget = o.GetFieldIndex(oRule.Key.Substring(0, 10))
+                        Dim iTarget As Integer = AttributeTransferTool.OutputFieldIndex(o.GetDefnRef(), oRule.Key)
                         If sRule Is Nothing OrElse iTarget < 0 Then Continue For
                         StateCopyModule.SetBufferStatistic(o, iTarget, sRule, oMerged.Where(Function(m) m.IsFieldSetAndNotNull(iSource)).ToList(), iSource)
                     Next
@@ -307,29 +293,20 @@ Partial Module DistanceSelectors
                                     ByVal bDissolve As Boolean, ByVal sDissolveFields As String,
                                     ByVal sStatisticsFields As String, ByVal bCreateMultipart As Boolean) As DatasetHandle
         Dim oLayer As Layer = pInDataset.ActiveLayer
-        Dim oDefn As FeatureDefn = oLayer.GetLayerDefn()
         Dim iDistance As Integer = If(String.IsNullOrWhiteSpace(sBufferField), -1, oLayer.FindFieldIndex(sBufferField.Trim(), 0))
         Dim sSide As String = LCase(Trim(If(sSideOption, "")))
         Dim dSign As Double = If(sSide = StringDecoder.Decode(78713), -1, 1)
         Dim oOptions As String() = If(sSide = StringDecoder.Decode(78739) OrElse sSide = StringDecoder.Decode(78713),
                                       {"SINGLE_SIDED=YES"}, {"ENDCAP_STYLE=" & If(bEndOption, "FLAT", "ROUND")})
         Dim oDissolve As List(Of String) = UpdateRuleParser.ParseFieldList(pInDataset, sDissolveFields, StringDecoder.Decode(5274))
-        ' Each statistic: its source field, its rule's name and the output field's name.
-        Dim oStatistics As New List(Of Tuple(Of Integer, String, String))
-        For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
-            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
-            Dim iField As Integer = oLayer.FindFieldIndex(parts(0).Trim(), 0)
-            Dim sRule As String = If(parts.Length > 1, StateCopyModule.BufferStatisticName(parts(1).Trim()), Nothing)
-            If iField >= 0 AndAlso sRule IsNot Nothing Then oStatistics.Add(Tuple.Create(iField, sRule, sRule & "_" & oDefn.GetFieldDefn(iField).GetName()))
-        Next
+        Dim oStatistics As List(Of Tuple(Of Integer, String, String)) = StateCopyModule.BufferStatistics(oLayer, sStatisticsFields)
 
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, If(bCreateMultipart, wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbPolygon), oLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         If bDissolve Then
             AttributeTransferTool.AddListedFields(hOut, pInDataset, oDissolve)
             For Each s As Tuple(Of Integer, String, String) In oStatistics
-                Dim eType As FieldType = If(s.Item2 = "COUNT", FieldType.OFTInteger, If(s.Item2 = "MEAN" OrElse s.Item2 = "SUM", FieldType.OFTReal, oDefn.GetFieldDefn(s.Item1).GetFieldType()))
-                hOut.ActiveLayer.CreateField(New FieldDefn(s.Item3, eType), 1)
+                StateCopyModule.AddBufferStatisticField(hOut, oLayer, s)
             Next
         Else
             hOut.CopyFields(pInDataset)
@@ -405,7 +382,7 @@ Partial Module DistanceSelectors
             Dim oIndex As New PolylineNodeTools.NodeIndex(0)
             For Each p As PolylineNodeTools.LinePart In oPieces
                 Using o As New Feature(hLinks.ActiveLayer.GetLayerDefn())
-                    o.SetGeometryDirectly(PolylineNodeTools.LineOf(p.Coords, p.Is3D))
+                    o.SetGeometryDirectly(SmoothBZLine(p.Coords, p.Is3D, False))
                     DatasetHandle.CopyAttributes(oFeatures(p.Feature), o)
                     o.SetField("FNODE", oIndex.NodeOf(p.Coords(0)) + 1)
                     o.SetField("TNODE", oIndex.NodeOf(p.Coords(p.Coords.Count - 1)) + 1)
@@ -480,7 +457,7 @@ Partial Module DistanceSelectors
     ''' partial module can name their own helpers freely: the linear parts of a layer as vertex
     ''' lists, their nodes, cutting them where they cross, writing lines and polygons.
     ''' </summary>
-    Private NotInheritable Class PolylineNodeTools
+    Friend NotInheritable Class PolylineNodeTools
 
         ''' <summary>Places closer than this are one node where no tolerance is given.</summary>
         Friend Const Eps As Double = 0.000000001
@@ -571,7 +548,7 @@ Partial Module DistanceSelectors
         ''' part's own z there.
         ''' </summary>
         Friend Shared Function SplitAtCrossings(ByVal oParts As List(Of LinePart)) As List(Of LinePart)
-            Dim oLines As List(Of Geometry) = oParts.Select(Function(p) LineOf(p.Coords, False)).ToList()
+            Dim oLines As List(Of Geometry) = oParts.Select(Function(p) SmoothBZLine(p.Coords, False, False)).ToList()
             Dim oBoxes As New List(Of OSGeo.OGR.Envelope)
             For Each g As Geometry In oLines
                 Dim e As New OSGeo.OGR.Envelope()
@@ -673,21 +650,13 @@ Partial Module DistanceSelectors
             Return d
         End Function
 
-        Friend Shared Function LineOf(ByVal oCoords As IEnumerable(Of Double()), ByVal b3D As Boolean) As Geometry
-            Dim g As New Geometry(wkbGeometryType.wkbLineString)
-            For Each p As Double() In oCoords
-                If b3D Then g.AddPoint(p(0), p(1), p(2)) Else g.AddPoint_2D(p(0), p(1))
-            Next
-            Return g
-        End Function
-
         ''' <summary>Writes oLines (if any) as one feature with oSource's fields: a line, or a multiline.</summary>
         Friend Shared Sub WriteLines(ByVal hOut As DatasetHandle, ByVal oSource As Feature, ByVal oLines As List(Of List(Of Double())), ByVal b3D As Boolean)
             If oLines.Count = 0 Then Return
-            Dim g As Geometry = LineOf(oLines(0), b3D)
+            Dim g As Geometry = SmoothBZLine(oLines(0), b3D, False)
             If oLines.Count > 1 Then
                 g = New Geometry(wkbGeometryType.wkbMultiLineString)
-                oLines.ForEach(Sub(l) g.AddGeometryDirectly(LineOf(l, b3D)))
+                oLines.ForEach(Sub(l) g.AddGeometryDirectly(SmoothBZLine(l, b3D, False)))
             End If
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 o.SetGeometryDirectly(g)

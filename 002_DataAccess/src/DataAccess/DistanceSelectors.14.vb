@@ -129,11 +129,7 @@ Partial Module DistanceSelectors
         Next
         joined.Sort(Function(a, b) a.Item1.CompareTo(b.Item1))
         For Each j As Tuple(Of Integer, List(Of LineParts14.Pt)) In joined
-            Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(owners(j.Item1), o)
-                o.SetGeometry(LineParts14.MakeLine(j.Item2, b3D))
-                hOut.ActiveLayer.CreateFeature(o)
-            End Using
+            FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeLine(j.Item2, b3D), owners(j.Item1))
         Next
         For Each o As Feature In owners.Distinct()
             o.Dispose()
@@ -247,7 +243,7 @@ Partial Module DistanceSelectors
     Public Function PolylineZCharacteristics(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
                                              ByVal iLinearPrecision As Integer, ByVal iAngularPrecision As Integer,
                                              ByVal dNodata As Double) As DatasetHandle
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         For Each sField As String In {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}
             LineParts14.AddField(hOut, sField, FieldType.OFTReal)
@@ -274,7 +270,7 @@ Partial Module DistanceSelectors
     ''' </summary>
     Public Function PolylineCharacteristics(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
                                             ByVal iPrecision As Integer, ByVal bCalculateFract As Boolean) As DatasetHandle
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         LineParts14.AddField(hOut, "LENGTH", FieldType.OFTReal)
         LineParts14.AddField(hOut, "VERTICES", FieldType.OFTInteger)
@@ -320,7 +316,7 @@ Partial Module DistanceSelectors
             Case FlipStartSouth : Score = Function(p) -p.Y
             Case FlipStartNorth : Score = Function(p) p.Y
         End Select
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         Dim b3D As Boolean = LineParts14.HasZ(apInDataset.ActiveLayer.GetGeomType())
         WriteCopiedLines14(apInDataset, hOut,
@@ -346,7 +342,7 @@ Partial Module DistanceSelectors
                                         ByVal dictColMapRecs As Dictionary(Of String, String),
                                         ByVal Places As Func(Of Feature, Integer, List(Of LineParts14.Pt), List(Of Double))) As DatasetHandle
         Dim oIn As Layer = apInDataset.ActiveLayer
-        Dim hOut As DatasetHandle = CopyLines14(apInDataset, sOutFName)
+        Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         Dim b3D As Boolean = LineParts14.HasZ(oIn.GetGeomType())
         Dim oRules As New SplitFieldRules14(oIn.GetLayerDefn(), dictColMapRecs)
@@ -423,26 +419,12 @@ Partial Module DistanceSelectors
                 If parts.Count = 0 Then
                     GeneralConstants.WriteToLogFile("FID " & f.GetFID() & NativeMethods.GetNewLine(), sErrorMsgsFName, True)
                 Else
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        DatasetHandle.CopyAttributes(f, o)
-                        o.SetGeometry(LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0))
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
+                    FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0), f)
                 End If
             End If
             f.Dispose()
             f = oIn.GetNextFeature()
         End While
-        Return hOut
-    End Function
-
-    ''' <summary>
-    ''' The output for a copy of the input's lines: same geometry type and spatial reference, and
-    ''' the input's fields.
-    ''' </summary>
-    Private Function CopyLines14(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String) As DatasetHandle
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, apInDataset.ActiveLayer.GetGeomType(), apInDataset.ActiveLayer.GetSpatialRef())
-        If hOut IsNot Nothing Then hOut.CopyFields(apInDataset)
         Return hOut
     End Function
 

@@ -88,27 +88,17 @@ Partial Module GeometryTools
     ''' </summary>
     Private Function WriteShapePerFeature(ByVal inDs As DatasetHandle, ByVal sOutFName As String, ByVal eType As wkbGeometryType,
                                           ByVal oMake As Func(Of Geometry, Geometry)) As DatasetHandle
-        Dim oOutDS As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, inDs.ActiveLayer.GetSpatialRef())
-        If oOutDS Is Nothing Then Return Nothing
-        oOutDS.CopyFields(inDs)
-        inDs.ActiveLayer.ResetReading()
-        Dim f As Feature = inDs.ActiveLayer.GetNextFeature()
-        While f IsNot Nothing
-            Dim g As Geometry = f.GetGeometryRef()
-            Dim oShape As Geometry = If(g Is Nothing OrElse g.IsEmpty(), Nothing, oMake(g))
-            If oShape IsNot Nothing AndAlso Not oShape.IsEmpty() Then
-                oShape.FlattenTo2D()
-                Using o As New Feature(oOutDS.ActiveLayer.GetLayerDefn())
-                    o.SetGeometry(oShape)
-                    DatasetHandle.CopyAttributes(f, o)
-                    oOutDS.ActiveLayer.CreateFeature(o)
-                End Using
-            End If
-            If oShape IsNot Nothing Then oShape.Dispose()
-            f.Dispose()
-            f = inDs.ActiveLayer.GetNextFeature()
-        End While
-        Return oOutDS
+        Return GeometryConverter.ConvertEachFeatureByRecord(inDs, sOutFName, eType,
+            Function(f)
+                Dim g As Geometry = f.GetGeometryRef()
+                Dim oShape As Geometry = If(g.IsEmpty(), Nothing, oMake(g))
+                If oShape IsNot Nothing AndAlso Not oShape.IsEmpty() Then
+                    oShape.FlattenTo2D()
+                    Return {oShape}
+                End If
+                If oShape IsNot Nothing Then oShape.Dispose()
+                Return New Geometry() {}
+            End Function)
     End Function
 
     ''' <summary>
@@ -136,26 +126,12 @@ Partial Module GeometryTools
     End Function
 
     ''' <summary>
-    ''' The vertices of g, or of its parts and rings, added to oPoints.
-    ''' </summary>
-    Private Sub CollectShapeVertices(ByVal g As Geometry, ByVal oPoints As List(Of Double()))
-        For i As Integer = 0 To g.GetGeometryCount() - 1
-            CollectShapeVertices(g.GetGeometryRef(i), oPoints)
-        Next
-        For i As Integer = 0 To g.GetPointCount() - 1
-            oPoints.Add(New Double() {g.GetX(i), g.GetY(i)})
-        Next
-    End Sub
-
-    ''' <summary>
     ''' The vertices of the convex hull of g (the last repeats the first when the hull is a polygon).
     ''' </summary>
     Private Function HullPointsOf(ByVal g As Geometry) As List(Of Double())
-        Dim oPoints As New List(Of Double())
         Using h As Geometry = g.ConvexHull()
-            CollectShapeVertices(h, oPoints)
+            Return AttributeTransferTool.Vertices(h)
         End Using
-        Return oPoints
     End Function
 
     ''' <summary>
@@ -260,12 +236,7 @@ Partial Module GeometryTools
     ''' height in w and h.
     ''' </summary>
     Private Function RectangleExtent(ByVal p As List(Of Double()), ByVal a As Double, ByRef w As Double, ByRef h As Double) As Double()
-        Dim e As Double() = {Double.MaxValue, Double.MinValue, Double.MaxValue, Double.MinValue}
-        For Each q As Double() In p
-            Dim u As Double = q(0) * Math.Cos(a) + q(1) * Math.Sin(a)
-            Dim v As Double = -q(0) * Math.Sin(a) + q(1) * Math.Cos(a)
-            e = {Math.Min(e(0), u), Math.Max(e(1), u), Math.Min(e(2), v), Math.Max(e(3), v)}
-        Next
+        Dim e As Double() = FeatureGenerator.TurnedBox(p, a)
         w = e(1) - e(0)
         h = e(3) - e(2)
         Return e
@@ -325,8 +296,7 @@ Partial Module GeometryTools
     ''' </summary>
     Private Sub CollectInscribedRings(ByVal g As Geometry, ByVal oRings As List(Of Double()()))
         If g.GetGeometryCount() = 0 Then
-            Dim r As New List(Of Double())
-            CollectShapeVertices(g, r)
+            Dim r As List(Of Double()) = AttributeTransferTool.Vertices(g)
             If r.Count > 1 Then oRings.Add(r.ToArray())
             Return
         End If
@@ -342,14 +312,13 @@ Partial Module GeometryTools
     Private Function DepthInRings(ByVal x As Double, ByVal y As Double, ByVal oRings As List(Of Double()())) As Double
         Dim bInside As Boolean = False
         Dim dMin As Double = Double.MaxValue
+        Dim p As Double() = {x, y}
         For Each r As Double()() In oRings
             For i As Integer = 0 To r.Length - 1
                 Dim a As Double() = r(i), b As Double() = r((i + r.Length - 1) Mod r.Length)
                 If (a(1) > y) <> (b(1) > y) AndAlso x < (b(0) - a(0)) * (y - a(1)) / (b(1) - a(1)) + a(0) Then bInside = Not bInside
-                Dim dx As Double = b(0) - a(0), dy As Double = b(1) - a(1)
-                Dim t As Double = 0
-                If dx <> 0 OrElse dy <> 0 Then t = Math.Max(0, Math.Min(1, ((x - a(0)) * dx + (y - a(1)) * dy) / (dx * dx + dy * dy)))
-                dMin = Math.Min(dMin, Math.Sqrt((a(0) + t * dx - x) ^ 2 + (a(1) + t * dy - y) ^ 2))
+                Dim t As Double
+                dMin = Math.Min(dMin, DistanceSelectors.SmoothBZSegmentDistance(p, a, b, t))
             Next
         Next
         Return If(bInside, dMin, -dMin)

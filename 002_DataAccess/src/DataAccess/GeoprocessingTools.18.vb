@@ -47,21 +47,12 @@ Partial Module GeoprocessingTools
         Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
         Dim selected As New List(Of Polygon18)
         If sSelectionMethod = s_SELECT_BY_ATTRIBUTES Then
-            Dim fids As New HashSet(Of Long)
+            Dim fids As HashSet(Of Long)
             Try
-                lyr.SetAttributeFilter(sExpression)
-                lyr.ResetReading()
-                Dim f As Feature = lyr.GetNextFeature()
-                While f IsNot Nothing
-                    fids.Add(f.GetFID())
-                    f.Dispose()
-                    f = lyr.GetNextFeature()
-                End While
+                fids = StateCopyModule.FilteredFids(lyr, sExpression)
             Catch ex As ApplicationException
                 GeneralConstants.WriteToLogFile(ERR_NOEXPRESSION & " " & ex.Message, "General_EliminateGapOrIsland", False)
                 Return Nothing
-            Finally
-                lyr.SetAttributeFilter(Nothing)
             End Try
             selected = polys.Where(Function(p) fids.Contains(p.Feature.GetFID())).ToList()
         Else
@@ -96,7 +87,7 @@ Partial Module GeoprocessingTools
             If a.Left < 0 OrElse a.Right < 0 Then Continue For
             Dim iKey As Long = CLng(Math.Min(a.Left, a.Right)) * polys.Count + Math.Max(a.Left, a.Right)
             If Not pairs.ContainsKey(iKey) Then pairs(iKey) = New Geometry(wkbGeometryType.wkbMultiLineString)
-            pairs(iKey).AddGeometryDirectly(ArcLine18(a))
+            pairs(iKey).AddGeometryDirectly(DistanceSelectors.SmoothBZLine(a.Points, False, False))
         Next
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbMultiLineString, ogDSInVect.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
@@ -156,7 +147,7 @@ Partial Module GeoprocessingTools
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 If a.Left >= 0 Then SetLink18(o, 0, polys(a.Left), iLink)
                 If a.Right >= 0 Then SetLink18(o, 1, polys(a.Right), iLink)
-                o.SetGeometry(ArcLine18(a))
+                o.SetGeometry(DistanceSelectors.SmoothBZLine(a.Points, False, False))
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
         Next
@@ -190,12 +181,12 @@ Partial Module GeoprocessingTools
         End If
         Dim all As New Geometry(wkbGeometryType.wkbMultiPolygon)
         For Each p As Polygon18 In polys.Where(Function(q) q.Shape IsNot Nothing)
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 all.AddGeometry(part)
             Next
         Next
         Dim gaps As New List(Of Polygon18)
-        For Each part As Geometry In PolygonParts18(all.UnionCascaded())
+        For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(all.UnionCascaded())
             For k As Integer = 1 To part.GetGeometryCount() - 1
                 Dim gap As New Geometry(wkbGeometryType.wkbPolygon)
                 gap.AddGeometry(part.GetGeometryRef(k))
@@ -237,11 +228,7 @@ Partial Module GeoprocessingTools
         hOut.CopyFields(h)
         For Each p As Polygon18 In polys
             If p.Feature Is Nothing OrElse p.Shape Is Nothing Then Continue For
-            Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                DatasetHandle.CopyAttributes(p.Feature, o)
-                o.SetGeometry(p.Shape)
-                hOut.ActiveLayer.CreateFeature(o)
-            End Using
+            FeatureGenerator.WriteGeneratedFeature(hOut, p.Shape, p.Feature)
         Next
         Return hOut
     End Function
@@ -291,22 +278,6 @@ Partial Module GeoprocessingTools
     End Function
 
     ''' <summary>
-    ''' The polygons of a polygon or multi-polygon (borrowed from g).
-    ''' </summary>
-    Private Function PolygonParts18(ByVal g As Geometry) As List(Of Geometry)
-        Dim parts As New List(Of Geometry)
-        If g Is Nothing OrElse g.IsEmpty() Then Return parts
-        If Ogr.GT_Flatten(g.GetGeometryType()) = wkbGeometryType.wkbPolygon Then
-            parts.Add(g)
-        Else
-            For i As Integer = 0 To g.GetGeometryCount() - 1
-                parts.AddRange(PolygonParts18(g.GetGeometryRef(i)))
-            Next
-        End If
-        Return parts
-    End Function
-
-    ''' <summary>
     ''' Moves every vertex onto the first vertex met before it that lies within dTol (vertices are
     ''' visited polygon by polygon, ring by ring).
     ''' </summary>
@@ -330,7 +301,7 @@ Partial Module GeoprocessingTools
                 Return New Double() {x, y}
             End Function
         For Each p As Polygon18 In polys
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = part.GetGeometryRef(r)
                     For k As Integer = 0 To ring.GetPointCount() - 1
@@ -353,7 +324,7 @@ Partial Module GeoprocessingTools
         If dFuzzy > 0 Then SnapVertices18(polys, dFuzzy)
         Dim lines As New Geometry(wkbGeometryType.wkbMultiLineString)
         For Each p As Polygon18 In polys
-            For Each part As Geometry In PolygonParts18(p.Shape)
+            For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = Ogr.ForceToLineString(part.GetGeometryRef(r).Clone())
                     ring.FlattenTo2D()
@@ -444,14 +415,6 @@ Partial Module GeoprocessingTools
             result.Add(joined)
         Next
         Return result
-    End Function
-
-    Private Function ArcLine18(ByVal a As Arc18) As Geometry
-        Dim g As New Geometry(wkbGeometryType.wkbLineString)
-        For Each p As Double() In a.Points
-            g.AddPoint_2D(p(0), p(1))
-        Next
-        Return g
     End Function
 
     ''' <summary>

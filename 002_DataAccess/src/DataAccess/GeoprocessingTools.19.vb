@@ -58,7 +58,7 @@ Partial Module GeoprocessingTools
                 For r As Integer = 0 To oParts.GetGeometryRef(i).GetGeometryCount() - 1
                     Dim pts As List(Of Double()) = DistanceSelectors.SmoothBZParts(oParts.GetGeometryRef(i).GetGeometryRef(r))(0)
                     If dFuzzy > 0 Then SnapVertices19(pts, grid, dFuzzy)
-                    oPoly.AddGeometryDirectly(PolygonTools.Ring19(pts, False, False))
+                    oPoly.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(pts, False, False, wkbGeometryType.wkbLinearRing))
                 Next
                 oSnapped.AddGeometryDirectly(oPoly)
             Next
@@ -342,11 +342,7 @@ Partial Module GeoprocessingTools
     End Sub
 
     Private Sub WritePolygon19(ByVal hOut As DatasetHandle, ByVal fFrom As Feature, ByVal oParts As Geometry)
-        Using fOut As New Feature(hOut.ActiveLayer.GetLayerDefn())
-            DatasetHandle.CopyAttributes(fFrom, fOut)
-            fOut.SetGeometry(If(oParts.GetGeometryCount() = 1, oParts.GetGeometryRef(0), oParts))
-            hOut.ActiveLayer.CreateFeature(fOut)
-        End Using
+        FeatureGenerator.WriteGeneratedFeature(hOut, If(oParts.GetGeometryCount() = 1, oParts.GetGeometryRef(0), oParts), fFrom)
     End Sub
 
 End Module

@@ -27,7 +27,7 @@ Partial Module GeoprocessingTools
     Public Function bSmoothPolygons(ByVal pDS As DatasetHandle, ByVal sOutFName As String, ByVal sTypeName As String,
                                     ByVal iSmoothness As Integer, ByVal iShapeParameter As Integer,
                                     ByVal dDensify As Double, ByVal dGeneralize As Double) As DatasetHandle
-        Return SmoothBZCopy(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
+        Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(), pDS.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If dDensify > 0 Then gIn.Segmentize(dDensify)
@@ -71,7 +71,7 @@ Partial Module GeoprocessingTools
         Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert20, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
         If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
-        Return SmoothBZCopy(pDS, sOutFName, eType,
+        Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, eType, pDS.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If bRefZ Then gIn.Set3D(1)
@@ -147,27 +147,8 @@ Partial Module GeoprocessingTools
     ''' </summary>
     Friend Function PolygonPiecesCopy20(ByVal pDS As DatasetHandle, ByVal sOutFName As String,
                                         ByVal fnPieces As Func(Of Geometry, List(Of Geometry))) As DatasetHandle
-        Dim oIn As Layer = pDS.ActiveLayer
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oIn.GetGeomType(), oIn.GetSpatialRef())
-        If hOut Is Nothing Then Return Nothing
-        hOut.CopyFields(pDS)
-        oIn.ResetReading()
-        Dim f As Feature = oIn.GetNextFeature()
-        While f IsNot Nothing
-            If f.GetGeometryRef() IsNot Nothing AndAlso Not f.GetGeometryRef().IsEmpty() Then
-                For Each oPiece As Geometry In fnPieces(f.GetGeometryRef())
-                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                        DatasetHandle.CopyAttributes(f, o)
-                        o.SetGeometry(oPiece)
-                        hOut.ActiveLayer.CreateFeature(o)
-                    End Using
-                    oPiece.Dispose()
-                Next
-            End If
-            f.Dispose()
-            f = oIn.GetNextFeature()
-        End While
-        Return hOut
+        Return GeometryConverter.ConvertEachFeatureByRecord(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
+            Function(f) If(f.GetGeometryRef().IsEmpty(), New List(Of Geometry), fnPieces(f.GetGeometryRef())))
     End Function
 
     ''' <summary>
@@ -234,8 +215,7 @@ Partial Module GeoprocessingTools
             For r As Integer = 1 To p
                 For j As Integer = p To r Step -1
                     Dim a As Double = (u - (k - p + j)) / (p + 1 - r)
-                    Dim lo As Double() = d(j - 1), hi As Double() = d(j)
-                    d(j) = {lo(0) + a * (hi(0) - lo(0)), lo(1) + a * (hi(1) - lo(1)), lo(2) + a * (hi(2) - lo(2)), lo(3) + a * (hi(3) - lo(3))}
+                    d(j) = SmoothBZLerp(d(j - 1), d(j), a)
                 Next
             Next
             res.Add(d(p))

@@ -70,7 +70,7 @@ Partial Module StateCopyModule
                                    ByVal bOption As Boolean) As DatasetHandle
         dsIn.ActiveLayer.SetAttributeFilter(If(String.IsNullOrWhiteSpace(sSQLExpression), Nothing, sSQLExpression))
         Try
-            Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetSpatialRef(), Function(g) g)
+            Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), dsIn.ActiveLayer.GetSpatialRef(), Function(g) g)
         Finally
             dsIn.ActiveLayer.SetAttributeFilter(Nothing)
         End Try
@@ -86,7 +86,7 @@ Partial Module StateCopyModule
         Dim oTo As SpatialReference = dsRef.ActiveLayer.GetSpatialRef()
         If oFrom Is Nothing OrElse oTo Is Nothing Then Return Nothing
         Dim ct As New CoordinateTransformation(oFrom, oTo)
-        Return CopyWithGeometryChange(dsIn, sOutFName, oTo,
+        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), oTo,
             Function(g)
                 g.Transform(ct)
                 Return g
@@ -146,15 +146,8 @@ Partial Module StateCopyModule
             For Each sField As String In dissolveFields
                 hOut.ActiveLayer.CreateField(lyr.GetLayerDefn().GetFieldDefn(lyr.FindFieldIndex(sField, 1)), 1)
             Next
-            For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
-                Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
-                Dim iField As Integer = lyr.FindFieldIndex(parts(0).Trim(), 0)
-                Dim sRule As String = If(parts.Length > 1, BufferStatisticName(parts(1).Trim()), Nothing)
-                If iField < 0 OrElse sRule Is Nothing Then Continue For
-                Dim oSource As FieldDefn = lyr.GetLayerDefn().GetFieldDefn(iField)
-                Dim eType As FieldType = If(sRule = "COUNT", FieldType.OFTInteger, If(sRule = "MEAN" OrElse sRule = "SUM", FieldType.OFTReal, oSource.GetFieldType()))
-                hOut.ActiveLayer.CreateField(New FieldDefn(sRule & "_" & oSource.GetName(), eType), 1)
-                stats.Add(Tuple.Create(iField, sRule, hOut.ActiveLayer.GetLayerDefn().GetFieldCount() - 1))
+            For Each s As Tuple(Of Integer, String, String) In BufferStatistics(lyr, sStatisticsFields)
+                stats.Add(Tuple.Create(s.Item1, s.Item2, AddBufferStatisticField(hOut, lyr, s)))
             Next
         Else
             hOut.CopyFields(dsIn)
@@ -208,6 +201,32 @@ Partial Module StateCopyModule
     End Function
 
     ''' <summary>
+    ''' The statistics entries "field(7802)rule(5274)..." that name a field of lyr and a known rule
+    ''' (BufferStatisticName): the source field's index, the rule's name and the output field's
+    ''' name (rule_field).
+    ''' </summary>
+    Friend Function BufferStatistics(ByVal lyr As Layer, ByVal sStatisticsFields As String) As List(Of Tuple(Of Integer, String, String))
+        Dim stats As New List(Of Tuple(Of Integer, String, String))
+        For Each sEntry As String In UpdateRuleParser.SplitList(sStatisticsFields, StringDecoder.Decode(5274))
+            Dim parts As String() = sEntry.Split(New String() {StringDecoder.Decode(7802)}, StringSplitOptions.None)
+            Dim iField As Integer = lyr.FindFieldIndex(parts(0).Trim(), 0)
+            Dim sRule As String = If(parts.Length > 1, BufferStatisticName(parts(1).Trim()), Nothing)
+            If iField >= 0 AndAlso sRule IsNot Nothing Then stats.Add(Tuple.Create(iField, sRule, sRule & "_" & lyr.GetLayerDefn().GetFieldDefn(iField).GetName()))
+        Next
+        Return stats
+    End Function
+
+    ''' <summary>
+    ''' Adds the output field of a statistic (BufferStatistics) and returns its index: an integer
+    ''' for COUNT, a real for MEAN and SUM, else the source field's type.
+    ''' </summary>
+    Friend Function AddBufferStatisticField(ByVal hOut As DatasetHandle, ByVal lyr As Layer, ByVal s As Tuple(Of Integer, String, String)) As Integer
+        Dim eType As FieldType = If(s.Item2 = "COUNT", FieldType.OFTInteger, If(s.Item2 = "MEAN" OrElse s.Item2 = "SUM", FieldType.OFTReal, lyr.GetLayerDefn().GetFieldDefn(s.Item1).GetFieldType()))
+        hOut.ActiveLayer.CreateField(New FieldDefn(s.Item3, eType), 1)
+        Return hOut.ActiveLayer.GetLayerDefn().GetFieldCount() - 1
+    End Function
+
+    ''' <summary>
     ''' Output name prefix of a buffer statistics rule as the buffer wizard passes it; Nothing for an
     ''' unknown rule.
     ''' </summary>
@@ -243,7 +262,7 @@ Partial Module StateCopyModule
     ''' </summary>
     Public Function MoveFeatures(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal sOption As String,
                                  ByVal dDeltaX As Double, ByVal dDeltaY As Double) As DatasetHandle
-        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetSpatialRef(),
+        Return CopyWithGeometryChange(dsIn, sOutFName, dsIn.ActiveLayer.GetGeomType(), dsIn.ActiveLayer.GetSpatialRef(),
             Function(g)
                 MoveGeometry(g, dDeltaX, dDeltaY)
                 Return g
@@ -273,13 +292,34 @@ Partial Module StateCopyModule
     End Sub
 
     ''' <summary>
-    ''' Writes the features the layer reads (its attribute filter applies) to a new output of the
-    ''' same geometry type in oSrs, with every field, each geometry passed through change (on a
-    ''' copy). Nothing when the output cannot be made.
+    ''' The FIDs of the features that match the attribute filter sExpression (OGR SQL); the layer's
+    ''' filter is cleared after. An invalid filter throws OGR's error.
     ''' </summary>
-    Friend Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal oSrs As SpatialReference,
-                                            ByVal change As Func(Of Geometry, Geometry)) As DatasetHandle
-        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, dsIn.ActiveLayer.GetGeomType(), oSrs)
+    Friend Function FilteredFids(ByVal lyr As Layer, ByVal sExpression As String) As HashSet(Of Long)
+        Dim fids As New HashSet(Of Long)
+        Try
+            lyr.SetAttributeFilter(sExpression)
+            lyr.ResetReading()
+            Dim f As Feature = lyr.GetNextFeature()
+            While f IsNot Nothing
+                fids.Add(f.GetFID())
+                f.Dispose()
+                f = lyr.GetNextFeature()
+            End While
+        Finally
+            lyr.SetAttributeFilter(Nothing)
+        End Try
+        Return fids
+    End Function
+
+    ''' <summary>
+    ''' Writes the features the layer reads (its attribute filter applies) to a new output of
+    ''' geometry type eType in oSrs, with every field, each geometry passed through change (on a
+    ''' copy; null geometries stay null). Nothing when the output cannot be made.
+    ''' </summary>
+    Friend Function CopyWithGeometryChange(ByVal dsIn As DatasetHandle, ByVal sOutFName As String, ByVal eType As wkbGeometryType,
+                                            ByVal oSrs As SpatialReference, ByVal change As Func(Of Geometry, Geometry)) As DatasetHandle
+        Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(dsIn)
         dsIn.ActiveLayer.ResetReading()
@@ -288,7 +328,11 @@ Partial Module StateCopyModule
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                 DatasetHandle.CopyAttributes(f, o)
                 Dim g As Geometry = f.GetGeometryRef()
-                If g IsNot Nothing Then o.SetGeometry(change(g.Clone()))
+                If g IsNot Nothing Then
+                    Using gOut As Geometry = change(g.Clone())
+                        o.SetGeometry(gOut)
+                    End Using
+                End If
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
             f.Dispose()
