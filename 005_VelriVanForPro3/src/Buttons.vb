@@ -15,8 +15,10 @@ Friend Class CYVOVO12Results
         Try
             Dim sPath As String = ""
             Dim FilePath As String
-            ' The user's temp folder (Mono reads no user-level environment variables).
-            FilePath = System.IO.Path.GetTempPath()
+            ' The user's temp folder (Mono reads no user-level environment variables) as the engine's log writer
+            ' (ralleTra's ETLogs) takes it: cut after its first Temp or tmp folder unless it ends in one, so a
+            ' TMPDIR of /tmp/user/0 still finds the history the engine wrote to /tmp/ET_Temp.
+            FilePath = System.Text.RegularExpressions.Regex.Match(System.IO.Path.GetTempPath().TrimEnd(System.IO.Path.DirectorySeparatorChar), "^(.*[\\/](temp|tmp)$|.*?[\\/](temp|tmp)(?=[\\/]))", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value
             FilePath = System.IO.Path.Combine(FilePath, "ET_Temp", "CYVOVO_History.xml")
             If Not System.IO.File.Exists(FilePath) Then
                 MsgBox("No history file found")

@@ -30,8 +30,10 @@ Public Class CYVOVO12Results
             Dim sOutFCPath As String = ""
 
             Dim pTempPath As String
-            ' The user's temp folder (Mono reads no user-level environment variables).
-            pTempPath = System.IO.Path.GetTempPath()
+            ' The user's temp folder (Mono reads no user-level environment variables) as the engine's log writer
+            ' (ralleTra's ETLogs) takes it: cut after its first Temp or tmp folder unless it ends in one, so a
+            ' TMPDIR of /tmp/user/0 still finds the history the engine wrote to /tmp/ET_Temp.
+            pTempPath = System.Text.RegularExpressions.Regex.Match(System.IO.Path.GetTempPath().TrimEnd(System.IO.Path.DirectorySeparatorChar), "^(.*[\\/](temp|tmp)$|.*?[\\/](temp|tmp)(?=[\\/]))", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value
             pTempPath = System.IO.Path.Combine(pTempPath, "ET_Temp", "CYVOVO_History.xml")
 
             aHistList = New GarteMex.EtHistoryViewForm(pTempPath)

@@ -270,6 +270,8 @@ Module ETFunctions
         Dim sName As String = ""
 
         Try
+            ' The program names a layer in a container x.gdb\fc on every system; split it at the separator here.
+            sOutFName = sOutFName.Replace("\"c, Path.DirectorySeparatorChar)
             ' The type comes from the path text alone. A class inside a feature dataset
             ' (x.gdb\ds\fc) has a path ending in ds and yields Unknown.
             dbType = ET_DatasourceTypeDetail(sOutFName)

@@ -420,9 +420,11 @@ Class CYVOVO12Results
             Dim sLayerPath As String = ""
             Dim sWinTmp As String
             Dim sHist As String
-            ' The user's temp folder (Mono reads no user-level environment variables). The history
+            ' The user's temp folder (Mono reads no user-level environment variables) as the engine's log writer
+            ' (ralleTra's ETLogs) takes it: cut after its first Temp or tmp folder unless it ends in one, so a
+            ' TMPDIR of /tmp/user/0 still finds the history the engine wrote to /tmp/ET_Temp. The history
             ' file is expected at %TEMP%\ET_Temp\CYVOVO_History.xml.
-            sWinTmp = IO.Path.GetTempPath()
+            sWinTmp = System.Text.RegularExpressions.Regex.Match(System.IO.Path.GetTempPath().TrimEnd(System.IO.Path.DirectorySeparatorChar), "^(.*[\\/](temp|tmp)$|.*?[\\/](temp|tmp)(?=[\\/]))", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value
             sHist = IO.Path.Combine("ET_Temp", "CYVOVO_History.xml")
             sHistFilePath = IO.Path.Combine(sWinTmp, sHist)
             If Not System.IO.File.Exists(sHistFilePath) Then

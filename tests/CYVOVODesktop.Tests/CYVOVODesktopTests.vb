@@ -125,6 +125,11 @@ Public Class CYVOVODesktopTests
                                        """ Success=""True"" Parameters="""" /></root>")
             Assert.Null(Click(New CYVOVODesktop.CYVOVO12Results()))
             Assert.Equal({"out", "Towns"}, map.AllLayers.Select(Function(l) l.Name))
+
+            ' A geodatabase output as the program names it: container\layer.
+            File.WriteAllText(History, File.ReadAllText(History).Replace(Path.Combine(Dir, "out.shp"), Path.Combine(Dir, "data.gdb") & "\roads"))
+            Assert.Null(Click(New CYVOVODesktop.CYVOVO12Results()))
+            Assert.Equal({"roads", "out", "Towns"}, map.AllLayers.Select(Function(l) l.Name))
         Finally
             File.Delete(History)
             If File.Exists(saved) Then File.Move(saved, History)

@@ -41,8 +41,9 @@ Module ProHost
         Project.Current = New Project(New MapProjectItem(TheMap))
         MapView.Active = New MapView(TheMap)
 
-        ' A results history with one run whose output is a third small file, unless the user already has one.
-        Dim history As String = Path.Combine(Path.GetTempPath(), "ET_Temp", "CYVOVO_History.xml")
+        ' A results history with one run whose output is a third small file, unless the user already has one, where
+        ' the add-in and the engine keep it (ET_Temp in the user's temp folder cut after its first Temp or tmp folder).
+        Dim history As String = Path.Combine(System.Text.RegularExpressions.Regex.Match(Path.GetTempPath().TrimEnd(Path.DirectorySeparatorChar), "^(.*[\\/](temp|tmp)$|.*?[\\/](temp|tmp)(?=[\\/]))", System.Text.RegularExpressions.RegexOptions.IgnoreCase).Value, "ET_Temp", "CYVOVO_History.xml")
         If Not File.Exists(history) Then
             Directory.CreateDirectory(Path.GetDirectoryName(history))
             File.WriteAllText(history, String.Format("<root><PolylinesToPoints Input=""{0}"" Input2="""" Output=""{1}"" Success=""True"" Parameters="""" /></root>",
@@ -71,6 +72,8 @@ Module ProHost
         Dim timer As New Timer With {.Interval = 500}
         AddHandler timer.Tick, AddressOf Tick
         timer.Start()
+        ' Clicks are posted to this thread's message loop: the host runs its buttons on its UI thread.
+        System.Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Application.Run()
     End Sub
 
