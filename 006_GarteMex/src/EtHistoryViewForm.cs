@@ -91,13 +91,14 @@ namespace GarteMex
                 // re-init items
                 XmlNode root = xml.FirstChild;
                 historyItems = new List<HistoryItem>();
-                // Each child of the first node is one run, named after its function. A missing
+                // Each child of the first node is one run, named after its function (an XML name:
+                // a name that is not one is stored encoded). A missing
                 // attribute or a Success value that is not "True" or "False" throws here.
                 foreach (XmlNode item in root.ChildNodes)
                 {
                     historyItems.Add(new HistoryItem()
                     {
-                        FunctionName = item.Name,
+                        FunctionName = XmlConvert.DecodeName(item.Name),
                         Input1 = item.Attributes["Input"].Value,
                         Input2 = item.Attributes["Input2"].Value,
                         Output = item.Attributes["Output"].Value,

@@ -76,6 +76,8 @@ Public Class EngineTests
             Dim tree As TreeView = frm.Controls.OfType(Of TreeView)().Single()
             Assert.Equal(2, tree.Nodes.Count)
             Assert.Equal("Output: out.shp", tree.Nodes(0).Nodes(4).Text)
+            ' A run name that is no XML name is stored encoded and shown as written.
+            Assert.Equal("Buffer Polygons", tree.Nodes(1).Text)
         End Using
     End Sub
 
