@@ -19,14 +19,8 @@ Partial Public Class CYVOVOOutRun
                                 Optional ByVal sOutLinkName As String = "") As Integer
 
         Dim sFuncName As String = "CleanPoints"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -38,59 +32,12 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                ' A link name that cannot be used does not stop the run, as in ThinPoints.
-                If DatasetHandle.OutputExists(sOutLinkName) Then sOutLinkName = ""
-                hOut = KeyValueSelectors.CleanPointFeatureClass(ds, sOutFName, sOutLinkName, sFuncName)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds},
+                Function()
+                    ' A link name that cannot be used does not stop the run, as in ThinPoints.
+                    If DatasetHandle.OutputExists(sOutLinkName) Then sOutLinkName = ""
+                    Return KeyValueSelectors.CleanPointFeatureClass(ds, sOutFName, sOutLinkName, sFuncName)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -111,14 +58,8 @@ Partial Public Class CYVOVOOutRun
                                         ByVal sOutType As String) As Integer
 
         Dim sFuncName As String = "ClusterPointsDBScan"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -126,57 +67,10 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.PointsDBScanClusters(ds, sOutFName, dTolerance, iMinPoints, sOutType)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds},
+                Function()
+                    Return KeyValueSelectors.PointsDBScanClusters(ds, sOutFName, dTolerance, iMinPoints, sOutType)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -195,14 +89,8 @@ Partial Public Class CYVOVOOutRun
                                    ByVal dDistance As Double, ByVal sMethod As String) As Integer
 
         Dim sFuncName As String = "DispersePoints"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -214,57 +102,10 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.DispersePointFeatures(ds, sOutFName, dDistance, sMethod)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds},
+                Function()
+                    Return KeyValueSelectors.DispersePointFeatures(ds, sOutFName, dDistance, sMethod)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -284,14 +125,8 @@ Partial Public Class CYVOVOOutRun
                                            Optional ByVal bKeepSourceSref As Boolean = True) As Integer
 
         Dim sFuncName As String = "PointsAngleAndPosition"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -304,57 +139,10 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Or dsRef.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.PointsAngleAndPositionFromReference(ds, dsRef, sOutFName, dTolerance, bKeepSourceSref)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds, dsRef},
+                Function()
+                    Return KeyValueSelectors.PointsAngleAndPositionFromReference(ds, dsRef, sOutFName, dTolerance, bKeepSourceSref)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -376,14 +164,8 @@ Partial Public Class CYVOVOOutRun
                                        ByVal dAngle As Double, ByVal sAngleField As String) As Integer
 
         Dim sFuncName As String = "PointsToRectangles"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -391,58 +173,11 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.PointsToRectanglePolygons(ds, sOutFName, sLocation, dWidth, sWidthField,
-                                                                   dLength, sLengthField, dAngle, sAngleField)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds},
+                Function()
+                    Return KeyValueSelectors.PointsToRectanglePolygons(ds, sOutFName, sLocation, dWidth, sWidthField,
+                                                                       dLength, sLengthField, dAngle, sAngleField)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -463,14 +198,8 @@ Partial Public Class CYVOVOOutRun
                                             ByVal dAngle As Double, ByVal sAngleField As String) As Integer
 
         Dim sFuncName As String = "PointsToRegularPolygons"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -478,58 +207,11 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.PointsToRegularPolygonFeatures(ds, sOutFName, iSides, sSizeType, dSize, sSizeField,
-                                                                        dAngle, sAngleField)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds},
+                Function()
+                    Return KeyValueSelectors.PointsToRegularPolygonFeatures(ds, sOutFName, iSides, sSizeType, dSize, sSizeField,
+                                                                            dAngle, sAngleField)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
@@ -550,14 +232,8 @@ Partial Public Class CYVOVOOutRun
                                Optional ByVal bKeepSourceSref As Boolean = True) As Integer
 
         Dim sFuncName As String = "SnapPoints"
-        Dim bContinue As Boolean
-        Dim sMsg As String = String.Empty
 
         Try
-            Dim bStop As Boolean
-            Dim bLicenseWarned As Boolean
-            Dim hOut As DatasetHandle
-
             ' Open input layer
             Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
@@ -570,63 +246,83 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            ' Check run permissions
-            LicenseChecker.RefreshLicense()
-            If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
-                bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
-                sMsg = StringDecoder.Decode(55714)
-                bContinue = False
-            Else
-                If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
-                    If LicenseState.HasExtension Then
-                        ' On a limited licence more than 100 features is refused.
-                        If ds.ActiveLayer.GetFeatureCount(1) > 100 Or dsRef.ActiveLayer.GetFeatureCount(1) > 100 Then
-                            sMsg = StringDecoder.Decode(55755)
-                            bContinue = False
-                        Else
-                            bContinue = True
-                        End If
-                    Else
-                        sMsg = StringDecoder.Decode(55866)
-                        bContinue = False
-                    End If
-                Else
-                    bContinue = True
-                End If
-            End If
-            ' when running, check that the output layer doesn't exist
-            If bContinue Then
-                If DatasetHandle.OutputExists(sOutFName) Then
-                    sMsg = StringDecoder.Decode(55887)
-                    bContinue = False
-                End If
-            End If
-            bStop = EnvironmentSetup.InitializeEnvironment()
-
-            If bContinue Then
-                GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
-                hOut = KeyValueSelectors.SnapPointFeatures(ds, dsRef, sOutFName, dSnapTol, sSnapToWhat, bSnapToZ, bKeepSourceSref)
-                If hOut IsNot Nothing Then
-                    ' close output layer
-                    hOut.ActiveLayer.Dispose()
-                    hOut.Dataset.Dispose()
-                    GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
-                    GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-                    Return 0
-                End If
-                ' Failure in processing
-                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
-            End If
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
-            GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
-            Return 1
+            Return RunPointTool(sFuncName, sInDatasetName, sOutFName, {ds, dsRef},
+                Function()
+                    Return KeyValueSelectors.SnapPointFeatures(ds, dsRef, sOutFName, dSnapTol, sSnapToWhat, bSnapToZ, bKeepSourceSref)
+                End Function)
 
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' What the point tools of this file do once their inputs are open: the licence gate (a limited
+    ''' licence refuses inputs of more than 100 features), the output-exists check, the environment, the
+    ''' tool itself, closing its output and the log and run history. Returns 0 when the tool wrote its
+    ''' output and 1 on any refusal or failure.
+    ''' </summary>
+    Private Function RunPointTool(ByVal sFuncName As String, ByVal sInDatasetName As String, ByVal sOutFName As String,
+                                  ByVal inputs As DatasetHandle(), ByVal tool As Func(Of DatasetHandle)) As Integer
+        Dim bContinue As Boolean
+        Dim sMsg As String = String.Empty
+        Dim bStop As Boolean
+        Dim bLicenseWarned As Boolean
+        Dim hOut As DatasetHandle
+
+        ' Check run permissions
+        LicenseChecker.RefreshLicense()
+        If 2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) <> 10 Then
+            bLicenseWarned = LicenseChecker.ReportLicenseProblem(StringDecoder.Decode(41751))
+            sMsg = StringDecoder.Decode(55714)
+            bContinue = False
+        Else
+            If Not LicenseState.IsFullLicense(LicenseState.GetLicenseLevel()) Then
+                If LicenseState.HasExtension Then
+                    ' On a limited licence more than 100 features is refused.
+                    If inputs.Any(Function(h) h.ActiveLayer.GetFeatureCount(1) > 100) Then
+                        sMsg = StringDecoder.Decode(55755)
+                        bContinue = False
+                    Else
+                        bContinue = True
+                    End If
+                Else
+                    sMsg = StringDecoder.Decode(55866)
+                    bContinue = False
+                End If
+            Else
+                bContinue = True
+            End If
+        End If
+        ' when running, check that the output layer doesn't exist
+        If bContinue Then
+            If DatasetHandle.OutputExists(sOutFName) Then
+                sMsg = StringDecoder.Decode(55887)
+                bContinue = False
+            End If
+        End If
+        bStop = EnvironmentSetup.InitializeEnvironment()
+
+        If bContinue Then
+            GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sFuncName, True)
+            hOut = tool()
+            If hOut IsNot Nothing Then
+                ' close output layer
+                hOut.ActiveLayer.Dispose()
+                hOut.Dataset.Dispose()
+                GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(True), "", "")
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55914), sFuncName, True)
+                GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+                Return 0
+            End If
+            ' Failure in processing
+            GeneralConstants.WriteTransactionLogEntry(sFuncName, sInDatasetName, sOutFName, CStr(False), "", "")
+        End If
+        GeneralConstants.WriteToLogFile(StringDecoder.Decode(36796) & sMsg, sFuncName, True)
+        GeneralConstants.WriteToLogFile(StringDecoder.Decode(55933), "", False) ' send result in case run as nested script
+        Return 1
     End Function
 
 End Class
