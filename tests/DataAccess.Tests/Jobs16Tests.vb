@@ -47,6 +47,12 @@ Public Class Jobs16Tests
     End Sub
 
     <Fact>
+    Public Sub KmlExportsDefaultLineColourGreyIsGrey()
+        ' ExportToGoogle's default sLineColor, as it turns it into the KML line colour.
+        Assert.Equal("ff808080", NativeMethods.ToKmlColor(NativeMethods.ColorFromName("Grey"), 0))
+    End Sub
+
+    <Fact>
     Public Sub MapInfoImportCopiesOneKindToTheOutputAndSplitsMixedKinds()
         Dim dsIn As DatasetHandle = Layer("parcels.tab", wkbGeometryType.wkbUnknown, 4326,
             "POLYGON ((0 0,1 0,1 1,0 0))|name=a|v=1", "POLYGON ((5 5,6 5,6 6,5 5))|name=b|v=2")

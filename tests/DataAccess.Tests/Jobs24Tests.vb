@@ -77,6 +77,16 @@ Public Class Jobs24Tests
     End Sub
 
     <Fact>
+    Public Sub MultiPartPolygonAndLineLayersPassTheGeometryCheck()
+        Dim sPolys As String = WriteLayer(P("m.gpkg\areas"), wkbGeometryType.wkbMultiPolygon, 0, "MULTIPOLYGON (((0 0,0 1,1 1,0 0)))")
+        Dim sLines As String = WriteLayer(P("m.gpkg\roads"), wkbGeometryType.wkbMultiLineString, 0, "MULTILINESTRING ((0 0,1 1))")
+        Assert.Equal(1, New CYVOVOOutRun(True, "").PolygonsToPolylines(sPolys, P("pl.shp")))
+        Assert.Equal(1, New CYVOVOOutRun(True, "").PolylinesToPolygons(sLines, P("pg.shp")))
+        Assert.DoesNotContain("must be a", ReadLog(_dir))
+        Assert.Contains("Fixed license not found.  PolylinesToPolygons", ReadLog(_dir))
+    End Sub
+
+    <Fact>
     Public Sub SettingsSettersClampTheToleranceAndKeepMemoryUseForTheNextStart()
         Dim engine As New CYVOVOOutRun(False)
         Assert.Equal(0, engine.SetCurveDensificationTolerance(25) + engine.UseMemoryForTempData(True))

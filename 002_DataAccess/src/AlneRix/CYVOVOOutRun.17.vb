@@ -242,7 +242,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Geometry type check
-            If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
+            If DatasetKind.GetGeometryType(pFC).Replace("Multi", "") <> "Polygon" Then
                 GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
@@ -349,7 +349,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Geometry type check
-            If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
+            If DatasetKind.GetGeometryType(pFC).Replace("Multi", "") <> "Polygon" Then
                 GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
@@ -479,7 +479,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Geometry type check
-            If DatasetKind.GetGeometryType(pFC) <> "LineString" Then
+            If DatasetKind.GetGeometryType(pFC).Replace("Multi", "") <> "LineString" Then
                 GeneralConstants.WriteToLogFile("Input dataset must be a polyline dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If
@@ -824,7 +824,7 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'Geometry type check
-            If DatasetKind.GetGeometryType(pFC) <> "Polygon" Then
+            If DatasetKind.GetGeometryType(pFC).Replace("Multi", "") <> "Polygon" Then
                 GeneralConstants.WriteToLogFile("Input dataset must be a polygon dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
             End If

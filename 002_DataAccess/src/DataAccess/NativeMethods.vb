@@ -47,10 +47,10 @@ Module NativeMethods
     End Sub
 
     ''' <summary>
-    ''' ARGB value of a named colour ("Red", "DarkGreen"); an unknown name gives 0.
+    ''' ARGB value of a named colour ("Red", "DarkGreen"; "Grey" as "Gray"); an unknown name gives 0.
     ''' </summary>
     Function ColorFromName(ByVal name As String) As Integer
-        Return Color.FromName(name).ToArgb()
+        Return Color.FromName(If(String.Equals(name, "Grey", StringComparison.OrdinalIgnoreCase), "Gray", name)).ToArgb()
     End Function
 
     ''' <summary>
