@@ -70,6 +70,13 @@ Public Class Jobs20Tests
     End Sub
 
     <Fact>
+    Public Sub CleanDanglesClosesAGapBetweenTwoLineEndsWithoutARepeatedVertex()
+        Dim h As DatasetHandle = Lines("g.shp", "LINESTRING (0 0,10 0)", "LINESTRING (12 -10,12 -1)")
+        Dim rows = Written(DistanceSelectors.CleanDangles(h, P("g1.shp"), 3, False, False, 0.001))
+        Assert.Equal({"LINESTRING (0 0,10 0,12 -1)", "LINESTRING (12 -10,12 -1)"}, rows.Select(Function(r) r("")))
+    End Sub
+
+    <Fact>
     Public Sub CleanPseudoNodesMergesLinesWithEqualDissolveFieldsByTheWizardsRules()
         Dim h As DatasetHandle = Lines("ps.shp", "LINESTRING (0 0,1 0)|T=a|V=1", "LINESTRING (2 0,1 0)|T=a|V=2",
                                        "LINESTRING (2 0,3 0)|T=b|V=4", "LINESTRING (3 0,4 0)|T=b|V=8", "LINESTRING (3 0,3 1)|T=b|V=16")

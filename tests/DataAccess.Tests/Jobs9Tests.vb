@@ -129,6 +129,15 @@ Public Class Jobs9Tests
     End Sub
 
     <Fact>
+    Public Sub UniformPointsSpreadOverTheWholePolygon()
+        Dim hIn = Poly("r.shp", "POLYGON((0 0,100 0,100 50,0 50,0 0))")
+        Dim pts = Shapes(FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, P("u.shp"), "", 8, "68701", 0, "", 5))
+        Assert.Equal(8, pts.Count)
+        Assert.Equal(50.0, pts.Average(Function(p) p.GetX()), 6)
+        Assert.Contains(pts, Function(p) p.GetX() > 75)
+    End Sub
+
+    <Fact>
     Public Sub UniformPointsTakeTheirNumberFromTheField()
         Dim hIn = Poly("two.shp", "POLYGON((0 0,10 0,10 10,0 10,0 0))|n=5", "POLYGON((20 0,30 0,30 10,20 10,20 0))|n=1")
         Dim h = FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, P("u.shp"), "n", 0, "68701", 0, "", 0)

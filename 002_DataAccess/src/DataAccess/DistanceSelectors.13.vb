@@ -128,7 +128,7 @@ Partial Module DistanceSelectors
                             End If
                         Next
                     Next
-                    If iTarget < 0 Then Continue For
+                    If iTarget < 0 OrElse dBest <= PolylineNodeTools.Eps Then Continue For
                     Dim oTo As List(Of Double()) = oPieces(iTarget).Coords
                     Dim oVertex As Double() = oTo.OrderBy(Function(v) PolylineNodeTools.Distance(p, v)).First()
                     If bNearest AndAlso PolylineNodeTools.Distance(p, oVertex) <= dDanglingTol Then

@@ -164,7 +164,7 @@ Partial Module FeatureGenerator
             Dim iFound As Integer = pts.Count
             Dim iKept As Integer = Math.Min(iCount, iFound)
             For k As Integer = 0 To iKept - 1
-                WriteGeneratedFeature(hOut, PointAt(pts(CInt(Math.Floor(CDbl(k) * iFound / iKept)))), f)
+                WriteGeneratedFeature(hOut, PointAt(pts(CInt(Math.Floor((k + 0.5) * iFound / iKept)))), f)
             Next
         Next
         Return hOut
