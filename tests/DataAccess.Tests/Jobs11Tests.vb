@@ -60,6 +60,13 @@ Public Class Jobs11Tests
     End Sub
 
     <Fact>
+    Public Sub BuildThiessenGivesPointsOnOneLineAStripEachWithoutBuffer()
+        Dim h As DatasetHandle = Points("line.shp", "POINT (0 0)", "POINT (10 0)", "POINT (20 0)")
+        Assert.Equal({"0 5 -10 10", "5 15 -10 10", "15 20 -10 10"},
+                     Rows(Written(GeoprocessingTools.BuildThiessen(h, P("strips.shp"), 0, True)), "minx", "maxx", "miny", "maxy"))
+    End Sub
+
+    <Fact>
     Public Sub ConvexHullWritesOnePolygonOrNothingForPointsOnALine()
         Dim h As DatasetHandle = Points("p.shp", "POINT (0 0)", "POINT (4 0)", "POINT (4 3)", "POINT (1 1)", "POINT (0 3)")
         Dim rows = Written(GeoprocessingTools.ConvexHull(h, P("hull.shp")))

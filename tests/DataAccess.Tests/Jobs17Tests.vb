@@ -62,6 +62,17 @@ Public Class Jobs17Tests
     End Sub
 
     <Fact>
+    Public Sub CogoInverseMakesCurvesLinearWithTheSavedToleranceAsTheAngleStep()
+        Dim h As DatasetHandle = Layer("arc.gpkg", wkbGeometryType.wkbCircularString, "CIRCULARSTRING (0 0,10 10,20 0)")
+        Dim engine As New AlneRix.CYVOVOOutRun(False)
+        For Each t As Integer In {10, 1}
+            engine.SetCurveDensificationTolerance(t)
+            ' The half circle in steps of t degrees: 180 / t segments, GDAL may add one.
+            Assert.InRange(Written(GeometryTools.CogoInverse(h, P("c" & t & ".shp"), False, False, "North", "Degree", 2, 2)).Count, 180 \ t, 180 \ t + 1)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CogoInverseReadsEveryDirectionTypeAndUnitOfTheWizard()
         Dim h As DatasetHandle = Layer("l.shp", wkbGeometryType.wkbLineString, "LINESTRING (0 0,1 -1)")
         Dim dir = Function(sType As String, sUnits As String, sName As String) _

@@ -379,7 +379,7 @@ Partial Module GeometryTools
     Private Function LineToolParts(ByVal g As Geometry) As List(Of List(Of Double()))
         Dim parts As New List(Of List(Of Double()))
         If g Is Nothing OrElse g.IsEmpty() Then Return parts
-        Using oLinear As Geometry = g.GetLinearGeometry()
+        Using oLinear As Geometry = g.GetLinearGeometry(SettingsAccess.Settings.curvesDensificationTolerance)
             LineToolAddParts(oLinear, parts)
         End Using
         Return parts

@@ -140,6 +140,9 @@ Partial Module GeoprocessingTools
         Dim dMaxX As Double = oPoints.Max(Function(p) p(0)) + dBufferDistance
         Dim dMinY As Double = oPoints.Min(Function(p) p(1)) - dBufferDistance
         Dim dMaxY As Double = oPoints.Max(Function(p) p(1)) + dBufferDistance
+        ' Points on one line leave a side of zero length: give it half the other side's on each side.
+        If dMaxY = dMinY Then dMinY -= (dMaxX - dMinX) / 2 : dMaxY += (dMaxX - dMinX) / 2
+        If dMaxX = dMinX Then dMinX -= (dMaxY - dMinY) / 2 : dMaxX += (dMaxY - dMinY) / 2
         Dim oFrame As New Geometry(wkbGeometryType.wkbPolygon)
         Dim oRing As New Geometry(wkbGeometryType.wkbLinearRing)
         oRing.AddPoint_2D(dMinX, dMinY) : oRing.AddPoint_2D(dMaxX, dMinY) : oRing.AddPoint_2D(dMaxX, dMaxY)

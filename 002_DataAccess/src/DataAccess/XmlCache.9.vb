@@ -193,7 +193,7 @@ Partial Module XmlCache
                 w.WriteEndElement()
             Case CType(8, wkbGeometryType) To CType(12, wkbGeometryType)
                 ' Circular and compound curves, curve polygons, multicurves and multisurfaces.
-                WriteKmlGeometry(w, g.GetLinearGeometry(), z, dUnit, sMode, bExtrude, iDigits)
+                WriteKmlGeometry(w, g.GetLinearGeometry(SettingsAccess.Settings.curvesDensificationTolerance), z, dUnit, sMode, bExtrude, iDigits)
         End Select
     End Sub
 
