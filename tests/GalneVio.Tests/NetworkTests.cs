@@ -181,14 +181,16 @@ namespace GalneVio.Tests
             Assert.Equal(new[] { 3 }, new SDNLoopCheck(diamond).HasLoops());
         }
 
-        /// <summary>Shreve magnitude (sources above each edge); Strahler and Topological as coded (value of each edge's lower vertex).</summary>
+        /// <summary>Streams() plus 3->5 and a separate 6->7: Shreve magnitude, Strahler order; Topological as coded (all 1).</summary>
         [Fact]
         public void SDN_StreamOrders()
         {
-            var net = Streams();
-            Assert.Equal(new[] { 1, 1, 2, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
-            Assert.Equal(new[] { 2, 2, 3, 3 }, new SDNStreamClassifyStrahler(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
-            Assert.Equal(new[] { 1, 1, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            var net = Vertices(0, 10, 10, 10, 5, 5, 5, 0, 10, 0, 5, -5, 20, 10, 20, 0);
+            Link(net, 0, 2, 1, false); Link(net, 1, 2, 1, false); Link(net, 2, 3, 1, false);
+            Link(net, 4, 3, 1, false); Link(net, 3, 5, 1, false); Link(net, 6, 7, 1, false);
+            Assert.Equal(new[] { 1, 1, 2, 1, 3, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            Assert.Equal(new[] { 1, 1, 2, 1, 2, 1 }, new SDNStreamClassifyStrahler(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            Assert.Equal(new[] { 1, 1, 1, 1, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
         }
     }
 }

@@ -19,15 +19,14 @@ namespace GalneVio.SDNAlgorithms
             }
             TraverseDownStreamAll((a, e, f) =>
             {
-                // Raises the target by one whenever an upstream value is at least as high.
-                // Repeated visits from several sources can push it above the source plus one.
-                if (classify[e.Target] <= classify[e.Source])
-                {
-                    classify[e.Target] += 1;
-                }
+                // Each visit recomputes the target from the orders of all edges into it (an edge's
+                // order is its upper vertex's): the highest, plus one where two or more share it.
+                var up = Network.Graph.Edges.Where(x => x.Target == e.Target).Select(x => classify[x.Source]);
+                int max = up.Max();
+                classify[e.Target] = up.Count(x => x == max) > 1 ? max + 1 : max;
             });
 
-            var result = Network.Graph.Edges.Select(a => Network.GetPolylineResult(a, classify[a.Target]));
+            var result = Network.Graph.Edges.Select(a => Network.GetPolylineResult(a, classify[a.Source]));
             return result;
 
 
