@@ -121,6 +121,15 @@ Public Class Jobs13Tests
     End Sub
 
     <Fact>
+    Public Sub BatchClipForcedMultiPartWritesThePointsInsideAndGoesOnToTheNextLayer()
+        Dim clip As DatasetHandle = ClipSquareAndHalfInside()
+        Points("pts.shp", "POINT(1 1)|name=in", "POINT(15 5)|name=out")
+        Assert.True(DuplicateRemovalTool.CBatchClip(clip, New List(Of String) From {P("pts.shp"), P("a.shp")}, _dir, "", "CLIP_", True))
+        Assert.Equal("in", ReadLayer(P("CLIP_pts.shp")).Single()("name"))
+        Assert.Equal("a 50", NameAndArea("CLIP_a.shp"))
+    End Sub
+
+    <Fact>
     Public Sub BatchEraseKeepsWhatTheClipPolygonsDoNotCoverAndReportsAMissingInput()
         Dim clip As DatasetHandle = ClipSquareAndHalfInside()
         Dim names As New List(Of String) From {P("missing.shp"), P("a.shp")}

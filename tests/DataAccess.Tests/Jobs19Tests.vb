@@ -38,6 +38,16 @@ Public Class Jobs19Tests
     End Sub
 
     <Fact>
+    Public Sub OrderAndDeleteFieldsFindFieldNamesHoldingAZero()
+        Dim h As DatasetHandle = Layer("in.shp", wkbGeometryType.wkbPoint, "POINT (1 2)|F10=x|VAL=5|NAME=y")
+        Dim rows = Written(FieldEditor.OrderFieldFeatureClass(h, P("o.shp"), UpdateRuleParser.ParseFieldList(h, "VAL;F10;NAME;", "0")))
+        Assert.Equal({"VAL", "F10", "NAME"}, Fields(rows(0)))
+        rows = Written(FieldEditor.DeleteFieldsFromFeatureClass(h, P("d.shp"), "Id", UpdateRuleParser.ParseFieldList(h, ChrW(0) & "F10", "0")))
+        Assert.Equal({"VAL", "NAME"}, Fields(rows(0)))
+        Assert.Equal({"F10"}, UpdateRuleParser.ParseFieldList(h, "F10", "0"))
+    End Sub
+
+    <Fact>
     Public Sub RedefineFieldsRenamesRetypesAndResizesAndMakesUnknownTypesText()
         Dim h As DatasetHandle = Layer("in.shp", wkbGeometryType.wkbPoint, "POINT (0 0)|name=Alexander|val=3.75|keep=7|same=s")
         Dim s7802 As String = StringDecoder.Decode(7802), s5274 As String = StringDecoder.Decode(5274)

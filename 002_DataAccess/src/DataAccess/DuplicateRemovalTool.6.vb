@@ -226,8 +226,8 @@ Partial Module DuplicateRemovalTool
     ''' Clips ("CLIP_") or erases ("ERASE_") each listed dataset with the clip polygons. Each result
     ''' goes into the workspace as sOperationPrefix, sSuffix (the wizard's prefix) and the input's
     ''' layer name, with the input's fields. bForceTopology writes the pieces as multi-part
-    ''' geometries of the input's kind. An input that cannot be opened or whose output exists is
-    ''' skipped and makes the result False; the others are still written.
+    ''' geometries of the input's kind (points stay points). An input that cannot be opened or
+    ''' whose output exists is skipped and makes the result False; the others are still written.
     ''' </summary>
     Public Function CBatchClip(ByVal pClipDS As DatasetHandle, ByVal lstInDTName As List(Of String),
                                ByVal sOutWorkspaceName As String, ByVal sSuffix As String,

@@ -81,11 +81,12 @@ Partial Module DuplicateRemovalTool
     ''' Clips (bClip) or erases the input features with the overlay polygons through OGR's layer
     ''' overlays: one output feature for each input feature that keeps something, with the input's
     ''' fields and kind of geometry (pieces of lower dimension, where shapes only touch, are not
-    ''' written). bMulti writes multi-part geometries.
+    ''' written). bMulti writes multi-part geometries; points stay points, as OGR's overlays write
+    ''' them.
     ''' </summary>
     Friend Function OverlayLayer(ByVal pIn As DatasetHandle, ByVal pOverlay As DatasetHandle, ByVal sOutFName As String,
                                  ByVal bClip As Boolean, ByVal bMulti As Boolean) As DatasetHandle
-        Dim h As DatasetHandle = CreateOverlayTarget(sOutFName, pIn, Nothing, bMulti)
+        Dim h As DatasetHandle = CreateOverlayTarget(sOutFName, pIn, Nothing, bMulti AndAlso Ogr.GT_Flatten(pIn.ActiveLayer.GetGeomType()) <> wkbGeometryType.wkbPoint)
         If h Is Nothing Then Return Nothing
         Try
             If bClip Then

@@ -36,11 +36,15 @@ Friend Module UpdateRuleParser
 
     ''' <summary>
     ''' The listed names that are fields of ds, in list order and spelt as ds spells them; names
-    ''' that are not fields are dropped.
+    ''' that are not fields are dropped. The list is split on the wizards' separators, and on
+    ''' sSeparator only when it holds none of them and is no field name (some callers pass a word or
+    ''' "0" there that is no separator).
     ''' </summary>
     Friend Function ParseFieldList(ByVal ds As DatasetHandle, ByVal sList As String, ByVal sSeparator As String) As List(Of String)
         Dim result As New List(Of String)
-        For Each sName As String In SplitList(sList, sSeparator)
+        Dim names As List(Of String) = SplitList(sList)
+        If names.Count = 1 AndAlso FindField(ds, names(0)) Is Nothing Then names = SplitList(sList, sSeparator)
+        For Each sName As String In names
             Dim sField As String = FindField(ds, sName)
             If sField IsNot Nothing AndAlso Not result.Contains(sField) Then result.Add(sField)
         Next
