@@ -42,9 +42,11 @@ namespace OBRITRA
         /// <summary>
         /// Selects the folder at path, opening the nodes above it. A path that is no folder selects
         /// the nearest existing folder above it; with none, DirectoryNotFoundException is thrown.
+        /// An empty path selects the home folder the tree opens on.
         /// </summary>
         public void SetPath(string path)
         {
+            if (path == "") path = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile);
             string folder = Path.GetFullPath(path.Replace('\\', Path.DirectorySeparatorChar));
             while (folder != null && !Directory.Exists(folder)) folder = Path.GetDirectoryName(folder);
             if (folder == null) throw new DirectoryNotFoundException(path);

@@ -111,6 +111,21 @@ namespace EtTools.Tests
         }
 
         [Fact]
+        public void EmptyPath_TreeSelectionStillListsTheFolder()
+        {
+            Make("ESRI Shapefile", Path.Combine(dir, "parcels.shp"), "parcels", wkbGeometryType.wkbPolygon, "POLYGON((0 0,1 0,1 1,0 0))");
+            using (ValbeLix dlg = new ValbeLix())
+            {
+                // A wizard's dialog path setting on a fresh install.
+                dlg.SetPath("");
+                dlg.Show();
+                Rows(dlg);
+                Field<OBRITRA.ShellTreeView>(dlg, "stvFolders").SetPath(dir);
+                Assert.Contains("parcels.shp", Rows(dlg).Select(r => r.Name));
+            }
+        }
+
+        [Fact]
         public void Save_ReturnsThePathAWizardHandsTheEngine()
         {
             GeoFileItem Save(string folder, string name)
