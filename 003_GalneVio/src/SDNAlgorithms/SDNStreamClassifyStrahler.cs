@@ -17,11 +17,12 @@ namespace GalneVio.SDNAlgorithms
             {
                 classify[i] = 1;
             }
+            var into = Network.Graph.Edges.ToLookup(x => x.Target);
             TraverseDownStreamAll((a, e, f) =>
             {
                 // Each visit recomputes the target from the orders of all edges into it (an edge's
                 // order is its upper vertex's): the highest, plus one where two or more share it.
-                var up = Network.Graph.Edges.Where(x => x.Target == e.Target).Select(x => classify[x.Source]);
+                var up = into[e.Target].Select(x => classify[x.Source]);
                 int max = up.Max();
                 classify[e.Target] = up.Count(x => x == max) > 1 ? max + 1 : max;
             });
