@@ -134,7 +134,10 @@ Public Class Jobs9Tests
         Dim pts = Shapes(FeatureGenerator.CreatePointsUniformlyInPolygons(hIn, P("u.shp"), "", 8, "68701", 0, "", 5))
         Assert.Equal(8, pts.Count)
         Assert.Equal(50.0, pts.Average(Function(p) p.GetX()), 6)
-        Assert.Contains(pts, Function(p) p.GetX() > 75)
+        Dim xs = pts.Select(Function(p) Math.Round(p.GetX(), 4)).Distinct().OrderBy(Function(x) x).ToList()
+        Assert.Equal(4, xs.Count)
+        Assert.Equal(xs(1) - xs(0), xs(3) - xs(2), 3)
+        Assert.Equal(xs(1) - xs(0), xs(2) - xs(1), 3)
     End Sub
 
     <Fact>

@@ -134,7 +134,8 @@ Partial Module FeatureGenerator
     ''' <summary>
     ''' Places a fixed or field-given number of evenly spaced points in each polygon, at least
     ''' dMinDistanceToBoundary inside it: the centres of a turned grid of about the polygon's area
-    ''' per point, narrowed until enough fall inside, thinned evenly to the number. Each point carries its polygon's attributes.
+    ''' per point, narrowed until enough fall inside or widened while more than enough still do, thinned evenly
+    ''' to the number. Each point carries its polygon's attributes.
     ''' </summary>
     Public Function CreatePointsUniformlyInPolygons(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                                     ByVal sNumberPointsField As String,
@@ -160,6 +161,13 @@ Partial Module FeatureGenerator
                 If pts.Count >= iCount Then Exit For
                 dSpacing *= 0.98
                 pts = New TurnedCellGrid(g, dTurn, dSpacing).CentresInside(g)
+            Next
+            ' Too many: the spacing widens while enough of the centres still fall inside.
+            For k As Integer = 1 To 200
+                If pts.Count <= iCount Then Exit For
+                Dim wider As List(Of Double()) = New TurnedCellGrid(g, dTurn, dSpacing * 1.02).CentresInside(g)
+                If wider.Count < iCount Then Exit For
+                dSpacing *= 1.02 : pts = wider
             Next
             Dim iFound As Integer = pts.Count
             Dim iKept As Integer = Math.Min(iCount, iFound)
