@@ -162,16 +162,21 @@ namespace GalneVio
                         this.values[index] = JulianDayToDateTime(julianDay).AddTicks(julianTime);
                         break;
                     case 'L':
-                        // Only the byte 'Y' yields true; every other byte yields false.
-                        if ((byte)'Y' == br.ReadByte())
+                        // The bytes 'Y', 'y', 'T' and 't' yield true; every other byte yields false.
+                        byte logical = br.ReadByte();
+                        if (logical == (byte)'Y' || logical == (byte)'y' || logical == (byte)'T' || logical == (byte)'t')
                             this.values[index] = true;
                         else
                             this.values[index] = false;
                         break;
                     case 'F':
                         tempRead = Encoding.ASCII.GetString(br.ReadBytes((int)field.length));
-                        // Anything other than digits, spaces and at most one '.' is stored as 0.
-                        if (IsNumber(tempRead))
+                        // Anything other than an optional leading '-', digits, spaces and at most
+                        // one '.' is stored as 0.
+                        String unsigned = tempRead.Trim();
+                        if (unsigned.StartsWith("-"))
+                            unsigned = unsigned.Substring(1);
+                        if (IsNumber(unsigned) && !unsigned.StartsWith(" "))
                         {
                             tempRead = tempRead.Replace(".",
                                 CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator);
@@ -181,6 +186,11 @@ namespace GalneVio
                         {
                             this.values[index] = 0.0f;
                         }
+                        break;
+                    default:
+                        // Types not decoded here are skipped so later fields keep their offsets.
+                        br.ReadBytes((int)field.length);
+                        this.values[index] = DBNull.Value;
                         break;
                 }
                 // index follows the order of fields, so values line up with GetValue(int).

@@ -53,10 +53,11 @@ namespace GalneVio.Tests
         public void DBFReader_ReadsTypesAndSkipsDeleted()
         {
             string file = Path.Combine(dir, "t.dbf");
-            WriteDbf(file, new[] { "NAME:C:8", "NUM:N:8", "CNT:N:4", "DAT:D:8", "OK:L:1", "F:F:8" },
-                " alpha      12.50   320240229Y    1.25",
-                "*beta        1.00   120240101N    2.00",
-                " gamma       0.10  42        N  abc   ");
+            WriteDbf(file, new[] { "NAME:C:8", "NUM:N:8", "CNT:N:4", "DAT:D:8", "MEMO:M:10", "OK:L:1", "F:F:8" },
+                " alpha      12.50   320240229         1Y    1.25",
+                "*beta        1.00   120240101          N    2.00",
+                " gamma       0.10  42                  N  abc   ",
+                " delta       0.00   1                  T   -1.25");
             var r = new DBFReader(file);
             try
             {
@@ -75,6 +76,11 @@ namespace GalneVio.Tests
                 Assert.Equal(DBNull.Value, r.GetRecord()["DAT"]);
                 Assert.Equal(false, r.GetValue("OK"));
                 Assert.Equal(0f, r.GetValue("F"));
+
+                Assert.True(r.MoveNext());
+                Assert.Equal(true, r.GetValue("OK"));
+                Assert.Equal(-1.25, r.GetValue("F"));
+                Assert.Equal(DBNull.Value, r.GetValue("MEMO"));
                 Assert.False(r.MoveNext());
 
                 r.MoveTo(0);
