@@ -250,6 +250,19 @@ namespace GalneVio
              * We're done.
              */
 
+            // get the edge's vertex topology: forward, means equal to the position's vertex.
+            var edgeTopology = (this.GetEdgePolylineDirection(edge) == PolylineDirection.Forward);
+
+            // get both new sides of the old polyline
+            var polyForward = edge.Polyline.GetSubpolyline(pos.Point, edgeTopology);
+            // The two calls take the parts on either side of the position; which one comes first
+            // depends on whether the polyline runs from the edge's source.
+            var polyReversed = edge.Polyline.GetSubpolyline(pos.Point, !edgeTopology);
+
+            //check for weird results (neither of them should be null)
+            if (polyForward == null || polyReversed == null)
+                return result;
+
             //remove the edge itself from the network.
             if (!this.Graph.RemoveEdge(edge))
                 return result;
@@ -260,19 +273,6 @@ namespace GalneVio
             // graph, -1 is returned and no vertex is added. The vertex is marked pseudo at once,
             // so IsPseudoEdge treats both new halves as pseudo edges.
             this.pseudoVertices.Add(pos);
-
-            // get the edge's vertex topology: forward, means equal to the position's vertex.
-            var edgeTopology = (this.GetEdgePolylineDirection(edge) == PolylineDirection.Forward);
-
-            // get both new sides of the old polyline
-            var polyForward = edge.Polyline.GetSubpolyline(pos.Point, edgeTopology);
-            // The two calls take the parts on either side of the position; which one comes first
-            // depends on whether the polyline runs from the edge's source.
-            var polyReversed = edge.Polyline.GetSubpolyline(pos.Point, !edgeTopology);
-
-            //check for weird results (one of them should not be null)
-            if (polyForward == null && polyReversed == null)
-                return result;
 
             //reverse the other part of the polyline.
             var reversedPoly = polyReversed.Reverse();
