@@ -313,6 +313,7 @@ namespace GalneVio
         {
             double minDist = double.MaxValue;
             double dist = 0;
+            double segStart = 0;
             int index = 0;
             PointD p = new PointD(x, y);
             for (int i = 0; i < _points.Length - 1; i++)
@@ -323,11 +324,9 @@ namespace GalneVio
                 {
                     minDist = dist2;
                     index = i;
+                    dist = segStart;
                 }
-                else
-                {
-                    dist += MathHelper.LineLength(_points[i], _points[i + 1]);
-                }
+                segStart += MathHelper.LineLength(_points[i], _points[i + 1]);
             }
 
 
@@ -364,6 +363,7 @@ namespace GalneVio
 
             snappedPoint.X = Math.Round(snappedPoint.X, 4);
             snappedPoint.Y = Math.Round(snappedPoint.Y, 4);
+            dist += MathHelper.LineLength(p1, snappedPoint);
 
             #endregion
             return new SnappedPoint(this, snappedPoint, dist);
@@ -389,7 +389,8 @@ namespace GalneVio
             foreach (var p in polylines)
             {
                 int index_end = p.Count - 1;
-                if (beginPoint != null && beginPoint.Equals(p[index_end]))
+                bool reversed = beginPoint != null && beginPoint.Equals(p[index_end]);
+                if (reversed)
                 {
                     for (int j = index_end; j > 0; j--)
                     {
@@ -404,7 +405,7 @@ namespace GalneVio
                     }
                 }
                 lastPolyline = p;
-                beginPoint = lastPolyline[index_end];
+                beginPoint = reversed ? lastPolyline[0] : lastPolyline[index_end];
             }
             if (lastPolyline != null)
                 points.Add(beginPoint.Value);
