@@ -161,6 +161,13 @@ namespace GalneVio.Tests
             Assert.All(all.Values, v => Assert.Equal("C1", v));
             var upper = algo.Execute(new Dictionary<int, object> { { 2, "A" } });
             Assert.Equal(new[] { 0, 1 }, upper.Keys.Select(p => p.DataIndex).OrderBy(i => i));
+
+            // A loop above the outlet (0->2->0) is walked once.
+            var looped = Streams();
+            Link(looped, 2, 0, 1, false);
+            var run = System.Threading.Tasks.Task.Run(() => new SDNDelineateCatchmentsAlgorithm(looped).Execute(new Dictionary<int, object> { { 3, "C1" } }));
+            Assert.True(run.Wait(10000));
+            Assert.Equal(5, run.Result.Count);
         }
 
         [Fact]

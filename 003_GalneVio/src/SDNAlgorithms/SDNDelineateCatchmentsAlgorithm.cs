@@ -35,6 +35,8 @@ namespace GalneVio.SDNAlgorithms
 
                 Queue<int> vetices = new Queue<int>();
                 vetices.Enqueue(poutlet);
+                HashSet<int> visited = new HashSet<int>();
+                visited.Add(poutlet);
 
                 while (vetices.Count > 0)
                 {
@@ -42,7 +44,8 @@ namespace GalneVio.SDNAlgorithms
                     var edges = Network.Graph.Edges.Where(e => e.Target == dv);
                     foreach (var edge in edges)
                     {
-                        vetices.Enqueue(edge.Source);
+                        if (visited.Add(edge.Source))
+                            vetices.Enqueue(edge.Source);
                         // d is the path cost from this outlet to the edge's source, building on
                         // the longest distance recorded for its target.
                         double d = distances[edge.Target] + edge.Tag;
