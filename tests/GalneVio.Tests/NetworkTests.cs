@@ -188,7 +188,7 @@ namespace GalneVio.Tests
             Assert.Equal(new[] { 3 }, new SDNLoopCheck(diamond).HasLoops());
         }
 
-        /// <summary>Streams() plus 3->5 and a separate 6->7: Shreve magnitude, Strahler order; Topological as coded (all 1).</summary>
+        /// <summary>Streams() plus 3->5 and a separate 6->7: Shreve magnitude, Strahler order, Topological edges to the pour point.</summary>
         [Fact]
         public void SDN_StreamOrders()
         {
@@ -197,7 +197,7 @@ namespace GalneVio.Tests
             Link(net, 4, 3, 1, false); Link(net, 3, 5, 1, false); Link(net, 6, 7, 1, false);
             Assert.Equal(new[] { 1, 1, 2, 1, 3, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
             Assert.Equal(new[] { 1, 1, 2, 1, 2, 1 }, new SDNStreamClassifyStrahler(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
-            Assert.Equal(new[] { 1, 1, 1, 1, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            Assert.Equal(new[] { 3, 3, 2, 2, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
         }
     }
 }

@@ -19,13 +19,13 @@ namespace GalneVio.SDNAlgorithms
             {
                 classify[i] = 1;
             }
-            // Walks up from each pour point and copies the lower downstream value to the source.
-            // Starting everywhere at 1, values never change, so every edge gets 1.
+            // Walks up from each pour point and gives the source one more than its downstream value.
+            // Starting everywhere at 1, each vertex keeps the largest count of edges to its pour point.
             TraverseUpStreamAll((a, e, f) =>
             {
-                if (classify[e.Target] < classify[e.Source])
+                if (classify[e.Target] + 1 > classify[e.Source])
                 {
-                    classify[e.Source] = classify[e.Target] ;
+                    classify[e.Source] = classify[e.Target] + 1;
                 }
             });
 
