@@ -23,7 +23,7 @@ namespace GalneVio
             var ends = this.Network.Graph.Vertices.Except(this.Network.Graph.Edges.Select(a => a.Target)).ToArray();
             var temp1 = ends.Where(a => this.Network.Graph.OutEdges(a).Count() > 1);
             var starts = this.Network.Graph.Vertices.Except(this.Network.Graph.Edges.Select(a => a.Source)).ToArray();
-            var temp2 = starts.Where(a => this.Network.Graph.Edges.Count(e => e.Source == a) > 1);
+            var temp2 = starts.Where(a => this.Network.Graph.Edges.Count(e => e.Target == a) > 1);
 
             if (temp1.Count() > 0 || temp2.Count() > 0)
             {

@@ -136,12 +136,13 @@ namespace GalneVio.Tests
             var net = Streams();
             Assert.Equal(new[] { 0, 1, 4 }, new SDNFindSourcesAlgorithm(net).Execute().OrderBy(v => v));
             Assert.Equal(new[] { 3 }, new SDNFindPourPointsAlgorithm(net).Execute());
-            Assert.True(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out IEnumerable<int> errors));
+            Assert.False(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out IEnumerable<int> errors));
+            Assert.Equal(new[] { 3 }, errors);
 
             net.AddVertex(new NetworkVertex(20, 0));
             Link(net, 4, 5, 1, false);
             Assert.False(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out errors));
-            Assert.Equal(new[] { 4 }, errors);
+            Assert.Equal(new[] { 3, 4 }, errors);
         }
 
         [Fact]
