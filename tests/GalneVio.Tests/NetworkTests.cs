@@ -95,6 +95,15 @@ namespace GalneVio.Tests
             Assert.Equal(20 + 2 + 2 + 12 / 15.0 * System.Math.Sqrt(200), Length(zone.Polylines), 6);
             Assert.Equal(3, rest.Polylines.Count());
             Assert.Equal(40 + System.Math.Sqrt(200), Length(zone.Polylines) + Length(rest.Polylines), 6);
+
+            // Influences 2 and 3 on a link of cost 10 and length 100 leave the stretch from 20 to 70.
+            var line = Vertices(0, 0, 100, 0);
+            Link(line, 0, 1, 10, false);
+            iz = new InfluenceZoneAlgorithm(line);
+            iz.Execute(0, 2, new NetworkInfluenceZone(1));
+            iz.Execute(1, 3, new NetworkInfluenceZone(2));
+            var gap = iz.GetNoMansLand().Polylines.Single().GraphicPolyline;
+            Assert.Equal(new[] { 20.0, 70.0 }, gap.Points.Select(p => p.X).OrderBy(x => x));
         }
 
         [Fact]

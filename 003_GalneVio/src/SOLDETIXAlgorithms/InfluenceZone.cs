@@ -440,10 +440,10 @@ namespace GalneVio.SOLDETIXAlgorithms
                     Polyline p;
                     if (eq)
                     {
-                        // First the w1 stretch is cut from the target end, then the middle w2 is
+                        // First the w0 stretch is cut from the source end, then the middle w2 is
                         // kept from the source side of what is left.
-                        p = edge.Polyline.GetSubpolyline(edge.Polyline.GetLength() - w1, false);
-                        p = p.GetSubpolyline(w2, true);
+                        p = edge.Polyline.GetSubpolyline(edge.Polyline.GetLength() - w0, false);
+                        p = p.GetSubpolyline(w2, false);
                     }
                     else
                     {
