@@ -95,6 +95,15 @@ namespace GalneVio.Tests
             Assert.Equal(20 + 2 + 2 + 12 / 15.0 * System.Math.Sqrt(200), Length(zone.Polylines), 6);
             Assert.Equal(3, rest.Polylines.Count());
             Assert.Equal(40 + System.Math.Sqrt(200), Length(zone.Polylines) + Length(rest.Polylines), 6);
+
+            // Influences 2 and 3 on a link of cost 10 and length 100 leave the stretch from 20 to 70.
+            var line = Vertices(0, 0, 100, 0);
+            Link(line, 0, 1, 10, false);
+            iz = new InfluenceZoneAlgorithm(line);
+            iz.Execute(0, 2, new NetworkInfluenceZone(1));
+            iz.Execute(1, 3, new NetworkInfluenceZone(2));
+            var gap = iz.GetNoMansLand().Polylines.Single().GraphicPolyline;
+            Assert.Equal(new[] { 20.0, 70.0 }, gap.Points.Select(p => p.X).OrderBy(x => x));
         }
 
         [Fact]
@@ -136,12 +145,13 @@ namespace GalneVio.Tests
             var net = Streams();
             Assert.Equal(new[] { 0, 1, 4 }, new SDNFindSourcesAlgorithm(net).Execute().OrderBy(v => v));
             Assert.Equal(new[] { 3 }, new SDNFindPourPointsAlgorithm(net).Execute());
-            Assert.True(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out IEnumerable<int> errors));
+            Assert.False(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out IEnumerable<int> errors));
+            Assert.Equal(new[] { 3 }, errors);
 
             net.AddVertex(new NetworkVertex(20, 0));
             Link(net, 4, 5, 1, false);
             Assert.False(new SDNDanglingPointsCheck(net).CheckDanglingPoints(out errors));
-            Assert.Equal(new[] { 4 }, errors);
+            Assert.Equal(new[] { 3, 4 }, errors);
         }
 
         [Fact]
@@ -161,6 +171,13 @@ namespace GalneVio.Tests
             Assert.All(all.Values, v => Assert.Equal("C1", v));
             var upper = algo.Execute(new Dictionary<int, object> { { 2, "A" } });
             Assert.Equal(new[] { 0, 1 }, upper.Keys.Select(p => p.DataIndex).OrderBy(i => i));
+
+            // A loop above the outlet (0->2->0) is walked once.
+            var looped = Streams();
+            Link(looped, 2, 0, 1, false);
+            var run = System.Threading.Tasks.Task.Run(() => new SDNDelineateCatchmentsAlgorithm(looped).Execute(new Dictionary<int, object> { { 3, "C1" } }));
+            Assert.True(run.Wait(10000));
+            Assert.Equal(5, run.Result.Count);
         }
 
         [Fact]
@@ -181,7 +198,7 @@ namespace GalneVio.Tests
             Assert.Equal(new[] { 3 }, new SDNLoopCheck(diamond).HasLoops());
         }
 
-        /// <summary>Streams() plus 3->5 and a separate 6->7: Shreve magnitude, Strahler order; Topological as coded (all 1).</summary>
+        /// <summary>Streams() plus 3->5 and a separate 6->7: Shreve magnitude, Strahler order, Topological edges to the pour point.</summary>
         [Fact]
         public void SDN_StreamOrders()
         {
@@ -190,7 +207,7 @@ namespace GalneVio.Tests
             Link(net, 4, 3, 1, false); Link(net, 3, 5, 1, false); Link(net, 6, 7, 1, false);
             Assert.Equal(new[] { 1, 1, 2, 1, 3, 1 }, new SDNStreamClassifyShreve(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
             Assert.Equal(new[] { 1, 1, 2, 1, 2, 1 }, new SDNStreamClassifyStrahler(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
-            Assert.Equal(new[] { 1, 1, 1, 1, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
+            Assert.Equal(new[] { 3, 3, 2, 2, 1, 1 }, new SDNStreamClassifyTopological(net).Execute().OrderBy(p => p.ID).Select(p => (int)p.Attribute));
         }
     }
 }
