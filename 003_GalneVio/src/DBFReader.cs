@@ -108,7 +108,7 @@ namespace GalneVio
                 {
                     case 'N':
                         // Numeric fields are space-padded ASCII text of field.length bytes.
-                        tempRead = Encoding.ASCII.GetString(br.ReadBytes((int)field.length));
+                        tempRead = Encoding.ASCII.GetString(br.ReadBytes(field.length));
 
                         if (tempRead.IndexOf(".") > -1)
                         {
@@ -132,7 +132,7 @@ namespace GalneVio
                         break;
                     case 'C':
                         // Padding spaces are trimmed from both ends.
-                        tempRead = Encoding.ASCII.GetString(br.ReadBytes((int)field.length)).Trim();
+                        tempRead = Encoding.ASCII.GetString(br.ReadBytes(field.length)).Trim();
                         this.values[index] = tempRead;
                         break;
                     case 'D':
@@ -170,7 +170,7 @@ namespace GalneVio
                             this.values[index] = false;
                         break;
                     case 'F':
-                        tempRead = Encoding.ASCII.GetString(br.ReadBytes((int)field.length));
+                        tempRead = Encoding.ASCII.GetString(br.ReadBytes(field.length));
                         // Anything other than an optional leading '-', digits, spaces and at most
                         // one '.' is stored as 0.
                         String unsigned = tempRead.Trim();
@@ -189,7 +189,7 @@ namespace GalneVio
                         break;
                     default:
                         // Types not decoded here are skipped so later fields keep their offsets.
-                        br.ReadBytes((int)field.length);
+                        br.ReadBytes(field.length);
                         this.values[index] = DBNull.Value;
                         break;
                 }
@@ -321,8 +321,7 @@ namespace GalneVio
         {
             // Converts a Julian day number to a Gregorian date using integer arithmetic carried
             // out in doubles; for example, 2451545 gives 2000-01-01.
-            Double aled = Convert.ToDouble(julianDay);
-            Double q = aled + 68569;
+            Double q = julianDay + 68569;
             Double z = Math.Floor((4 * q) / 146097);
             Double r = q - Math.Floor((146097 * z + 3d) / 4d);
             Double s = Math.Floor(4000 * (r + 1) / 1461001);
