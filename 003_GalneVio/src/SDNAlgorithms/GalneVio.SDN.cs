@@ -58,7 +58,7 @@ namespace GalneVio.SDNAlgorithms
         /// </summary>
         protected void TraverseUpStream(int outlet, VisitNodeAction action)
         {
-            Queue<VertexCost> vetices = new Queue<VertexCost>();
+            Queue<VertexCost> vertices = new Queue<VertexCost>();
 
             // Vertex ids are used as array indices, so ids must run from 0 to VertexCount-1.
             bool[] visited = new bool[Network.Graph.VertexCount];
@@ -67,11 +67,11 @@ namespace GalneVio.SDNAlgorithms
                 visited[i] = false;
             }
 
-            vetices.Enqueue(new VertexCost(outlet, 0));
+            vertices.Enqueue(new VertexCost(outlet, 0));
 
-            while (vetices.Count > 0)
+            while (vertices.Count > 0)
             {
-                VertexCost vc = vetices.Dequeue();
+                VertexCost vc = vertices.Dequeue();
                 if (visited[vc.Vertex])
                     continue;
 
@@ -82,25 +82,25 @@ namespace GalneVio.SDNAlgorithms
                 foreach (var edge in edges)
                 {
                     action(edge, vc.Cost);
-                    vetices.Enqueue(new VertexCost(edge.Source, vc.Cost + edge.Tag));
+                    vertices.Enqueue(new VertexCost(edge.Source, vc.Cost + edge.Tag));
                 }
             }
         }
 
         protected void TraverseDownStream(int inlet, VisitNodeAction action)
         {
-            Queue<VertexCost> vetices = new Queue<VertexCost>();
+            Queue<VertexCost> vertices = new Queue<VertexCost>();
             bool[] visited = new bool[Network.Graph.VertexCount];
             for (int i = 0; i < visited.Length; i++)
             {
                 visited[i] = false;
             }
 
-            vetices.Enqueue(new VertexCost(inlet, 0));
+            vertices.Enqueue(new VertexCost(inlet, 0));
 
-            while (vetices.Count > 0)
+            while (vertices.Count > 0)
             {
-                VertexCost vc = vetices.Dequeue();
+                VertexCost vc = vertices.Dequeue();
                 if (visited[vc.Vertex])
                     continue;
 
@@ -110,7 +110,7 @@ namespace GalneVio.SDNAlgorithms
                 foreach (var edge in edges)
                 {
                     action(edge, vc.Cost);
-                    vetices.Enqueue(new VertexCost(edge.Target, vc.Cost + edge.Tag));
+                    vertices.Enqueue(new VertexCost(edge.Target, vc.Cost + edge.Tag));
                 }
             }
         }

@@ -33,19 +33,19 @@ namespace GalneVio.SDNAlgorithms
             foreach (int poutlet in outlets.Keys)
             {
 
-                Queue<int> vetices = new Queue<int>();
-                vetices.Enqueue(poutlet);
+                Queue<int> vertices = new Queue<int>();
+                vertices.Enqueue(poutlet);
                 HashSet<int> visited = new HashSet<int>();
                 visited.Add(poutlet);
 
-                while (vetices.Count > 0)
+                while (vertices.Count > 0)
                 {
-                    int dv = vetices.Dequeue();
+                    int dv = vertices.Dequeue();
                     var edges = Network.Graph.Edges.Where(e => e.Target == dv);
                     foreach (var edge in edges)
                     {
                         if (visited.Add(edge.Source))
-                            vetices.Enqueue(edge.Source);
+                            vertices.Enqueue(edge.Source);
                         // d is the path cost from this outlet to the edge's source, building on
                         // the longest distance recorded for its target.
                         double d = distances[edge.Target] + edge.Tag;
