@@ -236,7 +236,7 @@ namespace GalneVio.SOLDETIXAlgorithms
                                 // This is the cost already spent from the zone source at the low
                                 // end. Total 10 with an end influence of 4 gives 6.
                                 pr.AccumulatedFromCosts = m_totalInfluences[zone] - influence;
-                                bool a0 = polys.Add(pr);
+                                polys.Add(pr);
                                 visited.Add(currentEdge.Polyline);
                             }
 
@@ -313,7 +313,7 @@ namespace GalneVio.SOLDETIXAlgorithms
                     // This is the cost from the zone source to the cut point at the end of this
                     // partial segment.
                     pres.AccumulatedFromCosts = m_totalInfluences[zone] - m_vertexInfluence[vertex] + newcost;
-                    bool a1 = polys.Add(pres);
+                    polys.Add(pres);
                     result.AddEndVertex(
                         new NetworkVertex(
                         pres.GraphicPolyline.ToNode,
@@ -375,8 +375,8 @@ namespace GalneVio.SOLDETIXAlgorithms
                         {
                             if (!visited.Contains(currentEdge.Polyline))
                             {
-                                bool a0 = polys.Add(pres);
-                                bool a1 = visited.Add(currentEdge.Polyline);
+                                polys.Add(pres);
+                                visited.Add(currentEdge.Polyline);
                             }
                         }
                     }
@@ -426,7 +426,7 @@ namespace GalneVio.SOLDETIXAlgorithms
             {
                 if (!currentPolylines.Contains(edge.Polyline))
                 {
-                    bool b0 = currentPolylines.Add(edge.Polyline);
+                    currentPolylines.Add(edge.Polyline);
                     double inf0 = this.m_vertexInfluence[edge.Source];
                     double inf1 = this.m_vertexInfluence[edge.Target];
                     bool eq =
