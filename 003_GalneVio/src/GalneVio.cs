@@ -305,7 +305,7 @@ namespace GalneVio
         {
             Network net = CreateFromShapefile(fileName, (a, b) =>
             {
-                double costs = (double)Convert.ToDouble(b.GetRecord()["Shape_Leng"]) * 1000;
+                double costs = Convert.ToDouble(b.GetRecord()["Shape_Leng"]) * 1000;
 
                 Direction dir = StringToDirection(Convert.ToString(b.GetRecord()[ directionAttrName]));
 
@@ -382,7 +382,7 @@ namespace GalneVio
         {
             UpdateNetworkCosts(network, dbfFileName, (a, b) =>
             {
-                double d = (double)Convert.ToDouble(b.GetRecord()[newCostAttr]);
+                double d = Convert.ToDouble(b.GetRecord()[newCostAttr]);
                 return d;
             });
 
