@@ -382,8 +382,7 @@ namespace GalneVio
         {
             UpdateNetworkCosts(network, dbfFileName, (a, b) =>
             {
-                double d = Convert.ToDouble(b.GetRecord()[newCostAttr]);
-                return d;
+                return Convert.ToDouble(b.GetRecord()[newCostAttr]);
             });
 
         }

@@ -53,9 +53,7 @@ namespace GalneVio
 
             // For a zero-length segment c1 and c2 are both 0, so neither branch above is taken and
             // this is 0/0, giving NaN.
-            double pb = Math.Abs((vx * (a.Y - point.Y) - (a.X - point.X) * vy)) / Math.Sqrt((vx * vx) + (vy * vy));
-
-            return pb;
+            return Math.Abs((vx * (a.Y - point.Y) - (a.X - point.X) * vy)) / Math.Sqrt((vx * vx) + (vy * vy));
         }
 
         /// <summary>
