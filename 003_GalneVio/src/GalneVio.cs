@@ -216,32 +216,32 @@ namespace GalneVio
         /// </summary>
         static int ToNetworkLevel(object a)
         {
-            int e = 1;
+            int level = 1;
             try
             {
                 try
                 {
-                    e = Convert.ToInt32(a);
+                    level = Convert.ToInt32(a);
                 }
                 catch
                 {
-                    var dArray = Convert.ToDouble(a);
-                    if (dArray < 0)
+                    var doubleValue = Convert.ToDouble(a);
+                    if (doubleValue < 0)
                     {
-                        e = 0;
+                        level = 0;
                     }
-                    else if (dArray > 255)
+                    else if (doubleValue > 255)
                     {
-                        e = 255;
+                        level = 255;
                     }
                 }
             }
             catch
             {
-                e = 1;
+                level = 1;
             }
 
-            return e;
+            return level;
         }
 
 
@@ -264,9 +264,9 @@ namespace GalneVio
                     bCost = 0;
                 }
 
-                int afl, atl;
-                afl = 1;
-                atl = 1;
+                int fromLevel, toLevel;
+                fromLevel = 1;
+                toLevel = 1;
 
                 // The null test comes after attributeNames has already been dereferenced above, so
                 // a null argument throws before reaching it.
@@ -274,22 +274,22 @@ namespace GalneVio
                     attributeNames.NetworkLevelName == null ||
                     attributeNames.NetworkLevelName.Length == 0)
                 {
-                    afl = attributeNames.NetworkALevel;
-                    atl = attributeNames.NetworkBLevel;
+                    fromLevel = attributeNames.NetworkALevel;
+                    toLevel = attributeNames.NetworkBLevel;
                 }
                 else
                 {
-                    afl = ToNetworkLevel(b.GetRecord()[attributeNames.NetworkLevelName]);
+                    fromLevel = ToNetworkLevel(b.GetRecord()[attributeNames.NetworkLevelName]);
                     // With a level attribute, only the from node takes its level. The to node
                     // always gets level 1.
-                    atl = 1;
+                    toLevel = 1;
                 }
 
 
 
                 Direction dir = StringToDirection(Convert.ToString(b.GetRecord()[attributeNames.Direction]));
 
-                return new PolylineAttributes() { Direction = dir, Costs = aCost, TFCosts = bCost, FromNodeLevel = afl, ToNodeLevel = atl };
+                return new PolylineAttributes() { Direction = dir, Costs = aCost, TFCosts = bCost, FromNodeLevel = fromLevel, ToNodeLevel = toLevel };
             });
 
             net.Params = attributeNames;
@@ -338,13 +338,13 @@ namespace GalneVio
             {
                 int edgeIndex = 0;
                 // The zero-based record number, which the edges carry as DataIndex.
-                int reconstructEdgeIndex = 0;
+                int recordIndex = 0;
                 // Sorting by DataIndex lets one forward pass over the records match each edge.
                 var edges = network.Graph.Edges.ToArray().OrderBy(a=>a.Polyline.DataIndex).ToArray();
                 while (dbfReader.MoveNext())
                 {
 
-                    while (edgeIndex < edges.Length && edges[edgeIndex].Polyline.DataIndex == reconstructEdgeIndex)
+                    while (edgeIndex < edges.Length && edges[edgeIndex].Polyline.DataIndex == recordIndex)
                     {
                        
                         // The edge is taken out of the graph and added back after its Tag changes,
@@ -361,7 +361,7 @@ namespace GalneVio
                         edgeIndex++;
                     }
 
-                    reconstructEdgeIndex++;
+                    recordIndex++;
 
 
                 }
