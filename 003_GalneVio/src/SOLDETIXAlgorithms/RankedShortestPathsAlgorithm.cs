@@ -24,12 +24,12 @@ namespace GalneVio.SOLDETIXAlgorithms
              g = new BidirectionAdapterGraph<int, NetworkEdge>(Network.Graph);
     
             
-            HoffmanPavleyRankedShortestPathAlgorithm<int, NetworkEdge> yen;
-            yen = new HoffmanPavleyRankedShortestPathAlgorithm<int, NetworkEdge>(g, (e) => e.Tag);
+            HoffmanPavleyRankedShortestPathAlgorithm<int, NetworkEdge> hoffmanPavley;
+            hoffmanPavley = new HoffmanPavleyRankedShortestPathAlgorithm<int, NetworkEdge>(g, (e) => e.Tag);
             // This is an upper bound, and fewer paths come back when fewer distinct routes exist.
-            yen.ShortestPathCount = count;
-            yen.Compute(source, target);
-            return yen.ComputedShortestPaths;
+            hoffmanPavley.ShortestPathCount = count;
+            hoffmanPavley.Compute(source, target);
+            return hoffmanPavley.ComputedShortestPaths;
         }
     }
 }

@@ -40,13 +40,13 @@ namespace GalneVio.SOLDETIXAlgorithms
         public IEnumerable<PolylineResult> FindUnreachablePolylines(
             IEnumerable<int> sources)
         {
-            IEnumerable<int> source_vertices = this.FindUnreachableVertices(sources);
+            IEnumerable<int> unreachableVertices = this.FindUnreachableVertices(sources);
 
             // A polyline reaches here through several out-edges, so grouping by polyline yields
             // one result for each segment.
-            return source_vertices.SelectMany(
+            return unreachableVertices.SelectMany(
                 this.GetOutEdges).GroupBy(a => a.Polyline).Select(
-                this.GetPolylineResultFromNetworkreachableVertexEdge).ToArray();
+                this.GetPolylineResultFromUnreachableVertexEdge).ToArray();
         }
 
         private IEnumerable<NetworkEdge> GetOutEdges(int a)
@@ -54,7 +54,7 @@ namespace GalneVio.SOLDETIXAlgorithms
             return this.Network.Graph.OutEdges(a);
         }
 
-        private PolylineResult GetPolylineResultFromNetworkreachableVertexEdge(
+        private PolylineResult GetPolylineResultFromUnreachableVertexEdge(
             IGrouping<Polyline, NetworkEdge> a)
         {
             NetworkEdge networkEdge = a.First();
