@@ -183,7 +183,7 @@ namespace GeoCore.Tools
         /// </summary>
         /// <param name="length"></param>
         /// <returns></returns>
-        private string ConvertLenght(long length)
+        private string ConvertLength(long length)
         {
             string uom = "KB";
             if (length > 1024)
@@ -668,25 +668,25 @@ namespace GeoCore.Tools
 
         private ListViewItem CreateListViewItem(FileItem fileItem)
         {
-            ListViewItem fileItemList = new ListViewItem(fileItem.Name, fileItem.IconIndex);
+            ListViewItem listViewItem = new ListViewItem(fileItem.Name, fileItem.IconIndex);
             if (fileItem.Type != FileType.Folder)
             {
-                fileItemList.SubItems.Add(ConvertLenght(fileItem.Size));
+                listViewItem.SubItems.Add(ConvertLength(fileItem.Size));
             }
             else
             {
-                fileItemList.SubItems.Add("");
+                listViewItem.SubItems.Add("");
             }
             
             // Items with no date set keep the DateTime default of year 1. For them the date column
             // is left out.
             if (fileItem.LastWriteTime.Year > 1900)
             {
-                fileItemList.SubItems.Add(fileItem.LastWriteTime.ToString());
+                listViewItem.SubItems.Add(fileItem.LastWriteTime.ToString());
             }
-            fileItemList.Tag = fileItem;
+            listViewItem.Tag = fileItem;
 
-            return fileItemList;
+            return listViewItem;
         }
 
         private void ReadFolderForItemTaskAction(Shell.ShellItem shellItem, System.Threading.CancellationToken token)
