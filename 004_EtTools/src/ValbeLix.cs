@@ -1289,7 +1289,7 @@ namespace GeoCore.Tools
         {
             // Index 4 lets every item through. Otherwise folders always pass, and grid, TIN and
             // geodatabase entries pass only at their own index.
-            if (FileTypeSelectedIndex == 4) return true;
+            if (FileTypeSelectedIndex == SupportedFileTypes.AllSupportedIndex) return true;
             switch(item.Type)
             {
                 case FileType.Folder:
