@@ -181,7 +181,6 @@ namespace ralleTra
         internal static string ET_GetTempPath()
         {
             bool bRet;
-            string sRet;
 
             try
             {
@@ -210,8 +209,7 @@ namespace ralleTra
                     }
                 }
 
-                sRet = sSetting;
-                return sRet;
+                return sSetting;
             }
             catch (Exception ex)
             {
@@ -226,7 +224,6 @@ namespace ralleTra
         /// <returns>The value of the setting (success) or a blank string (failure).</returns>
         internal static string ET_ReadSetting(string sName)
         {
-            string strRet;
             string sValue = String.Empty;
 
             try
@@ -283,8 +280,7 @@ namespace ralleTra
                     }
                 }
 
-                strRet = sValue;
-                return strRet;
+                return sValue;
             }
             catch (Exception ex)
             {
@@ -431,8 +427,6 @@ namespace ralleTra
         /// <returns>The Temp folder path on success, an empty string otherwise.</returns>
         internal static string ET_GetTrueWinTemp(string sPath)
         {
-            string strRet;
-
             try
             {
                 int I;
@@ -467,12 +461,10 @@ namespace ralleTra
 
                 if (bFound)
                 {
-                    strRet = sNewPath;
-                    return strRet;
+                    return sNewPath;
                 }
 
-                strRet = "";
-                return strRet;
+                return "";
             }
             catch (Exception ex)
             {
