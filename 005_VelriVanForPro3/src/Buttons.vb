@@ -34,9 +34,8 @@ Friend Class CYVOVO12Results
             Dim viewForm As New GarteMex.EtHistoryViewForm(FilePath)
             viewForm.Text = "ET GeoWizards Results"
             Dim result As System.Windows.Forms.DialogResult = viewForm.ShowDialog()
-            ' A value of 1 is DialogResult.OK, so only an OK close adds the chosen output; Cancel
-            ' or closing the window does nothing.
-            If result = 1 Then
+            ' Only an OK close adds the chosen output; Cancel or closing the window does nothing.
+            If result = System.Windows.Forms.DialogResult.OK Then
                 sPath = viewForm.ReturnPath
                 EGWFunc.ET_AddLayerToCurrentMap(sPath)
             End If
