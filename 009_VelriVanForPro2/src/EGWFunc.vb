@@ -47,7 +47,7 @@ Module EGWFunc
                 Next
             Else
                 Dim lay As Layer
-                lay = DirectCast(layLst.Item(0), Layer)
+                lay = layLst.Item(0)
                 If TypeOf lay Is FeatureLayer Then
                     pFL = TryCast(lay, FeatureLayer)
                 End If
