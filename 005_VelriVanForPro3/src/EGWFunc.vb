@@ -15,16 +15,14 @@ Module EGWFunc
             ' The name match is exact and case-sensitive. With no match, GetMap throws, a message
             ' box shows, and Nothing is returned.
             Dim pMapPrjItm As MapProjectItem = mapReltedItems.FirstOrDefault(Function(item) item.Name.Equals(sMapName))
-            Dim oMap As Map = pMapPrjItm.GetMap
-            Return oMap
+            Return pMapPrjItm.GetMap
         Catch ex As Exception
             MsgBox(ex.Message & "=" & sFN)
             Return Nothing
         End Try
     End Function
     Public Function ET_GetMap(pItem As MapProjectItem) As Map
-        Dim oMap As Map = pItem.GetMap
-        Return oMap
+        Return pItem.GetMap
     End Function
     Public Function ET_GetLayer(ByVal sLayerName As String, ByVal sMapName As String) As FeatureLayer
         Dim sFN As String = "ET_GetLayer"
@@ -334,11 +332,10 @@ Module EGWFunc
             End If
             k = 21
             Dim ps As New Process
-            Dim sFile As String = sAllLayers
             Try : k = 22
                 ps.StartInfo.FileName = sDir
                 k = 23
-                ps.StartInfo.Arguments = sFile
+                ps.StartInfo.Arguments = sAllLayers
                 k = 24
                 ps.Start()
             Catch ex As Exception

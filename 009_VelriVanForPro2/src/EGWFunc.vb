@@ -18,17 +18,14 @@ Module EGWFunc
             Dim en As IEnumerable(Of MapProjectItem) = prj.GetItems(Of MapProjectItem)()
             ' The name match is case-sensitive. If no map matches, FirstOrDefault yields Nothing,
             ' the GetMap call throws, and the handler shows the message and returns Nothing.
-            Dim map = en.FirstOrDefault(Function(item As MapProjectItem) item.Name.Equals(MapName)).GetMap()
-            Return map
+            Return en.FirstOrDefault(Function(item As MapProjectItem) item.Name.Equals(MapName)).GetMap()
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
     Public Function ET_GetMap(pItem As MapProjectItem) As Map
-        Dim map = pItem.GetMap()
-        Return map
+        Return pItem.GetMap()
     End Function
     Public Function ET_GetLayer(sLayerName As String, sMapName As String) As FeatureLayer
         Dim pFL As FeatureLayer = Nothing
@@ -54,8 +51,7 @@ Module EGWFunc
             End If
             ET_GetLayer = pFL
         Catch ex As Exception
-            Dim m = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
 
@@ -164,8 +160,7 @@ Module EGWFunc
 
             Return pFCNames
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
@@ -230,8 +225,7 @@ Module EGWFunc
 
             Return pFCNames
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
@@ -325,9 +319,8 @@ Module EGWFunc
                 Exit Sub
             End If
             Dim Process As New Diagnostics.Process()
-            Dim Arguments As String = LayerNameList
             Process.StartInfo.FileName = ExePath
-            Process.StartInfo.Arguments = Arguments
+            Process.StartInfo.Arguments = LayerNameList
 
             ' The toolkit runs on its own. The add-in does not wait for it to exit.
             Process.Start()
