@@ -280,19 +280,15 @@ Module ETFunctions
             Else
                 Dim sReturn As String
                 sReturn = ET_PathAndNameFromString(sOutFName, sPath, sName)
-                Dim myObj As Object
                 If dbType = "Shapefile" Then
                     ' The factory is created from its ProgID at run time, so that class must be
                     ' registered. If it is not, the exception returns Nothing.
-                    myObj = CreateObject("esriDataSourcesFile.ShapefileWorkspaceFactory")
-                    pWorkspaceFactory = myObj
+                    pWorkspaceFactory = CreateObject("esriDataSourcesFile.ShapefileWorkspaceFactory")
                 ElseIf dbType = "PGDB" Then
-                    myObj = CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory")
-                    pWorkspaceFactory = myObj
+                    pWorkspaceFactory = CreateObject("esriDataSourcesGDB.AccessWorkspaceFactory")
 
                 ElseIf dbType = "FGDB" Then
-                    myObj = CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory")
-                    pWorkspaceFactory = myObj
+                    pWorkspaceFactory = CreateObject("esriDataSourcesGDB.FileGDBWorkspaceFactory")
 
                 Else
                     Return Nothing
