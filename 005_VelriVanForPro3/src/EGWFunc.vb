@@ -262,7 +262,7 @@ Module EGWFunc
             Dim sAllLayers As String = String.Empty
             Dim sAllLayersAlias As String = String.Empty
             k = 1
-            Dim iCK As Integer = 0
+            Dim iRecordCount As Integer = 0
             For Each pItem As MapProjectItem In mapReltedItems
                 Await QueuedTask.Run(Sub()
                                          pMapPrj = pItem.GetMap
@@ -276,21 +276,21 @@ Module EGWFunc
                                                      For Each sLayer As String In lAllLayers
                                                          If sAllLayers = String.Empty Then
                                                              sAllLayers = sAllLayers & sLayer
-                                                             If iCK < 25 Then
+                                                             If iRecordCount < 25 Then
                                                                  sAllLayersAlias = sAllLayersAlias & sLayer
                                                              End If
                                                          Else
                                                              ' Records are joined with "*" across all maps.
                                                              sAllLayers = sAllLayers & "*" & sLayer
                                                              ' The first record is always added, then only while
-                                                             ' iCK < 20, so the alias list holds at most 20
+                                                             ' iRecordCount < 20, so the alias list holds at most 20
                                                              ' records. With 30 records the full list has 30 and
                                                              ' the alias list has 20.
-                                                             If iCK < 20 Then
+                                                             If iRecordCount < 20 Then
                                                                  sAllLayersAlias = sAllLayersAlias & "*" & sLayer
                                                              End If
                                                          End If
-                                                         iCK = iCK + 1
+                                                         iRecordCount = iRecordCount + 1
                                                      Next
                                                  End If
                                              End If
@@ -324,8 +324,8 @@ Module EGWFunc
             End If
             k = 16
             ' When no key is found, sPath is empty and this checks "\WelmeRio.exe".
-            Dim sDir As String = (sPath & "\WelmeRio.exe").Replace("\"c, Path.DirectorySeparatorChar)
-            If Not File.Exists(sDir) Then
+            Dim sExePath As String = (sPath & "\WelmeRio.exe").Replace("\"c, Path.DirectorySeparatorChar)
+            If Not File.Exists(sExePath) Then
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & Environment.NewLine &
                        "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
                 Return
@@ -333,7 +333,7 @@ Module EGWFunc
             k = 21
             Dim ps As New Process
             Try : k = 22
-                ps.StartInfo.FileName = sDir
+                ps.StartInfo.FileName = sExePath
                 k = 23
                 ps.StartInfo.Arguments = sAllLayers
                 k = 24
@@ -343,14 +343,14 @@ Module EGWFunc
                 ' started with no arguments.
                 Try : ps = New Process
                     k = 25
-                    ps.StartInfo.FileName = sDir
+                    ps.StartInfo.FileName = sExePath
                     ps.StartInfo.Arguments = sAllLayersAlias
                     k = 26
                     ps.Start()
                 Catch ex1 As Exception
                     ps = New Process
                     k = 27
-                    ps.StartInfo.FileName = sDir
+                    ps.StartInfo.FileName = sExePath
                     ps.StartInfo.Arguments = ""
                     k = 28
                     ' A failure of this last start reaches the outer handler.
