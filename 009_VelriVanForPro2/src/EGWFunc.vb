@@ -87,7 +87,7 @@ Module EGWFunc
             For Each L In pMap.GetLayersAsFlattenedList()
                 If TypeOf L Is FeatureLayer Then
                     pFL = TryCast(L, FeatureLayer)
-                    Dim lev As Boolean = True
+                    Dim layerReadOk As Boolean = True
                     Try
                         sFClName = pFL.Name
                         pFC = pFL.GetFeatureClass
@@ -128,10 +128,10 @@ Module EGWFunc
                         End If
                     Catch ex As Exception
                         ' Any failure while reading one layer skips only that layer. pFCDef is
-                        ' then not used, because the shape test below runs only when lev is True.
-                        lev = False
+                        ' then not used, because the shape test below runs only when layerReadOk is True.
+                        layerReadOk = False
                     End Try
-                    If lev Then
+                    If layerReadOk Then
                         If pFCDef.GetShapeType = GeometryType.Point Then
                             sShpTyp = "Point"
                         ElseIf pFCDef.GetShapeType = GeometryType.Polyline Then
