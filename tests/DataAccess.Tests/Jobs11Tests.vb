@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 11: the workers behind CYVOVOOutRun.4.vb (closest points, connections, Thiessen polygons,
+''' The workers behind CYVOVOOutRun.4.vb (closest points, connections, Thiessen polygons,
 ''' convex hull, attribute transfer), called as their entry points call them.
 ''' </summary>
 Public Class Jobs11Tests

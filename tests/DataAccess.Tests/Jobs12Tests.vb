@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.5.vb (issue 12), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.5.vb, called as their entry points call them behind the
 ''' licence gate: spatial join, feature distances, near, allocate, spider diagrams, duplicates.
 ''' </summary>
 Public Class Jobs12Tests

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.6 (issue 13), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.6, called as their entry points call them behind the
 ''' licence gate: transfer attributes, merge, split by location and attributes, batch clip and
 ''' erase, symmetrical difference and advanced merge.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.7 (issue 14), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.7, called as their entry points call them behind the
 ''' licence gate: intersect, merge, erase, clip, PostGIS export/import/delete (against the server
 ''' TEST_PG names) and GeoPackage export/import.
 ''' </summary>

@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.8.vb (issue 15), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.8.vb, called as their entry points call them behind the
 ''' licence gate: imports from an ArcGIS REST service and a WFS (the stand-in stubs/GisServer on
 ''' 127.0.0.1), GML, OSM, GeoJSON, GENERATE text and KML.
 ''' </summary>

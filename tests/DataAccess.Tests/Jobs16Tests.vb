@@ -7,7 +7,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.9.vb (issue 16), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.9.vb, called as their entry points call them behind the
 ''' licence gate: KML export, MapInfo and DXF import, shapefile to zip, new file geodatabase,
 ''' select and export, project, buffer, move.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 17: the workers behind CYVOVOOutRun.10.vb (scale, rotate, sort, COGO inverse, points and
+''' The workers behind CYVOVOOutRun.10.vb (scale, rotate, sort, COGO inverse, points and
 ''' station lines along lines, pies and lines from points), called as their entry points call them.
 ''' </summary>
 Public Class Jobs17Tests

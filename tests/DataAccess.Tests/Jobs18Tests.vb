@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 18: the workers behind CYVOVOOutRun.11.vb (inscribed circles, deepest points, circles,
+''' The workers behind CYVOVOOutRun.11.vb (inscribed circles, deepest points, circles,
 ''' envelopes, hulls, rectangles, copied fields), called as their entry points call them.
 ''' </summary>
 Public Class Jobs18Tests

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.12.vb (issue 19), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.12.vb, called as their entry points call them behind the
 ''' licence gate: order, redefine and delete fields, reverse geocoding, perpendiculars, point
 ''' intersection, thin points.
 ''' </summary>

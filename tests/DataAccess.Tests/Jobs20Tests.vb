@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.13.vb (issue 20), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.13.vb, called as their entry points call them behind the
 ''' licence gate: connect points, station points, select and flip, clean dangles and pseudo nodes,
 ''' buffer polylines, renode, export nodes.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.14.vb (issue 21), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.14.vb, called as their entry points call them behind the
 ''' licence gate: contour gaps, split and snap polylines, Z and line characteristics, flip by point.
 ''' </summary>
 Public Class Jobs21Tests

@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.15.vb (issue 22): flip by Z, generalize, densify, smoothing, clean
+''' Workers of CYVOVOOutRun.15.vb: flip by Z, generalize, densify, smoothing, clean
 ''' polylines and ZM to plain, called as their entry points call them behind the licence gate.
 ''' </summary>
 Public Class Jobs22Tests

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.16.vb (issue 23), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.16.vb, called as their entry points call them behind the
 ''' licence gate: multipoints, polylines and points converted into each other, explode multipart.
 ''' </summary>
 Public Class Jobs23Tests

@@ -6,7 +6,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.17.vb (issue 24), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.17.vb, called as their entry points call them behind the
 ''' licence gate: shapes to Z, points to ZM, polygons to polylines and points, polylines to
 ''' polygons, Eliminate; and the engine's public settings and licence calls.
 ''' </summary>

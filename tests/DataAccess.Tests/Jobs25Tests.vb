@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 25: the workers behind CYVOVOOutRun.18.vb (eliminate, adjacency, polygons to lines,
+''' The workers behind CYVOVOOutRun.18.vb (eliminate, adjacency, polygons to lines,
 ''' characteristics, clean gaps, fill holes, dissolve), called as their entry points call them.
 ''' </summary>
 Public Class Jobs25Tests

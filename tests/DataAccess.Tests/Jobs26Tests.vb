@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.19.vb (issue 26): clean and build polygons, centerlines, aggregate,
+''' Workers of CYVOVOOutRun.19.vb: clean and build polygons, centerlines, aggregate,
 ''' concave hull, densify and generalize polygons, called as their entry points call them behind
 ''' the licence gate.
 ''' </summary>

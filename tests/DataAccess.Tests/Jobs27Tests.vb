@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.20.vb (issue 27): smooth, snap, partition and triangulate polygons,
+''' Workers of CYVOVOOutRun.20.vb: smooth, snap, partition and triangulate polygons,
 ''' and the two network builders, called as their entry points call them behind the licence gate.
 ''' </summary>
 Public Class Jobs27Tests

@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.21.vb (issue 28), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.21.vb, called as their entry points call them behind the
 ''' licence gate, on networks written to and read back from GalneVio's network file: shortest
 ''' path, travelling salesman, OD matrix, closest facility, allocation on a network.
 ''' </summary>

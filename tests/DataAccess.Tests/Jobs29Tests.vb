@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.22.vb (issue 29), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.22.vb, called as their entry points call them behind the
 ''' licence gate, on networks written to and read back from GalneVio's network file: partition
 ''' network, unreachable links, and on stream networks sinks, sources, loops, traverse, classify.
 ''' </summary>

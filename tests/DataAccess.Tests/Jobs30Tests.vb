@@ -5,7 +5,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.23.vb (issue 30), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.23.vb, called as their entry points call them behind the
 ''' licence gate: delineate catchments, service area, outer boundaries, buffers without overlaps
 ''' (polygons, lines, points), k-means clusters.
 ''' </summary>

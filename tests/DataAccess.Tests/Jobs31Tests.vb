@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Workers of CYVOVOOutRun.24.vb (issue 31), called as their entry points call them behind the
+''' Workers of CYVOVOOutRun.24.vb, called as their entry points call them behind the
 ''' licence gate: subdivide polygons, connect natural neighbours.
 ''' </summary>
 Public Class Jobs31Tests

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 32: the point-tool workers behind CYVOVOOutRun.25.vb (clean, DBSCAN, disperse, angle and
+''' The point-tool workers behind CYVOVOOutRun.25.vb (clean, DBSCAN, disperse, angle and
 ''' position, rectangles, regular polygons, snap), called as their entry points call them.
 ''' </summary>
 Public Class Jobs32Tests

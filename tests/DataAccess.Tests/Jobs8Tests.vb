@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 8: the route and event workers (RouteToolFactory), called with the arguments the entry
+''' The route and event workers (RouteToolFactory), called with the arguments the entry
 ''' points of CYVOVOOutRun.vb pass behind the licence gate. Route 1 runs from (0 0) at measure 0
 ''' to (10 10) at measure 20.
 ''' </summary>

@@ -4,7 +4,7 @@ Imports OSGeo.OGR
 Imports Xunit
 
 ''' <summary>
-''' Issue 9: the FeatureGenerator workers behind CYVOVOOutRun.2 (tiles, square grids, point grids
+''' The FeatureGenerator workers behind CYVOVOOutRun.2 (tiles, square grids, point grids
 ''' and points in polygons), called with the arguments their entry points pass behind the gate.
 ''' </summary>
 Public Class Jobs9Tests

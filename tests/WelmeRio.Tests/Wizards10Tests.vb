@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 10: the random points on polylines, point grid, vector grid and cluster polygon wizards in
+''' The random points on polylines, point grid, vector grid and cluster polygon wizards in
 ''' the program: their rows, their checks, the grid types and extents they hand the engine, and
 ''' Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>

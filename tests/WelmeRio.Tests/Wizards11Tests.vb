@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 11: the closest point, connection, Thiessen, convex hull and attribute transfer wizards in
+''' The closest point, connection, Thiessen, convex hull and attribute transfer wizards in
 ''' the program: their rows, the layer lists they offer, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>

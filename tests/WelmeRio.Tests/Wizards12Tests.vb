@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 12: the spatial join, distance, near, allocate, spider diagram and duplicate removal wizards
+''' The spatial join, distance, near, allocate, spider diagram and duplicate removal wizards
 ''' in the program: their rows, their checks, and Finish reaching the engine, which answers as an
 ''' unregistered install. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 13: the transfer, merge, split, batch erase/clip, symmetrical difference and advanced merge
+''' The transfer, merge, split, batch erase/clip, symmetrical difference and advanced merge
 ''' wizards in the program: their rows, the rules they build for the engine, their checks, and Finish
 ''' ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>

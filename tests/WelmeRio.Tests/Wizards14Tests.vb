@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 14: the overlay wizards (intersect, merge, erase, clip), the PostGIS and GeoPackage import
+''' The overlay wizards (intersect, merge, erase, clip), the PostGIS and GeoPackage import
 ''' and export wizards and their connection dialog in the program: their rows, their checks, a PostGIS
 ''' connection saved through the dialog and listed from the TEST_PG server, and Finish ending in the
 ''' licence refusal. Layers: those of Wizards11Tests.

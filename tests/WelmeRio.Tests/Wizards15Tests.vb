@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 15: the ArcGIS Server REST, WFS, OSM, GeoJSON, GENERATE and KML wizards in the program:
+''' The ArcGIS Server REST, WFS, OSM, GeoJSON, GENERATE and KML wizards in the program:
 ''' their rows, a REST and a WFS connection saved through the connection dialog and listed from the
 ''' local stand-in service (stubs/GisServer, started here), their checks, and Finish ending in the
 ''' licence refusal. Layers: those of Wizards11Tests, also served by the stand-in.

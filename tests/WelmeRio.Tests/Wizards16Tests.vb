@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 16: the KML export, MapInfo/DXF import, shapefile to zip, new file geodatabase, select and
+''' The KML export, MapInfo/DXF import, shapefile to zip, new file geodatabase, select and
 ''' export, project and move wizards in the program: their rows, their checks, and Finish reaching
 ''' the engine (the zip and the new geodatabase are made for real: their entries ask no licence).
 ''' </summary>

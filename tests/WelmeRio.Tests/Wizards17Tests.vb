@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 17: the rotate/scale, sort, COGO inverse, points on polylines, station lines, pie segment
+''' The rotate/scale, sort, COGO inverse, points on polylines, station lines, pie segment
 ''' and lines-by-direction wizards in the program: their rows (the rotate wizard's two modes), their
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 18: the inscribed circle, deepest point, equal-area circle, envelope, bounding circle,
+''' The inscribed circle, deepest point, equal-area circle, envelope, bounding circle,
 ''' convex polygon, bounding rectangle and copy fields wizards in the program: their rows, their
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 19: the order, redefine and delete fields, reverse geocoding, perpendiculars and point
+''' The order, redefine and delete fields, reverse geocoding, perpendiculars and point
 ''' intersection wizards in the program: their rows, their checks, the values they hand the engine,
 ''' and Finish ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
 ''' </summary>

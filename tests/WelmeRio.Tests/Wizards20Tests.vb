@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 20: the connect points, station points, select and flip, clean dangles and pseudo nodes,
+''' The connect points, station points, select and flip, clean dangles and pseudo nodes,
 ''' buffer polylines, renode and export nodes wizards in the program: their rows, the layers they
 ''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports DataAccess
 Imports OSGeo
 
 ''' <summary>
-''' Issue 21: the contour gap, split, snap, Z and line characteristics and flip wizards in the
+''' The contour gap, split, snap, Z and line characteristics and flip wizards in the
 ''' program: their rows, their checks, the words they hand the engine, and Finish ending in the
 ''' licence refusal.
 ''' </summary>

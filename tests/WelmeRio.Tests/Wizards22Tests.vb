@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 22: the flip by Z, generalize, smoothing, clean polylines and ZM to plain wizards in the
+''' The flip by Z, generalize, smoothing, clean polylines and ZM to plain wizards in the
 ''' program: their rows, their checks, and Finish ending in the licence refusal. Data: the layers of
 ''' Wizards21Tests.
 ''' </summary>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 23: the multipoint, polyline and point conversion wizards and Explode in the program: their
+''' The multipoint, polyline and point conversion wizards and Explode in the program: their
 ''' rows, their checks, and Finish reaching the entry point of its mode, which answers as an
 ''' unregistered install. Data: the layers of Wizards11Tests.
 ''' </summary>

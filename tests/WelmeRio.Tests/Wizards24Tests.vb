@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 24: the Z/ZM, polygons to points and polylines to polygons wizards in the program: their
+''' The Z/ZM, polygons to points and polylines to polygons wizards in the program: their
 ''' rows, their checks, the options they hand the engine, and Finish reaching the engine, which
 ''' answers as an unregistered install.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 25: the eliminate, adjacency, advanced polygons to polylines, characteristics, clean gaps,
+''' The eliminate, adjacency, advanced polygons to polylines, characteristics, clean gaps,
 ''' fill holes and dissolve wizards in the program: their rows, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>

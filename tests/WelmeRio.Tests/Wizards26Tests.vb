@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 26: the clean, build, centerline, aggregate, concave hull, densify and generalize polygon
+''' The clean, build, centerline, aggregate, concave hull, densify and generalize polygon
 ''' wizards in the program: their rows, their checks, and Finish ending in the licence refusal.
 ''' Data: the layers of Wizards11Tests.
 ''' </summary>

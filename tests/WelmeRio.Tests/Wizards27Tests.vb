@@ -2,7 +2,7 @@ Imports DataAccess
 Imports OSGeo
 
 ''' <summary>
-''' Issue 27: the smooth, snap, partition and triangulate polygon wizards and the two network
+''' The smooth, snap, partition and triangulate polygon wizards and the two network
 ''' builders in the program: their rows, the layers they offer, their checks, the values they hand
 ''' the engine, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
 ''' line shapefile (the network builders read shapefiles).

@@ -1,7 +1,7 @@
 Imports DataAccess
 
 ''' <summary>
-''' Issue 28: the shortest path, travelling salesman, OD matrix, allocation and closest facility
+''' The shortest path, travelling salesman, OD matrix, allocation and closest facility
 ''' wizards in the program: their rows, the layers they offer, the network file they pick, their
 ''' checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
 ''' network built from Wizards27Tests' road shapefile.

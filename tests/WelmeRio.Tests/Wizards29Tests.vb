@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 29: the network wizards of CYVOVOOutRun.22 (unreachable links; on stream networks sinks,
+''' The network wizards of CYVOVOOutRun.22 (unreachable links; on stream networks sinks,
 ''' sources, loops, traverse, classify) in the program: their rows, the layers they offer, their
 ''' checks, and Finish reaching each entry point, which answers as an unregistered install.
 ''' Data: the layers of Wizards11Tests, a road network built by the road network builder's worker and

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 30: the wizards of CYVOVOOutRun.23 (catchments, service area, outer boundaries, buffers
+''' The wizards of CYVOVOOutRun.23 (catchments, service area, outer boundaries, buffers
 ''' without overlaps, k-means clusters) in the program: their rows, the layers they offer, their
 ''' checks, and Finish reaching each entry point, which answers as an unregistered install.
 ''' Data: the layers of Wizards11Tests and the network files of Wizards29Tests.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 31: the subdivide polygons and connect natural neighbours wizards in the program: their
+''' The subdivide polygons and connect natural neighbours wizards in the program: their
 ''' rows, the layers they offer, their checks, and Finish reaching the engine, which answers as an
 ''' unregistered install. Layers: Wizards11Tests' GeoPackage (wells, roads, parcels; fields name, code).
 ''' </summary>

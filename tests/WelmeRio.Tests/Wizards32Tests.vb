@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 32: the point tools whose entry points the engine lacked (clean, DBSCAN clusters,
+''' The point tools whose entry points the engine lacked (clean, DBSCAN clusters,
 ''' disperse, angle and position, rectangles, regular polygons, snap) in the program: their rows,
 ''' their checks, and Finish reaching the new entry points, which answer as an unregistered install.
 ''' Data: the point, line and polygon layers of Wizards11Tests.

@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 8: the route and event wizards (linear referencing band) in the program: their rows, the
+''' The route and event wizards (linear referencing band) in the program: their rows, the
 ''' layer lists they offer for routes and calibration points, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>

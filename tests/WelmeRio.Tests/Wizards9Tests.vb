@@ -1,7 +1,7 @@
 Imports OSGeo
 
 ''' <summary>
-''' Issue 9: the tiles, grids and points-in-polygons wizards (sampling band) in the program: their
+''' The tiles, grids and points-in-polygons wizards (sampling band) in the program: their
 ''' rows, the angle sources they hand the engine, their checks, and Finish reaching the engine.
 ''' </summary>
 Public Class Wizards9Tests
