@@ -18,17 +18,14 @@ Module EGWFunc
             Dim en As IEnumerable(Of MapProjectItem) = prj.GetItems(Of MapProjectItem)()
             ' The name match is case-sensitive. If no map matches, FirstOrDefault yields Nothing,
             ' the GetMap call throws, and the handler shows the message and returns Nothing.
-            Dim map = en.FirstOrDefault(Function(item As MapProjectItem) item.Name.Equals(MapName)).GetMap()
-            Return map
+            Return en.FirstOrDefault(Function(item As MapProjectItem) item.Name.Equals(MapName)).GetMap()
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
     Public Function ET_GetMap(pItem As MapProjectItem) As Map
-        Dim map = pItem.GetMap()
-        Return map
+        Return pItem.GetMap()
     End Function
     Public Function ET_GetLayer(sLayerName As String, sMapName As String) As FeatureLayer
         Dim pFL As FeatureLayer = Nothing
@@ -47,15 +44,14 @@ Module EGWFunc
                 Next
             Else
                 Dim lay As Layer
-                lay = DirectCast(layLst.Item(0), Layer)
+                lay = layLst.Item(0)
                 If TypeOf lay Is FeatureLayer Then
                     pFL = TryCast(lay, FeatureLayer)
                 End If
             End If
             ET_GetLayer = pFL
         Catch ex As Exception
-            Dim m = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
 
@@ -91,7 +87,7 @@ Module EGWFunc
             For Each L In pMap.GetLayersAsFlattenedList()
                 If TypeOf L Is FeatureLayer Then
                     pFL = TryCast(L, FeatureLayer)
-                    Dim lev As Boolean = True
+                    Dim layerReadOk As Boolean = True
                     Try
                         sFClName = pFL.Name
                         pFC = pFL.GetFeatureClass
@@ -132,10 +128,10 @@ Module EGWFunc
                         End If
                     Catch ex As Exception
                         ' Any failure while reading one layer skips only that layer. pFCDef is
-                        ' then not used, because the shape test below runs only when lev is True.
-                        lev = False
+                        ' then not used, because the shape test below runs only when layerReadOk is True.
+                        layerReadOk = False
                     End Try
-                    If lev Then
+                    If layerReadOk Then
                         If pFCDef.GetShapeType = GeometryType.Point Then
                             sShpTyp = "Point"
                         ElseIf pFCDef.GetShapeType = GeometryType.Polyline Then
@@ -164,8 +160,7 @@ Module EGWFunc
 
             Return pFCNames
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
@@ -230,8 +225,7 @@ Module EGWFunc
 
             Return pFCNames
         Catch ex As Exception
-            Dim m As String = ex.Message
-            MsgBox(m)
+            MsgBox(ex.Message)
             Return Nothing
         End Try
     End Function
@@ -325,9 +319,8 @@ Module EGWFunc
                 Exit Sub
             End If
             Dim Process As New Diagnostics.Process()
-            Dim Arguments As String = LayerNameList
             Process.StartInfo.FileName = ExePath
-            Process.StartInfo.Arguments = Arguments
+            Process.StartInfo.Arguments = LayerNameList
 
             ' The toolkit runs on its own. The add-in does not wait for it to exit.
             Process.Start()
