@@ -7,7 +7,7 @@ Imports Xunit
 ''' The workers behind CYVOVOOutRun.4.vb (closest points, connections, Thiessen polygons,
 ''' convex hull, attribute transfer), called as their entry points call them.
 ''' </summary>
-Public Class Jobs11Tests
+Public Class ProximityJobsTests
     Inherits FolderTests
 
     <Fact>

@@ -8,7 +8,7 @@ Imports Xunit
 ''' licence gate: intersect, merge, erase, clip, PostGIS export/import/delete (against the server
 ''' TEST_PG names) and GeoPackage export/import.
 ''' </summary>
-Public Class Jobs14Tests
+Public Class OverlayAndDatabaseJobsTests
     Inherits FolderTests
 
     Private Const SquareA As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))"

@@ -7,7 +7,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.24.vb, called as their entry points call them behind the
 ''' licence gate: subdivide polygons, connect natural neighbours.
 ''' </summary>
-Public Class Jobs31Tests
+Public Class SubdivideAndNaturalNeighborsJobsTests
     Inherits FolderTests
 
     Private Shared Function Strips(ByVal rows As List(Of Dictionary(Of String, String))) As String()

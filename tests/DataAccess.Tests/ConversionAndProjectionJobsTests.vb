@@ -11,7 +11,7 @@ Imports Xunit
 ''' licence gate: KML export, MapInfo and DXF import, shapefile to zip, new file geodatabase,
 ''' select and export, project, buffer, move.
 ''' </summary>
-Public Class Jobs16Tests
+Public Class ConversionAndProjectionJobsTests
     Inherits FolderTests
 
     Private Shared Function Num(ByVal s As String) As Double

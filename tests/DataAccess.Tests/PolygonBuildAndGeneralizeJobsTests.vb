@@ -8,7 +8,7 @@ Imports Xunit
 ''' concave hull, densify and generalize polygons, called as their entry points call them behind
 ''' the licence gate.
 ''' </summary>
-Public Class Jobs26Tests
+Public Class PolygonBuildAndGeneralizeJobsTests
     Inherits FolderTests
 
     Private Shared Function Square(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double) As String

@@ -8,7 +8,7 @@ Imports Xunit
 ''' The workers behind CYVOVOOutRun.11.vb (inscribed circles, deepest points, circles,
 ''' envelopes, hulls, rectangles, copied fields), called as their entry points call them.
 ''' </summary>
-Public Class Jobs18Tests
+Public Class BoundingShapeJobsTests
     Inherits FolderTests
 
     ''' <summary>{MinX, MaxX, MinY, MaxY} of a written geometry.</summary>

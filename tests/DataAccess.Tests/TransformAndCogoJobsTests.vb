@@ -7,7 +7,7 @@ Imports Xunit
 ''' The workers behind CYVOVOOutRun.10.vb (scale, rotate, sort, COGO inverse, points and
 ''' station lines along lines, pies and lines from points), called as their entry points call them.
 ''' </summary>
-Public Class Jobs17Tests
+Public Class TransformAndCogoJobsTests
     Inherits FolderTests
 
     Private Sub AssertSameShape(ByVal sExpected As String, ByVal sActual As String)

@@ -8,7 +8,7 @@ Imports Xunit
 ''' points of CYVOVOOutRun.vb pass behind the licence gate. Route 1 runs from (0 0) at measure 0
 ''' to (10 10) at measure 20.
 ''' </summary>
-Public Class Jobs8Tests
+Public Class RouteJobsTests
     Inherits FolderTests
 
     ''' <summary>An event table (no geometry) in a GeoPackage.</summary>

@@ -7,7 +7,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.14.vb, called as their entry points call them behind the
 ''' licence gate: contour gaps, split and snap polylines, Z and line characteristics, flip by point.
 ''' </summary>
-Public Class Jobs21Tests
+Public Class PolylineSplitAndSnapJobsTests
     Inherits FolderTests
     Private _n As Integer
 

@@ -9,7 +9,7 @@ Imports Xunit
 ''' licence gate: connect points, station points, select and flip, clean dangles and pseudo nodes,
 ''' buffer polylines, renode, export nodes.
 ''' </summary>
-Public Class Jobs20Tests
+Public Class PolylineNodeJobsTests
     Inherits FolderTests
 
     Private Shared Function Num(ByVal s As String) As String

@@ -8,7 +8,7 @@ Imports Xunit
 ''' licence gate: transfer attributes, merge, split by location and attributes, batch clip and
 ''' erase, symmetrical difference and advanced merge.
 ''' </summary>
-Public Class Jobs13Tests
+Public Class MergeAndSplitJobsTests
     Inherits FolderTests
 
     Private Const SquareA As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))"

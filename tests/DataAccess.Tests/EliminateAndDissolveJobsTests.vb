@@ -8,7 +8,7 @@ Imports Xunit
 ''' The workers behind CYVOVOOutRun.18.vb (eliminate, adjacency, polygons to lines,
 ''' characteristics, clean gaps, fill holes, dissolve), called as their entry points call them.
 ''' </summary>
-Public Class Jobs25Tests
+Public Class EliminateAndDissolveJobsTests
     Inherits FolderTests
 
     ' A 10 x 10 square, a long strip (area 150) along its right side below y = 5 and a small

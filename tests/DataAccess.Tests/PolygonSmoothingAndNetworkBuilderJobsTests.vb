@@ -8,7 +8,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.20.vb: smooth, snap, partition and triangulate polygons,
 ''' and the two network builders, called as their entry points call them behind the licence gate.
 ''' </summary>
-Public Class Jobs27Tests
+Public Class PolygonSmoothingAndNetworkBuilderJobsTests
     Inherits FolderTests
 
     Private Const Square As String = "POLYGON((0 0,10 0,10 10,0 10,0 0))|NAME=sq"

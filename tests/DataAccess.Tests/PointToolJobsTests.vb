@@ -7,7 +7,7 @@ Imports Xunit
 ''' The point-tool workers behind CYVOVOOutRun.25.vb (clean, DBSCAN, disperse, angle and
 ''' position, rectangles, regular polygons, snap), called as their entry points call them.
 ''' </summary>
-Public Class Jobs32Tests
+Public Class PointToolJobsTests
     Inherits FolderTests
 
     ''' <summary>"x y" of a row's vertex i, rounded to 4 decimals.</summary>

@@ -9,7 +9,7 @@ Imports Xunit
 ''' licence gate: delineate catchments, service area, outer boundaries, buffers without overlaps
 ''' (polygons, lines, points), k-means clusters.
 ''' </summary>
-Public Class Jobs30Tests
+Public Class CatchmentAndBufferJobsTests
     Inherits FolderTests
 
     <Fact>

@@ -7,7 +7,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.3.vb (random points on polylines, point and vector grids, cluster
 ''' polygons), called with the arguments their entry points pass behind the licence gate.
 ''' </summary>
-Public Class Jobs10Tests
+Public Class GridAndClusterJobsTests
     Inherits FolderTests
 
     Private Function Normalized(ByVal row As Dictionary(Of String, String)) As String

@@ -8,7 +8,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.5.vb, called as their entry points call them behind the
 ''' licence gate: spatial join, feature distances, near, allocate, spider diagrams, duplicates.
 ''' </summary>
-Public Class Jobs12Tests
+Public Class SpatialJoinAndNearJobsTests
     Inherits FolderTests
 
     Private Shared Function Num(ByVal s As String) As Double

@@ -10,7 +10,7 @@ Imports Xunit
 ''' licence gate: shapes to Z, points to ZM, polygons to polylines and points, polylines to
 ''' polygons, Eliminate; and the engine's public settings and licence calls.
 ''' </summary>
-Public Class Jobs24Tests
+Public Class ZAndPolygonConversionJobsTests
     Inherits FolderTests
 
     Private Const Holed As String = "POLYGON ((0 0,0 10,10 10,10 0,0 0),(2 2,8 2,8 8,2 8,2 2))"

@@ -9,7 +9,7 @@ Imports Xunit
 ''' licence gate, on networks written to and read back from GalneVio's network file: shortest
 ''' path, travelling salesman, OD matrix, closest facility, allocation on a network.
 ''' </summary>
-Public Class Jobs28Tests
+Public Class NetworkRoutingJobsTests
     Inherits FolderTests
 
     Private Shared Function Ring() As String()

@@ -7,7 +7,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.16.vb, called as their entry points call them behind the
 ''' licence gate: multipoints, polylines and points converted into each other, explode multipart.
 ''' </summary>
-Public Class Jobs23Tests
+Public Class PointAndLineConversionJobsTests
     Inherits FolderTests
 
     <Fact>

@@ -9,7 +9,7 @@ Imports Xunit
 ''' licence gate: imports from an ArcGIS REST service and a WFS (the stand-in stubs/GisServer on
 ''' 127.0.0.1), GML, OSM, GeoJSON, GENERATE text and KML.
 ''' </summary>
-Public Class Jobs15Tests
+Public Class ServiceAndFormatImportJobsTests
     Inherits FolderTests
 
     Private Function Rows(ByVal sName As String) As String

@@ -8,7 +8,7 @@ Imports Xunit
 ''' Workers of CYVOVOOutRun.15.vb: flip by Z, generalize, densify, smoothing, clean
 ''' polylines and ZM to plain, called as their entry points call them behind the licence gate.
 ''' </summary>
-Public Class Jobs22Tests
+Public Class PolylineSmoothingJobsTests
     Inherits FolderTests
 
     <Fact>

@@ -7,7 +7,7 @@ Imports Xunit
 ''' The FeatureGenerator workers behind CYVOVOOutRun.2 (tiles, square grids, point grids
 ''' and points in polygons), called with the arguments their entry points pass behind the gate.
 ''' </summary>
-Public Class Jobs9Tests
+Public Class SamplingJobsTests
     Inherits FolderTests
 
     ''' <summary>The geometries a worker wrote (see Written).</summary>

@@ -9,7 +9,7 @@ Imports Xunit
 ''' licence gate, on networks written to and read back from GalneVio's network file: partition
 ''' network, unreachable links, and on stream networks sinks, sources, loops, traverse, classify.
 ''' </summary>
-Public Class Jobs29Tests
+Public Class StreamNetworkJobsTests
     Inherits FolderTests
 
     Private Function PointLayer(ByVal ParamArray items() As String) As DatasetHandle

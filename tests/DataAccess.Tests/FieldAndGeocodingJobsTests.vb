@@ -8,7 +8,7 @@ Imports Xunit
 ''' licence gate: order, redefine and delete fields, reverse geocoding, perpendiculars, point
 ''' intersection, thin points.
 ''' </summary>
-Public Class Jobs19Tests
+Public Class FieldAndGeocodingJobsTests
     Inherits FolderTests
 
     Private Shared Function Fields(ByVal row As Dictionary(Of String, String)) As String()
