@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The order, redefine and delete fields, reverse geocoding, perpendiculars and point
 ''' intersection wizards in the program: their rows, their checks, the values they hand the engine,
-''' and Finish ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
+''' and Finish ending in the licence refusal. Data: the point, line and polygon layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards19Tests
+Public Class FieldAndGeocodingWizardsTests
 
     ''' <summary>The engine's run log as its Log screen shows it.</summary>
     Friend Shared Function EngineLog() As String
@@ -28,7 +28,7 @@ Public Class Wizards19Tests
             w.Show()
             w.cmbLay.Text = IO.Path.Combine(Dir, "none.shp")
             Assert.Equal("MSG_WZ_INPUT_INEXISTENT_miss", w.labMessage.Text)
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "ordered19.shp")
             Assert.Equal("MSG_dissolveFieldsEmpty_WZ", w.labMessage.Text)
             w.cmbDisFields.SelectedItem = "code"
@@ -43,7 +43,7 @@ Public Class Wizards19Tests
     Public Sub RedefineFieldsListsTheInputsFieldsAndMakesTypedNamesUsable()
         Using w As New RedefineFieldsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             Assert.False(w.panDissolve.Visible)
             w.txtResult.Text = IO.Path.Combine(Dir, "redefined19.shp")
             Assert.True(w.cmdFinish.Enabled)
@@ -62,7 +62,7 @@ Public Class Wizards19Tests
     Public Sub DeleteMultipleFieldsNeedsAPickedField()
         Using w As New DeleteMultipleFieldsWizard()
             w.Show()
-            w.LayerCombo.Text = Wizards11Tests.Wells
+            w.LayerCombo.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "deleted19.shp")
             Assert.Equal("select one or more field names", w.labMessage.Text)
             w.lstFields.SelectedItem = "code"
@@ -79,9 +79,9 @@ Public Class Wizards19Tests
             Dim before As Integer = EngineLog().Length
             Using w As New ReverseGeocodeWizard()
                 w.Show()
-                w.cmbLay.Text = Wizards11Tests.Wells
+                w.cmbLay.Text = ProximityWizardsTests.Wells
                 w.txtResult.Text = IO.Path.Combine(Dir, "geocoded19.shp")
-                w.cmbRefLay.Text = Wizards11Tests.Roads
+                w.cmbRefLay.Text = ProximityWizardsTests.Roads
                 w.txtTolerance.Text = "0"
                 Assert.Equal("ErrMsg31", w.labMessage.Text)
                 w.txtTolerance.Text = "5"
@@ -97,10 +97,10 @@ Public Class Wizards19Tests
     Public Sub PerpendicularsAndPointIntersectionCheckBothLayersAndReachTheEngine()
         Using w As New PerpendicularsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "perp19.shp")
             Assert.Equal("51033", w.labMessage.Text)
-            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbRefLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal("47655", w.labMessage.Text)
             w.txtTolerance.Text = "2"
             Assert.True(w.cmdFinish.Enabled)
@@ -108,11 +108,11 @@ Public Class Wizards19Tests
         End Using
         Using w As New PointIntersectionWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "inter19.shp")
             w.cmbRefLay.Text = IO.Path.Combine(Dir, "none.shp")
             Assert.Equal("strINPUTBADNAME", w.labMessage.Text)
-            w.cmbRefLay.Text = Wizards11Tests.Roads
+            w.cmbRefLay.Text = ProximityWizardsTests.Roads
             Assert.True(w.cmdFinish.Enabled)
             Assert.Equal("strLYRNOTOK", Finish(w.cmdFinish))
         End Using

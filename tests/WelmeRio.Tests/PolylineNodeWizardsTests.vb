@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The connect points, station points, select and flip, clean dangles and pseudo nodes,
 ''' buffer polylines, renode and export nodes wizards in the program: their rows, the layers they
-''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
+''' offer, their checks, and Finish ending in the licence refusal. Data: the layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards20Tests
+Public Class PolylineNodeWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -17,14 +17,14 @@ Public Class Wizards20Tests
 
     <Fact>
     Public Sub StationPointsAndCleanDanglesOfferTheLineLayersTheirEntriesTake()
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New StationPointsWizard()
-            Assert.Equal({Wizards11Tests.Roads}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Roads}, w.cmbLay.Items.Cast(Of String)())
         End Using
         Using w As New CleanDangleWizard()
-            Assert.Equal({Wizards11Tests.Roads}, w.LayerComboBox.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Roads}, w.LayerComboBox.Items.Cast(Of String)())
             w.Show()
-            w.LayerComboBox.Text = Wizards11Tests.Roads
+            w.LayerComboBox.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "dangles20.shp")
             w.txtDangleTol.Text = "0"
             Assert.Equal("97977", w.labMessage.Text)
@@ -33,7 +33,7 @@ Public Class Wizards20Tests
             Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New ConnectPointsWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
         End Using
     End Sub
 
@@ -42,7 +42,7 @@ Public Class Wizards20Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New RenodeWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "nodes20.shp")
             Assert.Equal("103321", w.labMessage.Text)
             w.txtLinkResult.Text = IO.Path.Combine(Dir, "pieces20.shp")
@@ -56,7 +56,7 @@ Public Class Wizards20Tests
     Public Sub BufferPolylinesNeedsADistanceOrAFieldPickedFromTheList()
         Using w As New BufferPolylinesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "buffer20.shp")
             w.txtBufferDistance.Text = ""
             Assert.Equal("55103", w.labMessage.Text)
@@ -73,7 +73,7 @@ Public Class Wizards20Tests
             w.Show()
             w.cmbLay.Text = IO.Path.Combine(Dir, "none.shp")
             Assert.False(w.txtExpression.Enabled)
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             Assert.Equal("SELECT * FROM roads WHERE (", w.labSQLStart.Text)
             Assert.True(w.txtExpression.Enabled)
             Assert.False(w.cmdFinish.Enabled)
@@ -87,20 +87,20 @@ Public Class Wizards20Tests
     Public Sub PointAndNodeWizardsReachTheEngine()
         Using w As New ConnectPointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "connected20.shp")
             Assert.Equal("There were nearly points found to make connection with given input layer. Please choose different input layer and adjust geo search distance. ", Finish(w.cmdFinish))
         End Using
         Using w As New StationPointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "stations20.shp")
             w.txtTolerance.Text = "2"
             Assert.StartsWith("Unable to get the uniform spaced station points", Finish(w.cmdFinish))
         End Using
         Using w As New CleanPseudoWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "pseudo20.shp")
             w.cmbDisFields.SelectedItem = "name"
             Assert.Equal({"name"}, w.lst2.Items.Cast(Of String)())
@@ -108,7 +108,7 @@ Public Class Wizards20Tests
         End Using
         Using w As New ExportNodesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "nodes20b.shp")
             Assert.Equal("45502", Finish(w.cmdFinish))

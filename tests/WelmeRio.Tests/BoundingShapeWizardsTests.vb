@@ -5,7 +5,7 @@ Imports OSGeo
 ''' convex polygon, bounding rectangle and copy fields wizards in the program: their rows, their
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
-Public Class Wizards18Tests
+Public Class BoundingShapeWizardsTests
     ' A GeoPackage with two polygon layers: parcels (name) and zones (code, area).
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Parcels As String = Gpkg & "\parcels"

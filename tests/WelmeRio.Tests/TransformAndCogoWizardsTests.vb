@@ -5,7 +5,7 @@ Imports OSGeo
 ''' and lines-by-direction wizards in the program: their rows (the rotate wizard's two modes), their
 ''' checks, and Finish reaching the engine, which answers as an unregistered install.
 ''' </summary>
-Public Class Wizards17Tests
+Public Class TransformAndCogoWizardsTests
     ' A GeoPackage with a line layer and a point layer holding numeric dir, dist, ang and a text name.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"

@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The random points on polylines, point grid, vector grid and cluster polygon wizards in
 ''' the program: their rows, their checks, the grid types and extents they hand the engine, and
-''' Finish ending in the licence refusal. Data: the layers of Wizards11Tests.
+''' Finish ending in the licence refusal. Data: the layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards10Tests
+Public Class GridAndClusterWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -26,7 +26,7 @@ Public Class Wizards10Tests
                 Assert.Equal(If(t = "HEXAGON", 7, 5), h.ActiveLayer.GetNextFeature().GetGeometryRef().GetGeometryRef(0).GetPointCount())
                 h.Dataset.Dispose()
             Next
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal({"0", "0", "4", "4"}, {w.txtMinX.Text, w.txtMinY.Text, w.txtMaxX.Text, w.txtMaxY.Text})
             Assert.Equal("lanNeedLayer", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "vgrid10out.shp")
@@ -41,7 +41,7 @@ Public Class Wizards10Tests
     Public Sub PointGridTakesTheReferenceExtentAndAsksForCountsInOriginMode()
         Using w As New PointGridWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal({"0", "0", "4", "4"}, {w.txtMinX.Text, w.txtMinY.Text, w.txtMaxX.Text, w.txtMaxY.Text})
             w.txtResult.Text = IO.Path.Combine(Dir, "pgrid10.shp")
             Assert.Equal("91618", w.labMessage.Text)
@@ -59,7 +59,7 @@ Public Class Wizards10Tests
     Public Sub RandomPointsAskForTheCountFieldPickedFromTheList()
         Using w As New RandomPointsOnPolylineWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "rpts10.shp")
             w.chkNumField.Checked = True
             Assert.Equal("Select points field", w.labMessage.Text)
@@ -74,7 +74,7 @@ Public Class Wizards10Tests
     Public Sub ClusterPolygonsAskForAPositiveTolerance()
         Using w As New CreateClusterPolygonsCWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "clusc10.shp")
             w.txtTolerance.Text = "0"
             Assert.Equal("48169", w.labMessage.Text)
@@ -84,7 +84,7 @@ Public Class Wizards10Tests
         End Using
         Using w As New CreateClusterPolygonsSWizard()
             w.Show()
-            w.LayerComboBox.Text = Wizards11Tests.Wells
+            w.LayerComboBox.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "cluss10.shp")
             w.txtTolerance.Text = "-1"
             Assert.Equal("Cluster tolerance must be > 0", w.labMessage.Text)

@@ -5,7 +5,7 @@ Imports OSGeo
 ''' fill holes and dissolve wizards in the program: their rows, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>
-Public Class Wizards25Tests
+Public Class EliminateAndDissolveWizardsTests
     ' Two squares side by side, 2 x 2 (thickness 2 area / perimeter = 1) and 4 x 4 (thickness 2).
     Private Shared ReadOnly Squares As String = AddLayer("sq25.gpkg", "sq", OGR.wkbGeometryType.wkbPolygon, 0, "code:Integer",
                                                          "POLYGON ((0 0,2 0,2 2,0 2,0 0))|1", "POLYGON ((2 0,6 0,6 4,2 4,2 0))|1") & "\sq"
@@ -28,7 +28,7 @@ Public Class Wizards25Tests
             Dim c = Function(name As String) w.Controls.Find(name, True)(0)
             c("cmbLay").Text = IO.Path.Combine(Dir, "none.shp")
             Assert.False(c("cmdFinish").Enabled)
-            c("cmbLay").Text = Wizards11Tests.Parcels
+            c("cmbLay").Text = ProximityWizardsTests.Parcels
             Assert.False(c("cmdFinish").Enabled)
             c("txtResult").Text = IO.Path.Combine(Dir, "poly25.shp")
             Assert.True(c("cmdFinish").Enabled)

@@ -5,7 +5,7 @@ Imports OSGeo
 ''' rows, their checks, the options they hand the engine, and Finish reaching the engine, which
 ''' answers as an unregistered install.
 ''' </summary>
-Public Class Wizards24Tests
+Public Class ZAndPolygonConversionWizardsTests
     ' A point layer with a real field z and an integer field code.
     Private Shared ReadOnly Pts As String = AddLayer("z24.gpkg", "pts", OGR.wkbGeometryType.wkbPoint, 0, "z:Real code:Integer", "POINT (1 1)|2.5") & "\pts"
 
@@ -44,11 +44,11 @@ Public Class Wizards24Tests
     <Fact>
     Public Sub PolygonsToPointsHandsTheEngineItsVerticesAndCentroidsOptions()
         For Each opt In {"opVertices", "opCenters", "opLabels"}
-            Dim log As String = Wizards23Tests.Logged(
+            Dim log As String = PointAndLineConversionWizardsTests.Logged(
                 Sub()
                     Using w As New PolygonsToPointsWizard()
                         w.Show()
-                        w.cmbLay.Text = Wizards11Tests.Parcels
+                        w.cmbLay.Text = ProximityWizardsTests.Parcels
                         w.txtResult.Text = IO.Path.Combine(Dir, "pp24.shp")
                         CType(w.Controls.Find(opt, True)(0), RadioButton).Checked = True
                         Assert.Equal("ERROR!", Finish(w.cmdFinish))
@@ -64,7 +64,7 @@ Public Class Wizards24Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New PolylinesToPolygonsWizard()
             w.Show()
-            w.LayerComboBox.Text = Wizards11Tests.Roads
+            w.LayerComboBox.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "pg24.shp")
             Assert.True(w.cmdFinish.Enabled)
             w.chkForce.Checked = True

@@ -4,9 +4,9 @@ Imports OSGeo
 ''' The overlay wizards (intersect, merge, erase, clip), the PostGIS and GeoPackage import
 ''' and export wizards and their connection dialog in the program: their rows, their checks, a PostGIS
 ''' connection saved through the dialog and listed from the TEST_PG server, and Finish ending in the
-''' licence refusal. Layers: those of Wizards11Tests.
+''' licence refusal. Layers: those of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards14Tests
+Public Class OverlayAndDatabaseWizardsTests
 
     ''' <summary>A part of the TEST_PG connection ("host=... port=... dbname=... user=...").</summary>
     Private Shared Function Pg(ByVal key As String) As String
@@ -59,11 +59,11 @@ Public Class Wizards14Tests
             w.Show()
             w.cmbLay.Text = IO.Path.Combine(Dir, "none.shp")
             Assert.Equal("45737", w.labMessage.Text)
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "intersect14.shp")
             Assert.Equal("87134", w.labMessage.Text)
-            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbRefLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
         Using w As New EraseWizard()
@@ -77,9 +77,9 @@ Public Class Wizards14Tests
     ''' <summary>Lines overlaid with polygons: Finish is offered and ends in the refusal, a failure.</summary>
     Private Shared Sub Overlay(ByVal w As Form, ByVal cmbLay As ComboBox, ByVal txtResult As TextBox, ByVal cmbRefLay As ComboBox, ByVal cmdFinish As Button, ByVal refusal As String)
         w.Show()
-        cmbLay.Text = Wizards11Tests.Roads
+        cmbLay.Text = ProximityWizardsTests.Roads
         txtResult.Text = IO.Path.Combine(Dir, "overlay14.shp")
-        cmbRefLay.Text = Wizards11Tests.Parcels
+        cmbRefLay.Text = ProximityWizardsTests.Parcels
         Assert.True(cmdFinish.Enabled)
         App.ResultStore.ResultPath = "earlier"
         Assert.Equal(refusal, Finish(cmdFinish))
@@ -90,11 +90,11 @@ Public Class Wizards14Tests
     Public Sub MergeLayersTakesOnlyALayerOfTheInputsGeometry()
         Using w As New MergeLayersWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "merged14.shp")
-            w.cmbRefLay.Text = Wizards11Tests.Roads
+            w.cmbRefLay.Text = ProximityWizardsTests.Roads
             Assert.Equal("errLayerTypeDiff", w.labMessage.Text)
-            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbRefLay.Text = ProximityWizardsTests.Parcels
             Assert.True(w.cmdFinish.Enabled)
             Assert.Equal("messageOperComplete1", Finish(w.cmdFinish))
         End Using
@@ -156,7 +156,7 @@ Public Class Wizards14Tests
             w.Show()
             w.cmbLay.Text = IO.Path.Combine(Dir, "none.gpkg")
             Assert.Equal("varFileDoesntExist", w.labMessage.Text)
-            w.cmbLay.Text = Wizards11Tests.Gpkg
+            w.cmbLay.Text = ProximityWizardsTests.Gpkg
             Assert.Equal({"wells", "roads", "parcels"}, w.cmbLayers.Items.Cast(Of String)())
             w.cmdAll.PerformClick()
             Assert.Equal({"wells geom", "roads geom", "parcels geom"},
@@ -167,7 +167,7 @@ Public Class Wizards14Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New ExportToGeoPackageWizard()
             w.Show()
-            w.lst2.Items.Add(Wizards11Tests.Parcels)
+            w.lst2.Items.Add(ProximityWizardsTests.Parcels)
             w.txtResult.Text = IO.Path.Combine(Dir, "export14.gpkg")
             w.lst2.SelectedIndex = 0
             Assert.True(w.cmdFinish.Enabled)

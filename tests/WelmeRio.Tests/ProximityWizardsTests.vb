@@ -5,7 +5,7 @@ Imports OSGeo
 ''' the program: their rows, the layer lists they offer, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>
-Public Class Wizards11Tests
+Public Class ProximityWizardsTests
     ' A GeoPackage with a point, a line and a polygon layer, each with a text field "name".
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Wells As String = Gpkg & "\wells"

@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The clean, build, centerline, aggregate, concave hull, densify and generalize polygon
 ''' wizards in the program: their rows, their checks, and Finish ending in the licence refusal.
-''' Data: the layers of Wizards11Tests.
+''' Data: the layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards26Tests
+Public Class PolygonBuildAndGeneralizeWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -16,7 +16,7 @@ Public Class Wizards26Tests
     Public Sub CleanPolygonsProposesTheLayersToleranceAndSortFields()
         Using w As New CleanPolygonWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             ' The layer's default: the longer extent side (4) / 10000.
             Assert.Equal(0.0004, CDbl(w.txtTolerance.Text), 9)
             Assert.Equal({"name", "code"}, w.cmbFields.Items.Cast(Of String)())
@@ -29,12 +29,12 @@ Public Class Wizards26Tests
     <Fact>
     Public Sub BuildPolygonsTakesLinesAndTheEngineTakesTheReferenceRegionsItOffers()
         ' The label kind the entry asks for is the polygon kind of the reference regions.
-        Dim h = DataAccess.DatasetHandle.OpenDataset(Wizards11Tests.Parcels)
+        Dim h = DataAccess.DatasetHandle.OpenDataset(ProximityWizardsTests.Parcels)
         Assert.Equal(DataAccess.RtnDatasetType.Dataset_Type_PolygonLabel, DataAccess.DatasetKind.GetDatasetType(h))
         h.Dataset.Dispose()
         Using w As New BuildPolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "built26.shp")
             Assert.True(w.cmdFinish.Enabled)
             w.cmbRefLay.Text = IO.Path.Combine(Dir, "none26.shp")
@@ -48,7 +48,7 @@ Public Class Wizards26Tests
     Public Sub CenterlinesAskForBothWidthsAndLockPartsOutside()
         Using w As New CreateCenterlinesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "center26.shp")
             Assert.Equal("49630", w.labMessage.Text)
             w.txtMax.Text = "3"
@@ -65,7 +65,7 @@ Public Class Wizards26Tests
     Public Sub ToleranceWizardsAskForAPositiveToleranceAndFinish()
         Using w As New AggregatePolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "aggr26.shp")
             Assert.Equal("TolLessAllValue", w.labMessage.Text)
             w.txtTolerance.Text = "2"
@@ -75,7 +75,7 @@ Public Class Wizards26Tests
         ' Its result texts reach the program's result dialog (not the engine object named app).
         Using w As New CreateConcaveHullWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "hull26.shp")
             w.txtTolerance.Text = "0"
             Assert.Equal("Point tolerance must be and positive", w.labMessage.Text)
@@ -84,7 +84,7 @@ Public Class Wizards26Tests
         End Using
         Using w As New DensifyPolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "dens26.shp")
             w.txtTolerance.Text = "-1"
             Assert.Equal("Некорректное значение величины отклонения", w.labMessage.Text)
@@ -93,7 +93,7 @@ Public Class Wizards26Tests
         End Using
         Using w As New GeneralizePolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "gen26.shp")
             w.txtTolerance.Text = "0"
             Assert.Equal("96144", w.labMessage.Text)

@@ -6,7 +6,7 @@ Imports OSGeo
 ''' program: their rows, their checks, the words they hand the engine, and Finish ending in the
 ''' licence refusal.
 ''' </summary>
-Public Class Wizards21Tests
+Public Class PolylineSplitAndSnapWizardsTests
     ' Lines (metres, fields len, code, name, fr, to), the same in degrees, and multipoints.
     Friend Shared ReadOnly Gpkg As String = MakeGpkg()
     Friend Shared ReadOnly Lines As String = Gpkg & "\lines"

@@ -4,12 +4,12 @@ Imports OSGeo
 ''' <summary>
 ''' The smooth, snap, partition and triangulate polygon wizards and the two network
 ''' builders in the program: their rows, the layers they offer, their checks, the values they hand
-''' the engine, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
+''' the engine, and Finish ending in the licence refusal. Data: the layers of ProximityWizardsTests and a
 ''' line shapefile (the network builders read shapefiles).
 ''' </summary>
-Public Class Wizards27Tests
-    Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
-    Private Shared ReadOnly Parcels As String = Wizards11Tests.Parcels
+Public Class PolygonSmoothingAndNetworkBuilderWizardsTests
+    Private Shared ReadOnly Roads As String = ProximityWizardsTests.Roads
+    Private Shared ReadOnly Parcels As String = ProximityWizardsTests.Parcels
 
     ''' <summary>Two lines meeting at (10 0), fields cost (real) and dir (text).</summary>
     Friend Shared Function RoadShapefile(ByVal name As String) As String
@@ -29,7 +29,7 @@ Public Class Wizards27Tests
     <Fact>
     Public Sub PartitionOffersPolygonsToCutWithLines()
         ' PartitionPolygonsWithPolylines(polygons, lines, out): the entry takes polygons as input.
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New PartitionPolygonsWithPolylinesWizard()
             w.Show()
             Assert.Equal({Parcels}, w.cmbLay.Items.Cast(Of String)())

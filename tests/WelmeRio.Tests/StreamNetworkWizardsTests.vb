@@ -2,17 +2,17 @@
 ''' The network wizards of CYVOVOOutRun.22 (unreachable links; on stream networks sinks,
 ''' sources, loops, traverse, classify) in the program: their rows, the layers they offer, their
 ''' checks, and Finish reaching each entry point, which answers as an unregistered install.
-''' Data: the layers of Wizards11Tests, a road network built by the road network builder's worker and
+''' Data: the layers of ProximityWizardsTests, a road network built by the road network builder's worker and
 ''' a stream network written to the same network file (no builder makes stream networks).
 ''' </summary>
-Public Class Wizards29Tests
+Public Class StreamNetworkWizardsTests
     ' Links (0 10)-(1 1)-(5 0) pointing downstream; the wells point lies at (1 1).
     Friend Shared ReadOnly Streams As String = StreamNet("0 10,1 1", "1 1,5 0")
     Friend Shared ReadOnly RoadNet As String = RoadNetwork()
 
     Private Shared Function RoadNetwork() As String
         Dim path As String = IO.Path.Combine(Dir, "roads29.mdb")
-        Assert.Equal(0, DataAccess.MiscConstants.CalculateNetworkCosts(Wizards27Tests.RoadShapefile("roads29"), path, "dir", "", "", "cost", "cost"))
+        Assert.Equal(0, DataAccess.MiscConstants.CalculateNetworkCosts(PolygonSmoothingAndNetworkBuilderWizardsTests.RoadShapefile("roads29"), path, "dir", "", "", "cost", "cost"))
         Return path
     End Function
 
@@ -42,14 +42,14 @@ Public Class Wizards29Tests
     <Fact>
     Public Sub StartPointsAndBarriersArePointLayers()
         ' The entries read the start points and the barriers as point layers only.
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New UnreachableLinksWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
         End Using
         Using w As New TraverseNetworkWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
         End Using
     End Sub
 
@@ -63,7 +63,7 @@ Public Class Wizards29Tests
             Assert.Equal("84632", w.labMessage.Text)
             w.cmbLay.Text = IO.Path.Combine(Dir, "none.shp")
             Assert.Equal("45737", w.labMessage.Text)
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "x"
             Assert.Equal("82371", w.labMessage.Text)
             w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
@@ -75,7 +75,7 @@ Public Class Wizards29Tests
             w.Show()
             w.txtInputNetwork.Text = Streams
             Assert.Equal("ERROR: endnodes layer not selected.", w.labMessage.Text)
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             Assert.Equal("ERROR: Tolerance is not a number", w.labMessage.Text)
             w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
             w.txtTolerance.Text = "1"
@@ -91,12 +91,12 @@ Public Class Wizards29Tests
         ' Each entry logs its refusal (36796) under its own name (IdentifyUnreachableLinks 71287,
         ' SDNTraverseNetwork 71622, SDNFindSinks 71389, SDNFindSources 71504, SDNCheckForLoops 71558,
         ' SDNClassifyStreams 71785) once the network, its type and the points pass.
-        Dim log As String = Wizards23Tests.Logged(
+        Dim log As String = PointAndLineConversionWizardsTests.Logged(
             Sub()
                 Using w As New UnreachableLinksWizard()
                     w.Show()
                     w.txtInputNetwork.Text = RoadNet
-                    w.cmbLay.Text = Wizards11Tests.Wells
+                    w.cmbLay.Text = ProximityWizardsTests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("unreach")
                     Assert.Equal("45502", Finish(w.cmdFinish))
@@ -104,7 +104,7 @@ Public Class Wizards29Tests
                 Using w As New TraverseNetworkWizard()
                     w.Show()
                     w.txtInputNetwork.Text = Streams
-                    w.cmbLay.Text = Wizards11Tests.Wells
+                    w.cmbLay.Text = ProximityWizardsTests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("traverse")
                     Assert.Equal("45502", Finish(w.cmdFinish))

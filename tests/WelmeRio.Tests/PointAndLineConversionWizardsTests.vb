@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The multipoint, polyline and point conversion wizards and Explode in the program: their
 ''' rows, their checks, and Finish reaching the entry point of its mode, which answers as an
-''' unregistered install. Data: the layers of Wizards11Tests.
+''' unregistered install. Data: the layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards23Tests
+Public Class PointAndLineConversionWizardsTests
     ' The engine's log (and its settings) in a folder of this run.
     Private Shared ReadOnly LogDir As String = IO.Path.Combine(Dir, "engine23")
     Private Shared ReadOnly LogFile As String = IO.Path.Combine(LogDir, "VelriVan.log")
@@ -35,7 +35,7 @@ Public Class Wizards23Tests
                 Sub()
                     Using w As New PointsToPolylinesZMWizard(mode)
                         w.Show()
-                        w.cmbLay.Text = Wizards11Tests.Wells
+                        w.cmbLay.Text = ProximityWizardsTests.Wells
                         w.txtResult.Text = IO.Path.Combine(Dir, "zm23.shp")
                         Assert.Equal("Не задан ID точек", w.labMessage.Text)
                         w.cmbID.SelectedItem = "code"
@@ -58,7 +58,7 @@ Public Class Wizards23Tests
             c("cmbLay").Text = IO.Path.Combine(Dir, "none.shp")
             Assert.False(c("cmdFinish").Enabled)
             Assert.Contains(c("labMessage").Text, {"45737", "Input layer not found: "})
-            c("cmbLay").Text = Wizards11Tests.Roads
+            c("cmbLay").Text = ProximityWizardsTests.Roads
             Assert.Contains(c("labMessage").Text, {"45796", "Invalid output file name:"})
             c("txtResult").Text = IO.Path.Combine(Dir, "conv23.shp")
             Assert.True(c("cmdFinish").Enabled)
@@ -71,7 +71,7 @@ Public Class Wizards23Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New MultipointToPointWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "points23.shp")
             Assert.Equal("The MultipointToPoint operation completed with errors.", Finish(w.cmdFinish))
             Assert.False(w.Visible)

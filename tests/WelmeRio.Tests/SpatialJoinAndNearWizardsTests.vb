@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The spatial join, distance, near, allocate, spider diagram and duplicate removal wizards
 ''' in the program: their rows, their checks, and Finish reaching the engine, which answers as an
-''' unregistered install. Data: the point, line and polygon layers of Wizards11Tests.
+''' unregistered install. Data: the point, line and polygon layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards12Tests
+Public Class SpatialJoinAndNearWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -20,13 +20,13 @@ Public Class Wizards12Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New RemoveExactDuplicatesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = IO.Path.Combine(Dir, "nodup12.shp")
             Assert.True(w.cmdFinish.Enabled)
-            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbRefLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal("контрольный слой не соответствует входному слою", w.labMessage.Text)
             Assert.False(w.cmdFinish.Enabled)
-            w.cmbRefLay.Text = Wizards11Tests.Roads
+            w.cmbRefLay.Text = ProximityWizardsTests.Roads
             Assert.True(w.cmdFinish.Enabled)
             Assert.Equal("удаление точных дубликатов не выполнено, см. файл сообщений", Finish(w.cmdFinish))
         End Using
@@ -37,9 +37,9 @@ Public Class Wizards12Tests
     Public Sub SpiderLinkFieldsPickedFromTheListsMustBeOnTheirLayers()
         Using w As New SpiderAttributesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "spider12.shp")
-            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "0"
             Assert.Equal("SpiderAttributesWizard_msg_toleranceHasNotAValidValue", w.labMessage.Text)
             w.txtTolerance.Text = "5"
@@ -56,9 +56,9 @@ Public Class Wizards12Tests
     Public Sub AllocateAsksForAToleranceAndAFacilityCountAboveZero()
         Using w As New AllocateWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "alloc12.shp")
-            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "0"
             Assert.Equal("47655", w.labMessage.Text)
             w.txtTolerance.Text = "10"

@@ -2,9 +2,9 @@
 ''' The wizards of CYVOVOOutRun.23 (catchments, service area, outer boundaries, buffers
 ''' without overlaps, k-means clusters) in the program: their rows, the layers they offer, their
 ''' checks, and Finish reaching each entry point, which answers as an unregistered install.
-''' Data: the layers of Wizards11Tests and the network files of Wizards29Tests.
+''' Data: the layers of ProximityWizardsTests and the network files of StreamNetworkWizardsTests.
 ''' </summary>
-Public Class Wizards30Tests
+Public Class CatchmentAndBufferWizardsTests
 
     Private Shared Function Out(ByVal sName As String) As String
         Return IO.Path.Combine(Dir, sName & "30.shp")
@@ -22,12 +22,12 @@ Public Class Wizards30Tests
     <Fact>
     Public Sub PointBuffersAndCatchmentBarriersArePointLayers()
         ' Their entries read points only.
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New BufferPointsNoOverlapsWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
         End Using
         Using w As New DelineateWatershedWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbBarrier.Items.Cast(Of String)())
         End Using
     End Sub
 
@@ -35,14 +35,14 @@ Public Class Wizards30Tests
     Public Sub CatchmentsNeedBothOutputsAndAnExistingBarrier()
         Using w As New DelineateWatershedWizard()
             w.Show()
-            w.txtInputNetwork.Text = Wizards29Tests.Streams
+            w.txtInputNetwork.Text = StreamNetworkWizardsTests.Streams
             Assert.Equal("You must specify an output path", w.labMessage.Text)
             w.txtResult.Text = Out("catch")
             w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
-            w.txtInputNetwork.Text = " " & Wizards29Tests.Streams
+            w.txtInputNetwork.Text = " " & StreamNetworkWizardsTests.Streams
             Assert.Equal("You must specify an output streams network path", w.labMessage.Text)
             w.txtOutSinks.Text = Out("outlets")
-            w.txtInputNetwork.Text = Wizards29Tests.Streams
+            w.txtInputNetwork.Text = StreamNetworkWizardsTests.Streams
             Assert.Equal("You must specify a valid barrier Me", w.labMessage.Text)
             Assert.False(w.cmdFinish.Enabled)
         End Using
@@ -53,7 +53,7 @@ Public Class Wizards30Tests
         ' Mono raises no TextChanged for a pick from a drop-down list.
         Using w As New BufferPolygonsNoOverlapsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Out("bufpg")
             w.txtBufferDist.Text = "0"
             Assert.Equal("74796", w.labMessage.Text)
@@ -64,7 +64,7 @@ Public Class Wizards30Tests
         End Using
         Using w As New BufferPolylinesNoOverlapsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = Out("bufpl")
             w.txtBufferDist.Text = "-1"
             Assert.Equal("Buffer distance and be greater than ZERO!", w.labMessage.Text)
@@ -75,7 +75,7 @@ Public Class Wizards30Tests
         End Using
         Using w As New CreateClustersKMeans()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("kmeans")
             For Each count In {"0", "1.5"}
                 w.txtTolerance.Text = count
@@ -92,32 +92,32 @@ Public Class Wizards30Tests
         ' ServiceArea 72028, PolygonOuterBoundaries 2595, BufferPolygonsNoOverlaps 72127,
         ' BufferPolylinesNoOverlaps 72259, BufferPointsNoOverlaps 72389, ClusterPointsKMeans 72523).
         Dim shown As New List(Of String)
-        Dim log As String = Wizards23Tests.Logged(
+        Dim log As String = PointAndLineConversionWizardsTests.Logged(
             Sub()
                 Using w As New DelineateWatershedWizard()
                     w.Show()
                     w.txtResult.Text = Out("catch")
                     w.txtOutSinks.Text = Out("outlets")
-                    w.txtInputNetwork.Text = Wizards29Tests.Streams
+                    w.txtInputNetwork.Text = StreamNetworkWizardsTests.Streams
                     shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New ServiceAreaWizard()
                     w.Show()
-                    w.txtInputNetwork.Text = Wizards29Tests.RoadNet
-                    w.cmbLay.Text = Wizards11Tests.Wells
+                    w.txtInputNetwork.Text = StreamNetworkWizardsTests.RoadNet
+                    w.cmbLay.Text = ProximityWizardsTests.Wells
                     w.txtTolerance.Text = "2"
                     w.txtResult.Text = Out("service")
                     shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New PolygonOuterBoundariesWizard()
                     w.Show()
-                    w.LayerCombo.Text = Wizards11Tests.Parcels
+                    w.LayerCombo.Text = ProximityWizardsTests.Parcels
                     w.txtResult.Text = Out("outer")
                     shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New BufferPolygonsNoOverlapsWizard()
                     w.Show()
-                    w.cmbLay.Text = Wizards11Tests.Parcels
+                    w.cmbLay.Text = ProximityWizardsTests.Parcels
                     w.txtResult.Text = Out("bufpg")
                     w.txtBufferDist.Text = "2"
                     w.cmbPgIDField.SelectedItem = "code"
@@ -125,7 +125,7 @@ Public Class Wizards30Tests
                 End Using
                 Using w As New BufferPolylinesNoOverlapsWizard()
                     w.Show()
-                    w.cmbLay.Text = Wizards11Tests.Roads
+                    w.cmbLay.Text = ProximityWizardsTests.Roads
                     w.txtResult.Text = Out("bufpl")
                     w.txtBufferDist.Text = "2"
                     w.cmbPgIDField.SelectedItem = "code"
@@ -133,14 +133,14 @@ Public Class Wizards30Tests
                 End Using
                 Using w As New BufferPointsNoOverlapsWizard()
                     w.Show()
-                    w.cmbLay.Text = Wizards11Tests.Wells
+                    w.cmbLay.Text = ProximityWizardsTests.Wells
                     w.txtResult.Text = Out("bufpt")
                     w.txtBufferDist.Text = "2"
                     shown.Add(Finish(w.cmdFinish))
                 End Using
                 Using w As New CreateClustersKMeans()
                     w.Show()
-                    w.cmbLay.Text = Wizards11Tests.Wells
+                    w.cmbLay.Text = ProximityWizardsTests.Wells
                     w.txtResult.Text = Out("kmeans")
                     w.txtTolerance.Text = "3"
                     shown.Add(Finish(w.cmdFinish))

@@ -1,21 +1,21 @@
 ''' <summary>
 ''' The subdivide polygons and connect natural neighbours wizards in the program: their
 ''' rows, the layers they offer, their checks, and Finish reaching the engine, which answers as an
-''' unregistered install. Layers: Wizards11Tests' GeoPackage (wells, roads, parcels; fields name, code).
+''' unregistered install. Layers: ProximityWizardsTests' GeoPackage (wells, roads, parcels; fields name, code).
 ''' </summary>
-Public Class Wizards31Tests
+Public Class SubdivideAndNaturalNeighborsWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizardsWhichOfferPointsToConnectAndPolygonsToSubdivide()
         Assert.Equal({"ConnectNaturalNeighborsWizard"}, OpenRows(Function(m) m.bndPoints, {"Connect Natural Neighbors"}))
         Assert.Equal({"SubdividePolygonsWizard"}, OpenRows(Function(m) m.bndPolygons, {"Subdivide Polygons"}))
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         ' ConnectNaturalNeighbors refuses any input but points.
         Using w As New ConnectNaturalNeighborsWizard()
-            Assert.Equal({Wizards11Tests.Wells}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
         End Using
         Using w As New SubdividePolygonsWizard()
-            Assert.Equal({Wizards11Tests.Parcels}, w.cmbLay.Items.Cast(Of String)())
+            Assert.Equal({ProximityWizardsTests.Parcels}, w.cmbLay.Items.Cast(Of String)())
         End Using
     End Sub
 
@@ -23,7 +23,7 @@ Public Class Wizards31Tests
     Public Sub SubdivideAsksForAPositiveCountOrAPickedCountField()
         Using w As New SubdividePolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal({"name", "code"}, w.cmbNumSubdivisionsField.Items.Cast(Of String)())
             Assert.Equal("Please initialize output dataset name", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "sub31.shp")
@@ -42,7 +42,7 @@ Public Class Wizards31Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New SubdividePolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "sub31.shp")
             ' The engine's failure text, not the input check's (which once got a settings file as reference layer).
             Assert.Equal("dns", Finish(w.cmdFinish))
@@ -50,7 +50,7 @@ Public Class Wizards31Tests
         Assert.Equal("", App.ResultStore.ResultPath)
         Using w As New ConnectNaturalNeighborsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = IO.Path.Combine(Dir, "nn31.shp")
             w.txtTolerance.Text = "0"
             Assert.Equal("45845", w.labMessage.Text)

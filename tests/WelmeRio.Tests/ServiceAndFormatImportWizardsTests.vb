@@ -2,15 +2,15 @@
 ''' The ArcGIS Server REST, WFS, OSM, GeoJSON, GENERATE and KML wizards in the program:
 ''' their rows, a REST and a WFS connection saved through the connection dialog and listed from the
 ''' local stand-in service (stubs/GisServer, started here), their checks, and Finish ending in the
-''' licence refusal. Layers: those of Wizards11Tests, also served by the stand-in.
+''' licence refusal. Layers: those of ProximityWizardsTests, also served by the stand-in.
 ''' </summary>
-Public Class Wizards15Tests
+Public Class ServiceAndFormatImportWizardsTests
 
     ''' <summary>The stand-in service on 127.0.0.1, serving the layers wells, roads and parcels.</summary>
     Private Shared Function Serve() As Global.GisServer.GisServer
         Dim folder As String = IO.Path.Combine(Dir, "served15")
         IO.Directory.CreateDirectory(folder)
-        IO.File.Copy(Wizards11Tests.Gpkg, IO.Path.Combine(folder, "w15.gpkg"), True)
+        IO.File.Copy(ProximityWizardsTests.Gpkg, IO.Path.Combine(folder, "w15.gpkg"), True)
         Return New Global.GisServer.GisServer(folder)
     End Function
 
@@ -27,7 +27,7 @@ Public Class Wizards15Tests
             Try
                 Using w As New ImportFromArcGISServer()
                     w.Show()
-                    Assert.Equal("3", Wizards14Tests.AddConnection(w.cmdAddConnection, name, server.RestUrl))
+                    Assert.Equal("3", OverlayAndDatabaseWizardsTests.AddConnection(w.cmdAddConnection, name, server.RestUrl))
                     w.cmbConnections.SelectedItem = name
                     Assert.Equal(server.RestUrl, w.labEndPoint.Text)
                     w.cmdConnect.PerformClick()
@@ -62,7 +62,7 @@ Public Class Wizards15Tests
             Try
                 Using w As New ImportFromWFSServer()
                     w.Show()
-                    Assert.Equal("3", Wizards14Tests.AddConnection(w.cmdAddConnection, name, server.WfsUrl))
+                    Assert.Equal("3", OverlayAndDatabaseWizardsTests.AddConnection(w.cmdAddConnection, name, server.WfsUrl))
                     w.cmbConnections.SelectedItem = name
                     Assert.Equal(server.WfsUrl, w.labEndPoint.Text)
                     w.cmdConnect.PerformClick()
@@ -80,7 +80,7 @@ Public Class Wizards15Tests
 
     <Fact>
     Public Sub FileConvertersCheckTheirInputAndFinishReachesTheEngine()
-        Dim file As String = Wizards11Tests.Gpkg
+        Dim file As String = ProximityWizardsTests.Gpkg
         Using w As New ImportGeoJsonWizard()
             Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, file, "msgUnknowLayer", "rezProblem")
         End Using
@@ -91,10 +91,10 @@ Public Class Wizards15Tests
             Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, file, "45737", "45502")
         End Using
         Using w As New ExportGeoJsonWizard()
-            Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, Wizards11Tests.Roads, "Invalid Holes layer structure or Holes layer does not exist", "Error creating GeoJSON file")
+            Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, ProximityWizardsTests.Roads, "Invalid Holes layer structure or Holes layer does not exist", "Error creating GeoJSON file")
         End Using
         Using w As New UngenerateWizard()
-            Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, Wizards11Tests.Roads, "Select valid Keyword", "Ungeneration failed")
+            Convert(w, w.cmbLay, w.txtResult, w.labMessage, w.cmdFinish, ProximityWizardsTests.Roads, "Select valid Keyword", "Ungeneration failed")
         End Using
         Using w As New GenerateWizard()
             w.Show()

@@ -1,9 +1,9 @@
 ''' <summary>
 ''' The transfer, merge, split, batch erase/clip, symmetrical difference and advanced merge
 ''' wizards in the program: their rows, the rules they build for the engine, their checks, and Finish
-''' ending in the licence refusal. Data: the point, line and polygon layers of Wizards11Tests.
+''' ending in the licence refusal. Data: the point, line and polygon layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards13Tests
+Public Class MergeAndSplitWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -17,10 +17,10 @@ Public Class Wizards13Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New TransferPolygonAttributesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             Assert.Equal("Select the result layer", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "transfer13.shp")
-            w.cmbRefLay.Text = Wizards11Tests.Parcels
+            w.cmbRefLay.Text = ProximityWizardsTests.Parcels
             w.cmbDisFields.SelectedItem = "name"
             w.cmbDisFields.SelectedItem = "code"
             Assert.Equal({"name=NullNot", "code=ValueEqual"},
@@ -35,11 +35,11 @@ Public Class Wizards13Tests
     Public Sub MergeLayersMustHaveTheBaseLayersGeometry()
         Using w As New MergeMultiWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
-            w.lst2.Items.Add(Wizards11Tests.Roads)
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
+            w.lst2.Items.Add(ProximityWizardsTests.Roads)
             w.txtResult.Text = IO.Path.Combine(Dir, "merged13.shp")
-            Assert.Equal("Тип объединяющего не соответствует базовому слою:" & vbCr & Wizards11Tests.Roads, w.labMessage.Text)
-            w.lst2.Items(0) = Wizards11Tests.Parcels
+            Assert.Equal("Тип объединяющего не соответствует базовому слою:" & vbCr & ProximityWizardsTests.Roads, w.labMessage.Text)
+            w.lst2.Items(0) = ProximityWizardsTests.Parcels
             w.txtResult.Text = IO.Path.Combine(Dir, "merged13b.shp")
             Assert.True(w.cmdFinish.Enabled)
             ' The batch tools ask for the extension licence first; this install has none.
@@ -49,19 +49,19 @@ Public Class Wizards13Tests
 
     <Fact>
     Public Sub BatchToolsRefuseWithoutTheExtensionLicence()
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New BatchEraseWizard()
             w.Show()
-            Assert.Equal({Wizards11Tests.Roads, Wizards11Tests.Parcels}, w.lst2.Items.Cast(Of String)())
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            Assert.Equal({ProximityWizardsTests.Roads, ProximityWizardsTests.Parcels}, w.lst2.Items.Cast(Of String)())
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Dir
             Assert.True(w.cmdFinish.Enabled)
             Assert.Equal("The extension licence is missing: this install is unregistered.", Finish(w.cmdFinish))
         End Using
         Using w As New BatchClipWizard()
             w.Show()
-            w.lst2.Items.Add(Wizards11Tests.Roads)
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.lst2.Items.Add(ProximityWizardsTests.Roads)
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Dir
             Assert.True(w.cmdFinish.Enabled)
             Assert.Equal("60986", Finish(w.cmdFinish))
@@ -72,7 +72,7 @@ Public Class Wizards13Tests
     Public Sub SplitByAttributesRechecksAFieldPickedFromTheList()
         Using w As New SplitByAttributesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Dir
             Assert.Equal("87370", w.labMessage.Text)
             ' Mono raises no TextChanged for a pick from a drop-down list.

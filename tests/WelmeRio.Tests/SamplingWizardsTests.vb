@@ -4,7 +4,7 @@ Imports OSGeo
 ''' The tiles, grids and points-in-polygons wizards (sampling band) in the program: their
 ''' rows, the angle sources they hand the engine, their checks, and Finish reaching the engine.
 ''' </summary>
-Public Class Wizards9Tests
+Public Class SamplingWizardsTests
     ' A GeoPackage holding one polygon (0 0)-(100 50) with an integer field n.
     Private Shared ReadOnly Parcels As String = AddLayer("grid9.gpkg", "parcels", OGR.wkbGeometryType.wkbPolygon, 0, "n:Integer",
                                                          "POLYGON ((0 0,100 0,100 50,0 50,0 0))|4") & "\parcels"

@@ -2,9 +2,9 @@
 ''' The point tools whose entry points the engine lacked (clean, DBSCAN clusters,
 ''' disperse, angle and position, rectangles, regular polygons, snap) in the program: their rows,
 ''' their checks, and Finish reaching the new entry points, which answer as an unregistered install.
-''' Data: the point, line and polygon layers of Wizards11Tests.
+''' Data: the point, line and polygon layers of ProximityWizardsTests.
 ''' </summary>
-Public Class Wizards32Tests
+Public Class PointToolWizardsTests
 
     Private Shared Function Out(ByVal sName As String) As String
         Return IO.Path.Combine(Dir, sName & "32.shp")
@@ -23,7 +23,7 @@ Public Class Wizards32Tests
     Public Sub DistancesAndCountsMustBeAboveZero()
         Using w As New CreateClustersDBScan()
             w.Show()
-            w.LayerComboBox.Text = Wizards11Tests.Wells
+            w.LayerComboBox.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("dbscan")
             w.txtTolerance.Text = "0"
             Assert.Equal("48169", w.labMessage.Text)
@@ -33,31 +33,31 @@ Public Class Wizards32Tests
         End Using
         Using w As New DispersePointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("disperse")
             w.txtTolerance.Text = "0"
             Assert.Equal("91993", w.labMessage.Text)
         End Using
         Using w As New PointAngleAndPositionWizard()
             w.Show()
-            w.InputLayerCombo.Text = Wizards11Tests.Wells
+            w.InputLayerCombo.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("angle")
             Assert.Equal("51033", w.labMessage.Text)
-            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "0"
             Assert.Equal("47655", w.labMessage.Text)
         End Using
         Using w As New SnapPointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("snap")
-            w.cmbRefLay.Text = Wizards11Tests.Roads
+            w.cmbRefLay.Text = ProximityWizardsTests.Roads
             w.txtTolerance.Text = "0"
             Assert.Equal("80744", w.labMessage.Text)
         End Using
         Using w As New PointsToRegularPolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("regular")
             w.txtSides.Text = "2"
             Assert.Equal("91488", w.labMessage.Text)
@@ -69,7 +69,7 @@ Public Class Wizards32Tests
         ' Mono raises no TextChanged for a pick from a drop-down list.
         Using w As New PointsToRectanglesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("rect")
             w.txtLength.Text = "3"
             w.chkWidth.Checked = True
@@ -83,7 +83,7 @@ Public Class Wizards32Tests
         End Using
         Using w As New PointsToRegularPolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("regular")
             w.chkSize.Checked = True
             Assert.Equal("91569", w.labMessage.Text)
@@ -98,35 +98,35 @@ Public Class Wizards32Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New CleanPointWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("clean")
             refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New CreateClustersDBScan()
             w.Show()
-            w.LayerComboBox.Text = Wizards11Tests.Parcels
+            w.LayerComboBox.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Out("dbscan")
             w.txtTolerance.Text = "2"
             refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New DispersePointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("disperse")
             w.txtTolerance.Text = "1"
             refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New PointAngleAndPositionWizard()
             w.Show()
-            w.InputLayerCombo.Text = Wizards11Tests.Wells
+            w.InputLayerCombo.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("angle")
-            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "5"
             refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New PointsToRectanglesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Parcels
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
             w.txtResult.Text = Out("rect")
             w.txtWidth.Text = "2"
             w.txtLength.Text = "3"
@@ -134,16 +134,16 @@ Public Class Wizards32Tests
         End Using
         Using w As New PointsToRegularPolygonsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Wells
+            w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtResult.Text = Out("regular")
             w.txtSize.Text = "2"
             refusals.Add(Finish(w.cmdFinish))
         End Using
         Using w As New SnapPointsWizard()
             w.Show()
-            w.cmbLay.Text = Wizards11Tests.Roads
+            w.cmbLay.Text = ProximityWizardsTests.Roads
             w.txtResult.Text = Out("snap")
-            w.cmbRefLay.Text = Wizards11Tests.Wells
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "1"
             refusals.Add(Finish(w.cmdFinish))
         End Using

@@ -5,7 +5,7 @@ Imports OSGeo
 ''' export, project and move wizards in the program: their rows, their checks, and Finish reaching
 ''' the engine (the zip and the new geodatabase are made for real: their entries ask no licence).
 ''' </summary>
-Public Class Wizards16Tests
+Public Class ConversionAndProjectionWizardsTests
     ' A shapefile of one line, no coordinate system; a GeoPackage layer of one point in UTM 33N.
     Private Shared ReadOnly Roads As String = AddLayer("roads16.shp", "roads16", OGR.wkbGeometryType.wkbLineString, 0, "name:String", "LINESTRING (0 0,10 0)|a")
     Private Shared ReadOnly Wells As String = AddLayer("wells16.gpkg", "wells", OGR.wkbGeometryType.wkbPoint, 32633, "", "POINT (5 5)") & "\wells"

@@ -5,7 +5,7 @@ Imports OSGeo
 ''' layer lists they offer for routes and calibration points, their checks, and Finish reaching the
 ''' engine, which answers as an unregistered install.
 ''' </summary>
-Public Class Wizards8Tests
+Public Class RouteWizardsTests
     ' A GeoPackage with routes (lines), calibration points, parcels and an event table, all keyed by rid.
     Private Shared ReadOnly Gpkg As String = MakeGpkg()
     Private Shared ReadOnly Roads As String = Gpkg & "\roads"

@@ -3,17 +3,17 @@ Imports DataAccess
 ''' <summary>
 ''' The shortest path, travelling salesman, OD matrix, allocation and closest facility
 ''' wizards in the program: their rows, the layers they offer, the network file they pick, their
-''' checks, and Finish ending in the licence refusal. Data: the layers of Wizards11Tests and a
-''' network built from Wizards27Tests' road shapefile.
+''' checks, and Finish ending in the licence refusal. Data: the layers of ProximityWizardsTests and a
+''' network built from PolygonSmoothingAndNetworkBuilderWizardsTests' road shapefile.
 ''' </summary>
-Public Class Wizards28Tests
-    Private Shared ReadOnly Wells As String = Wizards11Tests.Wells
-    Private Shared ReadOnly Roads As String = Wizards11Tests.Roads
+Public Class NetworkRoutingWizardsTests
+    Private Shared ReadOnly Wells As String = ProximityWizardsTests.Wells
+    Private Shared ReadOnly Roads As String = ProximityWizardsTests.Roads
     Private Shared ReadOnly Net As String = MakeNetwork()
 
     Private Shared Function MakeNetwork() As String
         Dim path As String = IO.Path.Combine(Dir, "roads28.mdb")
-        Assert.Equal(0, MiscConstants.CalculateNetworkCosts(Wizards27Tests.RoadShapefile("roads28"), path, "dir", "", "", "cost", "cost"))
+        Assert.Equal(0, MiscConstants.CalculateNetworkCosts(PolygonSmoothingAndNetworkBuilderWizardsTests.RoadShapefile("roads28"), path, "dir", "", "", "cost", "cost"))
         Return path
     End Function
 
@@ -41,7 +41,7 @@ Public Class Wizards28Tests
     <Fact>
     Public Sub ShortestPathTakesPointStopsAndBarriers()
         ' ShortestPath accepts only point layers for the stops and the barriers.
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New ShortestPathDijkstraWizard()
             w.Show()
             Assert.Equal({Wells}, w.cmbLay.Items.Cast(Of String)())
@@ -59,7 +59,7 @@ Public Class Wizards28Tests
 
     <Fact>
     Public Sub AllocationOpensItsNetworkPickerAndTakesPointBarriers()
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New AllocateOnNetworkWizard()
             w.Show()
             Assert.Equal({Roads}, w.cmbLay.Items.Cast(Of String)())
@@ -84,7 +84,7 @@ Public Class Wizards28Tests
 
     <Fact>
     Public Sub SalesmanODMatrixAndClosestFacilityCheckAndFinish()
-        Wizards11Tests.SetHostLayers()
+        ProximityWizardsTests.SetHostLayers()
         Using w As New TravelingSalesmanWizard()
             w.Show()
             Assert.Equal({Wells}, w.cmbBarrier.Items.Cast(Of String)())

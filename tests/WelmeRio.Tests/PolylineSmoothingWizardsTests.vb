@@ -3,9 +3,9 @@ Imports OSGeo
 ''' <summary>
 ''' The flip by Z, generalize, smoothing, clean polylines and ZM to plain wizards in the
 ''' program: their rows, their checks, and Finish ending in the licence refusal. Data: the layers of
-''' Wizards21Tests.
+''' PolylineSplitAndSnapWizardsTests.
 ''' </summary>
-Public Class Wizards22Tests
+Public Class PolylineSmoothingWizardsTests
 
     <Fact>
     Public Sub RowsOpenTheirWizards()
@@ -20,7 +20,7 @@ Public Class Wizards22Tests
         App.ResultStore.ResultPath = "earlier"
         Using w As New FlipPolylineZWizard()
             w.Show()
-            w.cmbLay.Text = Wizards21Tests.Lines
+            w.cmbLay.Text = PolylineSplitAndSnapWizardsTests.Lines
             Assert.Equal("wexCurImage0_0eMW40", w.labMessage.Text)
             w.cmbLay.Text = tab
             Assert.Equal("msgSaveFileError", w.labMessage.Text)
@@ -35,7 +35,7 @@ Public Class Wizards22Tests
     Public Sub GeneralizeAndSmoothingAskForPositiveTolerances()
         Using w As New GeneralizeWizard()
             w.Show()
-            w.cmbLay.Text = Wizards21Tests.Lines
+            w.cmbLay.Text = PolylineSplitAndSnapWizardsTests.Lines
             w.txtResult.Text = IO.Path.Combine(Dir, "gen22.shp")
             w.txtTolerance.Text = "0"
             Assert.Equal("Input positive value for tolerance", w.labMessage.Text)
@@ -44,7 +44,7 @@ Public Class Wizards22Tests
         End Using
         Using w As New SmoothPolylinesWizard()
             w.Show()
-            w.cmbLay.Text = Wizards21Tests.Lines
+            w.cmbLay.Text = PolylineSplitAndSnapWizardsTests.Lines
             w.txtResult.Text = IO.Path.Combine(Dir, "smooth22.shp")
             Assert.True(w.cmdFinish.Enabled)
             w.chkDensify.Checked = True
@@ -64,7 +64,7 @@ Public Class Wizards22Tests
     Public Sub CleanPolylinesProposesTheLayersToleranceAndZMToPlainFinishes()
         Using w As New CleanPolylineWizard()
             w.Show()
-            w.cmbLay.Text = Wizards21Tests.Lines
+            w.cmbLay.Text = PolylineSplitAndSnapWizardsTests.Lines
             ' The layer's default: the longer extent side (30) / 10000.
             Assert.Equal(0.003, CDbl(w.txtTolerance.Text), 9)
             Assert.Equal({"len", "code", "name", "fr", "to"}, w.cmbFields.Items.Cast(Of String)())
@@ -73,7 +73,7 @@ Public Class Wizards22Tests
         End Using
         Using w As New ZMToPlainWizard()
             w.Show()
-            w.cmbLay.Text = Wizards21Tests.Lines
+            w.cmbLay.Text = PolylineSplitAndSnapWizardsTests.Lines
             Assert.Equal("45796", w.labMessage.Text)
             w.txtResult.Text = IO.Path.Combine(Dir, "plain22.shp")
             Assert.Equal("45502", Finish(w.cmdFinish))
