@@ -1,7 +1,7 @@
 ''' <summary>
-''' The point tools whose entry points the engine lacked (clean, DBSCAN clusters,
+''' The point tools (clean, DBSCAN clusters,
 ''' disperse, angle and position, rectangles, regular polygons, snap) in the program: their rows,
-''' their checks, and Finish reaching the new entry points, which answer as an unregistered install.
+''' their checks, and Finish reaching their entry points, which answer as an unregistered install.
 ''' Data: the point, line and polygon layers of ProximityWizardsTests.
 ''' </summary>
 Public Class PointToolWizardsTests
