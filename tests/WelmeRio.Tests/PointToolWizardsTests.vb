@@ -93,7 +93,7 @@ Public Class PointToolWizardsTests
     End Sub
 
     <Fact>
-    Public Sub FinishReachesEachNewEntryPointWhichRefusesTheUnregisteredInstall()
+    Public Sub FinishReachesEachEntryPointWhichRefusesTheUnregisteredInstall()
         Dim refusals As New List(Of String)
         App.ResultStore.ResultPath = "earlier"
         Using w As New CleanPointWizard()

@@ -81,7 +81,7 @@ Public Class ScreensTests
         Assert.True(restarted.runInDebug)
         Assert.True(restarted.closeMain)
         Assert.False(restarted.useMemory)
-        ' The engine now writes its log in the chosen folder.
+        ' The engine writes its log in the chosen folder.
         Call New AlneRix.CYVOVOOutRun(False).WriteLogEntry("settings", "ScreensTests")
         Assert.True(IO.File.Exists(IO.Path.Combine(temp, "VelriVan.log")))
     End Sub
