@@ -54,7 +54,7 @@ Friend Module GeneralConstants
     ''' <summary>
     ''' Rejects an invalid argument: throws an ArgumentException naming sArgument.
     ''' </summary>
-    Friend Sub tj(ByVal sArgument As String, ByVal sMessage As String, ByVal bFlag As Boolean)
+    Friend Sub ThrowArgumentException(ByVal sArgument As String, ByVal sMessage As String, ByVal bFlag As Boolean)
         Throw New ArgumentException(sMessage, sArgument)
     End Sub
 

@@ -457,7 +457,7 @@ Namespace AlneRix.TGeometry
             <DebuggerStepThrough()> Set(ByVal value As Double)
                 ' Negative values go to the check below before the value is stored.
                 If value < 0.0 Then
-                    GeneralConstants.tj(StringDecoder.hy(76130), StringDecoder.hy(76159), False)
+                    GeneralConstants.ThrowArgumentException(StringDecoder.hy(76130), StringDecoder.hy(76159), False)
                 End If
                 _epsilon = value
             End Set
@@ -504,7 +504,7 @@ Namespace AlneRix.TGeometry
         ''' </summary>
         Public Function FindNearest(ByVal points As IList(Of PointD), ByVal q As PointD) As Integer Implements IPointDComparer.FindNearest
             If points Is Nothing OrElse points.Count = 0 Then
-                GeneralConstants.tj(StringDecoder.hy(76172), StringDecoder.hy(76193), False)
+                GeneralConstants.ThrowArgumentException(StringDecoder.hy(76172), StringDecoder.hy(76193), False)
             End If
 
             ' This holds the last index, not the count.
@@ -617,19 +617,19 @@ Namespace AlneRix.TGeometry
                     Return 0
                 Else
                     If Not (TypeOf b Is PointD) Then
-                        GeneralConstants.tj(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
+                        GeneralConstants.ThrowArgumentException(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
                     End If
                     Return -1
                 End If
             Else
                 If Not (TypeOf a Is PointD) Then
-                    GeneralConstants.tj(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
+                    GeneralConstants.ThrowArgumentException(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
                 End If
                 If b Is Nothing Then
                     Return 1
                 Else
                     If Not (TypeOf b Is PointD) Then
-                        GeneralConstants.tj(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
+                        GeneralConstants.ThrowArgumentException(StringDecoder.hy(76208), StringDecoder.hy(76159), False)
                     End If
                     ' Both arguments have passed the PointD type test before being unboxed here.
                     Return Compare(CType(a, PointD), CType(b, PointD))
