@@ -468,9 +468,9 @@ Namespace AlneRix.TGeometry
         ''' order CompareExact uses.
         ''' </summary>
         Public Function CompareEpsilon(ByVal a As PointD, ByVal b As PointD) As Integer Implements IPointDComparer.CompareEpsilon
-            Dim result As Integer = NumericHelpers.aen(a.Y, b.Y, _epsilon)
+            Dim result As Integer = NumericHelpers.CompareWithTolerance(a.Y, b.Y, _epsilon)
             If result <> 0 Then Return result
-            Return NumericHelpers.aen(a.X, b.X, _epsilon)
+            Return NumericHelpers.CompareWithTolerance(a.X, b.X, _epsilon)
         End Function
 
         ''' <summary>
@@ -478,9 +478,9 @@ Namespace AlneRix.TGeometry
         ''' instance is needed.
         ''' </summary>
         Public Shared Function CompareEpsilon(ByVal a As PointD, ByVal b As PointD, ByVal epsilon As Double) As Integer
-            Dim result As Integer = NumericHelpers.aen(a.Y, b.Y, epsilon)
+            Dim result As Integer = NumericHelpers.CompareWithTolerance(a.Y, b.Y, epsilon)
             If result <> 0 Then Return result
-            Return NumericHelpers.aen(a.X, b.X, epsilon)
+            Return NumericHelpers.CompareWithTolerance(a.X, b.X, epsilon)
         End Function
 
         Public Shared Function CompareExact(ByVal a As PointD, ByVal b As PointD) As Integer
