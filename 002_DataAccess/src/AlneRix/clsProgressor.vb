@@ -18,7 +18,7 @@ Public Class clsProgressor
         frm = New frmRun
 
         Dim x, y As Integer
-        Call NativeMethods.bup(0, x, y)
+        Call NativeMethods.GetProgressWindowPosition(0, x, y)
         frm.Left = x
         frm.Top = y
     End Sub

@@ -40,7 +40,7 @@ Module NativeMethods
     ''' Top-left position for the progress window: a third into the primary screen's working area.
     ''' hwnd is not used; the screen is read through Windows Forms.
     ''' </summary>
-    Sub bup(ByVal hwnd As Integer, ByRef x As Integer, ByRef y As Integer)
+    Sub GetProgressWindowPosition(ByVal hwnd As Integer, ByRef x As Integer, ByRef y As Integer)
         Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
         x = area.Left + area.Width \ 3
         y = area.Top + area.Height \ 3
