@@ -20,7 +20,7 @@ Partial Public Class CYVOVOOutRun
 	''' Returns 0 on success and 1 on any failure. Exceptions are caught, published as a message,
 	''' and turned into 1, so callers only ever see the return code.
 	''' </summary>
-	Public Function SubdividePolygons(ByVal sInDatasetName As String, ByVal sOutFName As String, Optional ByVal iNumberSubdivisions As Integer = 0, Optional ByVal iNumberSubdivisionsField As String = "", Optional ByVal sFieldListToProp As String = "") As Integer
+	Public Function SubdividePolygons(ByVal sInDatasetName As String, ByVal sOutFName As String, Optional ByVal iNumberSubdivisions As Integer = 0, Optional ByVal sNumberSubdivisionsField As String = "", Optional ByVal sFieldListToProp As String = "") As Integer
 		Dim cThisProcedure As String = "SubdividePolygons"
 
 		Dim bFail As Boolean = False
@@ -106,7 +106,7 @@ Partial Public Class CYVOVOOutRun
 				' The field list is resolved against the input layer, so names in sFieldListToProp
 				' must exist there.
 				Dim lstFieldsToProp As List(Of String) = UpdateRuleParser.ParseFieldList(eInLayer, sFieldListToProp, "None")
-				eOutLayer = PolygonTools.SubdividePolygons(eInLayer, sOutFName, iNumberSubdivisionsField, iNumberSubdivisions, lstFieldsToProp)
+				eOutLayer = PolygonTools.SubdividePolygons(eInLayer, sOutFName, sNumberSubdivisionsField, iNumberSubdivisions, lstFieldsToProp)
 
 				If Not (eOutLayer Is Nothing) Then
 					' The layer belongs to its data source, so it is disposed first. Both are

@@ -10,17 +10,17 @@ Partial Module PolygonTools
     ''' <summary>
     ''' Splits each polygon into a fixed or field-given number of parts, copying the listed fields.
     ''' The parts are strips of equal area across the longer side of the polygon's extent. The count
-    ''' comes from the field iNumberSubdivisionsField when one is named (the wizard then sends 0 as
+    ''' comes from the field sNumberSubdivisionsField when one is named (the wizard then sends 0 as
     ''' the count), else from iNumberSubdivisions; a polygon whose count is below 2 is written whole.
     ''' Nothing when the named field is not in the input, or when no field is named and the count is
     ''' below 1.
     ''' </summary>
     Public Function SubdividePolygons(ByVal eInLayer As DatasetHandle, ByVal sOutFName As String,
-                                      ByVal iNumberSubdivisionsField As String, ByVal iNumberSubdivisions As Integer,
+                                      ByVal sNumberSubdivisionsField As String, ByVal iNumberSubdivisions As Integer,
                                       ByVal lstFieldsToProp As List(Of String)) As DatasetHandle
         Dim iCountField As Integer = -1
-        If Not String.IsNullOrEmpty(iNumberSubdivisionsField) Then
-            iCountField = eInLayer.ActiveLayer.GetLayerDefn().GetFieldIndex(iNumberSubdivisionsField)
+        If Not String.IsNullOrEmpty(sNumberSubdivisionsField) Then
+            iCountField = eInLayer.ActiveLayer.GetLayerDefn().GetFieldIndex(sNumberSubdivisionsField)
             If iCountField < 0 Then Return Nothing
         ElseIf iNumberSubdivisions < 1 Then
             Return Nothing
