@@ -65,7 +65,7 @@ Friend Module DatasetKind
             Case wkbGeometryType.wkbNone : Return "table"
             Case wkbGeometryType.wkbPoint, wkbGeometryType.wkbMultiPoint : Return "point"
             Case wkbGeometryType.wkbLineString, wkbGeometryType.wkbMultiLineString : Return "line"
-            Case 8, 9, 11 : Return "curve"
+            Case wkbGeometryType.wkbCircularString, wkbGeometryType.wkbCompoundCurve, wkbGeometryType.wkbMultiCurve : Return "curve"
             Case wkbGeometryType.wkbPolygon, wkbGeometryType.wkbMultiPolygon : Return "polygon"
             Case Else : Return String.Empty
         End Select

@@ -391,7 +391,7 @@ Partial Module DistanceSelectors
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim eType As wkbGeometryType = oIn.GetGeomType()
         Dim b3D As Boolean = LineParts14.HasZ(eType) OrElse bRefZ
-        If b3D Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
+        If b3D Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(apInDataset)

@@ -70,7 +70,7 @@ Partial Module GeoprocessingTools
                                   Not String.Equals(Trim(sSnapToWhat), SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase)
         Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert20, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
-        If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
+        If bRefZ Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, eType, pDS.ActiveLayer.GetSpatialRef(),
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()

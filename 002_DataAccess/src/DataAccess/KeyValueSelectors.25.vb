@@ -302,7 +302,7 @@ Partial Module KeyValueSelectors
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices25, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
-        If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
+        If bRefZ Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)

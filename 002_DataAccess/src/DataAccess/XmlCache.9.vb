@@ -191,7 +191,7 @@ Partial Module XmlCache
                     WriteKmlGeometry(w, g.GetGeometryRef(i), z, dUnit, sMode, bExtrude, iDigits)
                 Next
                 w.WriteEndElement()
-            Case CType(8, wkbGeometryType) To CType(12, wkbGeometryType)
+            Case wkbGeometryType.wkbCircularString To wkbGeometryType.wkbMultiSurface
                 ' Circular and compound curves, curve polygons, multicurves and multisurfaces.
                 WriteKmlGeometry(w, g.GetLinearGeometry(SettingsAccess.Settings.curvesDensificationTolerance), z, dUnit, sMode, bExtrude, iDigits)
         End Select
