@@ -453,7 +453,7 @@ Partial Module AttributeTransferTool
         ''' spatial reference and they differ; bCentroids keeps the centroid in place of the geometry.
         ''' </summary>
         Friend Shared Function LoadItems(ByVal h As DatasetHandle, ByVal oSrs As SpatialReference, ByVal bCentroids As Boolean) As List(Of Item)
-            Dim ct As CoordinateTransformation = LineParts14.Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
+            Dim ct As CoordinateTransformation = LinePartTools.Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
             Dim items As New List(Of Item)
             h.ActiveLayer.ResetReading()
             Dim f As Feature = h.ActiveLayer.GetNextFeature()

@@ -58,14 +58,14 @@ Partial Module DistanceSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, oIn.GetGeomType(), oIn.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(apInDataset)
-        Dim b3D As Boolean = LineParts14.HasZ(oIn.GetGeomType())
+        Dim b3D As Boolean = LinePartTools.HasZ(oIn.GetGeomType())
 
         ' Every line part, its feature and its elevation; chain c has ends 2c (start) and 2c+1.
-        Dim chains As New List(Of List(Of LineParts14.Pt)), owners As New List(Of Feature), levels As New List(Of String)
+        Dim chains As New List(Of List(Of LinePartTools.Pt)), owners As New List(Of Feature), levels As New List(Of String)
         oIn.ResetReading()
         Dim f As Feature = oIn.GetNextFeature()
         While f IsNot Nothing
-            For Each p As List(Of LineParts14.Pt) In LineParts14.Parts(f.GetGeometryRef())
+            For Each p As List(Of LinePartTools.Pt) In LinePartTools.Parts(f.GetGeometryRef())
                 If p.Count < 2 Then Continue For
                 chains.Add(p)
                 owners.Add(f)
@@ -77,18 +77,18 @@ Partial Module DistanceSelectors
         ' Candidate gaps between open ends of one elevation, found by a sweep along X.
         Dim ends As New List(Of Integer)
         For c As Integer = 0 To chains.Count - 1
-            If Not LineParts14.IsClosed(chains(c)) Then ends.Add(2 * c) : ends.Add(2 * c + 1)
+            If Not LinePartTools.IsClosed(chains(c)) Then ends.Add(2 * c) : ends.Add(2 * c + 1)
         Next
-        Dim EndPt As Func(Of Integer, LineParts14.Pt) = Function(e) If(e Mod 2 = 0, chains(e \ 2)(0), chains(e \ 2)(chains(e \ 2).Count - 1))
+        Dim EndPt As Func(Of Integer, LinePartTools.Pt) = Function(e) If(e Mod 2 = 0, chains(e \ 2)(0), chains(e \ 2)(chains(e \ 2).Count - 1))
         ends.Sort(Function(a, b) EndPt(a).X.CompareTo(EndPt(b).X))
         Dim gaps As New List(Of Tuple(Of Double, Integer, Integer))
         For i As Integer = 0 To ends.Count - 1
-            Dim pi As LineParts14.Pt = EndPt(ends(i))
+            Dim pi As LinePartTools.Pt = EndPt(ends(i))
             For j As Integer = i + 1 To ends.Count - 1
-                Dim pj As LineParts14.Pt = EndPt(ends(j))
+                Dim pj As LinePartTools.Pt = EndPt(ends(j))
                 If pj.X - pi.X > dMaxGapToFill Then Exit For
                 If levels(ends(i) \ 2) <> levels(ends(j) \ 2) Then Continue For
-                Dim d As Double = LineParts14.Distance(pi, pj)
+                Dim d As Double = LinePartTools.Distance(pi, pj)
                 If d <= dMaxGapToFill Then gaps.Add(Tuple.Create(d, Math.Min(ends(i), ends(j)), Math.Max(ends(i), ends(j))))
             Next
         Next
@@ -106,30 +106,30 @@ Partial Module DistanceSelectors
 
         ' Walk the joined chains: open ones from an end without a gap, then the closed rings.
         Dim used(chains.Count - 1) As Boolean
-        Dim joined As New List(Of Tuple(Of Integer, List(Of LineParts14.Pt)))
+        Dim joined As New List(Of Tuple(Of Integer, List(Of LinePartTools.Pt)))
         For pass As Integer = 0 To 1
             For e As Integer = 0 To link.Length - 1
-                If used(e \ 2) OrElse (pass = 0 AndAlso (link(e) >= 0 OrElse LineParts14.IsClosed(chains(e \ 2)))) Then Continue For
-                Dim oLine As New List(Of LineParts14.Pt)
+                If used(e \ 2) OrElse (pass = 0 AndAlso (link(e) >= 0 OrElse LinePartTools.IsClosed(chains(e \ 2)))) Then Continue For
+                Dim oLine As New List(Of LinePartTools.Pt)
                 Dim iFirst As Integer = e \ 2
                 Dim cur As Integer = e
                 While cur >= 0 AndAlso Not used(cur \ 2)
                     used(cur \ 2) = True
                     iFirst = Math.Min(iFirst, cur \ 2)
-                    Dim p As New List(Of LineParts14.Pt)(chains(cur \ 2))
+                    Dim p As New List(Of LinePartTools.Pt)(chains(cur \ 2))
                     If cur Mod 2 = 1 Then p.Reverse()
-                    For Each v As LineParts14.Pt In p
-                        LineParts14.AddDistinct(oLine, v)
+                    For Each v As LinePartTools.Pt In p
+                        LinePartTools.AddDistinct(oLine, v)
                     Next
                     cur = link(cur Xor 1)
                 End While
-                If pass = 1 AndAlso Not LineParts14.IsClosed(oLine) Then oLine.Add(oLine(0))
+                If pass = 1 AndAlso Not LinePartTools.IsClosed(oLine) Then oLine.Add(oLine(0))
                 joined.Add(Tuple.Create(iFirst, oLine))
             Next
         Next
         joined.Sort(Function(a, b) a.Item1.CompareTo(b.Item1))
-        For Each j As Tuple(Of Integer, List(Of LineParts14.Pt)) In joined
-            FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeLine(j.Item2, b3D), owners(j.Item1))
+        For Each j As Tuple(Of Integer, List(Of LinePartTools.Pt)) In joined
+            FeatureGenerator.WriteGeneratedFeature(hOut, LinePartTools.MakeLine(j.Item2, b3D), owners(j.Item1))
         Next
         For Each o As Feature In owners.Distinct()
             o.Dispose()
@@ -144,9 +144,9 @@ Partial Module DistanceSelectors
     Public Function SplitPolylinesWithLines(ByVal apInDataset As DatasetHandle, ByVal apRefDataset As DatasetHandle,
                                             ByVal sOutFName As String,
                                             ByVal dictColMapRecs As Dictionary(Of String, String)) As DatasetHandle
-        Dim oRefs As New ReferenceParts14(apRefDataset, LineParts14.Transformation(apRefDataset.ActiveLayer.GetSpatialRef(), apInDataset.ActiveLayer.GetSpatialRef()), False)
-        Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs,
-                                  Function(f, iPart, p) oRefs.Crossings(p, f.GetFID(), iPart))
+        Dim oRefs As New ReferenceParts(apRefDataset, LinePartTools.Transformation(apRefDataset.ActiveLayer.GetSpatialRef(), apInDataset.ActiveLayer.GetSpatialRef()), False)
+        Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs,
+                                Function(f, iPart, p) oRefs.Crossings(p, f.GetFID(), iPart))
     End Function
 
     ''' <summary>
@@ -159,28 +159,28 @@ Partial Module DistanceSelectors
                                                ByVal apRefDataset As DatasetHandle, ByVal sOutFName As String,
                                                ByVal dSearchTol As Double,
                                                ByVal dictColMapRecs As Dictionary(Of String, String)) As DatasetHandle
-        Dim oRefs As New ReferenceParts14(apRefDataset, LineParts14.Transformation(apRefDataset.ActiveLayer.GetSpatialRef(), apInDataset.ActiveLayer.GetSpatialRef()), False)
+        Dim oRefs As New ReferenceParts(apRefDataset, LinePartTools.Transformation(apRefDataset.ActiveLayer.GetSpatialRef(), apInDataset.ActiveLayer.GetSpatialRef()), False)
         Dim sRefType As String = DatasetKind.GetDatasetType(apRefDataset)
         If sRefType = StringDecoder.Decode(324) OrElse sRefType = StringDecoder.Decode(335) Then
-            Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oRefs.NearestPlaces(p, dSearchTol))
+            Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oRefs.NearestPlaces(p, dSearchTol))
         End If
-        Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oRefs.Crossings(p, f.GetFID(), iPart))
+        Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oRefs.Crossings(p, f.GetFID(), iPart))
     End Function
 
     ''' <summary>
     ''' Moves the lines' vertices (sSnapWhat "vertices"), end vertices ("nodes") or vertices and
     ''' edges ("edges": reference vertices within the tolerance of an edge are put into it) to the
     ''' nearest vertex (sSnapToWhat "vertices") or nearest point of an edge ("edges") of the
-    ''' reference lines within dSnapTol; see SnapPolylinesCore14.
+    ''' reference lines within dSnapTol; see SnapPolylinesCore.
     ''' </summary>
     Public Function SnapPolylinesToLines(ByVal apInDataset As DatasetHandle, ByVal apRefDataset As DatasetHandle,
                                          ByVal sOutFName As String, ByVal dSnapTol As Double,
                                          ByVal sErrorMsgsFName As String, ByVal sProblemFeatsFName As String,
                                          ByVal sSnapWhat As String, ByVal sSnapToWhat As String,
                                          ByVal bSnapToZ As Boolean, ByVal bKeepSourceSref As Boolean) As DatasetHandle
-        Return SnapPolylinesCore14(apInDataset, apRefDataset, sOutFName, dSnapTol, sErrorMsgsFName, sSnapWhat,
-                                   String.Equals(Trim(sSnapToWhat), SnapToEdges, StringComparison.OrdinalIgnoreCase),
-                                   bSnapToZ, bKeepSourceSref)
+        Return SnapPolylinesCore(apInDataset, apRefDataset, sOutFName, dSnapTol, sErrorMsgsFName, sSnapWhat,
+                                 String.Equals(Trim(sSnapToWhat), SnapToEdges, StringComparison.OrdinalIgnoreCase),
+                                 bSnapToZ, bKeepSourceSref)
     End Function
 
     ''' <summary>
@@ -192,8 +192,8 @@ Partial Module DistanceSelectors
                                             ByVal sErrorMsgsFName As String, ByVal sProblemFeatsFName As String,
                                             ByVal sSnapWhat As String, ByVal bSnapToZ As Boolean,
                                             ByVal bKeepSourceSref As Boolean) As DatasetHandle
-        Return SnapPolylinesCore14(apInDataset, apRefDataset, sOutFName, dSnapTol, sErrorMsgsFName, sSnapWhat, True,
-                                   bSnapToZ, bKeepSourceSref)
+        Return SnapPolylinesCore(apInDataset, apRefDataset, sOutFName, dSnapTol, sErrorMsgsFName, sSnapWhat, True,
+                                 bSnapToZ, bKeepSourceSref)
     End Function
 
     ''' <summary>
@@ -207,28 +207,28 @@ Partial Module DistanceSelectors
                                    ByVal dictColMapRecs As Dictionary(Of String, String)) As DatasetHandle
         Dim sCrit As String = Trim(sSplitOption).ToLowerInvariant()
         If sCrit = SplitCritNodes Then
-            Dim oSelf As New ReferenceParts14(apInDataset, Nothing, True)
-            Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oSelf.Crossings(p, f.GetFID(), iPart))
+            Dim oSelf As New ReferenceParts(apInDataset, Nothing, True)
+            Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs, Function(f, iPart, p) oSelf.Crossings(p, f.GetFID(), iPart))
         End If
         If dSplitTol <= 0 Then Return Nothing
         Select Case sCrit
             Case SplitCritVertices, SplitCritSegments
                 Dim iStep As Integer = Math.Max(1, CInt(Math.Floor(dSplitTol)) - If(sCrit = SplitCritVertices, 1, 0))
-                Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs,
-                                          Function(f, iPart, p) LineParts14.VertexPlaces(p, iStep))
+                Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs,
+                                        Function(f, iPart, p) LinePartTools.VertexPlaces(p, iStep))
             Case SplitCritLengthEq, SplitCritLengthGT
-                Return WriteSplitPieces14(apInDataset, sOutFName, dictColMapRecs,
-                                          Function(f, iPart, p)
-                                              Dim dLength As Double = LineParts14.Length(p)
-                                              Dim dStep As Double = dSplitTol
-                                              If sCrit = SplitCritLengthGT Then dStep = dLength / Math.Max(1, Math.Floor(dLength / dSplitTol))
-                                              Dim places As New List(Of Double)
-                                              Dim n As Integer = CInt(Math.Ceiling(dLength / dStep - 0.000000001))
-                                              For k As Integer = 1 To n - 1
-                                                  places.Add(k * dStep)
-                                              Next
-                                              Return places
-                                          End Function)
+                Return WriteSplitPieces(apInDataset, sOutFName, dictColMapRecs,
+                                        Function(f, iPart, p)
+                                            Dim dLength As Double = LinePartTools.Length(p)
+                                            Dim dStep As Double = dSplitTol
+                                            If sCrit = SplitCritLengthGT Then dStep = dLength / Math.Max(1, Math.Floor(dLength / dSplitTol))
+                                            Dim places As New List(Of Double)
+                                            Dim n As Integer = CInt(Math.Ceiling(dLength / dStep - 0.000000001))
+                                            For k As Integer = 1 To n - 1
+                                                places.Add(k * dStep)
+                                            Next
+                                            Return places
+                                        End Function)
         End Select
         Return Nothing
     End Function
@@ -246,18 +246,18 @@ Partial Module DistanceSelectors
         Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
         For Each sField As String In {"MIN_Z", "MAX_Z", "AZIMUTH", "DIRECTION"}
-            LineParts14.AddField(hOut, sField, FieldType.OFTReal)
+            LinePartTools.AddField(hOut, sField, FieldType.OFTReal)
         Next
-        WriteCopiedLines14(apInDataset, hOut,
-                           Sub(g, parts, o, iField)
-                               Dim zs As List(Of Double) = parts.SelectMany(Function(p) p).Select(Function(v) v.Z).ToList()
-                               Dim bZ As Boolean = g.Is3D() <> 0 AndAlso zs.Count > 0
-                               o.SetField(iField, If(bZ, LineParts14.Round(zs.Min(), iLinearPrecision), dNodata))
-                               o.SetField(iField + 1, If(bZ, LineParts14.Round(zs.Max(), iLinearPrecision), dNodata))
-                               Dim dAzimuth As Double = LineParts14.Azimuth(parts)
-                               o.SetField(iField + 2, If(Double.IsNaN(dAzimuth), dNodata, LineParts14.Round(dAzimuth, iAngularPrecision)))
-                               o.SetField(iField + 3, If(Double.IsNaN(dAzimuth), dNodata, Math.Floor((dAzimuth + 22.5) / 45) Mod 8))
-                           End Sub)
+        WriteCopiedLines(apInDataset, hOut,
+                         Sub(g, parts, o, iField)
+                             Dim zs As List(Of Double) = parts.SelectMany(Function(p) p).Select(Function(v) v.Z).ToList()
+                             Dim bZ As Boolean = g.Is3D() <> 0 AndAlso zs.Count > 0
+                             o.SetField(iField, If(bZ, LinePartTools.Round(zs.Min(), iLinearPrecision), dNodata))
+                             o.SetField(iField + 1, If(bZ, LinePartTools.Round(zs.Max(), iLinearPrecision), dNodata))
+                             Dim dAzimuth As Double = LinePartTools.Azimuth(parts)
+                             o.SetField(iField + 2, If(Double.IsNaN(dAzimuth), dNodata, LinePartTools.Round(dAzimuth, iAngularPrecision)))
+                             o.SetField(iField + 3, If(Double.IsNaN(dAzimuth), dNodata, Math.Floor((dAzimuth + 22.5) / 45) Mod 8))
+                         End Sub)
         Return hOut
     End Function
 
@@ -272,29 +272,29 @@ Partial Module DistanceSelectors
                                             ByVal iPrecision As Integer, ByVal bCalculateFract As Boolean) As DatasetHandle
         Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
-        LineParts14.AddField(hOut, "LENGTH", FieldType.OFTReal)
-        LineParts14.AddField(hOut, "VERTICES", FieldType.OFTInteger)
-        LineParts14.AddField(hOut, "STRAIGHT", FieldType.OFTReal)
-        LineParts14.AddField(hOut, "SINUOSITY", FieldType.OFTReal)
-        If bCalculateFract Then LineParts14.AddField(hOut, "FRACTAL", FieldType.OFTReal)
-        WriteCopiedLines14(apInDataset, hOut,
-                           Sub(g, parts, o, iField)
-                               Dim pts As List(Of LineParts14.Pt) = parts.SelectMany(Function(p) p).ToList()
-                               If pts.Count = 0 Then Return
-                               Dim dLength As Double = parts.Sum(Function(p) LineParts14.Length(p))
-                               Dim dStraight As Double = LineParts14.Distance(pts(0), pts(pts.Count - 1))
-                               o.SetField(iField, LineParts14.Round(dLength, iPrecision))
-                               o.SetField(iField + 1, pts.Count)
-                               o.SetField(iField + 2, LineParts14.Round(dStraight, iPrecision))
-                               If dStraight > 0 Then o.SetField(iField + 3, LineParts14.Round(dLength / dStraight, iPrecision))
-                               If Not bCalculateFract Then Return
-                               Dim n As Integer = pts.Count - parts.Count
-                               Dim d As Double = pts.Max(Function(v) LineParts14.Distance(pts(0), v))
-                               If d <= 0 OrElse dLength <= 0 Then Return
-                               Dim dFractal As Double = 1
-                               If n > 1 AndAlso d < dLength Then dFractal = Math.Log(n) / (Math.Log(n) + Math.Log(d / dLength))
-                               o.SetField(iField + 4, LineParts14.Round(dFractal, iPrecision))
-                           End Sub)
+        LinePartTools.AddField(hOut, "LENGTH", FieldType.OFTReal)
+        LinePartTools.AddField(hOut, "VERTICES", FieldType.OFTInteger)
+        LinePartTools.AddField(hOut, "STRAIGHT", FieldType.OFTReal)
+        LinePartTools.AddField(hOut, "SINUOSITY", FieldType.OFTReal)
+        If bCalculateFract Then LinePartTools.AddField(hOut, "FRACTAL", FieldType.OFTReal)
+        WriteCopiedLines(apInDataset, hOut,
+                         Sub(g, parts, o, iField)
+                             Dim pts As List(Of LinePartTools.Pt) = parts.SelectMany(Function(p) p).ToList()
+                             If pts.Count = 0 Then Return
+                             Dim dLength As Double = parts.Sum(Function(p) LinePartTools.Length(p))
+                             Dim dStraight As Double = LinePartTools.Distance(pts(0), pts(pts.Count - 1))
+                             o.SetField(iField, LinePartTools.Round(dLength, iPrecision))
+                             o.SetField(iField + 1, pts.Count)
+                             o.SetField(iField + 2, LinePartTools.Round(dStraight, iPrecision))
+                             If dStraight > 0 Then o.SetField(iField + 3, LinePartTools.Round(dLength / dStraight, iPrecision))
+                             If Not bCalculateFract Then Return
+                             Dim n As Integer = pts.Count - parts.Count
+                             Dim d As Double = pts.Max(Function(v) LinePartTools.Distance(pts(0), v))
+                             If d <= 0 OrElse dLength <= 0 Then Return
+                             Dim dFractal As Double = 1
+                             If n > 1 AndAlso d < dLength Then dFractal = Math.Log(n) / (Math.Log(n) + Math.Log(d / dLength))
+                             o.SetField(iField + 4, LinePartTools.Round(dFractal, iPrecision))
+                         End Sub)
         Return hOut
     End Function
 
@@ -305,7 +305,7 @@ Partial Module DistanceSelectors
     ''' </summary>
     Public Function FlipPolylinesBasedOnPoint(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
                                               ByVal sFlipPointLocation As String) As DatasetHandle
-        Dim Score As Func(Of LineParts14.Pt, Double) = Nothing
+        Dim Score As Func(Of LinePartTools.Pt, Double) = Nothing
         Select Case Trim(sFlipPointLocation).ToUpperInvariant()
             Case FlipStartUpperLeft : Score = Function(p) p.Y - p.X
             Case FlipStartLowerLeft : Score = Function(p) -p.X - p.Y
@@ -318,18 +318,18 @@ Partial Module DistanceSelectors
         End Select
         Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
-        Dim b3D As Boolean = LineParts14.HasZ(apInDataset.ActiveLayer.GetGeomType())
-        WriteCopiedLines14(apInDataset, hOut,
-                           Sub(g, parts, o, iField)
-                               If Score Is Nothing OrElse parts.Count = 0 Then Return
-                               Dim oLast As List(Of LineParts14.Pt) = parts(parts.Count - 1)
-                               If Score(oLast(oLast.Count - 1)) <= Score(parts(0)(0)) Then Return
-                               parts.Reverse()
-                               For Each p As List(Of LineParts14.Pt) In parts
-                                   p.Reverse()
-                               Next
-                               o.SetGeometry(LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0))
-                           End Sub)
+        Dim b3D As Boolean = LinePartTools.HasZ(apInDataset.ActiveLayer.GetGeomType())
+        WriteCopiedLines(apInDataset, hOut,
+                         Sub(g, parts, o, iField)
+                             If Score Is Nothing OrElse parts.Count = 0 Then Return
+                             Dim oLast As List(Of LinePartTools.Pt) = parts(parts.Count - 1)
+                             If Score(oLast(oLast.Count - 1)) <= Score(parts(0)(0)) Then Return
+                             parts.Reverse()
+                             For Each p As List(Of LinePartTools.Pt) In parts
+                                 p.Reverse()
+                             Next
+                             o.SetGeometry(LinePartTools.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0))
+                         End Sub)
         Return hOut
     End Function
 
@@ -338,27 +338,27 @@ Partial Module DistanceSelectors
     ''' gives for the feature, the part's index and its vertices; each piece is a line with the
     ''' feature's fields, set by dictColMapRecs for its stretch of the feature's length.
     ''' </summary>
-    Private Function WriteSplitPieces14(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
-                                        ByVal dictColMapRecs As Dictionary(Of String, String),
-                                        ByVal Places As Func(Of Feature, Integer, List(Of LineParts14.Pt), List(Of Double))) As DatasetHandle
+    Private Function WriteSplitPieces(ByVal apInDataset As DatasetHandle, ByVal sOutFName As String,
+                                      ByVal dictColMapRecs As Dictionary(Of String, String),
+                                      ByVal Places As Func(Of Feature, Integer, List(Of LinePartTools.Pt), List(Of Double))) As DatasetHandle
         Dim oIn As Layer = apInDataset.ActiveLayer
         Dim hOut As DatasetHandle = FeatureGenerator.InPolygonOutput(apInDataset, sOutFName, apInDataset.ActiveLayer.GetGeomType())
         If hOut Is Nothing Then Return Nothing
-        Dim b3D As Boolean = LineParts14.HasZ(oIn.GetGeomType())
-        Dim oRules As New SplitFieldRules14(oIn.GetLayerDefn(), dictColMapRecs)
+        Dim b3D As Boolean = LinePartTools.HasZ(oIn.GetGeomType())
+        Dim oRules As New SplitFieldRules(oIn.GetLayerDefn(), dictColMapRecs)
         oIn.ResetReading()
         Dim f As Feature = oIn.GetNextFeature()
         While f IsNot Nothing
-            Dim parts As List(Of List(Of LineParts14.Pt)) = LineParts14.Parts(f.GetGeometryRef())
-            Dim dTotal As Double = parts.Sum(Function(p) LineParts14.Length(p))
+            Dim parts As List(Of List(Of LinePartTools.Pt)) = LinePartTools.Parts(f.GetGeometryRef())
+            Dim dTotal As Double = parts.Sum(Function(p) LinePartTools.Length(p))
             Dim dDone As Double = 0
             For iPart As Integer = 0 To parts.Count - 1
-                For Each oPiece As List(Of LineParts14.Pt) In LineParts14.SplitAt(parts(iPart), Places(f, iPart, parts(iPart)))
-                    Dim dLength As Double = LineParts14.Length(oPiece)
+                For Each oPiece As List(Of LinePartTools.Pt) In LinePartTools.SplitAt(parts(iPart), Places(f, iPart, parts(iPart)))
+                    Dim dLength As Double = LinePartTools.Length(oPiece)
                     Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
                         DatasetHandle.CopyAttributes(f, o)
                         oRules.Apply(f, o, dDone, dDone + dLength, dTotal)
-                        o.SetGeometry(LineParts14.MakeLine(oPiece, b3D))
+                        o.SetGeometry(LinePartTools.MakeLine(oPiece, b3D))
                         hOut.ActiveLayer.CreateFeature(o)
                     End Using
                     dDone += dLength
@@ -378,19 +378,19 @@ Partial Module DistanceSelectors
     ''' bKeepSourceSref. A feature left with no line of two vertices is not written; its FID goes to
     ''' the log under sErrorMsgsFName.
     ''' </summary>
-    Private Function SnapPolylinesCore14(ByVal apInDataset As DatasetHandle, ByVal apRefDataset As DatasetHandle,
-                                         ByVal sOutFName As String, ByVal dSnapTol As Double, ByVal sErrorMsgsFName As String,
-                                         ByVal sSnapWhat As String, ByVal bToEdges As Boolean,
-                                         ByVal bSnapToZ As Boolean, ByVal bKeepSourceSref As Boolean) As DatasetHandle
+    Private Function SnapPolylinesCore(ByVal apInDataset As DatasetHandle, ByVal apRefDataset As DatasetHandle,
+                                       ByVal sOutFName As String, ByVal dSnapTol As Double, ByVal sErrorMsgsFName As String,
+                                       ByVal sSnapWhat As String, ByVal bToEdges As Boolean,
+                                       ByVal bSnapToZ As Boolean, ByVal bKeepSourceSref As Boolean) As DatasetHandle
         Dim oIn As Layer = apInDataset.ActiveLayer
         Dim oSrcSrs As SpatialReference = oIn.GetSpatialRef()
         Dim oRefSrs As SpatialReference = apRefDataset.ActiveLayer.GetSpatialRef()
         Dim oOutSrs As SpatialReference = If(bKeepSourceSref OrElse oRefSrs Is Nothing, oSrcSrs, oRefSrs)
-        Dim oRefs As New ReferenceParts14(apRefDataset, LineParts14.Transformation(oRefSrs, oOutSrs), False)
-        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
+        Dim oRefs As New ReferenceParts(apRefDataset, LinePartTools.Transformation(oRefSrs, oOutSrs), False)
+        Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim eType As wkbGeometryType = oIn.GetGeomType()
-        Dim b3D As Boolean = LineParts14.HasZ(eType) OrElse bRefZ
+        Dim b3D As Boolean = LinePartTools.HasZ(eType) OrElse bRefZ
         If b3D Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oOutSrs)
         If hOut Is Nothing Then Return Nothing
@@ -403,23 +403,23 @@ Partial Module DistanceSelectors
             If g IsNot Nothing AndAlso Not g.IsEmpty() Then
                 g = g.Clone()
                 If ctSrc IsNot Nothing Then g.Transform(ctSrc)
-                Dim parts As New List(Of List(Of LineParts14.Pt))
-                For Each p As List(Of LineParts14.Pt) In LineParts14.Parts(g)
+                Dim parts As New List(Of List(Of LinePartTools.Pt))
+                For Each p As List(Of LinePartTools.Pt) In LinePartTools.Parts(g)
                     If sWhat = SnapWhatEdges Then p = oRefs.InsertNearVertices(p, dSnapTol, bRefZ)
-                    Dim oSnapped As New List(Of LineParts14.Pt)
+                    Dim oSnapped As New List(Of LinePartTools.Pt)
                     For i As Integer = 0 To p.Count - 1
-                        Dim v As LineParts14.Pt = p(i), q As LineParts14.Pt
+                        Dim v As LinePartTools.Pt = p(i), q As LinePartTools.Pt
                         If (sWhat <> SnapWhatNodes OrElse i = 0 OrElse i = p.Count - 1) AndAlso oRefs.Nearest(v, dSnapTol, bToEdges, q) Then
-                            v = New LineParts14.Pt(q.X, q.Y, If(bRefZ, q.Z, v.Z))
+                            v = New LinePartTools.Pt(q.X, q.Y, If(bRefZ, q.Z, v.Z))
                         End If
-                        LineParts14.AddDistinct(oSnapped, v)
+                        LinePartTools.AddDistinct(oSnapped, v)
                     Next
                     If oSnapped.Count >= 2 Then parts.Add(oSnapped)
                 Next
                 If parts.Count = 0 Then
                     GeneralConstants.WriteToLogFile("FID " & f.GetFID() & NativeMethods.GetNewLine(), sErrorMsgsFName, True)
                 Else
-                    FeatureGenerator.WriteGeneratedFeature(hOut, LineParts14.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0), f)
+                    FeatureGenerator.WriteGeneratedFeature(hOut, LinePartTools.MakeGeometry(parts, b3D, g.GetGeometryCount() > 0), f)
                 End If
             End If
             f.Dispose()
@@ -433,8 +433,8 @@ Partial Module DistanceSelectors
     ''' fields from iField on (those hOut has beyond the input's) and replace the geometry; it gets
     ''' the input geometry and its parts' vertices.
     ''' </summary>
-    Private Sub WriteCopiedLines14(ByVal apInDataset As DatasetHandle, ByVal hOut As DatasetHandle,
-                                   ByVal SetValues As Action(Of Geometry, List(Of List(Of LineParts14.Pt)), Feature, Integer))
+    Private Sub WriteCopiedLines(ByVal apInDataset As DatasetHandle, ByVal hOut As DatasetHandle,
+                                 ByVal SetValues As Action(Of Geometry, List(Of List(Of LinePartTools.Pt)), Feature, Integer))
         Dim oIn As Layer = apInDataset.ActiveLayer
         Dim iField As Integer = oIn.GetLayerDefn().GetFieldCount()
         oIn.ResetReading()
@@ -445,7 +445,7 @@ Partial Module DistanceSelectors
                 Dim g As Geometry = f.GetGeometryRef()
                 If g IsNot Nothing Then
                     o.SetGeometry(g)
-                    SetValues(g, LineParts14.Parts(g), o, iField)
+                    SetValues(g, LinePartTools.Parts(g), o, iField)
                 End If
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
@@ -458,7 +458,7 @@ Partial Module DistanceSelectors
     ''' The split workers' field rules (see SplitRuleByLength), read from the entry's dictionary of
     ''' field => rule: fields shared by length, and from-to pairs (a field is used in one pair only).
     ''' </summary>
-    Private NotInheritable Class SplitFieldRules14
+    Private NotInheritable Class SplitFieldRules
         Private ReadOnly _byLength As New List(Of Integer)
         Private ReadOnly _pairs As New List(Of Integer())
 
@@ -514,9 +514,9 @@ Partial Module DistanceSelectors
     ''' bSelf the layer is also the one being split, so a segment is not met by itself or its
     ''' neighbours.
     ''' </summary>
-    Friend NotInheritable Class ReferenceParts14
+    Friend NotInheritable Class ReferenceParts
         Private Structure Seg
-            Friend A, B As LineParts14.Pt
+            Friend A, B As LinePartTools.Pt
             Friend Fid As Long
             Friend Part, Index, Count As Integer
             Friend Closed As Boolean
@@ -524,7 +524,7 @@ Partial Module DistanceSelectors
 
         Private ReadOnly _segs As New List(Of Seg)
         Private ReadOnly _segMinX As New List(Of Double)
-        Private ReadOnly _points As New List(Of LineParts14.Pt)
+        Private ReadOnly _points As New List(Of LinePartTools.Pt)
         Private ReadOnly _pointX As New List(Of Double)
         Private _maxWidth As Double
         Private ReadOnly _self As Boolean
@@ -532,7 +532,7 @@ Partial Module DistanceSelectors
 
         Friend Sub New(ByVal h As DatasetHandle, ByVal ct As CoordinateTransformation, ByVal bSelf As Boolean)
             _self = bSelf
-            HasZ = LineParts14.HasZ(h.ActiveLayer.GetGeomType())
+            HasZ = LinePartTools.HasZ(h.ActiveLayer.GetGeomType())
             h.ActiveLayer.ResetReading()
             Dim f As Feature = h.ActiveLayer.GetNextFeature()
             While f IsNot Nothing
@@ -542,13 +542,13 @@ Partial Module DistanceSelectors
                         g = g.Clone()
                         g.Transform(ct)
                     End If
-                    Dim parts As List(Of List(Of LineParts14.Pt)) = LineParts14.Parts(g)
+                    Dim parts As List(Of List(Of LinePartTools.Pt)) = LinePartTools.Parts(g)
                     For iPart As Integer = 0 To parts.Count - 1
-                        Dim p As List(Of LineParts14.Pt) = parts(iPart)
+                        Dim p As List(Of LinePartTools.Pt) = parts(iPart)
                         _points.AddRange(p)
                         For i As Integer = 1 To p.Count - 1
                             _segs.Add(New Seg With {.A = p(i - 1), .B = p(i), .Fid = f.GetFID(), .Part = iPart, .Index = i - 1,
-                                                    .Count = p.Count - 1, .Closed = LineParts14.IsClosed(p)})
+                                                    .Count = p.Count - 1, .Closed = LinePartTools.IsClosed(p)})
                             _maxWidth = Math.Max(_maxWidth, Math.Abs(p(i).X - p(i - 1).X))
                         Next
                     Next
@@ -572,7 +572,7 @@ Partial Module DistanceSelectors
         End Function
 
         ''' <summary>The vertices in the given box.</summary>
-        Private Iterator Function PointsNear(ByVal dMinX As Double, ByVal dMaxX As Double, ByVal dMinY As Double, ByVal dMaxY As Double) As IEnumerable(Of LineParts14.Pt)
+        Private Iterator Function PointsNear(ByVal dMinX As Double, ByVal dMaxX As Double, ByVal dMinY As Double, ByVal dMaxY As Double) As IEnumerable(Of LinePartTools.Pt)
             For i As Integer = FirstAtLeast(_pointX, dMinX) To _points.Count - 1
                 If _pointX(i) > dMaxX Then Exit For
                 If _points(i).Y >= dMinY AndAlso _points(i).Y <= dMaxY Then Yield _points(i)
@@ -592,20 +592,20 @@ Partial Module DistanceSelectors
         ''' The places along part p (part iPart of feature iFid) where reference segments cross or
         ''' touch it, both ends of a shared stretch included.
         ''' </summary>
-        Friend Function Crossings(ByVal p As List(Of LineParts14.Pt), ByVal iFid As Long, ByVal iPart As Integer) As List(Of Double)
+        Friend Function Crossings(ByVal p As List(Of LinePartTools.Pt), ByVal iFid As Long, ByVal iPart As Integer) As List(Of Double)
             Dim places As New List(Of Double)
             Dim dDone As Double = 0
-            Dim bClosed As Boolean = LineParts14.IsClosed(p)
+            Dim bClosed As Boolean = LinePartTools.IsClosed(p)
             For i As Integer = 1 To p.Count - 1
-                Dim a As LineParts14.Pt = p(i - 1), b As LineParts14.Pt = p(i)
-                Dim dLength As Double = LineParts14.Distance(a, b)
+                Dim a As LinePartTools.Pt = p(i - 1), b As LinePartTools.Pt = p(i)
+                Dim dLength As Double = LinePartTools.Distance(a, b)
                 If dLength = 0 Then Continue For
                 For Each s As Seg In SegsNear(Math.Min(a.X, b.X), Math.Max(a.X, b.X), Math.Min(a.Y, b.Y), Math.Max(a.Y, b.Y))
                     If _self AndAlso s.Fid = iFid AndAlso s.Part = iPart Then
                         Dim k As Integer = Math.Abs(s.Index - (i - 1))
                         If k <= 1 OrElse (bClosed AndAlso k = s.Count - 1) Then Continue For
                     End If
-                    For Each t As Double In LineParts14.SegmentHits(a, b, s.A, s.B)
+                    For Each t As Double In LinePartTools.SegmentHits(a, b, s.A, s.B)
                         places.Add(dDone + t * dLength)
                     Next
                 Next
@@ -617,20 +617,20 @@ Partial Module DistanceSelectors
         ''' <summary>
         ''' For each reference vertex within dTol of part p, the place along p nearest to it.
         ''' </summary>
-        Friend Function NearestPlaces(ByVal p As List(Of LineParts14.Pt), ByVal dTol As Double) As List(Of Double)
+        Friend Function NearestPlaces(ByVal p As List(Of LinePartTools.Pt), ByVal dTol As Double) As List(Of Double)
             Dim places As New List(Of Double)
             If p.Count < 2 Then Return places
-            For Each q As LineParts14.Pt In PointsNear(p.Min(Function(v) v.X) - dTol, p.Max(Function(v) v.X) + dTol,
-                                                       p.Min(Function(v) v.Y) - dTol, p.Max(Function(v) v.Y) + dTol)
+            For Each q As LinePartTools.Pt In PointsNear(p.Min(Function(v) v.X) - dTol, p.Max(Function(v) v.X) + dTol,
+                                                         p.Min(Function(v) v.Y) - dTol, p.Max(Function(v) v.Y) + dTol)
                 Dim dBest As Double = Double.MaxValue, dPlace As Double = 0, dDone As Double = 0
                 For i As Integer = 1 To p.Count - 1
                     Dim t As Double
-                    Dim d As Double = LineParts14.Distance(q, LineParts14.Foot(p(i - 1), p(i), q, t))
+                    Dim d As Double = LinePartTools.Distance(q, LinePartTools.Foot(p(i - 1), p(i), q, t))
                     If d < dBest Then
                         dBest = d
-                        dPlace = dDone + t * LineParts14.Distance(p(i - 1), p(i))
+                        dPlace = dDone + t * LinePartTools.Distance(p(i - 1), p(i))
                     End If
-                    dDone += LineParts14.Distance(p(i - 1), p(i))
+                    dDone += LinePartTools.Distance(p(i - 1), p(i))
                 Next
                 If dBest <= dTol Then places.Add(dPlace)
             Next
@@ -641,18 +641,18 @@ Partial Module DistanceSelectors
         ''' The nearest reference vertex within dTol of v, or with bToEdges (when there are segments)
         ''' the nearest point of a segment, its Z interpolated. False when there is none.
         ''' </summary>
-        Friend Function Nearest(ByVal v As LineParts14.Pt, ByVal dTol As Double, ByVal bToEdges As Boolean, ByRef q As LineParts14.Pt) As Boolean
+        Friend Function Nearest(ByVal v As LinePartTools.Pt, ByVal dTol As Double, ByVal bToEdges As Boolean, ByRef q As LinePartTools.Pt) As Boolean
             Dim dBest As Double = Double.MaxValue
             If bToEdges AndAlso _segs.Count > 0 Then
                 For Each s As Seg In SegsNear(v.X - dTol, v.X + dTol, v.Y - dTol, v.Y + dTol)
                     Dim t As Double
-                    Dim oFoot As LineParts14.Pt = LineParts14.Foot(s.A, s.B, v, t)
-                    Dim d As Double = LineParts14.Distance(v, oFoot)
+                    Dim oFoot As LinePartTools.Pt = LinePartTools.Foot(s.A, s.B, v, t)
+                    Dim d As Double = LinePartTools.Distance(v, oFoot)
                     If d < dBest Then dBest = d : q = oFoot
                 Next
             Else
-                For Each p As LineParts14.Pt In PointsNear(v.X - dTol, v.X + dTol, v.Y - dTol, v.Y + dTol)
-                    Dim d As Double = LineParts14.Distance(v, p)
+                For Each p As LinePartTools.Pt In PointsNear(v.X - dTol, v.X + dTol, v.Y - dTol, v.Y + dTol)
+                    Dim d As Double = LinePartTools.Distance(v, p)
                     If d < dBest Then dBest = d : q = p
                 Next
             End If
@@ -664,21 +664,21 @@ Partial Module DistanceSelectors
         ''' than dTol from its ends) put into it, in order; the new vertex takes the reference's Z
         ''' with bRefZ, else the segment's.
         ''' </summary>
-        Friend Function InsertNearVertices(ByVal p As List(Of LineParts14.Pt), ByVal dTol As Double, ByVal bRefZ As Boolean) As List(Of LineParts14.Pt)
+        Friend Function InsertNearVertices(ByVal p As List(Of LinePartTools.Pt), ByVal dTol As Double, ByVal bRefZ As Boolean) As List(Of LinePartTools.Pt)
             If p.Count = 0 Then Return p
-            Dim oOut As New List(Of LineParts14.Pt) From {p(0)}
+            Dim oOut As New List(Of LinePartTools.Pt) From {p(0)}
             For i As Integer = 1 To p.Count - 1
-                Dim a As LineParts14.Pt = p(i - 1), b As LineParts14.Pt = p(i)
-                Dim oNew As New List(Of Tuple(Of Double, LineParts14.Pt))
-                For Each q As LineParts14.Pt In PointsNear(Math.Min(a.X, b.X) - dTol, Math.Max(a.X, b.X) + dTol, Math.Min(a.Y, b.Y) - dTol, Math.Max(a.Y, b.Y) + dTol)
+                Dim a As LinePartTools.Pt = p(i - 1), b As LinePartTools.Pt = p(i)
+                Dim oNew As New List(Of Tuple(Of Double, LinePartTools.Pt))
+                For Each q As LinePartTools.Pt In PointsNear(Math.Min(a.X, b.X) - dTol, Math.Max(a.X, b.X) + dTol, Math.Min(a.Y, b.Y) - dTol, Math.Max(a.Y, b.Y) + dTol)
                     Dim t As Double
-                    Dim oFoot As LineParts14.Pt = LineParts14.Foot(a, b, q, t)
-                    If t <= 0 OrElse t >= 1 OrElse LineParts14.Distance(q, oFoot) > dTol Then Continue For
-                    If LineParts14.Distance(q, a) <= dTol OrElse LineParts14.Distance(q, b) <= dTol Then Continue For
-                    oNew.Add(Tuple.Create(t, New LineParts14.Pt(q.X, q.Y, If(bRefZ, q.Z, oFoot.Z))))
+                    Dim oFoot As LinePartTools.Pt = LinePartTools.Foot(a, b, q, t)
+                    If t <= 0 OrElse t >= 1 OrElse LinePartTools.Distance(q, oFoot) > dTol Then Continue For
+                    If LinePartTools.Distance(q, a) <= dTol OrElse LinePartTools.Distance(q, b) <= dTol Then Continue For
+                    oNew.Add(Tuple.Create(t, New LinePartTools.Pt(q.X, q.Y, If(bRefZ, q.Z, oFoot.Z))))
                 Next
-                For Each n As Tuple(Of Double, LineParts14.Pt) In oNew.OrderBy(Function(x) x.Item1)
-                    LineParts14.AddDistinct(oOut, n.Item2)
+                For Each n As Tuple(Of Double, LinePartTools.Pt) In oNew.OrderBy(Function(x) x.Item1)
+                    LinePartTools.AddDistinct(oOut, n.Item2)
                 Next
                 oOut.Add(b)
             Next
@@ -689,7 +689,7 @@ Partial Module DistanceSelectors
     ''' <summary>
     ''' Vertex lists of line parts and the plane geometry the workers of this file share.
     ''' </summary>
-    Friend NotInheritable Class LineParts14
+    Friend NotInheritable Class LinePartTools
         Friend Structure Pt
             Friend X, Y, Z As Double
             Friend Sub New(ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double)

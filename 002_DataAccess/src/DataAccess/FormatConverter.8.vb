@@ -187,7 +187,7 @@ Partial Module FormatConverter
         If IO.File.Exists(sOutFName) Then Return False
         Dim oWgs84 As New OSGeo.OSR.SpatialReference("")
         oWgs84.ImportFromEPSG(4326)
-        Dim oToWgs84 As OSGeo.OSR.CoordinateTransformation = DistanceSelectors.LineParts14.Transformation(pLayer.GetSpatialRef(), oWgs84)
+        Dim oToWgs84 As OSGeo.OSR.CoordinateTransformation = DistanceSelectors.LinePartTools.Transformation(pLayer.GetSpatialRef(), oWgs84)
         Dim nodes As New List(Of XElement), ways As New List(Of XElement), relations As New List(Of XElement)
         Dim lId As Long = 0
         Dim inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture

@@ -63,7 +63,7 @@ Partial Module GeoprocessingTools
                                   ByVal sOutFName As String, ByVal dSnapTol As Double, ByVal sSnapWhat As String,
                                   ByVal sSnapToWhat As String, ByVal bSnapToZ As Boolean) As DatasetHandle
         Dim oIn As Layer = pDS.ActiveLayer
-        Dim oRefs As New ReferenceParts14(pRefDs, LineParts14.Transformation(pRefDs.ActiveLayer.GetSpatialRef(), oIn.GetSpatialRef()), False)
+        Dim oRefs As New ReferenceParts(pRefDs, LinePartTools.Transformation(pRefDs.ActiveLayer.GetSpatialRef(), oIn.GetSpatialRef()), False)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim sWhat As String = Trim(sSnapWhat)
         Dim bToEdges As Boolean = Not String.Equals(sWhat, SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase) AndAlso
@@ -77,13 +77,13 @@ Partial Module GeoprocessingTools
                     If bRefZ Then gIn.Set3D(1)
                     Return PolygonRingsMap20(gIn,
                         Function(pts As List(Of Double())) As List(Of Double())
-                            Dim p As List(Of LineParts14.Pt) = pts.Select(Function(v) New LineParts14.Pt(v(0), v(1), v(2))).ToList()
+                            Dim p As List(Of LinePartTools.Pt) = pts.Select(Function(v) New LinePartTools.Pt(v(0), v(1), v(2))).ToList()
                             If bInsert Then p = oRefs.InsertNearVertices(p, dSnapTol, bRefZ)
-                            Dim oSnapped As New List(Of LineParts14.Pt)
-                            For Each v As LineParts14.Pt In p
-                                Dim q As LineParts14.Pt
-                                If oRefs.Nearest(v, dSnapTol, bToEdges, q) Then v = New LineParts14.Pt(q.X, q.Y, If(bRefZ, q.Z, v.Z))
-                                LineParts14.AddDistinct(oSnapped, v)
+                            Dim oSnapped As New List(Of LinePartTools.Pt)
+                            For Each v As LinePartTools.Pt In p
+                                Dim q As LinePartTools.Pt
+                                If oRefs.Nearest(v, dSnapTol, bToEdges, q) Then v = New LinePartTools.Pt(q.X, q.Y, If(bRefZ, q.Z, v.Z))
+                                LinePartTools.AddDistinct(oSnapped, v)
                             Next
                             Return oSnapped.Select(Function(v) New Double() {v.X, v.Y, v.Z, 0}).ToList()
                         End Function)
@@ -100,7 +100,7 @@ Partial Module GeoprocessingTools
     Public Function bPartitionPolygons(ByVal pDS As DatasetHandle, ByVal pRefDs As DatasetHandle,
                                        ByVal sOutFName As String) As DatasetHandle
         Dim oRefLayer As Layer = pRefDs.ActiveLayer
-        Dim ct As OSGeo.OSR.CoordinateTransformation = LineParts14.Transformation(oRefLayer.GetSpatialRef(), pDS.ActiveLayer.GetSpatialRef())
+        Dim ct As OSGeo.OSR.CoordinateTransformation = LinePartTools.Transformation(oRefLayer.GetSpatialRef(), pDS.ActiveLayer.GetSpatialRef())
         Dim oLines As New List(Of Geometry)
         oRefLayer.ResetReading()
         Dim f As Feature = oRefLayer.GetNextFeature()

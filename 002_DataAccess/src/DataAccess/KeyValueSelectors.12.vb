@@ -37,13 +37,13 @@ Partial Module KeyValueSelectors
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
         AttributeTransferTool.AddListedFields(hOut, refFeatLay, aAdditionalFieldList)
-        Dim iFid As Integer = LineParts14.AddField(hOut, "NEAR_FID", FieldType.OFTInteger)
-        Dim iDist As Integer = LineParts14.AddField(hOut, "NEAR_DIST", FieldType.OFTReal)
-        Dim iSide As Integer = LineParts14.AddField(hOut, "SIDE", FieldType.OFTString)
-        Dim iAddr As Integer = If(sRanges Is Nothing, -1, LineParts14.AddField(hOut, "ADDR_NUM", FieldType.OFTInteger))
+        Dim iFid As Integer = LinePartTools.AddField(hOut, "NEAR_FID", FieldType.OFTInteger)
+        Dim iDist As Integer = LinePartTools.AddField(hOut, "NEAR_DIST", FieldType.OFTReal)
+        Dim iSide As Integer = LinePartTools.AddField(hOut, "SIDE", FieldType.OFTString)
+        Dim iAddr As Integer = If(sRanges Is Nothing, -1, LinePartTools.AddField(hOut, "ADDR_NUM", FieldType.OFTInteger))
 
         Dim oStreets As New ReferenceLineTools(refFeatLay, oRefSrs)
-        Dim ct As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oRefSrs)
+        Dim ct As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oRefSrs)
         srcFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = srcFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -104,11 +104,11 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbLineString, If(bKeepSourceSref, oSrcSrs, oRefSrs))
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LinePartTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
 
         Dim oLines As New ReferenceLineTools(refFeatLay, oRefSrs)
-        Dim ct As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oRefSrs)
-        Dim ctBack As CoordinateTransformation = If(bKeepSourceSref, LineParts14.Transformation(oRefSrs, oSrcSrs), Nothing)
+        Dim ct As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oRefSrs)
+        Dim ctBack As CoordinateTransformation = If(bKeepSourceSref, LinePartTools.Transformation(oRefSrs, oSrcSrs), Nothing)
         srcFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = srcFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -151,10 +151,10 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, oSrs)
         If hOut Is Nothing Then Return Nothing
         If bTransferSourceAttributes Then hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LinePartTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
 
         ' The reference features in the input's spatial reference, with their envelopes.
-        Dim ct As CoordinateTransformation = LineParts14.Transformation(refFeatLay.ActiveLayer.GetSpatialRef(), oSrs)
+        Dim ct As CoordinateTransformation = LinePartTools.Transformation(refFeatLay.ActiveLayer.GetSpatialRef(), oSrs)
         Dim oRefs As New List(Of Tuple(Of Integer, Geometry, OSGeo.OGR.Envelope))
         refFeatLay.ActiveLayer.ResetReading()
         Dim r As Feature = refFeatLay.ActiveLayer.GetNextFeature()
@@ -212,7 +212,7 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, srcFeatLay.ActiveLayer.GetGeomType(), oSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iLink As Integer = LineParts14.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
+        Dim iLink As Integer = LinePartTools.AddField(hOut, sOutIDLinkFieldName, FieldType.OFTInteger)
         Dim hLinks As DatasetHandle = Nothing
         Dim iLinkLink As Integer = -1
         If Not String.IsNullOrWhiteSpace(sOutLinkName) Then
@@ -221,7 +221,7 @@ Partial Module KeyValueSelectors
                 GeneralConstants.WriteToLogFile("Could not create the link layer " & sOutLinkName & ". " & NativeMethods.GetLastErrorMessage(), sOption, False)
             Else
                 hLinks.CopyFields(srcFeatLay)
-                iLinkLink = LineParts14.AddField(hLinks, sOutIDLinkFieldName, FieldType.OFTInteger)
+                iLinkLink = LinePartTools.AddField(hLinks, sOutIDLinkFieldName, FieldType.OFTInteger)
             End If
         End If
 
@@ -315,7 +315,7 @@ Partial Module KeyValueSelectors
         ''' Reads the segments of every part of h's features (polygon rings too), in oSrs.
         ''' </summary>
         Friend Sub New(ByVal h As DatasetHandle, ByVal oSrs As SpatialReference)
-            Dim ct As CoordinateTransformation = LineParts14.Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
+            Dim ct As CoordinateTransformation = LinePartTools.Transformation(h.ActiveLayer.GetSpatialRef(), oSrs)
             h.ActiveLayer.ResetReading()
             Dim f As Feature = h.ActiveLayer.GetNextFeature()
             While f IsNot Nothing

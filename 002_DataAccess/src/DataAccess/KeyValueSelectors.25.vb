@@ -79,7 +79,7 @@ Partial Module KeyValueSelectors
             hOut = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, ds.ActiveLayer.GetSpatialRef())
             If hOut Is Nothing Then Return Nothing
             hOut.CopyFields(ds)
-            Dim iField As Integer = LineParts14.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
+            Dim iField As Integer = LinePartTools.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
             Dim k As Integer = 0
             ForEachPoint25(ds, Sub(f, p)
                                    Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
@@ -172,12 +172,12 @@ Partial Module KeyValueSelectors
         Dim oTree As New KdTree(Of Integer)(2)
         Dim refPts As New List(Of Double())
         Dim refFids As New List(Of Long)
-        Dim ctRef As CoordinateTransformation = LineParts14.Transformation(oRefSrs, oOutSrs)
+        Dim ctRef As CoordinateTransformation = LinePartTools.Transformation(oRefSrs, oOutSrs)
         refFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = refFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
-            For Each part As List(Of LineParts14.Pt) In LineParts14.Parts(ReferenceLineTools.GeometryIn(f, ctRef))
-                For Each v As LineParts14.Pt In part
+            For Each part As List(Of LinePartTools.Pt) In LinePartTools.Parts(ReferenceLineTools.GeometryIn(f, ctRef))
+                For Each v As LinePartTools.Pt In part
                     oTree.Insert({v.X, v.Y}, refPts.Count)
                     refPts.Add({v.X, v.Y})
                     refFids.Add(f.GetFID())
@@ -190,10 +190,10 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iFid As Integer = LineParts14.AddField(hOut, "REF_FID", FieldType.OFTInteger)
-        Dim iDist As Integer = LineParts14.AddField(hOut, "DISTANCE", FieldType.OFTReal)
-        Dim iAngle As Integer = LineParts14.AddField(hOut, "ANGLE", FieldType.OFTReal)
-        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
+        Dim iFid As Integer = LinePartTools.AddField(hOut, "REF_FID", FieldType.OFTInteger)
+        Dim iDist As Integer = LinePartTools.AddField(hOut, "DISTANCE", FieldType.OFTReal)
+        Dim iAngle As Integer = LinePartTools.AddField(hOut, "ANGLE", FieldType.OFTReal)
+        Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
         ForEachPoint25(srcFeatLay, Sub(src, p)
                                        Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
                                            If ctSrc IsNot Nothing Then g.Transform(ctSrc)
@@ -285,7 +285,7 @@ Partial Module KeyValueSelectors
     ''' <summary>
     ''' Moves every point of the input (every vertex of other geometries) that lies within dSnapTol
     ''' of a reference feature onto its nearest vertex (sSnapToWhat "v1"), else onto its nearest
-    ''' vertex or edge point, as DistanceSelectors' snap workers do (ReferenceParts14); with
+    ''' vertex or edge point, as DistanceSelectors' snap workers do (ReferenceParts); with
     ''' bSnapToZ a moved point takes the reference's Z (when it has Z). Every feature is written with
     ''' its fields. The work and the output are in the input's spatial reference, or the
     ''' reference's without bKeepSourceSref.
@@ -297,8 +297,8 @@ Partial Module KeyValueSelectors
         Dim oSrcSrs As SpatialReference = oIn.GetSpatialRef()
         Dim oRefSrs As SpatialReference = refFeatLay.ActiveLayer.GetSpatialRef()
         Dim oOutSrs As SpatialReference = If(bKeepSourceSref OrElse oRefSrs Is Nothing, oSrcSrs, oRefSrs)
-        Dim oRefs As New ReferenceParts14(refFeatLay, LineParts14.Transformation(oRefSrs, oOutSrs), False)
-        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
+        Dim oRefs As New ReferenceParts(refFeatLay, LinePartTools.Transformation(oRefSrs, oOutSrs), False)
+        Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices25, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
@@ -323,7 +323,7 @@ Partial Module KeyValueSelectors
         Return hOut
     End Function
 
-    Private Sub SnapVertices25(ByVal g As Geometry, ByVal oRefs As ReferenceParts14, ByVal dTol As Double,
+    Private Sub SnapVertices25(ByVal g As Geometry, ByVal oRefs As ReferenceParts, ByVal dTol As Double,
                                ByVal bToEdges As Boolean, ByVal bRefZ As Boolean)
         If g.GetGeometryCount() > 0 Then
             For i As Integer = 0 To g.GetGeometryCount() - 1
@@ -332,8 +332,8 @@ Partial Module KeyValueSelectors
             Return
         End If
         For i As Integer = 0 To g.GetPointCount() - 1
-            Dim q As LineParts14.Pt
-            If Not oRefs.Nearest(New LineParts14.Pt(g.GetX(i), g.GetY(i), g.GetZ(i)), dTol, bToEdges, q) Then Continue For
+            Dim q As LinePartTools.Pt
+            If Not oRefs.Nearest(New LinePartTools.Pt(g.GetX(i), g.GetY(i), g.GetZ(i)), dTol, bToEdges, q) Then Continue For
             If bRefZ Then
                 g.SetPoint(i, q.X, q.Y, q.Z)
             ElseIf g.Is3D() <> 0 Then
