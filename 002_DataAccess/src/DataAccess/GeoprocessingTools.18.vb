@@ -12,7 +12,7 @@ Partial Module GeoprocessingTools
     ''' A polygon of the input while the workers of this file reshape it: its feature (Nothing for a
     ''' gap made by the worker) and its current shape (Nothing once merged into another polygon).
     ''' </summary>
-    Private Class Polygon18
+    Private Class ReshapedPolygon
         Friend Feature As Feature
         Friend Shape As Geometry
     End Class
@@ -21,7 +21,7 @@ Partial Module GeoprocessingTools
     ''' A run of the noded polygon boundaries between two nodes, with the polygon on its left and on
     ''' its right (indexes into the polygon list; -1 outside every polygon).
     ''' </summary>
-    Private Class Arc18
+    Private Class BoundaryArc
         Friend Points As List(Of Double())
         Friend Left As Integer
         Friend Right As Integer
@@ -44,8 +44,8 @@ Partial Module GeoprocessingTools
                                                  ByVal sExpression As String, ByVal dRatio As Double,
                                                  ByVal sJoinField As String, ByVal sOption As String) As DatasetHandle
         Dim lyr As Layer = ogDSInVect.ActiveLayer
-        Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
-        Dim selected As New List(Of Polygon18)
+        Dim polys As List(Of ReshapedPolygon) = ReadPolygons(ogDSInVect)
+        Dim selected As New List(Of ReshapedPolygon)
         If sSelectionMethod = s_SELECT_BY_ATTRIBUTES Then
             Dim fids As HashSet(Of Long)
             Try
@@ -56,21 +56,21 @@ Partial Module GeoprocessingTools
             End Try
             selected = polys.Where(Function(p) fids.Contains(p.Feature.GetFID())).ToList()
         Else
-            Dim Measure As Func(Of Polygon18, Double) = Function(p) p.Shape.Area()
+            Dim Measure As Func(Of ReshapedPolygon, Double) = Function(p) p.Shape.Area()
             If sSelectionMethod = s_PERIM_SMALLEST_PERC Then Measure = Function(p) p.Shape.Boundary().Length()
             Dim n As Integer = CInt(Math.Ceiling(dRatio * polys.Count - 0.000000001))
             selected = polys.OrderBy(Measure).Take(n).ToList()
         End If
 
-        Dim Score As Func(Of Polygon18, Double, Double) = Function(p, dBorder) dBorder
+        Dim Score As Func(Of ReshapedPolygon, Double, Double) = Function(p, dBorder) dBorder
         If String.Equals(sEliminationMethod, s_LARGEST_AREA, StringComparison.OrdinalIgnoreCase) Then
             Score = Function(p, dBorder) p.Shape.Area()
         ElseIf String.Equals(sEliminationMethod, s_LARGEST_PERIM, StringComparison.OrdinalIgnoreCase) Then
             Score = Function(p, dBorder) p.Shape.Boundary().Length()
         End If
         Dim iJoin As Integer = If(String.IsNullOrWhiteSpace(sJoinField), -1, lyr.FindFieldIndex(sJoinField.Trim(), 1))
-        MergeIntoNeighbours18(polys.Except(selected).ToList(), selected, Score, iJoin)
-        Return WritePolygons18(ogDSInVect, sOutFName, polys)
+        MergeIntoNeighbours(polys.Except(selected).ToList(), selected, Score, iJoin)
+        Return WritePolygons(ogDSInVect, sOutFName, polys)
     End Function
 
     ''' <summary>
@@ -81,9 +81,9 @@ Partial Module GeoprocessingTools
     ''' </summary>
     Public Function General_PolygonAdjacency(ByVal ogDSInVect As DatasetHandle, ByVal sOutFName As String,
                                              ByVal sLinkField As String, ByVal sOption As String) As DatasetHandle
-        Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
+        Dim polys As List(Of ReshapedPolygon) = ReadPolygons(ogDSInVect)
         Dim pairs As New Dictionary(Of Long, Geometry)
-        For Each a As Arc18 In BuildArcs18(polys, 0)
+        For Each a As BoundaryArc In BuildArcs(polys, 0)
             If a.Left < 0 OrElse a.Right < 0 Then Continue For
             Dim iKey As Long = CLng(Math.Min(a.Left, a.Right)) * polys.Count + Math.Max(a.Left, a.Right)
             If Not pairs.ContainsKey(iKey) Then pairs(iKey) = New Geometry(wkbGeometryType.wkbMultiLineString)
@@ -91,12 +91,12 @@ Partial Module GeoprocessingTools
         Next
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbMultiLineString, ogDSInVect.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
-        Dim iLink As Integer = AddLinkFields18(hOut, ogDSInVect, sLinkField, "POLY_1", "POLY_2")
+        Dim iLink As Integer = AddLinkFields(hOut, ogDSInVect, sLinkField, "POLY_1", "POLY_2")
         hOut.ActiveLayer.CreateField(New FieldDefn("LENGTH", FieldType.OFTReal), 1)
         For Each pair As KeyValuePair(Of Long, Geometry) In pairs.OrderBy(Function(kv) kv.Key)
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                SetLink18(o, 0, polys(CInt(pair.Key \ polys.Count)), iLink)
-                SetLink18(o, 1, polys(CInt(pair.Key Mod polys.Count)), iLink)
+                SetLink(o, 0, polys(CInt(pair.Key \ polys.Count)), iLink)
+                SetLink(o, 1, polys(CInt(pair.Key Mod polys.Count)), iLink)
                 o.SetField(2, pair.Value.Length())
                 o.SetGeometry(pair.Value)
                 hOut.ActiveLayer.CreateFeature(o)
@@ -117,7 +117,7 @@ Partial Module GeoprocessingTools
                                               ByVal dFuzzy As Double, ByVal sLabelsFName As String,
                                               ByVal sLinkField As String, ByVal sOption As String) As DatasetHandle
         Dim lyr As Layer = ogDSInVect.ActiveLayer
-        Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
+        Dim polys As List(Of ReshapedPolygon) = ReadPolygons(ogDSInVect)
         If Not String.IsNullOrWhiteSpace(sLabelsFName) Then
             If DatasetHandle.OutputExists(sLabelsFName) Then
                 GeneralConstants.WriteToLogFile(ERR_OUTDATASETEXIST & " " & sLabelsFName, "General_PolygonToPolyline", False)
@@ -128,7 +128,7 @@ Partial Module GeoprocessingTools
             hLab.CopyFields(ogDSInVect)
             Dim bId As Boolean = lyr.FindFieldIndex(If(sLinkField, "").Trim(), 1) < 0
             If bId Then hLab.ActiveLayer.CreateField(New FieldDefn("POLY_ID", FieldType.OFTInteger), 1)
-            For Each p As Polygon18 In polys
+            For Each p As ReshapedPolygon In polys
                 Using o As New Feature(hLab.ActiveLayer.GetLayerDefn())
                     DatasetHandle.CopyAttributes(p.Feature, o)
                     If bId Then o.SetField("POLY_ID", CInt(p.Feature.GetFID()))
@@ -139,14 +139,14 @@ Partial Module GeoprocessingTools
             hLab.ActiveLayer.Dispose()
             hLab.Dataset.Dispose()
         End If
-        Dim arcs As List(Of Arc18) = BuildArcs18(polys, dFuzzy)
+        Dim arcs As List(Of BoundaryArc) = BuildArcs(polys, dFuzzy)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbLineString, lyr.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
-        Dim iLink As Integer = AddLinkFields18(hOut, ogDSInVect, sLinkField, "LEFT_POLY", "RIGHT_POLY")
-        For Each a As Arc18 In arcs
+        Dim iLink As Integer = AddLinkFields(hOut, ogDSInVect, sLinkField, "LEFT_POLY", "RIGHT_POLY")
+        For Each a As BoundaryArc In arcs
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                If a.Left >= 0 Then SetLink18(o, 0, polys(a.Left), iLink)
-                If a.Right >= 0 Then SetLink18(o, 1, polys(a.Right), iLink)
+                If a.Left >= 0 Then SetLink(o, 0, polys(a.Left), iLink)
+                If a.Right >= 0 Then SetLink(o, 1, polys(a.Right), iLink)
                 o.SetGeometry(DistanceSelectors.SmoothBZLine(a.Points, False, False))
                 hOut.ActiveLayer.CreateFeature(o)
             End Using
@@ -166,9 +166,9 @@ Partial Module GeoprocessingTools
                                       ByVal sOutputText As String) As DatasetHandle
         Dim eType As wkbGeometryType = Ogr.GT_Flatten(ogDSInVect.ActiveLayer.GetGeomType())
         If eType <> wkbGeometryType.wkbPolygon AndAlso eType <> wkbGeometryType.wkbMultiPolygon Then Return Nothing
-        Dim polys As List(Of Polygon18) = ReadPolygons18(ogDSInVect)
+        Dim polys As List(Of ReshapedPolygon) = ReadPolygons(ogDSInVect)
         If bCleanPolygons Then
-            If dFuzzy > 0 Then SnapVertices18(polys, dFuzzy)
+            If dFuzzy > 0 Then SnapPolygonVertices(polys, dFuzzy)
             For i As Integer = 0 To polys.Count - 1
                 polys(i).Shape = polys(i).Shape.Buffer(0)
                 For j As Integer = 0 To i - 1
@@ -180,37 +180,37 @@ Partial Module GeoprocessingTools
             Next
         End If
         Dim all As New Geometry(wkbGeometryType.wkbMultiPolygon)
-        For Each p As Polygon18 In polys.Where(Function(q) q.Shape IsNot Nothing)
+        For Each p As ReshapedPolygon In polys.Where(Function(q) q.Shape IsNot Nothing)
             For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 all.AddGeometry(part)
             Next
         Next
-        Dim gaps As New List(Of Polygon18)
+        Dim gaps As New List(Of ReshapedPolygon)
         For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(all.UnionCascaded())
             For k As Integer = 1 To part.GetGeometryCount() - 1
                 Dim gap As New Geometry(wkbGeometryType.wkbPolygon)
                 gap.AddGeometry(part.GetGeometryRef(k))
                 Dim gapBoundary As Geometry = gap.Boundary()
-                If polys.Where(Function(q) q.Shape IsNot Nothing AndAlso SharedBorder18(gapBoundary, q.Shape) > 0).Take(2).Count() = 2 Then
-                    gaps.Add(New Polygon18 With {.Shape = gap})
+                If polys.Where(Function(q) q.Shape IsNot Nothing AndAlso SharedBorder(gapBoundary, q.Shape) > 0).Take(2).Count() = 2 Then
+                    gaps.Add(New ReshapedPolygon With {.Shape = gap})
                 End If
             Next
         Next
-        MergeIntoNeighbours18(polys, gaps, Function(p, dBorder) dBorder, -1)
-        Return WritePolygons18(ogDSInVect, sOutFName, polys)
+        MergeIntoNeighbours(polys, gaps, Function(p, dBorder) dBorder, -1)
+        Return WritePolygons(ogDSInVect, sOutFName, polys)
     End Function
 
     ''' <summary>
     ''' The features of the layer that have a polygon shape (their shape cloned), in reading order.
     ''' </summary>
-    Private Function ReadPolygons18(ByVal h As DatasetHandle) As List(Of Polygon18)
-        Dim result As New List(Of Polygon18)
+    Private Function ReadPolygons(ByVal h As DatasetHandle) As List(Of ReshapedPolygon)
+        Dim result As New List(Of ReshapedPolygon)
         h.ActiveLayer.ResetReading()
         Dim f As Feature = h.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
             Dim g As Geometry = f.GetGeometryRef()
             If g IsNot Nothing AndAlso Not g.IsEmpty() AndAlso g.GetDimension() = 2 Then
-                result.Add(New Polygon18 With {.Feature = f, .Shape = g.Clone()})
+                result.Add(New ReshapedPolygon With {.Feature = f, .Shape = g.Clone()})
             Else
                 f.Dispose()
             End If
@@ -222,11 +222,11 @@ Partial Module GeoprocessingTools
     ''' <summary>
     ''' Writes the polygons that have a feature and a shape, with the input's fields and geometry type.
     ''' </summary>
-    Private Function WritePolygons18(ByVal h As DatasetHandle, ByVal sOutFName As String, ByVal polys As List(Of Polygon18)) As DatasetHandle
+    Private Function WritePolygons(ByVal h As DatasetHandle, ByVal sOutFName As String, ByVal polys As List(Of ReshapedPolygon)) As DatasetHandle
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, h.ActiveLayer.GetGeomType(), h.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(h)
-        For Each p As Polygon18 In polys
+        For Each p As ReshapedPolygon In polys
             If p.Feature Is Nothing OrElse p.Shape Is Nothing Then Continue For
             FeatureGenerator.WriteGeneratedFeature(hOut, p.Shape, p.Feature)
         Next
@@ -238,16 +238,16 @@ Partial Module GeoprocessingTools
     ''' highest (Score gets the target and the shared border's length); with iJoin >= 0, targets with
     ''' the piece's value in that field come first. A merged piece loses its shape.
     ''' </summary>
-    Private Sub MergeIntoNeighbours18(ByVal targets As List(Of Polygon18), ByVal pieces As List(Of Polygon18),
-                                      ByVal Score As Func(Of Polygon18, Double, Double), ByVal iJoin As Integer)
-        For Each s As Polygon18 In pieces.OrderBy(Function(p) p.Shape.Area()).ToList()
+    Private Sub MergeIntoNeighbours(ByVal targets As List(Of ReshapedPolygon), ByVal pieces As List(Of ReshapedPolygon),
+                                    ByVal Score As Func(Of ReshapedPolygon, Double, Double), ByVal iJoin As Integer)
+        For Each s As ReshapedPolygon In pieces.OrderBy(Function(p) p.Shape.Area()).ToList()
             Dim sBoundary As Geometry = s.Shape.Boundary()
-            Dim best As Polygon18 = Nothing
+            Dim best As ReshapedPolygon = Nothing
             Dim dBest As Double = 0
             Dim bBestSame As Boolean = False
-            For Each t As Polygon18 In targets
+            For Each t As ReshapedPolygon In targets
                 If t.Shape Is Nothing Then Continue For
-                Dim dBorder As Double = SharedBorder18(sBoundary, t.Shape)
+                Dim dBorder As Double = SharedBorder(sBoundary, t.Shape)
                 If dBorder <= 0 Then Continue For
                 Dim bSame As Boolean = iJoin >= 0 AndAlso s.Feature.GetFieldAsString(iJoin) = t.Feature.GetFieldAsString(iJoin)
                 Dim d As Double = Score(t, dBorder)
@@ -268,7 +268,7 @@ Partial Module GeoprocessingTools
     ''' Length of the part of oBoundary that lies on the boundary of oShape (0 when it only touches it
     ''' at points or not at all).
     ''' </summary>
-    Private Function SharedBorder18(ByVal oBoundary As Geometry, ByVal oShape As Geometry) As Double
+    Private Function SharedBorder(ByVal oBoundary As Geometry, ByVal oShape As Geometry) As Double
         Dim a As New OSGeo.OGR.Envelope(), b As New OSGeo.OGR.Envelope()
         oBoundary.GetEnvelope(a)
         oShape.GetEnvelope(b)
@@ -281,7 +281,7 @@ Partial Module GeoprocessingTools
     ''' Moves every vertex onto the first vertex met before it that lies within dTol (vertices are
     ''' visited polygon by polygon, ring by ring).
     ''' </summary>
-    Private Sub SnapVertices18(ByVal polys As List(Of Polygon18), ByVal dTol As Double)
+    Private Sub SnapPolygonVertices(ByVal polys As List(Of ReshapedPolygon), ByVal dTol As Double)
         Dim grid As New Dictionary(Of Long, List(Of Double()))
         Dim Cell As Func(Of Double, Long) = Function(v) CLng(Math.Floor(v / dTol))
         Dim Snap As Func(Of Double, Double, Double()) =
@@ -300,7 +300,7 @@ Partial Module GeoprocessingTools
                 grid(iKey).Add(New Double() {x, y})
                 Return New Double() {x, y}
             End Function
-        For Each p As Polygon18 In polys
+        For Each p As ReshapedPolygon In polys
             For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = part.GetGeometryRef(r)
@@ -319,11 +319,11 @@ Partial Module GeoprocessingTools
     ''' where the side polygons change or more than two stretches meet. Where polygons overlap, the
     ''' one read first counts; a stretch with the same polygon on both sides is left out.
     ''' </summary>
-    Private Function BuildArcs18(ByVal polys As List(Of Polygon18), ByVal dFuzzy As Double) As List(Of Arc18)
-        Dim arcs As New List(Of Arc18)
-        If dFuzzy > 0 Then SnapVertices18(polys, dFuzzy)
+    Private Function BuildArcs(ByVal polys As List(Of ReshapedPolygon), ByVal dFuzzy As Double) As List(Of BoundaryArc)
+        Dim arcs As New List(Of BoundaryArc)
+        If dFuzzy > 0 Then SnapPolygonVertices(polys, dFuzzy)
         Dim lines As New Geometry(wkbGeometryType.wkbMultiLineString)
-        For Each p As Polygon18 In polys
+        For Each p As ReshapedPolygon In polys
             For Each part As Geometry In DistanceSelectors.PolylineNodeTools.Polygons(p.Shape)
                 For r As Integer = 0 To part.GetGeometryCount() - 1
                     Dim ring As Geometry = Ogr.ForceToLineString(part.GetGeometryRef(r).Clone())
@@ -367,37 +367,37 @@ Partial Module GeoprocessingTools
             Dim m As Integer = Enumerable.Range(0, pts.Count - 1).OrderByDescending(Function(k) Math.Sqrt((pts(k + 1)(0) - pts(k)(0)) ^ 2 + (pts(k + 1)(1) - pts(k)(1)) ^ 2)).First()
             Dim dx As Double = pts(m + 1)(0) - pts(m)(0), dy As Double = pts(m + 1)(1) - pts(m)(1)
             Dim mx As Double = pts(m)(0) + dx / 2, my As Double = pts(m)(1) + dy / 2
-            Dim a As New Arc18 With {.Points = pts, .Left = PolygonAt(mx - dy * 0.0001, my + dx * 0.0001),
+            Dim a As New BoundaryArc With {.Points = pts, .Left = PolygonAt(mx - dy * 0.0001, my + dx * 0.0001),
                                      .Right = PolygonAt(mx + dy * 0.0001, my - dx * 0.0001)}
             If a.Left <> a.Right Then arcs.Add(a)
         Next
-        Return JoinArcs18(arcs)
+        Return JoinArcs(arcs)
     End Function
 
     ''' <summary>
     ''' Joins arcs end to end through nodes where exactly two arcs meet with the same polygons on the
     ''' same sides, reversing an arc where needed.
     ''' </summary>
-    Private Function JoinArcs18(ByVal arcs As List(Of Arc18)) As List(Of Arc18)
+    Private Function JoinArcs(ByVal arcs As List(Of BoundaryArc)) As List(Of BoundaryArc)
         Dim Key As Func(Of Double(), String) = Function(p) p(0).ToString("R") & " " & p(1).ToString("R")
-        Dim ends As New Dictionary(Of String, List(Of Arc18))
-        For Each a As Arc18 In arcs
+        Dim ends As New Dictionary(Of String, List(Of BoundaryArc))
+        For Each a As BoundaryArc In arcs
             For Each sKey As String In {Key(a.Points(0)), Key(a.Points(a.Points.Count - 1))}
-                If Not ends.ContainsKey(sKey) Then ends(sKey) = New List(Of Arc18)
+                If Not ends.ContainsKey(sKey) Then ends(sKey) = New List(Of BoundaryArc)
                 ends(sKey).Add(a)
             Next
         Next
-        Dim done As New HashSet(Of Arc18)
-        Dim result As New List(Of Arc18)
-        For Each a As Arc18 In arcs
+        Dim done As New HashSet(Of BoundaryArc)
+        Dim result As New List(Of BoundaryArc)
+        For Each a As BoundaryArc In arcs
             If Not done.Add(a) Then Continue For
-            Dim joined As New Arc18 With {.Points = New List(Of Double())(a.Points), .Left = a.Left, .Right = a.Right}
+            Dim joined As New BoundaryArc With {.Points = New List(Of Double())(a.Points), .Left = a.Left, .Right = a.Right}
             For Each bForward As Boolean In {True, False}
-                Dim cur As Arc18 = a
+                Dim cur As BoundaryArc = a
                 Do
                     Dim sNode As String = Key(If(bForward, joined.Points(joined.Points.Count - 1), joined.Points(0)))
                     If ends(sNode).Count <> 2 Then Exit Do
-                    Dim nxt As Arc18 = ends(sNode).FirstOrDefault(Function(o) o IsNot cur)
+                    Dim nxt As BoundaryArc = ends(sNode).FirstOrDefault(Function(o) o IsNot cur)
                     If nxt Is Nothing OrElse done.Contains(nxt) Then Exit Do
                     Dim pts As New List(Of Double())(nxt.Points)
                     ' Walking on, the next arc must leave the node with the same polygons on each side.
@@ -421,8 +421,8 @@ Partial Module GeoprocessingTools
     ''' Adds the two fields that name polygons: of the type of sLinkField when it is a field of the
     ''' input (its index is returned), otherwise integers for feature ids (-1 is returned).
     ''' </summary>
-    Private Function AddLinkFields18(ByVal hOut As DatasetHandle, ByVal hIn As DatasetHandle, ByVal sLinkField As String,
-                                     ByVal sName1 As String, ByVal sName2 As String) As Integer
+    Private Function AddLinkFields(ByVal hOut As DatasetHandle, ByVal hIn As DatasetHandle, ByVal sLinkField As String,
+                                   ByVal sName1 As String, ByVal sName2 As String) As Integer
         Dim iLink As Integer = hIn.ActiveLayer.FindFieldIndex(If(sLinkField, "").Trim(), 1)
         For Each sName As String In {sName1, sName2}
             Dim oField As New FieldDefn(sName, FieldType.OFTInteger)
@@ -437,7 +437,7 @@ Partial Module GeoprocessingTools
         Return iLink
     End Function
 
-    Private Sub SetLink18(ByVal o As Feature, ByVal iField As Integer, ByVal p As Polygon18, ByVal iLink As Integer)
+    Private Sub SetLink(ByVal o As Feature, ByVal iField As Integer, ByVal p As ReshapedPolygon, ByVal iLink As Integer)
         If iLink < 0 Then
             o.SetField(iField, CInt(p.Feature.GetFID()))
         ElseIf p.Feature.IsFieldSetAndNotNull(iLink) Then
