@@ -51,37 +51,37 @@ Partial Module GeoprocessingTools
         Dim keptEnv As New List(Of OSGeo.OGR.Envelope)
         For Each f In feats
             Dim oParts As New Geometry(wkbGeometryType.wkbMultiPolygon)
-            PolygonTools.CollectPolygons19(oParts, f.GetGeometryRef())
+            PolygonTools.CollectPolygons(oParts, f.GetGeometryRef())
             Dim oSnapped As New Geometry(wkbGeometryType.wkbMultiPolygon)
             For i As Integer = 0 To oParts.GetGeometryCount() - 1
                 Dim oPoly As New Geometry(wkbGeometryType.wkbPolygon)
                 For r As Integer = 0 To oParts.GetGeometryRef(i).GetGeometryCount() - 1
                     Dim pts As List(Of Double()) = DistanceSelectors.SmoothBZParts(oParts.GetGeometryRef(i).GetGeometryRef(r))(0)
-                    If dFuzzy > 0 Then SnapVertices19(pts, grid, dFuzzy)
+                    If dFuzzy > 0 Then SnapVerticesInGrid(pts, grid, dFuzzy)
                     oPoly.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(pts, False, False, wkbGeometryType.wkbLinearRing))
                 Next
                 oSnapped.AddGeometryDirectly(oPoly)
             Next
             Dim oValid As New Geometry(wkbGeometryType.wkbMultiPolygon)
-            PolygonTools.CollectPolygons19(oValid, oSnapped.MakeValid())
+            PolygonTools.CollectPolygons(oValid, oSnapped.MakeValid())
             Dim oRest As Geometry = oValid
             Dim oEnv As New OSGeo.OGR.Envelope()
             oValid.GetEnvelope(oEnv)
             For k As Integer = 0 To kept.Count - 1
-                If Envelopes19(oEnv, keptEnv(k)) AndAlso oRest.Intersects(kept(k)) AndAlso Not oRest.Touches(kept(k)) Then oRest = oRest.Difference(kept(k))
+                If EnvelopesTouch(oEnv, keptEnv(k)) AndAlso oRest.Intersects(kept(k)) AndAlso Not oRest.Touches(kept(k)) Then oRest = oRest.Difference(kept(k))
             Next
             Dim oKept As New Geometry(wkbGeometryType.wkbMultiPolygon)
-            PolygonTools.CollectPolygons19(oKept, oRest)
+            PolygonTools.CollectPolygons(oKept, oRest)
             If bOverlaps AndAlso oKept.Area() < oValid.Area() Then
                 Dim oLost As New Geometry(wkbGeometryType.wkbMultiPolygon)
-                PolygonTools.CollectPolygons19(oLost, oValid.Difference(oKept))
-                If oLost.GetGeometryCount() > 0 Then WritePolygon19(hOver, f, oLost)
+                PolygonTools.CollectPolygons(oLost, oValid.Difference(oKept))
+                If oLost.GetGeometryCount() > 0 Then WritePolygon(hOver, f, oLost)
             End If
             If oKept.GetGeometryCount() > 0 Then
                 kept.Add(oKept)
                 keptEnv.Add(New OSGeo.OGR.Envelope())
                 oKept.GetEnvelope(keptEnv(keptEnv.Count - 1))
-                WritePolygon19(hOut, f, oKept)
+                WritePolygon(hOut, f, oKept)
             End If
             f.Dispose()
         Next
@@ -105,10 +105,10 @@ Partial Module GeoprocessingTools
         Dim oLayer As Layer = pInDataset.ActiveLayer
         Dim grid As New Dictionary(Of (Long, Long), List(Of Double()))
         Dim oArcs As New Geometry(wkbGeometryType.wkbMultiLineString)
-        PolygonTools.EachFeature19(oLayer,
+        PolygonTools.EachFeature(oLayer,
             Sub(fArc As Feature, g As Geometry)
                 For Each pts As List(Of Double()) In DistanceSelectors.SmoothBZParts(g)
-                    If dFuzzy > 0 Then SnapVertices19(pts, grid, dFuzzy)
+                    If dFuzzy > 0 Then SnapVerticesInGrid(pts, grid, dFuzzy)
                     If pts.Count > 1 Then oArcs.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(pts, False, False))
                 Next
             End Sub)
@@ -120,7 +120,7 @@ Partial Module GeoprocessingTools
             End Using
         End If
         Dim oFaces As New Geometry(wkbGeometryType.wkbMultiPolygon)
-        PolygonTools.CollectPolygons19(oFaces, oArcs.Polygonize())
+        PolygonTools.CollectPolygons(oFaces, oArcs.Polygonize())
         Dim labels As New List(Of Feature), labelEnv As New List(Of OSGeo.OGR.Envelope)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPolygon, oLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
@@ -148,7 +148,7 @@ Partial Module GeoprocessingTools
                 fOut.SetGeometry(oFace)
                 For k As Integer = 0 To labels.Count - 1
                     Dim g As Geometry = labels(k).GetGeometryRef()
-                    If Not Envelopes19(oEnv, labelEnv(k)) Then Continue For
+                    If Not EnvelopesTouch(oEnv, labelEnv(k)) Then Continue For
                     If If(g.GetDimension() = 0, oFace.Contains(g), g.Contains(oInner)) Then
                         DatasetHandle.CopyAttributes(labels(k), fOut)
                         Exit For
@@ -170,7 +170,7 @@ Partial Module GeoprocessingTools
     ''' </summary>
     Public Function CreateCenterlines(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                       ByVal dMaxWidth As Double, ByVal dMinWidth As Double, ByVal sOption As String) As DatasetHandle
-        Return PolygonTools.Centerlines19(pInDataset, sOutFName, dMaxWidth, dMinWidth, sOption = "2", False)
+        Return PolygonTools.Centerlines(pInDataset, sOutFName, dMaxWidth, dMinWidth, sOption = "2", False)
     End Function
 
     ''' <summary>
@@ -194,11 +194,11 @@ Partial Module GeoprocessingTools
         Dim oLayer As Layer = pInDataset.ActiveLayer
         Dim oSites As New Geometry(wkbGeometryType.wkbMultiPoint), oPolys As New Geometry(wkbGeometryType.wkbMultiPolygon)
         Dim dCut As Double = dDistance
-        PolygonTools.EachFeature19(oLayer,
+        PolygonTools.EachFeature(oLayer,
             Sub(f As Feature, g As Geometry)
                 If dCut > 0 Then g.Segmentize(dCut)
-                PolygonTools.CollectPolygons19(oPolys, g)
-                PolygonTools.CollectVertices19(oSites, g)
+                PolygonTools.CollectPolygons(oPolys, g)
+                PolygonTools.CollectVertices(oSites, g)
             End Sub)
         If oSites.GetGeometryCount() < 3 Then Return Nothing
         Dim oTin As Geometry = oSites.DelaunayTriangulation(0, 0)
@@ -220,7 +220,7 @@ Partial Module GeoprocessingTools
             Next
             tris.Add(v)
             For k As Integer = 0 To 2
-                Dim e As (Integer, Integer) = HullEdge19(v(k), v((k + 1) Mod 3))
+                Dim e As (Integer, Integer) = HullEdge(v(k), v((k + 1) Mod 3))
                 If Not edgeTris.ContainsKey(e) Then edgeTris(e) = New List(Of Integer)
                 edgeTris(e).Add(t)
             Next
@@ -264,7 +264,7 @@ Partial Module GeoprocessingTools
             If onHull(vThird) Then Continue While
             alive(live(0)) = False
             onHull(vThird) = True
-            For Each eNew As (Integer, Integer) In {HullEdge19(e.Item1, vThird), HullEdge19(e.Item2, vThird)}
+            For Each eNew As (Integer, Integer) In {HullEdge(e.Item1, vThird), HullEdge(e.Item2, vThird)}
                 If Length(eNew) > dDistance Then queue.Add(eNew)
             Next
         End While
@@ -302,11 +302,11 @@ Partial Module GeoprocessingTools
     End Function
 
     ''' <summary>True when the two envelopes overlap or touch.</summary>
-    Private Function Envelopes19(ByVal a As OSGeo.OGR.Envelope, ByVal b As OSGeo.OGR.Envelope) As Boolean
+    Private Function EnvelopesTouch(ByVal a As OSGeo.OGR.Envelope, ByVal b As OSGeo.OGR.Envelope) As Boolean
         Return a.MinX <= b.MaxX AndAlso b.MinX <= a.MaxX AndAlso a.MinY <= b.MaxY AndAlso b.MinY <= a.MaxY
     End Function
 
-    Private Function HullEdge19(ByVal a As Integer, ByVal b As Integer) As (Integer, Integer)
+    Private Function HullEdge(ByVal a As Integer, ByVal b As Integer) As (Integer, Integer)
         Return (Math.Min(a, b), Math.Max(a, b))
     End Function
 
@@ -314,7 +314,7 @@ Partial Module GeoprocessingTools
     ''' Moves each vertex {x, y, ...} within dFuzzy of a vertex kept earlier (in grid, cells of
     ''' dFuzzy) onto the nearest such vertex; a vertex with none near is kept for the later ones.
     ''' </summary>
-    Private Sub SnapVertices19(ByVal pts As List(Of Double()), ByVal grid As Dictionary(Of (Long, Long), List(Of Double())), ByVal dFuzzy As Double)
+    Private Sub SnapVerticesInGrid(ByVal pts As List(Of Double()), ByVal grid As Dictionary(Of (Long, Long), List(Of Double())), ByVal dFuzzy As Double)
         For k As Integer = 0 To pts.Count - 1
             Dim p As Double() = pts(k)
             Dim i As Long = CLng(Math.Floor(p(0) / dFuzzy)), j As Long = CLng(Math.Floor(p(1) / dFuzzy))
@@ -341,7 +341,7 @@ Partial Module GeoprocessingTools
         Next
     End Sub
 
-    Private Sub WritePolygon19(ByVal hOut As DatasetHandle, ByVal fFrom As Feature, ByVal oParts As Geometry)
+    Private Sub WritePolygon(ByVal hOut As DatasetHandle, ByVal fFrom As Feature, ByVal oParts As Geometry)
         FeatureGenerator.WriteGeneratedFeature(hOut, If(oParts.GetGeometryCount() = 1, oParts.GetGeometryRef(0), oParts), fFrom)
     End Sub
 

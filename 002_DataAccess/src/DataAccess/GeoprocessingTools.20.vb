@@ -31,16 +31,16 @@ Partial Module GeoprocessingTools
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If dDensify > 0 Then gIn.Segmentize(dDensify)
-                    Dim gOut As Geometry = PolygonRingsMap20(gIn,
+                    Dim gOut As Geometry = PolygonRingsMap(gIn,
                         Function(pts As List(Of Double())) As List(Of Double())
                             If pts.Count < 4 Then Return pts
                             Select Case sTypeName
                                 Case cGeomSmoothedBySpline
-                                    Return SmoothPolygonsBSpline20(pts, iSmoothness, iShapeParameter)
+                                    Return SmoothRingBSpline(pts, iSmoothness, iShapeParameter)
                                 Case cGeomSmoothedByTension
-                                    Return SmoothPolygonsCardinal20(pts, iSmoothness, iShapeParameter / 100.0)
+                                    Return SmoothRingCardinal(pts, iSmoothness, iShapeParameter / 100.0)
                                 Case Else
-                                    Return SmoothPolygonsCardinal20(pts, iSmoothness, 0)
+                                    Return SmoothRingCardinal(pts, iSmoothness, 0)
                             End Select
                         End Function)
                     If dGeneralize <= 0 Then Return gOut
@@ -75,7 +75,7 @@ Partial Module GeoprocessingTools
             Function(g As Geometry) As Geometry
                 Using gIn As Geometry = g.Clone()
                     If bRefZ Then gIn.Set3D(1)
-                    Return PolygonRingsMap20(gIn,
+                    Return PolygonRingsMap(gIn,
                         Function(pts As List(Of Double())) As List(Of Double())
                             Dim p As List(Of LinePartTools.Pt) = pts.Select(Function(v) New LinePartTools.Pt(v(0), v(1), v(2))).ToList()
                             If bInsert Then p = oRefs.InsertNearVertices(p, dSnapTol, bRefZ)
@@ -114,7 +114,7 @@ Partial Module GeoprocessingTools
             f.Dispose()
             f = oRefLayer.GetNextFeature()
         End While
-        Return PolygonPiecesCopy20(pDS, sOutFName,
+        Return PolygonPiecesCopy(pDS, sOutFName,
             Function(g As Geometry) As List(Of Geometry)
                 Dim oCut As New Geometry(wkbGeometryType.wkbMultiLineString)
                 For Each l As Geometry In oLines
@@ -145,8 +145,8 @@ Partial Module GeoprocessingTools
     ''' with the input's attributes, into a new output of the input's geometry type and spatial
     ''' reference (features with no geometry are not written).
     ''' </summary>
-    Friend Function PolygonPiecesCopy20(ByVal pDS As DatasetHandle, ByVal sOutFName As String,
-                                        ByVal fnPieces As Func(Of Geometry, List(Of Geometry))) As DatasetHandle
+    Friend Function PolygonPiecesCopy(ByVal pDS As DatasetHandle, ByVal sOutFName As String,
+                                      ByVal fnPieces As Func(Of Geometry, List(Of Geometry))) As DatasetHandle
         Return GeometryConverter.ConvertEachFeatureByRecord(pDS, sOutFName, pDS.ActiveLayer.GetGeomType(),
             Function(f) If(f.GetGeometryRef().IsEmpty(), New List(Of Geometry), fnPieces(f.GetGeometryRef())))
     End Function
@@ -156,7 +156,7 @@ Partial Module GeoprocessingTools
     ''' fnRing, Z and M as g has them. A ring left with fewer than four vertices is dropped, and a
     ''' polygon whose outer ring is dropped.
     ''' </summary>
-    Private Function PolygonRingsMap20(ByVal g As Geometry, ByVal fnRing As Func(Of List(Of Double()), List(Of Double()))) As Geometry
+    Private Function PolygonRingsMap(ByVal g As Geometry, ByVal fnRing As Func(Of List(Of Double()), List(Of Double()))) As Geometry
         Dim bMulti As Boolean = Ogr.GT_Flatten(g.GetGeometryType()) = wkbGeometryType.wkbMultiPolygon
         Dim gOut As New Geometry(If(bMulti, wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbPolygon))
         For iPoly As Integer = 0 To If(bMulti, g.GetGeometryCount() - 1, 0)
@@ -187,7 +187,7 @@ Partial Module GeoprocessingTools
     ''' corner before it and its second vertex after it, so that the tangents wrap round, and the
     ''' curve of its own edges is kept.
     ''' </summary>
-    Private Function SmoothPolygonsCardinal20(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal dTension As Double) As List(Of Double())
+    Private Function SmoothRingCardinal(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal dTension As Double) As List(Of Double())
         Dim n As Integer = pts.Count - 1
         Dim padded As New List(Of Double()) From {pts(n - 1)}
         padded.AddRange(pts)
@@ -201,7 +201,7 @@ Partial Module GeoprocessingTools
     ''' Closed (periodic) uniform B-spline of degree iDegree (at most corners - 1) with the ring's
     ''' vertices as control points, evaluated by de Boor at iSteps points per edge.
     ''' </summary>
-    Private Function SmoothPolygonsBSpline20(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal iDegree As Integer) As List(Of Double())
+    Private Function SmoothRingBSpline(ByVal pts As List(Of Double()), ByVal iSteps As Integer, ByVal iDegree As Integer) As List(Of Double())
         Dim n As Integer = pts.Count - 1
         Dim p As Integer = Math.Max(1, Math.Min(iDegree, n - 1))
         Dim res As New List(Of Double())

@@ -66,19 +66,19 @@ Partial Module PolygonTools
                                              ByVal dAreaTol As Double, ByVal sOption As String) As DatasetHandle
         Return StateCopyModule.CopyWithGeometryChange(ogDSInVect, sOutFName, ogDSInVect.ActiveLayer.GetGeomType(), ogDSInVect.ActiveLayer.GetSpatialRef(),
             Function(g)
-                FillHoles18(g, dAreaTol)
+                FillHoles(g, dAreaTol)
                 Return g
             End Function)
     End Function
 
-    Private Sub FillHoles18(ByVal g As Geometry, ByVal dAreaTol As Double)
+    Private Sub FillHoles(ByVal g As Geometry, ByVal dAreaTol As Double)
         If Ogr.GT_Flatten(g.GetGeometryType()) = wkbGeometryType.wkbPolygon Then
             For k As Integer = g.GetGeometryCount() - 1 To 1 Step -1
                 If g.GetGeometryRef(k).Area() < dAreaTol Then g.RemoveGeometry(k)
             Next
         ElseIf g.GetDimension() = 2 Then
             For i As Integer = 0 To g.GetGeometryCount() - 1
-                FillHoles18(g.GetGeometryRef(i), dAreaTol)
+                FillHoles(g.GetGeometryRef(i), dAreaTol)
             Next
         End If
     End Sub

@@ -14,7 +14,7 @@ Partial Module PolygonTools
     ''' </summary>
     Public Function PolygonToCenterlineV3(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                           ByVal dMaxWidth As Double, ByVal dMinWidth As Double) As DatasetHandle
-        Return Centerlines19(pInDataset, sOutFName, dMaxWidth, dMinWidth, False, True)
+        Return Centerlines(pInDataset, sOutFName, dMaxWidth, dMinWidth, False, True)
     End Function
 
     ''' <summary>
@@ -29,16 +29,16 @@ Partial Module PolygonTools
         Dim oLayer As Layer = pInDataset.ActiveLayer
         Dim oSrs As OSGeo.OSR.SpatialReference = oLayer.GetSpatialRef()
         Dim oAll As New Geometry(wkbGeometryType.wkbMultiPolygon), oGrown As New Geometry(wkbGeometryType.wkbMultiPolygon)
-        EachFeature19(oLayer,
+        EachFeature(oLayer,
             Sub(f As Feature, g As Geometry)
-                CollectPolygons19(oAll, g)
-                If dDistance > 0 Then CollectPolygons19(oGrown, g.Buffer(dDistance / 2, 8))
+                CollectPolygons(oAll, g)
+                If dDistance > 0 Then CollectPolygons(oGrown, g.Buffer(dDistance / 2, 8))
             End Sub)
         Dim oMerged As New Geometry(wkbGeometryType.wkbMultiPolygon)
         If oAll.GetGeometryCount() > 0 Then
             Dim oUnion As Geometry = oAll.UnionCascaded()
             If dDistance > 0 Then oUnion = oGrown.UnionCascaded().Buffer(-dDistance / 2, 8).Union(oUnion).SimplifyPreserveTopology(dDistance / 1000)
-            CollectPolygons19(oMerged, oUnion)
+            CollectPolygons(oMerged, oUnion)
         End If
         Dim dHoleArea As Double = dMaxArea * 10000
         If oSrs IsNot Nothing AndAlso oSrs.IsProjected() <> 0 Then dHoleArea /= oSrs.GetLinearUnits() ^ 2
@@ -67,14 +67,14 @@ Partial Module PolygonTools
     Public Function DensifyPolygonsV3(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String,
                                       ByVal dTolerance As Double, ByVal bGeneralize As Boolean) As DatasetHandle
         Return StateCopyModule.CopyWithGeometryChange(pInDataset, sOutFName, pInDataset.ActiveLayer.GetGeomType(), pInDataset.ActiveLayer.GetSpatialRef(),
-            Function(g As Geometry) DensifyPolygon19(g, dTolerance, bGeneralize))
+            Function(g As Geometry) DensifyPolygon(g, dTolerance, bGeneralize))
     End Function
 
-    Private Function DensifyPolygon19(ByVal g As Geometry, ByVal dTolerance As Double, ByVal bGeneralize As Boolean) As Geometry
+    Private Function DensifyPolygon(ByVal g As Geometry, ByVal dTolerance As Double, ByVal bGeneralize As Boolean) As Geometry
         Dim o As New Geometry(g.GetGeometryType())
         If g.GetGeometryCount() > 0 AndAlso g.GetGeometryRef(0).GetGeometryCount() > 0 Then
             For i As Integer = 0 To g.GetGeometryCount() - 1
-                o.AddGeometryDirectly(DensifyPolygon19(g.GetGeometryRef(i), dTolerance, bGeneralize))
+                o.AddGeometryDirectly(DensifyPolygon(g.GetGeometryRef(i), dTolerance, bGeneralize))
             Next
             Return o
         End If
@@ -92,7 +92,7 @@ Partial Module PolygonTools
     End Function
 
     ''' <summary>Calls fnEach with every feature of oLayer that has a geometry, and a 2D copy of that.</summary>
-    Friend Sub EachFeature19(ByVal oLayer As Layer, ByVal fnEach As Action(Of Feature, Geometry))
+    Friend Sub EachFeature(ByVal oLayer As Layer, ByVal fnEach As Action(Of Feature, Geometry))
         oLayer.ResetReading()
         Dim f As Feature = oLayer.GetNextFeature()
         While f IsNot Nothing
@@ -107,7 +107,7 @@ Partial Module PolygonTools
     End Sub
 
     ''' <summary>Adds every vertex of g to the multipoint oTarget, in 2D.</summary>
-    Friend Sub CollectVertices19(ByVal oTarget As Geometry, ByVal g As Geometry)
+    Friend Sub CollectVertices(ByVal oTarget As Geometry, ByVal g As Geometry)
         For Each part As List(Of Double()) In DistanceSelectors.SmoothBZParts(g)
             For Each p As Double() In part
                 Using oPt As New Geometry(wkbGeometryType.wkbPoint)
@@ -119,13 +119,13 @@ Partial Module PolygonTools
     End Sub
 
     ''' <summary>Adds the polygons of g (a polygon, multipolygon or collection) to the multipolygon oTarget.</summary>
-    Friend Sub CollectPolygons19(ByVal oTarget As Geometry, ByVal g As Geometry)
+    Friend Sub CollectPolygons(ByVal oTarget As Geometry, ByVal g As Geometry)
         Select Case CInt(g.GetGeometryType()) And &HFF
             Case wkbGeometryType.wkbPolygon
                 If Not g.IsEmpty() Then oTarget.AddGeometry(g)
             Case wkbGeometryType.wkbMultiPolygon, wkbGeometryType.wkbGeometryCollection
                 For i As Integer = 0 To g.GetGeometryCount() - 1
-                    CollectPolygons19(oTarget, g.GetGeometryRef(i))
+                    CollectPolygons(oTarget, g.GetGeometryRef(i))
                 Next
         End Select
     End Sub
@@ -137,8 +137,8 @@ Partial Module PolygonTools
     ''' where the polygon (or the gap) is between dMinWidth and dMaxWidth wide are drawn; a width of
     ''' 0 or less sets no limit.
     ''' </summary>
-    Friend Function Centerlines19(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String, ByVal dMaxWidth As Double,
-                                  ByVal dMinWidth As Double, ByVal bOutside As Boolean, ByVal bParts As Boolean) As DatasetHandle
+    Friend Function Centerlines(ByVal pInDataset As DatasetHandle, ByVal sOutFName As String, ByVal dMaxWidth As Double,
+                                ByVal dMinWidth As Double, ByVal bOutside As Boolean, ByVal bParts As Boolean) As DatasetHandle
         If dMaxWidth <= 0 Then dMaxWidth = Double.MaxValue
         If dMinWidth <= 0 Then dMinWidth = 0
         Dim oLayer As Layer = pInDataset.ActiveLayer
@@ -146,10 +146,10 @@ Partial Module PolygonTools
         If hOut Is Nothing Then Return Nothing
         If Not bOutside Then hOut.CopyFields(pInDataset)
         Dim oAll As New Geometry(wkbGeometryType.wkbMultiPolygon)
-        EachFeature19(oLayer,
+        EachFeature(oLayer,
             Sub(f As Feature, g As Geometry)
                 Dim oParts As New Geometry(wkbGeometryType.wkbMultiPolygon)
-                CollectPolygons19(If(bOutside, oAll, oParts), g)
+                CollectPolygons(If(bOutside, oAll, oParts), g)
                 Dim shapes As New List(Of Geometry)
                 If bParts Then
                     For i As Integer = 0 To oParts.GetGeometryCount() - 1
@@ -159,19 +159,19 @@ Partial Module PolygonTools
                     shapes.Add(oParts)
                 End If
                 For Each oShape As Geometry In shapes
-                    Dim chains As List(Of List(Of Double())) = CenterlineChains19(oShape, dMaxWidth, dMinWidth, False)
+                    Dim chains As List(Of List(Of Double())) = CenterlineChains(oShape, dMaxWidth, dMinWidth, False)
                     If chains.Count = 0 Then Continue For
                     Using fOut As New Feature(hOut.ActiveLayer.GetLayerDefn())
                         DatasetHandle.CopyAttributes(f, fOut)
-                        fOut.SetGeometryDirectly(CenterlineGeometry19(chains))
+                        fOut.SetGeometryDirectly(CenterlineGeometry(chains))
                         hOut.ActiveLayer.CreateFeature(fOut)
                     End Using
                 Next
             End Sub)
         If bOutside AndAlso oAll.GetGeometryCount() > 0 Then
-            For Each chain As List(Of Double()) In CenterlineChains19(oAll.UnionCascaded(), dMaxWidth, dMinWidth, True)
+            For Each chain As List(Of Double()) In CenterlineChains(oAll.UnionCascaded(), dMaxWidth, dMinWidth, True)
                 Using fOut As New Feature(hOut.ActiveLayer.GetLayerDefn())
-                    fOut.SetGeometryDirectly(CenterlineGeometry19(New List(Of List(Of Double())) From {chain}))
+                    fOut.SetGeometryDirectly(CenterlineGeometry(New List(Of List(Of Double())) From {chain}))
                     hOut.ActiveLayer.CreateFeature(fOut)
                 End Using
             Next
@@ -179,7 +179,7 @@ Partial Module PolygonTools
         Return hOut
     End Function
 
-    Private Function CenterlineGeometry19(ByVal chains As List(Of List(Of Double()))) As Geometry
+    Private Function CenterlineGeometry(ByVal chains As List(Of List(Of Double()))) As Geometry
         Dim g As New Geometry(wkbGeometryType.wkbMultiLineString)
         For Each c As List(Of Double()) In chains
             g.AddGeometryDirectly(DistanceSelectors.SmoothBZLine(c, False, False))
@@ -195,8 +195,8 @@ Partial Module PolygonTools
     ''' of the rest, the edges with the width at both ends within the range are joined into chains
     ''' between junctions and ends and generalized by a quarter of the sampling step.
     ''' </summary>
-    Private Function CenterlineChains19(ByVal oShape As Geometry, ByVal dMaxWidth As Double, ByVal dMinWidth As Double,
-                                        ByVal bOutside As Boolean) As List(Of List(Of Double()))
+    Private Function CenterlineChains(ByVal oShape As Geometry, ByVal dMaxWidth As Double, ByVal dMinWidth As Double,
+                                      ByVal bOutside As Boolean) As List(Of List(Of Double()))
         Dim oBoundary As Geometry = oShape.Boundary()
         Dim oEnv As New OSGeo.OGR.Envelope()
         oShape.GetEnvelope(oEnv)
@@ -207,7 +207,7 @@ Partial Module PolygonTools
         Dim oSamples As Geometry = oBoundary.Clone()
         oSamples.Segmentize(dStep)
         Dim oSites As New Geometry(wkbGeometryType.wkbMultiPoint)
-        CollectVertices19(oSites, oSamples)
+        CollectVertices(oSites, oSamples)
         Dim oTree As New KdTree(Of Integer)(2)
         For Each part As List(Of Double()) In DistanceSelectors.SmoothBZParts(oSamples)
             For Each p As Double() In part
@@ -225,7 +225,7 @@ Partial Module PolygonTools
             Next
         Next
         Dim oNodes As New Geometry(wkbGeometryType.wkbMultiPoint)
-        CollectVertices19(oNodes, oEdges)
+        CollectVertices(oNodes, oEdges)
         Dim oArea As Geometry = If(bOutside, oShape.ConvexHull().Difference(oShape), oShape)
         Dim inArea(xy.Count - 1) As Boolean, widths(xy.Count - 1) As Double
         For Each part As List(Of Double()) In DistanceSelectors.SmoothBZParts(oArea.Intersection(oNodes))

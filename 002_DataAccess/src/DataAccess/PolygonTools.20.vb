@@ -13,7 +13,7 @@ Partial Module PolygonTools
     ''' polygon with the attributes of the polygon it covers.
     ''' </summary>
     Public Function bTriangulatePolygons(ByVal pDS As DatasetHandle, ByVal sOutFName As String) As DatasetHandle
-        Return PolygonPiecesCopy20(pDS, sOutFName,
+        Return PolygonPiecesCopy(pDS, sOutFName,
             Function(g As Geometry) As List(Of Geometry)
                 Dim triangles As New List(Of Geometry)
                 Using oAll As Geometry = g.ConstrainedDelaunayTriangulation()
