@@ -36,7 +36,7 @@ Partial Module KeyValueSelectors
                                          ByVal iMinPoints As Integer, ByVal sOutType As String) As DatasetHandle
         If dTol <= 0 OrElse iMinPoints < 1 Then Return Nothing
         Dim pts As New List(Of Double())
-        ForEachPoint25(ds, Sub(f, p) pts.Add(p))
+        ForEachPoint(ds, Sub(f, p) pts.Add(p))
         Dim oTree As KdTree(Of Integer) = GeoprocessingTools.BuildPointTree(pts)
         ' The tree finds points closer than its radius, so a pair exactly dTol apart needs a hair more.
         Dim Neighbours As Func(Of Integer, List(Of Integer)) =
@@ -81,15 +81,15 @@ Partial Module KeyValueSelectors
             hOut.CopyFields(ds)
             Dim iField As Integer = LinePartTools.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
             Dim k As Integer = 0
-            ForEachPoint25(ds, Sub(f, p)
-                                   Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
-                                       DatasetHandle.CopyAttributes(f, o)
-                                       o.SetField(iField, iCluster(k))
-                                       o.SetGeometry(g)
-                                       hOut.ActiveLayer.CreateFeature(o)
-                                   End Using
-                                   k += 1
-                               End Sub)
+            ForEachPoint(ds, Sub(f, p)
+                                 Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
+                                     DatasetHandle.CopyAttributes(f, o)
+                                     o.SetField(iField, iCluster(k))
+                                     o.SetGeometry(g)
+                                     hOut.ActiveLayer.CreateFeature(o)
+                                 End Using
+                                 k += 1
+                             End Sub)
             Return hOut
         End If
         hOut = GeoprocessingTools.CreateClusterOutput(sOutFName, ds)
@@ -118,7 +118,7 @@ Partial Module KeyValueSelectors
         If dDistance <= 0 Then Return Nothing
         Dim bRandom As Boolean = String.Equals(Trim(sMethod), StringDecoder.Decode(91892), StringComparison.OrdinalIgnoreCase)
         Dim pts As New List(Of Double())
-        ForEachPoint25(ds, Sub(f, p) pts.Add(p))
+        ForEachPoint(ds, Sub(f, p) pts.Add(p))
         Dim oAt As New Dictionary(Of String, List(Of Integer))
         For i As Integer = 0 To pts.Count - 1
             Dim sKey As String = pts(i)(0).ToString("R", Globalization.CultureInfo.InvariantCulture) & " " & pts(i)(1).ToString("R", Globalization.CultureInfo.InvariantCulture)
@@ -143,15 +143,15 @@ Partial Module KeyValueSelectors
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(ds)
         Dim n As Integer = 0
-        ForEachPoint25(ds, Sub(f, p)
-                               Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = f.GetGeometryRef().Clone()
-                                   If g.Is3D() <> 0 Then g.SetPoint(0, moved(n)(0), moved(n)(1), g.GetZ(0)) Else g.SetPoint_2D(0, moved(n)(0), moved(n)(1))
-                                   DatasetHandle.CopyAttributes(f, o)
-                                   o.SetGeometry(g)
-                                   hOut.ActiveLayer.CreateFeature(o)
-                               End Using
-                               n += 1
-                           End Sub)
+        ForEachPoint(ds, Sub(f, p)
+                             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = f.GetGeometryRef().Clone()
+                                 If g.Is3D() <> 0 Then g.SetPoint(0, moved(n)(0), moved(n)(1), g.GetZ(0)) Else g.SetPoint_2D(0, moved(n)(0), moved(n)(1))
+                                 DatasetHandle.CopyAttributes(f, o)
+                                 o.SetGeometry(g)
+                                 hOut.ActiveLayer.CreateFeature(o)
+                             End Using
+                             n += 1
+                         End Sub)
         Return hOut
     End Function
 
@@ -194,25 +194,25 @@ Partial Module KeyValueSelectors
         Dim iDist As Integer = LinePartTools.AddField(hOut, "DISTANCE", FieldType.OFTReal)
         Dim iAngle As Integer = LinePartTools.AddField(hOut, "ANGLE", FieldType.OFTReal)
         Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
-        ForEachPoint25(srcFeatLay, Sub(src, p)
-                                       Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
-                                           If ctSrc IsNot Nothing Then g.Transform(ctSrc)
-                                           DatasetHandle.CopyAttributes(src, o)
-                                           o.SetGeometry(g)
-                                           Dim q As Double() = {g.GetX(0), g.GetY(0)}
-                                           Dim nn As AlneRix.NearestNeighbour(Of Integer) = oTree.Nearest(q, 1, dTol * (1 + 0.000000001))
-                                           If nn.MoveNext() Then
-                                               Dim r As Double() = refPts(nn.CurrentItem)
-                                               o.SetField(iFid, CInt(refFids(nn.CurrentItem)))
-                                               o.SetField(iDist, nn.Distance)
-                                               If nn.Distance > 0 Then
-                                                   Dim dAz As Double = Math.Atan2(q(0) - r(0), q(1) - r(1)) * 180 / Math.PI
-                                                   o.SetField(iAngle, If(dAz < 0, dAz + 360, dAz))
-                                               End If
-                                           End If
-                                           hOut.ActiveLayer.CreateFeature(o)
-                                       End Using
-                                   End Sub)
+        ForEachPoint(srcFeatLay, Sub(src, p)
+                                     Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
+                                         If ctSrc IsNot Nothing Then g.Transform(ctSrc)
+                                         DatasetHandle.CopyAttributes(src, o)
+                                         o.SetGeometry(g)
+                                         Dim q As Double() = {g.GetX(0), g.GetY(0)}
+                                         Dim nn As AlneRix.NearestNeighbour(Of Integer) = oTree.Nearest(q, 1, dTol * (1 + 0.000000001))
+                                         If nn.MoveNext() Then
+                                             Dim r As Double() = refPts(nn.CurrentItem)
+                                             o.SetField(iFid, CInt(refFids(nn.CurrentItem)))
+                                             o.SetField(iDist, nn.Distance)
+                                             If nn.Distance > 0 Then
+                                                 Dim dAz As Double = Math.Atan2(q(0) - r(0), q(1) - r(1)) * 180 / Math.PI
+                                                 o.SetField(iAngle, If(dAz < 0, dAz + 360, dAz))
+                                             End If
+                                         End If
+                                         hOut.ActiveLayer.CreateFeature(o)
+                                     End Using
+                                 End Sub)
         Return hOut
     End Function
 
@@ -239,13 +239,13 @@ Partial Module KeyValueSelectors
             Case "RB" : dX0 = -1 : dY0 = 0
             Case Else : dX0 = -0.5 : dY0 = -0.5
         End Select
-        Return WriteShapesAtPoints25(ds, sOutFName,
+        Return WriteShapesAtPoints(ds, sOutFName,
             Function(f, p)
-                Dim w As Double = ShapeValue25(f, iWidth, dWidth), l As Double = ShapeValue25(f, iLength, dLength)
+                Dim w As Double = ShapeValue(f, iWidth, dWidth), l As Double = ShapeValue(f, iLength, dLength)
                 If w <= 0 OrElse l <= 0 Then Return Nothing
                 Dim x0 As Double = dX0 * w, y0 As Double = dY0 * l
-                Return TurnedRing25(p, New List(Of Double()) From {New Double() {x0, y0}, New Double() {x0 + w, y0},
-                                    New Double() {x0 + w, y0 + l}, New Double() {x0, y0 + l}}, ShapeValue25(f, iAngle, dAngle))
+                Return TurnedRing(p, New List(Of Double()) From {New Double() {x0, y0}, New Double() {x0 + w, y0},
+                                  New Double() {x0 + w, y0 + l}, New Double() {x0, y0 + l}}, ShapeValue(f, iAngle, dAngle))
             End Function)
     End Function
 
@@ -269,16 +269,16 @@ Partial Module KeyValueSelectors
         Dim dRadius As Double = 1 / (2 * Math.Sin(dHalf))
         If Trim(sSizeType) = StringDecoder.Decode(91736) Then dRadius = 1
         If Trim(sSizeType) = StringDecoder.Decode(91753) Then dRadius = 1 / Math.Cos(dHalf)
-        Return WriteShapesAtPoints25(ds, sOutFName,
+        Return WriteShapesAtPoints(ds, sOutFName,
             Function(f, p)
-                Dim s As Double = ShapeValue25(f, iSize, dSize)
+                Dim s As Double = ShapeValue(f, iSize, dSize)
                 If s <= 0 Then Return Nothing
                 Dim corners As New List(Of Double())
                 For k As Integer = 0 To iSides - 1
                     Dim a As Double = -Math.PI / 2 - dHalf + 2 * dHalf * k
                     corners.Add({s * dRadius * Math.Cos(a), s * dRadius * Math.Sin(a)})
                 Next
-                Return TurnedRing25(p, corners, ShapeValue25(f, iAngle, dAngle))
+                Return TurnedRing(p, corners, ShapeValue(f, iAngle, dAngle))
             End Function)
     End Function
 
@@ -312,7 +312,7 @@ Partial Module KeyValueSelectors
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = ReferenceLineTools.GeometryIn(f, ctSrc)
                 DatasetHandle.CopyAttributes(f, o)
                 If g IsNot Nothing Then
-                    SnapVertices25(g, oRefs, dSnapTol, bToEdges, bRefZ)
+                    SnapVertices(g, oRefs, dSnapTol, bToEdges, bRefZ)
                     o.SetGeometry(g)
                 End If
                 hOut.ActiveLayer.CreateFeature(o)
@@ -323,11 +323,11 @@ Partial Module KeyValueSelectors
         Return hOut
     End Function
 
-    Private Sub SnapVertices25(ByVal g As Geometry, ByVal oRefs As ReferenceParts, ByVal dTol As Double,
-                               ByVal bToEdges As Boolean, ByVal bRefZ As Boolean)
+    Private Sub SnapVertices(ByVal g As Geometry, ByVal oRefs As ReferenceParts, ByVal dTol As Double,
+                             ByVal bToEdges As Boolean, ByVal bRefZ As Boolean)
         If g.GetGeometryCount() > 0 Then
             For i As Integer = 0 To g.GetGeometryCount() - 1
-                SnapVertices25(g.GetGeometryRef(i), oRefs, dTol, bToEdges, bRefZ)
+                SnapVertices(g.GetGeometryRef(i), oRefs, dTol, bToEdges, bRefZ)
             Next
             Return
         End If
@@ -348,7 +348,7 @@ Partial Module KeyValueSelectors
     ''' Calls Action with each feature that has a geometry, in reading order, and its point: a
     ''' point's own, else the geometry's centroid.
     ''' </summary>
-    Private Sub ForEachPoint25(ByVal ds As DatasetHandle, ByVal Action As Action(Of Feature, Double()))
+    Private Sub ForEachPoint(ByVal ds As DatasetHandle, ByVal Action As Action(Of Feature, Double()))
         ds.ActiveLayer.ResetReading()
         Dim f As Feature = ds.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -371,22 +371,22 @@ Partial Module KeyValueSelectors
     ''' The polygon output of the shape workers: for each feature's point, the polygon Shape makes
     ''' (none when it gives Nothing), with the feature's fields.
     ''' </summary>
-    Private Function WriteShapesAtPoints25(ByVal ds As DatasetHandle, ByVal sOutFName As String,
-                                           ByVal Shape As Func(Of Feature, Double(), Geometry)) As DatasetHandle
+    Private Function WriteShapesAtPoints(ByVal ds As DatasetHandle, ByVal sOutFName As String,
+                                         ByVal Shape As Func(Of Feature, Double(), Geometry)) As DatasetHandle
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPolygon, ds.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(ds)
-        ForEachPoint25(ds, Sub(f, p)
-                               Dim g As Geometry = Shape(f, p)
-                               If g Is Nothing Then Return
-                               FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
-                               g.Dispose()
-                           End Sub)
+        ForEachPoint(ds, Sub(f, p)
+                             Dim g As Geometry = Shape(f, p)
+                             If g Is Nothing Then Return
+                             FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
+                             g.Dispose()
+                         End Sub)
         Return hOut
     End Function
 
     ''' <summary>The closed ring of the corners (offsets from p) turned dAngle degrees counterclockwise about p.</summary>
-    Private Function TurnedRing25(ByVal p As Double(), ByVal corners As List(Of Double()), ByVal dAngle As Double) As Geometry
+    Private Function TurnedRing(ByVal p As Double(), ByVal corners As List(Of Double()), ByVal dAngle As Double) As Geometry
         Dim a As Double = dAngle * Math.PI / 180
         Dim oRing As New Geometry(wkbGeometryType.wkbLinearRing)
         For Each c As Double() In corners.Concat({corners(0)})
@@ -398,7 +398,7 @@ Partial Module KeyValueSelectors
     End Function
 
     ''' <summary>The feature's value of field iField, or dValue when there is no field.</summary>
-    Private Function ShapeValue25(ByVal f As Feature, ByVal iField As Integer, ByVal dValue As Double) As Double
+    Private Function ShapeValue(ByVal f As Feature, ByVal iField As Integer, ByVal dValue As Double) As Double
         Return If(iField < 0, dValue, f.GetFieldAsDouble(iField))
     End Function
 

@@ -8,25 +8,25 @@ Partial Module MiscConstants
     ''' <summary>
     ''' Builds a bidirectional network from the line shapefile into sOutFName; 0 means success.
     ''' Each line's direction comes from directionField, its cost from the from-node to the to-node
-    ''' from FromToCostField and the other way from ToFromCostField (see BuildRoadNetwork20).
+    ''' from FromToCostField and the other way from ToFromCostField (see BuildRoadNetwork).
     ''' </summary>
     Public Function CalculateNetworkCosts(ByVal sInDatasetName As String, ByVal sOutFName As String,
                                           ByVal directionField As String, ByVal fromLevelField As String,
                                           ByVal toLevelField As String, ByVal FromToCostField As String,
                                           ByVal ToFromCostField As String) As Integer
-        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, FromToCostField, ToFromCostField, NetworkType.Road)
+        Return BuildRoadNetwork(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, FromToCostField, ToFromCostField, NetworkType.Road)
     End Function
 
     ''' <summary>
     ''' Builds a single-direction network from the line shapefile into sOutFName; 0 means success.
-    ''' One cost field serves both ways a line may be travelled (see BuildRoadNetwork20). It is a
+    ''' One cost field serves both ways a line may be travelled (see BuildRoadNetwork). It is a
     ''' stream (SDN) network, the kind the stream tools of CYVOVOOutRun.22/.23 take.
     ''' </summary>
     Public Function CalculateSingleDirectionalNetworkCosts(ByVal sInDatasetName As String, ByVal sOutFName As String,
                                                            ByVal CostField As String, ByVal fromLevelField As String,
                                                            ByVal toLevelField As String,
                                                            ByVal directionField As String) As Integer
-        Return BuildRoadNetwork20(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, CostField, CostField, NetworkType.SDN)
+        Return BuildRoadNetwork(sInDatasetName, sOutFName, directionField, fromLevelField, toLevelField, CostField, CostField, NetworkType.SDN)
     End Function
 
     ''' <summary>
@@ -38,9 +38,9 @@ Partial Module MiscConstants
     ''' field or value), so lines meet only where ends of the same level coincide. The field names
     ''' are kept in the network's parameters.
     ''' </summary>
-    Private Function BuildRoadNetwork20(ByVal sIn As String, ByVal sOut As String, ByVal sDirection As String,
-                                        ByVal sFromLevel As String, ByVal sToLevel As String,
-                                        ByVal sFromToCost As String, ByVal sToFromCost As String, ByVal eType As NetworkType) As Integer
+    Private Function BuildRoadNetwork(ByVal sIn As String, ByVal sOut As String, ByVal sDirection As String,
+                                      ByVal sFromLevel As String, ByVal sToLevel As String,
+                                      ByVal sFromToCost As String, ByVal sToFromCost As String, ByVal eType As NetworkType) As Integer
         Dim sShp As String = sIn.Trim().Replace("\"c, IO.Path.DirectorySeparatorChar)
         Dim oDefaults As New NetworkParams()
         Dim ValueOf = Function(oRecord As DBFReader, sField As String) As Object
