@@ -12,8 +12,8 @@ Partial Module GeoprocessingTools
     ' "Edge" to the nearest point of a reference edge, "EdgeInsert" as "Edge" and puts reference
     ' vertices near an edge into it; sSnapToWhat "Vertex" (offered for line references) keeps the
     ' snapping to the reference vertices, "OVER" leaves it to sSnapWhat.
-    Private Const SnapPolygonsToVertex20 As String = "Vertex"
-    Private Const SnapPolygonsEdgeInsert20 As String = "EdgeInsert"
+    Private Const SnapPolygonsToVertex As String = "Vertex"
+    Private Const SnapPolygonsEdgeInsert As String = "EdgeInsert"
 
     ''' <summary>
     ''' Smooths every ring of the polygons as a closed curve, by sTypeName: cGeomSmoothedBySpline a
@@ -53,7 +53,7 @@ Partial Module GeoprocessingTools
 
     ''' <summary>
     ''' Moves the polygons' vertices to the nearest reference vertex, or point of a reference edge,
-    ''' within dSnapTol (see SnapPolygonsToVertex20); with "EdgeInsert" the reference vertices that
+    ''' within dSnapTol (see SnapPolygonsToVertex); with "EdgeInsert" the reference vertices that
     ''' lie within dSnapTol of a ring's edge are first put into it. With bSnapToZ a moved vertex
     ''' takes the reference's Z (when it has Z). The reference is read in the input's spatial
     ''' reference. A ring left with fewer than three corners is dropped, and a polygon whose outer
@@ -66,9 +66,9 @@ Partial Module GeoprocessingTools
         Dim oRefs As New ReferenceParts(pRefDs, LinePartTools.Transformation(pRefDs.ActiveLayer.GetSpatialRef(), oIn.GetSpatialRef()), False)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
         Dim sWhat As String = Trim(sSnapWhat)
-        Dim bToEdges As Boolean = Not String.Equals(sWhat, SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase) AndAlso
-                                  Not String.Equals(Trim(sSnapToWhat), SnapPolygonsToVertex20, StringComparison.OrdinalIgnoreCase)
-        Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert20, StringComparison.OrdinalIgnoreCase)
+        Dim bToEdges As Boolean = Not String.Equals(sWhat, SnapPolygonsToVertex, StringComparison.OrdinalIgnoreCase) AndAlso
+                                  Not String.Equals(Trim(sSnapToWhat), SnapPolygonsToVertex, StringComparison.OrdinalIgnoreCase)
+        Dim bInsert As Boolean = String.Equals(sWhat, SnapPolygonsEdgeInsert, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
         If bRefZ Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Return StateCopyModule.CopyWithGeometryChange(pDS, sOutFName, eType, pDS.ActiveLayer.GetSpatialRef(),

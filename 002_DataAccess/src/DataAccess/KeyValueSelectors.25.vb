@@ -9,7 +9,7 @@ Namespace DataAccess
 Partial Module KeyValueSelectors
 
     ''' <summary>SnapPointFeatures' option for snapping to the reference vertices only.</summary>
-    Private Const SnapToVertices25 As String = "v1"
+    Private Const SnapToVertices As String = "v1"
 
     ''' <summary>
     ''' ThinPointFeatureClass with the layer's default fuzzy tolerance: the longer side of its
@@ -300,7 +300,7 @@ Partial Module KeyValueSelectors
         Dim oRefs As New ReferenceParts(refFeatLay, LinePartTools.Transformation(oRefSrs, oOutSrs), False)
         Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
-        Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices25, StringComparison.OrdinalIgnoreCase)
+        Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
         If bRefZ Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oOutSrs)
