@@ -9,7 +9,7 @@ Namespace DataAccess
 Partial Module KeyValueSelectors
 
     ''' <summary>SnapPointFeatures' option for snapping to the reference vertices only.</summary>
-    Private Const SnapToVertices25 As String = "v1"
+    Private Const SnapToVertices As String = "v1"
 
     ''' <summary>
     ''' ThinPointFeatureClass with the layer's default fuzzy tolerance: the longer side of its
@@ -36,7 +36,7 @@ Partial Module KeyValueSelectors
                                          ByVal iMinPoints As Integer, ByVal sOutType As String) As DatasetHandle
         If dTol <= 0 OrElse iMinPoints < 1 Then Return Nothing
         Dim pts As New List(Of Double())
-        ForEachPoint25(ds, Sub(f, p) pts.Add(p))
+        ForEachPoint(ds, Sub(f, p) pts.Add(p))
         Dim oTree As KdTree(Of Integer) = GeoprocessingTools.BuildPointTree(pts)
         ' The tree finds points closer than its radius, so a pair exactly dTol apart needs a hair more.
         Dim Neighbours As Func(Of Integer, List(Of Integer)) =
@@ -79,17 +79,17 @@ Partial Module KeyValueSelectors
             hOut = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, ds.ActiveLayer.GetSpatialRef())
             If hOut Is Nothing Then Return Nothing
             hOut.CopyFields(ds)
-            Dim iField As Integer = LineParts14.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
+            Dim iField As Integer = LinePartTools.AddField(hOut, "CLUSTER_ID", FieldType.OFTInteger)
             Dim k As Integer = 0
-            ForEachPoint25(ds, Sub(f, p)
-                                   Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
-                                       DatasetHandle.CopyAttributes(f, o)
-                                       o.SetField(iField, iCluster(k))
-                                       o.SetGeometry(g)
-                                       hOut.ActiveLayer.CreateFeature(o)
-                                   End Using
-                                   k += 1
-                               End Sub)
+            ForEachPoint(ds, Sub(f, p)
+                                 Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
+                                     DatasetHandle.CopyAttributes(f, o)
+                                     o.SetField(iField, iCluster(k))
+                                     o.SetGeometry(g)
+                                     hOut.ActiveLayer.CreateFeature(o)
+                                 End Using
+                                 k += 1
+                             End Sub)
             Return hOut
         End If
         hOut = GeoprocessingTools.CreateClusterOutput(sOutFName, ds)
@@ -118,7 +118,7 @@ Partial Module KeyValueSelectors
         If dDistance <= 0 Then Return Nothing
         Dim bRandom As Boolean = String.Equals(Trim(sMethod), StringDecoder.Decode(91892), StringComparison.OrdinalIgnoreCase)
         Dim pts As New List(Of Double())
-        ForEachPoint25(ds, Sub(f, p) pts.Add(p))
+        ForEachPoint(ds, Sub(f, p) pts.Add(p))
         Dim oAt As New Dictionary(Of String, List(Of Integer))
         For i As Integer = 0 To pts.Count - 1
             Dim sKey As String = pts(i)(0).ToString("R", Globalization.CultureInfo.InvariantCulture) & " " & pts(i)(1).ToString("R", Globalization.CultureInfo.InvariantCulture)
@@ -143,15 +143,15 @@ Partial Module KeyValueSelectors
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(ds)
         Dim n As Integer = 0
-        ForEachPoint25(ds, Sub(f, p)
-                               Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = f.GetGeometryRef().Clone()
-                                   If g.Is3D() <> 0 Then g.SetPoint(0, moved(n)(0), moved(n)(1), g.GetZ(0)) Else g.SetPoint_2D(0, moved(n)(0), moved(n)(1))
-                                   DatasetHandle.CopyAttributes(f, o)
-                                   o.SetGeometry(g)
-                                   hOut.ActiveLayer.CreateFeature(o)
-                               End Using
-                               n += 1
-                           End Sub)
+        ForEachPoint(ds, Sub(f, p)
+                             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = f.GetGeometryRef().Clone()
+                                 If g.Is3D() <> 0 Then g.SetPoint(0, moved(n)(0), moved(n)(1), g.GetZ(0)) Else g.SetPoint_2D(0, moved(n)(0), moved(n)(1))
+                                 DatasetHandle.CopyAttributes(f, o)
+                                 o.SetGeometry(g)
+                                 hOut.ActiveLayer.CreateFeature(o)
+                             End Using
+                             n += 1
+                         End Sub)
         Return hOut
     End Function
 
@@ -172,12 +172,12 @@ Partial Module KeyValueSelectors
         Dim oTree As New KdTree(Of Integer)(2)
         Dim refPts As New List(Of Double())
         Dim refFids As New List(Of Long)
-        Dim ctRef As CoordinateTransformation = LineParts14.Transformation(oRefSrs, oOutSrs)
+        Dim ctRef As CoordinateTransformation = LinePartTools.Transformation(oRefSrs, oOutSrs)
         refFeatLay.ActiveLayer.ResetReading()
         Dim f As Feature = refFeatLay.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
-            For Each part As List(Of LineParts14.Pt) In LineParts14.Parts(ReferenceLineTools.GeometryIn(f, ctRef))
-                For Each v As LineParts14.Pt In part
+            For Each part As List(Of LinePartTools.Pt) In LinePartTools.Parts(ReferenceLineTools.GeometryIn(f, ctRef))
+                For Each v As LinePartTools.Pt In part
                     oTree.Insert({v.X, v.Y}, refPts.Count)
                     refPts.Add({v.X, v.Y})
                     refFids.Add(f.GetFID())
@@ -190,29 +190,29 @@ Partial Module KeyValueSelectors
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPoint, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
-        Dim iFid As Integer = LineParts14.AddField(hOut, "REF_FID", FieldType.OFTInteger)
-        Dim iDist As Integer = LineParts14.AddField(hOut, "DISTANCE", FieldType.OFTReal)
-        Dim iAngle As Integer = LineParts14.AddField(hOut, "ANGLE", FieldType.OFTReal)
-        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
-        ForEachPoint25(srcFeatLay, Sub(src, p)
-                                       Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
-                                           If ctSrc IsNot Nothing Then g.Transform(ctSrc)
-                                           DatasetHandle.CopyAttributes(src, o)
-                                           o.SetGeometry(g)
-                                           Dim q As Double() = {g.GetX(0), g.GetY(0)}
-                                           Dim nn As AlneRix.NearestNeighbour(Of Integer) = oTree.Nearest(q, 1, dTol * (1 + 0.000000001))
-                                           If nn.MoveNext() Then
-                                               Dim r As Double() = refPts(nn.CurrentItem)
-                                               o.SetField(iFid, CInt(refFids(nn.CurrentItem)))
-                                               o.SetField(iDist, nn.Distance)
-                                               If nn.Distance > 0 Then
-                                                   Dim dAz As Double = Math.Atan2(q(0) - r(0), q(1) - r(1)) * 180 / Math.PI
-                                                   o.SetField(iAngle, If(dAz < 0, dAz + 360, dAz))
-                                               End If
-                                           End If
-                                           hOut.ActiveLayer.CreateFeature(o)
-                                       End Using
-                                   End Sub)
+        Dim iFid As Integer = LinePartTools.AddField(hOut, "REF_FID", FieldType.OFTInteger)
+        Dim iDist As Integer = LinePartTools.AddField(hOut, "DISTANCE", FieldType.OFTReal)
+        Dim iAngle As Integer = LinePartTools.AddField(hOut, "ANGLE", FieldType.OFTReal)
+        Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
+        ForEachPoint(srcFeatLay, Sub(src, p)
+                                     Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = FeatureGenerator.PointAt(p)
+                                         If ctSrc IsNot Nothing Then g.Transform(ctSrc)
+                                         DatasetHandle.CopyAttributes(src, o)
+                                         o.SetGeometry(g)
+                                         Dim q As Double() = {g.GetX(0), g.GetY(0)}
+                                         Dim nn As AlneRix.NearestNeighbour(Of Integer) = oTree.Nearest(q, 1, dTol * (1 + 0.000000001))
+                                         If nn.MoveNext() Then
+                                             Dim r As Double() = refPts(nn.CurrentItem)
+                                             o.SetField(iFid, CInt(refFids(nn.CurrentItem)))
+                                             o.SetField(iDist, nn.Distance)
+                                             If nn.Distance > 0 Then
+                                                 Dim dAz As Double = Math.Atan2(q(0) - r(0), q(1) - r(1)) * 180 / Math.PI
+                                                 o.SetField(iAngle, If(dAz < 0, dAz + 360, dAz))
+                                             End If
+                                         End If
+                                         hOut.ActiveLayer.CreateFeature(o)
+                                     End Using
+                                 End Sub)
         Return hOut
     End Function
 
@@ -239,13 +239,13 @@ Partial Module KeyValueSelectors
             Case "RB" : dX0 = -1 : dY0 = 0
             Case Else : dX0 = -0.5 : dY0 = -0.5
         End Select
-        Return WriteShapesAtPoints25(ds, sOutFName,
+        Return WriteShapesAtPoints(ds, sOutFName,
             Function(f, p)
-                Dim w As Double = ShapeValue25(f, iWidth, dWidth), l As Double = ShapeValue25(f, iLength, dLength)
+                Dim w As Double = ShapeValue(f, iWidth, dWidth), l As Double = ShapeValue(f, iLength, dLength)
                 If w <= 0 OrElse l <= 0 Then Return Nothing
                 Dim x0 As Double = dX0 * w, y0 As Double = dY0 * l
-                Return TurnedRing25(p, New List(Of Double()) From {New Double() {x0, y0}, New Double() {x0 + w, y0},
-                                    New Double() {x0 + w, y0 + l}, New Double() {x0, y0 + l}}, ShapeValue25(f, iAngle, dAngle))
+                Return TurnedRing(p, New List(Of Double()) From {New Double() {x0, y0}, New Double() {x0 + w, y0},
+                                  New Double() {x0 + w, y0 + l}, New Double() {x0, y0 + l}}, ShapeValue(f, iAngle, dAngle))
             End Function)
     End Function
 
@@ -269,23 +269,23 @@ Partial Module KeyValueSelectors
         Dim dRadius As Double = 1 / (2 * Math.Sin(dHalf))
         If Trim(sSizeType) = StringDecoder.Decode(91736) Then dRadius = 1
         If Trim(sSizeType) = StringDecoder.Decode(91753) Then dRadius = 1 / Math.Cos(dHalf)
-        Return WriteShapesAtPoints25(ds, sOutFName,
+        Return WriteShapesAtPoints(ds, sOutFName,
             Function(f, p)
-                Dim s As Double = ShapeValue25(f, iSize, dSize)
+                Dim s As Double = ShapeValue(f, iSize, dSize)
                 If s <= 0 Then Return Nothing
                 Dim corners As New List(Of Double())
                 For k As Integer = 0 To iSides - 1
                     Dim a As Double = -Math.PI / 2 - dHalf + 2 * dHalf * k
                     corners.Add({s * dRadius * Math.Cos(a), s * dRadius * Math.Sin(a)})
                 Next
-                Return TurnedRing25(p, corners, ShapeValue25(f, iAngle, dAngle))
+                Return TurnedRing(p, corners, ShapeValue(f, iAngle, dAngle))
             End Function)
     End Function
 
     ''' <summary>
     ''' Moves every point of the input (every vertex of other geometries) that lies within dSnapTol
     ''' of a reference feature onto its nearest vertex (sSnapToWhat "v1"), else onto its nearest
-    ''' vertex or edge point, as DistanceSelectors' snap workers do (ReferenceParts14); with
+    ''' vertex or edge point, as DistanceSelectors' snap workers do (ReferenceParts); with
     ''' bSnapToZ a moved point takes the reference's Z (when it has Z). Every feature is written with
     ''' its fields. The work and the output are in the input's spatial reference, or the
     ''' reference's without bKeepSourceSref.
@@ -297,12 +297,12 @@ Partial Module KeyValueSelectors
         Dim oSrcSrs As SpatialReference = oIn.GetSpatialRef()
         Dim oRefSrs As SpatialReference = refFeatLay.ActiveLayer.GetSpatialRef()
         Dim oOutSrs As SpatialReference = If(bKeepSourceSref OrElse oRefSrs Is Nothing, oSrcSrs, oRefSrs)
-        Dim oRefs As New ReferenceParts14(refFeatLay, LineParts14.Transformation(oRefSrs, oOutSrs), False)
-        Dim ctSrc As CoordinateTransformation = LineParts14.Transformation(oSrcSrs, oOutSrs)
+        Dim oRefs As New ReferenceParts(refFeatLay, LinePartTools.Transformation(oRefSrs, oOutSrs), False)
+        Dim ctSrc As CoordinateTransformation = LinePartTools.Transformation(oSrcSrs, oOutSrs)
         Dim bRefZ As Boolean = bSnapToZ AndAlso oRefs.HasZ
-        Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices25, StringComparison.OrdinalIgnoreCase)
+        Dim bToEdges As Boolean = Not String.Equals(Trim(sSnapToWhat), SnapToVertices, StringComparison.OrdinalIgnoreCase)
         Dim eType As wkbGeometryType = oIn.GetGeomType()
-        If bRefZ Then eType = CType(CInt(eType) Or &H80000000, wkbGeometryType)
+        If bRefZ Then eType = CType(CInt(eType) Or Ogr.wkb25DBit, wkbGeometryType)
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, eType, oOutSrs)
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(srcFeatLay)
@@ -312,7 +312,7 @@ Partial Module KeyValueSelectors
             Using o As New Feature(hOut.ActiveLayer.GetLayerDefn()), g As Geometry = ReferenceLineTools.GeometryIn(f, ctSrc)
                 DatasetHandle.CopyAttributes(f, o)
                 If g IsNot Nothing Then
-                    SnapVertices25(g, oRefs, dSnapTol, bToEdges, bRefZ)
+                    SnapVertices(g, oRefs, dSnapTol, bToEdges, bRefZ)
                     o.SetGeometry(g)
                 End If
                 hOut.ActiveLayer.CreateFeature(o)
@@ -323,17 +323,17 @@ Partial Module KeyValueSelectors
         Return hOut
     End Function
 
-    Private Sub SnapVertices25(ByVal g As Geometry, ByVal oRefs As ReferenceParts14, ByVal dTol As Double,
-                               ByVal bToEdges As Boolean, ByVal bRefZ As Boolean)
+    Private Sub SnapVertices(ByVal g As Geometry, ByVal oRefs As ReferenceParts, ByVal dTol As Double,
+                             ByVal bToEdges As Boolean, ByVal bRefZ As Boolean)
         If g.GetGeometryCount() > 0 Then
             For i As Integer = 0 To g.GetGeometryCount() - 1
-                SnapVertices25(g.GetGeometryRef(i), oRefs, dTol, bToEdges, bRefZ)
+                SnapVertices(g.GetGeometryRef(i), oRefs, dTol, bToEdges, bRefZ)
             Next
             Return
         End If
         For i As Integer = 0 To g.GetPointCount() - 1
-            Dim q As LineParts14.Pt
-            If Not oRefs.Nearest(New LineParts14.Pt(g.GetX(i), g.GetY(i), g.GetZ(i)), dTol, bToEdges, q) Then Continue For
+            Dim q As LinePartTools.Pt
+            If Not oRefs.Nearest(New LinePartTools.Pt(g.GetX(i), g.GetY(i), g.GetZ(i)), dTol, bToEdges, q) Then Continue For
             If bRefZ Then
                 g.SetPoint(i, q.X, q.Y, q.Z)
             ElseIf g.Is3D() <> 0 Then
@@ -348,7 +348,7 @@ Partial Module KeyValueSelectors
     ''' Calls Action with each feature that has a geometry, in reading order, and its point: a
     ''' point's own, else the geometry's centroid.
     ''' </summary>
-    Private Sub ForEachPoint25(ByVal ds As DatasetHandle, ByVal Action As Action(Of Feature, Double()))
+    Private Sub ForEachPoint(ByVal ds As DatasetHandle, ByVal Action As Action(Of Feature, Double()))
         ds.ActiveLayer.ResetReading()
         Dim f As Feature = ds.ActiveLayer.GetNextFeature()
         While f IsNot Nothing
@@ -371,22 +371,22 @@ Partial Module KeyValueSelectors
     ''' The polygon output of the shape workers: for each feature's point, the polygon Shape makes
     ''' (none when it gives Nothing), with the feature's fields.
     ''' </summary>
-    Private Function WriteShapesAtPoints25(ByVal ds As DatasetHandle, ByVal sOutFName As String,
-                                           ByVal Shape As Func(Of Feature, Double(), Geometry)) As DatasetHandle
+    Private Function WriteShapesAtPoints(ByVal ds As DatasetHandle, ByVal sOutFName As String,
+                                         ByVal Shape As Func(Of Feature, Double(), Geometry)) As DatasetHandle
         Dim hOut As DatasetHandle = DatasetHandle.CreateOutput(sOutFName, wkbGeometryType.wkbPolygon, ds.ActiveLayer.GetSpatialRef())
         If hOut Is Nothing Then Return Nothing
         hOut.CopyFields(ds)
-        ForEachPoint25(ds, Sub(f, p)
-                               Dim g As Geometry = Shape(f, p)
-                               If g Is Nothing Then Return
-                               FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
-                               g.Dispose()
-                           End Sub)
+        ForEachPoint(ds, Sub(f, p)
+                             Dim g As Geometry = Shape(f, p)
+                             If g Is Nothing Then Return
+                             FeatureGenerator.WriteGeneratedFeature(hOut, g, f)
+                             g.Dispose()
+                         End Sub)
         Return hOut
     End Function
 
     ''' <summary>The closed ring of the corners (offsets from p) turned dAngle degrees counterclockwise about p.</summary>
-    Private Function TurnedRing25(ByVal p As Double(), ByVal corners As List(Of Double()), ByVal dAngle As Double) As Geometry
+    Private Function TurnedRing(ByVal p As Double(), ByVal corners As List(Of Double()), ByVal dAngle As Double) As Geometry
         Dim a As Double = dAngle * Math.PI / 180
         Dim oRing As New Geometry(wkbGeometryType.wkbLinearRing)
         For Each c As Double() In corners.Concat({corners(0)})
@@ -398,7 +398,7 @@ Partial Module KeyValueSelectors
     End Function
 
     ''' <summary>The feature's value of field iField, or dValue when there is no field.</summary>
-    Private Function ShapeValue25(ByVal f As Feature, ByVal iField As Integer, ByVal dValue As Double) As Double
+    Private Function ShapeValue(ByVal f As Feature, ByVal iField As Integer, ByVal dValue As Double) As Double
         Return If(iField < 0, dValue, f.GetFieldAsDouble(iField))
     End Function
 
