@@ -14,10 +14,10 @@ Namespace Global.App
         ''' <summary>
         ''' Constructor with params
         ''' </summary>
-        Friend Sub New(ByVal sName As String, ByVal sType As Short, ByVal sValue As Double)
+        Friend Sub New(ByVal sName As String, ByVal code As Short, ByVal amount As Double)
             _name = sName
-            _code = sType
-            _amount = sValue
+            _code = code
+            _amount = amount
         End Sub
         Friend Property Name() As String
             Get

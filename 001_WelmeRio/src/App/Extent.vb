@@ -18,12 +18,12 @@ Namespace Global.App
         ''' <summary>
         ''' Constructor with params
         ''' </summary>
-        Friend Sub New(ByVal minx As Double, ByVal miny As Double, ByVal maxx As Double, ByVal maxy As Double, ByVal l_style As String)
+        Friend Sub New(ByVal minx As Double, ByVal miny As Double, ByVal maxx As Double, ByVal maxy As Double, ByVal name As String)
             _minX = minx
             _minY = miny
             _maxX = maxx
             _maxY = maxy
-            _name = l_style
+            _name = name
         End Sub
         Friend Property MinX() As Double
             Get

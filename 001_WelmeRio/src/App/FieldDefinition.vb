@@ -15,11 +15,11 @@ Namespace Global.App
 
         End Sub
         'Constructor with params
-        Friend Sub New(ByVal sIMField As String, ByVal ssIMWidth As FieldType, ByVal val_1 As Integer, ByVal val_2 As Integer)
-            _name = sIMField
-            _dataType = ssIMWidth
-            _width = val_1
-            _precision = val_2
+        Friend Sub New(ByVal name As String, ByVal dataType As FieldType, ByVal width As Integer, ByVal precision As Integer)
+            _name = name
+            _dataType = dataType
+            _width = width
+            _precision = precision
         End Sub
 
         Friend Property Name() As String

@@ -15,10 +15,10 @@ Namespace Global.App
         ''' <summary>
         ''' Constructor with params
         ''' </summary>
-        Friend Sub New(ByVal sact_min As String, ByVal sact_max As String, ByVal snodata As String)
-            _title = sact_min
-            _path = sact_max
-            _description = snodata
+        Friend Sub New(ByVal title As String, ByVal path As String, ByVal description As String)
+            _title = title
+            _path = path
+            _description = description
         End Sub
 
 

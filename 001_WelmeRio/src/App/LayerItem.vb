@@ -5,9 +5,9 @@ Namespace Global.App
         Protected _index As Integer
         Friend Sub New()
         End Sub
-        Friend Sub New(ByVal Cvert As LayerSource, ByVal CgIDx As Integer)
-            _source = Cvert
-            _index = CgIDx
+        Friend Sub New(ByVal source As LayerSource, ByVal index As Integer)
+            _source = source
+            _index = index
         End Sub
         Friend Property Source() As LayerSource
             Get

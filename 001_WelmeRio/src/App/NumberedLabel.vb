@@ -17,9 +17,9 @@ Namespace Global.App
         ' ''' <summary>
         ' ''' Constructor with params
         ' ''' </summary>
-        Friend Sub New(ByVal sClass_id As Integer, ByVal sClass_name As String)
-            _number = sClass_id
-            _text = sClass_name
+        Friend Sub New(ByVal number As Integer, ByVal text As String)
+            _number = number
+            _text = text
         End Sub
 
         Friend Property Number() As Integer

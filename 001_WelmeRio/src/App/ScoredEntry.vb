@@ -12,10 +12,10 @@ Namespace Global.App
         ''' <summary>
         ''' Constructor with params
         ''' </summary>
-        Friend Sub New(ByVal sName As String, ByVal sType As FeatureItem, ByVal area As Double)
-            _label = sName
-            _target = sType
-            _score = area
+        Friend Sub New(ByVal label As String, ByVal target As FeatureItem, ByVal score As Double)
+            _label = label
+            _target = target
+            _score = score
         End Sub
         Friend Property Label() As String
             Get
