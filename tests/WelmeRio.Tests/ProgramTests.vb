@@ -33,7 +33,7 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub HostArgumentBecomesTheLayerListAWizardShowsFilteredByGeometry()
-        App.ResultStore.ri("Parcels|0|FileGDB|Polygon|" & Parcels & "*Wells|1|Shapefile|Point|/data/wells.shp*" &
+        App.ResultStore.LoadHostLayers("Parcels|0|FileGDB|Polygon|" & Parcels & "*Wells|1|Shapefile|Point|/data/wells.shp*" &
                            "Tab|2|Table|Table|/data/t.dbf*Roads|3|Shapefile|Polyline|/data/roads.shp")
         Using wizard As New BufferWizard()
             Assert.Equal({Parcels, "/data/wells.shp", "/data/roads.shp"}, wizard.cmbLay.Items.Cast(Of String)())

@@ -22,7 +22,7 @@ Public Class Wizards11Tests
     End Function
 
     Friend Shared Sub SetHostLayers()
-        App.ResultStore.ri("Wells|0|FileGDB|Point|" & Wells & "*Roads|1|FileGDB|Polyline|" & Roads &
+        App.ResultStore.LoadHostLayers("Wells|0|FileGDB|Point|" & Wells & "*Roads|1|FileGDB|Polyline|" & Roads &
                            "*Parcels|2|FileGDB|Polygon|" & Parcels)
     End Sub
 

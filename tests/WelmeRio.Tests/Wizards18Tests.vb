@@ -27,7 +27,7 @@ Public Class Wizards18Tests
 
     <Fact>
     Public Sub CopyFieldsOffersTheOtherLayersAndTheReferenceFieldsAndNeedsOnePicked()
-        App.ResultStore.ri("Parcels|0|GeoPackage|Polygon|" & Parcels & "*Zones|1|GeoPackage|Polygon|" & Zones)
+        App.ResultStore.LoadHostLayers("Parcels|0|GeoPackage|Polygon|" & Parcels & "*Zones|1|GeoPackage|Polygon|" & Zones)
         Using w As New CopyFieldsWizard()
             w.Show()
             w.cmbLay.Text = Parcels

@@ -31,7 +31,7 @@ Public Class Wizards8Tests
 
     <Fact>
     Public Sub RoutesComeFromLineLayersAndCalibrationPointsFromPointLayers()
-        App.ResultStore.ri("Roads|0|FileGDB|Polyline|" & Roads & "*Wells|1|FileGDB|Point|" & Wells & "*Parcels|2|FileGDB|Polygon|" & Parcels)
+        App.ResultStore.LoadHostLayers("Roads|0|FileGDB|Polyline|" & Roads & "*Wells|1|FileGDB|Point|" & Wells & "*Parcels|2|FileGDB|Polygon|" & Parcels)
         ' LocateFeaturesAlongRoutes gets (reference, input): the input layer holds the routes.
         Using w As New LocateFeaturesWizard()
             Assert.Equal({Roads}, w.InputLayerCombo.Items.Cast(Of String)())

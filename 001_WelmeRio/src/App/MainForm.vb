@@ -13,7 +13,7 @@ Partial Friend Class MainForm
         InitializeComponent()
 
         'Show app
-        LookupStrings.ou()
+        LookupStrings.LoadCaptions()
         ' Processes queued window messages before the longer setup below runs.
         Application.DoEvents()
 
@@ -34,7 +34,7 @@ Partial Friend Class MainForm
                     Case Else
                         fullPath = sCommandLine(1)
                         'if data carries the path, prepare list for saving
-                        Call ResultStore.ri(fullPath)
+                        Call ResultStore.LoadHostLayers(fullPath)
                 End Select
             End If
 
@@ -78,7 +78,7 @@ Partial Friend Class MainForm
             End If
 
             'add wizards
-            Call TextTables.uq()
+            Call TextTables.BuildWizardRows()
 
             'create licenses for the wizards
             Call TextTables.ur()

@@ -8,7 +8,7 @@ Namespace Global.App
         Friend ReadOnly Results As New List(Of String)
         Friend Property ResultPath As String = ""
 
-        Friend Sub ri(ByVal layerList As String)
+        Friend Sub LoadHostLayers(ByVal layerList As String)
             Layers.Clear()
             For Each item As String In layerList.Trim(""""c).Split("*"c)
                 Dim parts() As String = item.Split(New Char() {"|"c}, 5)

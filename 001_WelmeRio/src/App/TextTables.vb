@@ -7,7 +7,7 @@ Namespace Global.App
             "Sampling", "Fields", "LinRef", "Basic", "Misc", "Inout", "Network"}
 
         ''' <summary>
-        ''' The wizard rows uq builds: band, form class, mode argument ("" for none), row name.
+        ''' The wizard rows BuildWizardRows builds: band, form class, mode argument ("" for none), row name.
         ''' </summary>
         Friend ReadOnly WizardRows As New List(Of String())
 
@@ -69,7 +69,7 @@ Namespace Global.App
         ''' Builds the wizard rows; a row's name is its class name (without "Wizard") in words, with
         ''' the mode after a dash.
         ''' </summary>
-        Friend Sub uq()
+        Friend Sub BuildWizardRows()
             WizardRows.Clear()
             For b As Integer = 0 To Bands.Length - 1
                 For Each entry As String In Catalogue(b).Split(" "c)

@@ -39,7 +39,7 @@ Namespace Global.App
         ''' <summary>
         ''' Called first at start-up ("Show app"); touching the module sets its captions.
         ''' </summary>
-        Friend Sub ou()
+        Friend Sub LoadCaptions()
         End Sub
     End Module
 
