@@ -203,7 +203,7 @@ Public Class BatchEraseWizard
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim oParentForm As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.ETToolName)
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.ETToolName)
 
         Dim eraseLayerPath As String = Me.cmbLay.Text
 
@@ -246,7 +246,7 @@ Public Class BatchEraseWizard
 
         ' A return value of 0 means success. Any other value clears the stored result path and
         ' shows the batch-erase message instead.
-        Dim res As Integer = oParentForm.BatchErase(listLayers2Erase, eraseLayerPath, outPath, prefix2, force)
+        Dim res As Integer = outRun.BatchErase(listLayers2Erase, eraseLayerPath, outPath, prefix2, force)
 
         If res = 0 Then
 

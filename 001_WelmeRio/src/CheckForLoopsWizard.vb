@@ -91,11 +91,11 @@ Public Class CheckForLoopsWizard
 
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim oDB As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, sAppOutX)
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, sAppOutX)
         Dim inputNet As String = txtInputNetwork.Text
         Dim inputResults As String = txtResult.Text
 
-        Dim check As Integer = oDB.SDNCheckForLoops(inputNet, inputResults)
+        Dim check As Integer = outRun.SDNCheckForLoops(inputNet, inputResults)
         ' Zero means the check succeeded; any other value takes its message from the error
         ' handler.
         If check = 0 Then

@@ -107,7 +107,7 @@ Public Class ClassifyStreamWizard
 
     Private Sub ClassifyNetwork(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim res As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim i_strm_network As String = txtInputNetwork.Text
         Dim o_net_order As String = txtResult.Text
         Dim Method_of_classification_order_streams_for_network As Integer
@@ -121,7 +121,7 @@ Public Class ClassifyStreamWizard
         Else
             Throw New ArgumentException(StringTable.Lookup(81295))
         End If
-        Method_of_classification_order_streams_for_network = res.SDNClassifyStreams(i_strm_network, o_net_order, i_method)
+        Method_of_classification_order_streams_for_network = outRun.SDNClassifyStreams(i_strm_network, o_net_order, i_method)
         ' Zero means success. Any other value clears ResultStore.ResultPath so no stale output
         ' path remains.
         If Method_of_classification_order_streams_for_network = 0 Then

@@ -138,7 +138,7 @@ Public Class CleanDangleWizard
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim Outdcld As New CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim strInputFullFeatureName As String = LayerComboBox.Text
         Dim strOutputFullFeatureName As String = txtResult.Text
 
@@ -177,7 +177,7 @@ Public Class CleanDangleWizard
         Dim bChkNearest As Boolean = chkNearest.Checked
 
         'THE ACTUAL CALL TO THE ADVANCED EDITING
-        Dim nRes As Integer = Outdcld.CleanDangles(strInputFullFeatureName, strOutputFullFeatureName, dDangleTol, bChkNearest, dFuzzyResolution)
+        Dim nRes As Integer = outRun.CleanDangles(strInputFullFeatureName, strOutputFullFeatureName, dDangleTol, bChkNearest, dFuzzyResolution)
 
         'Display the result
         If nRes = 0 Then

@@ -115,7 +115,7 @@ Public Class CleanPolygonWizard
         End Try
     End Sub
     Private Sub cmdFinish_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim sv As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
         Dim p0 As String = cmbLay.Text
         Dim p1 As String = txtResult.Text
         Dim emsg As String = ""
@@ -140,7 +140,7 @@ Public Class CleanPolygonWizard
 
             ' Only 0 counts as success. Any other value clears the stored result path so an
             ' earlier result is not reused.
-            Dim res As Integer = sv.CleanPolygons(p0, p1, tolerance, dupresult, Fldr)
+            Dim res As Integer = outRun.CleanPolygons(p0, p1, tolerance, dupresult, Fldr)
             If res = 0 Then
                 ' ok
                 App.ResultStore.SaveResultPath(p1)

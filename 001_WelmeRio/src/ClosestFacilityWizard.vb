@@ -171,7 +171,7 @@ Public Class ClosestFacilityWizard
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim mbo As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
 
         Dim originlayer As String = Me.cmbOriginLay.Text
         Dim destinationLayer As String = Me.cmbDestinationLay.Text
@@ -207,7 +207,7 @@ Public Class ClosestFacilityWizard
         ' Barrier layer and direction go through as raw combo text and are empty when no barrier
         ' was chosen. opFacilityCustomer.Checked carries the tolerance model, and False means
         ' Customer -> Facility.
-        nCount = mbo.ClosestFacilities(inputNetwork, originlayer, destinationLayer,
+        nCount = outRun.ClosestFacilities(inputNetwork, originlayer, destinationLayer,
                                       resultLayer, tol, facilities, opFacilityCustomer.Checked,
                                       cmbBarrier.Text, cmbBarrierDirection.Text, bLinesOnly, dCutoff)
         ' A count of zero only changes the summary text. Any other count also clears

@@ -139,7 +139,7 @@ Public Class CogoInverseWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
         'Initialize dot progress reporter
-        Dim dotProgress = New AlneRix.CYVOVOOutRun(True, "created")
+        Dim outRun = New AlneRix.CYVOVOOutRun(True, "created")
 
         'Set the layer name variables from dialog from text
         Dim layerFullName As String = cmbLay.Text
@@ -198,7 +198,7 @@ Public Class CogoInverseWizard
         Dim addZM As Boolean = chkZM.Checked
 
         'Run the inverse on the input layer and write the result layer
-        Dim resAirPattern = dotProgress.CogoInverse(layerFullName, layResultName, addInverseXY, addZM, direction, units, linDensity, angDensity)
+        Dim resAirPattern = outRun.CogoInverse(layerFullName, layResultName, addInverseXY, addZM, direction, units, linDensity, angDensity)
 
         'update Message output
         If resAirPattern = 0 Then

@@ -154,7 +154,7 @@ Public Class ConnectNaturalNeighborsWizard
     '=====================================================================
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim myETGWSS As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim inputF As String = cmbLay.Text
         Dim destF As String = txtResult.Text
 
@@ -177,7 +177,7 @@ Public Class ConnectNaturalNeighborsWizard
 
         ' The tolerance text parses here because Finish is enabled only after CheckFieldsNTol
         ' accepted it as a number above zero.
-        Dim runR As Integer = myETGWSS.ConnectNaturalNeighbors(inputF, destF, snapDist)
+        Dim runR As Integer = outRun.ConnectNaturalNeighbors(inputF, destF, snapDist)
 
         ' Zero is the only value treated as success; any other code reports failure and clears the
         ' stored result path.

@@ -149,7 +149,7 @@ Public Class CreateRoutesWizard
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
         'Alg. vegrehajtasa
-        Dim ww As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
 
         Dim inputLayer As String
         Dim resultLayer As String
@@ -213,7 +213,7 @@ Public Class CreateRoutesWizard
 
         ' Only a return of 0 counts as success; any other value clears ResultStore.ResultPath and
         ' reports failure.
-        Dim res2 As Integer = ww.CreateRoutes(inputLayer, resultLayer, ids, dir, mCol, mCol2, dirStart, sel, maxRoutes)
+        Dim res2 As Integer = outRun.CreateRoutes(inputLayer, resultLayer, ids, dir, mCol, mCol2, dirStart, sel, maxRoutes)
         If res2 = 0 Then
             ResultStore.SaveResultPath(resultLayer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)

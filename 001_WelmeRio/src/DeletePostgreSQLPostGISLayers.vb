@@ -75,7 +75,7 @@ Public Class DeletePostgreSQLPostGISLayers
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
 
-        Dim Win As New AlneRix.CYVOVOOutRun(True, "delete layers from postgresql/postgis")
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, "delete layers from postgresql/postgis")
         Dim endPoint As String
         Dim databaseName As String
         endPoint = labEndPoint.Text
@@ -96,7 +96,7 @@ Public Class DeletePostgreSQLPostGISLayers
 
 
         Dim ok As Integer
-        ok = Win.DeletePostGISLayers(endPoint, databaseName, layers, m_DBPortGet, m_DBUserGet, m_DBPasswordGet)
+        ok = outRun.DeletePostGISLayers(endPoint, databaseName, layers, m_DBPortGet, m_DBUserGet, m_DBPasswordGet)
         ' Zero means success. Any other value reports errors and clears ResultStore.ResultPath.
         If ok = 0 Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = "Process realized."

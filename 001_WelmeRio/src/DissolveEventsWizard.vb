@@ -137,7 +137,7 @@ Public Class DissolveEventsWizard
     ''' <remarks>
     '''</remarks>
     Private Sub cmdFinish_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim ActivityReport As New AlneRix.CYVOVOOutRun(True, System.Windows.Forms.Application.StartupPath())
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, System.Windows.Forms.Application.StartupPath())
 
         Dim lEventTable As String = Me.cmbEventTable.Text
         Dim lOutputName As String = Me.txtResult.Text
@@ -167,7 +167,7 @@ Public Class DissolveEventsWizard
             Dim lTo As String = cmbMTo.Text
             ' A return value of 0 means the feature class was created. Any other value is turned
             ' into a message by CreateEventFLstatsMessage.
-            Dim lStats As Integer = ActivityReport.DissolveRouteEvents(lEventTable, lOutputName, lEventField, lDissolveField, lFrom, lTo)
+            Dim lStats As Integer = outRun.DissolveRouteEvents(lEventTable, lOutputName, lEventField, lDissolveField, lFrom, lTo)
 
             If (lStats = 0) Then
                 App.ResultStore.SaveResultPath(lOutputName)

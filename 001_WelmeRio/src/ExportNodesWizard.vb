@@ -116,7 +116,7 @@ Public Class ExportNodesWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim ots As CYVOVOOutRun = New CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As CYVOVOOutRun = New CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim NetName As String = cmbLay.Text
         Dim Nodes As String = txtResult.Text
 
@@ -152,7 +152,7 @@ Public Class ExportNodesWizard
 
         ' Only a return value of 0 counts as success. Any other value clears the stored result
         ' path instead of saving it.
-        Dim resl As Integer = ots.ExportNodes(NetName, Nodes, Dangling, Pseudo, Regular, NodeIDAttribute)
+        Dim resl As Integer = outRun.ExportNodes(NetName, Nodes, Dangling, Pseudo, Regular, NodeIDAttribute)
         If resl = 0 Then
             ResultStore.SaveResultPath(Nodes)
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)

@@ -157,7 +157,7 @@ Public Class ExportToGoogleWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim epw As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim layerName As String
         layerName = cmbLay.Text
 
@@ -225,7 +225,7 @@ Public Class ExportToGoogleWizard
         Dim ResOK As Integer
         ' A result of 0 is treated as success. Any other value clears ResultStore.ResultPath
         ' before the failure text is shown.
-        ResOK = epw.ExportToGoogle(layerName, KMLPath, DescrText, LabField, transparency, ZType, ZField, ZConst, ZUnits, ZAsp, extrPol, FillCol, LineCol, LineWidth, WLab, Symbol, 1, Prec)
+        ResOK = outRun.ExportToGoogle(layerName, KMLPath, DescrText, LabField, transparency, ZType, ZField, ZConst, ZUnits, ZAsp, extrPol, FillCol, LineCol, LineWidth, WLab, Symbol, 1, Prec)
         If ResOK = 0 Then
             AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
         Else

@@ -135,7 +135,7 @@ Public Class FeaturesToBoundingCirclesWizard
         End Try
     End Sub
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim event1 As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim tInText As String = cmbLay.Text
         Dim tResText As String = txtResult.Text
         Dim error1 As String = ""
@@ -157,7 +157,7 @@ Public Class FeaturesToBoundingCirclesWizard
         Else
 
             Dim appRes As Integer = 0
-            appRes = event1.FeaturesToCircles(tInText, tResText)
+            appRes = outRun.FeaturesToCircles(tInText, tResText)
 
             ' FeaturesToCircles returns 0 on success. Only then is the result path stored;
             ' otherwise the stored path is cleared.

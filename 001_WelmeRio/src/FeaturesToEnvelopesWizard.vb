@@ -136,7 +136,7 @@ Public Class FeaturesToEnvelopesWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim server = New CYVOVOOutRun(True, "FEATURES_TO_ENVELOPES")
+        Dim outRun = New CYVOVOOutRun(True, "FEATURES_TO_ENVELOPES")
 
         Dim inLayerName As String = Me.cmbLay.Text
         Dim outgeomName As String = Me.txtResult.Text
@@ -164,7 +164,7 @@ Public Class FeaturesToEnvelopesWizard
 
         ' Only a return of 0 counts as success and saves the output path. Any other value clears
         ' ResultStore.ResultPath.
-        Dim res_one As Integer = server.FeaturesToEnvelopes(inLayerName, outgeomName, tolerance)
+        Dim res_one As Integer = outRun.FeaturesToEnvelopes(inLayerName, outgeomName, tolerance)
         If res_one = 0 Then
             ResultStore.SaveResultPath(outgeomName)
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)

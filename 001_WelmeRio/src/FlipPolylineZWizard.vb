@@ -130,7 +130,7 @@ Public Class FlipPolylineZWizard
     End Sub
     Private Sub cmdFinish_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdFinish.Click
 
-        Dim rizProc As New AlneRix.CYVOVOOutRun(True, "eMapinfoTable.chm")
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, "eMapinfoTable.chm")
         Dim tableName As String = cmbLay.Text
         Dim outTable As String = Me.txtResult.Text
         Dim msg As String = ""
@@ -140,7 +140,7 @@ Public Class FlipPolylineZWizard
         Dim down As Boolean
         ' fraDir is hidden and nothing here shows it, so opDown stays checked and down is True.
         If Me.opDown.Checked Then down = True Else down = False
-        Dim rez As Integer = rizProc.FlipPolylinesZ(tableName, outTable, down)
+        Dim rez As Integer = outRun.FlipPolylinesZ(tableName, outTable, down)
         ' Only 0 counts as success; any other code clears the stored result path.
         If rez = 0 Then
             ResultStore.SaveResultPath(outTable)

@@ -157,7 +157,7 @@ Public Class GeneralizePolygonsWizard
 
     Private Sub ProcessWizard(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim ogr As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
 
         Dim intRet As Integer
 
@@ -185,7 +185,7 @@ Public Class GeneralizePolygonsWizard
         Dim tolerance As Double = Convert.ToDouble(txtTolerance.Text)
         Dim flgStandAlone As Boolean = chkStandAlone.Checked
 
-        intRet = ogr.GeneralizePolygons(istrInputShapeFile, ostrOutputFile, tolerance, flgStandAlone)
+        intRet = outRun.GeneralizePolygons(istrInputShapeFile, ostrOutputFile, tolerance, flgStandAlone)
 
         ' A zero return is treated as success; any other value clears the stored result path.
         If intRet = 0 Then

@@ -130,13 +130,13 @@ Public Class GeneralizeWizard
     End Sub
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim fun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim inLayer As String = cmbLay.Text
         Dim outLayer As String = txtResult.Text
         ' Finish is enabled only while checkRun accepts the tolerance, so this conversion gets
         ' numeric text above zero.
         Dim tol As Double = Convert.ToDouble(txtTolerance.Text)
-        Dim retval As Integer = fun.GeneralizePolylines(inLayer, outLayer, tol)
+        Dim retval As Integer = outRun.GeneralizePolylines(inLayer, outLayer, tol)
         ' Zero means success; any other value clears the stored result path.
         If retval = 0 Then
             ResultStore.SaveResultPath(outLayer)

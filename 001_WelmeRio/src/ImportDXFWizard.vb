@@ -149,11 +149,11 @@ Public Class ImportDXFWizard
 
 
     Private Sub cmdFinish_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFinish.Click
-        Dim rn As New AlneRix.CYVOVOOutRun(True, StrConstants.EEMiddleName)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StrConstants.EEMiddleName)
         Dim inputlayer As String = cmbLay.Text
         Dim outvariant As String = txtResult.Text
         Dim outputlayer As String = ""
-        Dim res_convert As Integer = rn.ImportFromDXF(inputlayer, outvariant)
+        Dim res_convert As Integer = outRun.ImportFromDXF(inputlayer, outvariant)
         ' Zero means the conversion succeeded. On any other code the stored result path is
         ' cleared.
         If res_convert = 0 Then

@@ -145,7 +145,7 @@ Public Class ImportFromGeoPackageWizard
     End Sub
 
     Private Sub OnImportExportFinish(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim MwinX As New AlneRix.CYVOVOOutRun(True, ImportGeoPackageWizardCap)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, ImportGeoPackageWizardCap)
         Dim InputFileName As String = Me.cmbLay.Text
         Dim OutputFileName As String = Me.txtResult.Text
         Dim LayerPathName As String = ""
@@ -164,7 +164,7 @@ Public Class ImportFromGeoPackageWizard
         Next
         ' Only a return of 0 counts as success. Any other value is reported as an error and clears
         ' ResultStore.ResultPath.
-        Dim IsFinished As Integer = MwinX.ImportFromGeoPackage(InputFileName, OutputFileName, LayersName)
+        Dim IsFinished As Integer = outRun.ImportFromGeoPackage(InputFileName, OutputFileName, LayersName)
         '
         If IsFinished = 0 Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = ImportWizardFinishOK

@@ -185,7 +185,7 @@ Public Class LocateFeaturesWizard
 
     ' Executes the script that carries the analysis
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim EtPy As New CYVOVOOutRun(True)
+        Dim outRun As New CYVOVOOutRun(True)
         Dim inputLayer As String = InputLayerCombo.Text
         Dim referenceLayer As String = cmbRefLay.Text
         Dim RouteIDField As String = cmbRouteIdField.Text
@@ -226,7 +226,7 @@ Public Class LocateFeaturesWizard
         Dim Attributes As Boolean
         Attributes = AttributesCheckBox.Checked
         ' Run the script
-        Dim result As Integer = EtPy.LocateFeaturesAlongRoutes(referenceLayer, inputLayer, _
+        Dim result As Integer = outRun.LocateFeaturesAlongRoutes(referenceLayer, inputLayer, _
                                                                resultLayer, RouteIDField, Tolerance, Table, Attributes)
         ' Only a return of 0 counts as success. On any other value the stored result path is
         ' cleared, so nothing from a failed run is kept.

@@ -174,7 +174,7 @@ Public Class MergeMultiWizard
 
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim CommonOutOldData As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim baseLayer As String = Me.cmbLay.Text
         Dim resLayer As String = Me.txtResult.Text
         Dim refLayer As String = ""
@@ -190,7 +190,7 @@ Public Class MergeMultiWizard
                 ' items A and B with separator S the string is "ASBS".
                 txtStrRes = txtStrRes & Me.lst2.Items.Item(cntr).ToString & StringTable.Lookup(5274)
             Next
-            tMergeRes = CommonOutOldData.MergeMulti(baseLayer, txtStrRes, resLayer)
+            tMergeRes = outRun.MergeMulti(baseLayer, txtStrRes, resLayer)
 
             ' MergeMulti returns 0 on success. Only then is the result path stored.
             If tMergeRes = 0 Then

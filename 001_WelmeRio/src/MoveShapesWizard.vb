@@ -129,7 +129,7 @@ Public Class MoveShapesWizard
 
 #Region "Finish"
     Private Sub cmdFinish_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFinish.Click
-        Dim q As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, "Move shapes")
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, "Move shapes")
         Dim inp As String = cmbLay.Text
         Dim outp As String = txtResult.Text
         Dim dx, dy As Double
@@ -146,7 +146,7 @@ Public Class MoveShapesWizard
         Else
             dy = 0
         End If
-        Dim res As Integer = q.MoveShapes(inp, outp, dx, dy)
+        Dim res As Integer = outRun.MoveShapes(inp, outp, dx, dy)
 
         ' A zero return is the only success case. Otherwise the stored result path is cleared
         ' rather than left pointing at an earlier output.

@@ -118,12 +118,12 @@ Public Class MultipointToPointWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim exe As New CYVOVOOutRun(True, NameOf(ExportToXYZWizard))
+        Dim outRun As New CYVOVOOutRun(True, NameOf(ExportToXYZWizard))
         Dim inputLayerName As String = cmbLay.Text
         Dim outputFC As String = txtResult.Text
         Dim inputZ As Boolean = chkZ.Checked
         Dim inputM As Boolean = chkM.Checked
-        Dim multipointToPointErr As Integer = exe.MultipointsToPoints(inputLayerName, outputFC, inputZ, inputM)
+        Dim multipointToPointErr As Integer = outRun.MultipointsToPoints(inputLayerName, outputFC, inputZ, inputM)
         ' Only zero counts as success. Any other code clears ResultPath so that no output path is
         ' kept for a failed run.
         If multipointToPointErr = 0 Then

@@ -191,7 +191,7 @@ Public Class PerpendicularsWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim cppCls As AlneRix.CYVOVOOutRun = New CYVOVOOutRun(True, "Warning")
+        Dim outRun As AlneRix.CYVOVOOutRun = New CYVOVOOutRun(True, "Warning")
 
         Dim sourceLayer As String = Me.cmbLay.Text
 
@@ -219,7 +219,7 @@ Public Class PerpendicularsWizard
         ' argument.
         Dim perpendInt As Boolean = chkKeepSourceSref.Checked
 
-        Dim res As Integer = cppCls.PerpendicularsToPolylines(sourceLayer, centerLayer, outputLayer, tolerance, perpendInt)
+        Dim res As Integer = outRun.PerpendicularsToPolylines(sourceLayer, centerLayer, outputLayer, tolerance, perpendInt)
 
         ' A zero return counts as success. Only then is the output path stored; any other value
         ' clears ResultPath.

@@ -154,7 +154,7 @@ Public Class PointIntersectionWizard
     ''' every show. On a failed selection check the wizard closes without running the intersection.
     ''' </summary>
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim ObjEt As New AlneRix.CYVOVOOutRun(True, My.Resources.oTestGW)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, My.Resources.oTestGW)
         'get feature name 
         Dim inp As String = cmbLay.Text
         Dim refLay As String = cmbRefLay.Text
@@ -172,7 +172,7 @@ Public Class PointIntersectionWizard
             Exit Sub
         End If
         Dim transferAtt As Boolean = Me.chkTransferAtt.Checked
-        Dim esito As Integer = ObjEt.PointIntersection(inp, refLay, result, transferAtt)
+        Dim esito As Integer = outRun.PointIntersection(inp, refLay, result, transferAtt)
         ' Zero means success. Only then is the result path stored; otherwise the stored path is
         ' cleared.
         If esito = 0 Then

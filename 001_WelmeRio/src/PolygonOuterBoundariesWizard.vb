@@ -181,7 +181,7 @@ Public Class PolygonOuterBoundariesWizard
         ' run function and show result
         '----------------------------------------------------
 
-        Dim etaGW As New AlneRix.CYVOVOOutRun(True, "")
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, "")
 
         Dim inplayer As String = LayerCombo.Text
         Dim outLayer As String = txtResult.Text
@@ -211,7 +211,7 @@ Public Class PolygonOuterBoundariesWizard
 
 
         ' 0 means success. Any other value is treated as failure.
-        resRun = etaGW.PolygonOuterBoundaries(inplayer, outLayer)
+        resRun = outRun.PolygonOuterBoundaries(inplayer, outLayer)
 
         If resRun = 0 Then
             App.ResultStore.SaveResultPath(outLayer)

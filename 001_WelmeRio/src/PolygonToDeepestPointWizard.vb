@@ -134,7 +134,7 @@ Public Class PolygonToDeepestPointWizard
     ''' shows its message instead of running the tool.
     ''' </summary>
     Private Sub apply(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim aSplash As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
         Dim resText, linLayName, polygonsLay As String
         Dim ret As Integer
         Dim mRes As DialogResult
@@ -156,7 +156,7 @@ Public Class PolygonToDeepestPointWizard
         Else
             '99. Запуск алгоритма, возврат результата, помещение результатов в слои, показ результатов
             '   Выполнение в AlneRix
-            ret = aSplash.PolygonsToDeepestPoints(linLayName, polygonsLay)
+            ret = outRun.PolygonsToDeepestPoints(linLayName, polygonsLay)
             ' A return of 0 is the only success. Only then is the output path saved; any other
             ' value clears the stored result path.
             If ret = 0 Then

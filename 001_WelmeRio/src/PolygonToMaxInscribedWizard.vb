@@ -150,7 +150,7 @@ Public Class PolygonToMaxInscribedWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim Ol As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
 
         Dim inputLayer As String = cmbLay.Text
         Dim outputLayer As String = txtResult.Text
@@ -174,7 +174,7 @@ Public Class PolygonToMaxInscribedWizard
 
         ' Zero means success. Any other return counts as failure and clears the stored result
         ' path.
-        Dim i = Ol.PolygonsToMaxInscribedCircles(inputLayer, outputLayer)
+        Dim i = outRun.PolygonsToMaxInscribedCircles(inputLayer, outputLayer)
         If i = 0 Then
             App.ResultStore.SaveResultPath(outputLayer) ' add layer
             App.AppContext.MainForms.ResultDialog.labRes.Text = App.StringTable.Lookup(19852)

@@ -157,7 +157,7 @@ Public Class PolygonToPolylineAdvancedWizard
         End Try
     End Sub
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
-        Dim xx As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
         ' Get input param values
         ' Полигональный слой
         Dim polygonsLayer As String = cmbLay.Text
@@ -194,7 +194,7 @@ Public Class PolygonToPolylineAdvancedWizard
         ' Добавляемое поле
         Dim appendedField As String = cmbFields.Text
         ' Execute convertion
-        Dim ress As Integer = xx.PolygonsToPolylinesAdvanced(polygonsLayer, resultLayer, stratch, attrMap, appendedField)
+        Dim ress As Integer = outRun.PolygonsToPolylinesAdvanced(polygonsLayer, resultLayer, stratch, attrMap, appendedField)
         ' Only a zero return counts as success. Any other value clears the stored result path
         ' instead of saving the new one.
         If ress = 0 Then

@@ -169,7 +169,7 @@ Public Class RedefineFieldsWizard
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles cmdFinish.Click
         '
-        Dim suit As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
         '
 
         Dim input$ = cmbLay.Text
@@ -248,7 +248,7 @@ Public Class RedefineFieldsWizard
 
         Next
         '
-        iTest = suit.RedefineFields(input, output, fields)
+        iTest = outRun.RedefineFields(input, output, fields)
         ' A return of 0 from RedefineFields counts as success. Only then is the output stored as
         ' the result path.
         If iTest = 0 Then

@@ -190,9 +190,9 @@ Public Class SelectAndExportWizard
         ' The result path is read before the run, and only a return of 0 counts as success; any
         ' other value clears ResultPath.
         Dim outputLayer As String = txtResult.Text
-        Dim zu As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
 
-        Dim ret As Integer = zu.SelectAndExport(cmbLay.Text, txtResult.Text, txtExpression.Text)
+        Dim ret As Integer = outRun.SelectAndExport(cmbLay.Text, txtResult.Text, txtExpression.Text)
         If ret = 0 Then
             'Загружаем слой
             App.ResultStore.SaveResultPath(outputLayer)

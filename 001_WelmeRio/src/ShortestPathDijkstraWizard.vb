@@ -159,7 +159,7 @@ Public Class ShortestPathDijkstraWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim mmoWizOp As New AlneRix.CYVOVOOutRun(True, "ShortestPathDijkstra")
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, "ShortestPathDijkstra")
 
         Dim LineLayer As String
         Dim InputNetwork As String
@@ -193,7 +193,7 @@ Public Class ShortestPathDijkstraWizard
         End If
 
         ' A return of 0 is treated as success; any other value counts as failure.
-        Dim res = mmoWizOp.ShortestPath(InputNetwork, LineLayer, ResultLayer, Tolerance, barrier, Direction, cmbDirection, sortOrder)
+        Dim res = outRun.ShortestPath(InputNetwork, LineLayer, ResultLayer, Tolerance, barrier, Direction, cmbDirection, sortOrder)
 
         If res = 0 Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)

@@ -118,7 +118,7 @@ Public Class SmoothPolygonsWizard
 
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
         Dim lret As Integer
-        Dim constrX As New CYVOVOOutRun(True, "")
+        Dim outRun As New CYVOVOOutRun(True, "")
         Dim inputLayer As String = Me.cmbLay.Text
         Dim outputLayer As String = Me.txtResult.Text
         Dim strError = ""
@@ -174,14 +174,14 @@ Public Class SmoothPolygonsWizard
             dGeneralize = 0
         End If
         If opBezier.Checked Then
-            lret = constrX.SmoothPolygonsBezier(inputLayer, outputLayer, iDegU, dDensify, dGeneralize)
+            lret = outRun.SmoothPolygonsBezier(inputLayer, outputLayer, iDegU, dDensify, dGeneralize)
         ElseIf opB.Checked Then
-            lret = constrX.SmoothPolygonsBSpline(inputLayer, outputLayer, iDegU, iDegV, dDensify, dGeneralize)
+            lret = outRun.SmoothPolygonsBSpline(inputLayer, outputLayer, iDegU, iDegV, dDensify, dGeneralize)
         ElseIf opT.Checked Then
-            lret = constrX.SmoothPolygonsTSpline(inputLayer, outputLayer, iDegU, iDegV, dDensify, dGeneralize)
+            lret = outRun.SmoothPolygonsTSpline(inputLayer, outputLayer, iDegU, iDegV, dDensify, dGeneralize)
         Else
             ' If no option is checked, Bezier smoothing is used.
-            lret = constrX.SmoothPolygonsBezier(inputLayer, outputLayer, iDegU, dDensify, dGeneralize)
+            lret = outRun.SmoothPolygonsBezier(inputLayer, outputLayer, iDegU, dDensify, dGeneralize)
         End If
 
         ' Only 0 counts as success. Any other code clears the stored result path and reports a

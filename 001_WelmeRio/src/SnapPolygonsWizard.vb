@@ -166,7 +166,7 @@ Public Class SnapPolygonsWizard
 #Region "BUTTONS"
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim QGWizard As New AlneRix.CYVOVOOutRun(True, "Snap polygons wizard")
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, "Snap polygons wizard")
 
 
         ' Manage input params
@@ -213,7 +213,7 @@ Public Class SnapPolygonsWizard
         Dim usez As Boolean = chkSnapZ.Checked
 
         ' Run snap
-        Dim retI As Integer = QGWizard.SnapPolygons(inLay, refLay, outLay, tol, method, opt, usez)
+        Dim retI As Integer = outRun.SnapPolygons(inLay, refLay, outLay, tol, method, opt, usez)
 
         ' Message
         If retI = 0 Then

@@ -154,7 +154,7 @@ Public Class SortShapesWizard
 
         'Инициалищация объекта класса операций работы с полигонами
 
-        Dim ogeneralization As New CYVOVOOutRun(True, "Obj Generalization")
+        Dim outRun As New CYVOVOOutRun(True, "Obj Generalization")
 
         Dim slay As String = Me.cmbLay.Text
         Dim soutlay As String = Me.txtResult.Text
@@ -191,7 +191,7 @@ Public Class SortShapesWizard
 
         Dim res As Integer
         ' Zero means success; any other value is reported as an error.
-        res = ogeneralization.SortShapes(slay, soutlay, psort)
+        res = outRun.SortShapes(slay, soutlay, psort)
 
         If res = 0 Then
             ResultStore.SaveResultPath(soutlay)

@@ -207,7 +207,7 @@ Public Class SpatialJoinWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
         'setup the Output
-        Dim etwx As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
 
         ' File path vars
         Dim tarlay As String = cmbLay.Text                                                                    ' Set the tarlay variable to equal the tarlay combobox text
@@ -266,7 +266,7 @@ Public Class SpatialJoinWizard
             Dim sa As Boolean = chkStats.Checked
             ' A return value of 0 is treated as success. Any other value clears the stored result
             ' path and shows the failure text.
-            Dim res As Integer = etwx.SpatialJoin(tarlay, reflay, output, str, T, summ, so, sa)
+            Dim res As Integer = outRun.SpatialJoin(tarlay, reflay, output, str, T, summ, so, sa)
 
             Select Case res
                 Case 0

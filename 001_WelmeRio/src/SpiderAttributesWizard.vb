@@ -201,7 +201,7 @@ Public Class SpiderAttributesWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim wOut_dll As New AlneRix.CYVOVOOutRun(True, cNetRes.SpiderAttributesWizard_caption)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, cNetRes.SpiderAttributesWizard_caption)
         Dim input_layer As String
         Dim input_ref_layer As String
         Dim result_layer As String
@@ -240,7 +240,7 @@ Public Class SpiderAttributesWizard
         checkSrs = Me.chkKeepSourceSref.Checked
         ' A return of 0 means success. Any other value clears the stored result path instead of
         ' saving it.
-        Dim ret As Integer = wOut_dll.SpiderDiagramAttributeLink(input_layer, input_ref_layer, result_layer, center_link_name, destination_link_name, tolerance, checkSrs)
+        Dim ret As Integer = outRun.SpiderDiagramAttributeLink(input_layer, input_ref_layer, result_layer, center_link_name, destination_link_name, tolerance, checkSrs)
         If ret = 0 Then
             App.ResultStore.SaveResultPath(result_layer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = cNetRes.common_msg_layerCreatedSuccessfully

@@ -128,7 +128,7 @@ Public Class StationLinesWizard
   Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
     ' Start the Dialog.
 
-    Dim oDialog As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, "Out Special")
+    Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, "Out Special")
 
     Dim lineLayer As String = cmbLay.Text
     Dim stationPointsLayer As String = txtResult.Text
@@ -185,7 +185,7 @@ Public Class StationLinesWizard
       End If
     End If
 
-    Dim metInput As Integer = oDialog.CreateStationLines(lineLayer, stationPointsLayer, stationDistance, stationSide, lineLengthMethod, arrowLength)
+    Dim metInput As Integer = outRun.CreateStationLines(lineLayer, stationPointsLayer, stationDistance, stationSide, lineLengthMethod, arrowLength)
     ' A return of 0 means success. Any other value clears the stored result path, so no layer is
     ' registered.
     If metInput = 0 Then

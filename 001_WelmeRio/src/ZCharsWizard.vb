@@ -168,7 +168,7 @@ Public Class ZCharsWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim mrThread As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.msgChezMill)
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.msgChezMill)
         '-------------------------------------------------------------------------------------------
         'Extract all params
         Dim _inputLayer As String = cmbLay.Text
@@ -189,7 +189,7 @@ Public Class ZCharsWizard
         Dim iReturn As Integer
 
         'Create GuidoThread and MultiThread
-        iReturn = mrThread.PolylineZCharacteristics(_inputLayer, _outputLayer, _LinearTolerance, _AngularTolerance, _MaxDistance)
+        iReturn = outRun.PolylineZCharacteristics(_inputLayer, _outputLayer, _LinearTolerance, _AngularTolerance, _MaxDistance)
         ' A zero return means the process started. Any other value clears the stored result path,
         ' but the result dialog is still shown.
         If iReturn = 0 Then
