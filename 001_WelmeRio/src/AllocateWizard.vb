@@ -72,12 +72,12 @@ Public Class AllocateWizard
         Try
 
             Dim fileitm As GeoCore.GeoFileItem
-            Dim eef As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim inPnt As String = AppGlobals.Settings.inputDialogPath
-            eef.SetPath(inPnt)
-            eef.Filter = AddressOf FilterGeo
-            eef.ShowDialog()
-            fileitm = eef.GeoFileItem
+            fileDialog.SetPath(inPnt)
+            fileDialog.Filter = AddressOf FilterGeo
+            fileDialog.ShowDialog()
+            fileitm = fileDialog.GeoFileItem
             ' A cancelled dialog gives no item and keeps the current selection.
             If fileitm Is Nothing Then Exit Sub
             Dim l As String = fileitm.FullFeatureName
@@ -129,11 +129,11 @@ Public Class AllocateWizard
             Dim valid As Boolean
             Dim b As Boolean
             Dim en As GeoCore.GeoFileItem
-            Dim eef As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim outPnt As String = AppGlobals.Settings.outputDialogPath
-            eef.SetPath(outPnt)
-            eef.Filter = AddressOf filterTabularData
-            en = eef.Save
+            fileDialog.SetPath(outPnt)
+            fileDialog.Filter = AddressOf filterTabularData
+            en = fileDialog.Save
             Dim Res As String
             If en Is Nothing Then
                 l = String.Empty
@@ -252,11 +252,11 @@ Public Class AllocateWizard
             Dim valid As Boolean
             Dim b As Boolean
             Dim en As GeoCore.GeoFileItem
-            Dim eef As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim outPnt As String = AppGlobals.Settings.outputDialogPath
-            eef.SetPath(outPnt)
-            eef.Filter = AddressOf filterTabularData
-            en = eef.Save
+            fileDialog.SetPath(outPnt)
+            fileDialog.Filter = AddressOf filterTabularData
+            en = fileDialog.Save
             Dim Res As String
             If en Is Nothing Then
                 l = String.Empty
@@ -372,12 +372,12 @@ Public Class AllocateWizard
         Try
 
             Dim fileitm As GeoCore.GeoFileItem
-            Dim eef As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim inPolygon As String = AppGlobals.Settings.inputDialogPath
-            eef.SetPath(inPolygon)
-            eef.Filter = AddressOf FilterRefGeo
-            Dim res As DialogResult = eef.ShowDialog
-            fileitm = eef.GeoFileItem
+            fileDialog.SetPath(inPolygon)
+            fileDialog.Filter = AddressOf FilterRefGeo
+            Dim res As DialogResult = fileDialog.ShowDialog
+            fileitm = fileDialog.GeoFileItem
             If fileitm Is Nothing Then Exit Sub
             Dim l As String = fileitm.FullFeatureName
             If fileitm.FileType = GeoCore.GeoFileType.Shapefile Then

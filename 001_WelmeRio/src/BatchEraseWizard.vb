@@ -85,14 +85,14 @@ Public Class BatchEraseWizard
 
         Try
 
-            Dim fCilp As GeoCore.Tools.ValbeLix = New GeoCore.Tools.ValbeLix
+            Dim fileDialog As GeoCore.Tools.ValbeLix = New GeoCore.Tools.ValbeLix
             Dim p As String = App.AppGlobals.Settings.inputDialogPath
-            fCilp.SetPath(p)
+            fileDialog.SetPath(p)
 
-            fCilp.Filter = AddressOf FilterLayers2
-            Dim resPath As DialogResult = fCilp.ShowDialog
+            fileDialog.Filter = AddressOf FilterLayers2
+            Dim resPath As DialogResult = fileDialog.ShowDialog
 
-            Dim geofile As GeoCore.GeoFileItem = fCilp.GeoFileItem
+            Dim geofile As GeoCore.GeoFileItem = fileDialog.GeoFileItem
             If geofile Is Nothing Then
 
                 Exit Sub

@@ -36,12 +36,12 @@ Public Class BufferPolylinesNoOverlapsWizard
             Dim layName As String
             Dim geoFileItem As GeoFileItem
 
-            Dim msg As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
             Dim path As String = App.AppGlobals.Settings.inputDialogPath
-            msg.SetPath(path)
-            msg.Filter = AddressOf myFilter
-            Dim res As DialogResult = msg.ShowDialog()
-            geoFileItem = msg.GeoFileItem
+            fileDialog.SetPath(path)
+            fileDialog.Filter = AddressOf myFilter
+            Dim res As DialogResult = fileDialog.ShowDialog()
+            geoFileItem = fileDialog.GeoFileItem
             If geoFileItem Is Nothing Then Exit Sub
             layName = geoFileItem.FullFeatureName
             ' A file geodatabase is remembered as itself, since the next dialog opens inside it;
@@ -91,11 +91,11 @@ Public Class BufferPolylinesNoOverlapsWizard
             Dim exists, ok As Boolean
 
             Dim geoFileItem As GeoFileItem
-            Dim msg As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
             Dim path As String = App.AppGlobals.Settings.outputDialogPath
-            msg.SetPath(path)
-            msg.Filter = AddressOf mySaveFilter
-            geoFileItem = msg.Save
+            fileDialog.SetPath(path)
+            fileDialog.Filter = AddressOf mySaveFilter
+            geoFileItem = fileDialog.Save
             If geoFileItem IsNot Nothing Then
                 If geoFileItem.FileType = GeoFileType.FileGDB Then
                     ' A geodatabase output is addressed as the geodatabase path plus "\" plus the

@@ -33,14 +33,14 @@ Public Class CreateSingleDirectionNetworkWizard
 
     Private Sub cmdInputLayer_Click(sender As Object, e As EventArgs) Handles cmdInputLayer.Click
         Try
-            Dim fl As ValbeLix = New ValbeLix()
+            Dim fileDialog As ValbeLix = New ValbeLix()
             Dim path As String = AppGlobals.Settings.inputDialogPath
-            fl.SetPath(path)
+            fileDialog.SetPath(path)
 
-            fl.Filter = New Predicate(Of FileItem)(AddressOf onlyLinesFilter)
-            Dim res As DialogResult = fl.ShowDialog()
+            fileDialog.Filter = New Predicate(Of FileItem)(AddressOf onlyLinesFilter)
+            Dim res As DialogResult = fileDialog.ShowDialog()
 
-            Dim rsItm As GeoFileItem = fl.GeoFileItem
+            Dim rsItm As GeoFileItem = fileDialog.GeoFileItem
             ' A cancelled or empty pick yields no item; the dialog result itself is not consulted.
             If rsItm Is Nothing Then Return
             Dim rsName As String = rsItm.FullFeatureName

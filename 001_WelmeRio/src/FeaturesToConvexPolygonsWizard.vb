@@ -42,12 +42,12 @@ Public Class FeaturesToConvexPolygonsWizard
     ''' <remarks>Выбранный слой добавляется в комбо-бокс входного слоя и становится текущим.</remarks>
     Private Sub cmdInputLayer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
         Try
-            Dim fileItem As ValbeLix = New ValbeLix()
+            Dim fileDialog As ValbeLix = New ValbeLix()
             Dim lastFile As String = App.AppGlobals.Settings.inputDialogPath
-            fileItem.SetPath(lastFile)
-            fileItem.Filter = AddressOf onFileDialogFilter
-            Dim answer As DialogResult = fileItem.ShowDialog()
-            Dim geofile As GeoFileItem = fileItem.GeoFileItem
+            fileDialog.SetPath(lastFile)
+            fileDialog.Filter = AddressOf onFileDialogFilter
+            Dim answer As DialogResult = fileDialog.ShowDialog()
+            Dim geofile As GeoFileItem = fileDialog.GeoFileItem
             ' Nothing is returned when the dialog is cancelled or no file was picked; the saved
             ' folder and the list then stay unchanged.
             If geofile Is Nothing Then Return 'Имя не задано - пустой список файлов
@@ -102,11 +102,11 @@ Public Class FeaturesToConvexPolygonsWizard
                 MsgBox("Задайте исходный слой!", MsgBoxStyle.OkOnly, "Ошибка")
                 Exit Sub
             End If
-            Dim fileItem As ValbeLix = New ValbeLix()
+            Dim fileDialog As ValbeLix = New ValbeLix()
             Dim lastFile As String = App.AppGlobals.Settings.outputDialogPath
-            fileItem.SetPath(lastFile)
-            fileItem.Filter = AddressOf onOutputFileDialogFilter
-            Dim buffer As GeoFileItem = fileItem.Save()
+            fileDialog.SetPath(lastFile)
+            fileDialog.Filter = AddressOf onOutputFileDialogFilter
+            Dim buffer As GeoFileItem = fileDialog.Save()
             Dim fullLayerName As String
             If buffer IsNot Nothing Then
                 If buffer.FileType = GeoFileType.Folder Then

@@ -37,19 +37,19 @@ Public Class PointsOnPolylinesWizard
 
             Dim iLay As Integer
             Dim sLayName As String
-            Dim fi As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
 
 
             Dim initDirectory As String
             initDirectory = AppGlobals.Settings.inputDialogPath
-            fi.SetPath(initDirectory)
-            fi.Filter = New Predicate(Of FileItem)(AddressOf isInputLayer)
+            fileDialog.SetPath(initDirectory)
+            fileDialog.Filter = New Predicate(Of FileItem)(AddressOf isInputLayer)
 
-            fi.ShowDialog()
+            fileDialog.ShowDialog()
 
             Dim geofi As GeoFileItem
 
-            geofi = fi.GeoFileItem
+            geofi = fileDialog.GeoFileItem
             If geofi Is Nothing Then Exit Sub
 
 
@@ -93,13 +93,13 @@ Public Class PointsOnPolylinesWizard
             End If
 
 
-            Dim fi As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
             Dim initDirectory As String
             initDirectory = AppGlobals.Settings.outputDialogPath
-            fi.SetPath(initDirectory)
-            fi.Filter = New Predicate(Of FileItem)(AddressOf isResultLayer)
+            fileDialog.SetPath(initDirectory)
+            fileDialog.Filter = New Predicate(Of FileItem)(AddressOf isResultLayer)
             Dim geofi As GeoFileItem
-            geofi = fi.Save
+            geofi = fileDialog.Save
             Dim firstPart As String
             If geofi IsNot Nothing Then
                 If geofi.FileType = GeoFileType.FileGDB Then

@@ -44,12 +44,12 @@ Public Class PolylineToMultipointWizard
 
     Private Sub cmdInputLayer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
         Try
-            Dim ed As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim outputPath As String = AppGlobals.Settings.inputDialogPath
-            ed.SetPath(outputPath)
-            ed.Filter = AddressOf FilterMethodPolylineM
-            Dim dr As DialogResult = ed.ShowDialog
-            Dim geoItem As GeoCore.GeoFileItem = ed.GeoFileItem
+            fileDialog.SetPath(outputPath)
+            fileDialog.Filter = AddressOf FilterMethodPolylineM
+            Dim dr As DialogResult = fileDialog.ShowDialog
+            Dim geoItem As GeoCore.GeoFileItem = fileDialog.GeoFileItem
 
             If geoItem Is Nothing Then Exit Sub
             Dim outLayer As String = geoItem.FullFeatureName
@@ -92,13 +92,13 @@ Public Class PolylineToMultipointWizard
             End If
             Dim outLayer As String
             Dim geoItem As GeoCore.GeoFileItem
-            Dim ed As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim oPath As String = AppGlobals.Settings.outputDialogPath
 
-            ed.SetPath(oPath)
-            ed.Filter = AddressOf FilterMethodAny
+            fileDialog.SetPath(oPath)
+            fileDialog.Filter = AddressOf FilterMethodAny
 
-            geoItem = ed.Save
+            geoItem = fileDialog.Save
 
             ' Cancelling the save dialog leaves outLayer empty, and that empty value is still
             ' passed to BuildResultPath below.

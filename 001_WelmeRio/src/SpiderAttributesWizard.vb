@@ -85,14 +85,14 @@ Public Class SpiderAttributesWizard
         Try
             Dim curItem As GeoCore.GeoFileItem
             Dim layerName As String
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim pathii As String
             pathii = App.AppGlobals.Settings.inputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
-            pp.Filter = AddressOf lyr_1_filter
-            pp.ShowDialog()
-            curItem = pp.GeoFileItem
+            fileDialog.Filter = AddressOf lyr_1_filter
+            fileDialog.ShowDialog()
+            curItem = fileDialog.GeoFileItem
             If curItem Is Nothing Then
                 Exit Sub
             End If
@@ -146,18 +146,18 @@ Public Class SpiderAttributesWizard
             Dim layerExists As Boolean
 
             Dim curItem As GeoCore.GeoFileItem
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
 
             Dim pathii As String
             pathii = App.AppGlobals.Settings.outputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
             'assign the filter
-            pp.Filter = AddressOf result_filter
+            fileDialog.Filter = AddressOf result_filter
 
             ' A cancelled save leaves layerFile empty. It is still passed to BuildResultPath, and
             ' whatever that returns replaces the previous result text.
-            curItem = pp.Save()
+            curItem = fileDialog.Save()
             If curItem Is Nothing Then
                 layerFile = String.Empty
             Else
@@ -389,14 +389,14 @@ Public Class SpiderAttributesWizard
         Try
             Dim curItem As GeoCore.GeoFileItem
             Dim layerName As String
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim pathii As String
             pathii = App.AppGlobals.Settings.inputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
-            pp.Filter = AddressOf lyr_2_filter
-            pp.ShowDialog()
-            curItem = pp.GeoFileItem
+            fileDialog.Filter = AddressOf lyr_2_filter
+            fileDialog.ShowDialog()
+            curItem = fileDialog.GeoFileItem
             If curItem Is Nothing Then
                 Exit Sub
             End If

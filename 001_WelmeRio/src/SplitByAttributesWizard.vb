@@ -65,13 +65,13 @@ Public Class SplitByAttributesWizard
 
     Private Sub cmdInputLayer_Click(sender As Object, e As EventArgs) Handles cmdInputLayer.Click
         Try
-            Dim fadfd As New ValbeLix()
+            Dim fileDialog As New ValbeLix()
             Dim inputDirectory As String = AppGlobals.Settings.inputDialogPath
-            fadfd.SetPath(inputDirectory)
-            fadfd.Filter = AddressOf FilterInput
-            fadfd.ShowDialog()
+            fileDialog.SetPath(inputDirectory)
+            fileDialog.Filter = AddressOf FilterInput
+            fileDialog.ShowDialog()
 
-            Dim selectedItem As GeoFileItem = fadfd.GeoFileItem
+            Dim selectedItem As GeoFileItem = fileDialog.GeoFileItem
             If selectedItem Is Nothing Then Return
 
             Dim fullPath As String = selectedItem.FullFeatureName

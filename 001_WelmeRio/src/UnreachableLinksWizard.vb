@@ -62,16 +62,16 @@ Public Class UnreachableLinksWizard
             Dim fileName As String
             Dim fobj As GeoFileItem
             '
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
             Dim p = AppGlobals.Settings.inputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByGeoType
 
-            cefd.Filter = entityFilter
-            Dim res = cefd.ShowDialog()
+            fileDialog.Filter = entityFilter
+            Dim res = fileDialog.ShowDialog()
             '
-            fobj = cefd.GeoFileItem
+            fobj = fileDialog.GeoFileItem
             ' Cancelling the dialog leaves the combo and the saved path unchanged.
             If fobj Is Nothing Then Exit Sub
 
@@ -114,15 +114,15 @@ Public Class UnreachableLinksWizard
             Dim resultFileName As String
             Dim IsFileExist As Boolean
             Dim IsFileRemoved As Boolean
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
 
             Dim p = AppGlobals.Settings.outputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByFileType
-            cefd.Filter = entityFilter
+            fileDialog.Filter = entityFilter
             '
-            Dim fileTranspRoutes = cefd.Save
+            Dim fileTranspRoutes = fileDialog.Save
             If Not fileTranspRoutes Is Nothing Then
                 '
                 If fileTranspRoutes.FileType = GeoFileType.MapInfo Then
@@ -372,15 +372,15 @@ Public Class UnreachableLinksWizard
             Dim fileBarrierName As String
             Dim fobj As GeoFileItem
             '
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
             Dim p = AppGlobals.Settings.inputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByGeoType
-            cefd.Filter = entityFilter
-            Dim res = cefd.ShowDialog()
+            fileDialog.Filter = entityFilter
+            Dim res = fileDialog.ShowDialog()
             '
-            fobj = cefd.GeoFileItem
+            fobj = fileDialog.GeoFileItem
             If fobj Is Nothing Then Exit Sub
 
             fileBarrierName = fobj.FullFeatureName

@@ -51,16 +51,16 @@ Public Class ZCharsWizard
             Dim strFeature As String
             Dim gItem As GeoFileItem
 
-            Dim ld As New ValbeLix
+            Dim fileDialog As New ValbeLix
             Dim sPath As String = AppGlobals.Settings.inputDialogPath
-            ld.SetPath(sPath)
+            fileDialog.SetPath(sPath)
             '------------------------------------------
             'set delegate for Filter object
-            ld.Filter = AddressOf VectorOrTab
+            fileDialog.Filter = AddressOf VectorOrTab
 
-            Dim ris As DialogResult = ld.ShowDialog()
+            Dim ris As DialogResult = fileDialog.ShowDialog()
             'Determine if the DialogResult value is DialogResult.OK.
-            gItem = ld.GeoFileItem
+            gItem = fileDialog.GeoFileItem
             ' The dialog result is not checked. A cancelled dialog is detected only by a missing
             ' item.
             If gItem Is Nothing Then
@@ -114,13 +114,13 @@ Public Class ZCharsWizard
             Dim bolExistPath As Boolean
             Dim bolFileExist As Boolean
 
-            Dim ld As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
             Dim sPath As String = AppGlobals.Settings.outputDialogPath
-            ld.SetPath(sPath)
+            fileDialog.SetPath(sPath)
             'set delegate for Filter object
-            ld.Filter = AddressOf VectorOrImage
+            fileDialog.Filter = AddressOf VectorOrImage
 
-            Dim gItemRes As GeoFileItem = ld.Save
+            Dim gItemRes As GeoFileItem = fileDialog.Save
             If Not gItemRes Is Nothing Then
                 'Start assigning path layer
                 If gItemRes.FileType = GeoFileType.FileGDB Then
