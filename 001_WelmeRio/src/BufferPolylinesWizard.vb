@@ -143,17 +143,17 @@ Public Class BufferPolylinesWizard
 
         Dim runApp As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
         Dim sInput, sOutput As String
-        Dim sParcer As String
+        Dim errorText As String
 
         sInput = Me.cmbLay.Text
         sOutput = Me.txtResult.Text
-        sParcer = ""
+        errorText = ""
 
-        ' On failure, sParcer receives the message, which is shown in the result dialog before the
+        ' On failure, errorText receives the message, which is shown in the result dialog before the
         ' wizard closes.
-        If Not App.InputValidator.CheckLayerSelection(sInput, sParcer, "") Then
+        If Not App.InputValidator.CheckLayerSelection(sInput, errorText, "") Then
 
-            App.AppContext.MainForms.ResultDialog.labRes.Text = sParcer
+            App.AppContext.MainForms.ResultDialog.labRes.Text = errorText
             With App.AppContext.MainForms.ResultDialog
                 .StartPosition = FormStartPosition.Manual
                 .Left = Me.Left

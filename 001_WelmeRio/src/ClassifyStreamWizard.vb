@@ -110,7 +110,7 @@ Public Class ClassifyStreamWizard
         Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim i_strm_network As String = txtInputNetwork.Text
         Dim o_net_order As String = txtResult.Text
-        Dim Method_of_classification_order_streams_for_network As Integer
+        Dim result As Integer
         Dim i_method As String
         ' Shreve starts checked and the two buttons share a group, so the Else branch is reached
         ' only if both are cleared in code.
@@ -121,10 +121,10 @@ Public Class ClassifyStreamWizard
         Else
             Throw New ArgumentException(StringTable.Lookup(81295))
         End If
-        Method_of_classification_order_streams_for_network = outRun.SDNClassifyStreams(i_strm_network, o_net_order, i_method)
+        result = outRun.SDNClassifyStreams(i_strm_network, o_net_order, i_method)
         ' Zero means success. Any other value clears ResultStore.ResultPath so no stale output
         ' path remains.
-        If Method_of_classification_order_streams_for_network = 0 Then
+        If result = 0 Then
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
         Else
             ResultStore.ResultPath = ""

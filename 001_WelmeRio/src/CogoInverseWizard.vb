@@ -198,10 +198,10 @@ Public Class CogoInverseWizard
         Dim addZM As Boolean = chkZM.Checked
 
         'Run the inverse on the input layer and write the result layer
-        Dim resAirPattern = outRun.CogoInverse(layerFullName, layResultName, addInverseXY, addZM, direction, units, linDensity, angDensity)
+        Dim result = outRun.CogoInverse(layerFullName, layResultName, addInverseXY, addZM, direction, units, linDensity, angDensity)
 
         'update Message output
-        If resAirPattern = 0 Then
+        If result = 0 Then
             App.ResultStore.SaveResultPath(layResultName)
             App.AppContext.MainForms.ResultDialog.labRes.Text = "Layer created successfully."
         Else

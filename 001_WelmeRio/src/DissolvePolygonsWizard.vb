@@ -474,35 +474,35 @@ exitDissolve:
             ' One grid row per field, in the same order as cmbDisFields.
             .RowCount = Me.cmbDisFields.Items.Count()
             Dim rY As Double = Me.pFlexGrid.Rows(0).Height
-            Dim releRow As Integer
-            Dim releStat As String
-            Dim releName As String
+            Dim row As Integer
+            Dim fieldType As String
+            Dim fieldName As String
 
-            For releRow = 0 To .RowCount - 1
-                releName = Me.cmbDisFields.Items(releRow).ToString()
-                .Rows(releRow).Cells(0).Value = releName
+            For row = 0 To .RowCount - 1
+                fieldName = Me.cmbDisFields.Items(row).ToString()
+                .Rows(row).Cells(0).Value = fieldName
                 ' Set default dissolve type. Text or numeric.
-                releStat = FieldService.GetFieldTypeName(cmbLay.Text, releName, 0, 0)
+                fieldType = FieldService.GetFieldTypeName(cmbLay.Text, fieldName, 0, 0)
 
                 ' Defaults match the first entry of each list in pFlexGrid_CellClick; unknown
                 ' types get the numeric default.
-                If releStat = StringTable.Lookup(8170) Then
-                    .Rows(releRow).Cells(1).Value = StringTable.Lookup(52241)
-                ElseIf releStat = StringTable.Lookup(8183) Then
-                    .Rows(releRow).Cells(1).Value = StringTable.Lookup(52234)
+                If fieldType = StringTable.Lookup(8170) Then
+                    .Rows(row).Cells(1).Value = StringTable.Lookup(52241)
+                ElseIf fieldType = StringTable.Lookup(8183) Then
+                    .Rows(row).Cells(1).Value = StringTable.Lookup(52234)
                 Else
-                    .Rows(releRow).Cells(1).Value = StringTable.Lookup(52241)
+                    .Rows(row).Cells(1).Value = StringTable.Lookup(52241)
                 End If
-                rY = rY + .Rows(releRow).Height
+                rY = rY + .Rows(row).Height
             Next
         End With
 
     End Sub
 
     Private Sub cmbDisFields_KeyPress(sender As Object, e As KeyPressEventArgs)
-        Dim releCom As TextBox = sender
-        Dim releKeyChar As Char = e.KeyChar
-        e.Handled = NativeMethods.FilterKeyChar(releCom, releKeyChar, False)
+        Dim box As TextBox = sender
+        Dim keyChar As Char = e.KeyChar
+        e.Handled = NativeMethods.FilterKeyChar(box, keyChar, False)
     End Sub
 
     Private Sub cmbDisFields_TextChanged(sender As Object, e As EventArgs)

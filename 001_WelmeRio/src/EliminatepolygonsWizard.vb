@@ -514,12 +514,12 @@ Public Class EliminatePolygonsWizard
             Return
         End If
 
-        Dim sxf As New QueryBuilderForm(Me.cmbLay.Text)
-        sxf.StartPosition = FormStartPosition.Manual
-        sxf.Left = Me.Left
-        sxf.Top = Me.Top
+        Dim queryBuilder As New QueryBuilderForm(Me.cmbLay.Text)
+        queryBuilder.StartPosition = FormStartPosition.Manual
+        queryBuilder.Left = Me.Left
+        queryBuilder.Top = Me.Top
 
-        Dim expr As String = sxf.GetExpressionSql()
+        Dim expr As String = queryBuilder.GetExpressionSql()
         ' An empty filter from the builder keeps the existing expression.
         If Trim(expr).Length > 0 Then
             Me.txtExpression.Text = expr

@@ -177,10 +177,10 @@ Public Class ExplodeWizard
       Dim outPath As String = txtResult.Text
 
 
-      Dim mResNor As Integer = CYVOVOOutLocal.ExplodeMultipart(inPath, outPath)
+      Dim result As Integer = CYVOVOOutLocal.ExplodeMultipart(inPath, outPath)
 
       ' Zero from ExplodeMultipart means success; any other value clears the stored result path.
-      If mResNor = 0 Then
+      If result = 0 Then
          App.ResultStore.SaveResultPath(outPath)
 
          App.AppContext.MainForms.ResultDialog.labRes.Text = App.StringTable.Lookup(19852)

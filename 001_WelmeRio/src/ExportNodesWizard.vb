@@ -194,16 +194,16 @@ Public Class ExportNodesWizard
     ''' </summary>
     Private Sub CheckInput()
 
-        Dim mObsh As String = cmbLay.Text
+        Dim inputLayer As String = cmbLay.Text
 
-        If Trim(mObsh).Length = 0 Then
+        If Trim(inputLayer).Length = 0 Then
             labMessage.Text = StringTable.Lookup(45692)
             cmdFinish.Enabled = False
             Exit Sub
         End If
 
         Dim rs As String = txtResult.Text
-        Dim reced As Boolean = PathValidator.IsValidPath(mObsh, StringTable.Lookup(1586))
+        Dim reced As Boolean = PathValidator.IsValidPath(inputLayer, StringTable.Lookup(1586))
 
         If Not reced Then
             labMessage.Text = StringTable.Lookup(45737)

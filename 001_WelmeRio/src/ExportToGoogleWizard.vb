@@ -216,8 +216,8 @@ Public Class ExportToGoogleWizard
         Else
             LineWidth = 1
         End If
-        Dim WLab As Boolean
-        WLab = chkLabels.Checked
+        Dim showLabels As Boolean
+        showLabels = chkLabels.Checked
         Dim Symbol As String
         Symbol = cmdSymbol.Text
         Dim Prec As Integer
@@ -225,7 +225,7 @@ Public Class ExportToGoogleWizard
         Dim ResOK As Integer
         ' A result of 0 is treated as success. Any other value clears ResultStore.ResultPath
         ' before the failure text is shown.
-        ResOK = outRun.ExportToGoogle(layerName, KMLPath, DescrText, LabField, transparency, ZType, ZField, ZConst, ZUnits, ZAsp, extrPol, FillCol, LineCol, LineWidth, WLab, Symbol, 1, Prec)
+        ResOK = outRun.ExportToGoogle(layerName, KMLPath, DescrText, LabField, transparency, ZType, ZField, ZConst, ZUnits, ZAsp, extrPol, FillCol, LineCol, LineWidth, showLabels, Symbol, 1, Prec)
         If ResOK = 0 Then
             AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
         Else

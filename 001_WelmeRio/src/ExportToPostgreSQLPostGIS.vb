@@ -287,17 +287,17 @@ Public Class ExportToPostgreSQLPostGIS
                 '
                 ' Get the layers from GDAL PostGIS library
                 '
-                Dim gDics As Dictionary(Of Integer, String) = LayerCatalog.GetPostGISLayers(pwServer, pwDbName, pwRemaining, pwUser, pwPassword)
+                Dim layers As Dictionary(Of Integer, String) = LayerCatalog.GetPostGISLayers(pwServer, pwDbName, pwRemaining, pwUser, pwPassword)
 
                 ' Credentials are kept and the count shown only when the layer lookup returns a
                 ' dictionary. Otherwise the placeholder stays and Start remains disabled.
-                If gDics IsNot Nothing Then
+                If layers IsNot Nothing Then
                     opPgDbs = selValue
                     opUser = pwUser
                     opPassword = pwPassword
                     ' The export endpoint is pwRemaining, not the server part of selValue.
                     opEndPoint = pwRemaining
-                    labNumberLayers.Text = gDics.Count.ToString
+                    labNumberLayers.Text = layers.Count.ToString
                 End If
             End If
 

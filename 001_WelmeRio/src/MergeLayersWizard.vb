@@ -7,7 +7,7 @@ Public Class MergeLayersWizard
     Dim hrefstring$
     Private inputLayerTypes As List(Of GeoType)
     Private refLayerTypes As List(Of GeoType)
-    Private labResult$
+    Private inputGeoType$
     ' The help page's address: the scheme before the page, and its anchor (unknown; its own name).
     Private Const navigate_file As String = "file://"
     Private Const inst_Path As String = "inst_Path"
@@ -32,7 +32,7 @@ Public Class MergeLayersWizard
         refLayerTypes.Add(GeoType.Polygon)
         refLayerTypes.Add(GeoType.Text)
         labMessage.Text = ""
-        labResult = String.Empty
+        inputGeoType = String.Empty
         FillWizardCombosLayers()
         FillWizardCombosResultsLayers()
     End Sub
@@ -218,9 +218,9 @@ Public Class MergeLayersWizard
             cmdFinish.Enabled = False
             Exit Sub
         Else
-            ' labResult is set only here, from the input layer. IncludeMergFiles and the type
+            ' inputGeoType is set only here, from the input layer. IncludeMergFiles and the type
             ' check below both depend on it.
-            labResult = LayerService.GetLayerGeoType(inputLayer)
+            inputGeoType = LayerService.GetLayerGeoType(inputLayer)
         End If
 
         Dim ouputLayer$ = txtResult.Text
@@ -242,10 +242,10 @@ Public Class MergeLayersWizard
             cmdFinish.Enabled = False
             Exit Sub
         Else
-            Dim rrq = LayerService.GetLayerGeoType(inputLayer2)
+            Dim refGeoType = LayerService.GetLayerGeoType(inputLayer2)
             ' The two names are compared as plain strings. Any difference, including wording,
             ' blocks Finish.
-            If rrq <> labResult Then
+            If refGeoType <> inputGeoType Then
                 labMessage.Text = StringLoader.GetString("errLayerTypeDiff")
                 cmdFinish.Enabled = False
                 Exit Sub
@@ -284,13 +284,13 @@ Public Class MergeLayersWizard
     Private Function IncludeMergFiles(ByVal item As FileItem) As Boolean
         ' With no input layer validated yet, no file passes the filter and the dialog lists
         ' nothing.
-        If labResult = String.Empty Then Return False
-        ' labResult must equal one of these resource strings exactly. Any other value filters out
+        If inputGeoType = String.Empty Then Return False
+        ' inputGeoType must equal one of these resource strings exactly. Any other value filters out
         ' every file.
-        If labResult = StringLoader.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.Point
-        If labResult = StringLoader.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.Polyline
-        If labResult = StringLoader.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.Polygon
-        If labResult = StringLoader.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.Text
+        If inputGeoType = StringLoader.GetString("supPoint") Then Return item.GeoItem.GeoType = GeoType.Point
+        If inputGeoType = StringLoader.GetString("supLine") Then Return item.GeoItem.GeoType = GeoType.Polyline
+        If inputGeoType = StringLoader.GetString("supPolygon") Then Return item.GeoItem.GeoType = GeoType.Polygon
+        If inputGeoType = StringLoader.GetString("supText") Then Return item.GeoItem.GeoType = GeoType.Text
         Return False
     End Function
 

@@ -431,14 +431,14 @@ Public Class PointGridWizard
     End Sub
 
     Private Sub cmbGridType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbGridType.SelectedIndexChanged
-        Dim sregtype = cmbGridType.Text
-        If sregtype = StringTable.Lookup(69624) Then
+        Dim gridType = cmbGridType.Text
+        If gridType = StringTable.Lookup(69624) Then
             txtSizeY.Text = txtSizeX.Text
             txtSizeY.Visible = False
             labSizeY.Visible = False
             lblUnits1.Visible = False
         Else
-            If sregtype = StringTable.Lookup(105050) Then
+            If gridType = StringTable.Lookup(105050) Then
                 txtSizeY.Visible = True
                 labSizeY.Visible = True
                 lblUnits1.Visible = True

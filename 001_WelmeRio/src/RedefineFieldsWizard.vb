@@ -410,17 +410,17 @@ Public Class RedefineFieldsWizard
 
     Private Sub Fill_Tmp_Tables()
         '
-        Dim syvecs As New Collection
+        Dim layers As New Collection
         '
         Try
-            syvecs = App.LayerService.LoadLayers(iList)
-            If Not syvecs Is Nothing Then
+            layers = App.LayerService.LoadLayers(iList)
+            If Not layers Is Nothing Then
 
-                If syvecs.Count > 0 Then
+                If layers.Count > 0 Then
                     ' LoadLayers returns a VB Collection, which is 1-based, so the loop runs from
                     ' 1 to Count.
-                    For i As Integer = 1 To syvecs.Count
-                        cmbLay.Items.Add(syvecs.Item(i))
+                    For i As Integer = 1 To layers.Count
+                        cmbLay.Items.Add(layers.Item(i))
                     Next
                 End If
             End If
@@ -441,7 +441,7 @@ Public Class RedefineFieldsWizard
 
         Dim attrList As List(Of String) = App.FieldService.GetFieldNamesList(inputFile, App.StringTable.Lookup(8148), False)
 
-        Dim haz As String
+        Dim fieldTypeName As String
 
         If attrList Is Nothing Then
             Exit Sub
@@ -453,19 +453,19 @@ Public Class RedefineFieldsWizard
 
         For Each attrT As String In attrList
 
-            haz = App.FieldService.GetFieldTypeName(inputFile, attrT, iR, iPR)
+            fieldTypeName = App.FieldService.GetFieldTypeName(inputFile, attrT, iR, iPR)
 
 
             ' Fields of type Lookup(8244) are left out. j counts only the rows added, and the grid
             ' starts empty, so j is always the index of the row just added.
-            If Not haz = App.StringTable.Lookup(8244) Then
+            If Not fieldTypeName = App.StringTable.Lookup(8244) Then
                 ' инициализация строки в панели
                 'Add method adds row to the end of collection
                 Dim r As Integer = pFlexGrid.Rows.Add
                 '
                 pFlexGrid.Item(0, j).Value = attrT
                 pFlexGrid.Item(1, j).Value = attrT
-                pFlexGrid.Item(2, j).Value = haz
+                pFlexGrid.Item(2, j).Value = fieldTypeName
                 '
                 If iR = 0 Then
                     pFlexGrid.Item(3, j).Value = 14
@@ -473,7 +473,7 @@ Public Class RedefineFieldsWizard
                     pFlexGrid.Item(3, j).Value = iR
                 End If
 
-                If haz = App.StringTable.Lookup(8322) Then
+                If fieldTypeName = App.StringTable.Lookup(8322) Then
                     If iPR = 0 Then
                         pFlexGrid.Item(4, j).Value = 4
                     Else

@@ -258,17 +258,17 @@ Public Class ShapesToShapesZWizard
     End Sub
 
     Private Sub FillInputLayers()
-        Dim FocyCol As New Collection()
+        Dim layers As New Collection()
         Try
-            FocyCol = LayerService.LoadLayers(fld_GeoTypes)
+            layers = LayerService.LoadLayers(fld_GeoTypes)
             'form collection
-            If Not FocyCol Is Nothing Then
-                If FocyCol.Count > 0 Then
+            If Not layers Is Nothing Then
+                If layers.Count > 0 Then
                     Dim i As Integer
                     ' VB Collection items are 1-based, so the loop runs from 1 to Count.
-                    For i = 1 To FocyCol.Count
+                    For i = 1 To layers.Count
                         Dim ind As Integer
-                        ind = cmbLay.Items.Add(FocyCol.Item(i))
+                        ind = cmbLay.Items.Add(layers.Item(i))
                     Next
                 End If
             End If

@@ -454,17 +454,17 @@ Public Class SpatialJoinWizard
         Dim nm = cmbDisFields.Text
         ' The count taken before Rows.Add is the index of the new row. This holds only because
         ' AllowUserToAddRows is False, so there is no placeholder row.
-        Dim ccmt As Integer = pFlexGrid.Rows.Count
+        Dim newRow As Integer = pFlexGrid.Rows.Count
         Dim op As String = FieldService.GetFieldTypeName(lyr, nm, 0, 0)
         ' check that it can be used in the trafs (by type, not uniqueness of name)
 
         If op <> StringTable.Lookup(8244) Then
             pFlexGrid.Rows.Add()
-            pFlexGrid.Item(0, ccmt).Value = nm
+            pFlexGrid.Item(0, newRow).Value = nm
             If op = StringTable.Lookup(8183) Then
-                pFlexGrid.Item(1, ccmt).Value = StringTable.Lookup(52234)
+                pFlexGrid.Item(1, newRow).Value = StringTable.Lookup(52234)
             Else
-                pFlexGrid.Item(1, ccmt).Value = StringTable.Lookup(52241)
+                pFlexGrid.Item(1, newRow).Value = StringTable.Lookup(52241)
             End If
         End If
         ' Resetting the text lets the same field be picked again. A repeated field is still sent

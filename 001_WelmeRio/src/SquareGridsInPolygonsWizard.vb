@@ -181,7 +181,7 @@ Public Class SquareGridsInPolygonsWizard
 
         Dim LayerResult As String = cmbLay.Text
         Dim PrmFile As String = txtResult.Text
-        Dim Retval88 As Integer
+        Dim result As Integer
         Dim ErrS As String = ""
 
         ' When the layer check fails, the error is shown in the result dialog and the wizard
@@ -246,10 +246,10 @@ Public Class SquareGridsInPolygonsWizard
 
         Dim nfeat As Boolean = chkInside.Checked
 
-        Retval88 = EtWorkerS.SquareGridsInPolygons(LayerResult, PrmFile, typeangle, numsize, stsize, dangle, stangle, nfeat)
+        result = EtWorkerS.SquareGridsInPolygons(LayerResult, PrmFile, typeangle, numsize, stsize, dangle, stangle, nfeat)
         ' A return value of 0 is success: only then is the output path stored, otherwise the
         ' stored path is cleared.
-        If Retval88 = 0 Then
+        If result = 0 Then
             ResultStore.SaveResultPath(PrmFile)
             AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
         Else

@@ -357,10 +357,10 @@ Public Class UnreachableLinksWizard
     Private Sub txtTolerance_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtTolerance.KeyPress
         Dim txt As TextBox
         txt = CType(sender, TextBox)
-        Dim koi8Key As Char = e.KeyChar
+        Dim keyChar As Char = e.KeyChar
         ' Setting Handled drops the key. Pasted text bypasses KeyPress, which is why TextChanged
         ' validates again.
-        e.Handled = NativeMethods.FilterKeyChar(txt, koi8Key, False)
+        e.Handled = NativeMethods.FilterKeyChar(txt, keyChar, False)
     End Sub
 
     Private Sub cmdSelectBarrier_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSelectBarrier.Click
