@@ -80,15 +80,11 @@ Public Class DissolvePolygonsWizard
     End Sub
 
     Private Function isPolygon(item As FileItem) As Boolean
-        Dim res As Boolean
-        res = item.GeoItem.GeoType = GeoCore.GeoType.Polygon
-        Return res
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
     End Function
 
     Private Function is2D(item As FileItem) As Boolean
-        Dim result As Boolean
-        result = ((item.GeoItem.FileType = GeoFileType.GeoPackage) Or (item.GeoItem.FileType = GeoFileType.Shapefile))
-        Return result
+        Return ((item.GeoItem.FileType = GeoFileType.GeoPackage) Or (item.GeoItem.FileType = GeoFileType.Shapefile))
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click

@@ -89,8 +89,7 @@ Public Class EliminatePolygonsWizard
     End Function
     Private Function IsVectorFile(ByVal item As FileItem) As Boolean
         ' Only SQLite and shapefile outputs are offered.
-        Dim R = item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
-        Return R
+        Return item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click

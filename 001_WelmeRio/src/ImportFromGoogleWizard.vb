@@ -105,8 +105,7 @@ Public Class ImportFromGoogleWizard
     End Function
 
     Private Function IsTabFile(obj As Tools.FileItem) As Boolean
-        Dim res As Boolean = obj.GeoItem.FileType = GeoFileType.MapInfo
-        Return res
+        Return obj.GeoItem.FileType = GeoFileType.MapInfo
     End Function
 
     ''' <summary>

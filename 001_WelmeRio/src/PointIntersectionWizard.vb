@@ -95,8 +95,7 @@ Public Class PointIntersectionWizard
     ''' Only polygon items are offered, matching m_outGeoTypes.
     ''' </summary>
     Private Function FilterGeoPoint(item As FileItem) As Boolean
-        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon)
-        Return ris
+        Return (item.GeoItem.GeoType = GeoType.Polygon)
     End Function
     ''' <summary>
     ''' Only model or shape files can be chosen as output.
@@ -264,8 +263,7 @@ Public Class PointIntersectionWizard
     ''' This accepts polygons and lines, matching m_refGeoTypes.
     ''' </summary>
     Private Function FilterRefGeoPointOrLine(item As FileItem) As Boolean
-        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
-        Return ris
+        Return (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
     End Sub

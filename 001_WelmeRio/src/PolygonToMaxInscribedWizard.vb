@@ -79,8 +79,7 @@ Public Class PolygonToMaxInscribedWizard
 
     Private Function FilterFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.GeoType = GeoCore.GeoType.Polygon, True, False)
-        Return f
+        Return If(itm.GeoItem.GeoType = GeoCore.GeoType.Polygon, True, False)
     End Function
 
     ''' <summary>
@@ -88,8 +87,7 @@ Public Class PolygonToMaxInscribedWizard
     ''' </summary>
     Private Function FilterFilesFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.FileGDB, True, False)
-        Return f
+        Return If(itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.FileGDB, True, False)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click

@@ -74,13 +74,11 @@ Public Class TraverseNetworkWizard
         End If
     End Sub
     Private Function validateFileTypeArcLayer(fi As GeoCore.Tools.FileItem) As Boolean
-        Dim ret As Boolean = fi.GeoItem.GeoType = GeoCore.GeoType.Point
-        Return ret
+        Return fi.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
     Private Function validateFileTypeArc(fi As GeoCore.Tools.FileItem) As Boolean
         ' Only shapefile or file geodatabase targets are offered for output.
-        Dim ret As Boolean = (fi.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
-        Return ret
+        Return (fi.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or fi.GeoItem.FileType = GeoCore.GeoFileType.FileGDB)
     End Function
     Private Sub btnResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try

@@ -62,12 +62,10 @@ Public Class PolylineCharacteristicsWizard
     End Sub
 
     Private Function FilterLineFeature(fi As Tools.FileItem) As Boolean
-        Dim result As Boolean = fi.GeoItem.GeoType = GeoType.Polyline
-        Return result
+        Return fi.GeoItem.GeoType = GeoType.Polyline
     End Function
     Private Function FilterOutput(fi As Tools.FileItem) As Boolean
-        Dim result As Boolean = (fi.GeoItem.FileType = GeoFileType.GeoPackage Or fi.GeoItem.FileType = GeoFileType.Shapefile)
-        Return result
+        Return (fi.GeoItem.FileType = GeoFileType.GeoPackage Or fi.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
