@@ -40,7 +40,7 @@ Public Class ExportGeoJsonWizard
             Dim fDlg As New ValbeLix()
             Dim curPath = AppGlobals.Settings.inputDialogPath
             fDlg.SetPath(curPath)
-            fDlg.Filter = DirectCast(AddressOf IsValidTypeDataset, Predicate(Of FileItem))
+            fDlg.Filter = AddressOf IsValidTypeDataset
             Dim resultDlg As DialogResult = fDlg.ShowDialog()
             Dim vectFileItem = fDlg.GeoFileItem
             If vectFileItem Is Nothing Then Exit Sub
