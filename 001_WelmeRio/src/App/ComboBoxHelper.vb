@@ -2,8 +2,7 @@ Imports WelmeRio
 
 Namespace Global.App
     ''' <summary>
-    ''' Fills a wizard's combo box with a layer's field names. Each function stands here once; the
-    ''' other names the wizards use for them are listed in APPNAMES.md.
+    ''' Fills a wizard's combo box with a layer's field names. Each function stands here once.
     ''' </summary>
     Friend Module ComboBoxHelper
         Friend Sub FillCoboboxWithAllFieldNames(ByVal combo As ComboBox, ByVal layer As String)

@@ -4,8 +4,7 @@ Imports OSGeo
 Namespace Global.App
     ''' <summary>
     ''' Field metadata of a layer over OGR. Field types are OGR's type names read from the data
-    ''' (Integer, Integer64, Real, String, Date ...). Each function stands here once; the other names
-    ''' the wizards use for it are listed in APPNAMES.md.
+    ''' (Integer, Integer64, Real, String, Date ...). Each function stands here once.
     ''' </summary>
     Friend Module FieldService
 

@@ -6,7 +6,7 @@ Namespace Global.App
     ''' <summary>
     ''' Layer access for the wizards over OGR: the host's layers, output-path checks, the units
     ''' label, default tolerance, geometry type name and extent of a layer. Each function stands
-    ''' here once; the other names the wizards use for it are listed in APPNAMES.md.
+    ''' here once.
     ''' </summary>
     Friend Module LayerService
 

@@ -1,7 +1,7 @@
 Namespace Global.App
     ''' <summary>
     ''' KeyPress filters of the wizards' number boxes: True means "drop this key" (assigned to
-    ''' e.Handled). The other names the wizards use for them are listed in APPNAMES.md.
+    ''' e.Handled).
     ''' </summary>
     Partial Module NativeMethods
         ''' <summary>
