@@ -5,13 +5,13 @@ Imports GeoCore
 
 Public Class ImportDXFWizard
 
-    Private set_H_file As String = App.AppContext.Workspace.Info.DirectoryPath + StrConstants.PATH_HELP
+    Private helpPath As String = App.AppContext.Workspace.Info.DirectoryPath + StrConstants.PATH_HELP
     Private formats_in_ As List(Of GeoType)
     Private formats_out_ As List(Of GeoType)
 
     Sub New()
         InitializeComponent()
-        Dim cmd As String = StrConstants.HTML_FILE_SCHEME + set_H_file + StrConstants.HTML_FILE_NAME
+        Dim cmd As String = StrConstants.HTML_FILE_SCHEME + helpPath + StrConstants.HTML_FILE_NAME
         helpBrowser.Navigate(cmd)
 
         labMessage.Text = ""

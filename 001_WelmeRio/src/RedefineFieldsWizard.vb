@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class RedefineFieldsWizard
     ' inputDialogPath, outputDialogPath - глобальный переменные, которые хранятся в реестре
-    Dim zH As String = App.AppContext.Workspace.Info.DirectoryPath & App.StringTable.Lookup(44614)
+    Dim helpPath As String = App.AppContext.Workspace.Info.DirectoryPath & App.StringTable.Lookup(44614)
     ''' <summary>
     ''' Geometry types used to load the layers listed in cmbLay.
     ''' </summary>
@@ -19,7 +19,7 @@ Public Class RedefineFieldsWizard
         ' Этот вызов является обязательным для конструктора форм Windows Forms.
         InitializeComponent()
         ' Добавьте все инициализирующие действия после вызова InitializeComponent().
-        Dim h$ = App.StringTable.Lookup(26263) & zH & App.StringTable.Lookup(59524)
+        Dim h$ = App.StringTable.Lookup(26263) & helpPath & App.StringTable.Lookup(59524)
         helpBrowser.Navigate(h)
         '
         iList = New List(Of GeoCore.GeoType)

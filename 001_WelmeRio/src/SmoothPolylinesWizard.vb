@@ -1,10 +1,10 @@
 Public Class SmoothPolylinesWizard
-    Private m_mapDoc As String
+    Private helpPath As String
     Private fGeos As List(Of GeoCore.GeoType)
     Public Sub New()
-        m_mapDoc = App.AppContext.Workspace.Info.DirectoryPath + App.StringTable.Lookup(44614)
+        helpPath = App.AppContext.Workspace.Info.DirectoryPath + App.StringTable.Lookup(44614)
         InitializeComponent()
-        Dim url As String = App.StringTable.Lookup(26263) + m_mapDoc + App.StringTable.Lookup(100578)
+        Dim url As String = App.StringTable.Lookup(26263) + helpPath + App.StringTable.Lookup(100578)
         helpBrowser.Navigate(url)
         fGeos = New List(Of GeoCore.GeoType)
         fGeos.Add(GeoCore.GeoType.Polyline)

@@ -185,10 +185,10 @@ Public Class StationLinesWizard
       End If
     End If
 
-    Dim metInput As Integer = outRun.CreateStationLines(lineLayer, stationPointsLayer, stationDistance, stationSide, lineLengthMethod, arrowLength)
+    Dim resultCode As Integer = outRun.CreateStationLines(lineLayer, stationPointsLayer, stationDistance, stationSide, lineLengthMethod, arrowLength)
     ' A return of 0 means success. Any other value clears the stored result path, so no layer is
     ' registered.
-    If metInput = 0 Then
+    If resultCode = 0 Then
       'to update the layer-tree and trees of TorvaRiaWizard
       App.ResultStore.SaveResultPath(stationPointsLayer)
       App.AppContext.MainForms.ResultDialog.labRes.Text = "Creation layer completed"
