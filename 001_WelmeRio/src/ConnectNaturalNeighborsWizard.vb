@@ -70,8 +70,8 @@ Public Class ConnectNaturalNeighborsWizard
     ''' <summary>
     ''' Falls through to the Boolean default of False, so only point items are listed.
     ''' </summary>
-    Private Function GeoTypeFilter(ftm As Tools.FileItem) As Boolean
-        If ftm.GeoItem.GeoType = GeoType.Point Then
+    Private Function GeoTypeFilter(item As Tools.FileItem) As Boolean
+        If item.GeoItem.GeoType = GeoType.Point Then
             Return True
         End If
     End Function

@@ -67,17 +67,17 @@ Public Class CreateRoutesWizard
         End Try
     End Sub
 
-    Private Function geoLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
+    Private Function geoLayersOnly(ByVal item As Tools.FileItem) As Boolean
 
         ' The input dialog lists only items with linear geometry.
-        Return fsd.GeoItem.GeoType = GeoCore.GeoType.Polyline
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
 
     End Function
 
-    Private Function treeLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
+    Private Function treeLayersOnly(ByVal item As Tools.FileItem) As Boolean
 
         ' The output dialog lists only OE and Database items.
-        Return fsd.GeoItem.FileType = GeoFileType.FileGDB Or fsd.GeoItem.FileType = GeoFileType.FileGDB
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click

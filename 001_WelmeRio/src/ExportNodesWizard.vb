@@ -56,12 +56,12 @@ Public Class ExportNodesWizard
         End Try
     End Sub
 
-    Private Function IsVector(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVector = efil.GeoItem.GeoType = GeoCore.GeoType.Polyline
+    Private Function IsVector(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        IsVector = item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
-    Private Function IsVectorOrServices(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVectorOrServices = efil.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or efil.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
+    Private Function IsVectorOrServices(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        IsVectorOrServices = item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click

@@ -128,9 +128,9 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
     End Sub
 
-    Private Function AcceptableLayers(ByVal acc As GeoCore.Tools.FileItem) As Boolean
+    Private Function AcceptableLayers(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
-        If acc.GeoItem.GeoType = GeoCore.GeoType.Polygon Then
+        If item.GeoItem.GeoType = GeoCore.GeoType.Polygon Then
             Return True
         Else
             Return False
@@ -141,10 +141,10 @@ Public Class PartitionPolygonsWithPolylinesWizard
     ''' Only Cadastre and shapefile outputs pass. Or is not short-circuit, so both comparisons
     ''' always run.
     ''' </summary>
-    Private Function AcceptableOutputLayers(ByVal acc As GeoCore.Tools.FileItem) As Boolean
+    Private Function AcceptableOutputLayers(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
-        If acc.GeoItem.FileType = GeoCore.GeoFileType.FileGDB _
-            Or acc.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile Then
+        If item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB _
+            Or item.GeoItem.FileType = GeoCore.GeoFileType.ShapeFile Then
             Return True
         Else
             Return False
@@ -413,9 +413,9 @@ Public Class PartitionPolygonsWithPolylinesWizard
     ''' <summary>
     ''' Accepts only Polyline layers, matching allowedRefLayerTypes.
     ''' </summary>
-    Private Function AcceptableRefLayers(ByVal acc As GeoCore.Tools.FileItem) As Boolean
+    Private Function AcceptableRefLayers(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
-        If acc.GeoItem.GeoType = GeoCore.GeoType.Polyline Then
+        If item.GeoItem.GeoType = GeoCore.GeoType.Polyline Then
             Return True
         Else
             Return False

@@ -66,12 +66,12 @@ Public Class Points2LinesDirDistWizard
 
     End Sub
 
-    Private Function isGeoLayer(ByVal io As GeoCore.Tools.FileItem) As Boolean
-        Return (io.GeoItem.GeoType = GeoCore.GeoType.Point)
+    Private Function isGeoLayer(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return (item.GeoItem.GeoType = GeoCore.GeoType.Point)
     End Function
 
-    Private Function isGeoOutFile(ByVal io As GeoCore.Tools.FileItem) As Boolean
-        Return (io.GeoItem.FileType = GeoCore.GeoFileType.MapInfo) Or (io.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
+    Private Function isGeoOutFile(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return (item.GeoItem.FileType = GeoCore.GeoFileType.MapInfo) Or (item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
 

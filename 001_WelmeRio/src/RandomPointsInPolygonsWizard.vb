@@ -61,15 +61,15 @@ Public Class RandomPointsInPolygonsWizard
         End Try
 
     End Sub
-    Private Function IsPoligon(ByVal spIt As FileItem) As Boolean
-        Return spIt.GeoItem.GeoType = GeoType.Polygon
+    Private Function IsPoligon(ByVal item As FileItem) As Boolean
+        Return item.GeoItem.GeoType = GeoType.Polygon
     End Function
 
     ''' <summary>
     ''' The output dialog offers only shapefiles and tables.
     ''' </summary>
-    Private Function CanEdit(ByVal spIt As FileItem) As Boolean
-        Return spIt.GeoItem.FileType = GeoFileType.Shapefile Or spIt.GeoItem.FileType = GeoFileType.FileGDB
+    Private Function CanEdit(ByVal item As FileItem) As Boolean
+        Return item.GeoItem.FileType = GeoFileType.Shapefile Or item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdResult.Click

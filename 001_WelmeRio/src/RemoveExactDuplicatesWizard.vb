@@ -109,16 +109,16 @@ Public Class RemoveExactDuplicatesWizard
     ''' <summary>
     ''' The input picker filters by geometry type. The result picker filters by file type instead.
     ''' </summary>
-    Private Function IsVectorCompatible(ByVal X As GeoCore.Tools.FileItem) As Boolean
-        Return X.GeoItem.GeoType = GeoCore.GeoType.Point Or _
-        X.GeoItem.GeoType = GeoCore.GeoType.Multipoint Or _
-        X.GeoItem.GeoType = GeoCore.GeoType.Polygon Or _
-        X.GeoItem.GeoType = GeoCore.GeoType.Polyline
+    Private Function IsVectorCompatible(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Point Or _
+        item.GeoItem.GeoType = GeoCore.GeoType.Multipoint Or _
+        item.GeoItem.GeoType = GeoCore.GeoType.Polygon Or _
+        item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
-    Private Function IsParamEqual(ByVal X As GeoCore.Tools.FileItem) As Boolean
-        Return X.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
-               X.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
+    Private Function IsParamEqual(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB Or _
+               item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -330,7 +330,7 @@ Public Class RemoveExactDuplicatesWizard
         End Try
     End Sub
 
-    Private Function IsVectorCompatibleRef(ByVal X As GeoCore.Tools.FileItem) As Boolean
+    Private Function IsVectorCompatibleRef(ByVal item As GeoCore.Tools.FileItem) As Boolean
 
         ' _gDbType is set only by checkFinishState once the input layer passes the path check.
         ' Until then it is empty, and the reference picker offers nothing.
@@ -339,19 +339,19 @@ Public Class RemoveExactDuplicatesWizard
         ' The reference layer must have the input layer's geometry type. Any other stored type
         ' rejects every item.
         If _gDbType = App.ClassesDbVer100.PointGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.Point
+            Return item.GeoItem.GeoType = GeoCore.GeoType.Point
         End If
 
         If _gDbType = App.ClassesDbVer100.MultiPointGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.Multipoint
+            Return item.GeoItem.GeoType = GeoCore.GeoType.Multipoint
         End If
 
         If _gDbType = App.ClassesDbVer100.PolygonGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.Polygon
+            Return item.GeoItem.GeoType = GeoCore.GeoType.Polygon
         End If
 
         If _gDbType = App.ClassesDbVer100.LineGeoType Then
-            Return X.GeoItem.GeoType = GeoCore.GeoType.Polyline
+            Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
         End If
 
         Return False

@@ -113,14 +113,14 @@ Public Class TransferPolygonAttributesWizard
     ''' <summary>
     ''' Input layers are filtered by geometry type, so only polygon layers can be picked.
     ''' </summary>
-    Private Function fFil(ByVal pI As GeoCore.Tools.FileItem) As Boolean
-        Return ((pI.GeoItem.GeoType = GeoType.Polygon))
+    Private Function fFil(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return ((item.GeoItem.GeoType = GeoType.Polygon))
     End Function
 
-    Private Function fFilPolygon(ByVal pI As GeoCore.Tools.FileItem) As Boolean
+    Private Function fFilPolygon(ByVal item As GeoCore.Tools.FileItem) As Boolean
         ' Result layers are filtered by storage type, either a file geodatabase feature class or a
         ' shapefile.
-        Return (pI.GeoItem.FileType = GeoFileType.FileGDB) Or (pI.GeoItem.FileType = GeoFileType.Shapefile)
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB) Or (item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     'Get Result Layer by user's input
@@ -342,8 +342,8 @@ Public Class TransferPolygonAttributesWizard
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Function fFilRefPolygon(ByVal pI As GeoCore.Tools.FileItem) As Boolean
-        Return ((pI.GeoItem.GeoType = GeoType.Polygon))
+    Private Function fFilRefPolygon(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        Return ((item.GeoItem.GeoType = GeoType.Polygon))
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
 

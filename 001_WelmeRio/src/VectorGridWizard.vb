@@ -76,19 +76,19 @@ Public Class VectorGridWizard
     ''' <summary>
     ''' Raster layers pass too, matching geoTypes.
     ''' </summary>
-    Private Function VectorFilter(ByVal par As FileItem) As Boolean
-        Return (par.GeoItem.GeoType = GeoType.Polyline) _
-            Or (par.GeoItem.GeoType = GeoType.Polygon) _
-            Or (par.GeoItem.GeoType = GeoType.Point) _
-            Or (par.GeoItem.GeoType = GeoType.Raster)
+    Private Function VectorFilter(ByVal item As FileItem) As Boolean
+        Return (item.GeoItem.GeoType = GeoType.Polyline) _
+            Or (item.GeoItem.GeoType = GeoType.Polygon) _
+            Or (item.GeoItem.GeoType = GeoType.Point) _
+            Or (item.GeoItem.GeoType = GeoType.Raster)
     End Function
 
     ''' <summary>
     ''' Only database or file items are offered as output targets.
     ''' </summary>
-    Private Function DataSetFilter(ByVal par As FileItem) As Boolean
-        Return (par.GeoItem.FileType = GeoFileType.FileGDB) _
-            Or (par.GeoItem.FileType = GeoFileType.Shapefile)
+    Private Function DataSetFilter(ByVal item As FileItem) As Boolean
+        Return (item.GeoItem.FileType = GeoFileType.FileGDB) _
+            Or (item.GeoItem.FileType = GeoFileType.Shapefile)
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
