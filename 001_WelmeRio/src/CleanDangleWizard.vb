@@ -32,7 +32,7 @@ Public Class CleanDangleWizard
 
             Dim sInitialDir As String = AppGlobals.Settings.inputDialogPath
             sFileDialog.SetPath(sInitialDir)
-            sFileDialog.Filter = AddressOf LayerPolygonFilter
+            sFileDialog.Filter = AddressOf LayerPolylineFilter
             Dim res As DialogResult = sFileDialog.ShowDialog
 
             Dim sFileItem As GeoFileItem = sFileDialog.GeoFileItem
@@ -66,7 +66,7 @@ Public Class CleanDangleWizard
     ''' <summary>
     ''' The input dialog lists only line items.
     ''' </summary>
-    Private Function LayerPolygonFilter(item As FileItem) As Boolean
+    Private Function LayerPolylineFilter(item As FileItem) As Boolean
         Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
     ''' <summary>

@@ -27,7 +27,7 @@ Public Class FindSourcesWizard
 #End Region
 
 #Region "Вспомогательные ф-ии"
-    Private Function sdoIsPolylineFunc(ByVal FileItem As GeoCore.Tools.FileItem) As Boolean
+    Private Function sdoIsPointFunc(ByVal FileItem As GeoCore.Tools.FileItem) As Boolean
         Return (FileItem.GeoItem.GeoType = GeoCore.GeoType.Point)
     End Function
 

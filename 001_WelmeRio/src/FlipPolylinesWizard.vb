@@ -90,7 +90,7 @@ Public Class FlipPolylinesWizard
             Dim DialogDir = AppGlobals.Settings.inputDialogPath
 
             OD.SetPath(DialogDir)
-            OD.Filter = AddressOf IsPolygons
+            OD.Filter = AddressOf IsPolylines
             OD.ShowDialog()
 
             feature = OD.GeoFileItem
@@ -120,7 +120,7 @@ Public Class FlipPolylinesWizard
         End Try
     End Sub
 
-    Private Function IsPolygons(feature As FileItem) As Boolean
+    Private Function IsPolylines(feature As FileItem) As Boolean
 
         ' Only polyline items pass this filter.
         Return feature.GeoItem.GeoType = GeoType.Polyline

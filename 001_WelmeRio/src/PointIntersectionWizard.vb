@@ -70,7 +70,7 @@ Public Class PointIntersectionWizard
             Dim openDial As New ValbeLix()
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
-            openDial.Filter = AddressOf FilterGeoPoint
+            openDial.Filter = AddressOf FilterPolygon
             Dim dresult As DialogResult = openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             ' A null item means nothing was picked; the dialog result itself is not checked.
@@ -94,7 +94,7 @@ Public Class PointIntersectionWizard
     ''' <summary>
     ''' Only polygon items are offered, matching m_outGeoTypes.
     ''' </summary>
-    Private Function FilterGeoPoint(item As FileItem) As Boolean
+    Private Function FilterPolygon(item As FileItem) As Boolean
         Return (item.GeoItem.GeoType = GeoType.Polygon)
     End Function
     ''' <summary>
@@ -238,7 +238,7 @@ Public Class PointIntersectionWizard
             Dim openDial As New ValbeLix()
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
-            openDial.Filter = AddressOf FilterRefGeoPointOrLine
+            openDial.Filter = AddressOf FilterRefPolygonOrLine
             Dim dresult As DialogResult = openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             If Not fitem Is Nothing Then
@@ -262,7 +262,7 @@ Public Class PointIntersectionWizard
     ''' <summary>
     ''' This accepts polygons and lines, matching m_refGeoTypes.
     ''' </summary>
-    Private Function FilterRefGeoPointOrLine(item As FileItem) As Boolean
+    Private Function FilterRefPolygonOrLine(item As FileItem) As Boolean
         Return (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged

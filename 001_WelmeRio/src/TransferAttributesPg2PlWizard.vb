@@ -104,7 +104,7 @@ Public Class TransferAttributesPg2PlWizard
     End Sub
 
     ' Filter functions for the open file dialog
-    Private Function FilterByPointGeoType(item As Tools.FileItem) As Boolean
+    Private Function FilterByPolygonGeoType(item As Tools.FileItem) As Boolean
         ' Accepts only polygon layers, for the cmbRefLay dialog.
         Return (item.GeoItem.GeoType = GeoType.Polygon)
     End Function
@@ -728,7 +728,7 @@ Public Class TransferAttributesPg2PlWizard
             eFileDlg.SetPath(fileDlgInitialPath)
             ' Only polygon layers are offered. This dialog shares inputDialogPath with the cmbLay
             ' dialog, so each opens where the other was last used.
-            eFileDlg.Filter = AddressOf FilterByPointGeoType
+            eFileDlg.Filter = AddressOf FilterByPolygonGeoType
             selResult = eFileDlg.ShowDialog()
             selectedItem = eFileDlg.GeoFileItem
 
