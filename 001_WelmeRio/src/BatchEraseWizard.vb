@@ -85,14 +85,14 @@ Public Class BatchEraseWizard
 
         Try
 
-            Dim fCilp As GeoCore.Tools.ValbeLix = New GeoCore.Tools.ValbeLix
+            Dim fileDialog As GeoCore.Tools.ValbeLix = New GeoCore.Tools.ValbeLix
             Dim p As String = App.AppGlobals.Settings.inputDialogPath
-            fCilp.SetPath(p)
+            fileDialog.SetPath(p)
 
-            fCilp.Filter = AddressOf FilterLayers2
-            Dim resPath As DialogResult = fCilp.ShowDialog
+            fileDialog.Filter = AddressOf FilterLayers2
+            Dim resPath As DialogResult = fileDialog.ShowDialog
 
-            Dim geofile As GeoCore.GeoFileItem = fCilp.GeoFileItem
+            Dim geofile As GeoCore.GeoFileItem = fileDialog.GeoFileItem
             If geofile Is Nothing Then
 
                 Exit Sub
@@ -203,7 +203,7 @@ Public Class BatchEraseWizard
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim oParentForm As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.ETToolName)
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.ETToolName)
 
         Dim eraseLayerPath As String = Me.cmbLay.Text
 
@@ -246,7 +246,7 @@ Public Class BatchEraseWizard
 
         ' A return value of 0 means success. Any other value clears the stored result path and
         ' shows the batch-erase message instead.
-        Dim res As Integer = oParentForm.BatchErase(listLayers2Erase, eraseLayerPath, outPath, prefix2, force)
+        Dim res As Integer = outRun.BatchErase(listLayers2Erase, eraseLayerPath, outPath, prefix2, force)
 
         If res = 0 Then
 

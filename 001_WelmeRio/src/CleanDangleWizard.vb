@@ -32,7 +32,7 @@ Public Class CleanDangleWizard
 
             Dim sInitialDir As String = AppGlobals.Settings.inputDialogPath
             sFileDialog.SetPath(sInitialDir)
-            sFileDialog.Filter = AddressOf LayerPolygonFilter
+            sFileDialog.Filter = AddressOf LayerPolylineFilter
             Dim res As DialogResult = sFileDialog.ShowDialog
 
             Dim sFileItem As GeoFileItem = sFileDialog.GeoFileItem
@@ -66,7 +66,7 @@ Public Class CleanDangleWizard
     ''' <summary>
     ''' The input dialog lists only line items.
     ''' </summary>
-    Private Function LayerPolygonFilter(item As FileItem) As Boolean
+    Private Function LayerPolylineFilter(item As FileItem) As Boolean
         Return item.GeoItem.GeoType = GeoType.Polyline
     End Function
     ''' <summary>
@@ -138,7 +138,7 @@ Public Class CleanDangleWizard
 
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim Outdcld As New CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim strInputFullFeatureName As String = LayerComboBox.Text
         Dim strOutputFullFeatureName As String = txtResult.Text
 
@@ -177,7 +177,7 @@ Public Class CleanDangleWizard
         Dim bChkNearest As Boolean = chkNearest.Checked
 
         'THE ACTUAL CALL TO THE ADVANCED EDITING
-        Dim nRes As Integer = Outdcld.CleanDangles(strInputFullFeatureName, strOutputFullFeatureName, dDangleTol, bChkNearest, dFuzzyResolution)
+        Dim nRes As Integer = outRun.CleanDangles(strInputFullFeatureName, strOutputFullFeatureName, dDangleTol, bChkNearest, dFuzzyResolution)
 
         'Display the result
         If nRes = 0 Then

@@ -70,8 +70,8 @@ Public Class ConnectNaturalNeighborsWizard
     ''' <summary>
     ''' Falls through to the Boolean default of False, so only point items are listed.
     ''' </summary>
-    Private Function GeoTypeFilter(ftm As Tools.FileItem) As Boolean
-        If ftm.GeoItem.GeoType = GeoType.Point Then
+    Private Function GeoTypeFilter(item As Tools.FileItem) As Boolean
+        If item.GeoItem.GeoType = GeoType.Point Then
             Return True
         End If
     End Function
@@ -154,7 +154,7 @@ Public Class ConnectNaturalNeighborsWizard
     '=====================================================================
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
-        Dim myETGWSS As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim inputF As String = cmbLay.Text
         Dim destF As String = txtResult.Text
 
@@ -177,7 +177,7 @@ Public Class ConnectNaturalNeighborsWizard
 
         ' The tolerance text parses here because Finish is enabled only after CheckFieldsNTol
         ' accepted it as a number above zero.
-        Dim runR As Integer = myETGWSS.ConnectNaturalNeighbors(inputF, destF, snapDist)
+        Dim runR As Integer = outRun.ConnectNaturalNeighbors(inputF, destF, snapDist)
 
         ' Zero is the only value treated as success; any other code reports failure and clears the
         ' stored result path.

@@ -67,17 +67,17 @@ Public Class CreateRoutesWizard
         End Try
     End Sub
 
-    Private Function geoLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
+    Private Function geoLayersOnly(ByVal item As Tools.FileItem) As Boolean
 
         ' The input dialog lists only items with linear geometry.
-        Return fsd.GeoItem.GeoType = GeoCore.GeoType.Polyline
+        Return item.GeoItem.GeoType = GeoCore.GeoType.Polyline
 
     End Function
 
-    Private Function treeLayersOnly(ByVal fsd As Tools.FileItem) As Boolean
+    Private Function treeLayersOnly(ByVal item As Tools.FileItem) As Boolean
 
         ' The output dialog lists only OE and Database items.
-        Return fsd.GeoItem.FileType = GeoFileType.FileGDB Or fsd.GeoItem.FileType = GeoFileType.FileGDB
+        Return item.GeoItem.FileType = GeoFileType.FileGDB Or item.GeoItem.FileType = GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -149,7 +149,7 @@ Public Class CreateRoutesWizard
     Private Sub cmdFinish_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFinish.Click
 
         'Alg. vegrehajtasa
-        Dim ww As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
 
         Dim inputLayer As String
         Dim resultLayer As String
@@ -213,7 +213,7 @@ Public Class CreateRoutesWizard
 
         ' Only a return of 0 counts as success; any other value clears ResultStore.ResultPath and
         ' reports failure.
-        Dim res2 As Integer = ww.CreateRoutes(inputLayer, resultLayer, ids, dir, mCol, mCol2, dirStart, sel, maxRoutes)
+        Dim res2 As Integer = outRun.CreateRoutes(inputLayer, resultLayer, ids, dir, mCol, mCol2, dirStart, sel, maxRoutes)
         If res2 = 0 Then
             ResultStore.SaveResultPath(resultLayer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)

@@ -89,8 +89,7 @@ Public Class EliminatePolygonsWizard
     End Function
     Private Function IsVectorFile(ByVal item As FileItem) As Boolean
         ' Only SQLite and shapefile outputs are offered.
-        Dim R = item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
-        Return R
+        Return item.GeoItem.FileType = GeoFileType.GeoPackage Or item.GeoItem.FileType = GeoFileType.Shapefile
     End Function
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
@@ -514,12 +513,12 @@ Public Class EliminatePolygonsWizard
             Return
         End If
 
-        Dim sxf As New QueryBuilderForm(Me.cmbLay.Text)
-        sxf.StartPosition = FormStartPosition.Manual
-        sxf.Left = Me.Left
-        sxf.Top = Me.Top
+        Dim queryBuilder As New QueryBuilderForm(Me.cmbLay.Text)
+        queryBuilder.StartPosition = FormStartPosition.Manual
+        queryBuilder.Left = Me.Left
+        queryBuilder.Top = Me.Top
 
-        Dim expr As String = sxf.GetExpressionSql()
+        Dim expr As String = queryBuilder.GetExpressionSql()
         ' An empty filter from the builder keeps the existing expression.
         If Trim(expr).Length > 0 Then
             Me.txtExpression.Text = expr

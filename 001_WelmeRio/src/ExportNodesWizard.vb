@@ -56,12 +56,12 @@ Public Class ExportNodesWizard
         End Try
     End Sub
 
-    Private Function IsVector(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVector = efil.GeoItem.GeoType = GeoCore.GeoType.Polyline
+    Private Function IsVector(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        IsVector = item.GeoItem.GeoType = GeoCore.GeoType.Polyline
     End Function
 
-    Private Function IsVectorOrServices(ByVal efil As GeoCore.Tools.FileItem) As Boolean
-        IsVectorOrServices = efil.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or efil.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
+    Private Function IsVectorOrServices(ByVal item As GeoCore.Tools.FileItem) As Boolean
+        IsVectorOrServices = item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or item.GeoItem.FileType = GeoCore.GeoFileType.FileGDB
     End Function
 
     Private Sub cmdResult_Click(sender As System.Object, e As System.EventArgs) Handles cmdResult.Click
@@ -116,7 +116,7 @@ Public Class ExportNodesWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim ots As CYVOVOOutRun = New CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As CYVOVOOutRun = New CYVOVOOutRun(True, StringTable.Lookup(23134))
         Dim NetName As String = cmbLay.Text
         Dim Nodes As String = txtResult.Text
 
@@ -152,7 +152,7 @@ Public Class ExportNodesWizard
 
         ' Only a return value of 0 counts as success. Any other value clears the stored result
         ' path instead of saving it.
-        Dim resl As Integer = ots.ExportNodes(NetName, Nodes, Dangling, Pseudo, Regular, NodeIDAttribute)
+        Dim resl As Integer = outRun.ExportNodes(NetName, Nodes, Dangling, Pseudo, Regular, NodeIDAttribute)
         If resl = 0 Then
             ResultStore.SaveResultPath(Nodes)
             App.AppContext.MainForms.ResultDialog.labRes.Text = StringTable.Lookup(19852)
@@ -194,16 +194,16 @@ Public Class ExportNodesWizard
     ''' </summary>
     Private Sub CheckInput()
 
-        Dim mObsh As String = cmbLay.Text
+        Dim inputLayer As String = cmbLay.Text
 
-        If Trim(mObsh).Length = 0 Then
+        If Trim(inputLayer).Length = 0 Then
             labMessage.Text = StringTable.Lookup(45692)
             cmdFinish.Enabled = False
             Exit Sub
         End If
 
         Dim rs As String = txtResult.Text
-        Dim reced As Boolean = PathValidator.IsValidPath(mObsh, StringTable.Lookup(1586))
+        Dim reced As Boolean = PathValidator.IsValidPath(inputLayer, StringTable.Lookup(1586))
 
         If Not reced Then
             labMessage.Text = StringTable.Lookup(45737)

@@ -70,7 +70,7 @@ Public Class PointIntersectionWizard
             Dim openDial As New ValbeLix()
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
-            openDial.Filter = AddressOf FilterGeoPoint
+            openDial.Filter = AddressOf FilterPolygon
             Dim dresult As DialogResult = openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             ' A null item means nothing was picked; the dialog result itself is not checked.
@@ -94,9 +94,8 @@ Public Class PointIntersectionWizard
     ''' <summary>
     ''' Only polygon items are offered, matching m_outGeoTypes.
     ''' </summary>
-    Private Function FilterGeoPoint(item As FileItem) As Boolean
-        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon)
-        Return ris
+    Private Function FilterPolygon(item As FileItem) As Boolean
+        Return (item.GeoItem.GeoType = GeoType.Polygon)
     End Function
     ''' <summary>
     ''' Only model or shape files can be chosen as output.
@@ -154,7 +153,7 @@ Public Class PointIntersectionWizard
     ''' every show. On a failed selection check the wizard closes without running the intersection.
     ''' </summary>
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim ObjEt As New AlneRix.CYVOVOOutRun(True, My.Resources.oTestGW)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, My.Resources.oTestGW)
         'get feature name 
         Dim inp As String = cmbLay.Text
         Dim refLay As String = cmbRefLay.Text
@@ -172,7 +171,7 @@ Public Class PointIntersectionWizard
             Exit Sub
         End If
         Dim transferAtt As Boolean = Me.chkTransferAtt.Checked
-        Dim esito As Integer = ObjEt.PointIntersection(inp, refLay, result, transferAtt)
+        Dim esito As Integer = outRun.PointIntersection(inp, refLay, result, transferAtt)
         ' Zero means success. Only then is the result path stored; otherwise the stored path is
         ' cleared.
         If esito = 0 Then
@@ -239,7 +238,7 @@ Public Class PointIntersectionWizard
             Dim openDial As New ValbeLix()
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
-            openDial.Filter = AddressOf FilterRefGeoPointOrLine
+            openDial.Filter = AddressOf FilterRefPolygonOrLine
             Dim dresult As DialogResult = openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             If Not fitem Is Nothing Then
@@ -263,9 +262,8 @@ Public Class PointIntersectionWizard
     ''' <summary>
     ''' This accepts polygons and lines, matching m_refGeoTypes.
     ''' </summary>
-    Private Function FilterRefGeoPointOrLine(item As FileItem) As Boolean
-        Dim ris = (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
-        Return ris
+    Private Function FilterRefPolygonOrLine(item As FileItem) As Boolean
+        Return (item.GeoItem.GeoType = GeoType.Polygon) Or (item.GeoItem.GeoType = GeoType.Polyline)
     End Function
     Private Sub cmbRefLay_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbRefLay.SelectedIndexChanged
     End Sub

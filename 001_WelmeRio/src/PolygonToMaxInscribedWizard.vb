@@ -79,8 +79,7 @@ Public Class PolygonToMaxInscribedWizard
 
     Private Function FilterFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.GeoType = GeoCore.GeoType.Polygon, True, False)
-        Return f
+        Return If(itm.GeoItem.GeoType = GeoCore.GeoType.Polygon, True, False)
     End Function
 
     ''' <summary>
@@ -88,8 +87,7 @@ Public Class PolygonToMaxInscribedWizard
     ''' </summary>
     Private Function FilterFilesFunction(ByVal itm As GeoCore.Tools.FileItem) As Boolean
         'filter
-        Dim f = If(itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.FileGDB, True, False)
-        Return f
+        Return If(itm.GeoItem.FileType = GeoCore.GeoFileType.Shapefile Or itm.GeoItem.FileType = GeoCore.GeoFileType.FileGDB, True, False)
     End Function
 
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
@@ -150,7 +148,7 @@ Public Class PolygonToMaxInscribedWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
-        Dim Ol As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, App.StringTable.Lookup(23134))
 
         Dim inputLayer As String = cmbLay.Text
         Dim outputLayer As String = txtResult.Text
@@ -174,7 +172,7 @@ Public Class PolygonToMaxInscribedWizard
 
         ' Zero means success. Any other return counts as failure and clears the stored result
         ' path.
-        Dim i = Ol.PolygonsToMaxInscribedCircles(inputLayer, outputLayer)
+        Dim i = outRun.PolygonsToMaxInscribedCircles(inputLayer, outputLayer)
         If i = 0 Then
             App.ResultStore.SaveResultPath(outputLayer) ' add layer
             App.AppContext.MainForms.ResultDialog.labRes.Text = App.StringTable.Lookup(19852)

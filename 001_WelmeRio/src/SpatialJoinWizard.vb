@@ -207,7 +207,7 @@ Public Class SpatialJoinWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
         'setup the Output
-        Dim etwx As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, StringTable.Lookup(23134))
 
         ' File path vars
         Dim tarlay As String = cmbLay.Text                                                                    ' Set the tarlay variable to equal the tarlay combobox text
@@ -266,7 +266,7 @@ Public Class SpatialJoinWizard
             Dim sa As Boolean = chkStats.Checked
             ' A return value of 0 is treated as success. Any other value clears the stored result
             ' path and shows the failure text.
-            Dim res As Integer = etwx.SpatialJoin(tarlay, reflay, output, str, T, summ, so, sa)
+            Dim res As Integer = outRun.SpatialJoin(tarlay, reflay, output, str, T, summ, so, sa)
 
             Select Case res
                 Case 0
@@ -454,17 +454,17 @@ Public Class SpatialJoinWizard
         Dim nm = cmbDisFields.Text
         ' The count taken before Rows.Add is the index of the new row. This holds only because
         ' AllowUserToAddRows is False, so there is no placeholder row.
-        Dim ccmt As Integer = pFlexGrid.Rows.Count
+        Dim newRow As Integer = pFlexGrid.Rows.Count
         Dim op As String = FieldService.GetFieldTypeName(lyr, nm, 0, 0)
         ' check that it can be used in the trafs (by type, not uniqueness of name)
 
         If op <> StringTable.Lookup(8244) Then
             pFlexGrid.Rows.Add()
-            pFlexGrid.Item(0, ccmt).Value = nm
+            pFlexGrid.Item(0, newRow).Value = nm
             If op = StringTable.Lookup(8183) Then
-                pFlexGrid.Item(1, ccmt).Value = StringTable.Lookup(52234)
+                pFlexGrid.Item(1, newRow).Value = StringTable.Lookup(52234)
             Else
-                pFlexGrid.Item(1, ccmt).Value = StringTable.Lookup(52241)
+                pFlexGrid.Item(1, newRow).Value = StringTable.Lookup(52241)
             End If
         End If
         ' Resetting the text lets the same field be picked again. A repeated field is still sent

@@ -85,14 +85,14 @@ Public Class SpiderAttributesWizard
         Try
             Dim curItem As GeoCore.GeoFileItem
             Dim layerName As String
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim pathii As String
             pathii = App.AppGlobals.Settings.inputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
-            pp.Filter = AddressOf lyr_1_filter
-            pp.ShowDialog()
-            curItem = pp.GeoFileItem
+            fileDialog.Filter = AddressOf lyr_1_filter
+            fileDialog.ShowDialog()
+            curItem = fileDialog.GeoFileItem
             If curItem Is Nothing Then
                 Exit Sub
             End If
@@ -146,18 +146,18 @@ Public Class SpiderAttributesWizard
             Dim layerExists As Boolean
 
             Dim curItem As GeoCore.GeoFileItem
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
 
             Dim pathii As String
             pathii = App.AppGlobals.Settings.outputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
             'assign the filter
-            pp.Filter = AddressOf result_filter
+            fileDialog.Filter = AddressOf result_filter
 
             ' A cancelled save leaves layerFile empty. It is still passed to BuildResultPath, and
             ' whatever that returns replaces the previous result text.
-            curItem = pp.Save()
+            curItem = fileDialog.Save()
             If curItem Is Nothing Then
                 layerFile = String.Empty
             Else
@@ -201,7 +201,7 @@ Public Class SpiderAttributesWizard
     End Sub
 
     Private Sub cmdFinish_Click(sender As System.Object, e As System.EventArgs) Handles cmdFinish.Click
-        Dim wOut_dll As New AlneRix.CYVOVOOutRun(True, cNetRes.SpiderAttributesWizard_caption)
+        Dim outRun As New AlneRix.CYVOVOOutRun(True, cNetRes.SpiderAttributesWizard_caption)
         Dim input_layer As String
         Dim input_ref_layer As String
         Dim result_layer As String
@@ -240,7 +240,7 @@ Public Class SpiderAttributesWizard
         checkSrs = Me.chkKeepSourceSref.Checked
         ' A return of 0 means success. Any other value clears the stored result path instead of
         ' saving it.
-        Dim ret As Integer = wOut_dll.SpiderDiagramAttributeLink(input_layer, input_ref_layer, result_layer, center_link_name, destination_link_name, tolerance, checkSrs)
+        Dim ret As Integer = outRun.SpiderDiagramAttributeLink(input_layer, input_ref_layer, result_layer, center_link_name, destination_link_name, tolerance, checkSrs)
         If ret = 0 Then
             App.ResultStore.SaveResultPath(result_layer)
             App.AppContext.MainForms.ResultDialog.labRes.Text = cNetRes.common_msg_layerCreatedSuccessfully
@@ -389,14 +389,14 @@ Public Class SpiderAttributesWizard
         Try
             Dim curItem As GeoCore.GeoFileItem
             Dim layerName As String
-            Dim pp As New GeoCore.Tools.ValbeLix
+            Dim fileDialog As New GeoCore.Tools.ValbeLix
             Dim pathii As String
             pathii = App.AppGlobals.Settings.inputDialogPath
-            pp.SetPath(pathii)
+            fileDialog.SetPath(pathii)
 
-            pp.Filter = AddressOf lyr_2_filter
-            pp.ShowDialog()
-            curItem = pp.GeoFileItem
+            fileDialog.Filter = AddressOf lyr_2_filter
+            fileDialog.ShowDialog()
+            curItem = fileDialog.GeoFileItem
             If curItem Is Nothing Then
                 Exit Sub
             End If

@@ -62,16 +62,16 @@ Public Class UnreachableLinksWizard
             Dim fileName As String
             Dim fobj As GeoFileItem
             '
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
             Dim p = AppGlobals.Settings.inputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByGeoType
 
-            cefd.Filter = entityFilter
-            Dim res = cefd.ShowDialog()
+            fileDialog.Filter = entityFilter
+            Dim res = fileDialog.ShowDialog()
             '
-            fobj = cefd.GeoFileItem
+            fobj = fileDialog.GeoFileItem
             ' Cancelling the dialog leaves the combo and the saved path unchanged.
             If fobj Is Nothing Then Exit Sub
 
@@ -114,15 +114,15 @@ Public Class UnreachableLinksWizard
             Dim resultFileName As String
             Dim IsFileExist As Boolean
             Dim IsFileRemoved As Boolean
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
 
             Dim p = AppGlobals.Settings.outputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByFileType
-            cefd.Filter = entityFilter
+            fileDialog.Filter = entityFilter
             '
-            Dim fileTranspRoutes = cefd.Save
+            Dim fileTranspRoutes = fileDialog.Save
             If Not fileTranspRoutes Is Nothing Then
                 '
                 If fileTranspRoutes.FileType = GeoFileType.MapInfo Then
@@ -357,10 +357,10 @@ Public Class UnreachableLinksWizard
     Private Sub txtTolerance_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtTolerance.KeyPress
         Dim txt As TextBox
         txt = CType(sender, TextBox)
-        Dim koi8Key As Char = e.KeyChar
+        Dim keyChar As Char = e.KeyChar
         ' Setting Handled drops the key. Pasted text bypasses KeyPress, which is why TextChanged
         ' validates again.
-        e.Handled = NativeMethods.FilterKeyChar(txt, koi8Key, False)
+        e.Handled = NativeMethods.FilterKeyChar(txt, keyChar, False)
     End Sub
 
     Private Sub cmdSelectBarrier_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSelectBarrier.Click
@@ -372,15 +372,15 @@ Public Class UnreachableLinksWizard
             Dim fileBarrierName As String
             Dim fobj As GeoFileItem
             '
-            Dim cefd = New ValbeLix
+            Dim fileDialog = New ValbeLix
             Dim p = AppGlobals.Settings.inputDialogPath
-            cefd.SetPath(p)
+            fileDialog.SetPath(p)
             '
             Dim entityFilter As Predicate(Of GeoCore.Tools.FileItem) = AddressOf filterEntDialogByGeoType
-            cefd.Filter = entityFilter
-            Dim res = cefd.ShowDialog()
+            fileDialog.Filter = entityFilter
+            Dim res = fileDialog.ShowDialog()
             '
-            fobj = cefd.GeoFileItem
+            fobj = fileDialog.GeoFileItem
             If fobj Is Nothing Then Exit Sub
 
             fileBarrierName = fobj.FullFeatureName

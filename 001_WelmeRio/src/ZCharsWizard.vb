@@ -51,16 +51,16 @@ Public Class ZCharsWizard
             Dim strFeature As String
             Dim gItem As GeoFileItem
 
-            Dim ld As New ValbeLix
+            Dim fileDialog As New ValbeLix
             Dim sPath As String = AppGlobals.Settings.inputDialogPath
-            ld.SetPath(sPath)
+            fileDialog.SetPath(sPath)
             '------------------------------------------
             'set delegate for Filter object
-            ld.Filter = AddressOf VectorOrTab
+            fileDialog.Filter = AddressOf VectorOrTab
 
-            Dim ris As DialogResult = ld.ShowDialog()
+            Dim ris As DialogResult = fileDialog.ShowDialog()
             'Determine if the DialogResult value is DialogResult.OK.
-            gItem = ld.GeoFileItem
+            gItem = fileDialog.GeoFileItem
             ' The dialog result is not checked. A cancelled dialog is detected only by a missing
             ' item.
             If gItem Is Nothing Then
@@ -114,13 +114,13 @@ Public Class ZCharsWizard
             Dim bolExistPath As Boolean
             Dim bolFileExist As Boolean
 
-            Dim ld As ValbeLix = New ValbeLix
+            Dim fileDialog As ValbeLix = New ValbeLix
             Dim sPath As String = AppGlobals.Settings.outputDialogPath
-            ld.SetPath(sPath)
+            fileDialog.SetPath(sPath)
             'set delegate for Filter object
-            ld.Filter = AddressOf VectorOrImage
+            fileDialog.Filter = AddressOf VectorOrImage
 
-            Dim gItemRes As GeoFileItem = ld.Save
+            Dim gItemRes As GeoFileItem = fileDialog.Save
             If Not gItemRes Is Nothing Then
                 'Start assigning path layer
                 If gItemRes.FileType = GeoFileType.FileGDB Then
@@ -168,7 +168,7 @@ Public Class ZCharsWizard
 
     Private Sub cmdFinish_Click(sender As Object, e As EventArgs) Handles cmdFinish.Click
 
-        Dim mrThread As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.msgChezMill)
+        Dim outRun As AlneRix.CYVOVOOutRun = New AlneRix.CYVOVOOutRun(True, My.Resources.msgChezMill)
         '-------------------------------------------------------------------------------------------
         'Extract all params
         Dim _inputLayer As String = cmbLay.Text
@@ -189,7 +189,7 @@ Public Class ZCharsWizard
         Dim iReturn As Integer
 
         'Create GuidoThread and MultiThread
-        iReturn = mrThread.PolylineZCharacteristics(_inputLayer, _outputLayer, _LinearTolerance, _AngularTolerance, _MaxDistance)
+        iReturn = outRun.PolylineZCharacteristics(_inputLayer, _outputLayer, _LinearTolerance, _AngularTolerance, _MaxDistance)
         ' A zero return means the process started. Any other value clears the stored result path,
         ' but the result dialog is still shown.
         If iReturn = 0 Then
