@@ -1,5 +1,5 @@
 // Stand-in for ArcGIS Pro's project (ArcGIS.Desktop.Core.Project): the open project and its items, as far
-// as the Pro add-ins 005 and 009 read them. The host sets Current to the project it opened.
+// as the Pro add-ins VelriVanForPro3 and VelriVanForPro2 read them. The host sets Current to the project it opened.
 using System.Collections.Generic;
 using System.Linq;
 

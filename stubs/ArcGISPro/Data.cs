@@ -1,5 +1,5 @@
 // Stand-in for ArcGIS Pro's data access (ArcGIS.Core.Data, ArcGIS.Core.Geometry.GeometryType): a feature
-// class, its datastore and its shape type, with only the members the Pro add-ins 005 and 009 call. The
+// class, its datastore and its shape type, with only the members the Pro add-ins VelriVanForPro3 and VelriVanForPro2 call. The
 // shape type is read from the data through OGR (stubs/OSGeo).
 using System;
 using System.IO;

@@ -1,5 +1,5 @@
 // Stand-in for the ArcGIS Pro framework (ArcGIS.Desktop.Framework*): the add-in base classes, the module
-// lookup and the queued task, with only the members the Pro add-ins 005 and 009 call. The host that loads
+// lookup and the queued task, with only the members the Pro add-ins VelriVanForPro3 and VelriVanForPro2 call. The host that loads
 // an add-in (ProHost) creates its module and buttons from Config.daml and clicks them.
 using System;
 using System.Collections.Generic;

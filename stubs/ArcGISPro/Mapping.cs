@@ -1,5 +1,5 @@
 // Stand-in for ArcGIS Pro's mapping classes (ArcGIS.Desktop.Mapping): maps, their layers, the active map
-// view and the layer factory, with only the members the Pro add-ins 005 and 009 call. A layer's data is
+// view and the layer factory, with only the members the Pro add-ins VelriVanForPro3 and VelriVanForPro2 call. A layer's data is
 // read from the file its URI names (ArcGIS.Core.Data in Data.cs).
 using System;
 using System.Collections.Generic;

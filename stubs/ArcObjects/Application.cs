@@ -1,4 +1,4 @@
-// Stand-in for the ArcMap application as the add-in 007 sees it (ESRI.ArcGIS.Desktop.AddIns, ESRI.ArcGIS.Framework,
+// Stand-in for the ArcMap application as the add-in CYVOVODesktop sees it (ESRI.ArcGIS.Desktop.AddIns, ESRI.ArcGIS.Framework,
 // ESRI.ArcGIS.ArcMapUI): the add-in button base class, the application, its document and the document's focus map,
 // with only the members the add-in calls. The host that loads the add-in (ArcMapHost) sets AddIn.Hook to its
 // application, creates the buttons Config.esriaddinx names and clicks them.

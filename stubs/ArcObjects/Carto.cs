@@ -1,5 +1,5 @@
 // Stand-in for ArcMap's maps and layers (ESRI.ArcGIS.Carto, ESRI.ArcGIS.esriSystem.UID), with only the members the
-// add-in 007 calls. A feature layer's data is a feature class opened from a file (Geodatabase.cs).
+// add-in CYVOVODesktop calls. A feature layer's data is a feature class opened from a file (Geodatabase.cs).
 using System.Collections.Generic;
 using ESRI.ArcGIS.esriSystem;
 using ESRI.ArcGIS.Geodatabase;

@@ -1,5 +1,5 @@
 // Stand-in for ArcMap's data access (ESRI.ArcGIS.Geodatabase, ESRI.ArcGIS.Geometry.esriGeometryType and the
-// workspace factories of ESRI.ArcGIS.DataSourcesFile / DataSourcesGDB), with only the members the add-in 007 calls.
+// workspace factories of ESRI.ArcGIS.DataSourcesFile / DataSourcesGDB), with only the members the add-in CYVOVODesktop calls.
 // A workspace is a folder of shapefiles or a file geodatabase (.gdb folder); a feature class's shape type is read
 // from the data through OGR (stubs/OSGeo). The factories carry the ProgIDs the add-in creates them by.
 using System;

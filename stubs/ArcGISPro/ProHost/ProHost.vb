@@ -1,4 +1,4 @@
-' Example host for the ArcGIS Pro add-ins (005_VelriVanForPro3, 009_VelriVanForPro2) on the stand-in in
+' Example host for the ArcGIS Pro add-ins (VelriVanForPro3, VelriVanForPro2) on the stand-in in
 ' stubs/ArcGISPro. It does the host's part: reads the add-in's Config.daml, creates its module and buttons,
 ' opens a project with one map of two small layers (made with ogr2ogr) and clicks the buttons. A timer plays
 ' the user on the dialogs the clicks open: in the results history it picks the first run's output and

@@ -1,4 +1,4 @@
-' Example host for the ArcMap add-in (007_CYVOVODesktop) on the stand-in in stubs/ArcObjects. It does the host's
+' Example host for the ArcMap add-in (CYVOVODesktop) on the stand-in in stubs/ArcObjects. It does the host's
 ' part: reads the add-in's Config.esriaddinx, creates the buttons it names, opens a document whose focus map has
 ' two small layers (made with ogr2ogr) and clicks the buttons. A timer plays the user on the dialogs the clicks
 ' open: in the results history it picks the first run's output and presses Add to Map; message boxes are printed
