@@ -32,7 +32,7 @@ Public Class AllocateWizard
     Private Sub ListComboLayers()
 
         Dim listCls As New Microsoft.VisualBasic.Collection
-        ' Any error while loading leaves the list as far as it got and is not reported.
+        ' Any error while loading is shown in a message box and leaves the list as far as it got.
         Try
             listCls = LayerService.LoadLayers(FilterList)
             If listCls IsNot Nothing Then
@@ -46,7 +46,7 @@ Public Class AllocateWizard
             End If
 
         Catch ex As Exception
-
+            Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -64,7 +64,7 @@ Public Class AllocateWizard
             End If
 
         Catch ex As Exception
-
+            Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -185,7 +185,7 @@ Public Class AllocateWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim r As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 
@@ -222,7 +222,7 @@ Public Class AllocateWizard
 
         Dim rs As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -350,8 +350,9 @@ Public Class AllocateWizard
             Exit Sub
         End If
 
-        If IsNumeric(Trim(txtNumFac.Text)) Then
-            Dim nfac As Integer = Convert.ToInt16(Trim(txtNumFac.Text))
+        Dim nfac16 As Short
+        If Short.TryParse(Trim(txtNumFac.Text), nfac16) Then
+            Dim nfac As Integer = nfac16
             If nfac <= 0 Then
                 labMessage.Text = StringTable.Lookup(47736)
                 cmdFinish.Enabled = False
