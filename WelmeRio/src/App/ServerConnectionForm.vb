@@ -5,7 +5,7 @@ Partial Friend Class ServerConnectionForm
     ''' <summary>
     ''' Win32 user32 call; nonzero result means the window came to the front.
     ''' </summary>
-    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Ansi Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
 End Class
 End Namespace
