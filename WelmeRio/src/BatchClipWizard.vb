@@ -55,7 +55,7 @@ Public Class BatchClipWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -76,7 +76,7 @@ Public Class BatchClipWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -229,7 +229,7 @@ Public Class BatchClipWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As System.Object, e As System.EventArgs) Handles cmdClose.Click
@@ -402,7 +402,7 @@ Public Class BatchClipWizard
         If lst2.SelectedIndex > 0 Then
             Dim strItem As String = lst2.SelectedItem.ToString
             Dim indx As Integer = lst2.SelectedIndex
-            lst2.Items.Remove(strItem)
+            lst2.Items.RemoveAt(indx)
             lst2.Items.Insert(indx - 1, strItem)
             lst2.SelectedIndex = indx - 1
         End If
@@ -412,7 +412,7 @@ Public Class BatchClipWizard
         If lst2.SelectedIndex < lst2.Items.Count - 1 Then
             Dim strItem As String = lst2.SelectedItem.ToString
             Dim indx As Integer = lst2.SelectedIndex
-            lst2.Items.Remove(strItem)
+            lst2.Items.RemoveAt(indx)
             lst2.Items.Insert(indx + 1, strItem)
             lst2.SelectedIndex = indx + 1
         End If
