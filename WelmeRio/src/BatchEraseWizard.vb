@@ -45,7 +45,8 @@ Public Class BatchEraseWizard
     Private Sub loadTypeLayersClip()
         'cargar la lista con los tipos soportados
         Dim listTypes As Collection = New Collection
-        ' Any failure while loading is swallowed, which leaves the list without preloaded layers.
+        ' Any failure while loading is shown in a message box and leaves the list without
+        ' preloaded layers.
         Try
             listTypes = App.LayerService.LoadLayers(typesLayer)
             If Not listTypes Is Nothing Then
@@ -57,7 +58,7 @@ Public Class BatchEraseWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -65,7 +66,8 @@ Public Class BatchEraseWizard
     Private Sub loadTypeLayerSpill()
         'cargar el combo con los tipos soportados
         Dim listTypes As Collection = New Collection
-        ' Any failure while loading is swallowed, which leaves the combo without preloaded layers.
+        ' Any failure while loading is shown in a message box and leaves the combo without
+        ' preloaded layers.
         Try
             listTypes = App.LayerService.LoadLayers(selectLayerType)
             If Not listTypes Is Nothing Then
@@ -76,7 +78,7 @@ Public Class BatchEraseWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -222,7 +224,7 @@ Public Class BatchEraseWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim rbat As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
 
             Exit Sub
 
@@ -264,7 +266,7 @@ Public Class BatchEraseWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim rbat2 As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -464,7 +466,7 @@ Public Class BatchEraseWizard
         If Me.lst2.SelectedIndex > 0 Then
             Dim it As String = Me.lst2.SelectedItem.ToString
             Dim index As Integer = Me.lst2.SelectedIndex
-            Me.lst2.Items.Remove(it)
+            Me.lst2.Items.RemoveAt(index)
             Me.lst2.Items.Insert(index - 1, it)
             Me.lst2.SelectedIndex = index - 1
         End If
@@ -477,7 +479,7 @@ Public Class BatchEraseWizard
         If Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
             Dim it As String = Me.lst2.SelectedItem.ToString
             Dim index As Integer = Me.lst2.SelectedIndex
-            Me.lst2.Items.Remove(it)
+            Me.lst2.Items.RemoveAt(index)
             Me.lst2.Items.Insert(index + 1, it)
             Me.lst2.SelectedIndex = index + 1
         End If
