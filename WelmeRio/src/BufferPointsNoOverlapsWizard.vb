@@ -12,7 +12,7 @@ Public Class BufferPointsNoOverlapsWizard
         'ESEGUIRE OGNI EVENTUALE INIZIALIZZAZIONE DOPO LA CHIAMATA A InitializeComponent().
 
         Dim myHtml As String = "<meta http-equiv=""refresh"" content=""0.1; url=" & appPath & """>"
-        helpBrowser.Navigate(myHtml)
+        helpBrowser.DocumentText = myHtml
 
 
         etOrigTypes = New List(Of GeoCore.GeoType)
@@ -151,7 +151,7 @@ Public Class BufferPointsNoOverlapsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 
@@ -188,7 +188,7 @@ Public Class BufferPointsNoOverlapsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
 
 
     End Sub
@@ -273,7 +273,7 @@ Public Class BufferPointsNoOverlapsWizard
 
         Dim collInp As New Collection
 
-        ' Any load error is swallowed, which can leave the list partly filled.
+        ' Any load error is shown in a message box and can leave the list partly filled.
         Try
 
             collInp = App.LayerService.LoadLayers(etOrigTypes)
@@ -286,7 +286,7 @@ Public Class BufferPointsNoOverlapsWizard
                 Next
             End If
         Catch ex As Exception
-
+            Dim a As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
