@@ -156,7 +156,7 @@ Public Class BufferPolylinesNoOverlapsWizard
 
             ' put the wizard form away since can't display the help form any where
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -165,11 +165,11 @@ Public Class BufferPolylinesNoOverlapsWizard
         Dim bufferDistField As String = cmbBufferField.Text
         ' get the buffer distance
         Dim minDist As Double
-        ' The run starts only when this text is numeric, even with a distance field chosen;
+        ' Without a distance field the run needs this text to be numeric;
         ' otherwise it stops here without a message.
         If IsNumeric(txtBufferDist.Text) Then
             minDist = Convert.ToDouble(txtBufferDist.Text)
-        Else
+        ElseIf bufferDistField.Length = 0 Then
             Exit Sub
         End If
         Dim precision As String = cmbPrecision.Text
@@ -194,7 +194,7 @@ Public Class BufferPolylinesNoOverlapsWizard
 
         ' put the wizard form away since can't display the help form any where
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -310,7 +310,7 @@ Public Class BufferPolylinesNoOverlapsWizard
     Private Sub populateDialogControls()
         ' Fill the layer combo box with the available line layers
         Dim lays As Collection = New Collection
-        ' A failure while loading leaves the list as far as it got, with no message.
+        ' A failure while loading is shown in a message box and leaves the list as far as it got.
         Try
             lays = App.LayerService.LoadLayers(validsGeoTypes)
             If lays IsNot Nothing Then
@@ -324,6 +324,7 @@ Public Class BufferPolylinesNoOverlapsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
