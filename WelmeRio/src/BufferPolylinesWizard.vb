@@ -163,7 +163,7 @@ Public Class BufferPolylinesWizard
             End With
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
 
             Exit Sub
         End If
@@ -254,7 +254,7 @@ Public Class BufferPolylinesWizard
 
         ' Exit Sub keeps the normal path from falling into the error handler below.
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
         '<EhFooter>
 cmdFinish_Click_Error:
@@ -475,7 +475,7 @@ cmdFinish_Click_Error:
             Dim Ind As Integer
             st = Me.lst2.SelectedItem.ToString
             Ind = lst2.SelectedIndex
-            lst2.Items.Remove(st)
+            lst2.Items.RemoveAt(Ind)
             lst2.Items.Insert(Ind - 1, st)
             lst2.SelectedIndex = Ind - 1
         End If
@@ -489,7 +489,7 @@ cmdFinish_Click_Error:
             Dim Ind As Integer
             st = Me.lst2.SelectedItem.ToString
             Ind = lst2.SelectedIndex
-            lst2.Items.Remove(st)
+            lst2.Items.RemoveAt(Ind)
             lst2.Items.Insert(Ind + 1, st)
             lst2.SelectedIndex = Ind + 1
         End If
@@ -504,13 +504,14 @@ cmdFinish_Click_Error:
                 If coll.Count > 0 Then
                     Dim i As Integer
                     ' A VB Collection is 1-based. Any error leaves the layer list as it was filled
-                    ' so far, with no message.
+                    ' so far, and is shown in a message box.
                     For i = 1 To coll.Count
                         Dim idx = Me.cmbLay.Items.Add(coll(i))
                     Next
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -553,6 +554,10 @@ cmdFinish_Click_Error:
         With Me.pFlexGrid
             ' There is one grid row per dissolve field, and each row gets a default option based
             ' on the field's type.
+            If Me.cmbDisFields.Items.Count() = 0 Then
+                .Rows.Clear()
+                Exit Sub
+            End If
             .RowCount = Me.cmbDisFields.Items.Count()
             nVectorFields = Me.pFlexGrid.Rows(0).Height
             For i = 0 To .RowCount - 1
@@ -587,6 +592,7 @@ cmdFinish_Click_Error:
     End Sub
 
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         Dim i As Integer
         ' Each pick appends to lst2, and the combo is reset so the same field can be picked again.
         i = lst2.Items.Add(cmbDisFields.Text)
