@@ -137,7 +137,7 @@ Public Class BufferWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
         ' A non-numeric distance is sent as 0. The field name in cmbFields is sent alongside, and
@@ -198,7 +198,7 @@ Public Class BufferWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim resDialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(sender As System.Object, e As System.EventArgs) Handles cmdClose.Click
         Me.Close()
@@ -358,7 +358,7 @@ Public Class BufferWizard
         If DissolveList.SelectedIndex > 0 Then
             Dim sRoad As String = DissolveList.SelectedItem.ToString
             Dim selIdx1 As Integer = DissolveList.SelectedIndex
-            DissolveList.Items.Remove(sRoad)
+            DissolveList.Items.RemoveAt(selIdx1)
             DissolveList.Items.Insert(selIdx1 - 1, sRoad)
             DissolveList.SelectedIndex = selIdx1 - 1
         End If
@@ -367,7 +367,7 @@ Public Class BufferWizard
         If DissolveList.SelectedIndex < DissolveList.Items.Count - 1 Then
             Dim sRoad As String = DissolveList.SelectedItem.ToString
             Dim selIdx1 As Integer = DissolveList.SelectedIndex
-            DissolveList.Items.Remove(sRoad)
+            DissolveList.Items.RemoveAt(selIdx1)
             DissolveList.Items.Insert(selIdx1 + 1, sRoad)
             DissolveList.SelectedIndex = selIdx1 + 1
         End If
@@ -377,8 +377,8 @@ Public Class BufferWizard
     ''' set input layers
     ''' </summary>
     Private Sub setInputLayers()
-        ' LoadLayers returns a VB Collection, which is 1-based. Any error is swallowed and leaves
-        ' cmbLay with whatever was added so far.
+        ' LoadLayers returns a VB Collection, which is 1-based. Any error is shown in a message box
+        ' and leaves cmbLay with whatever was added so far.
         Dim col = New Collection
         Try
             col = App.LayerService.LoadLayers(geoTypeList) ' return collection 
@@ -392,6 +392,7 @@ Public Class BufferWizard
             End If
 
         Catch ex As Exception
+            Dim res = MsgBox(ex.Message)
         End Try
     End Sub
     ''' Смена входного слоя заставляет обновить списки полей по которым производится NNbuffer
@@ -462,6 +463,7 @@ Public Class BufferWizard
         finishBlock()
     End Sub
     Private Sub cmbDisFields_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         ' Перенос выбранного поля в ListBox - список полей-кандидатов на рассортировку
         Dim idx = DissolveList.Items.Add(cmbDisFields.Text)
         cmbDisFields.Text = ""
