@@ -149,7 +149,7 @@ Public Class BulkImportFromArcGISServer
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -202,6 +202,7 @@ Public Class BulkImportFromArcGISServer
             dialogAdd.cmdAddConnection.Text = App.StringTable.Lookup(17044)
 
             Dim res As DialogResult = dialogAdd.ShowDialog()
+            dialogAdd.Dispose()
         End If
         ' Refresh runs whether the dialog was confirmed or cancelled, and it drops the current
         ' selection.
@@ -274,6 +275,7 @@ Public Class BulkImportFromArcGISServer
                 dialogAdd.cmdAddConnection.Text = App.StringTable.Lookup(17391)
 
                 Dim res As DialogResult = dialogAdd.ShowDialog()
+                dialogAdd.Dispose()
             End If
             RefreshConnections()
         Catch ex As Exception
@@ -298,9 +300,9 @@ Public Class BulkImportFromArcGISServer
 
                 Dim catalog As New App.ExportSettings
                 Dim catDict As Dictionary(Of String, String) = App.LayerCatalog.getAllLayersAndTables(endPoint, user, pwd, catalog)
-                labNumberLayers.Text = catDict.Count.ToString
                 listLay.Items.Clear()
                 If (catDict Is Nothing = False) Then
+                    labNumberLayers.Text = catDict.Count.ToString
                     If (catDict.Count > 0) Then
                         currentEndpointMetaData = endPoint
                         currentUserName = user
@@ -329,7 +331,9 @@ Public Class BulkImportFromArcGISServer
             End If
             InitializeFinishButtonStart()
         Catch ex As Exception
-            cmdAddConnection.Enabled = False
+            MsgBox(ex.Message)
+            ResetInfoControls()
+            InitializeFinishButtonStart()
         End Try
     End Sub
 
