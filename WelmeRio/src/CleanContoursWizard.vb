@@ -120,7 +120,13 @@ Public Class CleanContoursWizard
         Dim myTool As New AlneRix.CYVOVOOutRun(True, "VelriVan")
         Dim inputLayer As String = cmbLay.Text
         Dim resultLayer As String = txtResult.Text
-        Dim tol As Double = Convert.ToDouble(txtTolerance.Text)
+        Dim tol As Double
+        Try
+            tol = Convert.ToDouble(txtTolerance.Text)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+            Return
+        End Try
         Dim zField As String = cmbField.Text
         Dim ret As Integer = myTool.CleanContourGaps(inputLayer, resultLayer, tol, zField)
         ' A return of 0 means success, and only then is the result path stored. Any other value
@@ -140,7 +146,7 @@ Public Class CleanContoursWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
@@ -227,7 +233,7 @@ Public Class CleanContoursWizard
                 Next
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
