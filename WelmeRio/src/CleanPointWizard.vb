@@ -29,7 +29,7 @@ Public Class CleanPointWizard
                                "</body>" & _
                                "</html>"
 
-        helpBrowser.Navigate(mys)
+        helpBrowser.DocumentText = mys
         ' Only vector layers are offered in the input list.
         geoTypes = New List(Of GeoCore.GeoType)
         geoTypes.Add(GeoType.Vector)
@@ -152,7 +152,7 @@ Public Class CleanPointWizard
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
             AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -174,7 +174,7 @@ Public Class CleanPointWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim ris As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -254,6 +254,7 @@ Public Class CleanPointWizard
                 Next
             End If
         Catch ex As Exception
+            Dim Res As MsgBoxResult = MsgBox(ex.Message)
 
         End Try
     End Sub
@@ -298,7 +299,7 @@ Public Class CleanPointWizard
             validateTextBox()
         Catch ex As Exception
             Dim Res As MsgBoxResult = MsgBox(ex.Message)
-            txtResult.Text = String.Empty
+            txtLinkResult.Text = String.Empty
         End Try
     End Sub
 
