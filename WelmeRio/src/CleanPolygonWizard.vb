@@ -130,7 +130,7 @@ Public Class CleanPolygonWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             Dim tolerance As Double
             ' проверить задан ли коэф. подгонки
@@ -157,7 +157,7 @@ Public Class CleanPolygonWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim ds = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -227,8 +227,8 @@ Public Class CleanPolygonWizard
     End Sub
 #End Region
     ''' <summary>
-    ''' LoadLayers returns a VB Collection, which is indexed from 1. Errors are swallowed so the
-    ''' form still opens with an empty list.
+    ''' LoadLayers returns a VB Collection, which is indexed from 1. Errors are shown in a message
+    ''' box, and the form still opens with an empty list.
     ''' </summary>
     Private Sub initFromList()
         Dim col As New Collection
@@ -243,7 +243,7 @@ Public Class CleanPolygonWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -332,7 +332,7 @@ Public Class CleanPolygonWizard
 
         Catch ex As Exception
             Dim t = MsgBox(ex.Message)
-            txtResult.Text = String.Empty
+            txtDupResult.Text = String.Empty
         End Try
     End Sub
 
