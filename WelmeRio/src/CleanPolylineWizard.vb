@@ -160,7 +160,7 @@ Public Class CleanPolylineWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -195,7 +195,7 @@ Public Class CleanPolylineWizard
         Dim result1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -284,7 +284,7 @@ Public Class CleanPolylineWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim MessageBox As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -338,7 +338,7 @@ Public Class CleanPolylineWizard
         Catch ex As Exception
 
             Dim MessageBox As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
-            Me.txtResult.Text = String.Empty
+            Me.txtDupResult.Text = String.Empty
 
         End Try
     End Sub
