@@ -174,7 +174,7 @@ Public Class CleanPseudoWizard
 
             ' close the window
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -252,7 +252,7 @@ Public Class CleanPseudoWizard
 
         ' close the window
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
 
     End Sub
@@ -298,8 +298,8 @@ Public Class CleanPseudoWizard
             pRow = e.RowIndex
             Dim sCurrent As String
             
-            ' A cell with no value throws here, and the empty Catch ends the click.
-            sCurrent = pFlexGrid.Item(pCol, pRow).Value.ToString
+            ' A cell with no value reads as an empty string.
+            sCurrent = Convert.ToString(pFlexGrid.Item(pCol, pRow).Value)
 
             lstOptions.Visible = False
             lstFields.Visible = False
@@ -497,6 +497,7 @@ Public Class CleanPseudoWizard
                     ' needs to be paired with a PairedField...
                     If Trim(pairField).Length = 0 Then
                         labMessage.Text = StringTable.Lookup(52819) + dissolveField
+                        cmdFinish.Enabled = False
                         Exit Sub
                     Else
                         For c = 0 To pFlexGrid.Rows.Count - 1
@@ -504,10 +505,11 @@ Public Class CleanPseudoWizard
                                 Dim colName As String = pFlexGrid.Item(0, c).Value.ToString
                                 If colName = pairField Then
                                     'And it must be linked to the correct field.
-                                    Dim colop As String = pFlexGrid.Item(1, c).Value.ToString
-                                    Dim colpair As String = pFlexGrid.Item(2, c).Value.ToString
+                                    Dim colop As String = Convert.ToString(pFlexGrid.Item(1, c).Value)
+                                    Dim colpair As String = Convert.ToString(pFlexGrid.Item(2, c).Value)
                                     If colop <> fieldOps Or colpair <> dissolveField Then
                                         labMessage.Text = StringTable.Lookup(52819) + dissolveField
+                                        cmdFinish.Enabled = False
                                         Exit Sub
                                     End If
 
@@ -523,7 +525,10 @@ Public Class CleanPseudoWizard
             Next
 
 
-        Catch
+        Catch ex As Exception
+            labMessage.Text = ex.Message
+            cmdFinish.Enabled = False
+            Exit Sub
         End Try
         labMessage.Text = ""
 
@@ -552,6 +557,8 @@ Public Class CleanPseudoWizard
             End If
         Else
             cmd1.Enabled = False
+            cmd3.Enabled = False
+            cmd4.Enabled = False
         End If
     End Sub
 
@@ -597,7 +604,7 @@ Public Class CleanPseudoWizard
     End Sub
 
     ''' <summary>
-    ''' A missing or empty layer list leaves cmbLay empty; errors are swallowed.
+    ''' A missing or empty layer list leaves cmbLay empty; errors are shown in a message box.
     ''' </summary>
     Private Sub LoadInpLayers()
         Dim layer_list As New Collection
@@ -620,7 +627,8 @@ Public Class CleanPseudoWizard
                 End Select
             End If
 
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     '===========================================================================================
@@ -648,7 +656,7 @@ Public Class CleanPseudoWizard
             .RowCount = cmbDisFields.Items.Count
 
             ' rows need to be sized here
-            rHite = .Rows(0).Height
+            If .RowCount > 0 Then rHite = .Rows(0).Height
 
             Dim r As Integer
             ' Default operator by field type: numeric fields get entry 52234; text and any other
@@ -692,6 +700,7 @@ Public Class CleanPseudoWizard
     ''' Each pick appends the field to lst2, whose order becomes the order of JFields.
     ''' </summary>
     Private Sub fieldAdd(sender As System.Object, e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         lst2.Items.Add(cmbDisFields.Text)
         cmbDisFields.Text = ""
     End Sub
