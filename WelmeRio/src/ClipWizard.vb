@@ -80,6 +80,7 @@ Public Class ClipWizard
                 End If
             End If
         Catch ex As System.Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -97,6 +98,7 @@ Public Class ClipWizard
                 End If
             End If
         Catch ex As System.Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -274,7 +276,7 @@ Public Class ClipWizard
         AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
