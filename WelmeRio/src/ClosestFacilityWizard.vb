@@ -228,7 +228,7 @@ Public Class ClosestFacilityWizard
         Dim dialogResult As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -314,7 +314,8 @@ Public Class ClosestFacilityWizard
 
         ' CInt rounds to even before the test. "0.5" becomes 0 and is rejected, "1.5" and "2.5"
         ' both become 2 and pass.
-        If Not CInt(txtFacilities.Text) > 0 Then
+        Dim dFacilities As Double = CDbl(txtFacilities.Text)
+        If dFacilities < 0 OrElse dFacilities > Integer.MaxValue OrElse Not CInt(dFacilities) > 0 Then
             labMessage.Text = StringTable.Lookup(82487)
             cmdFinish.Enabled = False
             Exit Sub
