@@ -27,7 +27,7 @@ Public Class ConcatenateEventsWizard
 
         Dim TableList As New Collection
 
-        ' Any exception while loading leaves the list as filled so far, with no message shown.
+        ' Any exception while loading is shown in a message box, leaving the list as filled so far.
         Try
             TableList = LayerService.LoadLayers(Me._tableWithLine)
 
@@ -43,6 +43,7 @@ Public Class ConcatenateEventsWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -133,7 +134,7 @@ Public Class ConcatenateEventsWizard
             Dim M4 As DialogResult
             M4 = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             Dim LocationField = Me.cmbEventField.Text
             Dim MField As String = cmbDissolveField.Text
@@ -161,7 +162,7 @@ Public Class ConcatenateEventsWizard
 
             M2 = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub
