@@ -158,7 +158,7 @@ Public Class ConnectPointsWizard
             Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
 
             Dim dTolerance As Double
@@ -173,9 +173,14 @@ Public Class ConnectPointsWizard
             End If
 
             If Not Me.txtNumPoints.Text = String.Empty Then
-                ' The text must fit an Int16 (up to 32767), or Convert.ToInt16 throws. Empty text
+                ' The text must fit an Int16 (up to 32767), or the run is not started. Empty text
                 ' falls back to one neighbour.
-                iNumPoints = Convert.ToInt16(Me.txtNumPoints.Text)
+                Dim iParsed As Short
+                If Not Short.TryParse(Me.txtNumPoints.Text, iParsed) Then
+                    Dim resultNum As MsgBoxResult = MsgBox("Number of points is not valid: " & Me.txtNumPoints.Text)
+                    Exit Sub
+                End If
+                iNumPoints = iParsed
             Else
                 iNumPoints = 1
             End If
@@ -203,7 +208,7 @@ Public Class ConnectPointsWizard
             Dim result1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub
@@ -279,7 +284,7 @@ Public Class ConnectPointsWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
 
