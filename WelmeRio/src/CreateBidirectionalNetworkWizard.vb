@@ -166,7 +166,7 @@ Public Class CreateBidirectionalNetworkWizard
         Dim answer As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As System.Object, e As System.EventArgs) Handles cmdClose.Click
@@ -208,7 +208,7 @@ Public Class CreateBidirectionalNetworkWizard
             Exit Sub
         End If
 
-        If Not PathValidator.IsValidPath(tempLayerName, ".mdb") Then
+        If Not PathValidator.IsValidPath(tempLayerName, ".mdb") OrElse Trim(txtResult.Text).Length = 0 Then
             labMessage.Text = TR_EnterResultFolderAndFileName
             cmdFinish.Enabled = False
             Exit Sub
@@ -230,7 +230,7 @@ Public Class CreateBidirectionalNetworkWizard
             If geoItemList Is Nothing Then Exit Sub
 
             ' An empty or missing list leaves the combo unchanged. Any exception stops filling
-            ' silently and keeps the items already added.
+            ' and shows its message, keeping the items already added.
             Select Case geoItemList.Count
                 Case 0
                     Exit Sub
@@ -247,7 +247,7 @@ Public Class CreateBidirectionalNetworkWizard
 
             End Select
         Catch ex As Exception
-
+            Dim answer As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
