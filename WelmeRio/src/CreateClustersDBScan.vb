@@ -140,7 +140,7 @@ Public Class CreateClustersDBScan
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim res = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -176,7 +176,7 @@ Public Class CreateClustersDBScan
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res2 = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -243,10 +243,11 @@ Public Class CreateClustersDBScan
         End If
 
         Dim MinPoints As Double
-        If IsNumeric(Trim(txtMinPoints.Text)) Then
-            ' IsNumeric accepts decimal text, which Convert.ToInt16 rounds to even. For example,
-            ' "0.4" becomes 0 and is rejected, while "1.5" becomes 2 and passes.
-            MinPoints = Convert.ToInt16(Trim(txtMinPoints.Text))
+        Dim parsedMinPoints As Integer
+        If Integer.TryParse(Trim(txtMinPoints.Text), parsedMinPoints) Then
+            ' Only whole numbers that fit an Int32 are accepted. For example, "0" is rejected
+            ' below, while decimal text such as "1.5" is rejected as not a whole number.
+            MinPoints = parsedMinPoints
             If MinPoints <= 0 Then
                 labMessage.Text = App.StringTable.Lookup(48692)
                 cmdFinish.Enabled = False
@@ -263,7 +264,8 @@ Public Class CreateClustersDBScan
     End Sub
 
     ''' <summary>
-    ''' Any error while loading layers is ignored, leaving the list empty or partly filled.
+    ''' Any error while loading layers is shown in a message box, leaving the list empty or partly
+    ''' filled.
     ''' Collection items are indexed from 1.
     ''' </summary>
     Private Sub setComboLayers()
@@ -278,6 +280,7 @@ Public Class CreateClustersDBScan
                 End If
             End If
         Catch ex As Exception
+            Dim res As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
