@@ -151,7 +151,7 @@ Public Class CreateClustersKMeans
             Dim resMBO As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' The text is converted implicitly. It parses here because checkOk runs on every text
             ' change and enables Run only for a positive whole number.
@@ -172,7 +172,7 @@ Public Class CreateClustersKMeans
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim resMBO As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 
@@ -278,7 +278,7 @@ Public Class CreateClustersKMeans
                 Next i
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -328,7 +328,7 @@ Public Class CreateClustersKMeans
             checkOk()
         Catch ex As Exception
             Dim res1 = MsgBox(ex.Message)
-            txtResult.Text = String.Empty
+            txtLinkResult.Text = String.Empty
         End Try
 
     End Sub
