@@ -170,7 +170,7 @@ Public Class CreateRoutesWizard
             Dim drmbo As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim ids As String = cmbIdField.Text
@@ -203,12 +203,16 @@ Public Class CreateRoutesWizard
         Dim sel As Boolean = chkSelected.Checked
         Dim maxRoutes As Integer
         ' Non-numeric text falls back to 1000. Numeric text goes through CInt, which rounds halves
-        ' to even: "12.5" gives 12 and "13.5" gives 14. Text beyond the Integer range makes CInt
-        ' throw, and this handler has no Try.
+        ' to even: "12.5" gives 12 and "13.5" gives 14. Text beyond the Integer range also falls
+        ' back to 1000.
         If Not IsNumeric(txtMax.Text) Then
             maxRoutes = 1000
         Else
-            maxRoutes = CInt(txtMax.Text)
+            Try
+                maxRoutes = CInt(txtMax.Text)
+            Catch exc As OverflowException
+                maxRoutes = 1000
+            End Try
         End If
 
         ' Only a return of 0 counts as success; any other value clears ResultStore.ResultPath and
@@ -227,7 +231,7 @@ Public Class CreateRoutesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim pintqq As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -357,7 +361,7 @@ Public Class CreateRoutesWizard
             End If
 
         Catch exc As Exception
-
+            MsgBox(exc.Message)
         End Try
 
     End Sub
