@@ -159,7 +159,7 @@ Public Class CreateSingleDirectionNetworkWizard
         ' Modal, so the wizard closes only after the result dialog is dismissed.
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -190,8 +190,8 @@ Public Class CreateSingleDirectionNetworkWizard
     End Sub
 
     ''' <summary>
-    ''' Enables Finish from the input layer alone; the output path and field choices are not checked
-    ''' here.
+    ''' Enables Finish from the input layer and a non-empty output path; the field choices are not
+    ''' checked here.
     ''' </summary>
     Private Sub CheckReady()
         Dim lName As String = cmbLay.Text
@@ -204,6 +204,9 @@ Public Class CreateSingleDirectionNetworkWizard
             Dim lineType As String = GeoType.Polyline.ToString()
             If (Not PathValidator.IsValidPath(layerName, lineType)) Then
                 labMessage.Text = StringLoader.GetString("text_layer_without_route")
+                cmdFinish.Enabled = False
+            ElseIf (Trim(txtResult.Text).Length = 0) Then
+                labMessage.Text = ""
                 cmdFinish.Enabled = False
             Else
                 labMessage.Text = ""
@@ -235,6 +238,7 @@ Public Class CreateSingleDirectionNetworkWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Class
