@@ -243,7 +243,7 @@ Partial Public Class CreateTilesWizard
         Dim geom As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -421,7 +421,7 @@ Partial Public Class CreateTilesWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim answ As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -462,6 +462,7 @@ Partial Public Class CreateTilesWizard
     End Sub
 
     Private Sub cmbShape_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbShape.SelectedIndexChanged
+        fillShapePicture()
         validateForm()
     End Sub
 
