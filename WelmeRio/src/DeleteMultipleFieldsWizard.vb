@@ -34,7 +34,7 @@ Public Class DeleteMultipleFieldsWizard
                 Next i
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -174,7 +174,7 @@ Public Class DeleteMultipleFieldsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -241,9 +241,9 @@ Public Class DeleteMultipleFieldsWizard
         If lName.Length = 0 Then Return
 
         Dim sList As List(Of String) = FieldService.GetFieldNamesList(lName, StringTable.Lookup(8148), False)
-        ' When no names come back, the previous field list is kept rather than cleared.
-        If sList Is Nothing Then Return
         lstFields.Items.Clear()
+        ' When no names come back, the field list is left empty.
+        If sList Is Nothing Then Return
         For Each ss As String In sList
             Dim i As Integer = lstFields.Items.Add(ss)
         Next
