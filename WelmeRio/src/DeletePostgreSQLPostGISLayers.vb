@@ -111,7 +111,7 @@ Public Class DeletePostgreSQLPostGISLayers
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -158,6 +158,7 @@ Public Class DeletePostgreSQLPostGISLayers
             addConnectionForm.Top = Me.Top
             addConnectionForm.cmdAddConnection.Text = "New connection"
             returnCode = addConnectionForm.ShowDialog()
+            addConnectionForm.Dispose()
         End If
         ' Runs even when the dialog is cancelled. Clearing the items resets the combo selection to
         ' none.
@@ -236,6 +237,7 @@ Public Class DeletePostgreSQLPostGISLayers
                     addConnectionForm.txtPassword.Text = ""
                     addConnectionForm.cmdAddConnection.Text = "Edit connection"
                     addConnectionForm.ShowDialog()
+                    addConnectionForm.Dispose()
                 End If
 
                 LoadConnections()
@@ -304,7 +306,7 @@ Public Class DeletePostgreSQLPostGISLayers
             updateCmdFinish()
 
         Catch ex As Exception
-            cmdAddConnection.Enabled = False
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
