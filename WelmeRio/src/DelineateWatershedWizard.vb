@@ -119,6 +119,7 @@ Public Class DelineateWatershedWizard
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, Nothing)
             txtResult.Text = String.Empty
+            btnOkState()
         End Try
     End Sub
 
@@ -149,7 +150,7 @@ Public Class DelineateWatershedWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -210,7 +211,7 @@ Public Class DelineateWatershedWizard
         Try
             Dim file As String
             Dim inputDialogPath = AppGlobals.Settings.inputDialogPath
-            Dim ofDataset As OpenFileDialog = New OpenFileDialog()
+            Using ofDataset As OpenFileDialog = New OpenFileDialog()
             ofDataset.Filter = "Raster Files|*.img;*.tif;*.jpg;*.sid|All Files|*.*"
             ofDataset.DefaultExt = "*.img"
             ofDataset.CheckPathExists = True
@@ -228,6 +229,7 @@ Public Class DelineateWatershedWizard
                 ' Cancelling clears the input. The TextChanged handler then disables Run.
                 file = String.Empty
             End If
+            End Using
 
             txtInputNetwork.Text = file
         Catch ex As Exception
