@@ -167,7 +167,7 @@ Public Class DissolvePolygonsWizard
 
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
 
             GoTo exitDissolve
         End If
@@ -229,7 +229,7 @@ Public Class DissolvePolygonsWizard
 
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
 exitDissolve:
         Return
@@ -413,7 +413,7 @@ exitDissolve:
         If lst2.SelectedIndex > 0 Then
             Dim str As String = lst2.SelectedItem.ToString
             Dim i As Integer = lst2.SelectedIndex
-            lst2.Items.Remove(str)
+            lst2.Items.RemoveAt(i)
             ' Reinserting one slot up and reselecting lets repeated clicks keep moving the same
             ' item.
             lst2.Items.Insert(i - 1, str)
@@ -425,7 +425,7 @@ exitDissolve:
         If lst2.SelectedIndex < (lst2.Items.Count - 1) Then
             Dim str As String = lst2.SelectedItem.ToString
             Dim i As Integer = lst2.SelectedIndex
-            lst2.Items.Remove(str)
+            lst2.Items.RemoveAt(i)
             lst2.Items.Insert(i + 1, str)
             lst2.SelectedIndex = i + 1
         End If
@@ -447,6 +447,7 @@ exitDissolve:
                 Dim j = Me.cmbLay.Items.Add(list(i))
             Next
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -460,6 +461,7 @@ exitDissolve:
         If geoFields Is Nothing Then Return
 
         cmbDisFields.Items.Clear()
+        lst2.Items.Clear()
 
         For Each geoField As String In geoFields
             Dim i As Integer = cmbDisFields.Items.Add(geoField)
@@ -469,7 +471,7 @@ exitDissolve:
 
             ' One grid row per field, in the same order as cmbDisFields.
             .RowCount = Me.cmbDisFields.Items.Count()
-            Dim rY As Double = Me.pFlexGrid.Rows(0).Height
+            Dim rY As Double = If(.RowCount > 0, Me.pFlexGrid.Rows(0).Height, 0)
             Dim row As Integer
             Dim fieldType As String
             Dim fieldName As String
@@ -506,6 +508,7 @@ exitDissolve:
     End Sub
 
     Private Sub cmbDisFields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         ' Each pick is appended, so it becomes the last dissolve field.
         Dim indexList As Integer = Me.lst2.Items.Add(Me.cmbDisFields.Text)
         Me.cmbDisFields.Text = ""
