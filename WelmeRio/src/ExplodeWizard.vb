@@ -42,7 +42,7 @@ Public Class ExplodeWizard
          End If
 
       Catch ex As Exception
-
+         Dim msg As MsgBoxResult = MsgBox(ex.Message)
       End Try
 
    End Sub
@@ -200,7 +200,7 @@ Public Class ExplodeWizard
       App.AppContext.MainForms.ResultDialog.ShowDialog()
 
       Close()
-      Me.Finalize()
+      Me.Dispose()
 
    End Sub
 
