@@ -134,7 +134,7 @@ Public Class ExportNodesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim drm33 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -166,7 +166,7 @@ Public Class ExportNodesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim drm As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -224,7 +224,7 @@ Public Class ExportNodesWizard
     Private Sub PopulateLayers()
         Dim arres As New Collection
         Try
-            ' A failure while loading is caught with no message, leaving the list empty or partly
+            ' A failure while loading shows its message, leaving the list empty or partly
             ' filled.
             arres = LayerService.LoadLayers(LinesGeoTypes)
 
@@ -239,6 +239,7 @@ Public Class ExportNodesWizard
                 End If
             End If
         Catch ex As Exception
+            Dim msgres = MsgBox(ex.Message)
 
         End Try
 
