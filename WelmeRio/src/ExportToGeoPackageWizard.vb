@@ -47,6 +47,7 @@ Public Class ExportToGeoPackageWizard
                 Next
             End If
         Catch ex As Exception
+            Dim oRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -80,7 +81,7 @@ Public Class ExportToGeoPackageWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -109,7 +110,7 @@ Public Class ExportToGeoPackageWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Me.Finalize()
+        Me.Dispose()
 
         Return
     End Sub
@@ -242,7 +243,7 @@ Public Class ExportToGeoPackageWizard
         If lst2.SelectedIndex <= 0 Then Exit Sub
         Dim sss As String = lst2.SelectedItem.ToString
         Dim iii As Integer = lst2.SelectedIndex
-        lst2.Items.Remove(sss)
+        lst2.Items.RemoveAt(iii)
         ' The item is reinserted one place higher and selected again, so repeated clicks keep
         ' moving it.
         lst2.Items.Insert(iii - 1, sss)
@@ -254,7 +255,7 @@ Public Class ExportToGeoPackageWizard
         If lst2.SelectedIndex = lst2.Items.Count - 1 Then Exit Sub
         Dim sss As String = lst2.SelectedItem.ToString
         Dim iii As Integer = lst2.SelectedIndex
-        lst2.Items.Remove(sss)
+        lst2.Items.RemoveAt(iii)
         lst2.Items.Insert(iii + 1, sss)
         lst2.SelectedIndex = iii + 1
     End Sub
