@@ -221,7 +221,11 @@ Public Class ExportToGoogleWizard
         Dim Symbol As String
         Symbol = cmdSymbol.Text
         Dim Prec As Integer
-        Prec = txtPrec.Text
+        If IsNumeric(Trim(txtPrec.Text)) Then
+            Prec = Trim(txtPrec.Text)
+        Else
+            Prec = StringTable.Lookup(13307)
+        End If
         Dim ResOK As Integer
         ' A result of 0 is treated as success. Any other value clears ResultStore.ResultPath
         ' before the failure text is shown.
@@ -240,7 +244,7 @@ Public Class ExportToGoogleWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -359,7 +363,8 @@ Public Class ExportToGoogleWizard
         Dim tabs As New Collection
         Try
             ' LoadLayers returns a VB Collection, which is 1-based, so the loop runs from 1 to
-            ' Count. Any exception is swallowed and leaves cmbLay with whatever was already added.
+            ' Count. Any exception is shown in a message box and leaves cmbLay with whatever was
+            ' already added.
             tabs = LayerService.LoadLayers(ValidGeoTypes)
             If tabs Is Nothing Then Return
             If tabs.Count <= 0 Then Return
@@ -371,6 +376,7 @@ Public Class ExportToGoogleWizard
                 i += 1
             Loop
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
