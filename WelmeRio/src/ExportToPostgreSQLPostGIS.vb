@@ -104,7 +104,7 @@ Public Class ExportToPostgreSQLPostGIS
         Dim diagres = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -158,6 +158,7 @@ Public Class ExportToPostgreSQLPostGIS
             diaConn.Top = Me.Top
             diaConn.cmdAddConnection.Text = StringTable.Lookup(17044)
             diaConn.ShowDialog()
+            diaConn.Dispose()
 
         End If
 
@@ -245,6 +246,7 @@ Public Class ExportToPostgreSQLPostGIS
                     diaConn.txtPassword.Text = ""
                     diaConn.cmdAddConnection.Text = StringTable.Lookup(17391)
                     diaConn.ShowDialog()
+                    diaConn.Dispose()
 
                 End If
                 setConnectionList()
@@ -268,6 +270,7 @@ Public Class ExportToPostgreSQLPostGIS
             opUser = ""
             opPassword = ""
             opEndPoint = ""
+            SetListBoxNumLayers()
 
             If (cmbConnections.SelectedIndex >= 0) Then ' user selected a connection
 
@@ -304,7 +307,8 @@ Public Class ExportToPostgreSQLPostGIS
             Wizardfinish()
 
         Catch exc As Exception
-            Me.cmdAddConnection.Enabled = False
+            Dim xx As MsgBoxResult = MsgBox(exc.Message)
+            Wizardfinish()
         End Try
     End Sub
 
@@ -406,7 +410,7 @@ Public Class ExportToPostgreSQLPostGIS
             Dim itemTxt = Me.lst2.SelectedItem.ToString
             Dim itemIdx = Me.lst2.SelectedIndex
 
-            Me.lst2.Items.Remove(itemTxt)
+            Me.lst2.Items.RemoveAt(itemIdx)
             ' After Remove the list is one shorter, so inserting at the old index + 1 puts the
             ' item one place lower. For example, with 5 items the one at 2 is removed and
             ' reinserted at 3.
@@ -421,7 +425,7 @@ Public Class ExportToPostgreSQLPostGIS
             Dim itemTxt = Me.lst2.SelectedItem.ToString
             Dim itemIdx = Me.lst2.SelectedIndex
 
-            Me.lst2.Items.Remove(itemTxt)
+            Me.lst2.Items.RemoveAt(itemIdx)
             Me.lst2.Items.Insert(itemIdx - 1, itemTxt)
             Me.lst2.SelectedIndex = itemIdx - 1
         End If
