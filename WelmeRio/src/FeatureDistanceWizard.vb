@@ -172,7 +172,7 @@ Public Class FeatureDistanceWizard
         Dim dlg As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Close()
-        Finalize()
+        Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -263,7 +263,7 @@ Public Class FeatureDistanceWizard
                 Dim idx As Integer = cmbLay.Items.Add(geoItems(i))
             Next
         Catch ex As Exception
-
+            Dim mb As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
