@@ -154,13 +154,17 @@ Public Class FeaturesToEnvelopesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim mDres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
-        ' The text is parsed with the current culture. This handler has no Try, so empty or
-        ' non-numeric text raises an exception here.
-        Dim tolerance As Double = Convert.ToDouble(txtTolerance.Text)
+        ' The text is parsed with the current culture. Empty or non-numeric text is reported
+        ' and the handler returns without running.
+        Dim tolerance As Double
+        If Not Double.TryParse(txtTolerance.Text, tolerance) Then
+            Dim mTolRes As MsgBoxResult = MsgBox("Tolerance is not a valid number!", , "Execution error!")
+            Exit Sub
+        End If
 
         ' Only a return of 0 counts as success and saves the output path. Any other value clears
         ' ResultStore.ResultPath.
@@ -179,7 +183,7 @@ Public Class FeaturesToEnvelopesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim mDres1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -243,6 +247,7 @@ Public Class FeaturesToEnvelopesWizard
                 Next
             End If
         Catch ex As Exception
+            Dim msg = MsgBox(ex.Message)
         End Try
     End Sub
 
