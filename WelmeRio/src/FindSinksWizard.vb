@@ -111,7 +111,7 @@ Public Class FindSinksWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 #Region "Close buttons"
@@ -143,7 +143,7 @@ Public Class FindSinksWizard
         Try
             Dim oldPath As String = App.AppGlobals.Settings.inputDialogPath
 
-            Dim FileOpenDialog As New OpenFileDialog
+            Using FileOpenDialog As New OpenFileDialog
 
             Dim extFilter As String = App.StringTable.Lookup(80821)
 
@@ -166,6 +166,7 @@ Public Class FindSinksWizard
             ' Setting the text raises TextChanged, which updates the Finish button. An empty text
             ' keeps it disabled.
             txtInputNetwork.Text = res1
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
