@@ -12,7 +12,7 @@ Public Class GeneralizeWizard
         InitializeComponent()
 
         Dim helpStr As String = "<a href=""" & helpPath & """>Help Page</a>"
-        helpBrowser.Navigate(helpStr)
+        helpBrowser.Navigate(helpPath)
 
 
         ' Only polyline layers are offered in cmbLay.
@@ -152,7 +152,7 @@ Public Class GeneralizeWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        MyBase.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -231,7 +231,7 @@ Public Class GeneralizeWizard
 
             ll = LayerService.LoadLayers(gtList)
 
-            ' Errors are swallowed here, so the dialog still opens, perhaps with an empty list.
+            ' Errors are shown in a message box; the dialog still opens, perhaps with an empty list.
             If ll Is Nothing Then Exit Sub
 
             If ll.Count > 0 Then
@@ -243,7 +243,7 @@ Public Class GeneralizeWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
