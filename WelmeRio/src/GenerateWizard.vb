@@ -53,7 +53,7 @@ Public Class GenerateWizard
                 End If
             End If
         Catch exp As Exception
-
+            Dim result As MsgBoxResult = MsgBox(exp.Message)
         End Try
     End Sub
 
@@ -185,7 +185,7 @@ Public Class GenerateWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim dlgres = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -317,6 +317,7 @@ Public Class GenerateWizard
                 GetContent = ""
             Else
                 reader = New System.IO.StreamReader(strName)
+                Using reader
                 Str1 = reader.ReadLine()
 
                 ' Len treats Nothing as 0, so an empty file also reaches this point. It then skips
@@ -342,6 +343,7 @@ Public Class GenerateWizard
                     End If
                     Str1 = reader.ReadLine()
                 Next i
+                End Using
 
             End If
             GetContent = strContent
