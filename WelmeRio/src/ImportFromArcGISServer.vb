@@ -217,7 +217,7 @@ Public Class ImportFromArcGISServer
         Dim resultMess As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -272,6 +272,7 @@ Public Class ImportFromArcGISServer
 
             connValue.cmdAddConnection.Text = "Add Connection"
             connValue.ShowDialog()
+            connValue.Dispose()
         End If
 
         ' The list is reloaded whatever the dialog returned. Clearing the items drops the
@@ -345,6 +346,7 @@ Public Class ImportFromArcGISServer
 
                     connValue.cmdAddConnection.Text = "Save Connection"
                     Dim result As DialogResult = connValue.ShowDialog()
+                    connValue.Dispose()
                 End If
 
                 LoadConnections()
@@ -378,7 +380,7 @@ Public Class ImportFromArcGISServer
 
                 Dim infoKeyValues As Dictionary(Of String, String) = App.LayerCatalog.getAllLayersAndTables(endPointConn, userConn, passConn, info)
 
-                Me.labNumberLayers.Text = infoKeyValues.Count.ToString
+                If Not (infoKeyValues Is Nothing) Then Me.labNumberLayers.Text = infoKeyValues.Count.ToString
 
                 Me.cmbLay.Items.Clear()
                 If Not (infoKeyValues Is Nothing) Then
@@ -397,9 +399,8 @@ Public Class ImportFromArcGISServer
             End If
             FinishWizard()
         Catch ex As Exception
-            ' A failed Connect disables Add Connection, and no code in this class enables it
-            ' again.
-            cmdAddConnection.Enabled = False
+            ' A failed Connect reports the error and leaves Add Connection available.
+            Dim resultMesg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
