@@ -182,7 +182,7 @@ Public Class ImportFromGeoPackageWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -277,6 +277,7 @@ Public Class ImportFromGeoPackageWizard
 
     Private Sub cmbLayers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbLayers.SelectedIndexChanged
         Dim rowIndex As Int32
+        If cmbLayers.SelectedIndex < 0 Then Exit Sub
         With pFlexGrid
             rowIndex = .RowCount
             ' Raising RowCount appends one blank row at index rowIndex, which is then filled.
