@@ -166,7 +166,7 @@ Public Class ImportFromPostgreSQLPostGIS
 
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -231,6 +231,7 @@ Public Class ImportFromPostgreSQLPostGIS
             addForm.cmdAddConnection.Text = "Nueva conexión"
             Dim res As DialogResult
             res = addForm.ShowDialog()
+            addForm.Dispose()
         End If
         ' Reloads after the dialog whether it was confirmed or not, which also clears the
         ' selection.
@@ -317,6 +318,7 @@ Public Class ImportFromPostgreSQLPostGIS
                     editForm.cmdAddConnection.Text = strChange
                     Dim res As DialogResult
                     res = editForm.ShowDialog()
+                    editForm.Dispose()
                 End If
                 RefreshConnections()
             End If
@@ -334,6 +336,7 @@ Public Class ImportFromPostgreSQLPostGIS
             userSel = ""
             passwordSel = ""
             extraSel = ""
+            clearLayerList()
             If cmbConnections.SelectedIndex >= 0 Then
 
                 Dim itemStr As String = cmbConnections.Items(cmbConnections.SelectedIndex).ToString
@@ -353,11 +356,11 @@ Public Class ImportFromPostgreSQLPostGIS
                 DB = Split(registryStr, CONST_ARRAY_SEPARATOR)(1)
 
                 Dim layers As Dictionary(Of Integer, String) = App.LayerCatalog.getPostGISLayers(EndPoint, DB, extraStr, userStr, passwordStr)
-                labNumberLayers.Text = layers.Count.ToString
 
                 'pupulate checklist
                 listLay.Items.Clear()
                 If layers IsNot Nothing Then
+                    labNumberLayers.Text = layers.Count.ToString
                     If layers.Count > 0 Then
 
                         ' Credentials are kept only when at least one layer is found.
@@ -378,7 +381,8 @@ Public Class ImportFromPostgreSQLPostGIS
             updateZonesName()
 
         Catch ex As Exception
-            cmdAddConnection.Enabled = False
+            MsgBox(ex.Message)
+            updateZonesName()
         End Try
     End Sub
 
