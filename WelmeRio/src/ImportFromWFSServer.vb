@@ -177,7 +177,7 @@ Public Class ImportFromWFSServer
         Dim Dialogres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
@@ -237,6 +237,7 @@ Public Class ImportFromWFSServer
             ConBD.cmdAddConnection.Text = My.Resources.str00209
 
             Dim dlg As DialogResult = ConBD.ShowDialog()
+            ConBD.Dispose()
         End If
         ' Reloads whatever the dialog returned, so saved changes appear but the selection is
         ' reset.
@@ -317,6 +318,7 @@ Public Class ImportFromWFSServer
                 ConBD.txtPassword.Text = ""
                 ConBD.cmdAddConnection.Text = My.Resources.str00024
                 Dim dlg As DialogResult = ConBD.ShowDialog()
+                ConBD.Dispose()
             End If
             LoadConnections()
 
@@ -347,11 +349,11 @@ Public Class ImportFromWFSServer
 
                 Dim layDict As Dictionary(Of Integer, String) = LayerCatalog.ReturnServerLayersWithAttributes(sEndPoint, sUser, sPassword)
 
-                labNumberLayers.Text = layDict.Count.ToString()
-                listLay.Items.Clear()
+                ClearDBOptions()
 
                 Dim key As Integer
                 If Not (layDict Is Nothing) Then
+                    labNumberLayers.Text = layDict.Count.ToString()
                     If layDict.Count > 0 Then
 
                         curEndPoint = sEndPoint
@@ -372,7 +374,9 @@ Public Class ImportFromWFSServer
             RefreshDBOptions()
 
         Catch ex As Exception
-            Me.cmdAddConnection.Enabled = False
+            ClearDBOptions()
+            RefreshDBOptions()
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
