@@ -52,7 +52,7 @@ Public Class ImportGeoJsonWizard
             End If
 
         Catch ex As Exception
-
+            Dim rez = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -180,7 +180,7 @@ Public Class ImportGeoJsonWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
