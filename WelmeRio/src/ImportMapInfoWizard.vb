@@ -21,7 +21,7 @@ Public Class ImportMapInfoWizard
   Private Sub loadListOfLayers()
 
     Dim collAllLayers As New Collection
-    ' Any error is swallowed, so the list keeps whatever items were added before it.
+    ' Any error is shown in a message box, and the list keeps whatever items were added before it.
     Try
       collAllLayers = LayerService.LoadLayers(layers)
       If Not collAllLayers Is Nothing Then
@@ -35,6 +35,7 @@ Public Class ImportMapInfoWizard
         End If
       End If
     Catch ex As Exception
+      Dim msResult As MsgBoxResult = MsgBox(ex.Message)
     End Try
   End Sub
 
@@ -158,7 +159,7 @@ Public Class ImportMapInfoWizard
     ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
     Dim dlgres = AppContext.MainForms.ResultDialog.ShowDialog
     Me.Close()
-    Me.Finalize()
+    Me.Dispose()
   End Sub
 
   Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
