@@ -44,7 +44,8 @@ Public Class MergeMultiWizard
     Private Sub FillComboFromVector()
         Dim coll As New Microsoft.VisualBasic.Collection
         Try
-            ' A failure while loading is swallowed, leaving the combo empty or partly filled.
+            ' A failure while loading is shown in a message box, leaving the combo empty or partly
+            ' filled.
             coll = LayerService.LoadLayers(_baseLayers)
 
             If coll IsNot Nothing Then
@@ -59,6 +60,7 @@ Public Class MergeMultiWizard
             End If
 
         Catch ex As Exception
+            Dim msgRes = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillMergeLst()
@@ -75,6 +77,7 @@ Public Class MergeMultiWizard
                 End If
             End If
         Catch ex As Exception
+            Dim msgRes = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -208,7 +211,7 @@ Public Class MergeMultiWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim msp = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' Return to Main GUI
             App.AppContext.MainForms.ResultDialog.labRes.Text = "Задача прервана"
@@ -218,7 +221,7 @@ Public Class MergeMultiWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim msp = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 
@@ -395,7 +398,7 @@ Public Class MergeMultiWizard
             Dim selItem As String = Me.lst2.SelectedItem.ToString
             Dim selItemIndex As Integer = Me.lst2.SelectedIndex
 
-            Me.lst2.Items.Remove(selItem)
+            Me.lst2.Items.RemoveAt(selItemIndex)
             Me.lst2.Items.Insert(selItemIndex - 1, selItem)
             ' The moved item is reselected, so the buttons stay enabled and repeated clicks keep
             ' moving it.
@@ -409,7 +412,7 @@ Public Class MergeMultiWizard
             Dim selItem As String = Me.lst2.SelectedItem.ToString
             Dim selItemIndex As Integer = Me.lst2.SelectedIndex
 
-            Me.lst2.Items.Remove(selItem)
+            Me.lst2.Items.RemoveAt(selItemIndex)
             Me.lst2.Items.Insert(selItemIndex + 1, selItem)
             Me.lst2.SelectedIndex = selItemIndex + 1
         End If
