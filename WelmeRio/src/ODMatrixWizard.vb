@@ -48,8 +48,8 @@ Public Class ODMatrixWizard
 #Region "FORM"
     ''' <summary>
     ''' Appends to the existing items, so calling it again would list layers twice. A Nothing or
-    ''' empty result leaves the list unchanged. Any exception is swallowed, leaving whatever was
-    ''' added so far.
+    ''' empty result leaves the list unchanged. Any exception is shown in a message box, leaving
+    ''' whatever was added so far.
     ''' </summary>
     Private Sub FillOriginLayer()
         Dim listStr As New Collection
@@ -67,6 +67,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
+            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -85,6 +86,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
+            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -103,6 +105,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
+            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -180,6 +183,10 @@ Public Class ODMatrixWizard
     End Sub
 
     Private Sub cmbOriginLay_TextChanged(sender As Object, e As EventArgs) Handles cmbOriginLay.TextChanged
+        CheckForm()
+    End Sub
+
+    Private Sub cmbDestinationLay_TextChanged(sender As Object, e As EventArgs) Handles cmbDestinationLay.TextChanged
         CheckForm()
     End Sub
 
@@ -402,7 +409,7 @@ Public Class ODMatrixWizard
 
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub txtTolerance_TextChanged(sender As Object, e As EventArgs) Handles txtTolerance.TextChanged
