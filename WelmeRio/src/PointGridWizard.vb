@@ -47,6 +47,7 @@ Public Class PointGridWizard
             frm.Filter = AddressOf OkLayer
             frm.ShowDialog()
             fiLayer = frm.GeoFileItem
+            frm.Dispose()
             If IsNothing(fiLayer) Then Return
             sLayerName = fiLayer.FullFeatureName
             ' For pgdb the full file name is kept as the next start path. For other types only its
@@ -214,7 +215,7 @@ Public Class PointGridWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Return
     End Sub
 
@@ -378,13 +379,14 @@ Public Class PointGridWizard
             colApps = LayerService.LoadLayers(lb_geomtypes)
             If IsNothing(colApps) Then Return
             If colApps.Count > 0 Then
-                ' Collection is 1-based, hence the loop from 1 to Count. Exceptions from loading
-                ' are swallowed, leaving the list empty or partly filled.
+                ' Collection is 1-based, hence the loop from 1 to Count. Exceptions from loading are
+                ' shown in a message box, leaving the list empty or partly filled.
                 For i = 1 To colApps.Count
                     Dim iIndex As Integer = cmbLay.Items.Add(colApps(i))
                 Next
             End If
         Catch ex As Exception
+            Dim iret = MsgBox(ex.Message)
         End Try
     End Sub
 
