@@ -219,7 +219,6 @@ Public Class PointGridsInPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim dlgErrRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            MyBase.Finalize()
 
             Exit Sub
         End If
@@ -309,7 +308,6 @@ Public Class PointGridsInPolygonsWizard
         Dim dlgRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Close()
-        MyBase.Finalize()
 
     End Sub
     ' КНОПКА ВЫХОД
@@ -354,8 +352,8 @@ Public Class PointGridsInPolygonsWizard
 
         Dim col As New Collection
 
-        ' Errors while loading layers are ignored, so the list may stay empty or be only partly
-        ' filled.
+        ' Errors while loading layers are shown in a message box, and the list may stay empty or be
+        ' only partly filled.
         Try
             col = App.LayerService.LoadLayers(AllowableGeoTypes)
             If col Is Nothing Then
@@ -369,7 +367,7 @@ Public Class PointGridsInPolygonsWizard
                 Next index
             End If
         Catch ex As System.Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
