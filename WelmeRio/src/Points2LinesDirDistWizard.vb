@@ -149,7 +149,7 @@ Public Class Points2LinesDirDistWizard
             Dim msgRes As DialogResult
             msgRes = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -208,7 +208,7 @@ Public Class Points2LinesDirDistWizard
 
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -291,6 +291,7 @@ Public Class Points2LinesDirDistWizard
             End If
 
         Catch exept As Exception
+            MsgBox(exept.Message)
         End Try
 
 
