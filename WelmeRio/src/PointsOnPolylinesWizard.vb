@@ -165,12 +165,12 @@ Public Class PointsOnPolylinesWizard
             Dim result As DialogResult
             result = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
         Dim tolerance As Double
-        tolerance = Convert.ToDouble(txtTolerance.Text)
+        tolerance = Convert.ToDouble(Trim(txtTolerance.Text))
 
         Dim lineSegment As Double
         ' Finish is enabled only after controlsChanged accepted this value within [0,1].
@@ -207,7 +207,7 @@ Public Class PointsOnPolylinesWizard
         Dim result2 As DialogResult
         result2 = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -229,7 +229,7 @@ Public Class PointsOnPolylinesWizard
     End Sub
     Private Sub controlsChanged()
         Dim layerName As String = cmbLay.Text
-        ' Checks run in order: input present, input valid, output present, then station ratio.
+        ' Checks run in order: input present, input valid, output present, station ratio, then tolerance.
         ' Finish is enabled only if all pass.
         If Trim(layerName).Length = 0 Then
             labMessage.Text = StringTable.Lookup(45692)
@@ -264,6 +264,11 @@ Public Class PointsOnPolylinesWizard
             cmdFinish.Enabled = False
             Exit Sub
         End If
+        If Not IsNumeric(Trim(txtTolerance.Text)) Then
+            labMessage.Text = "Tolerance must be a number."
+            cmdFinish.Enabled = False
+            Exit Sub
+        End If
         labMessage.Text = ""
         cmdFinish.Enabled = True
 
@@ -272,8 +277,8 @@ Public Class PointsOnPolylinesWizard
         Dim col As Collection = New Microsoft.VisualBasic.Collection
         Try
             col = LayerService.LoadLayers(geoTypeFilter)
-            ' A missing or empty list leaves the combo empty. Exceptions are swallowed so the form
-            ' still opens.
+            ' A missing or empty list leaves the combo empty. Exceptions are shown in a message box,
+            ' and the form still opens.
             If col Is Nothing Then Exit Sub
             If col.Count <= 0 Then Exit Sub
 
@@ -287,7 +292,7 @@ Public Class PointsOnPolylinesWizard
                 addedIndex = cmbLay.Items.Add(col.Item(n))
             Next n
         Catch ex As Exception
-
+            Dim response As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -309,12 +314,11 @@ Public Class PointsOnPolylinesWizard
     End Sub
 
     Private Sub txtTolerance_TextChanged(sender As Object, e As EventArgs) Handles txtTolerance.TextChanged
-
+        controlsChanged()
     End Sub
 
     ''' <summary>
-    ''' Station edits revalidate. Tolerance edits do not, so its text is only parsed in
-    ''' cmdFinish_Click.
+    ''' Station edits revalidate, as tolerance edits do.
     ''' </summary>
     Private Sub txtStationDist_TextChanged(sender As Object, e As EventArgs) Handles txtStationDist.TextChanged
         controlsChanged()
