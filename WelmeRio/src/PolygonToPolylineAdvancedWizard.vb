@@ -176,7 +176,7 @@ Public Class PolygonToPolylineAdvancedWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         ' Таблица меток на выходе
@@ -212,7 +212,7 @@ Public Class PolygonToPolylineAdvancedWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -353,7 +353,7 @@ Public Class PolygonToPolylineAdvancedWizard
             labelControlsUpdate()
         Catch ex As Exception
             MsgBox(ex.Message)
-            txtResult.Text = String.Empty
+            txtLabResult.Text = String.Empty
         End Try
     End Sub
     ''' <summary>
