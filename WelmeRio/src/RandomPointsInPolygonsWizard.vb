@@ -149,7 +149,7 @@ Public Class RandomPointsInPolygonsWizard
             Dim resD As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -208,7 +208,7 @@ Public Class RandomPointsInPolygonsWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -274,10 +274,12 @@ Public Class RandomPointsInPolygonsWizard
             End If
         Else
             Dim a As Double
+            Dim n As Integer
             If IsNumeric(Trim(txtNumPoints.Text)) Then
                 a = Convert.ToDouble(Trim(txtNumPoints.Text))
-                ' A parsed value of 0 or less blocks Finish, as does non-numeric text.
-                If a <= 0 Then
+                ' A parsed value of 0 or less, or text that is no Integer (a fraction or one
+                ' above the Integer range), blocks Finish, as does non-numeric text.
+                If a <= 0 OrElse Not Integer.TryParse(Trim(txtNumPoints.Text), n) Then
                     labMessage.Text = "Укажите целое число больше нуля для максимального количества точек"
                     cmdFinish.Enabled = False
                     Return
@@ -325,7 +327,7 @@ Public Class RandomPointsInPolygonsWizard
             Next
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
