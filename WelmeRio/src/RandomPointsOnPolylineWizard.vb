@@ -135,7 +135,7 @@ Public Class RandomPointsOnPolylineWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim wizdlgres = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -184,7 +184,7 @@ Public Class RandomPointsOnPolylineWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim dlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Return
 
 
@@ -233,6 +233,7 @@ Public Class RandomPointsOnPolylineWizard
             Return
         End If
         Dim numPointsValue As Double
+        Dim numPointsCount As Integer
         If chkNumField.Checked Then
             ' In field mode, any non-empty selection is accepted.
             If Trim(cmbNumPointsField.Text).Length = 0 Then
@@ -244,7 +245,7 @@ Public Class RandomPointsOnPolylineWizard
             If IsNumeric(Trim(txtNumPoints.Text)) Then
                 numPointsValue = Convert.ToDouble(Trim(txtNumPoints.Text))
                 ' Zero and negative counts are rejected, the same as text that is not a number.
-                If numPointsValue <= 0 Then
+                If numPointsValue <= 0 OrElse Not Integer.TryParse(Trim(txtNumPoints.Text), numPointsCount) Then
                     labMessage.Text = "Set number of points > 0"
                     cmdFinish.Enabled = False
                     Return
@@ -296,6 +297,7 @@ Public Class RandomPointsOnPolylineWizard
                 cmbLay.Items.Add(ftc(i))
             Next
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
     End Sub
