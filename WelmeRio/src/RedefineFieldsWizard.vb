@@ -189,7 +189,7 @@ Public Class RedefineFieldsWizard
 
             Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         '
@@ -270,7 +270,7 @@ Public Class RedefineFieldsWizard
         Dim winDiagResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -358,6 +358,7 @@ Public Class RedefineFieldsWizard
 
         ' видимость таблицы атрибутов
         panDissolve.Visible = True
+        labMessage.Text = ""
         '
         ' проверка корректности таблицы атрибутов 
         Dim nameField As String = String.Empty
@@ -403,7 +404,6 @@ Public Class RedefineFieldsWizard
         Catch
         End Try
 
-        labMessage.Text = ""
         cmdFinish.Enabled = True
 
     End Sub
@@ -425,6 +425,7 @@ Public Class RedefineFieldsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim iopr = MsgBox(ex.Message)
         End Try
     End Sub
 
