@@ -38,7 +38,7 @@ Public Class RemoveExactDuplicatesWizard
 
     Private Sub fillMif()
         Dim actualMif As New Collection
-        ' A failed load is swallowed, so the form still opens with an empty list.
+        ' A failed load is shown in a message box, and the form still opens with an empty list.
         Try
             actualMif = App.LayerService.LoadLayers(_inputTypes)
 
@@ -55,6 +55,7 @@ Public Class RemoveExactDuplicatesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim a = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -75,6 +76,7 @@ Public Class RemoveExactDuplicatesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim a = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -195,7 +197,7 @@ Public Class RemoveExactDuplicatesWizard
             My.Forms.ResultDialog.Owner = Owner
             Dim dresSame As DialogResult = My.Forms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -219,7 +221,7 @@ Public Class RemoveExactDuplicatesWizard
         My.Forms.ResultDialog.Owner = Owner
         Dim dres As DialogResult = My.Forms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -262,6 +264,7 @@ Public Class RemoveExactDuplicatesWizard
         Dim isToEtExist As Boolean = App.PathValidator.IsValidPath(inLay)
         If Not isToEtExist Then
             labMessage.Text = "входной слой не является слоем пространственной базы"
+            _gDbType = String.Empty
             cmdFinish.Enabled = False
             Exit Sub
         End If
@@ -284,6 +287,7 @@ Public Class RemoveExactDuplicatesWizard
             Dim isToEtExistR As Boolean = App.PathValidator.IsValidPath(refLay)
             If Not isToEtExistR Then
                 labMessage.Text = "контрольный слой не является слоем пространственной базы"
+                cmdFinish.Enabled = False
                 Exit Sub
             End If
 
