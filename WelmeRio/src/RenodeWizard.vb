@@ -10,12 +10,12 @@ Public Class RenodeWizard
 
     Public Sub New()
 
-        ' Set before the help path is built, because that path starts with this value.
+        ' Temporary point output, kept in the workspace folder.
         Me.RenodeOutLayerName = App.AppContext.Workspace.Info.DirectoryPath & "\TempRenodePoint.shp"
 
         InitializeComponent()
         Dim helpFileName As String
-        helpFileName = "file:///" & Me.RenodeOutLayerName & App.StringTable.Lookup(103386)
+        helpFileName = "file:///" & App.AppContext.Workspace.Info.DirectoryPath & App.StringTable.Lookup(103386)
         Me.helpBrowser.Navigate(helpFileName)
         Me.enabledTypes = New List(Of GeoCore.GeoType)
         ' Polyline is the only type, so the layer list matches what FilterLayerFunction lets the
@@ -162,7 +162,7 @@ Public Class RenodeWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim nodeLayerName As String = Me.txtLinkResult.Text
@@ -186,7 +186,7 @@ Public Class RenodeWizard
 
         Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -276,6 +276,7 @@ Public Class RenodeWizard
                 End If
             End If
         Catch ex As Exception
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
