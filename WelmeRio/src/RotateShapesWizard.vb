@@ -30,7 +30,7 @@ Public Class RotateShapesWizard
             Label3.Text = "Коэф. по оси X:"
             Label4.Visible = True
             txtDY.Visible = True
-            Me.Text = "Сдвиг"
+            Me.Text = "Масштаб"
         End If
 
         'Список поддерживаемых типов входных слоев
@@ -59,8 +59,8 @@ Public Class RotateShapesWizard
     Private Sub FillLayer()
         Dim lays As New Collection
         Try
-            ' Any failure here is swallowed, which leaves the combo empty or partly filled with no
-            ' message.
+            ' Any failure here is shown in a message box and leaves the combo empty or partly
+            ' filled.
             lays = App.LayerService.LoadLayers(geoTypes)
 
             If lays IsNot Nothing Then
@@ -73,7 +73,7 @@ Public Class RotateShapesWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -168,8 +168,9 @@ Public Class RotateShapesWizard
                 End If
             End If
 
-            ' When the dialog was cancelled or the file was rejected, fn is empty here and is
-            ' still passed on.
+            ' When the dialog was cancelled or the file was rejected, fn is empty here and the
+            ' earlier output choice is kept.
+            If fn = String.Empty Then Exit Sub
             Dim s As String = App.LayerService.BuildResultPath(fn)
             txtResult.Text = s
             finish()
@@ -225,7 +226,7 @@ Public Class RotateShapesWizard
         n = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -284,10 +285,10 @@ Public Class RotateShapesWizard
                             cmdFinish.Enabled = False
                             Exit Sub
                         Else
-                            ' Comparing the text with the number 0 converts the text to a number,
-                            ' so "0", "0.0" or "00" all count as zero, while an empty field was
+                            ' Text that is not numeric, or that converts to zero such as "0", "0.0"
+                            ' or "00", counts as zero, while an empty field was
                             ' already caught above.
-                            If txtDX.Text = 0 Or txtDY.Text = 0 Then
+                            If Not IsNumeric(txtDX.Text) OrElse Not IsNumeric(txtDY.Text) OrElse CDbl(txtDX.Text) = 0 OrElse CDbl(txtDY.Text) = 0 Then
                                 labMessage.Text = EtStrings.ZeroDeltaErrors
                                 cmdFinish.Enabled = False
                                 Exit Sub
@@ -390,7 +391,7 @@ Public Class RotateShapesWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Class
