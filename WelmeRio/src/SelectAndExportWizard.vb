@@ -32,8 +32,8 @@ Public Class SelectAndExportWizard
         Try
             inputLay = App.LayerService.LoadLayers(inLayerList)
 
-            ' A null or empty list leaves the combo empty, and any load error is ignored so the
-            ' form still opens.
+            ' A null or empty list leaves the combo empty, and any load error is shown in a message
+            ' box; the form still opens.
             If Not inputLay Is Nothing Then
                 If inputLay.Count > 0 Then
                     ' Items of a Collection are indexed from 1.
@@ -44,7 +44,7 @@ Public Class SelectAndExportWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -211,7 +211,6 @@ Public Class SelectAndExportWizard
         ' ShowDialog blocks, so this form closes only after the result dialog is dismissed.
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
     End Sub
 
     ''' <summary>
