@@ -48,7 +48,7 @@ Public Class SelectAndFlipWizard
 
         Try
             ' The VB Collection is 1-based, so the loop below runs from 1 to Count. Any exception
-            ' while loading is swallowed and leaves the list empty or partly filled.
+            ' while loading is shown in a message box and leaves the list empty or partly filled.
             LLayList = App.LayerService.LoadLayers(inGeoTypes)
             If LLayList IsNot Nothing Then
                 Select Case LLayList.Count()
@@ -64,6 +64,7 @@ Public Class SelectAndFlipWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim Lerr As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
 
@@ -200,8 +201,10 @@ ExitSub:
             Else
                 FileNameToOpen = String.Empty
             End If
-            ' Cancel or a rejected path leaves an empty name, and that empty name is still passed
-            ' to BuildResultPath.
+            ' Cancel or a rejected path leaves an empty name, and then the previous result is kept.
+            If FileNameToOpen = String.Empty Then
+                GoTo ExitSub
+            End If
             OutputFeatureName = App.LayerService.BuildResultPath(FileNameToOpen)
             txtResult.Text = OutputFeatureName
             ' проверить, всё ли заполнено
@@ -238,7 +241,7 @@ ExitSub:
             Dim LMessRes = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
 
-            Me.Finalize()
+            Me.Dispose()
             GoTo ExitSub
         End If
 
@@ -266,7 +269,7 @@ ExitSub:
         Dim LMessRes2 = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
 
 ExitSub:
         ef = Nothing
