@@ -213,7 +213,7 @@ Public Class SortShapesWizard
 
         ' The wizard closes after the result dialog whatever the outcome.
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -461,6 +461,7 @@ Public Class SortShapesWizard
                 Dim index As Integer = cmbLay.Items.Add(availableFeatures(i))
             Next
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -502,6 +503,9 @@ Public Class SortShapesWizard
     Private Sub cmbFld1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
 
         Dim numRows As Integer
+        If cmbDisFields.SelectedIndex = -1 Then
+            Exit Sub
+        End If
 
         With pFlexGrid
             numRows = .RowCount
