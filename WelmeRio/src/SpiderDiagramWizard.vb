@@ -331,6 +331,7 @@ Public Class SpiderDiagramWizard
             Exit Sub
 
         Catch exp As Exception
+            MsgBox(exp.Message)
         End Try
 
     End Sub
