@@ -111,7 +111,7 @@ Partial Class SplitByLocationWizard
         'Label3
         '
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(16, 18)
+        Me.Label3.Location = New System.Drawing.Point(112, 18)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(33, 13)
         Me.Label3.TabIndex = 42
@@ -120,7 +120,7 @@ Partial Class SplitByLocationWizard
         'Label5
         '
         Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(112, 18)
+        Me.Label5.Location = New System.Drawing.Point(16, 18)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(60, 13)
         Me.Label5.TabIndex = 39
