@@ -53,6 +53,7 @@ Public Class SplitByLocationWizard
                 End If
             End If
         Catch ex As Exception
+            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -69,6 +70,7 @@ Public Class SplitByLocationWizard
                 End If
             End If
         Catch ex As Exception
+            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -180,7 +182,7 @@ Public Class SplitByLocationWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -202,7 +204,7 @@ Public Class SplitByLocationWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim resDlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
