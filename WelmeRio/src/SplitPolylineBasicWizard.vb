@@ -182,7 +182,7 @@ Public Class SplitPolylineBasicWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim obRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -273,7 +273,7 @@ Public Class SplitPolylineBasicWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -302,7 +302,7 @@ Public Class SplitPolylineBasicWizard
 
             lActiveColumn = e.ColumnIndex
             lActiveRow = e.RowIndex
-            Dim lCurVal As String = pFlexGrid.Item(lActiveColumn, lActiveRow).Value.ToString()
+            Dim lCurVal As String = Convert.ToString(pFlexGrid.Item(lActiveColumn, lActiveRow).Value)
 
             'kill option list
             lstOptions.Visible = False
@@ -536,16 +536,18 @@ Public Class SplitPolylineBasicWizard
                 If nmOpt = cd.Copy Or nmOpt = cd.CopyRenamed Then 'check cross ref
                     If Trim(pFld).Length = 0 Then
                         labMessage.Text = cd.FieldMustBePaired & fld
+                        cmdFinish.Enabled = False
                         Exit Sub
                     Else
                         For K = 0 To pFlexGrid.Rows.Count - 1
                             If K <> I Then
                                 fldSel = pFlexGrid.Item(0, K).Value.ToString
                                 If fldSel = pFld Then 'found the partnered field
-                                    Dim f1 As String = pFlexGrid.Item(1, K).Value.ToString
-                                    Dim f2 As String = pFlexGrid.Item(2, K).Value.ToString
+                                    Dim f1 As String = Convert.ToString(pFlexGrid.Item(1, K).Value)
+                                    Dim f2 As String = Convert.ToString(pFlexGrid.Item(2, K).Value)
                                     If f1 <> nmOpt Or f2 <> fld Then
                                         labMessage.Text = cd.FieldMustBePaired & fld
+                                        cmdFinish.Enabled = False
                                         Exit Sub
                                     End If
                                 End If
@@ -591,7 +593,7 @@ Public Class SplitPolylineBasicWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
