@@ -179,7 +179,7 @@ Public Class SplitPolylineWizard
 
             Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -265,7 +265,7 @@ Public Class SplitPolylineWizard
 
         Dim result As DialogResult = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -292,7 +292,7 @@ Public Class SplitPolylineWizard
             FlexGridColumn = e.ColumnIndex
             FlexGridRow = e.RowIndex
 
-            Dim str As String = pFlexGrid.Item(FlexGridColumn, FlexGridRow).Value.ToString
+            Dim str As String = Convert.ToString(pFlexGrid.Item(FlexGridColumn, FlexGridRow).Value)
             ' Both pop-up lists are hidden first, so only the one for the clicked column shows.
             lstOptions.Visible = False
             lstFields.Visible = False
@@ -540,6 +540,7 @@ Public Class SplitPolylineWizard
                     pTransferField = pFlexGrid(1, Col).Value.ToString
                 End If
 
+                pPairedField = String.Empty
                 If pFlexGrid(2, Col).Value IsNot Nothing Then
                     pPairedField = pFlexGrid(2, Col).Value.ToString
                 End If
@@ -549,6 +550,7 @@ Public Class SplitPolylineWizard
 
                     If Trim(pPairedField).Length = 0 Then
                         labMessage.Text = pairedFieldError & pNewField
+                        cmdFinish.Enabled = False
                         Exit Sub
                     End If
 
@@ -558,9 +560,10 @@ Public Class SplitPolylineWizard
                             'if got paired field then check to see if same value in other field in grid
                             If pLayerFieldname = pPairedField Then
                                 Dim pLayerTextField As String = pFlexGrid(1, Col2).Value.ToString
-                                Dim pLayerPairedTextField As String = pFlexGrid(2, Col2).Value.ToString
+                                Dim pLayerPairedTextField As String = Convert.ToString(pFlexGrid(2, Col2).Value)
                                 If pLayerTextField <> pTransferField Or pLayerPairedTextField <> pNewField Then
                                     labMessage.Text = pairedFieldError & pNewField
+                                    cmdFinish.Enabled = False
                                     Exit Sub
                                 End If
                             End If
@@ -598,7 +601,7 @@ Public Class SplitPolylineWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -616,7 +619,7 @@ Public Class SplitPolylineWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
