@@ -194,7 +194,7 @@ Public Class SquareGridsInPolygonsWizard
             AppContext.MainForms.ResultDialog.Owner = Owner
             AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -263,7 +263,7 @@ Public Class SquareGridsInPolygonsWizard
         AppContext.MainForms.ResultDialog.Owner = Owner
         Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -392,7 +392,7 @@ Public Class SquareGridsInPolygonsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -491,6 +491,7 @@ Public Class SquareGridsInPolygonsWizard
             txtAngle.Visible = False
             cmbAngle.Visible = False
         End If
+        doEnab()
 
     End Sub
 #End Region
