@@ -152,7 +152,11 @@ Public Class StationPointsWizard
         Dim outputLayerName As String = txtResult.Text
 
         ' Parsed with the current culture, so the decimal separator follows the user's locale.
-        Dim tolerance As Double = Convert.ToDouble(txtTolerance.Text)
+        Dim tolerance As Double
+        If Not Double.TryParse(txtTolerance.Text, tolerance) Then
+            MsgBox("Please enter a valid tolerance", MsgBoxStyle.OkOnly, "Station Points Wizard")
+            Return
+        End If
 
         Dim errCode = StationPoints.StationPoints(inputLayerName, outputLayerName, tolerance)
 
@@ -173,7 +177,7 @@ Public Class StationPointsWizard
         Global.App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim result = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -233,7 +237,8 @@ Public Class StationPointsWizard
 
     ''' <summary>
     ''' LoadLayers returns a 1-based VB Collection, so the loop runs from 1 to Count. If it fails,
-    ''' the combo keeps whatever items were added before the failure.
+    ''' the error is shown in a message box and the combo keeps whatever items were added before the
+    ''' failure.
     ''' </summary>
     Private Sub PopulateLayersCombo()
         Dim res As New Collection
@@ -248,7 +253,7 @@ Public Class StationPointsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
