@@ -158,7 +158,7 @@ Public Class SubdividePolygonsWizard
 
             Dim dlgRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -173,7 +173,7 @@ Public Class SubdividePolygonsWizard
         Else
             ' Finish is only enabled after SetControls has seen numeric text greater than zero
             ' here.
-            numSubdivisions = Convert.ToInt32(Trim(txtNumSubdivisions.Text))
+            numSubdivisions = Convert.ToInt32(Convert.ToDouble(Trim(txtNumSubdivisions.Text)))
             numSubdivFieldName = String.Empty
         End If
 
@@ -208,7 +208,7 @@ Public Class SubdividePolygonsWizard
 
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -298,7 +298,8 @@ Public Class SubdividePolygonsWizard
         Dim length As Integer
         Dim k As Integer
 
-        ' Load errors are ignored, leaving the list with whatever was added before the failure.
+        ' Load errors are shown in a message box, leaving the list with whatever was added before
+        ' the failure.
         Try
             InTestLay = App.LayerService.LoadLayers(geoTypes)
 
@@ -312,7 +313,7 @@ Public Class SubdividePolygonsWizard
                 End If
             End If
         Catch ex As Exception
-            ' do nothing
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -373,6 +374,7 @@ Public Class SubdividePolygonsWizard
     End Sub
 
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         ' The chosen field is appended to the preserve list, then the box is cleared ready for the
         ' next pick.
         lst2.Items.Add(cmbDisFields.Text)
