@@ -202,7 +202,7 @@ Public Class TransferAttributesPg2PlWizard
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
             AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Return
         End If
 
@@ -296,7 +296,7 @@ Public Class TransferAttributesPg2PlWizard
 
         AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -597,6 +597,8 @@ Public Class TransferAttributesPg2PlWizard
             Next
 
         Catch
+            cmdFinish.Enabled = False
+            Return
         End Try
 
         labMessage.Text = ""
@@ -623,6 +625,7 @@ Public Class TransferAttributesPg2PlWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -643,6 +646,7 @@ Public Class TransferAttributesPg2PlWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -652,6 +656,8 @@ Public Class TransferAttributesPg2PlWizard
         ' Get the input layer selected by the user from the combobox
         Dim inputLayerFileName = cmbLay.Text
         Dim fieldNames As List(Of String)
+        ' Remove the rows of the previously loaded layer
+        pFlexGrid.Rows.Clear()
         Dim fieldType As String
         Dim idx As Integer
         Dim fieldIdx As Integer
@@ -768,6 +774,7 @@ Public Class TransferAttributesPg2PlWizard
     ''' A new reference layer reloads the display field list before revalidating.
     ''' </summary>
     Private Sub cmbRefLay_TextChanged(sender As Object, e As EventArgs) Handles cmbRefLay.TextChanged
+        pFlexGridSource.Rows.Clear()
         LoadNumericFields()
         ValidateParameters()
     End Sub
@@ -798,6 +805,7 @@ Public Class TransferAttributesPg2PlWizard
     End Sub
 
     Private Sub cmbDisFields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
 
         Dim refLayerFileName = cmbRefLay.Text
         If refLayerFileName.Length = 0 Then
