@@ -57,7 +57,7 @@ Public Class TransferPolygonAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -74,7 +74,7 @@ Public Class TransferPolygonAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -200,7 +200,7 @@ Public Class TransferPolygonAttributesWizard
 
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -249,7 +249,7 @@ Public Class TransferPolygonAttributesWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 
@@ -373,6 +373,7 @@ Public Class TransferPolygonAttributesWizard
     End Sub
 
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         Dim currInputLay As String = cmbRefLay.Text
 
         If currInputLay.Length = 0 Then
