@@ -127,7 +127,7 @@ Public Class TriangulatePolygonsWizard
         Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         ' Reached only after the modal result window is closed.
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -185,6 +185,7 @@ Public Class TriangulatePolygonsWizard
                 Next
             End If
         Catch ex As Exception
+            Dim res = MsgBox(ex.Message)
         End Try
     End Sub
 End Class
