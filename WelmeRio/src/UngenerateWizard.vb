@@ -191,8 +191,10 @@ Public Class UngenerateWizard
         Dim attributes As Boolean = chkAttributes.Checked
         Dim envelopes As Boolean = chkEnvelopes.Checked
 
-        ' The TextChanged handler keeps a numeric value between 2 and 10.
-        Dim iPrec As Integer = CInt(txtPrec.Text)
+        ' The TextChanged handler keeps a numeric value between 2 and 10. Empty or non-numeric
+        ' text falls back to the default 6.
+        Dim iPrec As Integer = 6
+        If IsNumeric(Trim(txtPrec.Text)) = True Then iPrec = CInt(Trim(txtPrec.Text))
         Dim outRes As Integer = out.Ungenerate(inLayer, outResult, delimiter, attributes, envelopes, iPrec)
         ' Ungenerate returns 0 on success. Any other code counts as failure and clears the stored
         ' result path.
@@ -211,7 +213,7 @@ Public Class UngenerateWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 #End Region
@@ -304,8 +306,8 @@ Public Class UngenerateWizard
 
         '' Get geo layer list 
         Try
-            ' Any exception here is swallowed, leaving the combo with whatever was added so far,
-            ' possibly nothing.
+            ' Any exception here is shown in a message box, leaving the combo with whatever was
+            ' added so far, possibly nothing.
             KwCollection = App.LayerService.LoadLayers(sGeoTypes)
 
             If KwCollection Is Nothing Then Return
@@ -320,6 +322,7 @@ Public Class UngenerateWizard
             End If
 
         Catch ex As Exception
+            Dim aRes = MsgBox(ex.Message)
         End Try
     End Sub
 
