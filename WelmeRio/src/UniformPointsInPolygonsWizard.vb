@@ -154,7 +154,7 @@ Public Class UniformPointsInPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -229,7 +229,7 @@ Public Class UniformPointsInPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim vbRProcess = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -295,7 +295,7 @@ Public Class UniformPointsInPolygonsWizard
             ' "0" or "-3" is numeric but still rejected by the next check.
             If IsNumeric(Trim(txtNumPoints.Text)) Then
                 dSize = Convert.ToDouble(Trim(txtNumPoints.Text))
-                If dSize <= 0 Then
+                If dSize <= 0 OrElse dSize > Integer.MaxValue Then
                     labMessage.Text = "Number of points should be greater than zero"
                     cmdFinish.Enabled = False
                     Return
@@ -338,8 +338,8 @@ Public Class UniformPointsInPolygonsWizard
     End Sub
 
     ''' <summary>
-    ''' Fills cmbLay with loaded layers of the types in prjList. Any error is swallowed and leaves
-    ''' the list as it is.
+    ''' Fills cmbLay with loaded layers of the types in prjList. Any error is shown in a message box
+    ''' and leaves the list as it is.
     ''' </summary>
     Private Sub FillInputFields()
         Dim listLays As New Collection
@@ -356,6 +356,7 @@ Public Class UniformPointsInPolygonsWizard
                 Next
             End If
         Catch ex As Exception
+            Dim iVb = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -446,5 +447,6 @@ Public Class UniformPointsInPolygonsWizard
             txtAngle.Visible = False
             cmbAngle.Visible = False
         End If
+        readyForProcess()
     End Sub
 End Class
