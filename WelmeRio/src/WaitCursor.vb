@@ -20,5 +20,6 @@ Public Class WaitCursor
 
     Friend Sub Dispose() Implements IDisposable.Dispose
         SetFormsCursor(Cursors.Default)
+        Application.UseWaitCursor = False
     End Sub
 End Class
