@@ -16,7 +16,7 @@ Public Class ZCharsWizard
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        Dim StringCmd As String = "mshta.exe " + pathwizhelp2 + " ""scrollbars=auto toolbar=false status=no"" "
+        Dim StringCmd As String = pathwizhelp2
 
         helpBrowser.Navigate(StringCmd)
 
@@ -210,7 +210,7 @@ Public Class ZCharsWizard
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -287,8 +287,8 @@ Public Class ZCharsWizard
 #Region "fullfill"
 
     ''' <summary>
-    ''' Fills the input combo with the loaded layers of the allowed types. Errors are swallowed, so
-    ''' the dialog still opens with an empty list.
+    ''' Fills the input combo with the loaded layers of the allowed types. Errors are shown in a
+    ''' message box, and the dialog still opens with an empty list.
     ''' </summary>
     Private Sub FillFullFeatureClass()
         Dim col As Collection = New Collection
@@ -308,6 +308,7 @@ Public Class ZCharsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
