@@ -60,7 +60,8 @@ Public Class ZMToPlainWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim iAns As Microsoft.VisualBasic.MsgBoxResult
+            iAns = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -210,7 +211,7 @@ Public Class ZMToPlainWizard
         res = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Close()
-        Finalize()
+        Dispose()
     End Sub
 
     '////////////////////////////////////////////////////////////////////////////////
