@@ -119,7 +119,7 @@ Public Class frmETAddConnection
     ''' is needed before the connection can be stored.
     ''' </summary>
     Private Sub Changlistener(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles txtUser.TextChanged, txtEndPoint.TextChanged, txtPassword.TextChanged, txtConnectionName.TextChanged
+        Handles txtUser.TextChanged, txtEndPoint.TextChanged, txtPassword.TextChanged, txtConnectionName.TextChanged, txtDatabase.TextChanged, txtPort.TextChanged
         Me.cmdAddConnection.Enabled = False
     End Sub
 
