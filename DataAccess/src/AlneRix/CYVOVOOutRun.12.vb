@@ -15,10 +15,11 @@ Partial Public Class CYVOVOOutRun
         Dim sConstFieldName As String = StringDecoder.Decode(5646)
         Dim sInFromDateFieldName As String = StringDecoder.Decode(2640)
 
+        Dim srcFeatLay As DatasetHandle = Nothing
+
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
             Dim sAuxOutFName As String
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
@@ -130,6 +131,7 @@ Partial Public Class CYVOVOOutRun
 ' Every path sets the return value before jumping here: 0 only when the output dataset was
 ' created, 1 otherwise.
 ExitFunction:
+        ReleaseDataset(srcFeatLay)
     End Function
     ''' <summary>
     ''' Writes a copy of the input with fields redefined by sRedefineFieldList, passing "Id" as the
@@ -141,11 +143,11 @@ ExitFunction:
         Dim sFunctionName As String = "RedefineFields()"
         Dim sConstFieldName As String = "Id"
         Dim sAuxFieldName As String = StringDecoder.Decode(30222)
+        Dim srcFeatLay As DatasetHandle = Nothing
 
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
 
@@ -225,6 +227,7 @@ ExitFunction:
         End Try
 
 ExitFunction:
+        ReleaseDataset(srcFeatLay)
     End Function
     ''' <summary>
     ''' Writes a copy of the input without the listed fields, passing "Id" as the fixed field name.
@@ -235,11 +238,11 @@ ExitFunction:
         Dim sFunctionName As String = "DeleteMultipleFields()"
         Dim sConstFieldName As String = "Id"
         Dim sAuxFieldName As String = StringDecoder.Decode(30222)
+        Dim srcFeatLay As DatasetHandle = Nothing
 
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
 
@@ -329,6 +332,7 @@ ExitFunction:
         End Try
 
 ExitFunction:
+        ReleaseDataset(srcFeatLay)
     End Function
     ''' <summary>
     ''' Matches input features against the reference dataset within dSearchTol and writes the result
@@ -340,12 +344,12 @@ ExitFunction:
         Dim sFunctionName As String = "ReverseGeocoding()"
         Dim sConstFieldName As String = StringDecoder.Decode(16689)
         Dim sInFromDateFieldName As String = StringDecoder.Decode(2640)
+        Dim srcFeatLay As DatasetHandle = Nothing
+        Dim refFeatLay As DatasetHandle = Nothing
 
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
-            Dim refFeatLay As DatasetHandle
             Dim sGeomType As String
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
@@ -493,6 +497,8 @@ ExitFunction:
         End Try
 
 ExitFunction:
+        ReleaseDataset(refFeatLay)
+        ReleaseDataset(srcFeatLay)
 
     End Function
     ''' <summary>
@@ -505,12 +511,12 @@ ExitFunction:
         Dim sFunctionName As String = "PerpendicularsToPolylines()"
         Dim sOutIDLinkFieldName As String = StringDecoder.Decode(64554)
         Dim sInFromDateFieldName As String = StringDecoder.Decode(2640)
+        Dim srcFeatLay As DatasetHandle = Nothing
+        Dim refFeatLay As DatasetHandle = Nothing
 
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
-            Dim refFeatLay As DatasetHandle
             Dim sGeomType As String
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
@@ -609,6 +615,8 @@ ExitFunction:
         End Try
 
 ExitFunction:
+        ReleaseDataset(refFeatLay)
+        ReleaseDataset(srcFeatLay)
 
     End Function
     ''' <summary>
@@ -621,12 +629,12 @@ ExitFunction:
         Dim sFunctionName As String = "PointIntersection()"
         Dim sOutIDLinkFieldName As String = "PointIntersection()"
         Dim sInFromDateFieldName As String = StringDecoder.Decode(2640)
+        Dim srcFeatLay As DatasetHandle = Nothing
+        Dim refFeatLay As DatasetHandle = Nothing
 
         Try
             Dim bIsGood As Boolean
             Dim sMessaging As String = String.Empty
-            Dim srcFeatLay As DatasetHandle
-            Dim refFeatLay As DatasetHandle
             Dim sGeomType As String
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
@@ -726,6 +734,8 @@ ExitFunction:
         End Try
 
 ExitFunction:
+        ReleaseDataset(refFeatLay)
+        ReleaseDataset(srcFeatLay)
 
     End Function
     ''' <summary>
@@ -740,8 +750,9 @@ ExitFunction:
         Dim bIsGood As Boolean
         Dim sMessaging As String = String.Empty
 
+        Dim srcFeatLay As DatasetHandle = Nothing
+
         Try
-            Dim srcFeatLay As DatasetHandle
             Dim bEnvironOk As Boolean
             Dim bLicenseRequested As Boolean
             Dim lSrcCount As Long
@@ -843,8 +854,10 @@ ExitFunction:
             GoTo ExitFunction
         End Try
 ExitFunction:
+        ReleaseDataset(srcFeatLay)
 
     End Function
+
 #End Region
 
 End Class
