@@ -28,7 +28,7 @@ Partial Public Class CYVOVOOutRun
 		Dim bCanUseSHP As Boolean = False
 		Dim sMsg As String
 		Dim lRet As Integer
-		Dim ipInDst As DatasetHandle
+		Dim ipInDst As DatasetHandle = Nothing
 		Dim ipOutDst As DatasetHandle = Nothing
 		Dim sErrMsg As String = String.Empty
 
@@ -125,7 +125,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -144,7 +144,7 @@ Partial Public Class CYVOVOOutRun
         Dim bCanUseSHP As Boolean = False
         Dim sMsg As String
         Dim lRet As Integer
-        Dim ipInDst As DatasetHandle
+        Dim ipInDst As DatasetHandle = Nothing
         Dim ipOutDst As DatasetHandle = Nothing
         Dim sErrMsg As String = String.Empty
 
@@ -225,7 +225,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
 		Finally
-
+			ReleaseDataset(ipInDst)
 		End Try
 
 		Return lRet
@@ -247,7 +247,7 @@ Partial Public Class CYVOVOOutRun
         Dim bCanUseSHP As Boolean = False
         Dim sMsg As String
         Dim lRet As Integer
-        Dim ipInDst As DatasetHandle
+        Dim ipInDst As DatasetHandle = Nothing
         Dim ipOutDst As DatasetHandle
         Dim sErrMsg As String
 
@@ -331,7 +331,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -353,7 +353,7 @@ Partial Public Class CYVOVOOutRun
         Dim bCanUseSHP As Boolean = False
         Dim sMsg As String
         Dim lRet As Integer
-        Dim ipInDst As DatasetHandle
+        Dim ipInDst As DatasetHandle = Nothing
         Dim ipOutDst As DatasetHandle
         Dim sErrMsg As String
 
@@ -434,7 +434,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -452,7 +452,7 @@ Partial Public Class CYVOVOOutRun
         Dim bCanUseSHP As Boolean = False
         Dim sMsg As String
         Dim lRet As Integer
-        Dim ipInDst As DatasetHandle
+        Dim ipInDst As DatasetHandle = Nothing
         Dim ipOutDst As DatasetHandle
         Dim sErrMsg As String
 
@@ -533,7 +533,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -550,7 +550,7 @@ Partial Public Class CYVOVOOutRun
 		Dim bCanUseSHP As Boolean = False
 		Dim sMsg As String
 		Dim lRet As Integer
-		Dim ipInDst As DatasetHandle
+		Dim ipInDst As DatasetHandle = Nothing
 		Dim ipOutDst As DatasetHandle
 		Dim sErrMsg As String
 		Try
@@ -631,7 +631,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -654,7 +654,7 @@ Partial Public Class CYVOVOOutRun
 		Dim bCanUseSHP As Boolean = False
 		Dim sMsg As String
 		Dim lRet As Integer
-		Dim ipInDst As DatasetHandle
+		Dim ipInDst As DatasetHandle = Nothing
 		Dim ipOutDst As DatasetHandle
 		Dim sErrMsg As String
 
@@ -747,7 +747,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
@@ -769,7 +769,7 @@ Partial Public Class CYVOVOOutRun
         Dim bCanUseSHP As Boolean
         Dim sMsg As String
         Dim lRet As Integer
-        Dim ipInDst As DatasetHandle
+        Dim ipInDst As DatasetHandle = Nothing
         Dim ipOutDst As DatasetHandle
 
         Dim sErrMsg As String
@@ -856,7 +856,7 @@ Partial Public Class CYVOVOOutRun
             Call GeneralConstants.WriteToLogFile(sMsg, sPROC_NAME, True)
             lRet = 1
         Finally
-
+            ReleaseDataset(ipInDst)
         End Try
 
         Return lRet
