@@ -26,9 +26,9 @@ Partial Public Class CYVOVOOutRun
 		Dim bFail As Boolean = False
 		Dim sMessage As String
 		Dim bReturn As Boolean
+		Dim eInLayer As DatasetHandle = Nothing
 
 		Try
-			Dim eInLayer As DatasetHandle = Nothing
 			Dim eOutLayer As DatasetHandle = Nothing
 			Dim sReturn As String
 
@@ -144,6 +144,10 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally
+			If Not (eInLayer Is Nothing) Then
+				eInLayer.ActiveLayer.Dispose()
+				eInLayer.Dataset.Dispose()
+			End If
 		End Try
 
 	End Function
@@ -157,9 +161,9 @@ Partial Public Class CYVOVOOutRun
 		Dim bFail As Boolean = False
 		Dim sMessage As String
 		Dim bReturn As Boolean
+		Dim eInLayer As DatasetHandle = Nothing
 
 		Try
-			Dim eInLayer As DatasetHandle = Nothing
 			Dim eOutLayer As DatasetHandle = Nothing
 			Dim sReturn As String
 
@@ -260,6 +264,10 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally
+			If Not (eInLayer Is Nothing) Then
+				eInLayer.ActiveLayer.Dispose()
+				eInLayer.Dataset.Dispose()
+			End If
 		End Try
 
 	End Function
