@@ -36,13 +36,13 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входной набор
+        Dim oInDS As DatasetHandle = Nothing
+
         Try
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входной набор
-            Dim oInDS As DatasetHandle
 
             Dim bLicenseMsg As Boolean
             Dim nFeatureCount As Long
@@ -208,6 +208,11 @@ Partial Public Class CYVOVOOutRun
             ' Any exception from the checks, the environment setup or the tool ends here with 1,
             ' and no run report is written.
             Exit Function
+        Finally
+            If Not (oInDS Is Nothing) Then
+                oInDS.ActiveLayer.Dispose()
+                oInDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -244,13 +249,13 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входной набор
+        Dim oInDS As DatasetHandle = Nothing
+
         Try
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входной набор
-            Dim oInDS As DatasetHandle
 
             Dim bLicenseMsg As Boolean
             Dim nFeatureCount As Long
@@ -405,6 +410,11 @@ Partial Public Class CYVOVOOutRun
             'присвоение кода завершения
             ConnectToClosestPoint = 1
             Exit Function
+        Finally
+            If Not (oInDS Is Nothing) Then
+                oInDS.ActiveLayer.Dispose()
+                oInDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -446,13 +456,13 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входной набор
+        Dim oInDS As DatasetHandle = Nothing
+
         Try
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входной набор
-            Dim oInDS As DatasetHandle
 
             Dim bLicenseMsg As Boolean
             Dim nFeatureCount As Long
@@ -607,6 +617,11 @@ Partial Public Class CYVOVOOutRun
             'присвоение кода завершения
             ConnectUnstructuredPoints = 1
             Exit Function
+        Finally
+            If Not (oInDS Is Nothing) Then
+                oInDS.ActiveLayer.Dispose()
+                oInDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -646,13 +661,13 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входной набор
+        Dim oInDS As DatasetHandle = Nothing
+
         Try
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входной набор
-            Dim oInDS As DatasetHandle
 
             Dim bLicenseMsg As Boolean
             Dim nFeatureCount As Long
@@ -808,6 +823,11 @@ Partial Public Class CYVOVOOutRun
             'присвоение кода завершения
             BuildThiessen = 1
             Exit Function
+        Finally
+            If Not (oInDS Is Nothing) Then
+                oInDS.ActiveLayer.Dispose()
+                oInDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -838,15 +858,15 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входной набор
+        Dim oInDS As DatasetHandle = Nothing
+
         Try
 
             Dim bContinue As Boolean
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входной набор
-            Dim oInDS As DatasetHandle
 
             Dim bOutDSCreation As Boolean
             Dim bLicenseMsg As Boolean
@@ -993,6 +1013,11 @@ Partial Public Class CYVOVOOutRun
             'присвоение кода завершения
             ConvexHull = 1
             Exit Function
+        Finally
+            If Not (oInDS Is Nothing) Then
+                oInDS.ActiveLayer.Dispose()
+                oInDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -1034,15 +1059,16 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входные наборы
+        Dim oTargetDS As DatasetHandle = Nothing
+        Dim oSourceDS As DatasetHandle = Nothing
+
         Try
 
             Dim bContinue As Boolean
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входные наборы
-            Dim oTargetDS, oSourceDS As DatasetHandle
 
             Dim bLicenseMsg As Boolean
             Dim nSourceFeatureCount, nTargetFeatureCount As Long
@@ -1203,6 +1229,15 @@ Partial Public Class CYVOVOOutRun
             'присвоение кода завершения
             TransferPolylineAttributes = 1
             Exit Function
+        Finally
+            If Not (oSourceDS Is Nothing) Then
+                oSourceDS.ActiveLayer.Dispose()
+                oSourceDS.Dataset.Dispose()
+            End If
+            If Not (oTargetDS Is Nothing) Then
+                oTargetDS.ActiveLayer.Dispose()
+                oTargetDS.Dataset.Dispose()
+            End If
         End Try
 
 
@@ -1247,13 +1282,14 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim sNotification As String
 
+        'входные наборы
+        Dim oTargetDS As DatasetHandle = Nothing
+        Dim oSourceDS As DatasetHandle = Nothing
+
         Try
 
             'причина отказа в обработке
             Dim sReason As String
-
-            'входные наборы
-            Dim oTargetDS, oSourceDS As DatasetHandle
 
             Dim sTempString As String
             Dim dicUpdateRules As Dictionary(Of String, String)
@@ -1449,6 +1485,15 @@ Partial Public Class CYVOVOOutRun
             ' Any exception, including one from parsing the update rules, returns 1 with no run
             ' report.
             Exit Function
+        Finally
+            If Not (oSourceDS Is Nothing) Then
+                oSourceDS.ActiveLayer.Dispose()
+                oSourceDS.Dataset.Dispose()
+            End If
+            If Not (oTargetDS Is Nothing) Then
+                oTargetDS.ActiveLayer.Dispose()
+                oTargetDS.Dataset.Dispose()
+            End If
         End Try
 
 
