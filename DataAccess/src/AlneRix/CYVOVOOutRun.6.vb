@@ -14,12 +14,13 @@ Partial Public Class CYVOVOOutRun
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = "---" & vbCrLf
 
+        Dim tmpSourceCls As DatasetHandle = Nothing
+        Dim tmpTargetCls As DatasetHandle = Nothing
+
         Try 'Catch errors that occur during the function execution
 
             'Declarations
             Dim sMsg As String
-            Dim tmpSourceCls As DatasetHandle
-            Dim tmpTargetCls As DatasetHandle
 
             'Initializations
             sMsg = String.Empty
@@ -166,6 +167,9 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             TransferAttributes = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpSourceCls)
+            ReleaseDataset(tmpTargetCls)
         End Try
 
     End Function
@@ -178,13 +182,13 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "MergeMulti"
         Dim c_sOutput As String = ""
         Dim c_slstFlag As String = vbNewLine & "---" & vbNewLine
+        Dim tmpBaseCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Initializations
             Dim sMsg As String
             sMsg = String.Empty
-            Dim tmpBaseCls As DatasetHandle
 
             tmpBaseCls = DatasetHandle.OpenDataset(sBaseDatasetName, "")
             If tmpBaseCls Is Nothing Then
@@ -286,6 +290,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             MergeMulti = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpBaseCls)
         End Try
 
     End Function
@@ -301,14 +307,14 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "SplitByLocation"
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = "11"
+        Dim tmpInCls As DatasetHandle = Nothing
+        Dim tmpSeparatorCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Initializations
             Dim sMsg As String
             sMsg = String.Empty
-            Dim tmpInCls As DatasetHandle
-            Dim tmpSeparatorCls As DatasetHandle
 
             'Obtaining the vector data set 
             tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -404,6 +410,9 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SplitByLocation = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpInCls)
+            ReleaseDataset(tmpSeparatorCls)
         End Try
 
     End Function
@@ -418,13 +427,13 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "SplitByAttributes"
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = "11"
+        Dim tmpInCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Initializations
             Dim sMsg As String
             sMsg = String.Empty
-            Dim tmpInCls As DatasetHandle
 
             'Obtaining the vector data set 
             tmpInCls = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -507,6 +516,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SplitByAttributes = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpInCls)
         End Try
 
     End Function
@@ -524,13 +535,13 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "BatchErase"
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = "11"
+        Dim tmpClipCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Initializations
             Dim sMsg As String
             sMsg = String.Empty
-            Dim tmpClipCls As DatasetHandle
 
             'Obtaining the vector data set 
             tmpClipCls = DatasetHandle.OpenDataset(sClipDatasetName, "")
@@ -616,6 +627,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             BatchErase = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpClipCls)
         End Try
 
     End Function
@@ -630,13 +643,13 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "BatchClip"
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = "11"
+        Dim tmpClipCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Initializations
             Dim sMsg As String
             sMsg = String.Empty
-            Dim tmpClipCls As DatasetHandle
 
             'Obtaining the vector data set 
             tmpClipCls = DatasetHandle.OpenDataset(sClipDatasetName, "")
@@ -717,6 +730,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             BatchClip = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpClipCls)
         End Try
 
     End Function
@@ -735,13 +750,13 @@ Partial Public Class CYVOVOOutRun
         ' sSubsysName is set to vbCrLf here.
         Dim sSubsysName As String = vbCrLf
         Dim sSubsysCode As String = "---" & vbCrLf
+        Dim tmpInCls As DatasetHandle = Nothing
+        Dim tmpMergeCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Declarations
             Dim sMsg As String
-            Dim tmpInCls As DatasetHandle
-            Dim tmpMergeCls As DatasetHandle
 
             'Initializations
             sMsg = String.Empty
@@ -856,6 +871,9 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             SymmetricalDifference = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpInCls)
+            ReleaseDataset(tmpMergeCls)
         End Try
 
     End Function
@@ -870,13 +888,13 @@ Partial Public Class CYVOVOOutRun
         Dim sFunName As String = "AdvancedMerge"
         Dim sSubsysName As String = "编辑功能"
         Dim sSubsysCode As String = vbNewLine & "---" & vbNewLine
+        Dim tmpInCls As DatasetHandle = Nothing
+        Dim tmpMergeCls As DatasetHandle = Nothing
 
         Try 'Catch errors that occur during the function execution
 
             'Declarations
             Dim sMsg As String
-            Dim tmpInCls As DatasetHandle
-            Dim tmpMergeCls As DatasetHandle
 
             'Initializations
             sMsg = String.Empty
@@ -1011,9 +1029,19 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFunName, True)
             AdvancedMerge = 1
             Exit Try
+        Finally
+            ReleaseDataset(tmpInCls)
+            ReleaseDataset(tmpMergeCls)
         End Try
 
     End Function
+
+    ' Releases the layer before its owning dataset, as done for the output handles above.
+    Private Shared Sub ReleaseDataset(ByVal pDS As DatasetHandle)
+        If pDS Is Nothing Then Return
+        If pDS.ActiveLayer IsNot Nothing Then pDS.ActiveLayer.Dispose()
+        If pDS.Dataset IsNot Nothing Then pDS.Dataset.Dispose()
+    End Sub
 
 End Class
 End Namespace
