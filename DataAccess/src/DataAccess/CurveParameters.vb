@@ -25,8 +25,8 @@ Friend Class CurveParameters
         _originX = originXValue
         _originY = originYValue
         _radius = radiusValue
-        _centerX = originXValue
-        _centerY = originYValue
+        _centerX = centerXValue
+        _centerY = centerYValue
         _segments = segmentsValue
         _direction = directionValue
         _startAngle = startAngleValue
