@@ -99,7 +99,7 @@ Friend Class MinMaxHeap(Of T)
     Friend Sub Insert(ByVal key As Double, ByVal value As T)
         If (Count >= Capacity) Then
             ' Doubling happens before Count grows, so the write at Count - 1 is always in range.
-            Capacity *= 2
+            Capacity = System.Math.Max(Capacity * 2, 1)
             Dim temp1 As T() = New T(Capacity - 1) {}
             Array.Copy(values, temp1, values.Length)
             values = temp1
