@@ -253,7 +253,7 @@ Friend Class SolverSettings
         _pointLimitValue = 70001
 
         Dim l_arr(0 To 3) As Byte
-        l_arr(0) = 255
+        l_arr(0) = 127
         l_arr(1) = 127
         l_arr(2) = 255
         l_arr(3) = 255
