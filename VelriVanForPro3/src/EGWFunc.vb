@@ -214,20 +214,23 @@ Module EGWFunc
             Dim sPath As String = ""
             Dim sNodeString As String = "SOFTWARE\MiviLin\VelriVan"
             Dim sValueString As String = "InstallPath"
-            Dim RegKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
-            Dim RegKeyEt As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
-            ' HKLM (64-bit view) is checked first, then HKCU. A missing InstallPath value throws
-            ' and yields "".
-            RegKey = RegKey.OpenSubKey(sNodeString)
-            If RegKey IsNot Nothing Then
-                sPath = RegKey.GetValue(sValueString).ToString
-            Else
-                RegKeyEt = RegKeyEt.OpenSubKey(sNodeString)
-                If RegKeyEt IsNot Nothing Then
-                    sPath = RegKeyEt.GetValue(sValueString).ToString
-                Else
-                End If
-            End If
+            Using RegBase As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64),
+                  RegBaseEt As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
+                ' HKLM (64-bit view) is checked first, then HKCU. A missing InstallPath value throws
+                ' and yields "".
+                Using RegKey As RegistryKey = RegBase.OpenSubKey(sNodeString)
+                    If RegKey IsNot Nothing Then
+                        sPath = RegKey.GetValue(sValueString).ToString
+                    Else
+                        Using RegKeyEt As RegistryKey = RegBaseEt.OpenSubKey(sNodeString)
+                            If RegKeyEt IsNot Nothing Then
+                                sPath = RegKeyEt.GetValue(sValueString).ToString
+                            Else
+                            End If
+                        End Using
+                    End If
+                End Using
+            End Using
             Return sPath
         Catch ex As Exception
             Return ""
@@ -306,22 +309,26 @@ Module EGWFunc
             Dim sNodeString As String = "SOFTWARE\MiviLin\VelriVan"
             Dim sValueString As String = "InstallPath"
             k = 12
-            Dim RegKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+            Using RegBase As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
             k = 13
-            Dim RegKeyEt As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
+            Using RegBaseEt As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.CurrentUser, RegistryView.Registry64)
             k = 14
-            RegKey = RegKey.OpenSubKey(sNodeString)
+            Using RegKey As RegistryKey = RegBase.OpenSubKey(sNodeString)
             k = 15
             If RegKey IsNot Nothing Then
                 ' A key without an InstallPath value throws here and ends in the outer message
                 ' box.
                 sPath = RegKey.GetValue(sValueString).ToString
             Else
-                RegKeyEt = RegKeyEt.OpenSubKey(sNodeString)
-                If RegKeyEt IsNot Nothing Then
-                    sPath = RegKeyEt.GetValue(sValueString).ToString
-                End If
+                Using RegKeyEt As RegistryKey = RegBaseEt.OpenSubKey(sNodeString)
+                    If RegKeyEt IsNot Nothing Then
+                        sPath = RegKeyEt.GetValue(sValueString).ToString
+                    End If
+                End Using
             End If
+            End Using
+            End Using
+            End Using
             k = 16
             ' When no key is found, sPath is empty and this checks "\WelmeRio.exe".
             Dim sExePath As String = (sPath & "\WelmeRio.exe").Replace("\"c, Path.DirectorySeparatorChar)
@@ -360,6 +367,7 @@ Module EGWFunc
             End Try
             k = 28
             Dim iPID As Integer = ps.Id
+            ps.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & "=" & sFN & "=" & k.ToString)
         End Try
