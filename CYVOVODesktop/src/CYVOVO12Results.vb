@@ -50,11 +50,10 @@ Public Class CYVOVO12Results
                     MsgBox("Cannot open dataset " & sOutFCPath)
                 End If
             End If
+            aHistList.Dispose()
         Catch ex As Exception
             MsgBox(Err.Description)
         Finally
-            ET_ReleaseObject(pMxDoc)
-            ET_ReleaseObject(pMap)
         End Try
     End Sub
 
