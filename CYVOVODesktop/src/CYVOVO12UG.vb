@@ -20,12 +20,13 @@ Public Class CYVOVO12UG
                 MsgBox("ET GeoWizards User Guide not found.")
                 Exit Sub
             End If
-            Dim myProcess As New System.Diagnostics.Process
+            Using myProcess As New System.Diagnostics.Process
             ' The file is started through the shell, which is the default here, so the .chm opens
             ' in its associated viewer.
             myProcess.StartInfo.FileName = fileEntry
             myProcess.Start()
             Dim pID As Integer = myProcess.Id
+            End Using
             My.ArcMap.Application.CurrentTool = Nothing
         Catch ex As Exception
             MsgBox("Error opening ET GeoWizards User Guide!")
