@@ -38,17 +38,25 @@ Module ETFunctions
             ' Registry64 makes a 32-bit host read the 64-bit hive instead of the redirected 32-bit
             ' node.
             pRegKeyLM = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            pRegKeyCU = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
-            'First try local machine. Fallback to current user, if no entries found
-            pRegKeyLM = pRegKeyLM.OpenSubKey(regPath)
-            If Not pRegKeyLM Is Nothing Then
-                regValue = pRegKeyLM.GetValue(regKey).ToString
-            Else
-                pRegKeyCU = pRegKeyCU.OpenSubKey(regPath)
-                If Not pRegKeyCU Is Nothing Then
-                    regValue = pRegKeyCU.GetValue(regKey).ToString
-                End If
-            End If
+            Using pBaseLM As Microsoft.Win32.RegistryKey = pRegKeyLM
+                pRegKeyCU = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
+                Using pBaseCU As Microsoft.Win32.RegistryKey = pRegKeyCU
+                    'First try local machine. Fallback to current user, if no entries found
+                    pRegKeyLM = pRegKeyLM.OpenSubKey(regPath)
+                    If Not pRegKeyLM Is Nothing Then
+                        Using pRegKeyLM
+                            regValue = pRegKeyLM.GetValue(regKey).ToString
+                        End Using
+                    Else
+                        pRegKeyCU = pRegKeyCU.OpenSubKey(regPath)
+                        If Not pRegKeyCU Is Nothing Then
+                            Using pRegKeyCU
+                                regValue = pRegKeyCU.GetValue(regKey).ToString
+                            End Using
+                        End If
+                    End If
+                End Using
+            End Using
             Return regValue
         Catch ex As Exception
             Return ""
@@ -177,10 +185,8 @@ Module ETFunctions
         Catch ex As Exception
             Return Nothing
         Finally
-            ' Finally runs on every exit, including the early Return Nothing, so both references
-            ' are released on each call.
-            ET_ReleaseObject(pMxDoc)
-            ET_ReleaseObject(pMap)
+            ' The document and map wrappers are shared with the application, so they are not
+            ' released here.
         End Try
     End Function
 
@@ -251,8 +257,6 @@ Module ETFunctions
         Catch ex As Exception
             Return Nothing
         Finally
-            ET_ReleaseObject(pMxDoc)
-            ET_ReleaseObject(pMap)
         End Try
     End Function
 
