@@ -54,7 +54,7 @@ Public Class RunCYVOVOButton
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & vbCrLf & "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
                 Exit Sub
             End If
-            Dim myProcess As New System.Diagnostics.Process
+            Using myProcess As New System.Diagnostics.Process
             arguments = inputList
             ' Three attempts, in order: the full list, the first 25 items, then no arguments. If
             ' the last one also fails, the outer handler shows the message.
@@ -65,7 +65,7 @@ Public Class RunCYVOVOButton
             Catch ex As Exception
                 Try
                     myProcess.StartInfo.FileName = exePath
-                    myProcess.StartInfo.Arguments = inputListLim
+                    myProcess.StartInfo.Arguments = Chr(34) & inputListLim & Chr(34)
                     myProcess.Start()
                 Catch ex2 As Exception
                     myProcess.StartInfo.FileName = exePath
@@ -74,6 +74,7 @@ Public Class RunCYVOVOButton
                 End Try
             End Try
             Dim pID As Integer = myProcess.Id
+            End Using
             My.ArcMap.Application.CurrentTool = Nothing
 
         Catch ex As Exception
