@@ -5,7 +5,7 @@ Namespace Global.App
 ''' </summary>
 Friend Class AboutBox
 	Inherits System.Windows.Forms.Form
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     'Version and release date of this build; the licence state is the program's own (unregistered)
     Private Sub AboutBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
