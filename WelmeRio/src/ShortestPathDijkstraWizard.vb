@@ -29,7 +29,7 @@ Public Class ShortestPathDijkstraWizard
         ' The base element makes relative links and images in the help page resolve against
         ' startDir.
         Dim MMurl$ = "<!DOCTYPE HTML><html><head><base href=""" & startDir & """ /></head><body>"
-        helpBrowser.Navigate(MMurl)
+        helpBrowser.DocumentText = MMurl
 
         ' Both the start-location list and the barrier list only offer point layers.
         cmbInputLayerType = New List(Of GeoType)
