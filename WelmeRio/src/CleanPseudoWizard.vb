@@ -586,7 +586,7 @@ Public Class CleanPseudoWizard
             Dim nIndex As Integer = lst2.SelectedIndex
             ' Remove, reinsert one slot earlier and reselect, so repeated clicks keep moving the
             ' same item.
-            lst2.Items.Remove(a)
+            lst2.Items.RemoveAt(nIndex)
             lst2.Items.Insert(nIndex - 1, a)
             lst2.SelectedIndex = nIndex - 1
         End If
@@ -597,7 +597,7 @@ Public Class CleanPseudoWizard
         If lst2.SelectedIndex < (lst2.Items.Count - 1) Then
             Dim a As String = lst2.SelectedItem.ToString
             Dim nIndex As Integer = lst2.SelectedIndex
-            lst2.Items.Remove(a)
+            lst2.Items.RemoveAt(nIndex)
             lst2.Items.Insert(nIndex + 1, a)
             lst2.SelectedIndex = nIndex + 1
         End If
