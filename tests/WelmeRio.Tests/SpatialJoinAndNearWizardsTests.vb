@@ -68,4 +68,18 @@ Public Class SpatialJoinAndNearWizardsTests
             Assert.True(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AllocateAnswersAFacilityCountBeyondItsRangeWithTheCountMessage()
+        Using w As New AllocateWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "alloc12b.shp")
+            w.cmbRefLay.Text = ProximityWizardsTests.Wells
+            w.txtTolerance.Text = "10"
+            w.txtNumFac.Text = "40000"
+            Assert.Equal("47736", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
