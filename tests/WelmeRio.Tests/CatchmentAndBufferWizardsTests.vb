@@ -87,6 +87,20 @@ Public Class CatchmentAndBufferWizardsTests
     End Sub
 
     <Fact>
+    Public Sub PolylineBuffersWithADistanceFieldAndNoFixedDistanceReachTheEngine()
+        Using w As New BufferPolylinesNoOverlapsWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            w.txtResult.Text = Out("bufplf")
+            w.cmbBufferField.SelectedItem = "code"
+            w.cmbPgIDField.SelectedItem = "code"
+            w.txtBufferDist.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("Failed to create output", Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FinishReachesEachEntryPointWhichRefusesTheUnregisteredInstall()
         ' Each entry logs its refusal (36796) under its own name (SDNDelineateCatchment 71946,
         ' ServiceArea 72028, PolygonOuterBoundaries 2595, BufferPolygonsNoOverlaps 72127,
