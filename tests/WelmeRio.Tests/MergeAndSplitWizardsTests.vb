@@ -69,6 +69,31 @@ Public Class MergeAndSplitWizardsTests
     End Sub
 
     <Fact>
+    Public Sub BatchListsMoveTheSelectedCopyOfALayerAddedTwice()
+        Dim r As String = ProximityWizardsTests.Roads, p As String = ProximityWizardsTests.Parcels
+        Using w As New BatchEraseWizard()
+            w.Show()
+            w.lst2.Items.Clear()
+            w.lst2.Items.AddRange({r, p, r, p})
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({r, p, p, r}, w.lst2.Items.Cast(Of String)())
+            w.cmd3.PerformClick()
+            Assert.Equal({r, p, r, p}, w.lst2.Items.Cast(Of String)())
+        End Using
+        Using w As New BatchClipWizard()
+            w.Show()
+            w.lst2.Items.Clear()
+            w.lst2.Items.AddRange({r, p, r, p})
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({r, p, p, r}, w.lst2.Items.Cast(Of String)())
+            w.cmd3.PerformClick()
+            Assert.Equal({r, p, r, p}, w.lst2.Items.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SplitByAttributesRechecksAFieldPickedFromTheList()
         Using w As New SplitByAttributesWizard()
             w.Show()

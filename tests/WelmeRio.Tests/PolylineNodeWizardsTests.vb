@@ -114,4 +114,35 @@ Public Class PolylineNodeWizardsTests
             Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FieldListsMoveTheSelectedCopyOfAFieldPickedTwice()
+        ' Each pick from the drop-down list appends the field, so a field can be listed twice.
+        Using w As New BufferPolylinesWizard()
+            w.Show()
+            w.chkDissolve.Checked = True
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            For Each f In {"name", "code", "name", "code"}
+                w.cmbDisFields.SelectedItem = f
+            Next
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({"name", "code", "code", "name"}, w.lst2.Items.Cast(Of String)())
+            w.cmd3.PerformClick()
+            Assert.Equal({"name", "code", "name", "code"}, w.lst2.Items.Cast(Of String)())
+        End Using
+        Using w As New CleanPseudoWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            For Each f In {"name", "code", "name", "code"}
+                w.cmbDisFields.SelectedItem = f
+            Next
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({"name", "code", "code", "name"}, w.lst2.Items.Cast(Of String)())
+            w.cmd3.PerformClick()
+            Assert.Equal({"name", "code", "name", "code"}, w.lst2.Items.Cast(Of String)())
+        End Using
+    End Sub
+
 End Class

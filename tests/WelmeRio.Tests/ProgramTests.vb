@@ -57,6 +57,23 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub BufferDissolveListMovesTheSelectedCopyOfAFieldPickedTwice()
+        Using wizard As New BufferWizard()
+            wizard.Show()
+            wizard.chkDissolve.Checked = True
+            wizard.cmbLay.Text = Parcels
+            For Each f In {"name", "width", "name", "width"}
+                wizard.cmbDisFields.SelectedItem = f
+            Next
+            wizard.DissolveList.SelectedIndex = 2
+            wizard.MoveDownButton.PerformClick()
+            Assert.Equal({"name", "width", "width", "name"}, wizard.DissolveList.Items.Cast(Of String)())
+            wizard.MoveUpButton.PerformClick()
+            Assert.Equal({"name", "width", "name", "width"}, wizard.DissolveList.Items.Cast(Of String)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub WindowSettingsSavedOnDeactivationComeBackOnTheNextStart()
         Using main As New App.MainForm()
             main.Show()
