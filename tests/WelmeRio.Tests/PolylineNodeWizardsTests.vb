@@ -145,4 +145,20 @@ Public Class PolylineNodeWizardsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LayersWithoutFieldsLeaveTheFieldGridsEmpty()
+        Dim bare As String = AddLayer("bare20.gpkg", "bare", OSGeo.OGR.wkbGeometryType.wkbLineString, 0, "", "LINESTRING (0 0,1 1)") & "\bare"
+        Using w As New CleanPseudoWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            w.cmbLay.Text = bare
+            Assert.Equal(0, w.pFlexGrid.RowCount)
+        End Using
+        Using w As New BufferPolylinesWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            w.cmbLay.Text = bare
+            Assert.Equal(0, w.pFlexGrid.RowCount)
+        End Using
+    End Sub
 End Class
