@@ -423,10 +423,9 @@ Public Class AllocateOnNetworkWizard
             Exit Sub
         End If
         Dim num As Integer
-        If IsNumeric(Trim(txtNumFac.Text)) Then
-            ' The count goes through Convert.ToInt16 here as well, so text above 32767 throws
-            ' OverflowException out of whichever event handler called LayerCompleted.
-            num = Convert.ToInt16(Trim(txtNumFac.Text))
+        Dim num16 As Short
+        If Short.TryParse(Trim(txtNumFac.Text), num16) Then
+            num = num16
             If num <= 0 Then
                 labMessage.Text = "You need to have at least one facility allocated"
                 cmdFinish.Enabled = False
