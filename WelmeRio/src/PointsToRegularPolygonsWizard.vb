@@ -256,8 +256,8 @@ Public Class PointsToRegularPolygonsWizard
             Exit Sub
         End If
 
-        If IsNumeric(Trim(txtSides.Text)) Then
-            Dim inum As Integer = Convert.ToInt32(Trim(txtSides.Text))
+        Dim inum As Integer
+        If Integer.TryParse(Trim(txtSides.Text), inum) Then
             If inum < 3 Then
                 labMessage.Text = App.StringTable.Lookup(91488)
                 cmdFinish.Enabled = False
