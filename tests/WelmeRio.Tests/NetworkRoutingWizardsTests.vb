@@ -123,4 +123,28 @@ Public Class NetworkRoutingWizardsTests
             Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FacilityCountsBeyondTheirRangeAreRefusedByTheChecks()
+        Using w As New ClosestFacilityWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            w.cmbDestinationLay.Text = Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "cf28b.gdb") & "\closest"
+            w.txtTolerance.Text = "1"
+            w.cmbOriginLay.Text = Wells
+            w.txtFacilities.Text = "99999999999"
+            Assert.Equal("82487", w.labMessage.Text)
+        End Using
+        Using w As New AllocateOnNetworkWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "fac28b.shp")
+            w.cmbRefLay.Text = Roads
+            w.txtSnapTol.Text = "1"
+            w.txtNumFac.Text = "40000"
+            Assert.Equal("You need to have at least one facility allocated", w.labMessage.Text)
+        End Using
+    End Sub
 End Class

@@ -65,6 +65,27 @@ Public Class PointToolWizardsTests
     End Sub
 
     <Fact>
+    Public Sub CountsBeyondTheIntegerRangeOrWithDecimalsAreCheckedNotThrown()
+        Using w As New CreateClustersDBScan()
+            w.Show()
+            w.LayerComboBox.Text = ProximityWizardsTests.Wells
+            w.txtResult.Text = Out("dbscan")
+            w.txtTolerance.Text = "2"
+            w.txtMinPoints.Text = "40000"
+            Assert.True(w.cmdFinish.Enabled)
+            w.txtMinPoints.Text = "1.5"
+            Assert.Equal("48692", w.labMessage.Text)
+        End Using
+        Using w As New PointsToRegularPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Wells
+            w.txtResult.Text = Out("regular")
+            w.txtSides.Text = "3.5"
+            Assert.Equal("91488", w.labMessage.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SizesPickedFromAFieldListAreRechecked()
         ' Mono raises no TextChanged for a pick from a drop-down list.
         Using w As New PointsToRectanglesWizard()
