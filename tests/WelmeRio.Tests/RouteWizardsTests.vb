@@ -65,6 +65,18 @@ Public Class RouteWizardsTests
     End Sub
 
     <Fact>
+    Public Sub CreateRoutesFinishTakesARouteLimitBeyondTheIntegerRange()
+        Using w As New CreateRoutesWizard()
+            w.Show()
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "routes8b.shp")
+            w.cmbIdField.SelectedItem = "rid"
+            w.txtMax.Text = "99999999999"
+            Assert.Equal("45502", Finish(w.cmdFinish))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CalibrateRoutesRefusesAToleranceOfZero()
         Using w As New CalibrateRoutesWizard()
             w.Show()
