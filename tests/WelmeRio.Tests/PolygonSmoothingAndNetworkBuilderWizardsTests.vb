@@ -116,4 +116,23 @@ Public Class PolygonSmoothingAndNetworkBuilderWizardsTests
             Assert.Equal("Process not completed successfully", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NetworkBuildersKeepFinishOffWithoutAnOutput()
+        Dim shp As String = RoadShapefile("roads27b")
+        Using w As New CreateSingleDirectionNetworkWizard()
+            w.Show()
+            w.cmbLay.Text = shp
+            Assert.False(w.cmdFinish.Enabled)
+            w.txtResult.Text = IO.Path.Combine(Dir, "single27c.mdb")
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+        Using w As New CreateBidirectionalNetworkWizard()
+            w.Show()
+            w.cmbLay.Text = shp
+            Assert.Equal("Enter result folder and file name", w.labMessage.Text)
+            w.txtResult.Text = IO.Path.Combine(Dir, "bidir27c.mdb")
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
