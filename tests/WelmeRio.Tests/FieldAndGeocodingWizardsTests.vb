@@ -72,6 +72,18 @@ Public Class FieldAndGeocodingWizardsTests
     End Sub
 
     <Fact>
+    Public Sub DeleteMultipleFieldsDropsTheFieldsOfTheLayerBefore()
+        Using w As New DeleteMultipleFieldsWizard()
+            w.Show()
+            w.LayerCombo.Text = ProximityWizardsTests.Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "deleted19b.shp")
+            w.lstFields.SelectedItem = "code"
+            w.LayerCombo.Text = IO.Path.Combine(Dir, "none19.shp")
+            Assert.Empty(w.lstFields.Items)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ReverseGeocodingSendsTheAddressKindTheEngineAsksFieldsFor()
         ' The engine refuses the two- and four-field kinds without their range fields (entries 64153,
         ' 64338), before its licence check.
