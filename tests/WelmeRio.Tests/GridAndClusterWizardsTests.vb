@@ -92,4 +92,21 @@ Public Class GridAndClusterWizardsTests
             Assert.Equal("Task did not complete due to some errors", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RandomPointsOnPolylineTakeOnlyAnIntegerCount()
+        ' Finish turns the count into an Integer: a fraction or a count beyond that range blocks it.
+        Using w As New RandomPointsOnPolylineWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "rpts10b.shp")
+            For Each count In {"2.5", "3000000000"}
+                w.txtNumPoints.Text = count
+                Assert.Equal("Set number of points > 0", w.labMessage.Text)
+                Assert.False(w.cmdFinish.Enabled)
+            Next
+            w.txtNumPoints.Text = "3"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class

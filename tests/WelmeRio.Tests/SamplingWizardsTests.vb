@@ -77,4 +77,21 @@ Public Class SamplingWizardsTests
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "tiles9.shp")))
     End Sub
+
+    <Fact>
+    Public Sub RandomPointsInPolygonsTakeOnlyAnIntegerCount()
+        ' Finish turns the count into an Integer: text beyond that range or with a fraction blocks it.
+        Using w As New RandomPointsInPolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "random9.shp")
+            For Each count In {"3000000000", "2.5"}
+                w.txtNumPoints.Text = count
+                Assert.Equal("Укажите целое число больше нуля для максимального количества точек", w.labMessage.Text)
+                Assert.False(w.cmdFinish.Enabled)
+            Next
+            w.txtNumPoints.Text = "3"
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
