@@ -119,4 +119,28 @@ Public Class TransformAndCogoWizardsTests
             Assert.Equal("45502", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub NumbersBeingTypedBlockFinishWithoutACrash()
+        ' A scale factor just begun with a sign is no number yet.
+        Using w As New RotateShapesWizard("Scale")
+            w.Show()
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "scaled17b.shp")
+            w.txtDY.Text = "3"
+            w.txtDX.Text = "-"
+            Assert.Equal("ZeroDeltaErrors", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+        ' Finish converts the tolerance, so an empty one must block it.
+        Using w As New PointsOnPolylinesWizard()
+            w.Show()
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "along17b.shp")
+            w.txtStationDist.Text = "0.5"
+            Assert.True(w.cmdFinish.Enabled)
+            w.txtTolerance.Text = ""
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
