@@ -105,4 +105,21 @@ Public Class MergeAndSplitWizardsTests
             Assert.True(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MergeListMovesTheSelectedCopyOfALayerListedTwice()
+        Dim p As String = ProximityWizardsTests.Parcels, r As String = ProximityWizardsTests.Roads
+        Using w As New MergeMultiWizard()
+            w.Show()
+            w.lst2.Items.AddRange({p, r, p})
+            w.lst2.SelectedIndex = 2
+            w.cmd3.PerformClick()
+            Assert.Equal({p, p, r}, w.lst2.Items.Cast(Of String)())
+            w.lst2.Items.Clear()
+            w.lst2.Items.AddRange({p, r, p, r})
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({p, r, r, p}, w.lst2.Items.Cast(Of String)())
+        End Using
+    End Sub
 End Class
