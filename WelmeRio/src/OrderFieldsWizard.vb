@@ -301,6 +301,9 @@ Public Class OrderFieldsWizard
     End Sub
 #Region "filterd Field"
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex = -1 Then
+            Exit Sub
+        End If
         ' A field already in the list is not added twice.
         If Not lst2.Items.Contains(cmbDisFields.Text) Then
             Dim i As Integer = lst2.Items.Add(cmbDisFields.Text)
