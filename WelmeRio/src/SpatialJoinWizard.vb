@@ -448,7 +448,7 @@ Public Class SpatialJoinWizard
     ''' </summary>
     Private Sub cmbDisFields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDisFields.SelectedIndexChanged
         Dim lyr = cmbRefLay.Text
-        If lyr.Length = 0 Then
+        If lyr.Length = 0 OrElse cmbDisFields.SelectedIndex = -1 Then
             Exit Sub
         End If
         Dim nm = cmbDisFields.Text
