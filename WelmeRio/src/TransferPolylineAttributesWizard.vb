@@ -513,7 +513,7 @@ Public Class TransferPolylineAttributesWizard
 
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
         Dim refInFileName As String = cmbRefLay.Text
-        If refInFileName.Length = 0 Then
+        If refInFileName.Length = 0 OrElse cmbDisFields.SelectedIndex = -1 Then
             Return
         End If
 
