@@ -59,4 +59,16 @@ Public Class SubdivideAndNaturalNeighborsWizardsTests
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "sub31.shp")) OrElse IO.File.Exists(IO.Path.Combine(Dir, "nn31.shp")))
     End Sub
+
+    <Fact>
+    Public Sub SubdivideFinishTakesADecimalCountItsCheckAccepts()
+        Using w As New SubdividePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "sub31d.shp")
+            w.txtNumSubdivisions.Text = "2.5"
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("dns", Finish(w.cmdFinish))
+        End Using
+    End Sub
 End Class
