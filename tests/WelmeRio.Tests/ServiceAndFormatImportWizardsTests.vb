@@ -120,4 +120,16 @@ Public Class ServiceAndFormatImportWizardsTests
         Assert.Equal(refusal, Finish(cmdFinish))
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
+
+    <Fact>
+    Public Sub UngenerateFinishRunsWithAnEmptiedPrecision()
+        Using w As New UngenerateWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "ungen15.txt")
+            w.txtPrec.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("Ungeneration failed", Finish(w.cmdFinish))
+        End Using
+    End Sub
 End Class
