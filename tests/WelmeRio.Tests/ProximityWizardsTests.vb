@@ -120,4 +120,22 @@ Public Class ProximityWizardsTests
         Assert.Equal("", App.ResultStore.ResultPath)
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "hull11.shp")))
     End Sub
+
+    <Fact>
+    Public Sub TransferGridsHoldOnlyTheFieldsOfTheLayersNowChosen()
+        SetHostLayers()
+        Dim streets As String = AddLayer("other11.gpkg", "streets", OGR.wkbGeometryType.wkbLineString, 0, "kind:Integer", "LINESTRING (0 0,10 0)|1") & "\streets"
+        Dim zones As String = AddLayer("other11.gpkg", "zones", OGR.wkbGeometryType.wkbPolygon, 0, "area:Real", "POLYGON ((0 0,4 0,4 4,0 0))|1.5") & "\zones"
+        Using w As New TransferAttributesPg2PlWizard()
+            w.Show()
+            w.cmbLay.Text = Roads
+            w.cmbLay.Text = streets
+            Assert.Equal({"kind"}, w.pFlexGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))
+            w.cmbRefLay.Text = Parcels
+            w.cmbDisFields.SelectedItem = "code"
+            Assert.Equal(1, w.pFlexGridSource.Rows.Count)
+            w.cmbRefLay.Text = zones
+            Assert.Equal(0, w.pFlexGridSource.Rows.Count)
+        End Using
+    End Sub
 End Class
