@@ -169,4 +169,18 @@ Public Class PolylineSplitAndSnapWizardsTests
             Assert.Equal("Error occured while execution", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SplitBasicWithdrawsFinishFromACopyRowWithoutItsPair()
+        Using w As New SplitPolylineBasicWizard()
+            w.Show()
+            w.LayerComboBox.Text = Lines
+            w.txtResult.Text = Out("splitbasic21b.shp")
+            Assert.True(w.cmdFinish.Enabled)
+            w.pFlexGrid(1, 2).Value = CommonData.Copy
+            w.txtResult.Text = Out("splitbasic21c.shp")
+            Assert.Equal(CommonData.FieldMustBePaired & "fr", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
