@@ -63,4 +63,25 @@ Public Class EliminateAndDissolveWizardsTests
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
+
+    <Fact>
+    Public Sub DissolveFieldListFollowsTheLayerAndMovesTheSelectedCopy()
+        Dim bare As String = AddLayer("bare25.gpkg", "bare", OGR.wkbGeometryType.wkbPolygon, 0, "", "POLYGON ((0 0,2 0,2 2,0 2,0 0))") & "\bare"
+        Using w As New DissolvePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Squares
+            w.cmbDisFields.SelectedItem = "code"
+            w.lst2.Items.AddRange({"b", "code", "c"})
+            ' The selected later copy of "code" moves; the first copy stays first.
+            w.lst2.SelectedIndex = 2
+            w.cmd4.PerformClick()
+            Assert.Equal({"code", "b", "c", "code"}, w.lst2.Items.Cast(Of String)())
+            w.cmd3.PerformClick()
+            Assert.Equal({"code", "b", "code", "c"}, w.lst2.Items.Cast(Of String)())
+            ' A layer without fields gives an empty grid and drops the fields picked on the layer before.
+            w.cmbLay.Text = bare
+            Assert.Equal(0, w.pFlexGrid.RowCount)
+            Assert.Empty(w.lst2.Items)
+        End Using
+    End Sub
 End Class
