@@ -67,4 +67,16 @@ Public Class BoundingShapeWizardsTests
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "envelopes18.shp")))
     End Sub
+
+    <Fact>
+    Public Sub EnvelopesWithAnEmptyToleranceSayItAndStayOpen()
+        Using w As New FeaturesToEnvelopesWizard()
+            w.Show()
+            w.cmbLay.Text = Parcels
+            w.txtResult.Text = IO.Path.Combine(Dir, "envelopes18t.shp")
+            w.txtTolerance.Text = ""
+            Assert.Equal("Execution error!", AnswerMessage(AddressOf w.cmdFinish.PerformClick))
+            Assert.True(w.Visible)
+        End Using
+    End Sub
 End Class

@@ -85,4 +85,17 @@ Public Class ConversionAndProjectionWizardsTests
         End Using
         Assert.False(IO.File.Exists(IO.Path.Combine(Dir, "roads16.kml")))
     End Sub
+
+    <Fact>
+    Public Sub ExportToGoogleWithAnEmptyPrecisionStillReachesTheEngine()
+        Using w As New ExportToGoogleWizard()
+            w.Show()
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "roads16p.kml")
+            w.cmbLabelField.SelectedItem = "name"
+            w.txtPrec.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+            Assert.Equal("45502", Finish(w.cmdFinish))
+        End Using
+    End Sub
 End Class

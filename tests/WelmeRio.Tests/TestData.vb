@@ -81,4 +81,21 @@ Friend Module TestData
         End Using
         Return text
     End Function
+
+    ''' <summary>Runs a click and answers the message box it shows; returns the box's title (Nothing when none showed).</summary>
+    Friend Function AnswerMessage(ByVal click As Action) As String
+        Dim title As String = Nothing
+        Dim opened As Form() = Application.OpenForms.Cast(Of Form)().ToArray()
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) Not opened.Contains(f) AndAlso f.Visible AndAlso f.Modal)
+                                   If box Is Nothing Then Return
+                                   title = box.Text
+                                   box.Close()
+                               End Sub
+            t.Start()
+            click()
+        End Using
+        Return title
+    End Function
 End Module
