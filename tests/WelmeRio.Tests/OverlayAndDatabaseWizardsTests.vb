@@ -175,4 +175,60 @@ Public Class OverlayAndDatabaseWizardsTests
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
+
+    <Fact>
+    Public Sub PostGISWizardsDropTheEarlierListingAndKeepAddConnectionWhenConnectFails()
+        Dim table As String = "w14cparcels"
+        Dim name As String = "PostGIS W14c " & Guid.NewGuid().ToString("N")
+        Dim store As String = App.StringTable.Lookup(9978)
+        OGR.Ogr.RegisterAll()
+        Using ds As OGR.DataSource = OGR.Ogr.Open("PG:" & Environment.GetEnvironmentVariable("TEST_PG"), 1)
+            ds.CreateLayer(table, Nothing, OGR.wkbGeometryType.wkbPolygon, {"OVERWRITE=YES"})
+        End Using
+        Try
+            Using w As New ImportFromPostgreSQLPostGIS()
+                w.Show()
+                AddConnection(w.cmdAddConnection, name, Pg("host"), Pg("dbname"), Pg("port"), Pg("user"))
+                w.cmbConnections.SelectedItem = name
+                w.cmdConnect.PerformClick()
+                w.listLay.SelectedItem = table
+                w.txtResult.Text = Dir
+                Assert.True(w.cmdFinish.Enabled)
+                ' The same connection on a port where no server answers.
+                Dim user As String = "", password As String = "", port As String = ""
+                App.ConnectionStore.SetConnection(store, name, App.ConnectionStore.GetConnection(store, name, user, password, port), user, password, "1")
+                w.cmdConnect.PerformClick()
+                Assert.Empty(w.listLay.Items)
+                Assert.False(w.cmdFinish.Enabled)
+                Assert.True(w.cmdAddConnection.Enabled)
+            End Using
+            ' A saved value without the database part makes Connect fail.
+            App.ConnectionStore.SetConnection(store, name, Pg("host"), Pg("user"), "", Pg("port"))
+            Using w As New ExportToPostgreSQLPostGIS()
+                w.Show()
+                w.lst2.Items.Add(ProximityWizardsTests.Parcels)
+                Assert.NotNull(AnswerMessage(Sub() w.cmbConnections.SelectedItem = name))
+                Assert.NotNull(AnswerMessage(AddressOf w.cmdConnect.PerformClick))
+                Assert.True(w.cmdAddConnection.Enabled)
+                Assert.False(w.cmdFinish.Enabled)
+            End Using
+        Finally
+            App.ConnectionStore.DeleteConnection(store, name)
+            Using ds As OGR.DataSource = OGR.Ogr.Open("PG:" & Environment.GetEnvironmentVariable("TEST_PG"), 1)
+                ds.ExecuteSQL("DROP TABLE IF EXISTS " & table, Nothing, "")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GeoPackageExportMovesTheSelectedCopyUp()
+        Using w As New ExportToGeoPackageWizard()
+            w.Show()
+            w.lst2.Items.Clear()
+            w.lst2.Items.AddRange({"a", "b", "a"})
+            w.lst2.SelectedIndex = 2
+            w.cmd3.PerformClick()
+            Assert.Equal({"a", "a", "b"}, w.lst2.Items.Cast(Of String)())
+        End Using
+    End Sub
 End Class
