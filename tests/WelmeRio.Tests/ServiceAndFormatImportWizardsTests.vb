@@ -132,4 +132,35 @@ Public Class ServiceAndFormatImportWizardsTests
             Assert.Equal("Ungeneration failed", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ServiceWizardsDropTheEarlierListingWhenTheServiceStopsAnswering()
+        Dim rest As String = "REST W15c " & Guid.NewGuid().ToString("N")
+        Dim wfs As String = "WFS W15c " & Guid.NewGuid().ToString("N")
+        Try
+            Using w As New ImportFromArcGISServer(), v As New ImportFromWFSServer()
+                Dim server = Serve()
+                w.Show()
+                OverlayAndDatabaseWizardsTests.AddConnection(w.cmdAddConnection, rest, server.RestUrl)
+                w.cmbConnections.SelectedItem = rest
+                w.cmdConnect.PerformClick()
+                w.cmbLay.SelectedItem = "roads"
+                v.Show()
+                OverlayAndDatabaseWizardsTests.AddConnection(v.cmdAddConnection, wfs, server.WfsUrl)
+                v.cmbConnections.SelectedItem = wfs
+                v.cmdConnect.PerformClick()
+                v.listLay.SelectedItem = "roads"
+                server.Dispose()
+                w.cmdConnect.PerformClick()
+                Assert.Empty(w.cmbLay.Items)
+                Assert.True(w.cmdAddConnection.Enabled)
+                v.cmdConnect.PerformClick()
+                Assert.Empty(v.listLay.Items)
+                Assert.True(v.cmdAddConnection.Enabled)
+            End Using
+        Finally
+            App.ConnectionStore.DeleteConnection(App.StringTable.Lookup(9551), rest)
+            App.ConnectionStore.DeleteConnection(Global.WelmeRio.My.Resources.WFSServerRegPath, wfs)
+        End Try
+    End Sub
 End Class
