@@ -68,6 +68,28 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub EntryPointsCloseTheirInputs()
+        Dim sIn As String = WriteSquare("squares.shp")
+        Dim sRef As String = WriteSquare("other.shp")
+        Dim run As New CYVOVOOutRun(True, "")
+        run.OrderFields(sIn, P("o12.shp"), "")
+        run.PointIntersection(sIn, sRef, P("o12b.shp"))
+        run.MultipointsToPolylines(sIn, P("o16.shp"))
+        run.SubdividePolygons(sIn, P("o24.shp"), 2)
+        run.TransferPolylineAttributes(sIn, sRef, P("o4.shp"), 1.0, "")
+        run.AdvancedMerge(sIn, sRef, P("o6.shp"), "x")
+        ' The files the engine process still holds open, as /proc lists them.
+        Dim psi As New Diagnostics.ProcessStartInfo("ls", "-l /proc/" & Diagnostics.Process.GetCurrentProcess().Id & "/fd") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim sOpen As String
+        Using ls As Diagnostics.Process = Diagnostics.Process.Start(psi)
+            sOpen = ls.StandardOutput.ReadToEnd()
+            ls.WaitForExit()
+        End Using
+        Assert.DoesNotContain(P("squares."), sOpen)
+        Assert.DoesNotContain(P("other."), sOpen)
+    End Sub
+
+    <Fact>
     Public Sub RunRecordsAreListedByTheResultsDialog()
         GeneralConstants.WriteTransactionLogEntry("ConvexHull", "in.shp", "out.shp", CStr(True), "", "")
         GeneralConstants.WriteTransactionLogEntry("Buffer Polygons", "a.gpkg\x", "b.shp", CStr(False), "", "c.shp")
