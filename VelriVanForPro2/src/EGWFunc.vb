@@ -239,22 +239,23 @@ Module EGWFunc
             sInstallPath = ""
             Dim sRegKey As String = "SOFTWARE\MiviLin\VelriVan"
             Dim sKey As String = "InstallPath"
-            Dim lmReg As Microsoft.Win32.RegistryKey
-            Dim regKey As Microsoft.Win32.RegistryKey
-            lmReg = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            regKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
+            Using lmBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64),
+                  cuBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
 
-            lmReg = lmReg.OpenSubKey(sRegKey)
-            If Not lmReg Is Nothing Then
-                sInstallPath = lmReg.GetValue(sKey).ToString()
-            Else
-                regKey = regKey.OpenSubKey(sRegKey)
-                If Not regKey Is Nothing Then
-                    sInstallPath = regKey.GetValue(sKey).ToString()
-                Else
+                Using lmReg As Microsoft.Win32.RegistryKey = lmBase.OpenSubKey(sRegKey)
+                    If Not lmReg Is Nothing Then
+                        sInstallPath = lmReg.GetValue(sKey).ToString()
+                    Else
+                        Using regKey As Microsoft.Win32.RegistryKey = cuBase.OpenSubKey(sRegKey)
+                            If Not regKey Is Nothing Then
+                                sInstallPath = regKey.GetValue(sKey).ToString()
+                            Else
 
-                End If
-            End If
+                            End If
+                        End Using
+                    End If
+                End Using
+            End Using
             Return sInstallPath
         Catch ex As Exception
             Return ""
@@ -296,20 +297,21 @@ Module EGWFunc
             Dim InstallPath As String = ""
             Dim RegistryKeyPath As String = "SOFTWARE\MiviLin\VelriVan"
             Dim RegistryValueName As String = "InstallPath"
-            Dim LocalMachineKey As Microsoft.Win32.RegistryKey
-            Dim CurrentUserKey As Microsoft.Win32.RegistryKey
-            LocalMachineKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            CurrentUserKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
+            Using LocalMachineBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64),
+                  CurrentUserBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
 
-            LocalMachineKey = LocalMachineKey.OpenSubKey(RegistryKeyPath)
-            If Not LocalMachineKey Is Nothing Then
-                InstallPath = LocalMachineKey.GetValue(RegistryValueName).ToString()
-            Else
-                CurrentUserKey = CurrentUserKey.OpenSubKey(RegistryKeyPath)
-                If Not CurrentUserKey Is Nothing Then
-                    InstallPath = CurrentUserKey.GetValue(RegistryValueName).ToString()
-                End If
-            End If
+                Using LocalMachineKey As Microsoft.Win32.RegistryKey = LocalMachineBase.OpenSubKey(RegistryKeyPath)
+                    If Not LocalMachineKey Is Nothing Then
+                        InstallPath = LocalMachineKey.GetValue(RegistryValueName).ToString()
+                    Else
+                        Using CurrentUserKey As Microsoft.Win32.RegistryKey = CurrentUserBase.OpenSubKey(RegistryKeyPath)
+                            If Not CurrentUserKey Is Nothing Then
+                                InstallPath = CurrentUserKey.GetValue(RegistryValueName).ToString()
+                            End If
+                        End Using
+                    End If
+                End Using
+            End Using
 
             ' If no registry key is found, InstallPath stays empty, this file test fails, and the
             ' user gets the configuration message.
