@@ -320,13 +320,14 @@ Module EGWFunc
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & vbNewLine & "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
                 Exit Sub
             End If
-            Dim Process As New Diagnostics.Process()
-            Process.StartInfo.FileName = ExePath
-            Process.StartInfo.Arguments = LayerNameList
+            Using Process As New Diagnostics.Process()
+                Process.StartInfo.FileName = ExePath
+                Process.StartInfo.Arguments = LayerNameList
 
-            ' The toolkit runs on its own. The add-in does not wait for it to exit.
-            Process.Start()
-            Dim ProcessId As Integer = Process.Id
+                ' The toolkit runs on its own. The add-in does not wait for it to exit.
+                Process.Start()
+                Dim ProcessId As Integer = Process.Id
+            End Using
 
         Catch Exception As System.Exception
             MsgBox(Err.Description)
@@ -396,12 +397,13 @@ Class CYVOVO12UG
                 MsgBox("ET GeoWizards User Guide not found.")
                 Exit Sub
             End If
-            Dim prcs As New Process()
-            ' A .NET Framework Process uses the shell by default, so the .chm file opens in its
-            ' associated viewer.
-            prcs.StartInfo.FileName = sTrg
-            prcs.Start()
-            Dim id As Integer = prcs.Id
+            Using prcs As New Process()
+                ' A .NET Framework Process uses the shell by default, so the .chm file opens in its
+                ' associated viewer.
+                prcs.StartInfo.FileName = sTrg
+                prcs.Start()
+                Dim id As Integer = prcs.Id
+            End Using
         Catch ex As Exception
             MsgBox("Error opening ET GeoWizards User Guide!")
         End Try
@@ -446,6 +448,7 @@ Class CYVOVO12Results
                     ET_AddLayerToCurrentMap(sLayerPath)
                 End If
             End With
+            HV.Dispose()
         Catch ex As Exception
             MsgBox(Err.Description)
         Finally
