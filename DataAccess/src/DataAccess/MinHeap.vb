@@ -64,7 +64,7 @@ Friend Class MinHeap(Of T)
 
         If (Count >= Capacity) Then
             ' Full arrays double, for example 64 to 128, and the old entries are copied.
-            Capacity *= 2
+            Capacity = System.Math.Max(Capacity * 2, 1)
             Dim new1 As T() = New T(Capacity - 1) {}
             Array.Copy(values, new1, values.Length)
             values = new1
