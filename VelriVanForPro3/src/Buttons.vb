@@ -39,6 +39,7 @@ Friend Class CYVOVO12Results
                 sPath = viewForm.ReturnPath
                 EGWFunc.ET_AddLayerToCurrentMap(sPath)
             End If
+            viewForm.Dispose()
         Catch ex As Exception
             ' Err.Description holds the message of the exception just caught.
             MsgBox(Err.Description)
@@ -77,7 +78,7 @@ Friend Class CYVOVO12UG
             ' .NET 6 defaults this to False, so without it the URL would be run as a program name
             ' instead of opening in the default browser.
             procStartInfo.UseShellExecute = True
-            Process.Start(procStartInfo)
+            Process.Start(procStartInfo)?.Dispose()
 
             Return True
         Catch ex As Exception
