@@ -36,12 +36,12 @@ Namespace AlneRix
             Dim bValid As Boolean
             Dim bWriteMessageToLogOnly As Boolean = False
             Dim bCleanupAndExitFunctionNow As Boolean = False
+            Dim pEventTable As DatasetHandle = Nothing
 
             Try
 
                 Dim sErrMsg As String = String.Empty
 
-                Dim pEventTable As DatasetHandle = Nothing
                 ' The event table must be opened before the licence gate, because the restricted
                 ' tier counts its features.
                 pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
@@ -158,7 +158,7 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pEventTable)
             End Try
 
         End Function
@@ -176,12 +176,12 @@ Namespace AlneRix
             Dim bValid As Boolean
             Dim bWriteMessageToLogOnly As Boolean = False
             Dim bCleanupAndExitFunctionNow As Boolean = False
+            Dim pEventTable As DatasetHandle = Nothing
 
             Try
 
                 Dim sErrMsg As String = String.Empty
 
-                Dim pEventTable As DatasetHandle = Nothing
                 pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
                 If pEventTable Is Nothing Then
                     Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
@@ -277,7 +277,7 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pEventTable)
             End Try
 
         End Function
@@ -295,12 +295,13 @@ Namespace AlneRix
             Dim bValid As Boolean
             Dim bWriteMessageToLogOnly As Boolean = False
             Dim bCleanupAndExitFunctionNow As Boolean = False
+            Dim pInRouteDataset As DatasetHandle = Nothing
+            Dim pEventTable As DatasetHandle = Nothing
 
             Try
 
                 Dim sErrMsg As String = String.Empty
 
-                Dim pInRouteDataset As DatasetHandle = Nothing
                 pInRouteDataset = DatasetHandle.OpenDataset(sInRouteDatasetName, "")
                 If pInRouteDataset Is Nothing Then
                     Dim sTempVar As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
@@ -316,7 +317,6 @@ Namespace AlneRix
                     Return 1
                 End If
 
-                Dim pEventTable As DatasetHandle = Nothing
                 pEventTable = DatasetHandle.OpenDataset(sEventTableName, "")
                 If pEventTable Is Nothing Then
                     Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
@@ -422,7 +422,8 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pInRouteDataset)
+                ReleaseDataset(pEventTable)
             End Try
 
         End Function
@@ -436,13 +437,14 @@ Namespace AlneRix
             Dim sMethodName As String = "LocateFeaturesAlongRoutes" '<-- Name of this function
             Dim sLogfileName As String = Replace(sMethodName, " ", "_") '<-- Name of logfile
             Dim sSupplimentaryMessage As String = "supplimentary_message"
+            Dim pInDataset As DatasetHandle = Nothing
+            Dim pRouteDataset As DatasetHandle = Nothing
 
             Try
 
                 Dim bValid As Boolean
                 Dim sErrMsg As String = String.Empty
 
-                Dim pInDataset As DatasetHandle = Nothing
                 pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInDataset Is Nothing Then
                     Dim sMsg As String = "missing_d1_copy" & NativeMethods.GetNewLine()
@@ -450,7 +452,6 @@ Namespace AlneRix
                     Return 1
                 End If
 
-                Dim pRouteDataset As DatasetHandle = Nothing
                 pRouteDataset = DatasetHandle.OpenDataset(sRouteDatasetName, "")
 
                 If pRouteDataset Is Nothing Then
@@ -578,7 +579,8 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pInDataset)
+                ReleaseDataset(pRouteDataset)
             End Try
 
         End Function
@@ -596,12 +598,13 @@ Namespace AlneRix
             Dim bValid As Boolean
             Dim bWriteMessageToLogOnly As Boolean = False
             Dim bCleanupAndExitFunctionNow As Boolean = False
+            Dim pInRouteDataset As DatasetHandle = Nothing
+            Dim pCalibrationPointsDataset As DatasetHandle = Nothing
 
             Try
 
                 Dim sErrMsg As String = String.Empty
 
-                Dim pInRouteDataset As DatasetHandle = Nothing
                 pInRouteDataset = DatasetHandle.OpenDataset(sInRouteDatasetName, "")
                 If pInRouteDataset Is Nothing Then
                     Dim sMsg As String = "missing_in_route_dataset" & NativeMethods.GetNewLine()
@@ -616,7 +619,6 @@ Namespace AlneRix
                     Return 1
                 End If
 
-                Dim pCalibrationPointsDataset As DatasetHandle = Nothing
                 pCalibrationPointsDataset = DatasetHandle.OpenDataset(sCalibrationPointsDatasetName, "")
                 If pCalibrationPointsDataset Is Nothing Then
                     Dim sMsg As String = "missing_c2_copy" & NativeMethods.GetNewLine()
@@ -739,7 +741,8 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pInRouteDataset)
+                ReleaseDataset(pCalibrationPointsDataset)
             End Try
 
         End Function
@@ -758,12 +761,12 @@ Namespace AlneRix
             Dim bValid As Boolean
             Dim bWriteMessageToLogOnly As Boolean = False
             Dim bCleanupAndExitFunctionNow As Boolean = False
+            Dim pInDataset As DatasetHandle = Nothing
 
             Try
 
                 Dim sErrMsg As String = String.Empty
 
-                Dim pInDataset As DatasetHandle = Nothing
                 pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInDataset Is Nothing Then
                     Dim sMsg As String = "missing_d1_copy" & NativeMethods.GetNewLine()
@@ -880,7 +883,7 @@ Namespace AlneRix
                 Return 1
 
             Finally
-
+                ReleaseDataset(pInDataset)
             End Try
 
         End Function
