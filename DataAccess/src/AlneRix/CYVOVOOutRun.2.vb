@@ -51,12 +51,11 @@ Partial Public Class CYVOVOOutRun
 
 		Dim bOKToContinue As Boolean
 		Dim sUserMessage As String = String.Empty
+		Dim reader2 As DatasetHandle = Nothing
 
 		Try		'Try #1
 
 			Dim sWarningMsgFName As String
-
-			Dim reader2 As DatasetHandle
 
 			Dim cyvoVoOutRef As DataAccess.Envelope
 			Dim cs As OSGeo.OSR.SpatialReference
@@ -221,7 +220,7 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally 'Catch #1
-
+			ReleaseDataset(reader2)
 		End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
 	End Function
@@ -262,12 +261,11 @@ Partial Public Class CYVOVOOutRun
 
 		Dim bOKToContinue As Boolean
 		Dim sUserMessage As String = String.Empty
+		Dim reader2 As DatasetHandle = Nothing
 
 		Try		'Try #1
 
 			Dim sWarningMsgFName As String
-
-			Dim reader2 As DatasetHandle
 
 			Dim cyvoVoOutRef As DataAccess.Envelope
 			Dim cs As OSGeo.OSR.SpatialReference
@@ -494,7 +492,7 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally 'Catch #1
-
+			ReleaseDataset(reader2)
 		End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
 	End Function
@@ -523,6 +521,7 @@ Partial Public Class CYVOVOOutRun
         Dim bOKToContinue As Boolean
         Dim bInputVector As Boolean = False
         Dim bInflowPolys As Boolean = False
+        Dim inDs As DatasetHandle = Nothing
 
         Try		'Try #1
 
@@ -530,7 +529,6 @@ Partial Public Class CYVOVOOutRun
             Dim sWarningMsgFName As String
 
             'Create the input   polygons layer.
-            Dim inDs As DatasetHandle
             ' The input must open and hold polygons. Either failure returns 1 before the licence
             ' check, with no metadata written.
             inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -658,7 +656,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
 
         Finally 'Catch #1
-
+            ReleaseDataset(inDs)
         End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
     End Function
@@ -683,6 +681,7 @@ Partial Public Class CYVOVOOutRun
         Dim bOKToContinue As Boolean
         Dim bInputVector As Boolean = False
         Dim bInflowPolys As Boolean = False
+        Dim inDs As DatasetHandle = Nothing
 
         Try		'Try #1
 
@@ -690,7 +689,6 @@ Partial Public Class CYVOVOOutRun
             Dim sWarningMsgFName As String
 
             'Create the input   polygons layer.
-            Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
             inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -811,7 +809,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
 
         Finally 'Catch #1
-
+            ReleaseDataset(inDs)
         End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
     End Function
@@ -839,6 +837,7 @@ Partial Public Class CYVOVOOutRun
         Dim bOKToContinue As Boolean
         Dim bInputVector As Boolean = False
         Dim bInflowPolys As Boolean = False
+        Dim inDs As DatasetHandle = Nothing
 
         Try		'Try #1
 
@@ -846,7 +845,6 @@ Partial Public Class CYVOVOOutRun
             Dim sWarningMsgFName As String
 
             'Create the input   polygons layer.
-            Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
             inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -968,7 +966,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
 
         Finally 'Catch #1
-
+            ReleaseDataset(inDs)
     End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
     End Function
@@ -996,6 +994,7 @@ Partial Public Class CYVOVOOutRun
         Dim bOKToContinue As Boolean
         Dim bInputVector As Boolean = False
         Dim bInflowPolys As Boolean = False
+        Dim inDs As DatasetHandle = Nothing
 
         Try		'Try #1
 
@@ -1003,7 +1002,6 @@ Partial Public Class CYVOVOOutRun
             Dim sWarningMsgFName As String
 
             'Create the input   polygons layer.
-            Dim inDs As DatasetHandle
             ' The input must open and be polygonal. Either failure returns 1 before the licence
             ' check.
             inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
@@ -1126,7 +1124,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
 
         Finally 'Catch #1
-
+            ReleaseDataset(inDs)
     End Try ' Try #1 that started this block of Catches at the top of this procedure.
 
     End Function
