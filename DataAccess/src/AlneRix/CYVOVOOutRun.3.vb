@@ -29,9 +29,9 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean = False
         Dim bRunLicenseObtained As Boolean = False
+        Dim pLineDS As DatasetHandle = Nothing
         Try
             Dim sMessage As String = String.Empty
-            Dim pLineDS As DatasetHandle
             Dim bProjectionOK As Boolean
             Dim sMsg As String
             Dim bFeatureLicensed As Boolean
@@ -158,6 +158,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pLineDS)
         End Try
 
     End Function
@@ -197,9 +199,9 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pRefDS As DatasetHandle = Nothing
         Try
             Dim pExtent As Envelope
-            Dim pRefDS As DatasetHandle
             Dim pRefSpatialRef As OSGeo.OSR.SpatialReference
             Dim bProjectionOK As Boolean
             Dim bFeatureLicensed As Boolean
@@ -331,6 +333,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRefDS)
         End Try
 
     End Function
@@ -369,9 +373,9 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pRefDS As DatasetHandle = Nothing
         Try
             Dim pExtent As Envelope
-            Dim pRefDS As DatasetHandle
             Dim pRefSpatialRef As OSGeo.OSR.SpatialReference
             Dim bProjectionOK As Boolean
             Dim bFeatureLicensed As Boolean
@@ -483,6 +487,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRefDS)
         End Try
 
     End Function
@@ -517,9 +523,9 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pRefDS As DatasetHandle = Nothing
         Try
             Dim pExtent As Envelope
-            Dim pRefDS As DatasetHandle
             Dim pRefSpatialRef As OSGeo.OSR.SpatialReference
             Dim bProjectionOK As Boolean
             Dim bFeatureLicensed As Boolean
@@ -638,6 +644,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRefDS)
         End Try
 
     End Function
@@ -671,9 +679,9 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pRefDS As DatasetHandle = Nothing
         Try
             Dim pExtent As Envelope
-            Dim pRefDS As DatasetHandle
             Dim pRefSpatialRef As OSGeo.OSR.SpatialReference
             Dim bProjectionOK As Boolean
             Dim bFeatureLicensed As Boolean
@@ -780,6 +788,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRefDS)
         End Try
 
     End Function
@@ -805,8 +815,8 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pDS As DatasetHandle = Nothing
         Try
-            Dim pDS As DatasetHandle
             Dim bProjectionOK As Boolean
             Dim sMsg As String
             Dim bFeatureLicensed As Boolean
@@ -907,6 +917,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
@@ -932,8 +944,8 @@ Partial Public Class CYVOVOOutRun
         Dim bSuccess As Boolean
         Dim bOKToRun As Boolean
         Dim sMessage As String = String.Empty
+        Dim pDS As DatasetHandle = Nothing
         Try
-            Dim pDS As DatasetHandle
             Dim bProjectionOK As Boolean
             Dim sMsg As String
             Dim bFeatureLicensed As Boolean
@@ -1033,6 +1045,8 @@ Partial Public Class CYVOVOOutRun
             Dim sMsg As String = ex.Message & NativeMethods.GetLastErrorMessage()
             bSuccess = GeneralConstants.WriteToLogFile(sMsg, ProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
