@@ -13,6 +13,8 @@ Partial Public Class CYVOVOOutRun
         Dim sAppName As String = StringDecoder.Decode(58978)
         Dim sAlgOption As String = StringDecoder.Decode(59001)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
+        Dim pTargetDS As DatasetHandle = Nothing
+        Dim pJoinDS As DatasetHandle = Nothing
         Try
 
 
@@ -23,12 +25,12 @@ Partial Public Class CYVOVOOutRun
             Dim sMessage As String = String.Empty
             ' A failed open returns at once, before WriteTransactionLogEntry. The user sees the message,
             ' but the run is not recorded as finished.
-            Dim pTargetDS As DatasetHandle = DatasetHandle.OpenDataset(sTargetDatasetName, "")
+            pTargetDS = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             If pTargetDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(58757) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
-            Dim pJoinDS As DatasetHandle = DatasetHandle.OpenDataset(sJoinDatasetName, "")
+            pJoinDS = DatasetHandle.OpenDataset(sJoinDatasetName, "")
             If pJoinDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(59026) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -135,7 +137,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pTargetDS)
+            ReleaseDataset(pJoinDS)
         End Try
     End Function
     ''' <summary>
@@ -147,12 +150,13 @@ Partial Public Class CYVOVOOutRun
         Dim sAlgOption As String = StringDecoder.Decode(59217)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
 
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim bEnvOK As Boolean
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -224,7 +228,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDS)
         End Try
     End Function
     ''' <summary>
@@ -235,17 +239,19 @@ Partial Public Class CYVOVOOutRun
         Dim sAppName As String = StringDecoder.Decode(59266)
         Dim sAlgOption As String = StringDecoder.Decode(59289)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
+        Dim pInDS As DatasetHandle = Nothing
+        Dim pNearDS As DatasetHandle = Nothing
         Try
             Dim bEnvOK As Boolean
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
-            Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sNearDatasetName, "")
+            pNearDS = DatasetHandle.OpenDataset(sNearDatasetName, "")
             If pNearDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -318,7 +324,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDS)
+            ReleaseDataset(pNearDS)
         End Try
     End Function
     ''' <summary>
@@ -334,6 +341,8 @@ Partial Public Class CYVOVOOutRun
         Dim sAlgOption As String = StringDecoder.Decode(28654)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
 
+        Dim pInDS As DatasetHandle = Nothing
+        Dim pNearDS As DatasetHandle = Nothing
         Try
             ' A zero or negative cutoff is replaced by the same 1e9 used as the default, so 0 and
             ' -5 both behave like an omitted argument.
@@ -344,12 +353,12 @@ Partial Public Class CYVOVOOutRun
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sFacilitiesDatasetName, "")
+            pInDS = DatasetHandle.OpenDataset(sFacilitiesDatasetName, "")
             If pInDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
-            Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
+            pNearDS = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
             If pNearDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -428,7 +437,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDS)
+            ReleaseDataset(pNearDS)
         End Try
     End Function
     ''' <summary>
@@ -439,17 +449,19 @@ Partial Public Class CYVOVOOutRun
         Dim sAppName As String = StringDecoder.Decode(59314)
         Dim sAlgOption As String = StringDecoder.Decode(59367)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
+        Dim pInDS As DatasetHandle = Nothing
+        Dim pNearDS As DatasetHandle = Nothing
         Try
             Dim bEnvOK As Boolean
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sCentersDatasetName, "")
+            pInDS = DatasetHandle.OpenDataset(sCentersDatasetName, "")
             If pInDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
-            Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sDestDatasetName, "")
+            pNearDS = DatasetHandle.OpenDataset(sDestDatasetName, "")
             If pNearDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -524,7 +536,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDS)
+            ReleaseDataset(pNearDS)
         End Try
     End Function
     ''' <summary>
@@ -535,17 +548,19 @@ Partial Public Class CYVOVOOutRun
         Dim sAppName As String = StringDecoder.Decode(59426)
         Dim sAlgOption As String = StringDecoder.Decode(59453)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
+        Dim pInDS As DatasetHandle = Nothing
+        Dim pNearDS As DatasetHandle = Nothing
         Try
             Dim bEnvOK As Boolean
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pInDS As DatasetHandle = DatasetHandle.OpenDataset(sCentersDatasetName, "")
+            pInDS = DatasetHandle.OpenDataset(sCentersDatasetName, "")
             If pInDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
             End If
-            Dim pNearDS As DatasetHandle = DatasetHandle.OpenDataset(sDestDatasetName, "")
+            pNearDS = DatasetHandle.OpenDataset(sDestDatasetName, "")
             If pNearDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(52039) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -619,7 +634,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDS)
+            ReleaseDataset(pNearDS)
         End Try
     End Function
     ''' <summary>
@@ -630,12 +646,14 @@ Partial Public Class CYVOVOOutRun
         Dim sAppName As String = StringDecoder.Decode(59482)
         Dim sAlgOption As String = StringDecoder.Decode(59515)
         Dim sAlgEngine As String = StringDecoder.Decode(2640)
+        Dim pSourceDS As DatasetHandle = Nothing
+        Dim pReferenceDS As DatasetHandle = Nothing
         Try
             Dim bEnvOK As Boolean
             Dim bEnvReady As Boolean
             Dim bLicenseReported As Boolean
             Dim sMessage As String = String.Empty
-            Dim pSourceDS As DatasetHandle = DatasetHandle.OpenDataset(sSourceDatasetName, "")
+            pSourceDS = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             If pSourceDS Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sAppName, False)
                 Return 1
@@ -643,7 +661,6 @@ Partial Public Class CYVOVOOutRun
 
             Dim sSourceDatasetType As String = DatasetKind.GetDatasetType(pSourceDS)
 
-            Dim pReferenceDS As DatasetHandle
             ' Trim turns Nothing into an empty string, so Nothing, "" and a string of spaces all
             ' mean no reference.
             If Trim(sReferenceDatasetName) <> String.Empty Then
@@ -742,7 +759,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sAppName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pSourceDS)
+            ReleaseDataset(pReferenceDS)
         End Try
     End Function
 
