@@ -31,13 +31,15 @@ Partial Public Class CYVOVOOutRun
         Dim sLogFileTime As String = "IntersectPolygons Time"
 
 
+        Dim pInDataset As DatasetHandle = Nothing
+        Dim pIntersectDataset As DatasetHandle = Nothing
         Try
 
             Dim sErrorString As String
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
@@ -47,7 +49,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            Dim pIntersectDataset As DatasetHandle = DatasetHandle.OpenDataset(sIntersectDatasetName, "")
+            pIntersectDataset = DatasetHandle.OpenDataset(sIntersectDatasetName, "")
             If pIntersectDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
@@ -164,7 +166,8 @@ Partial Public Class CYVOVOOutRun
             Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDataset)
+            ReleaseDataset(pIntersectDataset)
         End Try
     End Function
 
@@ -183,20 +186,22 @@ Partial Public Class CYVOVOOutRun
         Dim sLogFileTime As String = "MergeLayers Time"
 
 
+        Dim pInDataset As DatasetHandle = Nothing
+        Dim pMrgDataset As DatasetHandle = Nothing
         Try
 
             Dim sErrorString As String
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pMrgDataset As DatasetHandle = DatasetHandle.OpenDataset(sMergeDatasetName, "")
+            pMrgDataset = DatasetHandle.OpenDataset(sMergeDatasetName, "")
             If pMrgDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
@@ -291,7 +296,8 @@ Partial Public Class CYVOVOOutRun
             Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDataset)
+            ReleaseDataset(pMrgDataset)
         End Try
     End Function
 
@@ -311,20 +317,22 @@ Partial Public Class CYVOVOOutRun
         Dim sLogFileTime As String = "EraseSingle Time"
 
 
+        Dim pInDataset As DatasetHandle = Nothing
+        Dim pEraseDataset As DatasetHandle = Nothing
         Try
 
             Dim sErrorString As String
             sErrorString = String.Empty
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pEraseDataset As DatasetHandle = DatasetHandle.OpenDataset(sEraseDatasetName, "")
+            pEraseDataset = DatasetHandle.OpenDataset(sEraseDatasetName, "")
             If pEraseDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
@@ -429,7 +437,8 @@ Partial Public Class CYVOVOOutRun
             Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDataset)
+            ReleaseDataset(pEraseDataset)
         End Try
     End Function
 
@@ -449,6 +458,8 @@ Partial Public Class CYVOVOOutRun
         Dim sLogFileTime As String = "ClipSingle Time"
 
 
+        Dim pInDataset As DatasetHandle = Nothing
+        Dim pClipDataset As DatasetHandle = Nothing
         Try
 
             Dim sErrorString As String
@@ -456,14 +467,14 @@ Partial Public Class CYVOVOOutRun
 
 
             '1. Check dataset existence
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
                 Return 1
             End If
 
-            Dim pClipDataset As DatasetHandle = DatasetHandle.OpenDataset(sClipDatasetName, "")
+            pClipDataset = DatasetHandle.OpenDataset(sClipDatasetName, "")
             If pClipDataset Is Nothing Then
                 Dim sMessage As String = msg8 & NativeMethods.GetNewLine()
                 Dim bRes = GeneralConstants.WriteToLogFile(sMessage, sLogFileName, False)
@@ -561,7 +572,8 @@ Partial Public Class CYVOVOOutRun
             Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
-
+            ReleaseDataset(pInDataset)
+            ReleaseDataset(pClipDataset)
         End Try
     End Function
 
@@ -897,6 +909,7 @@ Partial Public Class CYVOVOOutRun
         Dim sLogFileName As String = "ImportFromGeoPackage"
         Dim sLogFileTime As String = "ImportFromGeoPackage Time"
 
+        Dim pinDataSource As DataSource = Nothing
         Try
 
             Dim sErrorString As String
@@ -938,7 +951,7 @@ Partial Public Class CYVOVOOutRun
                 ' the failure branch.
                 Dim bOper As Boolean = False
 
-                Dim pinDataSource As DataSource = FormatConverter.OpenDataSource(sInFileName)
+                pinDataSource = FormatConverter.OpenDataSource(sInFileName)
                 Dim pLayerList As List(Of String) = Nothing
                 ' When the file does not open, ImportLayers is never called, and the failure log
                 ' shows msg2 with an empty sErrorString.
@@ -972,7 +985,7 @@ Partial Public Class CYVOVOOutRun
             Dim bRes As Boolean = GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sLogFileName, True)
             Return 1
         Finally
-
+            If pinDataSource IsNot Nothing Then pinDataSource.Dispose()
         End Try
     End Function
 
