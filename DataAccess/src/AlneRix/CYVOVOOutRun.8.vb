@@ -333,12 +333,12 @@ Partial Public Class CYVOVOOutRun
         Dim bValidLicense As Boolean
         Dim bCopyFeatures As Boolean = False
         Dim bCopyFeaturesAsIs As Boolean = False
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pInDS As DatasetHandle
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
 
@@ -429,7 +429,7 @@ Partial Public Class CYVOVOOutRun
             ImportFromGML = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pInDS)
         End Try
     End Function
 
@@ -447,12 +447,12 @@ Partial Public Class CYVOVOOutRun
         Dim bValidLicense As Boolean
         Dim bCopyFeatures As Boolean = False
         Dim bCopyFeaturesAsIs As Boolean = False
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pInDS As DatasetHandle
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
 
@@ -542,7 +542,7 @@ Partial Public Class CYVOVOOutRun
             ImportFromOSM = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pInDS)
         End Try
     End Function
 
@@ -558,13 +558,13 @@ Partial Public Class CYVOVOOutRun
         Dim pSubName As System.String = StringDecoder.GetString(61332)
         Dim sProcName As String = StringDecoder.GetString(61363)
         Dim sProcInfo As String = StringDecoder.GetString(34860)
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bValidLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pInDS As DatasetHandle
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
 
@@ -666,7 +666,7 @@ Partial Public Class CYVOVOOutRun
             ExportToGeoJson = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pInDS)
         End Try
     End Function
 
@@ -682,12 +682,12 @@ Partial Public Class CYVOVOOutRun
         Dim bValidLicense As Boolean
         Dim bCopyFeatures As Boolean = False
         Dim bCopyFeaturesAsIs As Boolean = False
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pInDS As DatasetHandle
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
 
@@ -776,7 +776,7 @@ Partial Public Class CYVOVOOutRun
             ImportFromGeoJson = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pInDS)
         End Try
     End Function
 
@@ -794,13 +794,13 @@ Partial Public Class CYVOVOOutRun
         Dim pSubName As System.String = StringDecoder.GetString(35493)
         Dim sProcName As String = StringDecoder.GetString(35493)
         Dim sProcInfo As String = StringDecoder.GetString(61472)
+        Dim pReferenceDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bValidLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pReferenceDS As DatasetHandle
             Dim pReferenceSR As SpatialReference
             Dim pFC As DatasetHandle
             ' An empty reference name means no reference dataset is opened, and the run goes on
@@ -932,7 +932,7 @@ Partial Public Class CYVOVOOutRun
             Generate = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pReferenceDS)
         End Try
     End Function
 
@@ -948,13 +948,13 @@ Partial Public Class CYVOVOOutRun
         Dim pSubName As System.String = StringDecoder.GetString(34839)
         Dim sProcName As String = StringDecoder.GetString(34839)
         Dim sProcInfo As String = StringDecoder.GetString(34860)
+        Dim pInDS As DatasetHandle = Nothing
         Try
             Dim sMsg As System.String
             Dim sLicenseStatus As String
             Dim bCheckLicense As Boolean
             Dim bValidLicense As Boolean
             Dim bEnvironment As Boolean
-            Dim pInDS As DatasetHandle
             Dim bOK As Boolean
             sLicenseStatus = String.Empty
 
@@ -1073,7 +1073,7 @@ Partial Public Class CYVOVOOutRun
             Ungenerate = 1 '1 'failure
             Exit Function
         Finally
-            'Nothing
+            ReleaseDataset(pInDS)
         End Try
     End Function
 
