@@ -25,6 +25,7 @@ Namespace AlneRix
             ' sTitle is declared outside the Try so the Catch block can still use it as the
             ' message title.
             Dim sTitle As String = StringDecoder.Decode(61900)
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 Dim bProceed As Boolean
@@ -32,7 +33,7 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 ' An open failure returns before the licence check, and shows only the error,
                 ' without the closing message the later paths show.
                 If dsIn Is Nothing Then
@@ -158,6 +159,8 @@ Namespace AlneRix
                 ' return value 1.
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
@@ -170,13 +173,14 @@ Namespace AlneRix
 
             Dim sTitle As String = StringDecoder.Decode(61929)
             Dim bProceed As Boolean
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 Dim sReason As String = String.Empty
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName)
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName)
                 If dsIn Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -225,6 +229,8 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
@@ -295,7 +301,7 @@ Namespace AlneRix
 
             Dim sTitle As String = StringDecoder.Decode(62063)
             Dim bProceed As Boolean
-            Dim dsIn As DatasetHandle
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 ' Load and check input dataset
@@ -329,6 +335,8 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
@@ -392,6 +400,7 @@ Namespace AlneRix
             Dim sTitle As String = StringDecoder.Decode(62234)
             Dim sFunction As String = StringDecoder.Decode(62265)
             Dim sModule As String = StringDecoder.Decode(2640)
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 Dim bProceed As Boolean
@@ -399,7 +408,7 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -470,6 +479,8 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
@@ -483,6 +494,8 @@ Namespace AlneRix
             Dim sTitle As String = StringDecoder.Decode(62300)
             Dim sFunction As String = StringDecoder.Decode(62300)
             Dim sModule As String = StringDecoder.Decode(2640)
+            Dim dsIn As DatasetHandle = Nothing
+            Dim dsRef As DatasetHandle = Nothing
 
             Try
                 Dim bProceed As Boolean
@@ -490,7 +503,7 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -498,7 +511,7 @@ Namespace AlneRix
 
                 ' A failure to open the reference dataset has its own message, distinct from the
                 ' one for the input dataset.
-                Dim dsRef As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
+                dsRef = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
                 If dsRef Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(59550) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -562,6 +575,9 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
+                ReleaseDataset(dsRef)
             End Try
 
         End Function
@@ -578,6 +594,7 @@ Namespace AlneRix
             ' not already exist. The distance, field, dissolve and multipart options are passed to
             ' BufferFeatures unchanged.
             Dim sTitle As String = StringDecoder.Decode(1005)
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 Dim bProceed As Boolean
@@ -585,7 +602,7 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -656,6 +673,8 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
@@ -667,6 +686,7 @@ Namespace AlneRix
         Public Function MoveShapes(ByVal sInDatasetName As String, ByVal sOutFName As String, ByVal dDeltaX As Double, ByVal dDeltaY As Double) As Integer
 
             Dim sTitle As String = StringDecoder.Decode(62325)
+            Dim dsIn As DatasetHandle = Nothing
 
             Try
                 Dim bProceed As Boolean
@@ -674,7 +694,7 @@ Namespace AlneRix
 
                 ' Load and check input dataset
                 '
-                Dim dsIn As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                dsIn = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If dsIn Is Nothing Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sTitle, False)
                     Return 1
@@ -717,7 +737,7 @@ Namespace AlneRix
                 If bProceed Then
                     GeneralConstants.WriteToLogFile(StringDecoder.Decode(42845), sTitle, True)
                     ' The layer and dataset of dsOut are released here after the call; dsIn is
-                    ' left open by every method in this class.
+                    ' released in the Finally.
                     Dim dsOut As DatasetHandle = StateCopyModule.MoveFeatures(dsIn, sOutFName, StringDecoder.Decode(5281), dDeltaX, dDeltaY)
                     If dsOut IsNot Nothing Then
                         dsOut.ActiveLayer.Dispose()
@@ -740,6 +760,8 @@ Namespace AlneRix
             Catch ex As Exception
                 GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sTitle, True)
                 Return 1
+            Finally
+                ReleaseDataset(dsIn)
             End Try
 
         End Function
