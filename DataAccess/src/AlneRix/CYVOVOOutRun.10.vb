@@ -10,6 +10,8 @@ Partial Public Class CYVOVOOutRun
     Public Function ScaleShapes(sInDatasetName As String, sOutFName As String, dScaleFactorX As Double, dScaleFactorY As Double, Optional sReferenceDatasetName As String = "", Optional dOriginX As Double = 0.0, Optional dOriginY As Double = 0.0) As Integer
 
         Dim sProcName As String = "ScaleShapes"
+        Dim ETInData As DatasetHandle = Nothing
+        Dim ETRefData As DatasetHandle = Nothing
 
         Try
             '
@@ -18,7 +20,7 @@ Partial Public Class CYVOVOOutRun
             Dim sErrMsg As String = String.Empty
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             ' The input must open before anything else. Returning here skips the licence check and
             ' writes no metadata entry.
             If ETInData Is Nothing Then
@@ -27,7 +29,6 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            Dim ETRefData As DatasetHandle
             ' VB string comparison treats Nothing and "" as equal, so an omitted or empty
             ' reference name both leave ETRefData as Nothing.
             If sReferenceDatasetName = vbNullString Then
@@ -150,7 +151,8 @@ Partial Public Class CYVOVOOutRun
             ' without a metadata entry.
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
+            ReleaseDataset(ETRefData)
         End Try
     End Function
 
@@ -161,6 +163,8 @@ Partial Public Class CYVOVOOutRun
     Public Function RotateShapes(sInDatasetName As String, sOutFName As String, dRotationAngle As Double, Optional sReferenceDatasetName As String = "", Optional dOriginX As Double = 0.0, Optional dOriginY As Double = 0.0) As Integer
 
         Dim sProcName As String = "RotateShapes"
+        Dim ETInData As DatasetHandle = Nothing
+        Dim ETRefData As DatasetHandle = Nothing
 
         Try
             '
@@ -169,13 +173,12 @@ Partial Public Class CYVOVOOutRun
             Dim sErrMsg As String = String.Empty
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
             End If
 
-            Dim ETRefData As DatasetHandle
             ' Nothing and "" compare equal here, so both give a Nothing reference dataset.
             If sReferenceDatasetName = vbNullString Then
                 ETRefData = Nothing
@@ -282,7 +285,8 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
+            ReleaseDataset(ETRefData)
         End Try
     End Function
 
@@ -300,11 +304,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -435,7 +440,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
     End Function
 
@@ -450,11 +455,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -564,7 +570,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
 
     End Function
@@ -580,11 +586,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -703,7 +710,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
 
     End Function
@@ -719,11 +726,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -840,7 +848,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
 
     End Function
@@ -856,11 +864,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -976,7 +985,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sProcName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
 
     End Function
@@ -992,11 +1001,12 @@ Partial Public Class CYVOVOOutRun
         Dim bAllAvailable As Boolean
         ' Instantiate error handling
         Dim sErrMsg As String = String.Empty
+        Dim ETInData As DatasetHandle = Nothing
 
         Try
 
             ' Open the input dataset
-            Dim ETInData As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ETInData = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ETInData Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sProcName, False)
                 Return 1
@@ -1114,7 +1124,7 @@ Partial Public Class CYVOVOOutRun
             ' A caught exception returns 1 with no metadata entry.
             Return 1
         Finally
-
+            ReleaseDataset(ETInData)
         End Try
 
     End Function
