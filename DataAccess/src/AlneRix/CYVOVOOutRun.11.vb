@@ -18,12 +18,13 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
             ' The input is opened before the licence checks because the feature-count limit below
             ' reads its active layer.
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -148,7 +149,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
 
         End Try
 
@@ -169,10 +170,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -275,7 +277,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -295,10 +297,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -392,7 +395,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -414,10 +417,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -512,7 +516,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -532,10 +536,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -629,7 +634,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -649,10 +654,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
 
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -745,7 +751,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -764,10 +770,11 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
 
         Try
             Dim sAlign As String
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sInDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -876,7 +883,7 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
         End Try
 
     End Function
@@ -896,12 +903,14 @@ Partial Public Class CYVOVOOutRun
         Dim bRetVal As Boolean
         Dim sAvail As String = String.Empty
         Dim bLic As Boolean
+        Dim inDs As DatasetHandle = Nothing
+        Dim inSDs As DatasetHandle = Nothing
 
         Try
             Dim sOutDName As String
             ' The target is opened first. Failure to open either dataset returns 1 with its own
             ' message before any licence check runs.
-            Dim inDs As DatasetHandle = DatasetHandle.OpenDataset(sTargetDatasetName, "")
+            inDs = DatasetHandle.OpenDataset(sTargetDatasetName, "")
             If inDs Is Nothing Then
 
                 sMsg = "Failed to open target Dataset." + NativeMethods.GetLastErrorMessage()
@@ -910,7 +919,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            Dim inSDs As DatasetHandle = DatasetHandle.OpenDataset(sSourceDatasetName, "")
+            inSDs = DatasetHandle.OpenDataset(sSourceDatasetName, "")
             If inSDs Is Nothing Then
 
                 sMsg = "Failed to open source Dataset." + NativeMethods.GetLastErrorMessage()
@@ -1017,7 +1026,8 @@ Partial Public Class CYVOVOOutRun
 
             Return 1
         Finally
-
+            ReleaseDataset(inDs)
+            ReleaseDataset(inSDs)
         End Try
 
     End Function
