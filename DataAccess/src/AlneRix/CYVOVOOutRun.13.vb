@@ -13,13 +13,14 @@ Partial Public Class CYVOVOOutRun
 
         Dim sFuncName As String = StringDecoder.Decode(65433)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
             ' If opening fails the method returns 1 at once with the native error text. No licence
             ' check runs and nothing is logged.
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -116,6 +117,8 @@ Partial Public Class CYVOVOOutRun
             ' All tools in this class return 0 only when an output dataset came back, and 1 for
             ' every refusal, failed run or exception.
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -129,11 +132,12 @@ Partial Public Class CYVOVOOutRun
 
         Dim sFuncName As String = StringDecoder.Decode(65460)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -202,6 +206,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -217,12 +223,13 @@ Partial Public Class CYVOVOOutRun
         ' sAlias and sCategory are decoded once and handed unchanged to the worker.
         Dim sAlias As String = StringDecoder.Decode(65514)
         Dim sCategory As String = StringDecoder.Decode(2640)
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim bOK As Boolean
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -284,6 +291,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -297,11 +306,12 @@ Partial Public Class CYVOVOOutRun
 
         Dim sFuncName As String = StringDecoder.Decode(65545)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -376,6 +386,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -389,11 +401,12 @@ Partial Public Class CYVOVOOutRun
 
         Dim sFuncName As String = StringDecoder.Decode(65570)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -463,6 +476,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -478,12 +493,13 @@ Partial Public Class CYVOVOOutRun
                                     Optional ByVal sStatisticsFields As String = "", Optional ByVal bCreateMultipart As Boolean = False) As Integer
 
         Dim sFuncName As String = StringDecoder.Decode(65640)
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim bOK As Boolean
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -560,6 +576,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -572,11 +590,12 @@ Partial Public Class CYVOVOOutRun
 
         Dim sFuncName As String = StringDecoder.Decode(65671)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -652,6 +671,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -669,11 +690,12 @@ Partial Public Class CYVOVOOutRun
         ' Returns 0 on success and 1 otherwise, following the same check order as the other tools.
         Dim sFuncName As String = StringDecoder.Decode(65735)
         Dim bOK As Boolean
+        Dim pInDataset As DatasetHandle = Nothing
 
         Try
             Dim sError As String
             sError = String.Empty
-            Dim pInDataset As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pInDataset Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage(), sFuncName, False)
                 Return 1
@@ -746,6 +768,8 @@ Partial Public Class CYVOVOOutRun
             ' generic error message generated when current function crashes
             GeneralConstants.WriteToLogFile(exc.Message & NativeMethods.GetLastErrorMessage(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
