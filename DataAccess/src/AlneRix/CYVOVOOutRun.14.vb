@@ -14,6 +14,7 @@ Partial Public Class CYVOVOOutRun
         Dim sProblemFeatsFName As String = "ClosureProblems.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
 
         ' Everything from the open onward runs inside this Try, so any exception returns 1 instead
         ' of reaching the caller.
@@ -22,7 +23,6 @@ Partial Public Class CYVOVOOutRun
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 ' Open and geometry failures return before the licence check. They log with the
@@ -162,6 +162,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
         End Try
     End Function
     '****************************************************************************************************
@@ -176,13 +177,14 @@ Partial Public Class CYVOVOOutRun
         Dim sProblemFeatsFName As String = "ClosureProblems.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
+        Dim apRefDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -196,7 +198,6 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'open up the reference dataset
-            Dim apRefDataset As DatasetHandle
             ' A reference open failure returns before the licence check, the same way a source
             ' open failure does. The reference geometry is not checked here, only read for the
             ' dispatch below.
@@ -317,6 +318,8 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
+            ReleaseDataset(apRefDataset)
         End Try
     End Function
 
@@ -338,13 +341,14 @@ Partial Public Class CYVOVOOutRun
         Dim sProblemFeatsFName As String = "ClosureProblems.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
+        Dim apRefDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -358,7 +362,6 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'open up the reference dataset
-            Dim apRefDataset As DatasetHandle
             ' The reference must open, but its geometry is only read for the dispatch and never
             ' refused here.
             apRefDataset = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
@@ -471,6 +474,8 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
+            ReleaseDataset(apRefDataset)
         End Try
     End Function
 
@@ -491,13 +496,13 @@ Partial Public Class CYVOVOOutRun
         Dim sProblemFeatsFName As String = "ClosureProblems.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -607,6 +612,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
         End Try
     End Function
 
@@ -628,13 +634,13 @@ Partial Public Class CYVOVOOutRun
         Dim sInFMeasFName As String = "FromMeas.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -733,6 +739,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
         End Try
     End Function
     ''' <summary>
@@ -750,13 +757,13 @@ Partial Public Class CYVOVOOutRun
         Dim sInFMeasFName As String = "FromMeas.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -859,6 +866,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
         End Try
     End Function
 
@@ -879,13 +887,13 @@ Partial Public Class CYVOVOOutRun
         Dim sInFMeasFName As String = "FromMeas.shp"
         Dim bErrorsLogged As Boolean = False
         Dim bProblemsLogged As Boolean = False
+        Dim apInDataset As DatasetHandle = Nothing
 
         Try
             Dim sUserErrMsg As String = String.Empty
             Dim sRecord As String
 
             'open up the source dataset, then check it
-            Dim apInDataset As DatasetHandle
             apInDataset = DatasetHandle.OpenDataset(sInDatasetName, "")
             If apInDataset Is Nothing Then
                 sRecord = gERRORUNABLETOOPENDATASET & NativeMethods.GetNewLine()
@@ -988,6 +996,7 @@ Partial Public Class CYVOVOOutRun
             Return 1
         Finally
             'any final cleanup
+            ReleaseDataset(apInDataset)
         End Try
     End Function
 End Class
