@@ -52,12 +52,13 @@ Namespace AlneRix
             Dim bContinue As Boolean
             Dim bOK As Boolean
             Dim lFeatCount As Long
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     ' Opening and type failures return before licensing runs. They write no
                     ' WriteTransactionLogEntry record and no cProcDone line, and the native error text is
@@ -182,7 +183,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
@@ -205,12 +206,13 @@ Namespace AlneRix
             Dim bCheckL As Boolean = False
             Dim bContinue As Boolean
             Dim bOK As Boolean
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -303,7 +305,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
@@ -326,12 +328,13 @@ Namespace AlneRix
             Dim bCheckL As Boolean = False
             Dim bContinue As Boolean
             Dim bOK As Boolean
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -421,7 +424,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
@@ -447,12 +450,13 @@ Namespace AlneRix
             Dim bContinue As Boolean
             Dim bOK As Boolean
             Dim lFeatCount As Long
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -557,7 +561,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
@@ -585,12 +589,13 @@ Namespace AlneRix
             Dim bContinue As Boolean
             Dim bOK As Boolean
             Dim lFeatCount As Long
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -703,7 +708,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
         End Function
 
@@ -730,12 +735,13 @@ Namespace AlneRix
             Dim bContinue As Boolean
             Dim bOK As Boolean
             Dim lFeatCount As Long
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -845,7 +851,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
@@ -873,12 +879,13 @@ Namespace AlneRix
             Dim bContinue As Boolean
             Dim bOK As Boolean
             Dim lFeatCount As Long
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
                 sErrDescription = ""
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -973,7 +980,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
         End Function
 
@@ -996,10 +1003,11 @@ Namespace AlneRix
 
             Dim bContinue As Boolean
             Dim bOK As Boolean
+            Dim pInTL As DatasetHandle = Nothing
 
             Try
 
-                Dim pInTL As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+                pInTL = DatasetHandle.OpenDataset(sInDatasetName, "")
                 If pInTL Is Nothing Then
                     sMsg = cTopolayerNotInit + NativeMethods.GetLastErrorMessage()
                     bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, False)
@@ -1083,7 +1091,7 @@ Namespace AlneRix
                 bRes = GeneralConstants.WriteToLogFile(sMsg, sBeginLine, True)
                 Return 1
             Finally
-
+                ReleaseDataset(pInTL)
             End Try
 
         End Function
