@@ -18,13 +18,14 @@ Partial Public Class CYVOVOOutRun
         Dim sFunctionName As String = "ShapeToShapeZ"
         Dim sProcLogPath As String = "\ShapeToShapeZ.etp"
         Dim sResultFileName As String = "\ProcessInfo.xml"
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             Dim sLicMsg As String = String.Empty
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -109,6 +110,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
@@ -130,11 +132,12 @@ Partial Public Class CYVOVOOutRun
         Dim bLicenseOk As Boolean
 
         Dim sLicMsg As String = String.Empty
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -214,6 +217,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
@@ -231,11 +235,12 @@ Partial Public Class CYVOVOOutRun
         Dim bLicenseOk As Boolean
 
         Dim sLicMsg As String = String.Empty
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -316,6 +321,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
@@ -336,13 +342,14 @@ Partial Public Class CYVOVOOutRun
         Dim bLogOk As Boolean = False
 
         Dim bLogDone As Boolean = False
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             Dim sLicMsg As String = String.Empty
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -447,6 +454,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
@@ -468,11 +476,12 @@ Partial Public Class CYVOVOOutRun
         Dim bLicenseOk As Boolean
 
         Dim sLicMsg As String = String.Empty
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -553,6 +562,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
@@ -811,13 +821,14 @@ Partial Public Class CYVOVOOutRun
         Dim bLicenseOk As Boolean
         Dim bGP11 As Boolean = False
         Dim bGP12 As Boolean = False
+        Dim pFC As DatasetHandle = Nothing
 
         Try
 
             Dim sLicMsg As String = String.Empty
 
             'Dataset check
-            Dim pFC As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pFC = DatasetHandle.OpenDataset(sInDatasetName, "")
             If pFC Is Nothing Then
                 GeneralConstants.WriteToLogFile("Cannot find dataset." & vbCrLf & NativeMethods.GetLastErrorMessage(), sFunctionName, False)
                 Return 1
@@ -939,6 +950,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(oEx.Message & NativeMethods.GetLastErrorMessage(), sFunctionName, True)
             Return 1
         Finally
+            ReleaseDataset(pFC)
         End Try
 
     End Function
