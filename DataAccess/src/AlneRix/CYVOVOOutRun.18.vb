@@ -28,12 +28,13 @@ Namespace AlneRix
                                Optional ByVal dRatio As Double = Nothing, _
                                Optional ByVal sJoinField As String = "") As Integer
       Dim sFName As String = "EliminateX"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
         ' Input failures return here, before the licence gate. Nothing is logged as an end of run
         ' and no metadata record is written.
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -163,6 +164,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
 
     End Function
@@ -175,10 +177,11 @@ Namespace AlneRix
                                      ByVal sOutFName As String, _
                                      Optional ByVal sLinkField As String = "") As Integer
       Dim sFName As String = "PolygonAdjacency"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -261,6 +264,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
     End Function
     ''' <summary>
@@ -275,10 +279,11 @@ Namespace AlneRix
                                                 Optional ByVal sLinkField As String = "") As Integer
 
       Dim sFName As String = "PolygonsToPolylinesAdvanced"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -360,6 +365,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
 
     End Function
@@ -374,10 +380,11 @@ Namespace AlneRix
                                            Optional bCalculateFract As Boolean = False, _
                                            Optional iPrecision As Integer = 5) As Integer
       Dim sFName As String = "PolygonCharacteristics"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -453,6 +460,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
     End Function
     ''' <summary>
@@ -464,10 +472,11 @@ Namespace AlneRix
                                Optional bCleanPolygons As Boolean = False, _
                                Optional dFuzzy As Double = Nothing) As Integer
       Dim sFName As String = "CleanGaps"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -542,6 +551,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
 
     End Function
@@ -553,10 +563,11 @@ Namespace AlneRix
                                ByVal sOutFName As String, _
                                Optional dAreaTol As Double = Nothing) As Integer
       Dim sFName As String = "FillPolygonHoles"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -634,6 +645,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
 
     End Function
@@ -648,10 +660,11 @@ Namespace AlneRix
                                      Optional ByVal sStatisticsFields As String = "", _
                                      Optional bCreateMultipart As Boolean = False) As Integer
       Dim sFName As String = "DissolvePolygons"
+      Dim ogDSInVect As DatasetHandle = Nothing
 
       Try
         Dim sErr As String = String.Empty
-        Dim ogDSInVect As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+        ogDSInVect = DatasetHandle.OpenDataset(sInDatasetName, "")
         If ogDSInVect Is Nothing Then
           Call GeneralConstants.WriteToLogFile(ERR_DATASETNOTFOUND & NativeMethods.GetLastErrorMessage(), sFName, False)
           Return 1
@@ -733,6 +746,7 @@ Namespace AlneRix
         Call GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetLastErrorMessage(), sFName, True)
         Return 1
       Finally
+        ReleaseDataset(ogDSInVect)
       End Try
 
     End Function
