@@ -14,11 +14,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -128,6 +128,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -144,11 +145,12 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
+        Dim pLabelDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset, pLabelDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -261,6 +263,8 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
+            ReleaseDataset(pLabelDataset)
         End Try
 
     End Function
@@ -277,11 +281,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -385,6 +389,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -401,11 +406,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -508,6 +513,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -523,11 +529,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -627,6 +633,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -643,11 +650,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -745,6 +752,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
@@ -761,11 +769,11 @@ Partial Public Class CYVOVOOutRun
         Dim bReady As Boolean
         Dim bLoadedFollowDirection As Boolean = False
         Dim bLogInitialized As Boolean = False
+        Dim pInDataset As DataAccess.DatasetHandle = Nothing
 
         Try
 
             Dim sMsg As String
-            Dim pInDataset As DataAccess.DatasetHandle
             Dim bConfigLoaded As Boolean
             Dim rslt As Boolean
             Dim nFeatCnt As Long
@@ -864,6 +872,7 @@ Partial Public Class CYVOVOOutRun
             DataAccess.GeneralConstants.WriteToLogFile(ex.Message & DataAccess.NativeMethods.GetLastErrorMessage(), sProcessInfoLogFName, True)
             Return 1
         Finally
+            ReleaseDataset(pInDataset)
         End Try
 
     End Function
