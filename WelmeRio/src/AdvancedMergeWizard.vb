@@ -33,8 +33,8 @@ Public Class AdvancedMergeWizard
 
         Dim lc_res As New Collection
 
-        ' Any exception is swallowed. The combo keeps whatever items were added before the
-        ' failure, or none.
+        ' Any exception is shown in a message box. The combo keeps whatever items were added
+        ' before the failure, or none.
         Try
             lc_res = LayerService.LoadLayers(Me.inputGeoTypes)
             If lc_res Is Nothing = False Then
@@ -55,7 +55,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-
+            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
 
 
         End Try
@@ -85,7 +85,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-
+            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
 
 
         End Try
