@@ -298,7 +298,7 @@ Public Class AggregatePolygonsWizard
                 Dim idx As Integer = cmbLay.Items.Add(colPolygonLayers(i))
             Next i
         Catch ex As Exception
-
+            Dim myMsgResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
