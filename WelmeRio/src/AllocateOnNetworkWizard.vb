@@ -61,7 +61,7 @@ Public Class AllocateOnNetworkWizard
     '--------------------------------------------------------------------------- 
     Private Sub PopulateLayList()
         ' The new Collection is replaced by LoadLayers. An exception leaves the combo empty
-        ' without any message.
+        ' and is shown in a message box.
         Dim colRecSet As New Collection
         Try
             colRecSet = App.LayerService.LoadLayers(Me.lay)
@@ -76,6 +76,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -95,12 +96,13 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
     ''' <summary>
     ''' Fills the barrier combo with the layers LoadLayers returns for barrierLay. Failures are
-    ''' swallowed as in the routines above.
+    ''' shown in a message box as in the routines above.
     ''' </summary>
     Private Sub PopulateBarriers()
         Dim colRecSet As New Collection
@@ -115,6 +117,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
