@@ -271,8 +271,8 @@ Public Class BufferPolygonsNoOverlapsWizard
     Private Sub FillLayerComboWithLayerTypeList()
         Dim inLayers As New Collection
         Try
-            ' Load errors are swallowed, so the combo keeps whatever layers were added before the
-            ' failure.
+            ' Load errors are shown in a message box; the combo keeps whatever layers were added
+            ' before the failure.
             inLayers = LayerService.LoadLayers(lay_type_list)
             If Not inLayers Is Nothing Then
 
@@ -284,7 +284,7 @@ Public Class BufferPolygonsNoOverlapsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
