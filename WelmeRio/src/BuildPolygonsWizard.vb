@@ -308,8 +308,8 @@ Public Class BuildPolygonsWizard
     ''' Add line layers to the source combo box
     ''' </summary>
     Private Sub InitCmbSourceLay()
-        ' The returned Collection is 1-based. Any load error is swallowed, leaving the list partly
-        ' filled or empty.
+        ' The returned Collection is 1-based. Any load error is shown in a message box, leaving
+        ' the list partly filled or empty.
         Dim items As Collection = New Collection
 
         Try
@@ -324,6 +324,7 @@ Public Class BuildPolygonsWizard
             End If
 
         Catch ex As Exception
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
