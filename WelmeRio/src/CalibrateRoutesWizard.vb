@@ -52,6 +52,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillRefLayer()
@@ -69,6 +70,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
