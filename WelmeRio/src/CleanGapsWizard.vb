@@ -231,8 +231,8 @@ Public Class CleanGapsWizard
     End Sub
 
     ''' <summary>
-    ''' Load errors are swallowed, leaving the list empty or partial; layers can still be added by
-    ''' hand.
+    ''' Load errors are shown in a message box, leaving the list empty or partial; layers can
+    ''' still be added by hand.
     ''' </summary>
     Private Sub FillLayerList()
         Dim layers As New Collection
@@ -247,6 +247,7 @@ Public Class CleanGapsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
