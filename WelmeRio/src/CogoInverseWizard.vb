@@ -294,7 +294,7 @@ Public Class CogoInverseWizard
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
