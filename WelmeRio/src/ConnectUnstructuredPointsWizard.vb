@@ -258,7 +258,7 @@ Public Class ConnectUnstructuredPointsWizard
         Dim shps As New Collection
         'popola la combo
         Try
-            ' Any exception is swallowed, so the combo keeps whatever was added before it.
+            ' Any exception is shown in a message box; the combo keeps whatever was added before it.
             shps = App.LayerService.LoadLayers(lastGeoTypes)
 
             If shps Is Nothing Then Exit Sub
@@ -271,7 +271,7 @@ Public Class ConnectUnstructuredPointsWizard
                 Dim newIdx = LayerCombo.Items.Add(shps(t))
             Next t
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
