@@ -48,7 +48,7 @@ Public Class CopyFieldsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
