@@ -299,7 +299,7 @@ Public Class CreateCenterlinesWizard
                 i = i + 1
             End While
         Catch myError As Exception
-
+            Dim rep As MsgBoxResult = MsgBox(myError.Message)
         End Try
     End Sub
 
