@@ -262,7 +262,7 @@ Public Class CreateClusterPolygonsCWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
