@@ -365,7 +365,7 @@ Public Class CreateConcaveHullWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
