@@ -278,7 +278,7 @@ Public Class DensifyPolygonsWizard
         'Add input layer in list
         Dim listLayer As New Collection
         ' Any failure while loading leaves the list holding whatever was added before it; the
-        ' error is not reported.
+        ' error is shown in a message box.
         Try
             listLayer = App.LayerService.LoadLayers(mSelectableGeoTypes)
             If listLayer IsNot Nothing Then 'Add in list item
@@ -292,7 +292,7 @@ Public Class DensifyPolygonsWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
