@@ -282,7 +282,7 @@ Public Class DispersePointsWizard
 
         Dim col As Collection = New Collection
 
-        ' On any error the list keeps the entries added so far, and no message is shown.
+        ' On any error the list keeps the entries added so far, and a message box shows the error.
         Try
 
             col = LayerService.LoadLayers(_geoTypes)
@@ -296,7 +296,7 @@ Public Class DispersePointsWizard
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
