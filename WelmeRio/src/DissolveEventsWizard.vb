@@ -50,7 +50,7 @@ Public Class DissolveEventsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
