@@ -359,7 +359,8 @@ Public Class EliminatePolygonsWizard
     Private Sub FillLayerCombo()
         Dim layerList As New Collection
 
-        ' Load errors are ignored, and the combo keeps whatever was added before the failure.
+        ' Load errors are shown in a message box, and the combo keeps whatever was added before
+        ' the failure.
         Try
             layerList = LayerService.LoadLayers(Me.gGeoTypes)
 
@@ -377,7 +378,7 @@ Public Class EliminatePolygonsWizard
 
             Next
         Catch myException As Exception
-
+            Dim myResult As MsgBoxResult = MsgBox(myException.Message)
         End Try
 
     End Sub
