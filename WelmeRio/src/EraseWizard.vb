@@ -50,6 +50,7 @@ Public Class EraseWizard
                     'Do nothing
             End Select
         Catch ex As Exception
+            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -70,6 +71,7 @@ Public Class EraseWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
