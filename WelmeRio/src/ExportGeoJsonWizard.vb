@@ -140,7 +140,8 @@ Public Class ExportGeoJsonWizard
 
     Private Sub FillFormLayers()
         Dim layers As New Collection
-        ' If loading throws, the list keeps whatever was added before the failure.
+        ' If loading throws, the error is shown in a message box and the list keeps whatever was
+        ' added before the failure.
         Try
             layers = LayerService.LoadLayers(shapeTypes)
             If Not layers Is Nothing Then
@@ -154,7 +155,7 @@ Public Class ExportGeoJsonWizard
                 End If
             End If
         Catch excp As Exception
-
+            MsgBox(excp.Message)
         End Try
     End Sub
 
