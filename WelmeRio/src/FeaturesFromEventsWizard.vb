@@ -76,7 +76,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
 
@@ -107,7 +107,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
     End Sub
