@@ -240,6 +240,7 @@ Public Class FeaturesToBoundingCirclesWizard
                 Next
             End If
         Catch ex As Exception
+            Dim info As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
