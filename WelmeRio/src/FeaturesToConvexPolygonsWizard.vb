@@ -256,8 +256,8 @@ Public Class FeaturesToConvexPolygonsWizard
     Private Sub SetCmbLays()
         Dim layList As Microsoft.VisualBasic.Collection = New Microsoft.VisualBasic.Collection
         Try
-            ' If LoadLayers throws, the error is ignored and the list keeps whatever was added
-            ' before it.
+            ' If LoadLayers throws, the error is shown in a message box and the list keeps
+            ' whatever was added before it.
             layList = App.LayerService.LoadLayers(snTypes)
             If layList IsNot Nothing Then
                 If layList.Count > 0 Then
@@ -269,6 +269,7 @@ Public Class FeaturesToConvexPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
