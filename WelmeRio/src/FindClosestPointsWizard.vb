@@ -245,7 +245,8 @@ Public Class FindClosestPointsWizard
 #Region "Methods"
     ''' <summary>
     ''' The VB Collection is 1-based, hence the loop from 1 to Count. A null or empty result leaves
-    ''' the combo empty. An exception stops the fill with no message, keeping items already added.
+    ''' the combo empty. An exception stops the fill with a message box, keeping items already
+    ''' added.
     ''' </summary>
     Private Sub FillLayerCombo()
         Dim coll As New Microsoft.VisualBasic.Collection
@@ -258,7 +259,7 @@ Public Class FindClosestPointsWizard
                 cmbLay.Items.Add(coll.Item(ii))
             Next
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
