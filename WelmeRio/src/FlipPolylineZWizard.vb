@@ -26,8 +26,8 @@ Public Class FlipPolylineZWizard
 
     End Sub
     ''' <summary>
-    ''' An empty or null layer collection, or an exception, leaves the combo box as filled so far,
-    ''' with no message.
+    ''' An empty or null layer collection, or an exception, leaves the combo box as filled so far;
+    ''' an exception is also shown in a message box.
     ''' </summary>
     Private Sub FillComboBoxFromMapinfo()
         Dim col As New Collection
@@ -42,6 +42,7 @@ Public Class FlipPolylineZWizard
             End If
 
         Catch ex As Exception
+            Dim t = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdInputLayer.Click
