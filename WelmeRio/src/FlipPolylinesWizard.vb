@@ -51,7 +51,7 @@ Public Class FlipPolylinesWizard
 
         Dim GeoLayers As New Collection
 
-        ' Errors while loading layers are ignored so the wizard still opens.
+        ' Errors while loading layers are shown in a message box; the wizard still opens.
         Try
 
             GeoLayers = LayerService.LoadLayers(GeoTypes)
@@ -69,7 +69,7 @@ Public Class FlipPolylinesWizard
             Next
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
 
         End Try
 
