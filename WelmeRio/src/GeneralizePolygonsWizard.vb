@@ -287,7 +287,7 @@ Public Class GeneralizePolygonsWizard
     Private Sub FillCombos()
 
         Dim TableList As New Collection
-        ' Any load error is ignored and leaves the combo empty or partly filled.
+        ' Any load error is shown in a message box and leaves the combo empty or partly filled.
         Try
 
             TableList = App.LayerService.LoadLayers(mInputGeoTypes)
@@ -305,7 +305,7 @@ Public Class GeneralizePolygonsWizard
 
             End If
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
