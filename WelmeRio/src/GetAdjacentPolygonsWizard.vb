@@ -285,8 +285,8 @@ Public Class GetAdjacentPolygonsWizard
     Private Sub InitLayers()
         Dim layList As New Collection
 
-        ' Errors while loading are swallowed. The combo keeps whatever layers were added before
-        ' the failure.
+        ' Errors while loading are shown in a message box. The combo keeps whatever layers were
+        ' added before the failure.
         Try
             layList = LayerService.LoadLayers(GeoTypes)
             If Not layList Is Nothing Then
@@ -304,7 +304,7 @@ Public Class GetAdjacentPolygonsWizard
             End If
 
         Catch ex As Exception
-
+            Dim res As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     '*************************************************************************
