@@ -38,8 +38,8 @@ Public Class ImportOSMWizard
     ''' </summary>
     Private Sub FillInputLayer()
         Dim collectionAv As Collection = New Collection
-        ' Any failure is ignored, so the dialog still opens with whatever items were loaded up to
-        ' that point.
+        ' Any failure is shown in a message box, and the dialog still opens with whatever items
+        ' were loaded up to that point.
         Try
             collectionAv = App.LayerService.LoadLayers(inputGeoTypes)
             If collectionAv IsNot Nothing Then
@@ -52,7 +52,7 @@ Public Class ImportOSMWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
