@@ -42,6 +42,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub LoadRefLayers()
@@ -57,6 +58,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
