@@ -47,8 +47,8 @@ Public Class LocateFeaturesWizard
     ' Fill the layers comboBox
     Private Sub FillLayersCombo()
         Dim lyList As New Collection
-        ' If loading fails, the combo is left empty with no message, and the user can still browse
-        ' for a layer.
+        ' If loading fails, the error is shown in a message box, the combo is left empty, and the
+        ' user can still browse for a layer.
         Try
             lyList = LayerService.LoadLayers(inGeoTypes)
             If Not lyList Is Nothing Then
@@ -61,6 +61,7 @@ Public Class LocateFeaturesWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -78,6 +79,7 @@ Public Class LocateFeaturesWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
