@@ -28,6 +28,7 @@ Public Class MoveShapesWizard
                 End If
             End If
         Catch ex As Exception
+            Dim Result = MsgBox(ex.Message)
         End Try
     End Sub
 
