@@ -31,6 +31,7 @@ Public Class MultipointToPointWizard
                 End Select
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
