@@ -28,8 +28,8 @@ Public Class MultipointToPolylineWizard
     '-------------------------------------------------------------------   
     Private Sub fillComponentsByLayerFromGDB()
         Dim coll As New Collection
-        ' Any exception while loading still lets the dialog open, with whatever layers were added
-        ' before the failure.
+        ' Any exception while loading is shown in a message box, and the dialog still opens with
+        ' whatever layers were added before the failure.
         Try
 
             coll = App.LayerService.LoadLayers(listGeoTypes)
@@ -44,7 +44,7 @@ Public Class MultipointToPolylineWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim res As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
