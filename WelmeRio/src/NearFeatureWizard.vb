@@ -45,7 +45,8 @@ Public Class NearFeatureWizard
 
 #Region "Components"
     ''' <summary>
-    ''' Any exception while loading is caught silently, so the list may be empty or partly filled.
+    ''' Any exception while loading is shown in a message box, and the list may be empty or partly
+    ''' filled.
     ''' </summary>
     Private Sub FillCmbLayers()
         Dim layerList As New Collection
@@ -62,7 +63,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim answer = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -80,7 +81,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim answer = MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
