@@ -286,6 +286,7 @@ Public Class OrderFieldsWizard
                 Next i
             End If
         Catch e As Exception
+            MsgBox(e.Message)
         End Try
     End Sub
     Private Sub loadFields()
