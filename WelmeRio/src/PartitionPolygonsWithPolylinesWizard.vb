@@ -40,7 +40,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
         Dim list As New Collection
         Try
             ' The Collection is 1-based, hence the loop from 1 to Count. Any exception is
-            ' swallowed, and the combo keeps whatever was added before it.
+            ' shown in a message box, and the combo keeps whatever was added before it.
             list = App.LayerService.LoadLayers(allowedLayerTypes)
             If list IsNot Nothing Then
                 Dim cnt As Integer
@@ -53,7 +53,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -74,7 +74,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
