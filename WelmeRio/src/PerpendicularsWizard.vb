@@ -50,12 +50,13 @@ Public Class PerpendicularsWizard
                 Dim index As Integer
                 Dim lCount As Integer = cLayers.Count
                 ' VB Collection indexes start at 1. An empty or null result adds nothing, and any
-                ' error is swallowed, leaving the combo as far as it got.
+                ' error is shown in a message box, leaving the combo as far as it got.
                 For index = 1 To lCount
                     Me.cmbLay.Items.Add(cLayers(index))
                 Next
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -78,7 +79,7 @@ Public Class PerpendicularsWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
