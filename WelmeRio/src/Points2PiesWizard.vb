@@ -280,14 +280,15 @@ Public Class Points2PiesWizard
             If lays IsNot Nothing Then
                 If lays.Count > 0 Then
                     Dim layCount As Integer = lays.Count
-                    ' Collection indexes start at 1. Any exception is swallowed, leaving whatever
-                    ' items were added so far.
+                    ' Collection indexes start at 1. Any exception is shown in a message box,
+                    ' leaving whatever items were added so far.
                     For layNum As Integer = 1 To layCount
                         Dim itemNum As Integer = LayerCombo.Items.Add(lays.Item(layNum))
                     Next
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
