@@ -305,7 +305,8 @@ Public Class PointsToPointsZMWizard
     ''' </summary>
     Private Sub FillDataSources()
 
-        ' LoadLayers errors are swallowed, and a Nothing or empty result leaves the list empty.
+        ' LoadLayers errors are shown in a message box, and a Nothing or empty result leaves the
+        ' list empty.
         Dim CollS As New Collection
 
         Try
@@ -324,7 +325,7 @@ Public Class PointsToPointsZMWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
