@@ -62,8 +62,8 @@ Public Class PointsToPolylinesZMWizard
         ' change runs checkStatus.
         Me.labMessage.Text = ""
 
-        ' fillCombos swallows every error, so a failed layer load leaves the input list empty with
-        ' no message.
+        ' fillCombos shows any error in a message box, and a failed layer load leaves the input
+        ' list empty.
         Call fillCombos()
     End Sub
 #End Region ' Конструкторы
@@ -340,6 +340,7 @@ Public Class PointsToPolylinesZMWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
