@@ -312,7 +312,8 @@ Public Class PointsToRegularPolygonsWizard
 
     Private Sub FillLayerCombo()
         Dim layList As Collection = New Collection
-        ' Any exception while loading is swallowed; the combo keeps the items added before it.
+        ' Any exception while loading is shown in a message box; the combo keeps the items added
+        ' before it.
         Try
             layList = App.LayerService.LoadLayers(_inputGeoTypes)
             If layList IsNot Nothing Then
@@ -325,6 +326,7 @@ Public Class PointsToRegularPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
