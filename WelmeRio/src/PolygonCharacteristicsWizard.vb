@@ -282,7 +282,7 @@ Public Class PolygonCharacteristicsWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
