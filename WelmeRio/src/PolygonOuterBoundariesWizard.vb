@@ -299,7 +299,8 @@ Public Class PolygonOuterBoundariesWizard
         ' fill combo with available input coverage layers in project
         '--------------------------
         Dim coll As New Collection
-        ' An exception here is swallowed. The combo keeps the layers added before the failure.
+        ' An exception here is shown in a message box. The combo keeps the layers added before the
+        ' failure.
         Try
             coll = App.LayerService.LoadLayers(inLayList)
 
@@ -317,7 +318,7 @@ Public Class PolygonOuterBoundariesWizard
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     '-----------------------------------------------------------------------------------------------
