@@ -30,7 +30,7 @@ Public Class PolygonToMaxInscribedWizard
         Dim listLayers As New Microsoft.VisualBasic.Collection
         Try
             ' The returned Collection is 1-based, hence the loop from 1 to Count. Errors are
-            ' swallowed, leaving any items already added.
+            ' shown in a message box, leaving any items already added.
             listLayers = App.LayerService.LoadLayers(routines)
             If listLayers Is Nothing Then Exit Sub
             If listLayers.Count <= 0 Then Exit Sub
@@ -39,7 +39,7 @@ Public Class PolygonToMaxInscribedWizard
                 cmbLay.Items.Add(listLayers(i))
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
