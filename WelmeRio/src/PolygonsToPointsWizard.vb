@@ -24,8 +24,8 @@ Public Class PolygonsToPointsWizard
         SetLayers()
     End Sub
     ''' <summary>
-    ''' Fills the input list with polygon layers only. Any failure is swallowed, leaving the list
-    ''' empty or partly filled, and the user can still browse for a layer.
+    ''' Fills the input list with polygon layers only. Any failure is shown in a message box,
+    ''' leaving the list empty or partly filled, and the user can still browse for a layer.
     ''' </summary>
     Private Sub SetLayers()
         Dim fCol As Collection = New Collection
@@ -42,6 +42,7 @@ Public Class PolygonsToPointsWizard
                 End Select
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
