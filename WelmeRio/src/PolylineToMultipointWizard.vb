@@ -21,8 +21,8 @@ Public Class PolylineToMultipointWizard
     Dim lstReqGeoType As List(Of GeoCore.GeoType)
 
     ''' <summary>
-    ''' Errors while loading layers are ignored and leave the list as it is. Collection is 1-based,
-    ''' hence the loop from 1.
+    ''' Errors while loading layers are shown in a message box and leave the list as it is.
+    ''' Collection is 1-based, hence the loop from 1.
     ''' </summary>
     Private Sub InitGw()
         Dim col As Collection
@@ -38,7 +38,7 @@ Public Class PolylineToMultipointWizard
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
