@@ -39,6 +39,7 @@ Public Class PolylinesToPointsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim res As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
