@@ -43,6 +43,7 @@ Public Class PolylinesToPolygonsWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
