@@ -43,7 +43,7 @@ Public Class ReverseGeocodeWizard
         Dim strList As New Collection
         Dim i As Integer
 
-        ' Errors are swallowed, so the combo may stay empty or partly filled.
+        ' Errors are shown in a message box, and the combo may stay empty or partly filled.
         Try
             strList = LayerService.LoadLayers(ptInLayerList)
             If Not strList Is Nothing Then
@@ -55,7 +55,7 @@ Public Class ReverseGeocodeWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -77,6 +77,7 @@ Public Class ReverseGeocodeWizard
                 End If
             End If
         Catch ex As Exception
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
