@@ -221,8 +221,8 @@ Public Class ServiceAreaWizard
 
 
     ''' <summary>
-    ''' Collection is 1-based, so the loop runs from 1 to Count. Errors are swallowed and the combo
-    ''' keeps whatever was added before the failure.
+    ''' Collection is 1-based, so the loop runs from 1 to Count. Errors are shown in a message box
+    ''' and the combo keeps whatever was added before the failure.
     ''' </summary>
     Sub LoadInputMru()
         Dim thelist As New Collection
@@ -234,6 +234,7 @@ Public Class ServiceAreaWizard
                 Dim mru As Integer = cmbLay.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
+            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private m_barriMruName As List(Of GeoCore.GeoType)
@@ -248,7 +249,7 @@ Public Class ServiceAreaWizard
                 Dim mru As Integer = cmbBarrier.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
-
+            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
