@@ -58,7 +58,7 @@ Public Class ShapefileToZipWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
