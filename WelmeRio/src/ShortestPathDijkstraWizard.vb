@@ -290,7 +290,7 @@ Public Class ShortestPathDijkstraWizard
 
     End Sub
     ''' <summary>
-    ''' Any exception leaves the items added so far and shows no message.
+    ''' Any exception leaves the items added so far and is shown in a message box.
     ''' </summary>
     Private Sub LoadLayInput()
 
@@ -311,7 +311,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
-
+            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -334,6 +334,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
+            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
