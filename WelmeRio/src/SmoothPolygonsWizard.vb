@@ -293,6 +293,7 @@ Public Class SmoothPolygonsWizard
 
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub KeyPress_Digital_Point(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtDensify.KeyPress, txtGeneralize.KeyPress
