@@ -285,7 +285,7 @@ Public Class SmoothPolylinesWizard
     End Sub
     ''' <summary>
     ''' Fills cmbLay with layers of the types in fGeos, which is polylines only. Any exception is
-    ''' swallowed and leaves the list as far as it got.
+    ''' shown in a message box and leaves the list as far as it got.
     ''' </summary>
     Private Sub mLayersList()
         Dim coll As New Microsoft.VisualBasic.Collection
@@ -301,7 +301,7 @@ Public Class SmoothPolylinesWizard
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
