@@ -42,8 +42,8 @@ Public Class SnapPointsWizard
 
     Private Sub InitInLayersCombo()
         Dim InLayerList As Collection = New Collection
-        ' Any exception while loading layers is swallowed, and the combo keeps only the items
-        ' added before the failure.
+        ' Any exception while loading layers is shown in a message box, and the combo keeps only
+        ' the items added before the failure.
         Try
             InLayerList = App.LayerService.LoadLayers(listGeoTypeSource)
             If (InLayerList IsNot Nothing) Then
@@ -57,6 +57,7 @@ Public Class SnapPointsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub InitRefLayersCombo()
@@ -72,6 +73,7 @@ Public Class SnapPointsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
