@@ -53,7 +53,7 @@ Public Class SnapPolygonsWizard
                 End Select
             End If
         Catch ex As Exception
-            'do nothing
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
@@ -388,7 +388,7 @@ Public Class SnapPolygonsWizard
                 End Select
             End If
         Catch ex As Exception
-            'do nothing
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmbRefLay_TextChanged(sender As Object, e As EventArgs) Handles cmbRefLay.TextChanged
