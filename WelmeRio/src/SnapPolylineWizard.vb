@@ -33,7 +33,8 @@ Public Class SnapPolylineWizard
         Dim layNames As New Collection
         Try
             ' LoadLayers returns a VB Collection, which is 1-based, hence the loop from 1 to
-            ' Count. Any error leaves the list empty or partly filled.
+            ' Count. Any error is shown in a message box and leaves the list empty or partly
+            ' filled.
             layNames = App.LayerService.LoadLayers(layPolyList)
             If Not layNames Is Nothing AndAlso layNames.Count > 0 Then
                 Dim cnt As Integer = layNames.Count
@@ -42,6 +43,7 @@ Public Class SnapPolylineWizard
                 Next
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillRefListBoxes()
@@ -55,6 +57,7 @@ Public Class SnapPolylineWizard
                 Next
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
