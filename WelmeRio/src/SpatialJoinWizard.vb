@@ -58,8 +58,8 @@ Public Class SpatialJoinWizard
         Dim layers As New Collection
         Try
 
-            ' The returned collection is indexed from 1. An exception leaves the combo with only
-            ' the items added before it was thrown.
+            ' The returned collection is indexed from 1. An exception is shown in a message box
+            ' and leaves the combo with only the items added before it was thrown.
             layers = LayerService.LoadLayers(m_validTargetlayers)
             If layers IsNot Nothing Then
                 Select Case layers.Count
@@ -71,7 +71,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -93,7 +93,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 #Region "Target Layer"
