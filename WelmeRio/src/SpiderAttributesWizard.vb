@@ -37,8 +37,7 @@ Public Class SpiderAttributesWizard
         _lyr_2_allowed_types.Add(GeoType.Multipoint)
 
         Me.labMessage.Text = ""
-        ' Errors while loading are swallowed, so a failure leaves the combo empty without any
-        ' message.
+        ' Errors while loading are shown in a message box, and a failure leaves the combo empty.
         loadLayersFromGH()
         loadLayersFromGH_2()
     End Sub
@@ -59,6 +58,7 @@ Public Class SpiderAttributesWizard
                 End Select
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -77,6 +77,7 @@ Public Class SpiderAttributesWizard
                 End Select
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
