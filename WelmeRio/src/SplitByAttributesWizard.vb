@@ -43,7 +43,8 @@ Public Class SplitByAttributesWizard
 
     ''' <summary>
     ''' LoadLayers returns a VB Collection, which is 1-based, so the loop runs from 1 to Count. An
-    ''' exception ends the fill with whatever items were already added.
+    ''' exception is shown in a message box and ends the fill with whatever items were already
+    ''' added.
     ''' </summary>
     Private Sub FillComboBoxByFeatureLayers()
         Dim fileItems As Collection = New Collection()
@@ -59,7 +60,7 @@ Public Class SplitByAttributesWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
