@@ -47,8 +47,8 @@ Public Class SymmetricalDifferenceWizard
 
         Dim shpList = New Collection
 
-        ' A failure while loading layers is not reported, and the combo keeps whatever items were
-        ' added before it.
+        ' A failure while loading layers is shown in a message box, and the combo keeps whatever
+        ' items were added before it.
         Try
 
             shpList = App.LayerService.LoadLayers(lstGeoItemType)
@@ -72,7 +72,7 @@ Public Class SymmetricalDifferenceWizard
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -102,7 +102,7 @@ Public Class SymmetricalDifferenceWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
