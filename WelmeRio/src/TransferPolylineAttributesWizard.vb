@@ -43,7 +43,8 @@ Public Class TransferPolylineAttributesWizard
     Private Sub fillLayers()
         Dim inPolyLaysList As New Collection
 
-        ' Any exception is ignored, and the combo keeps whatever items were added before it.
+        ' Any exception is shown in a message box, and the combo keeps whatever items were added
+        ' before it.
         Try
             inPolyLaysList = App.LayerService.LoadLayers(_geoPolyFileTypes)
 
@@ -62,7 +63,7 @@ Public Class TransferPolylineAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -74,7 +75,8 @@ Public Class TransferPolylineAttributesWizard
     Private Sub fillRefLayers()
         Dim inSqrLaysList As New Collection
 
-        ' Any exception is ignored, and the combo keeps whatever items were added before it.
+        ' Any exception is shown in a message box, and the combo keeps whatever items were added
+        ' before it.
         Try
             inSqrLaysList = App.LayerService.LoadLayers(_geoSqrFileTypes)
 
@@ -93,7 +95,7 @@ Public Class TransferPolylineAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
