@@ -438,8 +438,8 @@ Public Class TravelingSalesmanWizard
         ' Array dei layer geo trovati
         Dim mArray As New Collection
 
-        ' Errors are swallowed, so the form still opens with an empty or partly filled list and no
-        ' message.
+        ' Errors are shown in a message box, and the form still opens with an empty or partly
+        ' filled list.
         Try
 
             ' Ricerco una lista di Layer geo
@@ -464,7 +464,7 @@ Public Class TravelingSalesmanWizard
             End Select
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -498,6 +498,7 @@ Public Class TravelingSalesmanWizard
             End Select
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -530,6 +531,7 @@ Public Class TravelingSalesmanWizard
             End Select
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
