@@ -26,8 +26,8 @@ Public Class TraverseNetworkWizard
         ' This clears the placeholder "Message" text set in the designer.
         labMessage.Text = ""
 
-        ' Load failures are swallowed in both init routines, so either combo may simply start
-        ' empty.
+        ' Load failures are shown in a message box in both init routines, and either combo may
+        ' simply start empty.
         initControl()
         initControlNetwork()
 
@@ -239,6 +239,7 @@ Public Class TraverseNetworkWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mbRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub initControlNetwork()
@@ -253,6 +254,7 @@ Public Class TraverseNetworkWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mbRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
