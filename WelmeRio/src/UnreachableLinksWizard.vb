@@ -261,7 +261,7 @@ Public Class UnreachableLinksWizard
     Private Sub fillRefLayers()
         '
         Dim layers = New Collection
-        ' Errors are swallowed, so the combo may stay empty or partly filled.
+        ' Errors are shown in a message box, and the combo may stay empty or partly filled.
         Try
             '
             ' Читаем слои entity и заполняем списки
@@ -280,6 +280,7 @@ Public Class UnreachableLinksWizard
                 cmbLay.Items.Add(layers(i))
             Next
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
