@@ -357,7 +357,8 @@ Public Class VectorGridWizard
 
     Private Sub fillLayerPath()
         Dim GeoLayers As New Collection
-        ' A failure while loading stops silently, leaving whatever entries were already added.
+        ' A failure while loading is shown in a message box, leaving whatever entries were already
+        ' added.
         Try
             GeoLayers = App.LayerService.LoadLayers(Me.geoTypes)
             If GeoLayers Is Nothing Then Exit Sub
@@ -371,6 +372,7 @@ Public Class VectorGridWizard
                 idx = cmbLay.Items.Add(GeoLayers(I))
             Next I
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
