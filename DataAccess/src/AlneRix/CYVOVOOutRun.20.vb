@@ -24,12 +24,13 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
             ' An input that cannot be opened, or whose geometry type is not sLABELPOLYLAY, returns 1
             ' at once. The native error stack is added to the logged text.
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -169,6 +170,8 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
@@ -187,10 +190,11 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -307,6 +311,8 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
@@ -326,10 +332,11 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -444,6 +451,8 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
@@ -467,10 +476,12 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
+        Dim pRefDs As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -488,7 +499,7 @@ Partial Public Class CYVOVOOutRun
 
             ' The reference dataset must open, but its geometry type is only read here and not
             ' compared with any expected layer.
-            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
+            pRefDs = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
 
             If pRefDs Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -588,6 +599,9 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
+            ReleaseDataset(pRefDs)
         End Try
 
     End Function
@@ -606,10 +620,12 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
+        Dim pRefDs As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -625,7 +641,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
 
-            Dim pRefDs As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
+            pRefDs = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If pRefDs Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
                 Call GeneralConstants.WriteToLogFile(sErrDescription, sProcName, False)
@@ -729,6 +745,9 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
+            ReleaseDataset(pRefDs)
         End Try
 
     End Function
@@ -747,10 +766,11 @@ Partial Public Class CYVOVOOutRun
         Dim bCheck As Boolean = False
 
         Dim bStartEdit As Boolean = False
+        Dim pDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
-            Dim pDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pDS = DatasetHandle.OpenDataset(sInDatasetName, "")
 
             If pDS Is Nothing Then
                 sErrDescription = cGWUtil.bFERR_OpeningInDs & NativeMethods.GetLastErrorMessage()
@@ -853,6 +873,8 @@ Partial Public Class CYVOVOOutRun
             Dim bchk = GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
 
+        Finally
+            ReleaseDataset(pDS)
         End Try
 
     End Function
@@ -874,13 +896,14 @@ Partial Public Class CYVOVOOutRun
         Dim sProcName As String = "BuildBidirectionalNetwork"
 
         Dim sErrDescription As String = ""
+        Dim pRoadsDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
 
             ' The roads dataset is opened only so its features can be counted. The cost routine
             ' receives the path again, not this handle.
-            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pRoadsDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             Dim bLicensed As Boolean = False
             Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -952,6 +975,8 @@ Partial Public Class CYVOVOOutRun
             sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
             Call GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRoadsDS)
         End Try
     End Function
     ''' <summary>
@@ -970,11 +995,12 @@ Partial Public Class CYVOVOOutRun
         Dim sProcName As String = "BuildSingleDirectionalNetwork"
 
         Dim sErrDescription As String = ""
+        Dim pRoadsDS As DatasetHandle = Nothing
 
         Try
             Dim sMsg As String = String.Empty
 
-            Dim pRoadsDS As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            pRoadsDS = DatasetHandle.OpenDataset(sInDatasetName, "")
             Dim bLicensed As Boolean = False
             Call LicenseChecker.RefreshLicense()
             If Not (2 * LookupTables.CountBuffer(5) + LookupTables.CountBuffer(2) + LookupTables.CountBuffer(9) = 10) Then
@@ -1038,6 +1064,8 @@ Partial Public Class CYVOVOOutRun
             sMsg = ex.Message & NativeMethods.GetLastErrorMessage()
             Call GeneralConstants.WriteToLogFile(sMsg, sProcName, True)
             Return 1
+        Finally
+            ReleaseDataset(pRoadsDS)
         End Try
     End Function
 
