@@ -34,6 +34,8 @@ Namespace AlneRix
 
             Dim bAddPointIDs As Boolean = False
             Dim bAddLinkIDs As Boolean = False
+            Dim pointsDataset As DatasetHandle = Nothing
+            Dim barriersDataset As DatasetHandle = Nothing
 
             Try
 
@@ -54,7 +56,7 @@ Namespace AlneRix
                 End If
 
                 'Read the points dataset
-                Dim pointsDataset As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
+                pointsDataset = DatasetHandle.OpenDataset(pointsLayerName, "")
                 ' A missing points layer and a layer that is not a feature dataset are reported
                 ' separately. Each returns 1 at once.
                 If pointsDataset Is Nothing Then
@@ -68,7 +70,6 @@ Namespace AlneRix
                 End If
 
                 'Read the barriers dataset
-                Dim barriersDataset As DatasetHandle = Nothing
                 ' Barriers are optional. An empty name leaves barriersDataset as Nothing, and it
                 ' is passed on that way. A named layer that cannot be opened is an error, not
                 ' ignored.
@@ -181,6 +182,9 @@ Namespace AlneRix
                 ' other error prompt in this method.
                 GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
+            Finally
+                ReleaseDataset(pointsDataset)
+                ReleaseDataset(barriersDataset)
             End Try
 
 
@@ -218,6 +222,9 @@ Namespace AlneRix
 
             Dim bAddPointIDs As Boolean = False
             Dim bAddLinkIDs As Boolean = False
+            Dim originsDataset As DatasetHandle = Nothing
+            Dim destinationsDataset As DatasetHandle = Nothing
+            Dim barriersDataset As DatasetHandle = Nothing
 
             Try
 
@@ -236,7 +243,7 @@ Namespace AlneRix
                 End If
 
                 'read the origins dataset
-                Dim originsDataset As DatasetHandle = DatasetHandle.OpenDataset(originLayerName, "")
+                originsDataset = DatasetHandle.OpenDataset(originLayerName, "")
                 ' The origin must open and be a feature dataset. Each failure is reported
                 ' separately and returns 1.
                 If originsDataset Is Nothing Then
@@ -251,7 +258,7 @@ Namespace AlneRix
 
 
                 'read the destinations dataset
-                Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationsLayerName, "")
+                destinationsDataset = DatasetHandle.OpenDataset(destinationsLayerName, "")
                 ' The destinations follow the same two checks as the origin.
                 If destinationsDataset Is Nothing Then
                     Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
@@ -264,7 +271,6 @@ Namespace AlneRix
                 End If
 
                 'Read the barriers dataset
-                Dim barriersDataset As DatasetHandle = Nothing
                 ' The barriers layer is optional. An empty name passes Nothing on, while a named
                 ' layer that cannot be opened returns 1.
                 If barriersLayerName <> "" Then
@@ -366,6 +372,10 @@ Namespace AlneRix
                 ' Exceptions from any step return 1, with the native error text appended.
                 GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
+            Finally
+                ReleaseDataset(originsDataset)
+                ReleaseDataset(destinationsDataset)
+                ReleaseDataset(barriersDataset)
             End Try
 
         End Function ' TravelingSalesman
@@ -409,6 +419,9 @@ Namespace AlneRix
 
             Dim bAddPointIDs As Boolean = False
             Dim bAddLinkIDs As Boolean = False
+            Dim originsDataset As DatasetHandle = Nothing
+            Dim destinationsDataset As DatasetHandle = Nothing
+            Dim barriersDataset As DatasetHandle = Nothing
 
             Try
                 Dim theNetwork As Network
@@ -425,7 +438,7 @@ Namespace AlneRix
                 End If
 
                 'Read the origins dataset
-                Dim originsDataset As DatasetHandle = DatasetHandle.OpenDataset(originPointLayerName, "")
+                originsDataset = DatasetHandle.OpenDataset(originPointLayerName, "")
                 ' The origins must open and be a feature dataset. Each failure returns 1 with its
                 ' own message.
                 If originsDataset Is Nothing Then
@@ -439,7 +452,7 @@ Namespace AlneRix
                 End If
 
                 'Read the destinations dataset
-                Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationPointLayerName, "")
+                destinationsDataset = DatasetHandle.OpenDataset(destinationPointLayerName, "")
                 ' The destinations are held to the same two checks as the origins.
                 If destinationsDataset Is Nothing Then
                     Dim sErrMsg As String = gcsDestinMLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
@@ -452,7 +465,6 @@ Namespace AlneRix
                 End If
 
                 'Read the barriers dataset
-                Dim barriersDataset As DatasetHandle = Nothing
                 ' Barriers are optional. An empty name passes Nothing; a named layer that cannot
                 ' be opened returns 1.
                 If barriersLayerName <> "" Then
@@ -554,6 +566,10 @@ Namespace AlneRix
                 ' Every exception returns 1, with the native error text appended to its message.
                 GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
+            Finally
+                ReleaseDataset(originsDataset)
+                ReleaseDataset(destinationsDataset)
+                ReleaseDataset(barriersDataset)
             End Try
         End Function ' ODMatrix
 
@@ -592,6 +608,9 @@ Namespace AlneRix
             Dim sLogMsg As String = csFunction + gcsTabDelim + csParams + gcsTabDelim
             Dim sCapFN As String = gcsOutNetworkAllocLinkFNCAP
             Dim sSeparator As String = StringDecoder.Decode(2640)
+            Dim destinationsDataset As DatasetHandle = Nothing
+            Dim originsDataset As DatasetHandle = Nothing
+            Dim barriersDataset As DatasetHandle = Nothing
 
             Try
 
@@ -616,7 +635,7 @@ Namespace AlneRix
                 End If
 
                 'Read the Facilities (destinations) dataset
-                Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(sFacilitiesDatasetName, "")
+                destinationsDataset = DatasetHandle.OpenDataset(sFacilitiesDatasetName, "")
                 ' Facilities serve as destinations. For this layer and the customers layer only
                 ' opening is checked, not the feature-dataset type that the barriers layer must
                 ' have.
@@ -627,7 +646,7 @@ Namespace AlneRix
                 End If
 
                 'Read the Customers (origins) dataset
-                Dim originsDataset As DatasetHandle = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
+                originsDataset = DatasetHandle.OpenDataset(sCustomersDatasetName, "")
                 ' Customers serve as origins. A layer that cannot be opened returns 1 at once.
                 If originsDataset Is Nothing Then
                     Dim sErrMsg As String = gsCustomersNL + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
@@ -636,7 +655,6 @@ Namespace AlneRix
                 End If
 
                 'Read the barriers dataset
-                Dim barriersDataset As DatasetHandle = Nothing
                 ' Barriers are optional. An empty name passes Nothing; a named layer that cannot
                 ' be opened or is not a feature dataset returns 1.
                 If barriersLayerName <> "" Then
@@ -743,6 +761,10 @@ Namespace AlneRix
                 ' Every exception returns 1, with the native error text appended.
                 GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
+            Finally
+                ReleaseDataset(destinationsDataset)
+                ReleaseDataset(originsDataset)
+                ReleaseDataset(barriersDataset)
             End Try
         End Function ' AllocateBasedOnNetwork
 
@@ -790,6 +812,9 @@ Namespace AlneRix
 
             Dim bAddPointIDs As Boolean = False
             Dim bAddLinkIDs As Boolean = False
+            Dim originsDataset As DatasetHandle = Nothing
+            Dim destinationsDataset As DatasetHandle = Nothing
+            Dim barriersDataset As DatasetHandle = Nothing
 
             Try
                 Dim theNetwork As Network
@@ -806,7 +831,7 @@ Namespace AlneRix
                 End If
 
                 'Read the origins dataset
-                Dim originsDataset As DatasetHandle = DatasetHandle.OpenDataset(originPointLayerName, "")
+                originsDataset = DatasetHandle.OpenDataset(originPointLayerName, "")
                 ' The origins must open and be a feature dataset. Each failure returns 1 with its
                 ' own message.
                 If originsDataset Is Nothing Then
@@ -820,7 +845,7 @@ Namespace AlneRix
                 End If
 
                 'Read the destinations dataset
-                Dim destinationsDataset As DatasetHandle = DatasetHandle.OpenDataset(destinationPointLayerName, "")
+                destinationsDataset = DatasetHandle.OpenDataset(destinationPointLayerName, "")
                 ' The destinations are held to the same two checks.
                 If destinationsDataset Is Nothing Then
                     Dim sErrMsg As String = gcsDestinSLayerName + gcsCantFindLayer + NativeMethods.GetLastErrorMessage()
@@ -833,7 +858,6 @@ Namespace AlneRix
                 End If
 
                 'Read the barriers dataset
-                Dim barriersDataset As DatasetHandle = Nothing
                 ' Barriers are optional. An empty name passes Nothing; a named layer that cannot
                 ' be opened returns 1.
                 If barriersLayerName <> "" Then
@@ -935,6 +959,10 @@ Namespace AlneRix
                 ' Every exception returns 1, with the native error text appended to its message.
                 GeneralConstants.WriteToLogFile(excError.Message + NativeMethods.GetLastErrorMessage(), sLogMsg, True)
                 Return 1
+            Finally
+                ReleaseDataset(originsDataset)
+                ReleaseDataset(destinationsDataset)
+                ReleaseDataset(barriersDataset)
             End Try
         End Function ' ClosestFacilities
 
