@@ -20,6 +20,8 @@ Partial Public Class CYVOVOOutRun
         Dim noSymptoms As String = StringDecoder.Decode(2640)
         Dim somewhatStable As Boolean = False 'good initial tests unless it says otherwise
         Dim productionReady As Boolean = False 'works well enough to put in a tool
+        Dim vPtLayer As DatasetHandle = Nothing
+        Dim vBarrierLayer As DatasetHandle = Nothing
 
         Try
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
@@ -31,7 +33,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
             'read points layer
-            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
+            vPtLayer = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
                 Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
                 GeneralConstants.WriteToLogFile(errstr, errFunName, False)
@@ -45,7 +47,6 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
             'read barriers layer
-            Dim vBarrierLayer As DatasetHandle = Nothing
             ' An empty barrier name means no barriers. vBarrierLayer then stays Nothing and is
             ' passed on as Nothing.
             If Not barriersLayerName = "" Then
@@ -159,6 +160,9 @@ Partial Public Class CYVOVOOutRun
             Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
             GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
+        Finally
+            ReleaseDataset(vPtLayer)
+            ReleaseDataset(vBarrierLayer)
         End Try
     End Function
 
@@ -174,6 +178,8 @@ Partial Public Class CYVOVOOutRun
         Dim noSymptoms As String = StringDecoder.Decode(2640)
         Dim somewhatStable As Boolean = False 'good initial tests unless it says otherwise
         Dim productionReady As Boolean = False 'works well enough to put in a tool
+        Dim vPtLayer As DatasetHandle = Nothing
+        Dim vBarrierLayer As DatasetHandle = Nothing
 
         Try
             Dim theNetwork As Network = NetworkStore.ReadNetwork(sNetworkName)
@@ -183,7 +189,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
             'read points layer
-            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
+            vPtLayer = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
                 Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
                 GeneralConstants.WriteToLogFile(errstr, errFunName, False)
@@ -195,7 +201,6 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
             'read barriers layer
-            Dim vBarrierLayer As DatasetHandle = Nothing
             If Not barriersLayerName = "" Then
                 vBarrierLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
                 If vBarrierLayer Is Nothing Then
@@ -278,6 +283,9 @@ Partial Public Class CYVOVOOutRun
             Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
             GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
+        Finally
+            ReleaseDataset(vPtLayer)
+            ReleaseDataset(vBarrierLayer)
         End Try
     End Function
 
@@ -558,6 +566,8 @@ Partial Public Class CYVOVOOutRun
         Dim noSymptoms As String = StringDecoder.Decode(2640)
         Dim somewhatStable As Boolean = False 'good initial tests unless it says otherwise
         Dim productionReady As Boolean = False 'works well enough to put in a tool
+        Dim vPtLayer As DatasetHandle = Nothing
+        Dim vBarrierLayer As DatasetHandle = Nothing
 
         Try
             'read the network from the Network Store
@@ -567,7 +577,7 @@ Partial Public Class CYVOVOOutRun
                 Return 1
             End If
             'read points
-            Dim vPtLayer As DatasetHandle = DatasetHandle.OpenDataset(pointsLayerName, "")
+            vPtLayer = DatasetHandle.OpenDataset(pointsLayerName, "")
             If vPtLayer Is Nothing Then
                 Dim errstr As String = StringDecoder.Decode(14454) & NativeMethods.GetLastErrorMessage()
                 GeneralConstants.WriteToLogFile(errstr, errFunName, False)
@@ -580,7 +590,6 @@ Partial Public Class CYVOVOOutRun
             End If
 
             'read barriers layer
-            Dim vBarrierLayer As DatasetHandle = Nothing
             ' An empty barrier name passes Nothing to the trace.
             If Not barriersLayerName = "" Then
                 vBarrierLayer = DatasetHandle.OpenDataset(barriersLayerName, "")
@@ -682,6 +691,9 @@ Partial Public Class CYVOVOOutRun
             Dim errstr As String = ex.Message & NativeMethods.GetLastErrorMessage()
             GeneralConstants.WriteToLogFile(errstr, errFunName, True)
             Return 1
+        Finally
+            ReleaseDataset(vPtLayer)
+            ReleaseDataset(vBarrierLayer)
         End Try
     End Function
 
