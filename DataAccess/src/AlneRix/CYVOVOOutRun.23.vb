@@ -22,6 +22,7 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(2640)
         Dim bIsLimited As Boolean = False
         Dim bOuputLayerExists As Boolean = False
+        Dim bariersLayer As DatasetHandle = Nothing
 
         Try
 
@@ -36,7 +37,6 @@ Partial Public Class CYVOVOOutRun
 
             ' Get input barriers if needed
             '
-            Dim bariersLayer As DatasetHandle = Nothing
             ' An empty barriers name means no barriers. The handle then stays Nothing and is
             ' passed on as Nothing to the delineation.
             If barriersLayerName <> "" Then
@@ -144,6 +144,8 @@ Partial Public Class CYVOVOOutRun
             ' code 1. No run is reported through WriteTransactionLogEntry on this path.
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(bariersLayer)
         End Try
 
     End Function
@@ -168,6 +170,8 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(2640)
         Dim bIsLimited As Boolean = False
         Dim bOuputLayerExists As Boolean = False
+        Dim pointsLayer As DatasetHandle = Nothing
+        Dim bariersLayer As DatasetHandle = Nothing
 
         Try
 
@@ -183,7 +187,7 @@ Partial Public Class CYVOVOOutRun
             ' Open inputs
             '
             ' Open input points
-            Dim pointsLayer As DatasetHandle _
+            pointsLayer _
                  = DatasetHandle.OpenDataset(pointsLayerName, "")
             If pointsLayer Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(14454) & NativeMethods.GetNewLine(), sFuncName, False)
@@ -197,7 +201,6 @@ Partial Public Class CYVOVOOutRun
             '
             ' Get input barriers if needed
             '
-            Dim bariersLayer As DatasetHandle = Nothing
             ' Barriers are optional. barriersDirectionField is passed on even when no barriers
             ' layer is opened.
             If barriersLayerName <> "" Then
@@ -293,6 +296,9 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(pointsLayer)
+            ReleaseDataset(bariersLayer)
         End Try
 
     End Function
@@ -309,9 +315,9 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(30222)
         Dim bContinue As Boolean
         Dim sMsg As String = String.Empty
+        Dim ds As DatasetHandle = Nothing
 
         Try
-            Dim ds As DatasetHandle
             Dim bStop As Boolean
             Dim bLicenseWarned As Boolean
             Dim polygonOut As DatasetHandle
@@ -410,7 +416,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -432,9 +438,9 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(30222)
         Dim bContinue As Boolean
         Dim sMsg As String = String.Empty
+        Dim ds As DatasetHandle = Nothing
 
         Try
-            Dim ds As DatasetHandle
             Dim bStop As Boolean
             Dim bLicenseWarned As Boolean
             Dim polygonOut As DatasetHandle
@@ -530,7 +536,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -552,9 +558,9 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(30222)
         Dim bContinue As Boolean
         Dim sMsg As String = String.Empty
+        Dim ds As DatasetHandle = Nothing
 
         Try
-            Dim ds As DatasetHandle
             Dim bStop As Boolean
             Dim bLicenseWarned As Boolean
             Dim polygonOut As DatasetHandle
@@ -649,7 +655,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -667,9 +673,9 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(30222)
         Dim bContinue As Boolean
         Dim sMsg As String = String.Empty
+        Dim ds As DatasetHandle = Nothing
 
         Try
-            Dim ds As DatasetHandle
             Dim bStop As Boolean
             Dim bLicenseWarned As Boolean
             Dim polygonOut As DatasetHandle
@@ -765,7 +771,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -785,9 +791,9 @@ Partial Public Class CYVOVOOutRun
         Dim sFuncGroup As String = StringDecoder.Decode(2640)
         Dim bContinue As Boolean
         Dim sMsg As String = String.Empty
+        Dim ds As DatasetHandle = Nothing
 
         Try
-            Dim ds As DatasetHandle
             Dim bStop As Boolean
             Dim bLicenseWarned As Boolean
             Dim nPoints As Long
@@ -903,7 +909,7 @@ Partial Public Class CYVOVOOutRun
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
         Finally
-
+            ReleaseDataset(ds)
         End Try
 
     End Function
