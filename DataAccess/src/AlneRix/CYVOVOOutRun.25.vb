@@ -19,10 +19,11 @@ Partial Public Class CYVOVOOutRun
                                 Optional ByVal sOutLinkName As String = "") As Integer
 
         Dim sFuncName As String = "CleanPoints"
+        Dim ds As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -42,6 +43,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -58,10 +61,11 @@ Partial Public Class CYVOVOOutRun
                                         ByVal sOutType As String) As Integer
 
         Dim sFuncName As String = "ClusterPointsDBScan"
+        Dim ds As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -75,6 +79,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -89,10 +95,11 @@ Partial Public Class CYVOVOOutRun
                                    ByVal dDistance As Double, ByVal sMethod As String) As Integer
 
         Dim sFuncName As String = "DispersePoints"
+        Dim ds As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -110,6 +117,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -125,15 +134,17 @@ Partial Public Class CYVOVOOutRun
                                            Optional ByVal bKeepSourceSref As Boolean = True) As Integer
 
         Dim sFuncName As String = "PointsAngleAndPosition"
+        Dim ds As DatasetHandle = Nothing
+        Dim dsRef As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
-            Dim dsRef As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
+            dsRef = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If dsRef Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -147,6 +158,9 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
+            ReleaseDataset(dsRef)
         End Try
 
     End Function
@@ -164,10 +178,11 @@ Partial Public Class CYVOVOOutRun
                                        ByVal dAngle As Double, ByVal sAngleField As String) As Integer
 
         Dim sFuncName As String = "PointsToRectangles"
+        Dim ds As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -182,6 +197,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -198,10 +215,11 @@ Partial Public Class CYVOVOOutRun
                                             ByVal dAngle As Double, ByVal sAngleField As String) As Integer
 
         Dim sFuncName As String = "PointsToRegularPolygons"
+        Dim ds As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -216,6 +234,8 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
         End Try
 
     End Function
@@ -232,15 +252,17 @@ Partial Public Class CYVOVOOutRun
                                Optional ByVal bKeepSourceSref As Boolean = True) As Integer
 
         Dim sFuncName As String = "SnapPoints"
+        Dim ds As DatasetHandle = Nothing
+        Dim dsRef As DatasetHandle = Nothing
 
         Try
             ' Open input layer
-            Dim ds As DatasetHandle = DatasetHandle.OpenDataset(sInDatasetName, "")
+            ds = DatasetHandle.OpenDataset(sInDatasetName, "")
             If ds Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
             End If
-            Dim dsRef As DatasetHandle = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
+            dsRef = DatasetHandle.OpenDataset(sReferenceDatasetName, "")
             If dsRef Is Nothing Then
                 GeneralConstants.WriteToLogFile(StringDecoder.Decode(57976) & NativeMethods.GetNewLine(), sFuncName, False)
                 Return 1
@@ -254,6 +276,9 @@ Partial Public Class CYVOVOOutRun
         Catch ex As Exception
             GeneralConstants.WriteToLogFile(ex.Message & NativeMethods.GetNewLine(), sFuncName, True)
             Return 1
+        Finally
+            ReleaseDataset(ds)
+            ReleaseDataset(dsRef)
         End Try
 
     End Function
