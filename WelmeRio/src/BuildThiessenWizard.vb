@@ -219,6 +219,7 @@ Public Sub New()
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
