@@ -280,8 +280,8 @@ Public Class ConnectNaturalNeighborsWizard
 
     Private Sub PopulateCurrLays()
         Dim curColLays As New Collection
-        ' Any load error is swallowed, leaving the list empty so the user can still browse for a
-        ' layer.
+        ' Any load error is shown in a message box, leaving the list empty so the user can still
+        ' browse for a layer.
         Try
             curColLays = LayerService.LoadLayers(srcLayTypes)
             If curColLays IsNot Nothing Then
@@ -294,7 +294,7 @@ Public Class ConnectNaturalNeighborsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
