@@ -253,8 +253,8 @@ Public Class ConnectToClosestPointsWizard
         Dim SomeCol As New Collection
         Try
             SomeCol = LayerService.LoadLayers(alLayType)
-            ' A missing or empty collection leaves the list empty. Load errors are swallowed too,
-            ' so the wizard still opens.
+            ' A missing or empty collection leaves the list empty. Load errors are shown in a
+            ' message box, and the wizard still opens.
             If SomeCol Is Nothing Then
                 Return
             End If
@@ -270,7 +270,7 @@ Public Class ConnectToClosestPointsWizard
                 id = cmbLay.Items.Add(SomeCol(I))
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
