@@ -47,7 +47,7 @@ Public Class ConvexHullWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
