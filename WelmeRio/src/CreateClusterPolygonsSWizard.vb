@@ -299,7 +299,7 @@ Public Class CreateClusterPolygonsSWizard
       End If
 
     Catch ex As Exception
-
+      MsgBox(ex.Message)
     End Try
 
   End Sub
