@@ -35,6 +35,7 @@ Public Class ImportDXFWizard
             End If
 
         Catch ex As Exception
+            Dim rslt = MsgBox(ex.Message)
         End Try
     End Sub
 
