@@ -44,7 +44,8 @@ Public Class ImportFromGoogleWizard
 
     Private Sub UpdateOnTimer()
 
-        ' Any exception while loading is swallowed, so the list may stay empty or partly filled.
+        ' Any exception while loading is shown in a message box; the list may stay empty or partly
+        ' filled.
         Dim collec As New Collection
         Try
             'тип слоя
@@ -60,6 +61,7 @@ Public Class ImportFromGoogleWizard
             End If
 
         Catch ex As Exception
+            Dim r1 As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
