@@ -38,8 +38,8 @@ Public Class PointAngleAndPositionWizard
 
     Private Sub LoadInputLayers()
         Dim layers As Collection = New Collection
-        ' If loading fails, the combo keeps whatever was added so far, and the browse button still
-        ' lets the user pick a layer.
+        ' If loading fails, the error is shown in a message box, the combo keeps whatever was added
+        ' so far, and the browse button still lets the user pick a layer.
         Try
             layers = App.LayerService.LoadLayers(inputLayerTypes)
             If layers IsNot Nothing Then
@@ -51,6 +51,7 @@ Public Class PointAngleAndPositionWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -66,6 +67,7 @@ Public Class PointAngleAndPositionWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
