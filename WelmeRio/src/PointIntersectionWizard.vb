@@ -37,15 +37,16 @@ Public Class PointIntersectionWizard
             lay = LayerService.LoadLayers(m_outGeoTypes)
             If Not lay Is Nothing Then
                 If lay.Count > 0 Then
-                    ' Collection is 1-based, so the loop runs from 1 to Count. If loading fails,
-                    ' the combo keeps only the items added before the failure, and no message is
-                    ' shown.
+                    ' Collection is 1-based, so the loop runs from 1 to Count. If loading fails, the
+                    ' combo keeps only the items added before the failure, and a message box shows
+                    ' the error.
                     For i As Integer = 1 To lay.Count
                         Me.cmbLay.Items.Add(lay(i))
                     Next
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private m_refGeoTypes As List(Of GeoType)
@@ -61,6 +62,7 @@ Public Class PointIntersectionWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(sender As System.Object, e As System.EventArgs) Handles cmdInputLayer.Click
