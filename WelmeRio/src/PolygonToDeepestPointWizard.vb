@@ -17,7 +17,8 @@ Public Class PolygonToDeepestPointWizard
 #Region "Заполнение комбо бокса слоями в контейнере"
     Private Sub fillLayerCmb()
         Dim layers As New Collection
-        ' On any exception the list keeps whatever was added so far, and no message is shown.
+        ' On any exception the list keeps whatever was added so far, and a message box shows the
+        ' error.
         Try
             layers = App.LayerService.LoadLayers(inLayerType)
             If Not (layers Is Nothing) Then
@@ -31,6 +32,7 @@ Public Class PolygonToDeepestPointWizard
 #End Region
             End If
         Catch ex As Exception
+            Dim msgResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
