@@ -47,8 +47,8 @@ Public Class ProjectLayerWizard
     ''' <summary> Заполнить комбо слоев </summary>
     Private Sub fillInputLayerCombo()
         Dim layList As New Collection
-        ' If loading fails, the combo keeps whatever was added before the failure, and no message
-        ' is shown.
+        ' If loading fails, the combo keeps whatever was added before the failure, and a message box
+        ' shows the error.
         Try
             layList = App.LayerService.LoadLayers(inputTypes)
             If layList IsNot Nothing Then
@@ -61,6 +61,7 @@ Public Class ProjectLayerWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim a As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -77,6 +78,7 @@ Public Class ProjectLayerWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim a As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
