@@ -209,7 +209,7 @@ Public Class PolylineCharacteristicsWizard
                 cmbLay.Items.Add(itms(i))
             Next
         Catch ex As Exception
-
+            Dim e2 = MsgBox(ex.Message)
         End Try
     End Sub
 
