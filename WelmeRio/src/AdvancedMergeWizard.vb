@@ -246,7 +246,7 @@ Public Class AdvancedMergeWizard
             Dim lc_ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
             ' After the failure message is shown, the dialog closes without running the merge.
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim lx_keepall As Boolean = Me.chkAllAtt.Checked
@@ -282,7 +282,7 @@ Public Class AdvancedMergeWizard
 
         Dim ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

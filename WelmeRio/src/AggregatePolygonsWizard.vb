@@ -195,7 +195,7 @@ Public Class AggregatePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim myResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()

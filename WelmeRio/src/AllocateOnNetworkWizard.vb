@@ -290,7 +290,7 @@ Public Class AllocateOnNetworkWizard
         ' ShowDialog blocks until the result dialog closes, and only then does this wizard close.
         Dim resShow As System.Windows.Forms.DialogResult = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub CmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -143,7 +143,7 @@ Public Class BufferPolygonsNoOverlapsWizard
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim dres As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -181,7 +181,7 @@ Public Class BufferPolygonsNoOverlapsWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click( sender As Object,  e As EventArgs) Handles cmdClose.Click

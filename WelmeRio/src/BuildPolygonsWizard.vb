@@ -171,7 +171,7 @@ Public Class BuildPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim dlgResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 
@@ -205,7 +205,7 @@ Public Class BuildPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 

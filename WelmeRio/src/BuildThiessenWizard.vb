@@ -134,7 +134,7 @@ Public Sub New()
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             Dim tolerance As Double
             ' Text that is not numeric, including an empty box, gives a tolerance of 0.
@@ -162,7 +162,7 @@ Public Sub New()
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 

@@ -147,7 +147,7 @@ Public Class CalibrateRoutesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim diagres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -213,7 +213,7 @@ Public Class CalibrateRoutesWizard
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -114,7 +114,7 @@ Public Class CheckForLoopsWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim check1 As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

@@ -141,7 +141,7 @@ Public Class ClassifyStreamWizard
         Dim adsf As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
         Me.Close()
-        Finalize()
+        Dispose()
     End Sub
 
 

@@ -154,7 +154,7 @@ Public Class CleanDangleWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim DRwfo As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -200,7 +200,7 @@ Public Class CleanDangleWizard
 
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

@@ -149,7 +149,7 @@ Public Class CleanGapsWizard
         Dim result = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -155,7 +155,7 @@ Public Class CogoInverseWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -216,7 +216,7 @@ Public Class CogoInverseWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim dresult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
 

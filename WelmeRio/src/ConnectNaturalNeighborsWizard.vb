@@ -169,7 +169,7 @@ Public Class ConnectNaturalNeighborsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim mbr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         '==== Snap distance is in the units of the  layer.
@@ -200,7 +200,7 @@ Public Class ConnectNaturalNeighborsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim mbr1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
 
     End Sub

@@ -156,7 +156,7 @@ Public Class ConnectToClosestPointsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim iRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
         Dim intRes As Integer = OPRun.ConnectToClosestPoint(lay1, lay2, tol, duplicates)
@@ -177,7 +177,7 @@ Public Class ConnectToClosestPointsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
 
     End Sub
 

@@ -151,7 +151,7 @@ Public Class ConnectUnstructuredPointsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -176,7 +176,7 @@ Public Class ConnectUnstructuredPointsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim result As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -192,7 +192,7 @@ Public Class ConvexHullWizard
         AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -184,7 +184,7 @@ Public Class CopyFieldsWizard
         Me.Close()
 
         With Me
-            .Finalize()
+            .Dispose()
         End With
 
     End Sub

@@ -132,7 +132,7 @@ Public Class CreateClusterPolygonsCWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim res = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -170,7 +170,7 @@ Public Class CreateClusterPolygonsCWizard
         Dim rs = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

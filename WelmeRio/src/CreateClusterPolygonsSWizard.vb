@@ -172,7 +172,7 @@ Public Class CreateClusterPolygonsSWizard
       App.AppContext.MainForms.ResultDialog.Owner = Owner
       App.AppContext.MainForms.ResultDialog.ShowDialog()
       Me.Close()
-      Me.Finalize()
+      Me.Dispose()
       Exit Sub
     End If
 
@@ -198,7 +198,7 @@ Public Class CreateClusterPolygonsSWizard
     App.AppContext.MainForms.ResultDialog.ShowDialog()
 
     Me.Close()
-    Me.Finalize()
+    Me.Dispose()
 
 
   End Sub

@@ -160,7 +160,7 @@ Public Class CreateConcaveHullWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res0 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     ''' <summary>
     ''' Click on Close button

@@ -179,7 +179,7 @@ Public Class DensifyPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim _res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -207,7 +207,7 @@ Public Class DensifyPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim _res1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -162,7 +162,7 @@ Public Class DispersePointsWizard
             Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -199,7 +199,7 @@ Public Class DispersePointsWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -159,7 +159,7 @@ Public Class DissolveEventsWizard
             Dim lResult As DialogResult
             lResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             Dim lEventField As String = cmbEventField.Text
             Dim lDissolveField As String = cmbDissolveField.Text
@@ -188,7 +188,7 @@ Public Class DissolveEventsWizard
             Dim lResult As DialogResult
             lResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub

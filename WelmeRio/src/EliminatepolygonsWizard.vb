@@ -175,7 +175,7 @@ Public Class EliminatePolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim myresult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -240,7 +240,7 @@ Public Class EliminatePolygonsWizard
 
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -90,7 +90,7 @@ Public Class ExportGeoJsonWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

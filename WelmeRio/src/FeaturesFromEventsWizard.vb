@@ -271,7 +271,7 @@ Public Class FeaturesFromEventsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
 
         End If
@@ -324,7 +324,7 @@ Public Class FeaturesFromEventsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 

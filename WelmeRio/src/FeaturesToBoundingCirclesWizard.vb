@@ -153,7 +153,7 @@ Public Class FeaturesToBoundingCirclesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
 
             Dim appRes As Integer = 0
@@ -176,7 +176,7 @@ Public Class FeaturesToBoundingCirclesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim result As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -164,7 +164,7 @@ Public Class FeaturesToBoundingRectanglesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 
@@ -200,7 +200,7 @@ Public Class FeaturesToBoundingRectanglesWizard
         Dim dlResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
         Close()
-        Finalize()
+        Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

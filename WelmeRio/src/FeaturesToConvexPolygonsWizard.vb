@@ -171,7 +171,7 @@ Public Class FeaturesToConvexPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -193,7 +193,7 @@ Public Class FeaturesToConvexPolygonsWizard
         ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
         Dim res1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
     End Sub
 

@@ -148,7 +148,7 @@ Public Class FillPolygonHolesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim risp2 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -145,7 +145,7 @@ Public Class FindClosestPointsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim dres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' Finish is enabled only after CheckStatus accepted this text as a number above zero.
             Dim asTol As Double = Convert.ToDouble(txtTolerance.Text)
@@ -167,7 +167,7 @@ Public Class FindClosestPointsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 

@@ -137,7 +137,7 @@ Public Class FlipPolylineZWizard
         Dim msg As String = ""
         ' The combo text is editable, so the layer is checked again at run time.
         Dim yesm = InputValidator.CheckLayerSelection(tableName, msg, "")
-        If Not yesm Then AppContext.MainForms.ResultDialog.labRes.Text = msg : AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual : AppContext.MainForms.ResultDialog.Left = Me.Left : AppContext.MainForms.ResultDialog.Top = Me.Top : AppContext.MainForms.ResultDialog.Owner = Me.Owner : AppContext.MainForms.ResultDialog.ShowDialog() : Me.Close() : Me.Finalize() : Return
+        If Not yesm Then AppContext.MainForms.ResultDialog.labRes.Text = msg : AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual : AppContext.MainForms.ResultDialog.Left = Me.Left : AppContext.MainForms.ResultDialog.Top = Me.Top : AppContext.MainForms.ResultDialog.Owner = Me.Owner : AppContext.MainForms.ResultDialog.ShowDialog() : Me.Close() : Me.Dispose() : Return
         Dim down As Boolean
         ' fraDir is hidden and nothing here shows it, so opDown stays checked and down is True.
         If Me.opDown.Checked Then down = True Else down = False
@@ -155,7 +155,7 @@ Public Class FlipPolylineZWizard
         AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual : AppContext.MainForms.ResultDialog.Left = Me.Left : AppContext.MainForms.ResultDialog.Top = Me.Top : AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim dialogResultt As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdClose.Click

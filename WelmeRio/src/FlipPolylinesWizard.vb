@@ -268,7 +268,7 @@ Public Class FlipPolylinesWizard
         ' ShowDialog is modal, so the wizard closes only after the user dismisses the result
         ' dialog.
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

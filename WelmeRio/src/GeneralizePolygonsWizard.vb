@@ -175,7 +175,7 @@ Public Class GeneralizePolygonsWizard
             Dim dres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
 
         End If
@@ -206,7 +206,7 @@ Public Class GeneralizePolygonsWizard
         Dim ret As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
 
     End Sub

@@ -176,7 +176,7 @@ Public Class GetAdjacentPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim hh As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -205,7 +205,7 @@ Public Class GetAdjacentPolygonsWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
 
     End Sub

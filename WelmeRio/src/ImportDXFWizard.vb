@@ -171,7 +171,7 @@ Public Class ImportDXFWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdClose.Click

@@ -189,7 +189,7 @@ Public Class ImportFromGoogleWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim rl = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
     End Sub
 
     ''' <summary>

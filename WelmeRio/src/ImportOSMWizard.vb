@@ -164,7 +164,7 @@ Public Class ImportOSMWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         ' Blocks until the result window closes. Only then is this form closed.
         Dim dlgres As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
-        Me.Close() : Me.Finalize()
+        Me.Close() : Me.Dispose()
     End Sub
     ''' <summary>
     ''' Закрываем форму

@@ -189,7 +189,7 @@ Public Class IntersectPolygonsWizard
             Dim DR As DialogResult
             DR = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -218,7 +218,7 @@ Public Class IntersectPolygonsWizard
         DResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

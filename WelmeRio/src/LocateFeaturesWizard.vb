@@ -204,7 +204,7 @@ Public Class LocateFeaturesWizard
             AppContext.MainForms.ResultDialog.Owner = Owner
             Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -246,7 +246,7 @@ Public Class LocateFeaturesWizard
         AppContext.MainForms.ResultDialog.Owner = Owner
         Dim resultD As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     ' Close the wizard

@@ -178,7 +178,7 @@ Public Class MergeLayersWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -167,7 +167,7 @@ Public Class MoveShapesWizard
         Dim diRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 #End Region
 

@@ -143,7 +143,7 @@ Public Class MultipointToPointWizard
         ' Displays the form
         Dim r As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

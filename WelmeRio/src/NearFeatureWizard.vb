@@ -209,7 +209,7 @@ Public Class NearFeatureWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            MyBase.Finalize()
+            MyBase.Dispose()
             Exit Sub
         End If
 
@@ -240,7 +240,7 @@ Public Class NearFeatureWizard
 
         ok = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        MyBase.Finalize()
+        MyBase.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

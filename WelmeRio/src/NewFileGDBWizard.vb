@@ -79,7 +79,7 @@ Public Class NewFileGDBWizard
         Global.App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim rDlg = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

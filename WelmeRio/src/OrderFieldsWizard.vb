@@ -140,7 +140,7 @@ Public Class OrderFieldsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize() ' Free the associated memory'
+            Me.Dispose() ' Free the associated memory'
         Else
 
 
@@ -169,7 +169,7 @@ Public Class OrderFieldsWizard
             Dim result As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
             ' Close the current object window and free the associated memory
-            Me.Close() : Me.Finalize()
+            Me.Close() : Me.Dispose()
         End If
     End Sub
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -271,7 +271,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -210,7 +210,7 @@ Public Class PerpendicularsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim s As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
         ' Finish is enabled only after VerifyDialogs accepted this text as a positive number.
@@ -239,7 +239,7 @@ Public Class PerpendicularsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim scl As Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

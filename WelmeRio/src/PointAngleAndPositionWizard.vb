@@ -179,7 +179,7 @@ Public Class PointAngleAndPositionWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' Finish is enabled only after CheckInputs has accepted the tolerance as a positive
             ' number. Every edit of the text box runs CheckInputs again.
@@ -203,7 +203,7 @@ Public Class PointAngleAndPositionWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 

@@ -169,7 +169,7 @@ Public Class PointIntersectionWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim transferAtt As Boolean = Me.chkTransferAtt.Checked
@@ -189,7 +189,7 @@ Public Class PointIntersectionWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim ris As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClosee_Click(sender As System.Object, e As System.EventArgs) Handles cmdClose.Click

@@ -135,7 +135,7 @@ Public Class Points2PiesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             res_dialog = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         ' Get type of angle
@@ -191,7 +191,7 @@ Public Class Points2PiesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

@@ -188,7 +188,7 @@ Public Class PointsToPointsZMWizard
         End With
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

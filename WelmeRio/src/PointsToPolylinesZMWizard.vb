@@ -232,7 +232,7 @@ Public Class PointsToPolylinesZMWizard
 
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub 'cmdFinish_Click
 

@@ -151,7 +151,7 @@ Public Class PointsToRectanglesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Exit Sub
         Else
             Dim wWid As String
@@ -229,7 +229,7 @@ Public Class PointsToRectanglesWizard
             Dim dResCommon As DialogResult
             dResCommon = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 

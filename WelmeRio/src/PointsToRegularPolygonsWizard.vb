@@ -144,7 +144,7 @@ Public Class PointsToRegularPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim resD As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -199,7 +199,7 @@ Public Class PointsToRegularPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

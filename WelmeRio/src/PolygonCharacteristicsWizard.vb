@@ -189,7 +189,7 @@ Public Class PolygonCharacteristicsWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -205,7 +205,7 @@ Public Class PolygonOuterBoundariesWizard
             App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -233,7 +233,7 @@ Public Class PolygonOuterBoundariesWizard
         '--- close the form
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
     End Sub
 

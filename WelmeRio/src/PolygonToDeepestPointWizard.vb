@@ -154,7 +154,7 @@ Public Class PolygonToDeepestPointWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             mRes = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             '99. Запуск алгоритма, возврат результата, помещение результатов в слои, показ результатов
             '   Выполнение в AlneRix
@@ -175,7 +175,7 @@ Public Class PolygonToDeepestPointWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             mRes = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
 #End Region
         End If
     End Sub

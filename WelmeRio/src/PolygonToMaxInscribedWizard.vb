@@ -166,7 +166,7 @@ Public Class PolygonToMaxInscribedWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim dlgres = App.AppContext.MainForms.ResultDialog.ShowDialog
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
 
@@ -187,7 +187,7 @@ Public Class PolygonToMaxInscribedWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim dlgres2 = App.AppContext.MainForms.ResultDialog.ShowDialog
         Close()
-        Finalize()
+        Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

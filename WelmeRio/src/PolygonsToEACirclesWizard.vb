@@ -161,7 +161,7 @@ Public Class PolygonsToEACirclesWizard
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' Only 0 counts as success. Any other code clears the stored result path.
             Dim res As Integer = cyvovo_OUT.PolygonsToEqualAreaCircles(inputLayerName, ouputLayerName)
@@ -178,7 +178,7 @@ Public Class PolygonsToEACirclesWizard
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
             AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 

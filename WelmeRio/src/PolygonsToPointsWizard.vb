@@ -175,7 +175,7 @@ Public Class PolygonsToPointsWizard
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim rres = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

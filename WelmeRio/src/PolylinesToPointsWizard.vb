@@ -199,7 +199,7 @@ Public Class PolylinesToPointsWizard
         Dim eRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

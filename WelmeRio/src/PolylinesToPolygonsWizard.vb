@@ -195,7 +195,7 @@ Public Class PolylinesToPolygonsWizard
         Dim msgres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

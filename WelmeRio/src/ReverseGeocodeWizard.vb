@@ -207,7 +207,7 @@ Public Class ReverseGeocodeWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            MyBase.Finalize()
+            MyBase.Dispose()
             Exit Sub
         End If
 
@@ -261,7 +261,7 @@ Public Class ReverseGeocodeWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        MyBase.Finalize()
+        MyBase.Dispose()
 
     End Sub
 

@@ -157,7 +157,7 @@ Public Class ServiceAreaWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim theDialogResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

@@ -214,7 +214,7 @@ Public Class ShortestPathDijkstraWizard
         Dim saveDlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -134,7 +134,7 @@ Public Class SmoothPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim drr = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim sSplineType As String
@@ -199,7 +199,7 @@ Public Class SmoothPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

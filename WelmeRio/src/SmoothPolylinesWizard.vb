@@ -133,7 +133,7 @@ Public Class SmoothPolylinesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim result1 As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -203,7 +203,7 @@ Public Class SmoothPolylinesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim result As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Me.Close()

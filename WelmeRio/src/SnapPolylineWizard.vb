@@ -185,7 +185,7 @@ Public Class SnapPolylineWizard
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             ' The form closes after the message, so a failed selection check ends the wizard.
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else ' parameters are Ok
             toleranceText = txtTolerance.Text
             treatType = chkKeepSourceSref.Checked
@@ -232,7 +232,7 @@ Public Class SnapPolylineWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim dlg = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub

@@ -227,7 +227,7 @@ Public Class SpatialJoinWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim frst As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             'tools specific vars
             Dim T As Double = Convert.ToDouble(txtTolerance.Text)
@@ -286,7 +286,7 @@ Public Class SpatialJoinWizard
             Dim frst As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             ' close this form
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub

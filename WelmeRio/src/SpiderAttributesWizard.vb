@@ -229,7 +229,7 @@ Public Class SpiderAttributesWizard
             Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -257,7 +257,7 @@ Public Class SpiderAttributesWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As System.Object, e As System.EventArgs) Handles cmdClose.Click

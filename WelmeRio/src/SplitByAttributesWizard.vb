@@ -183,7 +183,7 @@ Public Class SplitByAttributesWizard
             Dim resDialog As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -207,7 +207,7 @@ Public Class SplitByAttributesWizard
         AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

@@ -146,7 +146,7 @@ Public Class StationLinesWizard
       ' Show the Dialog.
       Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
       Me.Close()
-      Me.Finalize()
+      Me.Dispose()
       Exit Sub
     End If
 
@@ -202,7 +202,7 @@ Public Class StationLinesWizard
     App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
     App.AppContext.MainForms.ResultDialog.ShowDialog()
     Me.Close()
-    Me.Finalize()
+    Me.Dispose()
   End Sub
 
   Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -262,7 +262,7 @@ Public Class SymmetricalDifferenceWizard
             Dim rspM As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
 
         End If
@@ -293,7 +293,7 @@ Public Class SymmetricalDifferenceWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
 
     End Sub

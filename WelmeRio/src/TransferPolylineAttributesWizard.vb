@@ -261,7 +261,7 @@ Public Class TransferPolylineAttributesWizard
 
                 Dim DialogResult As DialogResult = .ShowDialog
                 Me.Close()
-                Me.Finalize()
+                Me.Dispose()
             End With
 
             Exit Sub
@@ -318,7 +318,7 @@ Public Class TransferPolylineAttributesWizard
 
             Dim DialogResult As DialogResult = .ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End With
     End Sub
     '..............................................................................

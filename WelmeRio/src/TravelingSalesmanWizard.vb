@@ -279,7 +279,7 @@ Public Class TravelingSalesmanWizard
         ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
         Dim dlgResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

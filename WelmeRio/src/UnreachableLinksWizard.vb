@@ -198,7 +198,7 @@ Public Class UnreachableLinksWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         '
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -207,7 +207,7 @@ Public Class VectorGridWizard
 
         Me.Close()
 
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

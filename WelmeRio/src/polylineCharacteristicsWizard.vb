@@ -145,7 +145,7 @@ Public Class PolylineCharacteristicsWizard
         Dim responce As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
