@@ -239,22 +239,23 @@ Module EGWFunc
             sInstallPath = ""
             Dim sRegKey As String = "SOFTWARE\MiviLin\VelriVan"
             Dim sKey As String = "InstallPath"
-            Dim lmReg As Microsoft.Win32.RegistryKey
-            Dim regKey As Microsoft.Win32.RegistryKey
-            lmReg = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            regKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
+            Using lmBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64),
+                  cuBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
 
-            lmReg = lmReg.OpenSubKey(sRegKey)
-            If Not lmReg Is Nothing Then
-                sInstallPath = lmReg.GetValue(sKey).ToString()
-            Else
-                regKey = regKey.OpenSubKey(sRegKey)
-                If Not regKey Is Nothing Then
-                    sInstallPath = regKey.GetValue(sKey).ToString()
-                Else
+                Using lmReg As Microsoft.Win32.RegistryKey = lmBase.OpenSubKey(sRegKey)
+                    If Not lmReg Is Nothing Then
+                        sInstallPath = lmReg.GetValue(sKey).ToString()
+                    Else
+                        Using regKey As Microsoft.Win32.RegistryKey = cuBase.OpenSubKey(sRegKey)
+                            If Not regKey Is Nothing Then
+                                sInstallPath = regKey.GetValue(sKey).ToString()
+                            Else
 
-                End If
-            End If
+                            End If
+                        End Using
+                    End If
+                End Using
+            End Using
             Return sInstallPath
         Catch ex As Exception
             Return ""
@@ -296,20 +297,21 @@ Module EGWFunc
             Dim InstallPath As String = ""
             Dim RegistryKeyPath As String = "SOFTWARE\MiviLin\VelriVan"
             Dim RegistryValueName As String = "InstallPath"
-            Dim LocalMachineKey As Microsoft.Win32.RegistryKey
-            Dim CurrentUserKey As Microsoft.Win32.RegistryKey
-            LocalMachineKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64)
-            CurrentUserKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
+            Using LocalMachineBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Microsoft.Win32.RegistryView.Registry64),
+                  CurrentUserBase As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.CurrentUser, Microsoft.Win32.RegistryView.Registry64)
 
-            LocalMachineKey = LocalMachineKey.OpenSubKey(RegistryKeyPath)
-            If Not LocalMachineKey Is Nothing Then
-                InstallPath = LocalMachineKey.GetValue(RegistryValueName).ToString()
-            Else
-                CurrentUserKey = CurrentUserKey.OpenSubKey(RegistryKeyPath)
-                If Not CurrentUserKey Is Nothing Then
-                    InstallPath = CurrentUserKey.GetValue(RegistryValueName).ToString()
-                End If
-            End If
+                Using LocalMachineKey As Microsoft.Win32.RegistryKey = LocalMachineBase.OpenSubKey(RegistryKeyPath)
+                    If Not LocalMachineKey Is Nothing Then
+                        InstallPath = LocalMachineKey.GetValue(RegistryValueName).ToString()
+                    Else
+                        Using CurrentUserKey As Microsoft.Win32.RegistryKey = CurrentUserBase.OpenSubKey(RegistryKeyPath)
+                            If Not CurrentUserKey Is Nothing Then
+                                InstallPath = CurrentUserKey.GetValue(RegistryValueName).ToString()
+                            End If
+                        End Using
+                    End If
+                End Using
+            End Using
 
             ' If no registry key is found, InstallPath stays empty, this file test fails, and the
             ' user gets the configuration message.
@@ -318,13 +320,14 @@ Module EGWFunc
                 MsgBox("ET GeoWizards not installed or not correctly configured!" & vbNewLine & "Open ET GeoWizards dialog from Windows ==> Settings to correct.")
                 Exit Sub
             End If
-            Dim Process As New Diagnostics.Process()
-            Process.StartInfo.FileName = ExePath
-            Process.StartInfo.Arguments = LayerNameList
+            Using Process As New Diagnostics.Process()
+                Process.StartInfo.FileName = ExePath
+                Process.StartInfo.Arguments = LayerNameList
 
-            ' The toolkit runs on its own. The add-in does not wait for it to exit.
-            Process.Start()
-            Dim ProcessId As Integer = Process.Id
+                ' The toolkit runs on its own. The add-in does not wait for it to exit.
+                Process.Start()
+                Dim ProcessId As Integer = Process.Id
+            End Using
 
         Catch Exception As System.Exception
             MsgBox(Err.Description)
@@ -394,12 +397,13 @@ Class CYVOVO12UG
                 MsgBox("ET GeoWizards User Guide not found.")
                 Exit Sub
             End If
-            Dim prcs As New Process()
-            ' A .NET Framework Process uses the shell by default, so the .chm file opens in its
-            ' associated viewer.
-            prcs.StartInfo.FileName = sTrg
-            prcs.Start()
-            Dim id As Integer = prcs.Id
+            Using prcs As New Process()
+                ' A .NET Framework Process uses the shell by default, so the .chm file opens in its
+                ' associated viewer.
+                prcs.StartInfo.FileName = sTrg
+                prcs.Start()
+                Dim id As Integer = prcs.Id
+            End Using
         Catch ex As Exception
             MsgBox("Error opening ET GeoWizards User Guide!")
         End Try
@@ -444,6 +448,7 @@ Class CYVOVO12Results
                     ET_AddLayerToCurrentMap(sLayerPath)
                 End If
             End With
+            HV.Dispose()
         Catch ex As Exception
             MsgBox(Err.Description)
         Finally

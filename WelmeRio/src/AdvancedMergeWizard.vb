@@ -33,8 +33,8 @@ Public Class AdvancedMergeWizard
 
         Dim lc_res As New Collection
 
-        ' Any exception is swallowed. The combo keeps whatever items were added before the
-        ' failure, or none.
+        ' Any exception is shown in a message box. The combo keeps whatever items were added
+        ' before the failure, or none.
         Try
             lc_res = LayerService.LoadLayers(Me.inputGeoTypes)
             If lc_res Is Nothing = False Then
@@ -55,7 +55,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-
+            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
 
 
         End Try
@@ -85,7 +85,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-
+            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
 
 
         End Try
@@ -246,7 +246,7 @@ Public Class AdvancedMergeWizard
             Dim lc_ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
             ' After the failure message is shown, the dialog closes without running the merge.
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         Dim lx_keepall As Boolean = Me.chkAllAtt.Checked
@@ -282,7 +282,7 @@ Public Class AdvancedMergeWizard
 
         Dim ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

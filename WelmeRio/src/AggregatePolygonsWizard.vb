@@ -195,7 +195,7 @@ Public Class AggregatePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim myResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
         Me.Close()
@@ -298,7 +298,7 @@ Public Class AggregatePolygonsWizard
                 Dim idx As Integer = cmbLay.Items.Add(colPolygonLayers(i))
             Next i
         Catch ex As Exception
-
+            Dim myMsgResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -61,7 +61,7 @@ Public Class AllocateOnNetworkWizard
     '--------------------------------------------------------------------------- 
     Private Sub PopulateLayList()
         ' The new Collection is replaced by LoadLayers. An exception leaves the combo empty
-        ' without any message.
+        ' and is shown in a message box.
         Dim colRecSet As New Collection
         Try
             colRecSet = App.LayerService.LoadLayers(Me.lay)
@@ -76,6 +76,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -95,12 +96,13 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
     ''' <summary>
     ''' Fills the barrier combo with the layers LoadLayers returns for barrierLay. Failures are
-    ''' swallowed as in the routines above.
+    ''' shown in a message box as in the routines above.
     ''' </summary>
     Private Sub PopulateBarriers()
         Dim colRecSet As New Collection
@@ -115,6 +117,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -287,7 +290,7 @@ Public Class AllocateOnNetworkWizard
         ' ShowDialog blocks until the result dialog closes, and only then does this wizard close.
         Dim resShow As System.Windows.Forms.DialogResult = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub CmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -423,10 +426,9 @@ Public Class AllocateOnNetworkWizard
             Exit Sub
         End If
         Dim num As Integer
-        If IsNumeric(Trim(txtNumFac.Text)) Then
-            ' The count goes through Convert.ToInt16 here as well, so text above 32767 throws
-            ' OverflowException out of whichever event handler called LayerCompleted.
-            num = Convert.ToInt16(Trim(txtNumFac.Text))
+        Dim num16 As Short
+        If Short.TryParse(Trim(txtNumFac.Text), num16) Then
+            num = num16
             If num <= 0 Then
                 labMessage.Text = "You need to have at least one facility allocated"
                 cmdFinish.Enabled = False

@@ -52,6 +52,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillRefLayer()
@@ -69,6 +70,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
@@ -145,7 +147,7 @@ Public Class CalibrateRoutesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim diagres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -211,7 +213,7 @@ Public Class CalibrateRoutesWizard
         Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

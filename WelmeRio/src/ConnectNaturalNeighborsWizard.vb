@@ -169,7 +169,7 @@ Public Class ConnectNaturalNeighborsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             Dim mbr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
         '==== Snap distance is in the units of the  layer.
@@ -200,7 +200,7 @@ Public Class ConnectNaturalNeighborsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Owner
         Dim mbr1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
 
     End Sub
@@ -280,8 +280,8 @@ Public Class ConnectNaturalNeighborsWizard
 
     Private Sub PopulateCurrLays()
         Dim curColLays As New Collection
-        ' Any load error is swallowed, leaving the list empty so the user can still browse for a
-        ' layer.
+        ' Any load error is shown in a message box, leaving the list empty so the user can still
+        ' browse for a layer.
         Try
             curColLays = LayerService.LoadLayers(srcLayTypes)
             If curColLays IsNot Nothing Then
@@ -294,7 +294,7 @@ Public Class ConnectNaturalNeighborsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 

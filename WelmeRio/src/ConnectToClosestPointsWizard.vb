@@ -156,7 +156,7 @@ Public Class ConnectToClosestPointsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim iRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Finalize()
+            Dispose()
             Exit Sub
         End If
         Dim intRes As Integer = OPRun.ConnectToClosestPoint(lay1, lay2, tol, duplicates)
@@ -177,7 +177,7 @@ Public Class ConnectToClosestPointsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Finalize()
+        Dispose()
 
     End Sub
 
@@ -253,8 +253,8 @@ Public Class ConnectToClosestPointsWizard
         Dim SomeCol As New Collection
         Try
             SomeCol = LayerService.LoadLayers(alLayType)
-            ' A missing or empty collection leaves the list empty. Load errors are swallowed too,
-            ' so the wizard still opens.
+            ' A missing or empty collection leaves the list empty. Load errors are shown in a
+            ' message box, and the wizard still opens.
             If SomeCol Is Nothing Then
                 Return
             End If
@@ -270,7 +270,7 @@ Public Class ConnectToClosestPointsWizard
                 id = cmbLay.Items.Add(SomeCol(I))
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -47,7 +47,7 @@ Public Class ConvexHullWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -192,7 +192,7 @@ Public Class ConvexHullWizard
         AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click

@@ -48,7 +48,7 @@ Public Class CopyFieldsWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -184,7 +184,7 @@ Public Class CopyFieldsWizard
         Me.Close()
 
         With Me
-            .Finalize()
+            .Dispose()
         End With
 
     End Sub

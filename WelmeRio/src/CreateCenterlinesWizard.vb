@@ -177,7 +177,7 @@ Public Class CreateCenterlinesWizard
         AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -299,7 +299,7 @@ Public Class CreateCenterlinesWizard
                 i = i + 1
             End While
         Catch myError As Exception
-
+            Dim rep As MsgBoxResult = MsgBox(myError.Message)
         End Try
     End Sub
 

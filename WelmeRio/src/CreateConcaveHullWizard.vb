@@ -160,7 +160,7 @@ Public Class CreateConcaveHullWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim res0 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     ''' <summary>
     ''' Click on Close button
@@ -365,7 +365,7 @@ Public Class CreateConcaveHullWizard
                 End If
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub

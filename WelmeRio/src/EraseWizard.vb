@@ -50,6 +50,7 @@ Public Class EraseWizard
                     'Do nothing
             End Select
         Catch ex As Exception
+            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -70,6 +71,7 @@ Public Class EraseWizard
                 End Select
             End If
         Catch ex As Exception
+            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -245,7 +247,7 @@ Public Class EraseWizard
         Dim mb As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdClose.Click

@@ -76,7 +76,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
 
@@ -107,7 +107,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
     End Sub
@@ -271,7 +271,7 @@ Public Class FeaturesFromEventsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Finalize()
+            Dispose()
             Exit Sub
 
         End If
@@ -324,7 +324,7 @@ Public Class FeaturesFromEventsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
-        Finalize()
+        Dispose()
 
     End Sub
 

@@ -42,6 +42,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub LoadRefLayers()
@@ -57,6 +58,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
@@ -187,7 +189,7 @@ Public Class IntersectPolygonsWizard
             Dim DR As DialogResult
             DR = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -216,7 +218,7 @@ Public Class IntersectPolygonsWizard
         DResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click

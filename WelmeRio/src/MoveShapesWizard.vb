@@ -28,6 +28,7 @@ Public Class MoveShapesWizard
                 End If
             End If
         Catch ex As Exception
+            Dim Result = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -166,7 +167,7 @@ Public Class MoveShapesWizard
         Dim diRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 #End Region
 

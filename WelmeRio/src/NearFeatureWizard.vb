@@ -45,7 +45,8 @@ Public Class NearFeatureWizard
 
 #Region "Components"
     ''' <summary>
-    ''' Any exception while loading is caught silently, so the list may be empty or partly filled.
+    ''' Any exception while loading is shown in a message box, and the list may be empty or partly
+    ''' filled.
     ''' </summary>
     Private Sub FillCmbLayers()
         Dim layerList As New Collection
@@ -62,7 +63,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim answer = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -80,7 +81,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-
+            Dim answer = MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
@@ -208,7 +209,7 @@ Public Class NearFeatureWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            MyBase.Finalize()
+            MyBase.Dispose()
             Exit Sub
         End If
 
@@ -239,7 +240,7 @@ Public Class NearFeatureWizard
 
         ok = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        MyBase.Finalize()
+        MyBase.Dispose()
 
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

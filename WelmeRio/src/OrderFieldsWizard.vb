@@ -140,7 +140,7 @@ Public Class OrderFieldsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize() ' Free the associated memory'
+            Me.Dispose() ' Free the associated memory'
         Else
 
 
@@ -169,7 +169,7 @@ Public Class OrderFieldsWizard
             Dim result As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
             ' Close the current object window and free the associated memory
-            Me.Close() : Me.Finalize()
+            Me.Close() : Me.Dispose()
         End If
     End Sub
     Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdClose.Click
@@ -286,6 +286,7 @@ Public Class OrderFieldsWizard
                 Next i
             End If
         Catch e As Exception
+            MsgBox(e.Message)
         End Try
     End Sub
     Private Sub loadFields()
@@ -301,6 +302,9 @@ Public Class OrderFieldsWizard
     End Sub
 #Region "filterd Field"
     Private Sub cmbDisFields_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDisFields.SelectedIndexChanged
+        If cmbDisFields.SelectedIndex = -1 Then
+            Exit Sub
+        End If
         ' A field already in the list is not added twice.
         If Not lst2.Items.Contains(cmbDisFields.Text) Then
             Dim i As Integer = lst2.Items.Add(cmbDisFields.Text)

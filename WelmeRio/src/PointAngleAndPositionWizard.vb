@@ -38,8 +38,8 @@ Public Class PointAngleAndPositionWizard
 
     Private Sub LoadInputLayers()
         Dim layers As Collection = New Collection
-        ' If loading fails, the combo keeps whatever was added so far, and the browse button still
-        ' lets the user pick a layer.
+        ' If loading fails, the error is shown in a message box, the combo keeps whatever was added
+        ' so far, and the browse button still lets the user pick a layer.
         Try
             layers = App.LayerService.LoadLayers(inputLayerTypes)
             If layers IsNot Nothing Then
@@ -51,6 +51,7 @@ Public Class PointAngleAndPositionWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -66,6 +67,7 @@ Public Class PointAngleAndPositionWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -177,7 +179,7 @@ Public Class PointAngleAndPositionWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             ' Finish is enabled only after CheckInputs has accepted the tolerance as a positive
             ' number. Every edit of the text box runs CheckInputs again.
@@ -201,7 +203,7 @@ Public Class PointAngleAndPositionWizard
             App.AppContext.MainForms.ResultDialog.Owner = Owner
             App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
     End Sub
 

@@ -144,7 +144,7 @@ Public Class PointsToRegularPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim resD As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
         End If
 
@@ -199,7 +199,7 @@ Public Class PointsToRegularPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
@@ -256,8 +256,8 @@ Public Class PointsToRegularPolygonsWizard
             Exit Sub
         End If
 
-        If IsNumeric(Trim(txtSides.Text)) Then
-            Dim inum As Integer = Convert.ToInt32(Trim(txtSides.Text))
+        Dim inum As Integer
+        If Integer.TryParse(Trim(txtSides.Text), inum) Then
             If inum < 3 Then
                 labMessage.Text = App.StringTable.Lookup(91488)
                 cmdFinish.Enabled = False
@@ -312,7 +312,8 @@ Public Class PointsToRegularPolygonsWizard
 
     Private Sub FillLayerCombo()
         Dim layList As Collection = New Collection
-        ' Any exception while loading is swallowed; the combo keeps the items added before it.
+        ' Any exception while loading is shown in a message box; the combo keeps the items added
+        ' before it.
         Try
             layList = App.LayerService.LoadLayers(_inputGeoTypes)
             If layList IsNot Nothing Then
@@ -325,6 +326,7 @@ Public Class PointsToRegularPolygonsWizard
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

@@ -189,7 +189,7 @@ Public Class PolygonCharacteristicsWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -282,7 +282,7 @@ Public Class PolygonCharacteristicsWizard
             End If
 
         Catch ex As Exception
-
+            Dim result As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -39,6 +39,7 @@ Public Class PolylinesToPointsWizard
                 End If
             End If
         Catch ex As Exception
+            Dim res As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -198,7 +199,7 @@ Public Class PolylinesToPointsWizard
         Dim eRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -43,6 +43,7 @@ Public Class PolylinesToPolygonsWizard
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -194,7 +195,7 @@ Public Class PolylinesToPolygonsWizard
         Dim msgres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 

@@ -29,7 +29,7 @@ Public Class ShortestPathDijkstraWizard
         ' The base element makes relative links and images in the help page resolve against
         ' startDir.
         Dim MMurl$ = "<!DOCTYPE HTML><html><head><base href=""" & startDir & """ /></head><body>"
-        helpBrowser.Navigate(MMurl)
+        helpBrowser.DocumentText = MMurl
 
         ' Both the start-location list and the barrier list only offer point layers.
         cmbInputLayerType = New List(Of GeoType)
@@ -214,7 +214,7 @@ Public Class ShortestPathDijkstraWizard
         Dim saveDlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
 
     End Sub
 
@@ -290,7 +290,7 @@ Public Class ShortestPathDijkstraWizard
 
     End Sub
     ''' <summary>
-    ''' Any exception leaves the items added so far and shows no message.
+    ''' Any exception leaves the items added so far and is shown in a message box.
     ''' </summary>
     Private Sub LoadLayInput()
 
@@ -311,7 +311,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
-
+            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -334,6 +334,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
+            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -133,7 +133,7 @@ Public Class SmoothPolylinesWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim result1 As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Return
         End If
 
@@ -203,7 +203,7 @@ Public Class SmoothPolylinesWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         Dim result As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
     End Sub
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Me.Close()
@@ -285,7 +285,7 @@ Public Class SmoothPolylinesWizard
     End Sub
     ''' <summary>
     ''' Fills cmbLay with layers of the types in fGeos, which is polylines only. Any exception is
-    ''' swallowed and leaves the list as far as it got.
+    ''' shown in a message box and leaves the list as far as it got.
     ''' </summary>
     Private Sub mLayersList()
         Dim coll As New Microsoft.VisualBasic.Collection
@@ -301,7 +301,7 @@ Public Class SmoothPolylinesWizard
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

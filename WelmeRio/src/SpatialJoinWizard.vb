@@ -58,8 +58,8 @@ Public Class SpatialJoinWizard
         Dim layers As New Collection
         Try
 
-            ' The returned collection is indexed from 1. An exception leaves the combo with only
-            ' the items added before it was thrown.
+            ' The returned collection is indexed from 1. An exception is shown in a message box
+            ' and leaves the combo with only the items added before it was thrown.
             layers = LayerService.LoadLayers(m_validTargetlayers)
             If layers IsNot Nothing Then
                 Select Case layers.Count
@@ -71,7 +71,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -93,7 +93,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-
+            Dim msg As MsgBoxResult = MsgBox(ex.Message)
         End Try
     End Sub
 #Region "Target Layer"
@@ -227,7 +227,7 @@ Public Class SpatialJoinWizard
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
             Dim frst As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         Else
             'tools specific vars
             Dim T As Double = Convert.ToDouble(txtTolerance.Text)
@@ -286,7 +286,7 @@ Public Class SpatialJoinWizard
             Dim frst As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog
             ' close this form
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
         End If
 
     End Sub
@@ -448,7 +448,7 @@ Public Class SpatialJoinWizard
     ''' </summary>
     Private Sub cmbDisFields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDisFields.SelectedIndexChanged
         Dim lyr = cmbRefLay.Text
-        If lyr.Length = 0 Then
+        If lyr.Length = 0 OrElse cmbDisFields.SelectedIndex = -1 Then
             Exit Sub
         End If
         Dim nm = cmbDisFields.Text

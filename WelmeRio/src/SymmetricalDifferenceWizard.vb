@@ -47,8 +47,8 @@ Public Class SymmetricalDifferenceWizard
 
         Dim shpList = New Collection
 
-        ' A failure while loading layers is not reported, and the combo keeps whatever items were
-        ' added before it.
+        ' A failure while loading layers is shown in a message box, and the combo keeps whatever
+        ' items were added before it.
         Try
 
             shpList = App.LayerService.LoadLayers(lstGeoItemType)
@@ -72,7 +72,7 @@ Public Class SymmetricalDifferenceWizard
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -102,7 +102,7 @@ Public Class SymmetricalDifferenceWizard
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -262,7 +262,7 @@ Public Class SymmetricalDifferenceWizard
             Dim rspM As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
-            Me.Finalize()
+            Me.Dispose()
             Exit Sub
 
         End If
@@ -293,7 +293,7 @@ Public Class SymmetricalDifferenceWizard
         App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
-        Me.Finalize()
+        Me.Dispose()
         Exit Sub
 
     End Sub
