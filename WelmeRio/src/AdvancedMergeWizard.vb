@@ -55,7 +55,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
 
         End Try
@@ -85,7 +85,7 @@ Public Class AdvancedMergeWizard
 
             End If
         Catch ex As Exception
-            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
 
         End Try
@@ -135,7 +135,7 @@ Public Class AdvancedMergeWizard
 
         Catch ex As Exception
 
-            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
 
         End Try
@@ -216,7 +216,7 @@ Public Class AdvancedMergeWizard
             Exit Sub
 
         Catch ex As Exception
-            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the result fires CheckInputs, which disables Finish.
             Me.txtResult.Text = String.Empty
             Exit Sub
@@ -410,7 +410,7 @@ Public Class AdvancedMergeWizard
 
         Catch ex As Exception
 
-            Dim msgret As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
 
         End Try

@@ -75,7 +75,7 @@ Public Class AggregatePolygonsWizard
             CheckData()
 
         Catch ex As Exception
-            Dim myMsgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
@@ -298,7 +298,7 @@ Public Class AggregatePolygonsWizard
                 Dim idx As Integer = cmbLay.Items.Add(colPolygonLayers(i))
             Next i
         Catch ex As Exception
-            Dim myMsgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

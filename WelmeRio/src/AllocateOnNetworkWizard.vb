@@ -76,7 +76,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -96,7 +96,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -117,7 +117,7 @@ Public Class AllocateOnNetworkWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -178,7 +178,7 @@ Public Class AllocateOnNetworkWizard
             LayerCompleted()
 
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -473,7 +473,7 @@ Public Class AllocateOnNetworkWizard
             'Redo check and enable the finish
             LayerCompleted()
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -595,7 +595,7 @@ Public Class AllocateOnNetworkWizard
 
             LayerCompleted()
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub

@@ -351,7 +351,7 @@ Public Class BatchClipWizard
             ToggleStatus()
 
         Catch ex As Exception
-            Dim msgres = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

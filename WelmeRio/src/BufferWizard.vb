@@ -75,7 +75,7 @@ Public Class BufferWizard
         Try
             ' The output is chosen only after an input layer is set.
             If cmbLay.Text = String.Empty Then
-                Dim res As MsgBoxResult = MsgBox("Set input layer and try again.", MsgBoxStyle.OkOnly, "Вы чего?")
+                MsgBox("Set input layer and try again.", MsgBoxStyle.OkOnly, "Вы чего?")
                 Return
             End If
             Dim dlg As New GeoCore.Tools.ValbeLix
@@ -392,7 +392,7 @@ Public Class BufferWizard
             End If
 
         Catch ex As Exception
-            Dim res = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' Смена входного слоя заставляет обновить списки полей по которым производится NNbuffer

@@ -74,7 +74,7 @@ Public Class BuildPolygonsWizard
             CheckStatus()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -324,7 +324,7 @@ Public Class BuildPolygonsWizard
             End If
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -357,7 +357,7 @@ Public Class BuildPolygonsWizard
             CheckStatus()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -66,7 +66,7 @@ Public Class BulkImportFromArcGISServer
         Try
             ' The output can only be chosen after at least one layer is selected.
             If (listLay.SelectedItems.Count = 0) Then
-                Dim msg As MsgBoxResult = MsgBox(App.StringTable.Lookup(62110), vbOKOnly, App.StringTable.Lookup(10131))
+                MsgBox(App.StringTable.Lookup(62110), vbOKOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
             Dim fileName As String

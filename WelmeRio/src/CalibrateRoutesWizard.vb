@@ -52,7 +52,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillRefLayer()
@@ -70,7 +70,7 @@ Public Class CalibrateRoutesWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
@@ -103,7 +103,7 @@ Public Class CalibrateRoutesWizard
                 SetParam()
             End If
         Catch ex As Exception
-            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -277,7 +277,7 @@ Public Class CalibrateRoutesWizard
             ' case where the text did not change and no event fires.
             SetParam()
         Catch ex As Exception
-            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Emptying the output raises TextChanged, so Finish is disabled again.
             txtResult.Text = String.Empty
         End Try
@@ -317,7 +317,7 @@ Public Class CalibrateRoutesWizard
             End If
             SetParam()
         Catch ex As Exception
-            Dim messageBoxVB As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -356,7 +356,7 @@ Public Class CalibrateRoutesWizard
         End If
         'verifica che sia genenrata
         If Not PathValidator.IsValidPath(layName) Then
-            Dim messageBoxVB As MsgBoxResult = MsgBox(StringTable.Lookup(71182))
+            MsgBox(StringTable.Lookup(71182))
             ' Clearing the text raises cmbLay.TextChanged, which empties the route ID list and
             ' reruns SetParam. That nested run stops at the empty-name check and shows its
             ' message.

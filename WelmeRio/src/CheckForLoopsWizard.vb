@@ -151,7 +151,7 @@ Public Class CheckForLoopsWizard
             txtInputNetwork.Text = inputName
 
         Catch exc As Exception
-            Dim mb = MsgBox(exc.Message)
+            MsgBox(exc.Message)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub

@@ -198,7 +198,7 @@ Public Class ClassifyStreamWizard
             ' Cancelling clears the input, and the TextChanged handler then disables Finish.
             txtInputNetwork.Text = s
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         Finally
 

@@ -59,7 +59,7 @@ Public Class CleanDangleWizard
             CheckitemsInCombo()
 
         Catch ex As Exception
-            Dim Msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -331,7 +331,7 @@ Public Class CleanDangleWizard
             End If
 
         Catch ex As Exception
-            Dim Msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub txtTolerance_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txtTolerance.KeyPress

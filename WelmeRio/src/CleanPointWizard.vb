@@ -68,7 +68,7 @@ Public Class CleanPointWizard
             cmbLay.SelectedIndex = lastLayer
             Call validateTextBox()
         Catch ex As Exception
-            Dim Res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -254,7 +254,7 @@ Public Class CleanPointWizard
                 Next
             End If
         Catch ex As Exception
-            Dim Res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         End Try
     End Sub

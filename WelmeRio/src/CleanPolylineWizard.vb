@@ -64,7 +64,7 @@ Public Class CleanPolylineWizard
 
         Catch ex As Exception
 
-            Dim MessageBox As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
 
@@ -284,7 +284,7 @@ Public Class CleanPolylineWizard
                 End If
             End If
         Catch ex As Exception
-            Dim MessageBox As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 

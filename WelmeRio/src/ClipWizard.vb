@@ -216,7 +216,7 @@ Public Class ClipWizard
             Call SetButtons()
 
         Catch ex As System.Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Me.txtResult.Text = String.Empty
         End Try
 

@@ -130,7 +130,7 @@ Public Class CogoInverseWizard
             txtResult.Text = resultPath
             enableFinish()
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the result box raises TextChanged, which runs enableFinish and disables
             ' Finish.
             txtResult.Text = String.Empty

@@ -93,7 +93,7 @@ Public Class ConcatenateEventsWizard
 
                     tableValid = LayerService.IsLayerFileValid(ResultTableName)
                     If tableValid = False Then
-                        Dim Mm As MsgBoxResult = MsgBox("Could not delete the existing table:" & vbNewLine & ResultTableName, MsgBoxStyle.OkOnly)
+                        MsgBox("Could not delete the existing table:" & vbNewLine & ResultTableName, MsgBoxStyle.OkOnly)
                         ResultTableName = String.Empty
                     End If
 
@@ -110,7 +110,7 @@ Public Class ConcatenateEventsWizard
             SetButtonStatus()
 
         Catch ex As Exception
-            Dim M As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
             ' Clearing the name through TextChanged disables Finish.
             txtResult.Text = String.Empty
         End Try

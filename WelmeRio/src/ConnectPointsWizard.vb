@@ -177,7 +177,7 @@ Public Class ConnectPointsWizard
                 ' falls back to one neighbour.
                 Dim iParsed As Short
                 If Not Short.TryParse(Me.txtNumPoints.Text, iParsed) Then
-                    Dim resultNum As MsgBoxResult = MsgBox("Number of points is not valid: " & Me.txtNumPoints.Text)
+                    MsgBox("Number of points is not valid: " & Me.txtNumPoints.Text)
                     Exit Sub
                 End If
                 iNumPoints = iParsed
@@ -284,7 +284,7 @@ Public Class ConnectPointsWizard
             End If
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
 

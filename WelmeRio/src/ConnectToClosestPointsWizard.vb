@@ -129,7 +129,7 @@ Public Class ConnectToClosestPointsWizard
             txtResult.Text = ExtOut
             EnableFinish()
         Catch ex As Exception
-            Dim mess As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub

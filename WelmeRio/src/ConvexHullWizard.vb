@@ -47,7 +47,7 @@ Public Class ConvexHullWizard
             End If
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -87,7 +87,7 @@ Public Class ConvexHullWizard
 
             CheckEnableFinishButton()
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

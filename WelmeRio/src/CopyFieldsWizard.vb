@@ -101,7 +101,7 @@ Public Class CopyFieldsWizard
             ' An output cannot be chosen until an input layer is named.
             If cmbLay.Text = String.Empty Then
                 ' Display OK Message Box
-                Dim msgResBut As MsgBoxResult = MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
                 Exit Sub
             End If
 
@@ -137,7 +137,7 @@ Public Class CopyFieldsWizard
             txtResult.Text = resFilename
             Call checkFinishButtonEnabled()
         Catch ex As Exception
-            Dim msgError As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -327,7 +327,7 @@ Public Class CopyFieldsWizard
             Call checkFinishButtonEnabled()
 
         Catch ex As Exception
-            Dim msgError As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -77,7 +77,7 @@ Public Class CreateBidirectionalNetworkWizard
             working_CheckValues()
 
         Catch ex As Exception
-            Dim answer As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
 
@@ -107,7 +107,7 @@ Public Class CreateBidirectionalNetworkWizard
         Try
             ' An output file cannot be chosen before an input layer is set.
             If cmbLay.Text = String.Empty Then
-                Dim result As MsgBoxResult = MsgBox(TR_ChooseInputLayerFirst, , TR_Error)
+                MsgBox(TR_ChooseInputLayerFirst, , TR_Error)
                 Exit Sub
             End If
 
@@ -135,7 +135,7 @@ Public Class CreateBidirectionalNetworkWizard
 
             working_CheckValues()
         Catch ex As Exception
-            Dim answer As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
 
@@ -247,7 +247,7 @@ Public Class CreateBidirectionalNetworkWizard
 
             End Select
         Catch ex As Exception
-            Dim answer As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

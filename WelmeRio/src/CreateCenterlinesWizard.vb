@@ -62,7 +62,7 @@ Public Class CreateCenterlinesWizard
             checkButtonStatus()
 
         Catch myError As Exception
-            Dim rep As MsgBoxResult = MsgBox(myError.Message)
+            MsgBox(myError.Message)
         End Try
     End Sub
 
@@ -106,7 +106,7 @@ Public Class CreateCenterlinesWizard
                 If fileNotExists Then
                     Dim fileOpen As Boolean = LayerService.IsLayerFileValid(newPath)
                     If Not fileOpen Then
-                        Dim res As MsgBoxResult = MsgBox(StringTable.Lookup(45431) & newPath)
+                        MsgBox(StringTable.Lookup(45431) & newPath)
                         newPath = String.Empty
                     End If
                 End If
@@ -299,7 +299,7 @@ Public Class CreateCenterlinesWizard
                 i = i + 1
             End While
         Catch myError As Exception
-            Dim rep As MsgBoxResult = MsgBox(myError.Message)
+            MsgBox(myError.Message)
         End Try
     End Sub
 

@@ -97,7 +97,7 @@ Public Class CreateClusterPolygonsCWizard
                     fileExist = App.LayerService.IsLayerFileValid(res)
                     If Not fileExist Then
                         ' Clearing res still sends the empty string through BuildResultPath below.
-                        Dim reply = MsgBox("Incorrect output path: " & res)
+                        MsgBox("Incorrect output path: " & res)
                         res = String.Empty
 
                     End If

@@ -57,7 +57,7 @@ Public Class CreateClustersDBScan
 
             SetCmdFinish()
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -102,7 +102,7 @@ Public Class CreateClustersDBScan
                 If App.PathValidator.IsValidPath(layerName, App.StringTable.Lookup(1586)) = True Then
                     Dim res As Boolean = App.LayerService.IsLayerFileValid(layerName)
                     If res = False Then
-                        Dim rest = MsgBox(App.StringTable.Lookup(45431) & layerName)
+                        MsgBox(App.StringTable.Lookup(45431) & layerName)
                         layerName = String.Empty
                     End If
                 End If
@@ -280,7 +280,7 @@ Public Class CreateClustersDBScan
                 End If
             End If
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -83,7 +83,7 @@ Public Class CreateClustersKMeans
 
             ' An input layer must be chosen before an output path can be picked.
             If cmbLay.Text = String.Empty Then
-                Dim res1 = MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
+                MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
             'вызов сохранения файла и проверка сохранения файла

@@ -81,7 +81,7 @@ Partial Public Class CreateTilesWizard
             validateForm()
 
         Catch ex As Exception
-            Dim answ As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
@@ -147,7 +147,7 @@ Partial Public Class CreateTilesWizard
             validateForm()
 
         Catch ex As Exception
-            Dim answ As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the output keeps Finish disabled, because validateForm rejects an empty
             ' result path.
             txtResult.Text = String.Empty
@@ -421,7 +421,7 @@ Partial Public Class CreateTilesWizard
                 End If
             End If
         Catch ex As Exception
-            Dim answ As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -79,7 +79,7 @@ Public Class EliminatePolygonsWizard
             Call EnableCmdFinish()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         End Try
 
@@ -207,7 +207,7 @@ Public Class EliminatePolygonsWizard
             ' The field is checked again here even though EnableCmdFinish also blocks Finish
             ' without a field.
             If Me.cmbFields.SelectedIndex < 0 Then
-                Dim myresult1 As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired), , My.Resources.ResourceCYVOVO.Str_Information)
+                MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired), , My.Resources.ResourceCYVOVO.Str_Information)
 
                 Return
             End If
@@ -378,7 +378,7 @@ Public Class EliminatePolygonsWizard
 
             Next
         Catch myException As Exception
-            Dim myResult As MsgBoxResult = MsgBox(myException.Message)
+            MsgBox(myException.Message)
         End Try
 
     End Sub
@@ -510,7 +510,7 @@ Public Class EliminatePolygonsWizard
     Private Sub cmdExpression_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExpression.Click
 
         If Trim(Me.cmbLay.Text).Length = 0 Then
-            Dim myMsg As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
+            MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
             Return
         End If
 
@@ -566,7 +566,7 @@ Public Class EliminatePolygonsWizard
 
                 Call EnableCmdFinish()
             Catch ex As Exception
-                Dim myStringReturn As MsgBoxResult = MsgBox(ex.Message)
+                MsgBox(ex.Message)
 
             Finally
                 layerSelection.Close()

@@ -50,7 +50,7 @@ Public Class EraseWizard
                     'Do nothing
             End Select
         Catch ex As Exception
-            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -71,7 +71,7 @@ Public Class EraseWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -117,7 +117,7 @@ Public Class EraseWizard
             CheckSettings()
 
         Catch ex As Exception
-            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -363,7 +363,7 @@ Public Class EraseWizard
             CheckSettings()
 
         Catch ex As Exception
-            Dim msBoRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -42,7 +42,7 @@ Public Class ExplodeWizard
          End If
 
       Catch ex As Exception
-         Dim msg As MsgBoxResult = MsgBox(ex.Message)
+         MsgBox(ex.Message)
       End Try
 
    End Sub
@@ -83,7 +83,7 @@ Public Class ExplodeWizard
 
          CheckForRun()
       Catch ex As Exception
-         Dim msg As MsgBoxResult = MsgBox(ex.Message)
+         MsgBox(ex.Message)
       End Try
 
    End Sub

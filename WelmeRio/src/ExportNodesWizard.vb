@@ -52,7 +52,7 @@ Public Class ExportNodesWizard
             cmbLay.SelectedIndex = i
             CheckInput()
         Catch ex As Exception
-            Dim msgres = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -70,7 +70,7 @@ Public Class ExportNodesWizard
             ' An output layer can only be chosen once an input layer is set. Otherwise txtResult
             ' keeps its value.
             If cmbLay.Text = String.Empty Then
-                Dim msgShow = MsgBox(StringTable.Lookup(45380), 0, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(45380), 0, StringTable.Lookup(10131))
             Else
                 Dim resName As String
                 Dim etfdia As GeoCore.Tools.ValbeLix = New GeoCore.Tools.ValbeLix()
@@ -92,7 +92,7 @@ Public Class ExportNodesWizard
                     If PathValidator.IsValidPath(resName, StringTable.Lookup(1586)) Then
                         Dim isWorkspace As Boolean = LayerService.IsLayerFileValid(resName)
                         If Not isWorkspace Then
-                            Dim msgShowWork = MsgBox(StringTable.Lookup(45431) & resName)
+                            MsgBox(StringTable.Lookup(45431) & resName)
                             resName = String.Empty
                         End If
 
@@ -109,7 +109,7 @@ Public Class ExportNodesWizard
             End If
             
         Catch ex As Exception
-            Dim msgres = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the result makes CheckInput disable Process through TextChanged.
             txtResult.Text = String.Empty
         End Try
@@ -239,7 +239,7 @@ Public Class ExportNodesWizard
                 End If
             End If
         Catch ex As Exception
-            Dim msgres = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         End Try
 

@@ -47,7 +47,7 @@ Public Class ExportToGeoPackageWizard
                 Next
             End If
         Catch ex As Exception
-            Dim oRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -201,7 +201,7 @@ Public Class ExportToGeoPackageWizard
             CheckFinish()
 
         Catch ex As Exception
-            Dim oRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -292,7 +292,7 @@ Public Class ExportToGeoPackageWizard
             CheckFinish()
 
         Catch ex As Exception
-            Dim qq As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub

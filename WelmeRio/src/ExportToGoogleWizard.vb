@@ -147,7 +147,7 @@ Public Class ExportToGoogleWizard
             FillOkButton()
             Exit Sub
         Catch ex As Exception
-            Dim rA = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
             Exit Sub
         End Try

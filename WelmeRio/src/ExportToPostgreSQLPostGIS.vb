@@ -210,7 +210,7 @@ Public Class ExportToPostgreSQLPostGIS
 
             End If
         Catch exc As Exception
-            Dim xx As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
 
@@ -253,7 +253,7 @@ Public Class ExportToPostgreSQLPostGIS
             End If
 
         Catch exc As Exception
-            Dim xx As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
 
@@ -307,7 +307,7 @@ Public Class ExportToPostgreSQLPostGIS
             Wizardfinish()
 
         Catch exc As Exception
-            Dim xx As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
             Wizardfinish()
         End Try
     End Sub
@@ -377,7 +377,7 @@ Public Class ExportToPostgreSQLPostGIS
             Wizardfinish()
 
         Catch exc As Exception
-            Dim xx As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
 

@@ -66,7 +66,7 @@ Public Class FeatureDistanceWizard
 
             configCommands()
         Catch ex As Exception
-            Dim mb As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -263,7 +263,7 @@ Public Class FeatureDistanceWizard
                 Dim idx As Integer = cmbLay.Items.Add(geoItems(i))
             Next
         Catch ex As Exception
-            Dim mb As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -76,7 +76,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
 
@@ -107,7 +107,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
 
         End Try
     End Sub
@@ -158,7 +158,7 @@ Public Class FeaturesFromEventsWizard
 
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
             Exit Sub
         End Try
     End Sub
@@ -371,7 +371,7 @@ Public Class FeaturesFromEventsWizard
 
         If Not PathValidator.IsValidPath(iFile) Then
             ' Not a known geo format
-            Dim result As MsgBoxResult = MsgBox(Lang.c2672, MsgBoxStyle.OkOnly)
+            MsgBox(Lang.c2672, MsgBoxStyle.OkOnly)
             ' Clearing the text re-enters enableStart through cmbLay_TextChanged. That re-entry
             ' sets the "empty layer" message, which is why no message is set here.
             cmbLay.Text = String.Empty
@@ -507,7 +507,7 @@ Public Class FeaturesFromEventsWizard
             enableStart()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
             Exit Sub
         End Try
 

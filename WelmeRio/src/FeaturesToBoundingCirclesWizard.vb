@@ -65,7 +65,7 @@ Public Class FeaturesToBoundingCirclesWizard
             Me.checkFileAccess()
 
         Catch ex As Exception
-            Dim info As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Function addLayerFilter(ByVal file As FileItem) As Boolean
@@ -240,7 +240,7 @@ Public Class FeaturesToBoundingCirclesWizard
                 Next
             End If
         Catch ex As Exception
-            Dim info As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -64,7 +64,7 @@ Public Class FeaturesToBoundingRectanglesWizard
             CheckGui()
 
         Catch ex As Exception
-            Dim r As MsgBoxResult = MsgBox(ex.Message, vbOKOnly)
+            MsgBox(ex.Message, vbOKOnly)
         End Try
 
     End Sub

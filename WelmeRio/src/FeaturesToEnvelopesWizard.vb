@@ -66,7 +66,7 @@ Public Class FeaturesToEnvelopesWizard
             checkEnabled()
 
         Catch ex As Exception
-            Dim msg = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -129,7 +129,7 @@ Public Class FeaturesToEnvelopesWizard
             checkEnabled()
 
         Catch ex As Exception
-            Dim msgB = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -162,7 +162,7 @@ Public Class FeaturesToEnvelopesWizard
         ' and the handler returns without running.
         Dim tolerance As Double
         If Not Double.TryParse(txtTolerance.Text, tolerance) Then
-            Dim mTolRes As MsgBoxResult = MsgBox("Tolerance is not a valid number!", , "Execution error!")
+            MsgBox("Tolerance is not a valid number!", , "Execution error!")
             Exit Sub
         End If
 
@@ -247,7 +247,7 @@ Public Class FeaturesToEnvelopesWizard
                 Next
             End If
         Catch ex As Exception
-            Dim msg = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -55,7 +55,7 @@ Public Class FillPolygonHolesWizard
             checkData()
 
         Catch ex As Exception
-            Dim Risp As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
     End Sub

@@ -57,7 +57,7 @@ Public Class FindClosestPointsWizard
 
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -259,7 +259,7 @@ Public Class FindClosestPointsWizard
                 cmbLay.Items.Add(coll.Item(ii))
             Next
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -69,7 +69,7 @@ Public Class FindSinksWizard
                     ' A layer that fails the check is reported and then dropped, so the result
                     ' falls back to an empty selection.
                     If Not resexist Then
-                        Dim message1 As MsgBoxResult = MsgBox(App.StringTable.Lookup(45431) & res1)
+                        MsgBox(App.StringTable.Lookup(45431) & res1)
                         res1 = String.Empty
                     End If
                 End If

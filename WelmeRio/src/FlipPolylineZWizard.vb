@@ -42,7 +42,7 @@ Public Class FlipPolylineZWizard
             End If
 
         Catch ex As Exception
-            Dim t = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdInputLayer.Click
@@ -75,7 +75,7 @@ Public Class FlipPolylineZWizard
             cmbLay.SelectedIndex = indx
             VerifyParameters()
         Catch ex As Exception
-            Dim t = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Function IsMapinfoPolyline(ByVal item As GeoCore.Tools.FileItem) As Boolean

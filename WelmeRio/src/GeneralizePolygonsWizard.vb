@@ -70,7 +70,7 @@ Public Class GeneralizePolygonsWizard
             CheckForFinish()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -305,7 +305,7 @@ Public Class GeneralizePolygonsWizard
 
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

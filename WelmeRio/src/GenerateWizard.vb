@@ -53,7 +53,7 @@ Public Class GenerateWizard
                 End If
             End If
         Catch exp As Exception
-            Dim result As MsgBoxResult = MsgBox(exp.Message)
+            MsgBox(exp.Message)
         End Try
     End Sub
 
@@ -313,7 +313,7 @@ Public Class GenerateWizard
 
             ' A missing file returns an empty string after the message.
             If Not App.AppContext.Computer.FileSystem.FileExists(strName) Then
-                Dim result As MsgBoxResult = MsgBox("Не обнаружен текстовый файл")
+                MsgBox("Не обнаружен текстовый файл")
                 GetContent = ""
             Else
                 reader = New System.IO.StreamReader(strName)
@@ -327,7 +327,7 @@ Public Class GenerateWizard
                         Str1 = reader.ReadLine()
 
                         If Str1 Is Nothing Then
-                            Dim result1 As MsgBoxResult = MsgBox("Файл состоит из пустых строк!")
+                            MsgBox("Файл состоит из пустых строк!")
                             GetContent = ""
                         End If
                     End While

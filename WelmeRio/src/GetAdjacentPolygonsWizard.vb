@@ -128,7 +128,7 @@ Public Class GetAdjacentPolygonsWizard
                     Dim isExist As Boolean
                     isExist = LayerService.IsLayerFileValid(fInpName)
                     If Not isExist Then
-                        Dim mb As MsgBoxResult = MsgBox(StringTable.Lookup(45431) & fInpName)
+                        MsgBox(StringTable.Lookup(45431) & fInpName)
                         fInpName = String.Empty
                     End If
                 End If
@@ -304,7 +304,7 @@ Public Class GetAdjacentPolygonsWizard
             End If
 
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     '*************************************************************************

@@ -35,7 +35,7 @@ Public Class ImportDXFWizard
             End If
 
         Catch ex As Exception
-            Dim rslt = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -64,7 +64,7 @@ Public Class ImportDXFWizard
             ControlVal()
 
         Catch ex As Exception
-            Dim rslt = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -95,7 +95,7 @@ Public Class ImportFromArcGISServer
 
             FinishWizard()
         Catch ex As Exception
-            Dim msgresult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -299,7 +299,7 @@ Public Class ImportFromArcGISServer
             End If
             FinishWizard()
         Catch ex As Exception
-            Dim resultMesg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -312,7 +312,7 @@ Public Class ImportFromArcGISServer
                 LoadConnections()
             End If
         Catch ex As Exception
-            Dim resultMesg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -352,7 +352,7 @@ Public Class ImportFromArcGISServer
                 LoadConnections()
             End If
         Catch ex As Exception
-            Dim resultMesg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -400,7 +400,7 @@ Public Class ImportFromArcGISServer
             FinishWizard()
         Catch ex As Exception
             ' A failed Connect reports the error and leaves Add Connection available.
-            Dim resultMesg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

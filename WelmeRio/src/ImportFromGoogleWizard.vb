@@ -61,7 +61,7 @@ Public Class ImportFromGoogleWizard
             End If
 
         Catch ex As Exception
-            Dim r1 As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -95,7 +95,7 @@ Public Class ImportFromGoogleWizard
             End If
             CheckButtons()
         Catch ex As Exception
-            Dim r1 As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Public Class ImportFromGoogleWizard
         Try
             ' An output path can be chosen only after an input is set.
             If cmbLay.Text = String.Empty Then
-                Dim msgRes As MsgBoxResult = MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
                 Return
             End If
 
@@ -148,7 +148,7 @@ Public Class ImportFromGoogleWizard
                 res = Directory.Exists(sResult)
 
                 If Not res Then
-                    Dim rrr As MsgBoxResult = MsgBox(StringTable.Lookup(62196) + sResult)
+                    MsgBox(StringTable.Lookup(62196) + sResult)
                     txtResult.Text = String.Empty
                     Return
                 End If
@@ -159,7 +159,7 @@ Public Class ImportFromGoogleWizard
             txtResult.Text = Trim(sResult)
             CheckButtons()
         Catch ex As Exception
-            Dim r1 As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub

@@ -265,7 +265,7 @@ Public Class ImportFromPostgreSQLPostGIS
 
             updateZonesName()
         Catch ex As Exception
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -52,7 +52,7 @@ Public Class ImportGeoJsonWizard
             End If
 
         Catch ex As Exception
-            Dim rez = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -83,7 +83,7 @@ Public Class ImportGeoJsonWizard
             CheckFinishButton()
 
         Catch ex As Exception
-            Dim rez = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

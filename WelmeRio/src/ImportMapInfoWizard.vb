@@ -35,7 +35,7 @@ Public Class ImportMapInfoWizard
         End If
       End If
     Catch ex As Exception
-      Dim msResult As MsgBoxResult = MsgBox(ex.Message)
+      MsgBox(ex.Message)
     End Try
   End Sub
 
@@ -65,7 +65,7 @@ Public Class ImportMapInfoWizard
       checkFinish()
 
     Catch ex As Exception
-      Dim msResult As MsgBoxResult = MsgBox(ex.Message)
+      MsgBox(ex.Message)
     End Try
 
   End Sub

@@ -42,7 +42,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
-            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub LoadRefLayers()
@@ -58,7 +58,7 @@ Public Class IntersectPolygonsWizard
                 End If
             End If
         Catch ex As Exception
-            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub cmdInputLayer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdInputLayer.Click
@@ -96,7 +96,7 @@ Public Class IntersectPolygonsWizard
             Me.CheckRequiredEntries()
 
         Catch ex As Exception
-            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Function IsPolygon(ByVal item As Tools.FileItem) As Boolean
@@ -306,7 +306,7 @@ Public Class IntersectPolygonsWizard
             Me.CheckRequiredEntries()
 
         Catch ex As Exception
-            Dim mRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Function IsPolygon1(ByVal item As Tools.FileItem) As Boolean

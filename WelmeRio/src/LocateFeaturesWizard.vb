@@ -176,7 +176,7 @@ Public Class LocateFeaturesWizard
             txtResult.Text = FulloutputFileName
             CheckIODataLoad()
         Catch ex As Exception
-            Dim resMsg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -383,7 +383,7 @@ Public Class LocateFeaturesWizard
             cmbRefLay.SelectedIndex = ix
             CheckIODataLoad()
         Catch ex As Exception
-            Dim resMsg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

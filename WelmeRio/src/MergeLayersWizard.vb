@@ -94,7 +94,7 @@ Public Class MergeLayersWizard
             cmbLay.SelectedIndex = myIndx
             activate_finish()
         Catch exx As Exception
-            Dim myerr = MsgBox(exx.Message)
+            MsgBox(exx.Message)
         End Try
     End Sub
     Private Function IncludeVectorFiles(ByVal item As FileItem) As Boolean
@@ -112,7 +112,7 @@ Public Class MergeLayersWizard
             ' The input layer must be chosen first, because validation compares the result against
             ' it.
             If cmbLay.Text = String.Empty Then
-                Dim meBox1 = MsgBox(StringLoader.GetString("errOpenInputLayer"), , StringLoader.GetString("errTitleInsufficientData"))
+                MsgBox(StringLoader.GetString("errOpenInputLayer"), , StringLoader.GetString("errTitleInsufficientData"))
                 Exit Sub
             End If
 
@@ -277,7 +277,7 @@ Public Class MergeLayersWizard
             cmbRefLay.SelectedIndex = myIndx
             activate_finish()
         Catch exx As Exception
-            Dim myerr = MsgBox(exx.Message)
+            MsgBox(exx.Message)
         End Try
     End Sub
 

@@ -60,7 +60,7 @@ Public Class MergeMultiWizard
             End If
 
         Catch ex As Exception
-            Dim msgRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub FillMergeLst()
@@ -77,7 +77,7 @@ Public Class MergeMultiWizard
                 End If
             End If
         Catch ex As Exception
-            Dim msgRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -111,7 +111,7 @@ Public Class MergeMultiWizard
 
             Call CheckInputLayers()
         Catch ex As Exception
-            Dim msgRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -169,7 +169,7 @@ Public Class MergeMultiWizard
             Me.txtResult.Text = resFilter
             Call CheckInputLayers()
         Catch ex As Exception
-            Dim msgRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Me.txtResult.Text = String.Empty
         End Try
 
@@ -336,7 +336,7 @@ Public Class MergeMultiWizard
             End If
             Call CheckInputLayers()
         Catch ex As Exception
-            Dim msgRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -28,7 +28,7 @@ Public Class MoveShapesWizard
                 End If
             End If
         Catch ex As Exception
-            Dim Result = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -61,7 +61,7 @@ Public Class MoveShapesWizard
             cmbLay.SelectedIndex = n
             CheckInput()
         Catch ex As Exception
-            Dim Result = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
 
@@ -110,7 +110,7 @@ Public Class MoveShapesWizard
                 Dim pathInfo As String = App.StringTable.Lookup(1586)
                 If App.PathValidator.IsValidPath(layerName, pathInfo) Then
                     If Not App.LayerService.IsLayerFileValid(layerName) Then
-                        Dim Result1 = MsgBox("Smth goes wrong." & vbNewLine & "Layer is invalid: " & layerName)
+                        MsgBox("Smth goes wrong." & vbNewLine & "Layer is invalid: " & layerName)
                         layerName = String.Empty
                     End If
                 End If

@@ -58,7 +58,7 @@ Public Class MultipointToPointWizard
             cmbLay.SelectedIndex = count
             selectOpt()
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -73,7 +73,7 @@ Public Class MultipointToPointWizard
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
             If cmbLay.Text = String.Empty Then
-                Dim res As MsgBoxResult = MsgBox("Empty Input Layer name.", , "Attention !")
+                MsgBox("Empty Input Layer name.", , "Attention !")
                 Return
             End If
             Dim pathName As String
@@ -101,7 +101,7 @@ Public Class MultipointToPointWizard
                     ' An invalid name or a cancelled dialog leaves pathName empty. Writing the
                     ' built path to txtResult then disables Finish through TextChanged.
                     If Not fileExist Then
-                        Dim ret As MsgBoxResult = MsgBox("Invalid name of Output file/layer: " & pathName)
+                        MsgBox("Invalid name of Output file/layer: " & pathName)
                         pathName = String.Empty
                     End If
                 End If

@@ -44,7 +44,7 @@ Public Class MultipointToPolylineWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -63,7 +63,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-            Dim answer = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -81,7 +81,7 @@ Public Class NearFeatureWizard
                 End If
             End If
         Catch ex As Exception
-            Dim answer = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
@@ -121,7 +121,7 @@ Public Class NearFeatureWizard
             cmbLay.SelectedIndex = itemCount
             CheckGuiSettings()
         Catch oEx As Exception
-            Dim answer = MsgBox(oEx.Message)
+            MsgBox(oEx.Message)
         End Try
     End Sub
     ''' <summary>
@@ -360,7 +360,7 @@ Public Class NearFeatureWizard
             cmbRefLay.SelectedIndex = itemCount
             CheckGuiSettings()
         Catch oEx As Exception
-            Dim answer = MsgBox(oEx.Message)
+            MsgBox(oEx.Message)
         End Try
     End Sub
     ''' <summary>

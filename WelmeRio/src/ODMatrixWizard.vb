@@ -67,7 +67,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -86,7 +86,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -105,7 +105,7 @@ Public Class ODMatrixWizard
                 End If
             End If
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -156,7 +156,7 @@ Public Class ODMatrixWizard
             Me.cmbOriginLay.SelectedIndex = index
             CheckForm()
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -303,7 +303,7 @@ Public Class ODMatrixWizard
             txtInputNetwork.Text = layName
 
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub
@@ -317,7 +317,7 @@ Public Class ODMatrixWizard
         Try
             Dim layName As String
             If Me.txtInputNetwork.Text = String.Empty Or Me.cmbOriginLay.Text = String.Empty Or Me.cmbDestinationLay.Text = String.Empty Then
-                Dim rez2 As MsgBoxResult = MsgBox(App.StringTable.Lookup(82064), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
+                MsgBox(App.StringTable.Lookup(82064), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
             Dim etFileDia As New ValbeLix
@@ -352,7 +352,7 @@ Public Class ODMatrixWizard
             CheckForm()
         Catch ex As Exception
             ' Any exception leaves the result box empty.
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
 
@@ -464,7 +464,7 @@ Public Class ODMatrixWizard
             Me.cmbDestinationLay.SelectedIndex = index
             CheckForm()
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -512,7 +512,7 @@ Public Class ODMatrixWizard
             App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
             CheckForm()
         Catch ex As Exception
-            Dim msgRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

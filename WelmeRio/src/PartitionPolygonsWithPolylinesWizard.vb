@@ -167,7 +167,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
             tmpFolder = cmbLay.Text
             ' An output path cannot be chosen before an input layer is set.
             If tmpFolder = String.Empty Then
-                Dim res As MsgBoxResult = MsgBox("Не задан слой", MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
+                MsgBox("Не задан слой", MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
 

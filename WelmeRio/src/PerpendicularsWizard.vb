@@ -114,7 +114,7 @@ Public Class PerpendicularsWizard
 
             VerifyDialogs()
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -169,7 +169,7 @@ Public Class PerpendicularsWizard
                     'Не существует
                     If Not result Then
                         Dim msg$ = App.StringTable.Lookup(45431) & layerName
-                        Dim res = MsgBox(msg, , )
+                        MsgBox(msg, , )
                         layerName = String.Empty
                     End If
                 End If

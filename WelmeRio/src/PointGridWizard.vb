@@ -67,7 +67,7 @@ Public Class PointGridWizard
             cmbLay.SelectedIndex = ilastind
             checkLayshown()
         Catch ex As Exception
-            Dim iret = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -386,7 +386,7 @@ Public Class PointGridWizard
                 Next
             End If
         Catch ex As Exception
-            Dim iret = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -167,7 +167,7 @@ Public Class PointGridsInPolygonsWizard
                     ' When the layer file is rejected, the name is cleared after the message, so
                     ' the result path is built from an empty name.
                     If fileName = False Then
-                        Dim res = MsgBox("Файл с именем " & LayerName)
+                        MsgBox("Файл с именем " & LayerName)
                         LayerName = String.Empty
                     End If
 

@@ -146,7 +146,7 @@ Public Class PointIntersectionWizard
             InitState()
         Catch ex As Exception
             ' Clearing the output raises TextChanged, which disables Finish through InitState.
-            Dim risExc As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -258,7 +258,7 @@ Public Class PointIntersectionWizard
                 InitState()
             End If
         Catch ex As Exception
-            Dim risExc As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

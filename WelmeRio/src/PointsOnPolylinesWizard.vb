@@ -292,7 +292,7 @@ Public Class PointsOnPolylinesWizard
                 addedIndex = cmbLay.Items.Add(col.Item(n))
             Next n
         Catch ex As Exception
-            Dim response As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -131,7 +131,7 @@ Public Class PointsToPointsZMWizard
                 If PathValidator.IsValidPath(sLay, StringTable.Lookup(1586)) Then
                     Dim res = LayerService.IsLayerFileValid(sLay)
                     If Not res Then
-                        Dim ans = MsgBox(StringTable.Lookup(45431) & sLay)
+                        MsgBox(StringTable.Lookup(45431) & sLay)
                         sLay = String.Empty
                     End If
                 End If

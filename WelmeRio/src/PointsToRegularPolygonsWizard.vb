@@ -80,7 +80,7 @@ Public Class PointsToRegularPolygonsWizard
         Try
             ' An output can only be chosen once an input layer is set.
             If cmbLay.Text = String.Empty Then
-                Dim res As MsgBoxResult = MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
+                MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
 
@@ -111,7 +111,7 @@ Public Class PointsToRegularPolygonsWizard
                 If exists Then
                     isOk = App.LayerService.IsLayerFileValid(fileName)
                     If Not isOk Then
-                        Dim R As MsgBoxResult = MsgBox(App.StringTable.Lookup(45431) + fileName)
+                        MsgBox(App.StringTable.Lookup(45431) + fileName)
                         fileName = String.Empty
                     End If
                 End If

@@ -75,7 +75,7 @@ Public Class PolygonCharacteristicsWizard
             CheckInput()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Exit Sub
         End Try
     End Sub
@@ -131,7 +131,7 @@ Public Class PolygonCharacteristicsWizard
                     ' An existing target that fails the layer check is reported and dropped, as if
                     ' nothing was chosen.
                     If res1 = False Then
-                        Dim msgRes As MsgBoxResult = MsgBox(StringTable.Lookup(45431) + str)
+                        MsgBox(StringTable.Lookup(45431) + str)
                         str = String.Empty
                     End If
                 End If
@@ -282,7 +282,7 @@ Public Class PolygonCharacteristicsWizard
             End If
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

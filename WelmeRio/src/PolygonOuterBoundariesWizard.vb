@@ -82,7 +82,7 @@ Public Class PolygonOuterBoundariesWizard
 
         Catch ex As Exception
 
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         End Try
     End Sub

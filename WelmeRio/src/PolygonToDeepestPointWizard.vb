@@ -32,7 +32,7 @@ Public Class PolygonToDeepestPointWizard
 #End Region
             End If
         Catch ex As Exception
-            Dim msgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -68,7 +68,7 @@ Public Class PolygonToDeepestPointWizard
             cmbLay.SelectedIndex = selInd
             Call setControlProperty()  '4.4.2.3
         Catch ex As Exception
-            Dim msgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 #Region "Фильтры"
@@ -124,7 +124,7 @@ Public Class PolygonToDeepestPointWizard
             Me.txtResult.Text = resText
             setControlProperty()  '4.4.2.3
         Catch ex As Exception
-            Dim msgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Emptying the output after an error keeps Finish disabled.
             Me.txtResult.Text = String.Empty
         End Try

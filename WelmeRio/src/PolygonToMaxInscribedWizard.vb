@@ -72,7 +72,7 @@ Public Class PolygonToMaxInscribedWizard
             checkFinishEnable()
 
         Catch ex As Exception
-            Dim i = MsgBox(ex.Message)
+            MsgBox(ex.Message)
 
         End Try
     End Sub
@@ -139,7 +139,7 @@ Public Class PolygonToMaxInscribedWizard
             checkFinishEnable()
 
         Catch ex As Exception
-            Dim Response = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the box fires TextChanged, which disables Execute.
             txtResult.Text = System.String.Empty
 

@@ -137,7 +137,7 @@ Public Class PolygonToPolylineAdvancedWizard
                     ' Проверяем наличие выходного слоя, если есть получаем подтверждение удаления слоя
                     Dim canOutput As Boolean = App.LayerService.IsLayerFileValid(layName)
                     If Not canOutput Then
-                        Dim resx As MsgBoxResult = MsgBox(App.StringTable.Lookup(45431) + layName, MsgBoxStyle.OkOnly)
+                        MsgBox(App.StringTable.Lookup(45431) + layName, MsgBoxStyle.OkOnly)
                         layName = String.Empty
                     End If
                 End If
@@ -151,7 +151,7 @@ Public Class PolygonToPolylineAdvancedWizard
             ' Update form
             labelControlsUpdate()
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the output fires TextChanged, which disables Finish again.
             txtResult.Text = String.Empty
         End Try

@@ -78,7 +78,7 @@ Public Class PolygonsToEACirclesWizard
             cmbLay.SelectedIndex = ii
             CheckControls()
         Catch exc As Exception
-            Dim count As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
     End Sub
 
@@ -125,7 +125,7 @@ Public Class PolygonsToEACirclesWizard
                     exist = LayerService.IsLayerFileValid(outputFileName)
                     'Если файл существует то задаем новое имя или отменяем команду.
                     If exist = False Then
-                        Dim answer As MsgBoxResult = MsgBox(StringTable.Lookup(45431) & outputFileName)
+                        MsgBox(StringTable.Lookup(45431) & outputFileName)
                         outputFileName = String.Empty
                     End If
                 End If

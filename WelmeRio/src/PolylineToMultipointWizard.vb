@@ -87,7 +87,7 @@ Public Class PolylineToMultipointWizard
 
             ' The output cannot be chosen before an input layer is set.
             If cmbLay.Text = String.Empty Then
-                Dim msResult As MsgBoxResult = MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(45380), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
                 Exit Sub
             End If
             Dim outLayer As String
@@ -130,7 +130,7 @@ Public Class PolylineToMultipointWizard
             CheckFinishEnabled()
 
         Catch ex As Exception
-            Dim vbRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the result also fires txtResult_TextChanged, which disables Finish again.
             txtResult.Text = String.Empty
         End Try

@@ -39,7 +39,7 @@ Public Class PolylinesToPointsWizard
                 End If
             End If
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -78,7 +78,7 @@ Public Class PolylinesToPointsWizard
             Me.cmbLay.SelectedIndex = iCount
             Call Me.checkEnabled()
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -78,7 +78,7 @@ Public Class ProjectLayerWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -340,7 +340,7 @@ Public Class ProjectLayerWizard
             CheckValues()
 
         Catch exc As Exception
-            Dim a As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
     End Sub
 

@@ -66,7 +66,7 @@ Public Class RedefineFieldsWizard
             Dim index% = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
         Catch ex As Exception
-            Dim iopr = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -425,7 +425,7 @@ Public Class RedefineFieldsWizard
                 End If
             End If
         Catch ex As Exception
-            Dim iopr = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

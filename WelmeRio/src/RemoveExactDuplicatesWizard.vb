@@ -104,7 +104,7 @@ Public Class RemoveExactDuplicatesWizard
             cmbLay.SelectedIndex = lastIndex
             checkFinishState()
         Catch ex As Exception
-            Dim a = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -156,7 +156,7 @@ Public Class RemoveExactDuplicatesWizard
                 If isHere Then
                     isEqual = App.LayerService.IsLayerFileValid(sPath)
                     If Not isEqual Then
-                        Dim i = MsgBox("параметры не соответствуют выходному слою " & sPath)
+                        MsgBox("параметры не соответствуют выходному слою " & sPath)
                         sPath = String.Empty
                     End If
                 End If
@@ -169,7 +169,7 @@ Public Class RemoveExactDuplicatesWizard
             txtResult.Text = resPath
             checkFinishState()
         Catch exq As Exception
-            Dim d = MsgBox(exq.Message)
+            MsgBox(exq.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -330,7 +330,7 @@ Public Class RemoveExactDuplicatesWizard
             cmbRefLay.SelectedIndex = lastIndex
             checkFinishState()
         Catch ex As Exception
-            Dim a = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

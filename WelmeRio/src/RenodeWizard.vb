@@ -58,7 +58,7 @@ Public Class RenodeWizard
             End If
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -276,7 +276,7 @@ Public Class RenodeWizard
                 End If
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -55,7 +55,7 @@ Public Class ReverseGeocodeWizard
                 End If
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -77,7 +77,7 @@ Public Class ReverseGeocodeWizard
                 End If
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -111,7 +111,7 @@ Public Class ReverseGeocodeWizard
             cmbLay.SelectedIndex = index
             ChangeTextSub()
         Catch exc As Exception
-            Dim result As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
 
@@ -423,7 +423,7 @@ Public Class ReverseGeocodeWizard
             cmbRefLay.SelectedIndex = index
             ChangeTextSub()
         Catch exc As Exception
-            Dim result As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
 

@@ -162,7 +162,7 @@ Public Class RotateShapesWizard
 
                 If sameFileFromAvoid = True Then
                     If Not App.LayerService.IsLayerFileValid(fn) Then
-                        Dim res As MsgBoxResult = MsgBox(EtStrings.CannotDeleteFileString + vbCrLf + fn)
+                        MsgBox(EtStrings.CannotDeleteFileString + vbCrLf + fn)
                         fn = String.Empty
                     End If
                 End If
@@ -369,7 +369,7 @@ Public Class RotateShapesWizard
 
             finish()
         Catch ex As Exception
-            Dim msgResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -64,7 +64,7 @@ Public Class SelectAndFlipWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim Lerr As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
 
@@ -119,7 +119,7 @@ Public Class SelectAndFlipWizard
 ExitSub:
 
         Catch ex As Exception
-            Dim Lerr As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -62,7 +62,7 @@ Public Class ServiceAreaWizard
             App.ComboBoxHelper.FillCoboboxWithAllFieldNames(cmbCutoffField, cmbLay.Text)
             CheckSettings()
         Catch ex As Exception
-            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -234,7 +234,7 @@ Public Class ServiceAreaWizard
                 Dim mru As Integer = cmbLay.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
-            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private m_barriMruName As List(Of GeoCore.GeoType)
@@ -249,7 +249,7 @@ Public Class ServiceAreaWizard
                 Dim mru As Integer = cmbBarrier.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
-            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -275,7 +275,7 @@ Public Class ServiceAreaWizard
             End If
             txtInputNetwork.Text = ReturnFileName
         Catch ex As Exception
-            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub
@@ -324,7 +324,7 @@ Public Class ServiceAreaWizard
             App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
             CheckSettings()
         Catch ex As Exception
-            Dim newMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

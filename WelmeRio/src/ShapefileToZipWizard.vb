@@ -125,7 +125,7 @@ Public Class ShapefileToZipWizard
                 txtResult.Text = resultDialog.FileName
             End If
         Catch ex As Exception
-            Dim res = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the output also disables Finish through TextChanged.
             txtResult.Text = String.Empty
         End Try

@@ -80,7 +80,7 @@ Public Class ShapesToShapesZWizard
     Private Sub cmdResult_Click(sender As Object, e As EventArgs) Handles cmdResult.Click
         Try
             If cmbLay.Text = String.Empty Then
-                Dim r As MsgBoxResult = MsgBox("Select the input layer first.", MsgBoxStyle.OkOnly, "No input layer")
+                MsgBox("Select the input layer first.", MsgBoxStyle.OkOnly, "No input layer")
                 Exit Sub
             End If
 
@@ -119,7 +119,7 @@ Public Class ShapesToShapesZWizard
                 If fexists = True Then
                     fok = LayerService.IsLayerFileValid(outlay)
                     If fok = False Then
-                        Dim xr As MsgBoxResult = MsgBox(StringTable.Lookup(45431) + outlay)
+                        MsgBox(StringTable.Lookup(45431) + outlay)
                         outlay = String.Empty
                     End If
                 End If

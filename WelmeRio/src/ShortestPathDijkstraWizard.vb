@@ -311,7 +311,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
-            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -334,7 +334,7 @@ Public Class ShortestPathDijkstraWizard
             End Select
 
         Catch ex As Exception
-            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -361,7 +361,7 @@ Public Class ShortestPathDijkstraWizard
             txtInputNetwork.Text = ss
 
         Catch ex As Exception
-            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub
@@ -421,7 +421,7 @@ Public Class ShortestPathDijkstraWizard
             Call CheckParam()
 
         Catch ex As Exception
-            Dim MyMsgBoxResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -359,7 +359,7 @@ Public Class SnapPolygonsWizard
             EnableFinishBtn()
 
         Catch exc As Exception
-            Dim res As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
     End Sub

@@ -91,7 +91,7 @@ Public Class SnapPolylineWizard
             cmbLay.SelectedIndex = idx1  'set index to just added item
             ButtonState()
         Catch ex As Exception
-            Dim res = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     ''' <summary>

@@ -71,7 +71,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -93,7 +93,7 @@ Public Class SpatialJoinWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 #Region "Target Layer"
@@ -127,7 +127,7 @@ Public Class SpatialJoinWizard
             cmbLay.SelectedIndex = ln                                                      ' Set the layer combo index
             Finish_Check()
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)                                ' generic error message
+            MsgBox(ex.Message)                                ' generic error message
         End Try
 
     End Sub
@@ -402,7 +402,7 @@ Public Class SpatialJoinWizard
             cmbRefLay.SelectedIndex = ic                                                       ' Set the layer combo index
             Finish_Check()
         Catch ex As Exception
-            Dim msg As MsgBoxResult = MsgBox(ex.Message)                                ' generic error message
+            MsgBox(ex.Message)                                ' generic error message
         End Try
     End Sub
     ''' <summary>

@@ -94,7 +94,7 @@ Public Class SplitByAttributesWizard
 
             Validation()
         Catch ex As Exception
-            Dim res As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -119,7 +119,7 @@ Public Class SplitByAttributesWizard
 
             ' An output can only be chosen after an input layer is set.
             If (Me.cmbLay.Text = String.Empty) Then
-                Dim res As MsgBoxResult = MsgBox(StringTable.Lookup(65631), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(65631), MsgBoxStyle.OkOnly, StringTable.Lookup(10131))
                 Return
             End If
 

@@ -53,7 +53,7 @@ Public Class SplitByLocationWizard
                 End If
             End If
         Catch ex As Exception
-            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -70,7 +70,7 @@ Public Class SplitByLocationWizard
                 End If
             End If
         Catch ex As Exception
-            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -105,7 +105,7 @@ Public Class SplitByLocationWizard
                 CheckValues()
             End If
         Catch ex As Exception
-            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -126,7 +126,7 @@ Public Class SplitByLocationWizard
         Try
             ' An output folder can only be chosen after an input layer name is present.
             If cmbLay.Text = String.Empty Then
-                Dim mesRes As MsgBoxResult = MsgBox(My.Resources.it_is_need_to_define_input_lay_part_1, , My.Resources.it_is_need_to_define_input_lay_part_2)
+                MsgBox(My.Resources.it_is_need_to_define_input_lay_part_1, , My.Resources.it_is_need_to_define_input_lay_part_2)
                 Return
             End If
             ' Save Result
@@ -301,7 +301,7 @@ Public Class SplitByLocationWizard
                 CheckValues()
             End If
         Catch ex As Exception
-            Dim nowResult As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

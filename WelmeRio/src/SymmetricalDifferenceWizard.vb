@@ -213,7 +213,7 @@ Public Class SymmetricalDifferenceWizard
                     ' If the chosen result fails the layer check, the user is told and the path is
                     ' cleared before it is built into txtResult.
                     If Not fileExists Then
-                        Dim rspM As MsgBoxResult = MsgBox(App.StringTable.Lookup(45431) & resultLayer)
+                        MsgBox(App.StringTable.Lookup(45431) & resultLayer)
                         resultLayer = String.Empty
                     End If
 

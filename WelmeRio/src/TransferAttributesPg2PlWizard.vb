@@ -120,7 +120,7 @@ Public Class TransferAttributesPg2PlWizard
 
             ' verify that the input layer has been selected
             If (cmbLay.Text = String.Empty) Then
-                Dim resMsg = MsgBox(StringTable.Lookup(45380), vbOKOnly, StringTable.Lookup(10131))
+                MsgBox(StringTable.Lookup(45380), vbOKOnly, StringTable.Lookup(10131))
                 Return
             End If
 

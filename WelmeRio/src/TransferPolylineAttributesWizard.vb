@@ -63,7 +63,7 @@ Public Class TransferPolylineAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -95,7 +95,7 @@ Public Class TransferPolylineAttributesWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -144,7 +144,7 @@ Public Class TransferPolylineAttributesWizard
             updateBack()
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -170,7 +170,7 @@ Public Class TransferPolylineAttributesWizard
         Try
             ' The output path can be chosen only after an input layer is set.
             If cmbLay.Text = String.Empty Then
-                Dim rs As MsgBoxResult = MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
+                MsgBox(App.StringTable.Lookup(45380), MsgBoxStyle.OkOnly, App.StringTable.Lookup(10131))
                 Exit Sub
             End If
 
@@ -201,7 +201,7 @@ Public Class TransferPolylineAttributesWizard
                 'It is not allowed to paste data into input layer
                 If App.PathValidator.IsValidPath(FilePath, App.StringTable.Lookup(1586)) = True Then
                     If App.LayerService.IsLayerFileValid(FilePath) = False Then
-                        Dim res As MsgBoxResult = MsgBox(App.StringTable.Lookup(45431) & FilePath)
+                        MsgBox(App.StringTable.Lookup(45431) & FilePath)
                         FilePath = String.Empty
                     End If
                 End If
@@ -220,7 +220,7 @@ Public Class TransferPolylineAttributesWizard
 
         Catch ex As Exception
             ' Clearing txtResult on error also disables Finish through its TextChanged handler.
-            Dim result As MsgBoxResult = MsgBox(ex.Message) : txtResult.Text = String.Empty
+            MsgBox(ex.Message) : txtResult.Text = String.Empty
         End Try
 
     End Sub
@@ -469,7 +469,7 @@ Public Class TransferPolylineAttributesWizard
 
             updateBack()
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

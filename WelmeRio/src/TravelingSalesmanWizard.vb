@@ -78,7 +78,7 @@ Public Class TravelingSalesmanWizard
             'Send message.
             Const MSG_MISSING_INPUT_NETWORK As String = "Input vector layer missing."
             ' Every layer picker requires the network to be chosen first.
-            Dim resBox As MsgBoxResult = MsgBox(MSG_MISSING_INPUT_NETWORK, MsgBoxStyle.OkOnly, g_VelriVanAssistantCaption)
+            MsgBox(MSG_MISSING_INPUT_NETWORK, MsgBoxStyle.OkOnly, g_VelriVanAssistantCaption)
         Else
 
             Try
@@ -583,7 +583,7 @@ Public Class TravelingSalesmanWizard
             txtInputNetwork.Text = strSelectedFile
 
         Catch ex As Exception
-            Dim resBox As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtInputNetwork.Text = String.Empty
         End Try
 

@@ -239,7 +239,7 @@ Public Class TraverseNetworkWizard
                 End If
             End If
         Catch ex As Exception
-            Dim mbRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub initControlNetwork()
@@ -254,7 +254,7 @@ Public Class TraverseNetworkWizard
                 End If
             End If
         Catch ex As Exception
-            Dim mbRes As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -281,7 +281,7 @@ Public Class TraverseNetworkWizard
             End If
             txtInputNetwork.Text = tmpFile
         Catch ex As Exception
-            Dim mbRes As MsgBoxResult = MsgBox(ex.Message,, Nothing)
+            MsgBox(ex.Message,, Nothing)
             txtInputNetwork.Text = String.Empty
         End Try
     End Sub
@@ -332,7 +332,7 @@ Public Class TraverseNetworkWizard
                 ' field changes.
                 checkWizard()
             Catch ex As Exception
-                Dim mbRes As MsgBoxResult = MsgBox(ex.Message,, Nothing)
+                MsgBox(ex.Message,, Nothing)
             End Try
         End If
     End Sub

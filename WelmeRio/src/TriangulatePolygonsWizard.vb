@@ -59,7 +59,7 @@ Public Class TriangulatePolygonsWizard
         Try
             ' The result cannot be chosen before an input layer is given.
             If (cmbLay.Text = String.Empty) Then
-                Dim resm = MsgBox("Не задан входной слой", MsgBoxStyle.OkOnly, "Неверные параметры")
+                MsgBox("Не задан входной слой", MsgBoxStyle.OkOnly, "Неверные параметры")
                 Exit Sub
             End If
             Dim strCBl As String
@@ -97,7 +97,7 @@ Public Class TriangulatePolygonsWizard
             txtResult.Text = newFullName
             validateParams()
         Catch ex As Exception
-            Dim res = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -185,7 +185,7 @@ Public Class TriangulatePolygonsWizard
                 Next
             End If
         Catch ex As Exception
-            Dim res = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Class

@@ -106,7 +106,7 @@ Public Class UngenerateWizard
             ValidateInput()
 
         Catch ex As Exception
-            Dim aRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -165,7 +165,7 @@ Public Class UngenerateWizard
             ValidateInput()
 
         Catch ex As Exception
-            Dim ans = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
     End Sub
@@ -322,7 +322,7 @@ Public Class UngenerateWizard
             End If
 
         Catch ex As Exception
-            Dim aRes = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

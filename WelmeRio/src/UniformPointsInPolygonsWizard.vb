@@ -76,7 +76,7 @@ Public Class UniformPointsInPolygonsWizard
             cmbLay.SelectedIndex = idxCount
             Call readyForProcess()
         Catch ex As Exception
-            Dim iVb = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Function LayerFilter(GeoFileItem As GeoCore.Tools.FileItem) As Boolean
@@ -356,7 +356,7 @@ Public Class UniformPointsInPolygonsWizard
                 Next
             End If
         Catch ex As Exception
-            Dim iVb = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -57,7 +57,7 @@ Public Class PolylineCharacteristicsWizard
                 DoChecks()
             End With
         Catch ex As Exception
-            Dim e2 = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -114,7 +114,7 @@ Public Class PolylineCharacteristicsWizard
                 DoChecks()
             End With
         Catch ex As Exception
-            Dim msgR As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             txtResult.Text = String.Empty
         End Try
 
@@ -209,7 +209,7 @@ Public Class PolylineCharacteristicsWizard
                 cmbLay.Items.Add(itms(i))
             Next
         Catch ex As Exception
-            Dim e2 = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
