@@ -103,7 +103,7 @@ Public Class AdvancedMergeWizard
             myDlgInput.SetPath(tpath)
             myDlgInput.Filter = AddressOf InputLayerFilter
 
-            Dim result As DialogResult = myDlgInput.ShowDialog()
+            myDlgInput.ShowDialog()
 
             Dim lc_GeoItem As GeoFileItem = myDlgInput.GeoFileItem
 
@@ -243,7 +243,7 @@ Public Class AdvancedMergeWizard
             AppContext.MainForms.ResultDialog.Top = Me.Top
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-            Dim lc_ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+            AppContext.MainForms.ResultDialog.ShowDialog()
             ' After the failure message is shown, the dialog closes without running the merge.
             Me.Close()
             Me.Dispose()
@@ -280,7 +280,7 @@ Public Class AdvancedMergeWizard
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

@@ -42,7 +42,7 @@ Public Class AggregatePolygonsWizard
             ' Set file name filter - only polygon layers are aloowed
             FD.Filter = AddressOf Me.PolygonFileNameTypeFilter
             ' Запускаем диалог
-            Dim Result As DialogResult = FD.ShowDialog()
+            FD.ShowDialog()
 
             ' Check file item
             Dim efi As GeoFileItem = FD.GeoFileItem
@@ -193,7 +193,7 @@ Public Class AggregatePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim myResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -288,7 +288,7 @@ Public Class AllocateOnNetworkWizard
         Global.App.AppContext.MainForms.ResultDialog.Top = Me.Top
         Global.App.AppContext.MainForms.ResultDialog.Owner = Owner
         ' ShowDialog blocks until the result dialog closes, and only then does this wizard close.
-        Dim resShow As System.Windows.Forms.DialogResult = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
+        Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -37,7 +37,7 @@ Public Class BufferPointsNoOverlapsWizard
             etDialog.SetPath(initialDir)
             etDialog.Filter = AddressOf IsArea
 
-            Dim result As DialogResult = etDialog.ShowDialog()
+            etDialog.ShowDialog()
             Dim gfi As GeoCore.GeoFileItem = etDialog.GeoFileItem
 
             ' A cancelled dialog returns Nothing and leaves the form unchanged.
@@ -149,7 +149,7 @@ Public Class BufferPointsNoOverlapsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Owner
-            Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Dispose()
             Exit Sub

@@ -141,7 +141,7 @@ Public Class BufferPolygonsNoOverlapsWizard
             AppContext.MainForms.ResultDialog.Left = Me.Left
             AppContext.MainForms.ResultDialog.Top = Me.Top
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim dres As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+            AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -179,7 +179,7 @@ Public Class BufferPolygonsNoOverlapsWizard
         AppContext.MainForms.ResultDialog.Left = Me.Left
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -40,7 +40,7 @@ Public Class BufferPolylinesNoOverlapsWizard
             Dim path As String = App.AppGlobals.Settings.inputDialogPath
             fileDialog.SetPath(path)
             fileDialog.Filter = AddressOf myFilter
-            Dim res As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             geoFileItem = fileDialog.GeoFileItem
             If geoFileItem Is Nothing Then Exit Sub
             layName = geoFileItem.FullFeatureName
@@ -152,7 +152,7 @@ Public Class BufferPolylinesNoOverlapsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim ds As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             ' put the wizard form away since can't display the help form any where
             Me.Close()
@@ -190,7 +190,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         ' put the wizard form away since can't display the help form any where
         Me.Close()

@@ -48,7 +48,7 @@ Public Class BuildPolygonsWizard
             Dim initialDir = AppGlobals.Settings.inputDialogPath
             dialog.SetPath(initialDir)
             dialog.Filter = AddressOf UserFilter
-            Dim dr As DialogResult = dialog.ShowDialog() 'вызов диалога. Пользователь выбирает файлы
+            dialog.ShowDialog() 'вызов диалога. Пользователь выбирает файлы
             geoItem = dialog.GeoFileItem
 
             ' A cancelled dialog leaves the selection and the saved start path unchanged.
@@ -169,7 +169,7 @@ Public Class BuildPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Left = Left
             App.AppContext.MainForms.ResultDialog.Top = Top
             App.AppContext.MainForms.ResultDialog.Owner = Owner
-            Dim dlgResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
             Dispose()
             Exit Sub

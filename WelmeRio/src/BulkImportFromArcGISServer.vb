@@ -201,7 +201,7 @@ Public Class BulkImportFromArcGISServer
             dialogAdd.Top = Me.Top
             dialogAdd.cmdAddConnection.Text = App.StringTable.Lookup(17044)
 
-            Dim res As DialogResult = dialogAdd.ShowDialog()
+            dialogAdd.ShowDialog()
             dialogAdd.Dispose()
         End If
         ' Refresh runs whether the dialog was confirmed or cancelled, and it drops the current
@@ -274,7 +274,7 @@ Public Class BulkImportFromArcGISServer
                 dialogAdd.txtPassword.Text = ""
                 dialogAdd.cmdAddConnection.Text = App.StringTable.Lookup(17391)
 
-                Dim res As DialogResult = dialogAdd.ShowDialog()
+                dialogAdd.ShowDialog()
                 dialogAdd.Dispose()
             End If
             RefreshConnections()

@@ -84,7 +84,7 @@ Public Class CalibrateRoutesWizard
             Dim actPath As String = AppGlobals.Settings.inputDialogPath
             fileDlg.SetPath(actPath)
             fileDlg.Filter = AddressOf FilterLay
-            Dim dr As DialogResult = fileDlg.ShowDialog()
+            fileDlg.ShowDialog()
             Dim CurItem As GeoFileItem = fileDlg.GeoFileItem
             If CurItem IsNot Nothing Then
                 FilenameEx = CurItem.FullFeatureName
@@ -145,7 +145,7 @@ Public Class CalibrateRoutesWizard
             ' The owner is taken from the wizard's owner, not the wizard itself, because the
             ' wizard closes as soon as the dialog returns.
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim diagres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -210,7 +210,7 @@ Public Class CalibrateRoutesWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()
@@ -295,7 +295,7 @@ Public Class CalibrateRoutesWizard
             Dim actPath As String = AppGlobals.Settings.inputDialogPath
             fileDlg.SetPath(actPath)
             fileDlg.Filter = AddressOf FilterRefLay
-            Dim dr As DialogResult = fileDlg.ShowDialog()
+            fileDlg.ShowDialog()
             Dim CurItem As GeoFileItem = fileDlg.GeoFileItem
             ' Cancelling the dialog leaves the list and the remembered path untouched.
             If CurItem Is Nothing Then

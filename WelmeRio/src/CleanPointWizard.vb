@@ -49,7 +49,7 @@ Public Class CleanPointWizard
             Dim dialogFolder As String = AppGlobals.Settings.inputDialogPath
             dlg.SetPath(dialogFolder)
             dlg.Filter = AddressOf vecFilter
-            Dim m_Res As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             ' Whether to continue depends only on a returned item, not on the dialog result.
             m_file = dlg.GeoFileItem
             If m_file Is Nothing Then Exit Sub
@@ -172,7 +172,7 @@ Public Class CleanPointWizard
         AppContext.MainForms.ResultDialog.Left = Me.Left
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim ris As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

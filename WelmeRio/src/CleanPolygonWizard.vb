@@ -27,7 +27,7 @@ Public Class CleanPolygonWizard
             selDia.SetPath(startPath)
 
             selDia.Filter = AddressOf filter1
-            Dim res As DialogResult = selDia.ShowDialog()
+            selDia.ShowDialog()
             Selitem = selDia.GeoFileItem
             If Selitem Is Nothing Then Return
             Dim shortf As String = Selitem.FullFeatureName

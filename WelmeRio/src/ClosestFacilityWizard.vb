@@ -53,7 +53,7 @@ Public Class ClosestFacilityWizard
 
             filedia.SetPath(dlgPathString)
             filedia.Filter = AddressOf Filter_EtPointLayer
-            Dim fileResult As DialogResult = filedia.ShowDialog()
+            filedia.ShowDialog()
             Dim etgeoitem As GeoCore.GeoFileItem = filedia.GeoFileItem
 
             If etgeoitem Is Nothing Then
@@ -460,7 +460,7 @@ Public Class ClosestFacilityWizard
 
             filedia.SetPath(dlgPathString)
             filedia.Filter = AddressOf Filter_EtPointLayer
-            Dim fileResult As DialogResult = filedia.ShowDialog()
+            filedia.ShowDialog()
             Dim etgeoitem As GeoCore.GeoFileItem = filedia.GeoFileItem
 
             If etgeoitem Is Nothing Then

@@ -49,7 +49,7 @@ Public Class CogoInverseWizard
             Dim initialPath As String = App.AppGlobals.Settings.inputDialogPath
             eDlg.SetPath(initialPath)
             eDlg.Filter = AddressOf geoLayerTypeFilter
-            Dim dlgRes As DialogResult = eDlg.ShowDialog()
+            eDlg.ShowDialog()
             cInFileItem = eDlg.GeoFileItem
 
             'Check dialog results
@@ -214,7 +214,7 @@ Public Class CogoInverseWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim dresult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

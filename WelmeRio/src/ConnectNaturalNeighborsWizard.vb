@@ -39,7 +39,7 @@ Public Class ConnectNaturalNeighborsWizard
             Dim currInputsStr As String = AppGlobals.Settings.inputDialogPath
             etDialog.SetPath(currInputsStr)
             etDialog.Filter = AddressOf GeoTypeFilter
-            Dim getFiles As DialogResult = etDialog.ShowDialog()
+            etDialog.ShowDialog()
 
             fileItem = etDialog.GeoFileItem
             ' Nothing means no layer was picked, so the saved path and the list stay unchanged.
@@ -167,7 +167,7 @@ Public Class ConnectNaturalNeighborsWizard
             App.AppContext.MainForms.ResultDialog.Left = Left
             App.AppContext.MainForms.ResultDialog.Top = Top
             App.AppContext.MainForms.ResultDialog.Owner = Owner
-            Dim mbr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -198,7 +198,7 @@ Public Class ConnectNaturalNeighborsWizard
         App.AppContext.MainForms.ResultDialog.Left = Left
         App.AppContext.MainForms.ResultDialog.Top = Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim mbr1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
         Exit Sub

@@ -40,7 +40,7 @@ Public Class ConnectToClosestPointsWizard
             Dim tmpDirectoryName As String = AppGlobals.Settings.inputDialogPath
             oFileDialog.SetPath(tmpDirectoryName)
             oFileDialog.Filter = AddressOf Geo_Filter
-            Dim iResult As DialogResult = oFileDialog.ShowDialog()
+            oFileDialog.ShowDialog()
             Dim oGeoItem As GeoFileItem = oFileDialog.GeoFileItem
             If oGeoItem Is Nothing Then Exit Sub
             inLay = oGeoItem.FullFeatureName
@@ -154,7 +154,7 @@ Public Class ConnectToClosestPointsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim iRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Dispose()
             Exit Sub

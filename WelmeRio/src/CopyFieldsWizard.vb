@@ -59,7 +59,7 @@ Public Class CopyFieldsWizard
             Dim dlg As New GeoCore.Tools.ValbeLix
             dlg.SetPath(AppGlobals.Settings.inputDialogPath)
             dlg.Filter = New Predicate(Of FileItem)(AddressOf LayerAndFeatureFilter)
-            Dim dlgres As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             item = dlg.GeoFileItem
             If item Is Nothing Then Exit Sub
             Dim phName As String = item.FullFeatureName
@@ -307,7 +307,7 @@ Public Class CopyFieldsWizard
             Dim dlg As New GeoCore.Tools.ValbeLix
             dlg.SetPath(AppGlobals.Settings.inputDialogPath)
             dlg.Filter = New Predicate(Of FileItem)(AddressOf LayerAndFeatureFilter)
-            Dim dlgres As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             Dim item As GeoFileItem = dlg.GeoFileItem
             If item Is Nothing Then Exit Sub
             Dim phName As String = item.FullFeatureName

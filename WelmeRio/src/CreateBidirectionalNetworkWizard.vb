@@ -163,7 +163,7 @@ Public Class CreateBidirectionalNetworkWizard
         ' The dialog is owned by the wizard's owner because the wizard closes right after it.
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim answer As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -35,7 +35,7 @@ Public Class CreateClustersDBScan
             dlg.SetPath(path)
             'Setting filter condition for files to be accepted by file dialog box
             dlg.Filter = AddressOf validRaster
-            Dim result As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             gfi = dlg.GeoFileItem
 
             If gfi Is Nothing Then Exit Sub

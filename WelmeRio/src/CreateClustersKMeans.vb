@@ -39,7 +39,7 @@ Public Class CreateClustersKMeans
 
             dialog.SetPath(dlgOpenInputLayerPath)
             dialog.Filter = AddressOf PointFilter
-            Dim dlgRes As DialogResult = dialog.ShowDialog()
+            dialog.ShowDialog()
             getPointLayer = dialog.GeoFileItem
             ' A cancelled dialog returns here, so the saved start path and the list stay
             ' unchanged.

@@ -38,7 +38,7 @@ Public Class CreateSingleDirectionNetworkWizard
             fileDialog.SetPath(path)
 
             fileDialog.Filter = New Predicate(Of FileItem)(AddressOf onlyLinesFilter)
-            Dim res As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
 
             Dim rsItm As GeoFileItem = fileDialog.GeoFileItem
             ' A cancelled or empty pick yields no item; the dialog result itself is not consulted.
@@ -157,7 +157,7 @@ Public Class CreateSingleDirectionNetworkWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
         ' Modal, so the wizard closes only after the result dialog is dismissed.
-        Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

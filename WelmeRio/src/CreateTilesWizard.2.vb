@@ -240,7 +240,7 @@ Partial Public Class CreateTilesWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim geom As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Dispose()

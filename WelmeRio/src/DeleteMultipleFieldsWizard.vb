@@ -48,7 +48,7 @@ Public Class DeleteMultipleFieldsWizard
             Dim path = AppGlobals.Settings.inputDialogPath
             dlg.SetPath(path)
             dlg.Filter = AddressOf ShapeAndTabFilter
-            Dim res As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             Dim gf As GeoFileItem = dlg.GeoFileItem
 
             If gf Is Nothing Then Return
@@ -172,7 +172,7 @@ Public Class DeleteMultipleFieldsWizard
         App.AppContext.MainForms.ResultDialog.Left = Left
         App.AppContext.MainForms.ResultDialog.Top = Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

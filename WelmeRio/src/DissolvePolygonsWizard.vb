@@ -50,7 +50,7 @@ Public Class DissolvePolygonsWizard
             dlg.SetPath(defPath)
             ' The open dialog shows only polygon items.
             dlg.Filter = AddressOf isPolygon
-            Dim result As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
 
             Dim GeoFile As GeoFileItem = dlg.GeoFileItem
             If GeoFile Is Nothing Then
@@ -227,7 +227,7 @@ Public Class DissolvePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

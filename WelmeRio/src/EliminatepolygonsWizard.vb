@@ -47,7 +47,7 @@ Public Class EliminatePolygonsWizard
 
             fileDialog.SetPath(f)
             fileDialog.Filter = AddressOf IsPolygonFile
-            Dim R As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             geoItem = fileDialog.GeoFileItem
 
             If geoItem Is Nothing Then
@@ -173,7 +173,7 @@ Public Class EliminatePolygonsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim myresult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Return

@@ -244,7 +244,7 @@ Public Class EraseWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         ' ShowDialog is modal, so the wizard stays open until the result dialog is dismissed.
-        Dim mb As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -41,7 +41,7 @@ Public Class ExportGeoJsonWizard
             Dim curPath = AppGlobals.Settings.inputDialogPath
             fDlg.SetPath(curPath)
             fDlg.Filter = AddressOf IsValidTypeDataset
-            Dim resultDlg As DialogResult = fDlg.ShowDialog()
+            fDlg.ShowDialog()
             Dim vectFileItem = fDlg.GeoFileItem
             If vectFileItem Is Nothing Then Exit Sub
             Dim layKey As String

@@ -79,7 +79,7 @@ Public Class ExportToGeoPackageWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
             Me.Dispose()
             Return
@@ -108,7 +108,7 @@ Public Class ExportToGeoPackageWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim res1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
         Me.Dispose()
 
@@ -171,7 +171,7 @@ Public Class ExportToGeoPackageWizard
             OpenFileDialog.Filter = AddressOf IsIMports
             OpenFileDialog.MultiSelect = True
 
-            Dim result As DialogResult = OpenFileDialog.ShowDialog()
+            OpenFileDialog.ShowDialog()
 
             Dim iCount As Integer = OpenFileDialog.SelectedItems.Count
             Dim GeoItem As GeoFileItem = OpenFileDialog.GeoFileItem

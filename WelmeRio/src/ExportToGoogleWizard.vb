@@ -242,7 +242,7 @@ Public Class ExportToGoogleWizard
         AppContext.MainForms.ResultDialog.Left = Me.Left
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim ret As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

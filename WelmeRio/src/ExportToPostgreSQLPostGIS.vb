@@ -344,7 +344,7 @@ Public Class ExportToPostgreSQLPostGIS
             GwFileDia.SetPath(setPath)
             GwFileDia.Filter = AddressOf filterInputs
             GwFileDia.MultiSelect = True
-            Dim res As DialogResult = GwFileDia.ShowDialog()
+            GwFileDia.ShowDialog()
 
 
             Dim numFiles As Integer = GwFileDia.SelectedItems.Count

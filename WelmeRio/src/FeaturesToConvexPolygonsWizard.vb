@@ -46,7 +46,7 @@ Public Class FeaturesToConvexPolygonsWizard
             Dim lastFile As String = App.AppGlobals.Settings.inputDialogPath
             fileDialog.SetPath(lastFile)
             fileDialog.Filter = AddressOf onFileDialogFilter
-            Dim answer As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             Dim geofile As GeoFileItem = fileDialog.GeoFileItem
             ' Nothing is returned when the dialog is cancelled or no file was picked; the saved
             ' folder and the list then stay unchanged.

@@ -152,7 +152,7 @@ Public Class FeaturesToEnvelopesWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim mDres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -181,7 +181,7 @@ Public Class FeaturesToEnvelopesWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim mDres1 As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -120,7 +120,7 @@ Public Class FindSourcesWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         ' This call is modal, so this form closes only after the result dialog is dismissed.
-        Dim rh As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -153,7 +153,7 @@ Public Class FlipPolylineZWizard
         ' The result dialog opens over the wizard and takes its owner, since the wizard closes
         ' next.
         AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual : AppContext.MainForms.ResultDialog.Left = Me.Left : AppContext.MainForms.ResultDialog.Top = Me.Top : AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim dialogResultt As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

@@ -172,7 +172,7 @@ Public Class GeneralizePolygonsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim dres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
             Me.Dispose()
@@ -203,7 +203,7 @@ Public Class GeneralizePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim ret As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

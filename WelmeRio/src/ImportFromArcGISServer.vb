@@ -77,7 +77,7 @@ Public Class ImportFromArcGISServer
             myFileDlg.SetPath(initPath)
             myFileDlg.Filter = AddressOf OnFilterType
 
-            Dim sel As DialogResult = myFileDlg.ShowDialog()
+            myFileDlg.ShowDialog()
             geoFileItem = myFileDlg.GeoFileItem
             If geoFileItem Is Nothing Then Return
 
@@ -214,7 +214,7 @@ Public Class ImportFromArcGISServer
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim resultMess As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()
@@ -345,7 +345,7 @@ Public Class ImportFromArcGISServer
                     connValue.txtPassword.Text = ""
 
                     connValue.cmdAddConnection.Text = "Save Connection"
-                    Dim result As DialogResult = connValue.ShowDialog()
+                    connValue.ShowDialog()
                     connValue.Dispose()
                 End If
 

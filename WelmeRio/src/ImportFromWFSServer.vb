@@ -174,7 +174,7 @@ Public Class ImportFromWFSServer
         App.AppContext.MainForms.ResultDialog.Left = Left
         App.AppContext.MainForms.ResultDialog.Top = Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner()
-        Dim Dialogres As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()
@@ -236,7 +236,7 @@ Public Class ImportFromWFSServer
             ConBD.Top = Top
             ConBD.cmdAddConnection.Text = My.Resources.str00209
 
-            Dim dlg As DialogResult = ConBD.ShowDialog()
+            ConBD.ShowDialog()
             ConBD.Dispose()
         End If
         ' Reloads whatever the dialog returned, so saved changes appear but the selection is
@@ -317,7 +317,7 @@ Public Class ImportFromWFSServer
                 ' The stored password is not prefilled.
                 ConBD.txtPassword.Text = ""
                 ConBD.cmdAddConnection.Text = My.Resources.str00024
-                Dim dlg As DialogResult = ConBD.ShowDialog()
+                ConBD.ShowDialog()
                 ConBD.Dispose()
             End If
             LoadConnections()

@@ -285,7 +285,7 @@ Public Class IntersectPolygonsWizard
             Dim gItem As GeoCore.GeoFileItem
             FileDialog.SetPath(fName)
             FileDialog.Filter = AddressOf Me.IsPolygon1
-            Dim DRes As DialogResult = FileDialog.ShowDialog()
+            FileDialog.ShowDialog()
             gItem = FileDialog.GeoFileItem
             If (gItem Is Nothing) Then
                 Exit Sub

@@ -94,7 +94,7 @@ Public Class LocateFeaturesWizard
             fileDialog.SetPath(InputDialogPath)
             ' Only shows layers that have the required geometry
             fileDialog.Filter = AddressOf IsGoodInPutLayer
-            Dim result As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             Dim fileItem As GeoFileItem = fileDialog.GeoFileItem
             If fileItem Is Nothing Then
                 Exit Sub

@@ -90,7 +90,7 @@ Public Class MergeMultiWizard
             dlg.SetPath(path)
             dlg.Filter = AddressOf isFeatureFilter
 
-            Dim dlgRes As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             f = dlg.GeoFileItem
             If f Is Nothing Then Exit Sub
 
@@ -310,7 +310,7 @@ Public Class MergeMultiWizard
             dlg.SetPath(path)
             dlg.Filter = AddressOf SelectionFilter
             dlg.MultiSelect = True
-            Dim dlgRes As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
 
             Dim layVectorName As String
             Dim totalLayers = dlg.SelectedItems.Count

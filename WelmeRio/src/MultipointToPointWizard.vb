@@ -141,7 +141,7 @@ Public Class MultipointToPointWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         ' Displays the form
-        Dim r As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -194,7 +194,7 @@ Public Class MultipointToPolylineWizard
 
 
         ' The window is modal, so this form closes only after the result window is dismissed.
-        Dim r As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

@@ -96,7 +96,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
             ' Accepts only polygon layers, the same type as allowedLayerTypes; keep the two in
             ' step.
             FileDialog.Filter = AddressOf AcceptableLayers
-            Dim Results As DialogResult = FileDialog.ShowDialog()
+            FileDialog.ShowDialog()
 
             tmpGeoItem = FileDialog.GeoFileItem
             ' Without a chosen item, neither the combo nor the remembered dialog path changes.
@@ -381,7 +381,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
             ' Shares inputDialogPath with the polygon picker, so each picker starts where the
             ' other last left off.
             FileDialog.Filter = AddressOf AcceptableRefLayers
-            Dim Results As DialogResult = FileDialog.ShowDialog()
+            FileDialog.ShowDialog()
 
             tmpGeoItem = FileDialog.GeoFileItem
 

@@ -63,7 +63,7 @@ Public Class PointGridsInPolygonsWizard
             fdlg.Filter = AddressOf AllowableFileItem
 
             'показываем диалговое окно
-            Dim res As DialogResult = fdlg.ShowDialog()
+            fdlg.ShowDialog()
 
             'получаем выбранный слой
             GeoFI = fdlg.GeoFileItem
@@ -217,7 +217,7 @@ Public Class PointGridsInPolygonsWizard
             ' The result dialog gets this form's owner, because this form closes right after the
             ' dialog is shown.
             App.AppContext.MainForms.ResultDialog.Owner = Owner
-            Dim dlgErrRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Close()
 
             Exit Sub
@@ -305,7 +305,7 @@ Public Class PointGridsInPolygonsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
 
         App.AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim dlgRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Close()
 

@@ -73,7 +73,7 @@ Public Class PointIntersectionWizard
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
             openDial.Filter = AddressOf FilterPolygon
-            Dim dresult As DialogResult = openDial.ShowDialog()
+            openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             ' A null item means nothing was picked; the dialog result itself is not checked.
             If fitem Is Nothing Then Exit Sub
@@ -187,7 +187,7 @@ Public Class PointIntersectionWizard
         App.AppContext.MainForms.ResultDialog.Left = Left
         App.AppContext.MainForms.ResultDialog.Top = Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim ris As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Close()
         Me.Dispose()
     End Sub
@@ -241,7 +241,7 @@ Public Class PointIntersectionWizard
             Dim sDir As String = AppGlobals.Settings.inputDialogPath
             openDial.SetPath(sDir)
             openDial.Filter = AddressOf FilterRefPolygonOrLine
-            Dim dresult As DialogResult = openDial.ShowDialog()
+            openDial.ShowDialog()
             fitem = openDial.GeoFileItem
             If Not fitem Is Nothing Then
                 modName = fitem.FullFeatureName

@@ -38,7 +38,7 @@ Public Class Points2LinesDirDistWizard
             ' Set the filter to ensure only point layers are seen
             inPoint.Filter = AddressOf isGeoLayer
 
-            Dim result As DialogResult = inPoint.ShowDialog()
+            inPoint.ShowDialog()
             Dim layFile As GeoCore.GeoFileItem = inPoint.GeoFileItem
             If layFile Is Nothing Then Exit Sub
 

@@ -189,7 +189,7 @@ Public Class Points2PiesWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -46,7 +46,7 @@ Public Class PointsToPointsZMWizard
 
             dlgFile.Filter = AddressOf IsTab
 
-            Dim dr As DialogResult = dlgFile.ShowDialog()
+            dlgFile.ShowDialog()
 
             Dim GeoFileItem = dlgFile.GeoFileItem
 

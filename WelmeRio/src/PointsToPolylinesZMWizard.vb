@@ -81,7 +81,7 @@ Public Class PointsToPolylinesZMWizard
             fdg.SetPath(indPath)
             fdg.Filter = AddressOf onInputFilter
 
-            Dim mres As DialogResult = fdg.ShowDialog()
+            fdg.ShowDialog()
             Dim item As GeoFileItem = fdg.GeoFileItem
 
             If (item Is Nothing) Then
@@ -228,7 +228,7 @@ Public Class PointsToPolylinesZMWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim mgb As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
 
         Me.Close()

@@ -228,7 +228,7 @@ Public Class PolygonOuterBoundariesWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Owner
 
-        Dim resMess As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         '--- close the form
 

@@ -52,7 +52,7 @@ Public Class PolygonToMaxInscribedWizard
 
             dlg.Filter = New Predicate(Of GeoCore.Tools.FileItem)(AddressOf FilterFunction)
 
-            Dim res As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             Dim geoFileItem As GeoCore.GeoFileItem = dlg.GeoFileItem
             If geoFileItem Is Nothing Then Return
             er = geoFileItem.FullFeatureName

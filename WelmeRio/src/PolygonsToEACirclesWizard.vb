@@ -59,7 +59,7 @@ Public Class PolygonsToEACirclesWizard
             Dim p As String = AppGlobals.Settings.inputDialogPath
             fileDialog.SetPath(p)
             fileDialog.Filter = AddressOf fcFilterPoly
-            Dim dlgResult As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             Dim geoFileItem As GeoCore.GeoFileItem = fileDialog.GeoFileItem
             If geoFileItem Is Nothing Then
                 Return

@@ -55,7 +55,7 @@ Public Class PolylinesToPointsWizard
 
             eFD.Filter = AddressOf Me.GeoVectorFileItem
 
-            Dim eRes As DialogResult = eFD.ShowDialog()
+            eFD.ShowDialog()
 
             Dim eGeoFileItem As GeoCore.GeoFileItem = eFD.GeoFileItem
             ' The dialog result is not checked; a missing file item is what signals that nothing
@@ -196,7 +196,7 @@ Public Class PolylinesToPointsWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim eRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -91,7 +91,7 @@ Public Class ProjectLayerWizard
             dialog.SetPath(currentPath)
 
             dialog.Filter = AddressOf IsGeoFileItem
-            Dim ret As DialogResult = dialog.ShowDialog()
+            dialog.ShowDialog()
             'Если в диалоговом окне ничего не выбрано
             Dim geoFileItem As GeoCore.GeoFileItem = dialog.GeoFileItem
             ' The dialog result is ignored. A selection is detected only by GeoFileItem being set.
@@ -322,7 +322,7 @@ Public Class ProjectLayerWizard
             dialog.SetPath(currentPath)
 
             dialog.Filter = AddressOf IsRefGeoFileItem
-            Dim ret As DialogResult = dialog.ShowDialog()
+            dialog.ShowDialog()
             'Если в диалоговом окне ничего не выбрано
             Dim geoFileItem As GeoCore.GeoFileItem = dialog.GeoFileItem
             If geoFileItem Is Nothing Then Return

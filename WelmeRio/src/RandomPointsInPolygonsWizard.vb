@@ -146,7 +146,7 @@ Public Class RandomPointsInPolygonsWizard
             App.AppContext.MainForms.ResultDialog.Top = Top
             App.AppContext.MainForms.ResultDialog.Owner = Owner
 
-            Dim resD As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
             Me.Dispose()

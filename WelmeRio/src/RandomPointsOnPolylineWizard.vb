@@ -182,7 +182,7 @@ Public Class RandomPointsOnPolylineWizard
         ' The dialog takes the wizard's owner rather than the wizard, because the wizard closes
         ' right after the dialog returns.
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim dlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
         Return

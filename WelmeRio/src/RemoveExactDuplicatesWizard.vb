@@ -195,7 +195,7 @@ Public Class RemoveExactDuplicatesWizard
             My.Forms.ResultDialog.Left = Me.Left
             My.Forms.ResultDialog.Top = Me.Top
             My.Forms.ResultDialog.Owner = Owner
-            Dim dresSame As DialogResult = My.Forms.ResultDialog.ShowDialog()
+            My.Forms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -219,7 +219,7 @@ Public Class RemoveExactDuplicatesWizard
         My.Forms.ResultDialog.Left = Me.Left
         My.Forms.ResultDialog.Top = Me.Top
         My.Forms.ResultDialog.Owner = Owner
-        Dim dres As DialogResult = My.Forms.ResultDialog.ShowDialog()
+        My.Forms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -350,7 +350,7 @@ Public Class RotateShapesWizard
             Dim dir As String = App.AppGlobals.Settings.inputDialogPath
             fileBrowser.SetPath(dir)
             fileBrowser.Filter = AddressOf pFilterReference
-            Dim result As DialogResult = fileBrowser.ShowDialog()
+            fileBrowser.ShowDialog()
             it = fileBrowser.GeoFileItem
 
             If it Is Nothing Then Exit Sub

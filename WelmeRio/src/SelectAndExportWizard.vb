@@ -209,7 +209,7 @@ Public Class SelectAndExportWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
         ' ShowDialog blocks, so this form closes only after the result dialog is dismissed.
-        Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
     End Sub
 

@@ -36,7 +36,7 @@ Public Class ServiceAreaWizard
             Dim theInputDialogPath As String = App.AppGlobals.Settings.inputDialogPath
             Dlg.SetPath(theInputDialogPath)
             Dlg.Filter = AddressOf IsStartItem
-            Dim theResult As DialogResult = Dlg.ShowDialog()
+            Dlg.ShowDialog()
 
             Dim theGeoFileItem As GeoCore.GeoFileItem = Dlg.GeoFileItem
             ' The dialog result is not checked; only a Nothing item stops here.
@@ -155,7 +155,7 @@ Public Class ServiceAreaWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim theDialogResult As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub
@@ -305,7 +305,7 @@ Public Class ServiceAreaWizard
             Dlg.SetPath(theInputDialogPath)
             ' Barriers use the same point-only filter as start layers.
             Dlg.Filter = AddressOf IsStartItem
-            Dim theResult As DialogResult = Dlg.ShowDialog()
+            Dlg.ShowDialog()
 
             Dim theGeoFileItem As GeoCore.GeoFileItem = Dlg.GeoFileItem
             If theGeoFileItem Is Nothing Then Exit Sub

@@ -154,7 +154,7 @@ Public Class ShapefileToZipWizard
         AppContext.MainForms.ResultDialog.Left = Me.Left
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

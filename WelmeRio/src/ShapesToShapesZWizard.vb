@@ -33,7 +33,7 @@ Public Class ShapesToShapesZWizard
             sPath = AppGlobals.Settings.inputDialogPath
             dlg.SetPath(sPath)
             dlg.Filter = AddressOf GeomForInputLayer
-            Dim dr As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
 
             Dim gfi As GeoCore.GeoFileItem = dlg.GeoFileItem
             If gfi Is Nothing Then Exit Sub
@@ -166,7 +166,7 @@ Public Class ShapesToShapesZWizard
         App.AppContext.MainForms.ResultDialog.Left = Left
         App.AppContext.MainForms.ResultDialog.Top = Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim drT As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -66,7 +66,7 @@ Public Class ShortestPathDijkstraWizard
             'Point layers only
             fSelected.Filter = Function(x) x.GeoItem.GeoType = GeoType.Point
 
-            Dim resDialog As DialogResult = fSelected.ShowDialog()
+            fSelected.ShowDialog()
             Dim geoItem = fSelected.GeoFileItem
 
             ' The dialog result is not checked; a Nothing item is what ends the handler on cancel.
@@ -211,7 +211,7 @@ Public Class ShortestPathDijkstraWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim saveDlg As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

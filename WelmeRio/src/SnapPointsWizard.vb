@@ -87,7 +87,7 @@ Public Class SnapPointsWizard
             dlg.SetPath(dialogPath)
 
             dlg.Filter = AddressOf FilterLine
-            Dim result As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             Dim f As GeoCore.GeoFileItem = dlg.GeoFileItem
             If f Is Nothing Then
                 Return
@@ -195,7 +195,7 @@ Public Class SnapPointsWizard
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-            Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -235,7 +235,7 @@ Public Class SnapPointsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim resH As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub
@@ -350,7 +350,7 @@ Public Class SnapPointsWizard
             dlg.SetPath(dialogPath)
 
             dlg.Filter = AddressOf FilterPointsLineOrPoly
-            Dim result As DialogResult = dlg.ShowDialog()
+            dlg.ShowDialog()
             Dim f As GeoCore.GeoFileItem = dlg.GeoFileItem
             If f Is Nothing Then
                 Return

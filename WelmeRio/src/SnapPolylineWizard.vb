@@ -71,7 +71,7 @@ Public Class SnapPolylineWizard
             Dim inputPath As String = App.AppGlobals.Settings.inputDialogPath
             etDialog.SetPath(inputPath)
             etDialog.Filter = AddressOf FilterPolyline
-            Dim dlgres As DialogResult = etDialog.ShowDialog()
+            etDialog.ShowDialog()
             fitem = etDialog.GeoFileItem
             If fitem Is Nothing Then
                 Exit Sub
@@ -315,7 +315,7 @@ Public Class SnapPolylineWizard
             Dim inputPath As String = App.AppGlobals.Settings.inputDialogPath
             etDialog.SetPath(inputPath)
             etDialog.Filter = AddressOf FilterSnapLayers
-            Dim dlgres As DialogResult = etDialog.ShowDialog()
+            etDialog.ShowDialog()
             fitem = etDialog.GeoFileItem
             If fitem Is Nothing Then Exit Sub
             fName = fitem.FullFeatureName

@@ -51,7 +51,7 @@ Public Class SortShapesWizard
             ' Отображает диалоговое окно открытия файла
             etDialog.SetPath(dialogPath)
             etDialog.Filter = AddressOf filterPolygon
-            Dim reply As DialogResult = etDialog.ShowDialog()
+            etDialog.ShowDialog()
             fileName = etDialog.GeoFileItem
             If fileName Is Nothing Then
                 Exit Sub
@@ -209,7 +209,7 @@ Public Class SortShapesWizard
         ' The result dialog gets the wizard's owner, not the wizard itself, as the wizard closes
         ' right after.
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim reply As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         ' The wizard closes after the result dialog whatever the outcome.
         Me.Close()

@@ -119,7 +119,7 @@ Public Class SpiderDiagramWizard
             tmpInDialog.Filter = accepted
 
             'open
-            Dim res As DialogResult = tmpInDialog.ShowDialog()
+            tmpInDialog.ShowDialog()
 
             'get selected feature name based on geofiletype
             selectedItem = tmpInDialog.GeoFileItem

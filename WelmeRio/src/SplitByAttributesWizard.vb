@@ -180,7 +180,7 @@ Public Class SplitByAttributesWizard
             AppContext.MainForms.ResultDialog.Left = Me.Left
             AppContext.MainForms.ResultDialog.Top = Me.Top
             AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim resDialog As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+            AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
             Me.Dispose()

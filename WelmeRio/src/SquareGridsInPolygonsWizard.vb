@@ -59,7 +59,7 @@ Public Class SquareGridsInPolygonsWizard
             fileDlg.SetPath(pth)
             fileDlg.Filter = AddressOf FilterGeo4
 
-            Dim res As DialogResult = fileDlg.ShowDialog()
+            fileDlg.ShowDialog()
 
             geoFileItem_ = fileDlg.GeoFileItem
             ' A cancelled dialog yields no item, and the combo and remembered path are left
@@ -261,7 +261,7 @@ Public Class SquareGridsInPolygonsWizard
         AppContext.MainForms.ResultDialog.Left = Me.Left
         AppContext.MainForms.ResultDialog.Top = Me.Top
         AppContext.MainForms.ResultDialog.Owner = Owner
-        Dim res As DialogResult = AppContext.MainForms.ResultDialog.ShowDialog()
+        AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

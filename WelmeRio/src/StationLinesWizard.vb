@@ -30,7 +30,7 @@ Public Class StationLinesWizard
       etFD.SetPath(previousFolderPath)
       etFD.Filter = AddressOf isGeoTypeToFilter
       '
-      Dim result As DialogResult = etFD.ShowDialog()
+      etFD.ShowDialog()
       Dim fileItem As GeoCore.GeoFileItem = etFD.GeoFileItem
       '
       If fileItem Is Nothing Then Exit Sub

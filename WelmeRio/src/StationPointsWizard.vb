@@ -43,7 +43,7 @@ Public Class StationPointsWizard
             ' The browse dialog lists only line datasets.
             myDlg.Filter = AddressOf CheckInputDataSetTypeGeo
 
-            Dim result As DialogResult = myDlg.ShowDialog()
+            myDlg.ShowDialog()
 
 
             Dim geoFileItem = myDlg.GeoFileItem

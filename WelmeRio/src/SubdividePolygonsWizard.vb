@@ -156,7 +156,7 @@ Public Class SubdividePolygonsWizard
             ' The result dialog opens at the wizard's top-left corner and shares its owner.
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-            Dim dlgRes As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
             Me.Close()
             Me.Dispose()
             Exit Sub
@@ -206,7 +206,7 @@ Public Class SubdividePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim dr As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
     End Sub

@@ -259,7 +259,7 @@ Public Class SymmetricalDifferenceWizard
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-            Dim rspM As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
             Me.Dispose()

@@ -46,7 +46,7 @@ Public Class TraverseNetworkWizard
                 geoFileDialog.SetPath(defaultDialogPath)
 
                 geoFileDialog.Filter = AddressOf validateFileTypeArcLayer
-                Dim dlgRes As DialogResult = geoFileDialog.ShowDialog()
+                geoFileDialog.ShowDialog()
 
                 Dim fi As GeoCore.GeoFileItem = geoFileDialog.GeoFileItem
                 If fi Is Nothing Then Return

@@ -48,7 +48,7 @@ Public Class VectorGridWizard
             Dim LayerPath As String = App.AppGlobals.Settings.inputDialogPath
             Fdlg.SetPath(LayerPath)
             Fdlg.Filter = AddressOf VectorFilter
-            Dim res As System.Windows.Forms.DialogResult = Fdlg.ShowDialog()
+            Fdlg.ShowDialog()
             geoFileItem = Fdlg.GeoFileItem
             ' A cancelled dialog returns no item and leaves the form unchanged.
             If geoFileItem Is Nothing Then Exit Sub Else namItem = geoFileItem.FullFeatureName
@@ -203,7 +203,7 @@ Public Class VectorGridWizard
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
         ' The result dialog is modal, so this wizard closes only after the dialog is dismissed.
-        Dim dlgr2 As System.Windows.Forms.DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
 

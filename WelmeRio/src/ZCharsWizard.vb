@@ -58,7 +58,7 @@ Public Class ZCharsWizard
             'set delegate for Filter object
             fileDialog.Filter = AddressOf VectorOrTab
 
-            Dim ris As DialogResult = fileDialog.ShowDialog()
+            fileDialog.ShowDialog()
             'Determine if the DialogResult value is DialogResult.OK.
             gItem = fileDialog.GeoFileItem
             ' The dialog result is not checked. A cancelled dialog is detected only by a missing
@@ -207,7 +207,7 @@ Public Class ZCharsWizard
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim res As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
         Me.Dispose()

@@ -142,7 +142,7 @@ Public Class PolylineCharacteristicsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim responce As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
         ' ShowDialog blocks, so the wizard closes only after the result dialog is dismissed.
         Me.Close()
         Me.Dispose()
