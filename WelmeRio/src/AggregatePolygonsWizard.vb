@@ -63,7 +63,7 @@ Public Class AggregatePolygonsWizard
             End If
 
             ' Add feature class name to the list
-            Dim idx As Integer = cmbLay.Items.Add(nameFC)
+            cmbLay.Items.Add(nameFC)
 
             ' We have a new feature class - select it in the combobox
             Dim sidx As Integer = cmbLay.Items.Count - 1
@@ -295,7 +295,7 @@ Public Class AggregatePolygonsWizard
             End If
             ' Collection is 1-based, so the loop runs from 1 through Count.
             For i As Integer = 1 To colPolygonLayers.Count
-                Dim idx As Integer = cmbLay.Items.Add(colPolygonLayers(i))
+                cmbLay.Items.Add(colPolygonLayers(i))
             Next i
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -171,7 +171,7 @@ Public Class AllocateOnNetworkWizard
             ' The new item goes to the end, so Count - 1 is its index. Selecting it fires
             ' cmbLay_TextChanged, which repopulates the field combos. Browsing the same layer
             ' again adds a duplicate entry.
-            Dim itm As Integer = Me.cmbLay.Items.Add(layerName)
+            Me.cmbLay.Items.Add(layerName)
             Dim idx As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = idx
             'Redo check and enable finish
@@ -467,7 +467,7 @@ Public Class AllocateOnNetworkWizard
             Else
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
             End If
-            Dim itm As Integer = Me.cmbRefLay.Items.Add(layerName)
+            Me.cmbRefLay.Items.Add(layerName)
             Dim idx As Integer = Me.cmbRefLay.Items.Count - 1
             Me.cmbRefLay.SelectedIndex = idx
             'Redo check and enable the finish
@@ -544,7 +544,7 @@ Public Class AllocateOnNetworkWizard
         Dim fields As List(Of String) = App.FieldService.GetFieldNamesList(FullFeatureName, ";", False)
         If fields Is Nothing Then Exit Sub
         For Each field As String In fields
-            Dim itm As Integer = Me.cmbDestinationLinkField.Items.Add(field)
+            Me.cmbDestinationLinkField.Items.Add(field)
         Next
     End Sub
 
@@ -627,7 +627,7 @@ Public Class AllocateOnNetworkWizard
                 Else
                     App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
                 End If
-                Dim itm As Integer = Me.cmbBarrier.Items.Add(layerName)
+                Me.cmbBarrier.Items.Add(layerName)
                 Dim idx As Integer = Me.cmbBarrier.Items.Count - 1
                 Me.cmbBarrier.SelectedIndex = idx
                 'Populate the barrier direction field

@@ -386,7 +386,7 @@ Public Class AllocateWizard
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fileitm.FullFileName)
             End If
-            Dim it As Integer = Me.cmbRefLay.Items.Add(l)
+            Me.cmbRefLay.Items.Add(l)
             Dim Index As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = Index
 

@@ -69,7 +69,7 @@ Public Class BatchClipWizard
                     Dim i As Integer
                     ' Collection is 1-based, hence For 1 To Count.
                     For i = 1 To layerlist.Count
-                        Dim ind1 As Integer = cmbLay.Items.Add(layerlist.Item(i))
+                        cmbLay.Items.Add(layerlist.Item(i))
                     Next
                 End If
 

@@ -55,7 +55,7 @@ Public Class BufferPointsNoOverlapsWizard
 
             ' Duplicate names are allowed. The new item is always last, so selecting it picks the
             ' file just chosen.
-            Dim index As Integer = cmbLay.Items.Add(theLayerName)
+            cmbLay.Items.Add(theLayerName)
             Dim count As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = count
 
@@ -282,7 +282,7 @@ Public Class BufferPointsNoOverlapsWizard
             If collInp.Count > 0 Then
                 ' The Collection is 1-based, so the loop runs from 1 to Count.
                 For k As Integer = 1 To collInp.Count
-                    Dim index As Integer = cmbLay.Items.Add(collInp.Item(k))
+                    cmbLay.Items.Add(collInp.Item(k))
                 Next
             End If
         Catch ex As Exception

@@ -25,8 +25,8 @@ Public Class BufferPolygonsNoOverlapsWizard
         ' The list is rebuilt with three options, and the first one is the default.
         cmbPrecision.Items.Clear()
         cmbPrecision.Items.Add(StringTable.Lookup(75333))
-        Dim ind04 As Integer = cmbPrecision.Items.Add(StringTable.Lookup(75346))
-        Dim ind005 As Integer = cmbPrecision.Items.Add(StringTable.Lookup(75359))
+        cmbPrecision.Items.Add(StringTable.Lookup(75346))
+        cmbPrecision.Items.Add(StringTable.Lookup(75359))
         cmbPrecision.Text = StringTable.Lookup(75333)
 
         FillLayerComboWithLayerTypeList()
@@ -57,7 +57,7 @@ Public Class BufferPolygonsNoOverlapsWizard
 
             ' The name is added even if it is already listed, so duplicates can appear. Selecting
             ' it fires cmbLay_TextChanged, which refills the fields.
-            Dim ind As Integer = cmbLay.Items.Add(layerName)
+            cmbLay.Items.Add(layerName)
             Dim indx As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = indx
             CheckInputs()
@@ -279,7 +279,7 @@ Public Class BufferPolygonsNoOverlapsWizard
                 If inLayers.Count > 0 Then
                     ' Collection is 1-based, so the loop runs from 1 to Count.
                     For i As Integer = 1 To inLayers.Count
-                        Dim ind As Integer = cmbLay.Items.Add(inLayers.Item(i))
+                        cmbLay.Items.Add(inLayers.Item(i))
                     Next
                 End If
             End If
@@ -300,7 +300,7 @@ Public Class BufferPolygonsNoOverlapsWizard
         Dim fildlist As List(Of String) = FieldService.GetFieldNamesList(tabName, StringTable.Lookup(8196), False)
         If fildlist Is Nothing Then Exit Sub
         For Each fld As String In fildlist
-            Dim ind As Integer = cmbPgIDField.Items.Add(fld)
+            cmbPgIDField.Items.Add(fld)
         Next
     End Sub
 

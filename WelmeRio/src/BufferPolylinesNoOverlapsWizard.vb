@@ -25,7 +25,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         cmbPrecision.Items.Clear()
         minIndex = cmbPrecision.Items.Add("minOfXYZ")
         cmbPrecision.Items.Add("maxOfXYZ")
-        Dim matchIndex As Integer = cmbPrecision.Items.Add("matchXYZs")
+        cmbPrecision.Items.Add("matchXYZs")
         ' On a DropDownList, setting Text selects the matching item, so "minOfXYZ" is the default.
         cmbPrecision.Text = "minOfXYZ"
         Call populateDialogControls()
@@ -54,7 +54,7 @@ Public Class BufferPolylinesNoOverlapsWizard
 
             ' The picked layer is appended even if already listed; selecting it fires TextChanged,
             ' which refills the field lists.
-            Dim index As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim maxIndex As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = maxIndex
             setControls()
@@ -318,7 +318,7 @@ Public Class BufferPolylinesNoOverlapsWizard
                 If lays.Count > 0 Then
                     ' The layer list is a VB Collection, so indexing starts at 1.
                     For index = 1 To lays.Count
-                        Dim thislay As Integer = cmbLay.Items.Add(lays(index))
+                        cmbLay.Items.Add(lays(index))
                     Next
 
                 End If
@@ -353,7 +353,7 @@ Public Class BufferPolylinesNoOverlapsWizard
         Dim minDistlists As List(Of String) = App.FieldService.GetFieldNamesList(lay, "ftDouble", False)
         If minDistlists Is Nothing Then Exit Sub
         For Each minDistField As String In minDistlists
-            Dim thisB As Integer = cmbBufferField.Items.Add(minDistField)
+            cmbBufferField.Items.Add(minDistField)
         Next
 
     End Sub

@@ -57,7 +57,7 @@ Public Class BufferPolylinesWizard
             End If
 
             ' Add file at combobox
-            Dim itm As Integer = Me.cmbLay.Items.Add(name)
+            Me.cmbLay.Items.Add(name)
             ' The new item is appended, so its index is Count - 1. Selecting it raises
             ' cmbLay.TextChanged, which refills the field lists and revalidates.
             Dim ind As Integer = Me.cmbLay.Items.Count - 1

@@ -67,7 +67,7 @@ Public Class BuildPolygonsWizard
             ' Each pick appends a new entry, even if that layer is already listed. Selecting it
             ' changes Text, which raises TextChanged, so SetTolerance and CheckStatus run before
             ' the explicit call below.
-            Dim source As Integer = cmbLay.Items.Add(layFullName)
+            cmbLay.Items.Add(layFullName)
             Dim index As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
 
@@ -318,7 +318,7 @@ Public Class BuildPolygonsWizard
                 Dim cnt As Integer = items.Count
                 If cnt > 0 Then
                     For i As Integer = 1 To cnt
-                        Dim itm As Integer = cmbLay.Items.Add(items(i))
+                        cmbLay.Items.Add(items(i))
                     Next
                 End If
             End If

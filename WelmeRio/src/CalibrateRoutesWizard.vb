@@ -46,7 +46,7 @@ Public Class CalibrateRoutesWizard
                     Case > 0
                         ' The Collection is 1-based, so items run from 1 to Count.
                         For i As Integer = 1 To col.Count
-                            Dim idx As Integer = cmbLay.Items.Add(col.Item(i))
+                            cmbLay.Items.Add(col.Item(i))
                         Next
                     Case Else
                 End Select
@@ -64,7 +64,7 @@ Public Class CalibrateRoutesWizard
                     Case > 0
                         For i As Integer = 1 To col.Count
 
-                            Dim idx As Integer = cmbRefLay.Items.Add(col.Item(i))
+                            cmbRefLay.Items.Add(col.Item(i))
                         Next
                     Case Else
                 End Select
@@ -97,7 +97,7 @@ Public Class CalibrateRoutesWizard
                 End If
                 ' The same name can be added more than once. The new entry is always the last, so
                 ' it is the one selected.
-                Dim idx As Integer = cmbLay.Items.Add(FilenameEx)
+                cmbLay.Items.Add(FilenameEx)
                 Dim last As Integer = cmbLay.Items.Count - 1
                 cmbLay.SelectedIndex = last
                 SetParam()
@@ -310,7 +310,7 @@ Public Class CalibrateRoutesWizard
                     AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(CurItem.FullFileName)
                 End If
                 'Add path and layer into combo list
-                Dim idx As Integer = cmbRefLay.Items.Add(FilenameEx)
+                cmbRefLay.Items.Add(FilenameEx)
                 Dim last As Integer = cmbRefLay.Items.Count - 1
                 cmbRefLay.SelectedIndex = last
 
@@ -508,7 +508,7 @@ Public Class CalibrateRoutesWizard
             Exit Sub
         End If
         For Each FieldName As String In colList
-            Dim idx As Integer = cmbRouteIdField.Items.Add(FieldName)
+            cmbRouteIdField.Items.Add(FieldName)
 
         Next
 

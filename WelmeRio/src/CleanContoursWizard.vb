@@ -41,7 +41,7 @@ Public Class CleanContoursWizard
 
             ' Selecting the new item changes cmbLay.Text, which raises TextChanged and reloads the
             ' fields before CheckCondition runs.
-            Dim index As Integer = Me.cmbLay.Items.Add(layName)
+            Me.cmbLay.Items.Add(layName)
             Dim index0 As Integer = cmbLay.Items.Count - 1
 
             cmbLay.SelectedIndex = index0
@@ -229,7 +229,7 @@ Public Class CleanContoursWizard
             If collLayers.Count > 0 Then
                 ' A Visual Basic Collection is 1-based, so the loop runs from 1 to Count.
                 For i As Integer = 1 To collLayers.Count
-                    Dim index As Integer = Me.cmbLay.Items.Add(collLayers(i))
+                    Me.cmbLay.Items.Add(collLayers(i))
                 Next
             End If
         Catch ex As Exception
@@ -248,7 +248,7 @@ Public Class CleanContoursWizard
         ListOfFields = App.FieldService.GetFieldNamesList(layname, App.StringTable.Lookup(8196), False)
         If ListOfFields Is Nothing Then Return
         For Each f As String In ListOfFields
-            Dim index As Integer = Me.cmbField.Items.Add(f)
+            Me.cmbField.Items.Add(f)
         Next
     End Sub
     Private Sub tolerance_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTolerance.KeyPress

@@ -242,7 +242,7 @@ Public Class CleanGapsWizard
                 If layers.Count > 0 Then
                     ' A VB Collection is 1-based, hence 1 To Count.
                     For i As Integer = 1 To layers.Count
-                        Dim index As Integer = cmbLay.Items.Add(layers(i))
+                        cmbLay.Items.Add(layers(i))
                     Next
                 End If
             End If

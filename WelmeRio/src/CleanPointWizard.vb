@@ -63,7 +63,7 @@ Public Class CleanPointWizard
             End If
             ' Items.Add appends even when the name is already listed, so the new entry is always
             ' the last one and gets selected.
-            Dim i As Integer = cmbLay.Items.Add(m_layerName)
+            cmbLay.Items.Add(m_layerName)
             Dim lastLayer As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = lastLayer
             Call validateTextBox()

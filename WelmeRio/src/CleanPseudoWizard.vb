@@ -621,7 +621,7 @@ Public Class CleanPseudoWizard
 
                         ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                         For j = 1 To layer_list.Count
-                            Dim idx As Integer = cmbLay.Items.Add(layer_list(j))
+                            cmbLay.Items.Add(layer_list(j))
 
                         Next
                 End Select

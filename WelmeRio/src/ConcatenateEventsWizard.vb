@@ -271,7 +271,7 @@ Public Class ConcatenateEventsWizard
 
             ' No check is made for an existing entry, so picking the same table twice lists it
             ' twice.
-            Dim num As Integer = cmbEventTable.Items.Add(TableName)
+            cmbEventTable.Items.Add(TableName)
 
 
             ' The last index is the item just added. Selecting it changes the text, which reloads
@@ -336,7 +336,7 @@ Public Class ConcatenateEventsWizard
         For Each s As String In FieldList
             Me.cmbEventField.Items.Add(s)
 
-            Dim ii As Integer = Me.cmbDissolveField.Items.Add(s)
+            Me.cmbDissolveField.Items.Add(s)
         Next
 
 
@@ -347,9 +347,9 @@ Public Class ConcatenateEventsWizard
         If FieldList Is Nothing Then Exit Sub
 
         For Each s As String In FieldList
-            Dim i As Integer = Me.cmbMFrom.Items.Add(s)
+            Me.cmbMFrom.Items.Add(s)
 
-            Dim k As Integer = Me.MToBox.Items.Add(s)
+            Me.MToBox.Items.Add(s)
 
         Next
 

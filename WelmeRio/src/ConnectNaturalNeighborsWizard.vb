@@ -57,7 +57,7 @@ Public Class ConnectNaturalNeighborsWizard
             End If
 
             'Add to combo box
-            Dim addLay As Integer = cmbLay.Items.Add(lname)
+            cmbLay.Items.Add(lname)
             Dim index As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
 

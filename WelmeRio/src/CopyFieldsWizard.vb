@@ -43,7 +43,7 @@ Public Class CopyFieldsWizard
                 If fldList.Count > 0 Then
                     ' Collection is 1-based, so the loop runs from 1 to Count.
                     For i As Integer = 1 To fldList.Count
-                        Dim pos As Integer = cmbLay.Items.Add(fldList(i))
+                        cmbLay.Items.Add(fldList(i))
                     Next
                 End If
             End If
@@ -293,7 +293,7 @@ Public Class CopyFieldsWizard
         ' a Nothing result keeps the previous fields.
         lstFields.Items.Clear()
         For Each fld As String In fieldsList
-            Dim FPos As Integer = lstFields.Items.Add(fld)
+            lstFields.Items.Add(fld)
         Next
 
     End Sub

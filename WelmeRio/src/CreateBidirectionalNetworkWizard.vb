@@ -62,7 +62,7 @@ Public Class CreateBidirectionalNetworkWizard
                 txtResult.Text = System.IO.Path.ChangeExtension(selectedGeoFileItem.FullFileName, ".mdb")
             End If
 
-            Dim temp As Integer = cmbLay.Items.Add(selectedGeoItemName)
+            cmbLay.Items.Add(selectedGeoItemName)
             ' The new name was appended, so it is the last item; selecting it changes the combo
             ' text.
             Dim index As Int32 = cmbLay.Items.Count - 1
@@ -241,7 +241,7 @@ Public Class CreateBidirectionalNetworkWizard
                     Do Until t > geoItemList.Count
 
 
-                        Dim f2 As Integer = cmbLay.Items.Add(geoItemList.Item(t))
+                        cmbLay.Items.Add(geoItemList.Item(t))
                         t += 1
                     Loop
 

@@ -56,7 +56,7 @@ Public Class CreateCenterlinesWizard
 
             ' Picking the same layer twice adds a second entry, and the new entry is always the
             ' last one selected.
-            Dim layerIndex As Integer = cmbLay.Items.Add(layerName)
+            cmbLay.Items.Add(layerName)
             Dim itemIndex As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = itemIndex
             checkButtonStatus()
@@ -295,7 +295,7 @@ Public Class CreateCenterlinesWizard
             ' The Collection is 1-based, so the loop runs from 1 to Count inclusive.
             While i <= ldbInputLayers.Count
                 Dim layer As Object = ldbInputLayers(i)
-                Dim layerIndex As Integer = Me.cmbLay.Items.Add(layer)
+                Me.cmbLay.Items.Add(layer)
                 i = i + 1
             End While
         Catch myError As Exception

@@ -51,7 +51,7 @@ Public Class CreateClustersDBScan
 
             ' The chosen layer is appended even if it is already listed, so picking it twice gives
             ' a duplicate entry. Selecting it fires TextChanged, which already runs SetCmdFinish.
-            Dim indx As Integer = LayerComboBox.Items.Add(layerName)
+            LayerComboBox.Items.Add(layerName)
             Dim valuer As Integer = LayerComboBox.Items.Count - 1
             LayerComboBox.SelectedIndex = valuer
 
@@ -275,7 +275,7 @@ Public Class CreateClustersDBScan
             If layerNames IsNot Nothing Then
                 If layerNames.Count > 0 Then
                     For i = 1 To layerNames.Count
-                        Dim indx As Integer = LayerComboBox.Items.Add(layerNames.Item(i))
+                        LayerComboBox.Items.Add(layerNames.Item(i))
                     Next
                 End If
             End If

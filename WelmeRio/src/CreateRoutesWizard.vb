@@ -56,7 +56,7 @@ Public Class CreateRoutesWizard
 
             ' Items.Add keeps duplicates. Selecting the last index picks the item just added, and
             ' that fires cmbLay_TextChanged, which refills the field lists.
-            Dim ix As Integer = cmbLay.Items.Add(layerName)
+            cmbLay.Items.Add(layerName)
             Dim last As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = last
             checkRequired()
@@ -397,7 +397,7 @@ Public Class CreateRoutesWizard
 
         For Each fname As String In entCols
             Dim i1 As Integer = cmbMFrom.Items.Add(fname)
-            Dim i2 As Integer = cmbMTo.Items.Add(fname)
+            cmbMTo.Items.Add(fname)
             cmbM.Items.Add(fname)
         Next
 

@@ -63,7 +63,7 @@ Public Class DeleteMultipleFieldsWizard
             End If
             ' Picking the same layer twice adds a second entry. Selecting the new last item raises
             ' TextChanged, which loads its fields.
-            Dim k As Integer = LayerCombo.Items.Add(layName)
+            LayerCombo.Items.Add(layName)
             Dim i As Integer = LayerCombo.Items.Count - 1
             LayerCombo.SelectedIndex = i
             CheckControlData()
@@ -245,7 +245,7 @@ Public Class DeleteMultipleFieldsWizard
         ' When no names come back, the field list is left empty.
         If sList Is Nothing Then Return
         For Each ss As String In sList
-            Dim i As Integer = lstFields.Items.Add(ss)
+            lstFields.Items.Add(ss)
         Next
     End Sub
 

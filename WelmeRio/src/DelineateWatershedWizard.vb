@@ -37,7 +37,7 @@ Public Class DelineateWatershedWizard
                 If barrierItems.Count > 0 Then
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For i = 1 To barrierItems.Count
-                        Dim index As Integer = cmbBarrier.Items.Add(barrierItems(i))
+                        cmbBarrier.Items.Add(barrierItems(i))
                     Next
                 End If
             End If
@@ -279,7 +279,7 @@ Public Class DelineateWatershedWizard
                 End If
                 ' Each pick appends a new entry, even a repeated one, and selects it. Combo events
                 ' are not wired, so the Run state is refreshed explicitly.
-                Dim index As Integer = cmbBarrier.Items.Add(barrier)
+                cmbBarrier.Items.Add(barrier)
                 Dim lastInd As Integer = cmbBarrier.Items.Count - 1
                 cmbBarrier.SelectedIndex = lastInd
                 btnOkState()

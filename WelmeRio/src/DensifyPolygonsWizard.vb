@@ -69,7 +69,7 @@ Public Class DensifyPolygonsWizard
             End If
 
             'Add in list
-            Dim schemeExistsIndex As Integer = cmbLay.Items.Add(schemeALayer)
+            cmbLay.Items.Add(schemeALayer)
             ' The new layer is always the last item, so selecting Count - 1 picks it; this changes
             ' Text and raises TextChanged as well.
             Dim itemCount As Integer = cmbLay.Items.Count - 1 'First value is 0 
@@ -286,7 +286,7 @@ Public Class DensifyPolygonsWizard
                     Dim indx As Integer
                     ' Collection items are 1-based, so the loop runs from 1 to Count.
                     For indx = 1 To listLayer.Count
-                        Dim itemIndex As Integer = cmbLay.Items.Add(listLayer.Item(indx))
+                        cmbLay.Items.Add(listLayer.Item(indx))
                     Next indx
                 End If
             End If

@@ -44,7 +44,7 @@ Public Class DissolveEventsWizard
                     ' A VB Collection is indexed from 1, so the loop runs from 1 to Count and not
                     ' from 0.
                     For lIndex = 1 To lEventLayers.Count
-                        Dim lIndexAdded As Integer = Me.cmbEventTable.Items.Add(lEventLayers(lIndex))
+                        Me.cmbEventTable.Items.Add(lEventLayers(lIndex))
                     Next
 
                 End If

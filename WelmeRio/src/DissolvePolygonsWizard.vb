@@ -68,7 +68,7 @@ Public Class DissolvePolygonsWizard
 
             ' Selecting the new entry changes cmbLay.Text, so cmbLay_TextChanged refills the field
             ' list and grid and rechecks Finish.
-            Dim index As Integer = cmbLay.Items.Add(finalName)
+            cmbLay.Items.Add(finalName)
             Dim uitems As Integer = cmbLay.Items.Count
             cmbLay.SelectedIndex = uitems - 1
             Return
@@ -464,7 +464,7 @@ exitDissolve:
         lst2.Items.Clear()
 
         For Each geoField As String In geoFields
-            Dim i As Integer = cmbDisFields.Items.Add(geoField)
+            cmbDisFields.Items.Add(geoField)
         Next
 
         With Me.pFlexGrid
@@ -510,7 +510,7 @@ exitDissolve:
     Private Sub cmbDisFields_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDisFields.SelectedIndexChanged
         If cmbDisFields.SelectedIndex < 0 Then Exit Sub
         ' Each pick is appended, so it becomes the last dissolve field.
-        Dim indexList As Integer = Me.lst2.Items.Add(Me.cmbDisFields.Text)
+        Me.lst2.Items.Add(Me.cmbDisFields.Text)
         Me.cmbDisFields.Text = ""
     End Sub
 

@@ -70,7 +70,7 @@ Public Class EliminatePolygonsWizard
 
             ' Picking the same layer again adds a second entry. Selecting the new item changes
             ' cmbLay.Text, which refills the field list through cmbLay_TextChanged.
-            Dim mypos As Integer = Me.cmbLay.Items.Add(fn)
+            Me.cmbLay.Items.Add(fn)
 
             Dim lastPos As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = lastPos
@@ -374,7 +374,7 @@ Public Class EliminatePolygonsWizard
             Dim i As Integer
             ' VB Collection items are indexed from 1.
             For i = 1 To layerList.Count
-                Dim mypos As Integer = Me.cmbLay.Items.Add(layerList.Item(i))
+                Me.cmbLay.Items.Add(layerList.Item(i))
 
             Next
         Catch myException As Exception
@@ -419,7 +419,7 @@ Public Class EliminatePolygonsWizard
 
         For Each a In fieldList
 
-            Dim mypos As Integer = Me.cmbFields.Items.Add(a)
+            Me.cmbFields.Items.Add(a)
 
         Next
 

@@ -44,7 +44,7 @@ Public Class EraseWizard
                 Case Is > 0
                     ' Collection is 1-based, so the loop runs from 1 to Count inclusive.
                     For i As Integer = 1 To col.Count
-                        Dim iTest As Integer = Me.cmbLay.Items.Add(col.Item(i))
+                        Me.cmbLay.Items.Add(col.Item(i))
                     Next
                 Case Else
                     'Do nothing
@@ -64,7 +64,7 @@ Public Class EraseWizard
                 Select Case col.Count
                     Case Is > 0
                         For i As Integer = 1 To col.Count
-                            Dim iTest As Integer = Me.cmbRefLay.Items.Add(col.Item(i))
+                            Me.cmbRefLay.Items.Add(col.Item(i))
                         Next
                     Case Else
                         'Do nothing
@@ -105,7 +105,7 @@ Public Class EraseWizard
             End If
 
             'Eintrag hinzufügen
-            Dim iTest As Integer = Me.cmbLay.Items.Add(fullFeatureName)
+            Me.cmbLay.Items.Add(fullFeatureName)
             ' Items.Add appends to the end, so Count - 1 is the entry just added. A layer picked
             ' twice appears twice in the list.
             Dim lIndex As Integer = Me.cmbLay.Items.Count - 1
@@ -353,7 +353,7 @@ Public Class EraseWizard
             End If
 
             'Eintrag hinzufügen
-            Dim iTest As Integer = Me.cmbRefLay.Items.Add(fullFeatureName)
+            Me.cmbRefLay.Items.Add(fullFeatureName)
             Dim lIndex As Integer = Me.cmbRefLay.Items.Count - 1
 
             'Eintrag auswählen

@@ -260,7 +260,7 @@ Public Class FeatureDistanceWizard
             Dim i As Integer
             ' A VB Collection is 1-based, so the loop runs from 1 to Count.
             For i = 1 To cnt
-                Dim idx As Integer = cmbLay.Items.Add(geoItems(i))
+                cmbLay.Items.Add(geoItems(i))
             Next
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -264,7 +264,7 @@ Public Class FeaturesToConvexPolygonsWizard
                     Dim count As Integer = layList.Count
                     ' VB Collection indexes start at 1, hence 1 To count.
                     For i As Integer = 1 To count
-                        Dim ind As Integer = cmbLay.Items.Add(layList(i))
+                        cmbLay.Items.Add(layList(i))
                     Next
                 End If
             End If

@@ -243,7 +243,7 @@ Public Class FeaturesToEnvelopesWizard
             If linCol.Count > 0 Then
                 ' VB Collection items are indexed from 1.
                 For i As Integer = 1 To linCol.Count
-                    Dim ind As Integer = cmbLay.Items.Add(linCol.Item(i))
+                    cmbLay.Items.Add(linCol.Item(i))
                 Next
             End If
         Catch ex As Exception

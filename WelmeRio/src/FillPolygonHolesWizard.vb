@@ -224,7 +224,7 @@ Public Class FillPolygonHolesWizard
                 If layers.Count > 0 Then
                     ' A VB Collection is indexed from 1.
                     For i = 1 To layers.Count
-                        Dim idx As Integer = cmbLay.Items.Add(layers(i))
+                        cmbLay.Items.Add(layers(i))
                     Next
                 End If
             End If

@@ -50,7 +50,7 @@ Public Class FindClosestPointsWizard
             End If
             ' Add appends, so the last index is the new entry. Selecting it also raises
             ' TextChanged, which runs CheckStatus.
-            Dim indx As Integer = cmbLay.Items.Add(layNam)
+            cmbLay.Items.Add(layNam)
             Dim ii As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = ii
             CheckStatus()

@@ -37,7 +37,7 @@ Public Class FlipPolylineZWizard
             ElseIf col.Count > 0 Then
                 ' Collection indexes start at 1.
                 For i As Integer = 1 To col.Count
-                    Dim i2 As Integer = Me.cmbLay.Items.Add(col(i))
+                    Me.cmbLay.Items.Add(col(i))
                 Next
             End If
 
@@ -70,7 +70,7 @@ Public Class FlipPolylineZWizard
 
             ' The name is appended even if it is already listed, so the combo box can hold
             ' duplicates.
-            Dim n As Integer = cmbLay.Items.Add(tableName)
+            cmbLay.Items.Add(tableName)
             Dim indx As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = indx
             VerifyParameters()

@@ -299,7 +299,7 @@ Public Class GeneralizePolygonsWizard
                     Dim i As Integer
                     For i = 1 To cout Step +1
                         ' Collection indexes start at 1, hence the loop from 1 to Count.
-                        Dim ind As Integer = Me.cmbLay.Items.Add(TableList.Item(i))
+                        Me.cmbLay.Items.Add(TableList.Item(i))
                     Next
                 End If
 

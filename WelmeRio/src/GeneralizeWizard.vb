@@ -54,7 +54,7 @@ Public Class GeneralizeWizard
 
             ' A new item is added on each pick, so a layer picked twice is listed twice. Selecting
             ' it changes cmbLay.Text, which also runs checkRun.
-            Dim num As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim p As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = p
 
@@ -238,7 +238,7 @@ Public Class GeneralizeWizard
                 Dim count As Integer = ll.Count
                 ' The VB Collection is 1-based.
                 For i As Integer = 1 To count
-                    Dim num As Integer = cmbLay.Items.Add(ll(i))
+                    cmbLay.Items.Add(ll(i))
                 Next
             End If
 

@@ -336,7 +336,7 @@ Public Class GetAdjacentPolygonsWizard
         If n Is Nothing Then Return
 
         For Each s1 As String In n
-            Dim h As Integer = cmbFields.Items.Add(s1)
+            cmbFields.Items.Add(s1)
         Next
     End Sub
 End Class

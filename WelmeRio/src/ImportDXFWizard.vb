@@ -29,7 +29,7 @@ Public Class ImportDXFWizard
                 If importitems.Count > 0 Then
                     Dim iindex As Integer
                     For iindex = 1 To importitems.Count
-                        Dim p_item As Integer = cmbLay.Items.Add(importitems(iindex))
+                        cmbLay.Items.Add(importitems(iindex))
                     Next
                 End If
             End If

@@ -56,7 +56,7 @@ Public Class ImportFromArcGISServer
             ' Ok state.
             If (connections.Count > 0) Then
                 For Each val As String In connections
-                    Dim i As Integer = Me.cmbConnections.Items.Add(val)
+                    Me.cmbConnections.Items.Add(val)
                 Next
             End If
         Catch ex As Exception
@@ -88,7 +88,7 @@ Public Class ImportFromArcGISServer
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
             End If
 
-            Dim i As Integer = Me.cmbLay.Items.Add(featureName)
+            Me.cmbLay.Items.Add(featureName)
 
             Dim index As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = index
@@ -391,7 +391,7 @@ Public Class ImportFromArcGISServer
                         ' The combo shows the dictionary values (layer names).
                         ' cmbLay_SelectedIndexChanged searches the values to find the key again.
                         For Each key As String In infoKeyValues.Keys
-                            Dim i As Integer = Me.cmbLay.Items.Add(infoKeyValues.Item(key))
+                            Me.cmbLay.Items.Add(infoKeyValues.Item(key))
                         Next
                         _infoLayer = infoKeyValues
                     End If
@@ -440,7 +440,7 @@ Public Class ImportFromArcGISServer
                         Me.lstFields.Items.Clear()
                         ' Only the field names (keys) are listed. The aliases are not shown.
                         For Each propKey As String In fields.Keys
-                            Dim i As Integer = Me.lstFields.Items.Add(propKey)
+                            Me.lstFields.Items.Add(propKey)
                         Next
 
                     End If

@@ -70,7 +70,7 @@ Public Class ImportFromGeoPackageWizard
 
                 Dim existFile As String = fileOpenDialog.FileName
                 ' Selecting the new item raises TextChanged, which loads its layers.
-                Dim itemPosition As Integer = cmbLay.Items.Add(existFile)
+                cmbLay.Items.Add(existFile)
                 Dim itemCount = cmbLay.Items.Count - 1
                 cmbLay.SelectedIndex = itemCount
                 AppGlobals.Settings.inputFilePath = System.IO.Path.GetDirectoryName(existFile)

@@ -47,7 +47,7 @@ Public Class ImportFromPostgreSQLPostGIS
             If connectionItems.Count > 0 Then
 
                 For Each itemStr As String In connectionItems
-                    Dim x As Integer = cmbConnections.Items.Add(itemStr)
+                    cmbConnections.Items.Add(itemStr)
                 Next
             End If
         Catch ex As Exception
@@ -371,7 +371,7 @@ Public Class ImportFromPostgreSQLPostGIS
                         ' Items are added in the order the dictionary's keys are enumerated. Only
                         ' the names go into the list box.
                         For Each idLayer As Integer In layers.Keys
-                            Dim i As Integer = listLay.Items.Add(layers(idLayer))
+                            listLay.Items.Add(layers(idLayer))
                         Next
                         layerList = layers
                     End If

@@ -25,7 +25,7 @@ Public Class ImportGeoJsonWizard
         helpBrowser.Navigate(strWebHelp)
 
         cmbShape.Items.Add(My.Resources.fldRusName) '0
-        Dim ndx As Integer = cmbShape.Items.Add(My.Resources.fldMskName) '1
+        cmbShape.Items.Add(My.Resources.fldMskName) '1
         cmbShape.Items.Add(My.Resources.fldNskName) '2
         cmbShape.Items.Add(My.Resources.fldGSName) '3
 
@@ -46,7 +46,7 @@ Public Class ImportGeoJsonWizard
                 If rList.Count > 0 Then
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For i As Integer = 1 To rList.Count
-                        Dim ndx As Integer = cmbLay.Items.Add(rList(i))
+                        cmbLay.Items.Add(rList(i))
                     Next
                 End If
             End If
@@ -67,7 +67,7 @@ Public Class ImportGeoJsonWizard
             If (fileOpenDialog.ShowDialog() = DialogResult.OK) Then
                 Dim filePath As String = fileOpenDialog.FileName
 
-                Dim ndx As Integer = cmbLay.Items.Add(filePath)
+                cmbLay.Items.Add(filePath)
                 ' Selecting the added item makes it the source and fires TextChanged, so the
                 ' checks run again.
                 Me.cmbLay.SelectedIndex = cmbLay.Items.Count - 1

@@ -51,7 +51,7 @@ Public Class ImportMapInfoWizard
         Dim strLayerName As String = fileOpenDialog.FileName
         ' Each pick appends a new entry, even a duplicate, so the last index is always the file
         ' just chosen.
-        Dim Idx As Integer = cmbLay.Items.Add(strLayerName)
+        cmbLay.Items.Add(strLayerName)
         Dim itemCount As Integer = cmbLay.Items.Count
         Dim Ind As Integer = itemCount - 1
         cmbLay.SelectedIndex = Ind

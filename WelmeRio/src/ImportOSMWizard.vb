@@ -20,9 +20,9 @@ Public Class ImportOSMWizard
         ' order.
         Dim helpFile As String = App.StringTable.Lookup(26263) & helpFolderPath & App.StringTable.Lookup(64449)
         helpBrowser.Navigate(helpFile)
-        Dim item0Ind As Integer = cmbShape.Items.Add(App.StringTable.Lookup(10046))
-        Dim item1Ind As Integer = cmbShape.Items.Add(App.StringTable.Lookup(9993))
-        Dim item2Ind As Integer = cmbShape.Items.Add(App.StringTable.Lookup(10008))
+        cmbShape.Items.Add(App.StringTable.Lookup(10046))
+        cmbShape.Items.Add(App.StringTable.Lookup(9993))
+        cmbShape.Items.Add(App.StringTable.Lookup(10008))
         ' The last item has to be added before it is set as Text: with DropDownList style, Text
         ' can only select an item that already exists.
         cmbShape.Items.Add(App.StringTable.Lookup(8148))
@@ -47,7 +47,7 @@ Public Class ImportOSMWizard
                     Dim i As Integer
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For i = 1 To collectionAv.Count
-                        Dim ind As Integer = cmbLay.Items.Add(collectionAv(i))
+                        cmbLay.Items.Add(collectionAv(i))
                     Next
                 End If
             End If
@@ -69,7 +69,7 @@ Public Class ImportOSMWizard
                 Select Case fileOpenDialog.Filter
                     Case Else
                         Dim inputFileName As String = fileOpenDialog.FileName
-                        Dim ind As Integer = cmbLay.Items.Add(inputFileName)
+                        cmbLay.Items.Add(inputFileName)
                         ' The new item is appended last, so Count - 1 is its index. Selecting it
                         ' raises TextChanged, which calls Test.
                         Dim ind1 As Integer = cmbLay.Items.Count - 1

@@ -37,7 +37,7 @@ Public Class IntersectPolygonsWizard
                 If ALayer.Count > 0 Then
                     Dim J As Integer
                     For J = 1 To ALayer.Count
-                        Dim K As Integer = Me.cmbLay.Items.Add(ALayer(J))
+                        Me.cmbLay.Items.Add(ALayer(J))
                     Next
                 End If
             End If
@@ -53,7 +53,7 @@ Public Class IntersectPolygonsWizard
                 If ALayer.Count > 0 Then
                     Dim J As Integer
                     For J = 1 To ALayer.Count
-                        Dim K As Integer = Me.cmbRefLay.Items.Add(ALayer(J))
+                        Me.cmbRefLay.Items.Add(ALayer(J))
                     Next
                 End If
             End If
@@ -89,7 +89,7 @@ Public Class IntersectPolygonsWizard
 
             ' The picked feature is appended even if it is already listed, then selected as the
             ' last item.
-            Dim Indx As Integer = Me.cmbLay.Items.Add(FeatureName)
+            Me.cmbLay.Items.Add(FeatureName)
             Dim j As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = j
 

@@ -56,7 +56,7 @@ Public Class LocateFeaturesWizard
                     Dim ix As Integer
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For ix = 1 To lyList.Count
-                        Dim index As Integer = InputLayerCombo.Items.Add(lyList(ix))
+                        InputLayerCombo.Items.Add(lyList(ix))
                     Next
                 End If
             End If
@@ -74,7 +74,7 @@ Public Class LocateFeaturesWizard
                 If lyList.Count > 0 Then
                     Dim ix As Integer
                     For ix = 1 To lyList.Count
-                        Dim index As Integer = cmbRefLay.Items.Add(lyList(ix))
+                        cmbRefLay.Items.Add(lyList(ix))
                     Next
                 End If
             End If
@@ -376,7 +376,7 @@ Public Class LocateFeaturesWizard
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileItem.FullFileName)
             End If
             ' Add the layer to the combo and select it
-            Dim index As Integer = cmbRefLay.Items.Add(lyrName)
+            cmbRefLay.Items.Add(lyrName)
             ' The same rule applies as for the input combo: the new item is last, selecting it
             ' reruns the checks, and duplicates are not removed.
             Dim ix As Integer = cmbRefLay.Items.Count - 1
@@ -435,7 +435,7 @@ Public Class LocateFeaturesWizard
             Return
         End If
         For Each onefield As String In inputFields
-            Dim index As Integer = cmbRouteIdField.Items.Add(onefield)
+            cmbRouteIdField.Items.Add(onefield)
         Next
     End Sub
 

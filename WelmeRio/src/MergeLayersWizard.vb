@@ -44,7 +44,7 @@ Public Class MergeLayersWizard
                 If colLayers.Count > 0 Then
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For hLayer As Integer = 1 To colLayers.Count
-                        Dim il As Integer = cmbLay.Items.Add(colLayers(hLayer))
+                        cmbLay.Items.Add(colLayers(hLayer))
                     Next
                 End If
             End If
@@ -60,7 +60,7 @@ Public Class MergeLayersWizard
             If Not colLayers Is Nothing Then
                 If colLayers.Count > 0 Then
                     For hLayer As Integer = 1 To colLayers.Count
-                        Dim il As Integer = cmbRefLay.Items.Add(colLayers(hLayer))
+                        cmbRefLay.Items.Add(colLayers(hLayer))
                     Next
                 End If
             End If

@@ -72,7 +72,7 @@ Public Class MergeMultiWizard
                 If coll.Count > 0 Then
                     Dim totalLayers As Integer = coll.Count
                     For tCounter = 1 To totalLayers
-                        Dim id As Integer = lst2.Items.Add(coll.Item(tCounter))
+                        lst2.Items.Add(coll.Item(tCounter))
                     Next
                 End If
             End If

@@ -53,7 +53,7 @@ Public Class MultipointToPointWizard
             End If
             ' The new entry is always last, so Count - 1 selects it. Setting SelectedIndex changes
             ' the text and already triggers selectOpt through TextChanged.
-            Dim idx As Integer = cmbLay.Items.Add(pathName)
+            cmbLay.Items.Add(pathName)
             Dim count As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = count
             selectOpt()

@@ -76,7 +76,7 @@ Public Class MultipointToPolylineWizard
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(geoItem.FullFileName)
             End If
 
-            Dim ind As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
 
             ' Items.Add appends at the end, so Count - 1 is the new item. Selecting it changes the
             ' combo text, which raises TextChanged.

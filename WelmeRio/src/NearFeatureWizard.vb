@@ -56,7 +56,7 @@ Public Class NearFeatureWizard
                 If layerList.Count > 0 Then
                     ' Collection is 1-based, hence 1 To Count.
                     For i As Integer = 1 To layerList.Count
-                        Dim itemAdded As Integer = cmbLay.Items.Add(layerList(i))
+                        cmbLay.Items.Add(layerList(i))
                     Next
                 Else
                     ' No layers are loaded, do nothing.
@@ -74,7 +74,7 @@ Public Class NearFeatureWizard
             If Not layerList Is Nothing Then
                 If layerList.Count > 0 Then
                     For i As Integer = 1 To layerList.Count
-                        Dim itemAdded As Integer = cmbRefLay.Items.Add(layerList(i))
+                        cmbRefLay.Items.Add(layerList(i))
                     Next
                 Else
                     ' No layers are loaded, do nothing.

@@ -61,7 +61,7 @@ Public Class ODMatrixWizard
 
                     ' VB Collection indexes start at 1, so the loop runs from 1 to Count.
                     For i As Integer = 1 To listStr.Count
-                        Dim idx As Integer = Me.cmbOriginLay.Items.Add(listStr.Item(i))
+                        Me.cmbOriginLay.Items.Add(listStr.Item(i))
                     Next
 
                 End If
@@ -80,7 +80,7 @@ Public Class ODMatrixWizard
                 If listStr.Count > 0 Then
 
                     For i As Integer = 1 To listStr.Count
-                        Dim idx As Integer = Me.cmbDestinationLay.Items.Add(listStr.Item(i))
+                        Me.cmbDestinationLay.Items.Add(listStr.Item(i))
                     Next
 
                 End If
@@ -148,7 +148,7 @@ Public Class ODMatrixWizard
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileLayer.FullFileName)
             End If
 
-            Dim idx As Integer = Me.cmbOriginLay.Items.Add(layName)
+            Me.cmbOriginLay.Items.Add(layName)
             ' Add appends because the combo is unsorted, so the new item is at Count - 1.
             ' Selecting it raises TextChanged, which also runs CheckForm.
             Dim index As Integer = (Me.cmbOriginLay.Items.Count - 1)
@@ -458,7 +458,7 @@ Public Class ODMatrixWizard
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(geoFileLayer.FullFileName)
             End If
 
-            Dim idx As Integer = Me.cmbDestinationLay.Items.Add(layName)
+            Me.cmbDestinationLay.Items.Add(layName)
             Dim index As Integer = (Me.cmbDestinationLay.Items.Count - 1)
 
             Me.cmbDestinationLay.SelectedIndex = index

@@ -51,7 +51,7 @@ Public Class OrderFieldsWizard
             End If
             ' Adding and selecting the name changes the combo text, which fires TextChanged and
             ' reloads the field list.
-            Dim i As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim m As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = m
         Catch ex As Exception
@@ -297,7 +297,7 @@ Public Class OrderFieldsWizard
         If listOfFields Is Nothing Then Return
         cmbDisFields.Items.Clear()
         For Each fld As String In listOfFields
-            Dim x As Integer = cmbDisFields.Items.Add(fld)
+            cmbDisFields.Items.Add(fld)
         Next
     End Sub
 #Region "filterd Field"
@@ -307,7 +307,7 @@ Public Class OrderFieldsWizard
         End If
         ' A field already in the list is not added twice.
         If Not lst2.Items.Contains(cmbDisFields.Text) Then
-            Dim i As Integer = lst2.Items.Add(cmbDisFields.Text)
+            lst2.Items.Add(cmbDisFields.Text)
         End If
         cmbDisFields.Text = ""
         setCmdFinish()
@@ -317,7 +317,7 @@ Public Class OrderFieldsWizard
         lst2.Items.Clear()
         Dim y As Integer
         For y = 0 To cmbDisFields.Items.Count - 1
-            Dim i As Integer = lst2.Items.Add(cmbDisFields.Items(y).ToString)
+            lst2.Items.Add(cmbDisFields.Items(y).ToString)
         Next y
         setCmdFinish()
     End Sub

@@ -48,7 +48,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
                 If cnt > 0 Then
                     Dim i As Integer
                     For i = 1 To cnt
-                        Dim idx As Integer = cmbLay.Items.Add(list.Item(i))
+                        cmbLay.Items.Add(list.Item(i))
                     Next
                 End If
             End If
@@ -114,7 +114,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
             ' The name is appended even if already listed. Selecting the last item raises
             ' TextChanged, which clears the reference layer.
-            Dim idx As Integer = cmbLay.Items.Add(tmpLayerName)
+            cmbLay.Items.Add(tmpLayerName)
             Dim i As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = i
 

@@ -72,7 +72,7 @@ Public Class PerpendicularsWizard
                     Dim lCount As Integer = cLayers.Count
 
                     For index = 1 To lCount
-                        Dim newItem As Integer = Me.cmbRefLay.Items.Add(cLayers(index))
+                        Me.cmbRefLay.Items.Add(cLayers(index))
                     Next
                 End If
 
@@ -107,7 +107,7 @@ Public Class PerpendicularsWizard
 
             ' A duplicate name is still added. Selecting the last index picks the new entry, not
             ' an earlier copy.
-            Dim newItem As Integer = Me.cmbLay.Items.Add(layerName)
+            Me.cmbLay.Items.Add(layerName)
             Dim index As Integer = Me.cmbLay.Items.Count - 1
 
             Me.cmbLay.SelectedIndex = index
@@ -352,7 +352,7 @@ Public Class PerpendicularsWizard
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(finfo.FullFileName)
             End If
 
-            Dim newItem As Integer = Me.cmbRefLay.Items.Add(layerName)
+            Me.cmbRefLay.Items.Add(layerName)
             Dim index As Integer = Me.cmbRefLay.Items.Count - 1
             Me.cmbRefLay.SelectedIndex = index
             VerifyDialogs()

@@ -382,7 +382,7 @@ Public Class PointGridWizard
                 ' Collection is 1-based, hence the loop from 1 to Count. Exceptions from loading are
                 ' shown in a message box, leaving the list empty or partly filled.
                 For i = 1 To colApps.Count
-                    Dim iIndex As Integer = cmbLay.Items.Add(colApps(i))
+                    cmbLay.Items.Add(colApps(i))
                 Next
             End If
         Catch ex As Exception

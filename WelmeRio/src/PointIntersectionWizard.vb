@@ -57,7 +57,7 @@ Public Class PointIntersectionWizard
             If Not lay Is Nothing Then
                 If lay.Count > 0 Then
                     For i As Integer = 1 To lay.Count
-                        Dim it As Integer = Me.cmbRefLay.Items.Add(lay(i))
+                        Me.cmbRefLay.Items.Add(lay(i))
                     Next
                 End If
             End If
@@ -85,7 +85,7 @@ Public Class PointIntersectionWizard
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fitem.FullFileName)
             End If
             ' imposta il nome della feature
-            Dim myind As Integer = cmbLay.Items.Add(modName)
+            cmbLay.Items.Add(modName)
             Dim myCount As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = myCount
             InitState()

@@ -283,7 +283,7 @@ Public Class Points2PiesWizard
                     ' Collection indexes start at 1. Any exception is shown in a message box,
                     ' leaving whatever items were added so far.
                     For layNum As Integer = 1 To layCount
-                        Dim itemNum As Integer = LayerCombo.Items.Add(lays.Item(layNum))
+                        LayerCombo.Items.Add(lays.Item(layNum))
                     Next
                 End If
             End If
@@ -312,9 +312,9 @@ Public Class Points2PiesWizard
         If lType Is Nothing Then Exit Sub
         For Each s As String In lType
             ' Add resut  to list of available texts
-            Dim itemNum1 As Integer = cmbDist.Items.Add(s)
-            Dim itemNum2 As Integer = AngleCombo.Items.Add(s)
-            Dim itemNum3 As Integer = cmbDir.Items.Add(s)
+            cmbDist.Items.Add(s)
+            AngleCombo.Items.Add(s)
+            cmbDir.Items.Add(s)
         Next
     End Sub
 

@@ -64,7 +64,7 @@ Public Class PointsToPointsZMWizard
             End If
 
             ' - Set
-            Dim lay_index As Integer = Me.cmbLay.Items.Add(strLayerFullName)
+            Me.cmbLay.Items.Add(strLayerFullName)
             ' Items.Add always appends, so picking the same layer twice adds a duplicate. Setting
             ' SelectedIndex changes Text, which reloads the fields.
             Dim n As Integer
@@ -319,7 +319,7 @@ Public Class PointsToPointsZMWizard
 
                     ' A VB Collection is 1-based.
                     For ii = 1 To iCount
-                        Dim iNum As Integer = Me.cmbLay.Items.Add(CollS(ii))
+                        Me.cmbLay.Items.Add(CollS(ii))
                     Next ii
                 End If
             End If
@@ -354,8 +354,8 @@ Public Class PointsToPointsZMWizard
         End If
 
         For Each s As String In lf
-            Dim r As Integer = Me.cmbZ.Items.Add(s)
-            Dim r1 As Integer = Me.cmbM.Items.Add(s)
+            Me.cmbZ.Items.Add(s)
+            Me.cmbM.Items.Add(s)
         Next
 
     End Sub

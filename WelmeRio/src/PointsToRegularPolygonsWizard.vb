@@ -27,9 +27,9 @@ Public Class PointsToRegularPolygonsWizard
         'controls initialization
         labMessage.Text = ""
 
-        Dim n1 As Integer = cmbType.Items.Add(App.StringTable.Lookup(91736))
-        Dim n2 As Integer = cmbType.Items.Add(App.StringTable.Lookup(91753))
-        Dim n3 As Integer = cmbType.Items.Add(App.StringTable.Lookup(91772))
+        cmbType.Items.Add(App.StringTable.Lookup(91736))
+        cmbType.Items.Add(App.StringTable.Lookup(91753))
+        cmbType.Items.Add(App.StringTable.Lookup(91772))
         ' The third type entry is the default selection.
         cmbType.Text = App.StringTable.Lookup(91772)
         FillLayerCombo()
@@ -57,7 +57,7 @@ Public Class PointsToRegularPolygonsWizard
 
             ' Selecting the added item changes the combo text, which refills the field combos.
             ' Picking the same layer again adds another entry.
-            Dim n As Integer = cmbLay.Items.Add(cmbText)
+            cmbLay.Items.Add(cmbText)
             Dim index As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
             ControlUpdate()
@@ -321,7 +321,7 @@ Public Class PointsToRegularPolygonsWizard
                     Dim cc As Integer = layList.Count
                     ' Collection is 1-based, so the loop runs from 1 to Count.
                     For i As Integer = 1 To cc
-                        Dim n As Integer = cmbLay.Items.Add(layList(i))
+                        cmbLay.Items.Add(layList(i))
                     Next
                 End If
             End If
@@ -349,8 +349,8 @@ Public Class PointsToRegularPolygonsWizard
             Exit Sub
         End If
         For Each colName As String In fields
-            Dim n As Integer = cmbSize.Items.Add(colName)
-            Dim nn As Integer = cmbAngle.Items.Add(colName)
+            cmbSize.Items.Add(colName)
+            cmbAngle.Items.Add(colName)
         Next
 
     End Sub

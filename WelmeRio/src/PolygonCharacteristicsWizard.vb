@@ -68,7 +68,7 @@ Public Class PolygonCharacteristicsWizard
 
             ' The name is appended even if already listed. The new entry is last, so Count - 1
             ' selects it.
-            Dim i As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim index As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = index
 
@@ -276,7 +276,7 @@ Public Class PolygonCharacteristicsWizard
                 If listLayers.Count > 0 Then
                     ' Collection is 1-based, so the loop runs from 1 to Count.
                     For i As Integer = 1 To listLayers.Count
-                        Dim idx As Integer = cmbLay.Items.Add(listLayers.Item(i))
+                        cmbLay.Items.Add(listLayers.Item(i))
                     Next
                 End If
             End If

@@ -311,7 +311,7 @@ Public Class PolygonOuterBoundariesWizard
                 If coll.Count > 0 Then
                     ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                     For k As Integer = 1 To coll.Count
-                        Dim index As Integer = LayerCombo.Items.Add(coll(k))
+                        LayerCombo.Items.Add(coll(k))
                     Next k
                 End If
             End If

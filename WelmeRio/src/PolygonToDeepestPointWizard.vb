@@ -63,7 +63,7 @@ Public Class PolygonToDeepestPointWizard
             End If
             ' The name is appended at the end, so Count - 1 selects it. Picking the same layer
             ' again adds a second entry.
-            Dim addIndex As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim selInd As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = selInd
             Call setControlProperty()  '4.4.2.3

@@ -43,7 +43,7 @@ Public Class PolygonsToEACirclesWizard
                 Dim Count As Integer
                 ' A VB Collection is 1-based, so the loop runs from 1 to Count.
                 For Count = 1 To layItems.Count
-                    Dim idx As Integer = cmbLay.Items.Add(layItems.Item(Count))
+                    cmbLay.Items.Add(layItems.Item(Count))
                 Next
             End If
         Catch exc As Exception
@@ -73,7 +73,7 @@ Public Class PolygonsToEACirclesWizard
             End If
             ' The layer is added even if it is already listed. Selecting it changes Text, which
             ' also raises TextChanged.
-            Dim idx As Integer = cmbLay.Items.Add(inputLayerName)
+            cmbLay.Items.Add(inputLayerName)
             Dim ii As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = ii
             CheckControls()

@@ -36,7 +36,7 @@ Public Class PolygonsToPointsWizard
                     Case Is > 0
                         ' The Collection is 1-based, so the loop runs from 1 to Count.
                         For i As Integer = 1 To fCol.Count
-                            Dim a As Integer = cmbLay.Items.Add(fCol(i))
+                            cmbLay.Items.Add(fCol(i))
                         Next
 
                 End Select
@@ -67,7 +67,7 @@ Public Class PolygonsToPointsWizard
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fditem.FullFileName)
             End If
-            Dim ib As Integer = Me.cmbLay.Items.Add(ffileName)
+            Me.cmbLay.Items.Add(ffileName)
             Dim ic As Integer = cmbLay.Items.Count - 1
             ' The new entry is always last. Selecting it changes the text, which already re-runs
             ' checkSettings.

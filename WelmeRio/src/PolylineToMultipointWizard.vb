@@ -33,7 +33,7 @@ Public Class PolylineToMultipointWizard
             If col.Count > 0 Then
                 Dim i As Integer
                 For i = 1 To col.Count
-                    Dim ind As Integer = cmbLay.Items.Add(col.Item(i))
+                    cmbLay.Items.Add(col.Item(i))
                 Next
 
             End If

@@ -73,7 +73,7 @@ Public Class PolylinesToPointsWizard
             End If
 
             ' The new item is appended, so the last index selects it.
-            Dim iIndex As Integer = Me.cmbLay.Items.Add(strInput)
+            Me.cmbLay.Items.Add(strInput)
             Dim iCount As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = iCount
             Call Me.checkEnabled()

@@ -106,7 +106,7 @@ Public Class ProjectLayerWizard
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
             End If
 
-            Dim ind As Integer = cmbLay.Items.Add(inputFeature)
+            cmbLay.Items.Add(inputFeature)
             Dim index As Integer = cmbLay.Items.Count - 1
             ' Items.Add appends because the combo is unsorted, so Count - 1 is the new item.
             ' Setting SelectedIndex changes Text, which already raises cmbLay_TextChanged and
@@ -334,7 +334,7 @@ Public Class ProjectLayerWizard
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem.FullFileName)
             End If
 
-            Dim ind As Integer = cmbRefLay.Items.Add(inputFeature)
+            cmbRefLay.Items.Add(inputFeature)
             Dim index As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = index
             CheckValues()

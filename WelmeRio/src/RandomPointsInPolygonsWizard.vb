@@ -48,7 +48,7 @@ Public Class RandomPointsInPolygonsWizard
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(spIt.FullFileName)
             End If
 
-            Dim ind As Integer = cmbLay.Items.Add(layName)
+            cmbLay.Items.Add(layName)
             Dim j As Integer = cmbLay.Items.Count - 1
             ' Selecting the new last item raises TextChanged, which refills the field lists for
             ' this layer.

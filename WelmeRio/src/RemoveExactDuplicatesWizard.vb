@@ -99,7 +99,7 @@ Public Class RemoveExactDuplicatesWizard
             End If
 
             ' Each browsed layer is appended even if it is already listed, then selected.
-            Dim newIndex As Integer = cmbLay.Items.Add(sPath)
+            cmbLay.Items.Add(sPath)
             Dim lastIndex As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = lastIndex
             checkFinishState()
@@ -325,7 +325,7 @@ Public Class RemoveExactDuplicatesWizard
                 App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fItem.FullFileName)
             End If
 
-            Dim newIndex As Integer = cmbRefLay.Items.Add(sPath)
+            cmbRefLay.Items.Add(sPath)
             Dim lastIndex As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = lastIndex
             checkFinishState()

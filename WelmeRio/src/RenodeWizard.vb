@@ -50,7 +50,7 @@ Public Class RenodeWizard
 
                 ' The opened layer is appended even if already listed, so duplicates can appear.
                 ' Selecting it fires TextChanged as well.
-                Dim addedIndex As Integer = Me.cmbLay.Items.Add(openedLayerFullName)
+                Me.cmbLay.Items.Add(openedLayerFullName)
                 Dim lastIndex As Integer = Me.cmbLay.Items.Count - 1
                 Me.cmbLay.SelectedIndex = lastIndex
                 Call Me.UpdateInputWidgets()
@@ -271,7 +271,7 @@ Public Class RenodeWizard
                     Dim col As Integer = lcol.Count
                     For i As Integer = 1 To col
 
-                        Dim addedIndex As Integer = Me.cmbLay.Items.Add(lcol.Item(i))
+                        Me.cmbLay.Items.Add(lcol.Item(i))
                     Next
                 End If
             End If

@@ -82,7 +82,7 @@ Public Class SelectAndExportWizard
 
             ' Selecting the new last item raises the combo's change events, which also run
             ' refreshControlls.
-            Dim ind As Integer = cmbLay.Items.Add(outFeatureName)
+            cmbLay.Items.Add(outFeatureName)
             Dim indLast As Integer = cmbLay.Items.Count - 1
 
             cmbLay.SelectedIndex = indLast

@@ -58,7 +58,7 @@ Public Class SelectAndFlipWizard
                         ' заполняем список слоев
                         Dim LCnt As Integer = LLayList.Count()
                         For i As Integer = 1 To LCnt Step 1
-                            Dim t As Integer = cmbLay.Items.Add(LLayList(i))
+                            cmbLay.Items.Add(LLayList(i))
                         Next
 
                 End Select
@@ -109,7 +109,7 @@ Public Class SelectAndFlipWizard
 
 
             inLayerName = FileNameToOpen
-            Dim LAddIndex As Integer = cmbLay.Items.Add(inLayerName)
+            cmbLay.Items.Add(inLayerName)
 
             ' The combo box is not sorted, so the added item is the last one.
             Dim LNewIndex As Integer = cmbLay.Items.Count - 1

@@ -53,7 +53,7 @@ Public Class ServiceAreaWizard
 
             ' Items.Add appends, so the new layer is the last item and is selected next. Picking
             ' the same layer twice adds a second entry.
-            Dim mru As Integer = cmbLay.Items.Add(LyrName)
+            cmbLay.Items.Add(LyrName)
 
             Dim i As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = i
@@ -231,7 +231,7 @@ Public Class ServiceAreaWizard
             If thelist Is Nothing Then Exit Sub
             If thelist.Count <= 0 Then Exit Sub
             For i As Integer = 1 To thelist.Count
-                Dim mru As Integer = cmbLay.Items.Add(thelist.Item(i))
+                cmbLay.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -246,7 +246,7 @@ Public Class ServiceAreaWizard
             If thelist Is Nothing Then Exit Sub
             If thelist.Count <= 0 Then Exit Sub
             For i As Integer = 1 To thelist.Count
-                Dim mru As Integer = cmbBarrier.Items.Add(thelist.Item(i))
+                cmbBarrier.Items.Add(thelist.Item(i))
             Next ' i
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -317,7 +317,7 @@ Public Class ServiceAreaWizard
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(theGeoFileItem.FullFileName)
             End If
 
-            Dim mru As Integer = cmbBarrier.Items.Add(LyrName)
+            cmbBarrier.Items.Add(LyrName)
 
             Dim i As Integer = cmbBarrier.Items.Count - 1
             cmbBarrier.SelectedIndex = i

@@ -295,7 +295,7 @@ Public Class ShapesToShapesZWizard
         If resultAttributes Is Nothing Then Exit Sub
 
         For Each s As String In resultAttributes
-            Dim f As Integer = cmbZ.Items.Add(s)
+            cmbZ.Items.Add(s)
         Next
     End Sub
 

@@ -20,7 +20,7 @@ Public Class SmoothPolygonsWizard
         labMessage.Text = ""
         cmbPar1.Items.Clear()
         For I As Integer = 2 To 20
-            Dim index As Integer = cmbPar1.Items.Add(CStr(I))
+            cmbPar1.Items.Add(CStr(I))
         Next
         ' The list is a DropDownList, so setting Text selects the matching item "5" among 2 to 20.
         ' The items must already be added, or nothing is selected.
@@ -287,7 +287,7 @@ Public Class SmoothPolygonsWizard
                     DataCount = DataList.Count
                     ' A VB Collection is indexed from 1, so the loop runs 1 to Count.
                     For I As Integer = 1 To DataCount
-                        Dim index As Integer = Me.cmbLay.Items.Add(DataList(I))
+                        Me.cmbLay.Items.Add(DataList(I))
                     Next
                 End If
 

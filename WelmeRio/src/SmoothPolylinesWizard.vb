@@ -295,7 +295,7 @@ Public Class SmoothPolylinesWizard
                 If coll.Count > 0 Then
                     ' A VB Collection is 1-based.
                     For i As Int32 = 1 To coll.Count
-                        Dim result1 As Integer = cmbLay.Items.Add(coll.Item(i))
+                        cmbLay.Items.Add(coll.Item(i))
                     Next
                 End If
 

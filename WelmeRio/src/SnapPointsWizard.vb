@@ -68,7 +68,7 @@ Public Class SnapPointsWizard
                 If InLayerList.Count > 0 Then
                     Dim n As Integer = InLayerList.Count
                     For i As Integer = 1 To n
-                        Dim ind As Integer = cmbRefLay.Items.Add(InLayerList(i))
+                        cmbRefLay.Items.Add(InLayerList(i))
                     Next
                 End If
             End If
@@ -105,7 +105,7 @@ Public Class SnapPointsWizard
             ' The chosen layer is always appended, so picking the same layer twice gives two
             ' entries. Selecting the new last entry fires TextChanged, which already runs
             ' DoEnabling, and DoEnabling runs once more below.
-            Dim ind As Integer = cmbLay.Items.Add(fullFeatureName)
+            cmbLay.Items.Add(fullFeatureName)
             Dim ci As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = ci
             DoEnabling()
@@ -363,7 +363,7 @@ Public Class SnapPointsWizard
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(f.FullFileName)
             End If
 
-            Dim ind As Integer = cmbRefLay.Items.Add(fullFeatureName)
+            cmbRefLay.Items.Add(fullFeatureName)
             Dim ci As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = ci
             DoEnabling()

@@ -83,7 +83,7 @@ Public Class SnapPolygonsWizard
             End If
 
             ' Set comboBox and selection
-            Dim retI As Integer = cmbLay.Items.Add(FullFeatureName)
+            cmbLay.Items.Add(FullFeatureName)
             Dim idxPos As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = idxPos
             EnableFinishBtn()
@@ -353,7 +353,7 @@ Public Class SnapPolygonsWizard
             End If
 
             ' Set comboBox and selection
-            Dim retI As Integer = cmbRefLay.Items.Add(FullFeatureName)
+            cmbRefLay.Items.Add(FullFeatureName)
             Dim idxPos As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = idxPos
             EnableFinishBtn()
@@ -383,7 +383,7 @@ Public Class SnapPolygonsWizard
                     Case coll.Count > 0
                         Dim i As Integer = coll.Count
                         For n As Integer = 1 To i
-                            Dim index As Integer = cmbRefLay.Items.Add(coll.Item(n))
+                            cmbRefLay.Items.Add(coll.Item(n))
                         Next
                 End Select
             End If

@@ -84,7 +84,7 @@ Public Class SnapPolylineWizard
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fitem.FullFileName)
             End If
-            Dim idx As Integer = cmbLay.Items.Add(fName)
+            cmbLay.Items.Add(fName)
             ' Setting SelectedIndex changes Text, which already triggers ButtonState through
             ' TextChanged.
             Dim idx1 As Integer = cmbLay.Items.Count - 1
@@ -324,7 +324,7 @@ Public Class SnapPolylineWizard
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fitem.FullFileName)
             End If
-            Dim idx As Integer = cmbRefLay.Items.Add(fName)
+            cmbRefLay.Items.Add(fName)
             Dim idx1 As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = idx1  'set index to just added item
             ButtonState()

@@ -68,7 +68,7 @@ Public Class SortShapesWizard
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fileName.FullFileName)
             End If
             ' Добавляет слой в список и делает его активным
-            Dim index As Integer = cmbLay.Items.Add(sName)
+            cmbLay.Items.Add(sName)
 
             ' The new item is always last; selecting it changes cmbLay.Text, which refills the
             ' field list and rechecks Run.
@@ -458,7 +458,7 @@ Public Class SortShapesWizard
 
             ' Collection indices start at 1.
             For i As Integer = 1 To count
-                Dim index As Integer = cmbLay.Items.Add(availableFeatures(i))
+                cmbLay.Items.Add(availableFeatures(i))
             Next
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -481,7 +481,7 @@ Public Class SortShapesWizard
         End If
         cmbDisFields.Items.Clear()
         For Each myField As String In fieldList
-            Dim index As Integer = cmbDisFields.Items.Add(myField)
+            cmbDisFields.Items.Add(myField)
         Next
 
     End Sub

@@ -66,7 +66,7 @@ Public Class SpatialJoinWizard
                     Case Is > 0
                         Dim i As Integer = 0
                         For i = 1 To layers.Count
-                            Dim iac As Integer = cmbLay.Items.Add(layers.Item(i))
+                            cmbLay.Items.Add(layers.Item(i))
                         Next
                 End Select
             End If
@@ -88,7 +88,7 @@ Public Class SpatialJoinWizard
                     Case Is > 0
                         Dim i As Integer = 0
                         For i = 1 To layers.Count
-                            Dim iac As Integer = cmbRefLay.Items.Add(layers.Item(i))
+                            cmbRefLay.Items.Add(layers.Item(i))
                         Next
                 End Select
             End If
@@ -120,7 +120,7 @@ Public Class SpatialJoinWizard
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fl.FullFileName)
             End If
 
-            Dim lcm As Integer = cmbLay.Items.Add(lnc)                                     ' add file to the layer combo
+            cmbLay.Items.Add(lnc)                                     ' add file to the layer combo
             Dim ln As Integer = cmbLay.Items.Count - 1                                     ' Set the layer combo index to the newly added item
             ' Setting the index changes the combo text and raises cmbLay_TextChanged, which also
             ' empties the join layer. The item is added even if it is already in the list.
@@ -395,7 +395,7 @@ Public Class SpatialJoinWizard
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(fl.FullFileName)
             End If
 
-            Dim bb As Integer = cmbRefLay.Items.Add(vn)                                     ' add file to the layer combo
+            cmbRefLay.Items.Add(vn)                                     ' add file to the layer combo
             Dim ic As Integer = cmbRefLay.Items.Count - 1                                     ' Set the layer combo index to the newly added item
             ' Setting the index raises cmbRefLay_TextChanged, which clears the summary grid and
             ' reloads the field list for this layer.
@@ -439,7 +439,7 @@ Public Class SpatialJoinWizard
             Exit Sub
         End If
         For Each nm As String In layer
-            Dim iTotal As Integer = cmbDisFields.Items.Add(nm)
+            cmbDisFields.Items.Add(nm)
         Next
     End Sub
     ''' <summary>

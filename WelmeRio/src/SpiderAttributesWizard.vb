@@ -51,7 +51,7 @@ Public Class SpiderAttributesWizard
                         ' VB Collection indices start at 1, so the loop runs from 1 to Count
                         ' inclusive.
                         For j As Integer = 1 To theLayers.Count
-                            Dim iiidx As Integer = Me.cmbLay.Items.Add(theLayers(j))
+                            Me.cmbLay.Items.Add(theLayers(j))
                         Next
                     Case Else
                         'no layers
@@ -70,7 +70,7 @@ Public Class SpiderAttributesWizard
                 Select Case True
                     Case theLayers.Count > 0
                         For j As Integer = 1 To theLayers.Count
-                            Dim iiidx As Integer = Me.cmbRefLay.Items.Add(theLayers(j))
+                            Me.cmbRefLay.Items.Add(theLayers(j))
                         Next
                     Case Else
                         'no layers
@@ -110,7 +110,7 @@ Public Class SpiderAttributesWizard
 
             ' The layer is appended even when it is already listed, so duplicates can appear.
             ' Selecting the last index always picks the entry just added.
-            Dim idx As Integer = Me.cmbLay.Items.Add(layerName)
+            Me.cmbLay.Items.Add(layerName)
             Dim indx As Integer = Me.cmbLay.Items.Count - 1
 
             ' Setting SelectedIndex changes Text, which fires cmbLay_TextChanged (field reload
@@ -545,7 +545,7 @@ Public Class SpiderAttributesWizard
 
         Dim lnk As String
         For Each lnk In links
-            Dim idx As Integer = Me.cmbDestinationLinkField.Items.Add(lnk)
+            Me.cmbDestinationLinkField.Items.Add(lnk)
         Next
     End Sub
 

@@ -71,7 +71,7 @@ Public Class SpiderDiagramWizard
             If layNames.Count > 0 Then
                 ' The VB Collection is 1-based, so the loop runs from 1 to Count inclusive.
                 For i = 1 To layNames.Count
-                    Dim intIndex As Integer = Me.cmbLay.Items.Add(layNames.Item(i))
+                    Me.cmbLay.Items.Add(layNames.Item(i))
                 Next
             End If
 
@@ -139,7 +139,7 @@ Public Class SpiderDiagramWizard
             End If
 
             'fill layers combo in combo
-            Dim indexInCombo As Integer = Me.cmbLay.Items.Add(selectLayerName)
+            Me.cmbLay.Items.Add(selectLayerName)
             ' The new name was appended last, so Count - 1 selects it. Picking the same layer
             ' twice adds a second entry.
             Dim itemsCount As Integer = Me.cmbLay.Items.Count() - 1
@@ -474,7 +474,7 @@ Public Class SpiderDiagramWizard
                 AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(selectedItem.FullFileName)
             End If
 
-            Dim indexInCombo As Integer = Me.cmbRefLay.Items.Add(selectLayerName)
+            Me.cmbRefLay.Items.Add(selectLayerName)
             Dim itemsCount As Integer = Me.cmbRefLay.Items.Count() - 1
 
             Me.cmbRefLay.SelectedIndex = itemsCount

@@ -307,7 +307,7 @@ Public Class SplitByAttributesWizard
                 Return
             End If
             For Each nAme As String In names
-                Dim k As Integer = cmbDisFields.Items.Add(nAme)
+                cmbDisFields.Items.Add(nAme)
             Next
         End If
     End Sub

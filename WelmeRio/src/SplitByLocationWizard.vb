@@ -99,7 +99,7 @@ Public Class SplitByLocationWizard
                 End If
                 ' The chosen layer is appended even if it is already listed. Selecting it raises
                 ' TextChanged, which runs the checks once before the explicit call below.
-                Dim inpIndex As Integer = cmbLay.Items.Add(layerName)
+                cmbLay.Items.Add(layerName)
                 Dim selectInd As Integer = cmbLay.Items.Count - 1
                 cmbLay.SelectedIndex = selectInd
                 CheckValues()
@@ -295,7 +295,7 @@ Public Class SplitByLocationWizard
                 Else
                     App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(my_FileItem.FullFileName)
                 End If
-                Dim inpIndex As Integer = cmbRefLay.Items.Add(layerName)
+                cmbRefLay.Items.Add(layerName)
                 Dim selectInd As Integer = cmbRefLay.Items.Count - 1
                 cmbRefLay.SelectedIndex = selectInd
                 CheckValues()

@@ -80,7 +80,7 @@ Public Class SplitPolylineWizard
 
             ' Selecting the new last item changes the text, which refills the grid and revalidates
             ' through cmbLay_TextChanged. Choosing the same layer twice adds a second entry.
-            Dim i As Integer = cmbLay.Items.Add(pFeatureLay)
+            cmbLay.Items.Add(pFeatureLay)
             Dim index As Integer = cmbLay.Items.Count - 1
 
             cmbLay.SelectedIndex = index
@@ -596,7 +596,7 @@ Public Class SplitPolylineWizard
             If pvColLayers.Count > 0 Then
                 ' Collection items are 1-based.
                 For nLCounter As Integer = 1 To pvColLayers.Count
-                    Dim i As Integer = cmbLay.Items.Add(pvColLayers.Item(nLCounter))
+                    cmbLay.Items.Add(pvColLayers.Item(nLCounter))
                 Next
             End If
 
@@ -614,7 +614,7 @@ Public Class SplitPolylineWizard
 
             If pvColLayers.Count > 0 Then
                 For nLCounter As Integer = 1 To pvColLayers.Count
-                    Dim i As Integer = cmbRefLay.Items.Add(pvColLayers.Item(nLCounter))
+                    cmbRefLay.Items.Add(pvColLayers.Item(nLCounter))
                 Next
             End If
 
@@ -702,7 +702,7 @@ Public Class SplitPolylineWizard
                 App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(pGeoFileItem.FullFileName)
             End If
 
-            Dim i As Integer = cmbRefLay.Items.Add(pFeatureLay)
+            cmbRefLay.Items.Add(pFeatureLay)
             Dim index As Integer = cmbRefLay.Items.Count - 1
 
             cmbRefLay.SelectedIndex = index

@@ -36,8 +36,8 @@ Public Class SquareGridsInPolygonsWizard
         ' and cmbAngleFrom_SelectedIndexChanged, so those lookups must stay identical in all four
         ' places.
         cmbAngleFrom.Items.Add(StringTable.Lookup(68701))
-        Dim Res1 As Integer = cmbAngleFrom.Items.Add(StringTable.Lookup(106099))
-        Dim Res2 As Integer = cmbAngleFrom.Items.Add(StringTable.Lookup(106141))
+        cmbAngleFrom.Items.Add(StringTable.Lookup(106099))
+        cmbAngleFrom.Items.Add(StringTable.Lookup(106141))
         cmbAngleFrom.Items.Add(StringTable.Lookup(106118))
         ' The list is DropDownList, so setting Text selects the matching item and raises
         ' SelectedIndexChanged, which shows txtAngle and hides cmbAngle as the starting state.
@@ -78,7 +78,7 @@ Public Class SquareGridsInPolygonsWizard
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(geoFileItem_.FullFileName)
             End If
 
-            Dim indx As Integer = cmbLay.Items.Add(layername)
+            cmbLay.Items.Add(layername)
 
             Dim N As Integer = cmbLay.Items.Count - 1
             ' Selecting the new entry changes cmbLay.Text, which refills the field lists through
@@ -387,7 +387,7 @@ Public Class SquareGridsInPolygonsWizard
                 If columnList.Count > 0 Then
                     ' The Visual Basic Collection is indexed from 1, hence 1 To Count.
                     For i As Integer = 1 To columnList.Count
-                        Dim Indx As Integer = cmbLay.Items.Add(columnList(i))
+                        cmbLay.Items.Add(columnList(i))
                     Next
                 End If
             End If
@@ -424,8 +424,8 @@ Public Class SquareGridsInPolygonsWizard
         If Not listItems Is Nothing Then
             ' Size and angle fields are offered from the same column list.
             For Each s As String In listItems
-                Dim Indx As Integer = cmbSize.Items.Add(s)
-                Dim Indx2 As Integer = cmbAngle.Items.Add(s)
+                cmbSize.Items.Add(s)
+                cmbAngle.Items.Add(s)
             Next
         End If
     End Sub

@@ -43,7 +43,7 @@ Public Class StationLinesWizard
         App.AppGlobals.Settings.inputDialogPath = System.IO.Path.GetDirectoryName(fileItem.FullFileName)
       End If
       '----------------------------
-      Dim index As Integer = cmbLay.Items.Add(fileLayerName)
+      cmbLay.Items.Add(fileLayerName)
       ' The added item is the last one, so selecting Count - 1 selects the layer just picked.
       Dim myIndex As Integer = cmbLay.Items.Count - 1
       cmbLay.SelectedIndex() = myIndex
@@ -301,7 +301,7 @@ Public Class StationLinesWizard
       If num <= 0 Then Exit Sub
       '
       For i As Integer = 1 To num
-        Dim ind As Integer = cmbLay.Items.Add(col0.Item(i))
+        cmbLay.Items.Add(col0.Item(i))
       Next
     Catch ex As Exception
       Exit Sub

@@ -308,7 +308,7 @@ Public Class SubdividePolygonsWizard
                 If length > 0 Then
                     ' Collection is 1-based, so counting runs from 1 to Count.
                     For k = 1 To length
-                        Dim sLay As Integer = cmbLay.Items.Add(InTestLay.Item(k))
+                        cmbLay.Items.Add(InTestLay.Item(k))
                     Next
                 End If
             End If

@@ -99,7 +99,7 @@ Public Class TransferPolygonAttributesWizard
             Else
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(pFileItem.FullFileName)
             End If
-            Dim ind As Integer = cmbLay.Items.Add(layername)
+            cmbLay.Items.Add(layername)
             Dim lastind As Integer = cmbLay.Items.Count - 1
             ' Selecting the new last item changes the text, which raises the TextChanged handler
             ' and clears the reference layer.
@@ -334,7 +334,7 @@ Public Class TransferPolygonAttributesWizard
                 App.AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(pFileItem.FullFileName)
             End If
 
-            Dim ind As Integer = cmbRefLay.Items.Add(layername)
+            cmbRefLay.Items.Add(layername)
             Dim lastind As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = lastind
             fOKToProceed()

@@ -55,7 +55,7 @@ Public Class TransferPolylineAttributesWizard
                     Case Is > 0
                         ' Collection is 1-based, so the loop runs from 1 to Count.
                         For k As Integer = 1 To inPolyLaysList.Count
-                            Dim item As Integer = cmbLay.Items.Add(inPolyLaysList.Item(k))
+                            cmbLay.Items.Add(inPolyLaysList.Item(k))
                         Next
                     Case Else
                         'skip adding any layers
@@ -87,7 +87,7 @@ Public Class TransferPolylineAttributesWizard
                     Case Is > 0
                         ' Collection is 1-based, so the loop runs from 1 to Count.
                         For k As Integer = 1 To inSqrLaysList.Count
-                            Dim item As Integer = cmbRefLay.Items.Add(inSqrLaysList.Item(k))
+                            cmbRefLay.Items.Add(inSqrLaysList.Item(k))
                         Next
                     Case Else
                         'skip adding any layers

@@ -457,7 +457,7 @@ Public Class TravelingSalesmanWizard
                     ' Collection is 1-based, hence 1 To Count.
                     For i As Integer = 1 To layerCount
 
-                        Dim lIndex As Integer = Me.cmbOriginLay.Items.Add(mArray(i))
+                        Me.cmbOriginLay.Items.Add(mArray(i))
 
                     Next
 
@@ -491,7 +491,7 @@ Public Class TravelingSalesmanWizard
                     ' Collection is 1-based, hence 1 To Count.
                     For i As Integer = 1 To layerCount
 
-                        Dim lIndex As Integer = Me.cmbDestinationLay.Items.Add(mArray(i))
+                        Me.cmbDestinationLay.Items.Add(mArray(i))
 
                     Next
 
@@ -524,7 +524,7 @@ Public Class TravelingSalesmanWizard
                     ' Collection is 1-based, hence 1 To Count.
                     For i As Integer = 1 To layerCount
 
-                        Dim lIndex As Integer = Me.cmbBarrier.Items.Add(mArray(i))
+                        Me.cmbBarrier.Items.Add(mArray(i))
 
                     Next
 
@@ -674,7 +674,7 @@ Public Class TravelingSalesmanWizard
                 End If
 
                 ' Add new Item in list
-                Dim mIndex As Integer = cmbBarrier.Items.Add(strLayerName)
+                cmbBarrier.Items.Add(strLayerName)
                 ' Set new item
                 Dim iIndex As Integer = cmbBarrier.Items.Count - 1
                 ' Setting SelectedIndex changes Text and raises cmbBarrier_TextChanged, which

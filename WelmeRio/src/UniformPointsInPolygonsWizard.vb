@@ -69,7 +69,7 @@ Public Class UniformPointsInPolygonsWizard
                 AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(fileObj.FullFileName)
             End If
             ' Choosing the same layer twice adds a second identical entry.
-            Dim idx As Integer = cmbLay.Items.Add(strLayerName)
+            cmbLay.Items.Add(strLayerName)
             Dim idxCount As Integer = cmbLay.Items.Count() - 1
             ' Selecting the new entry changes cmbLay.Text, which raises cmbLay_TextChanged and
             ' reloads the field lists before readyForProcess runs below.
@@ -352,7 +352,7 @@ Public Class UniformPointsInPolygonsWizard
                 Dim idx As Integer
                 ' Collection is 1-based, so the loop runs from 1 to Count.
                 For idx = 1 To listLays.Count
-                    Dim i As Integer = cmbLay.Items.Add(listLays(idx))
+                    cmbLay.Items.Add(listLays(idx))
                 Next
             End If
         Catch ex As Exception

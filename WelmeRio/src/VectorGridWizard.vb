@@ -31,7 +31,7 @@ Public Class VectorGridWizard
         ' cmbGridType is a DropDownList, so setting Text selects an entry only once that entry has
         ' been added.
         cmbGridType.Items.Add(lanImport)
-        Dim gr As Integer = cmbGridType.Items.Add(lanNewVGrid)
+        cmbGridType.Items.Add(lanNewVGrid)
         cmbGridType.Text = lanNewVGrid
 
         fillLayerPath()
@@ -63,7 +63,7 @@ Public Class VectorGridWizard
             ' The new entry is always last because the list is unsorted. Selecting it raises
             ' TextChanged, which loads its extent. Picking the same layer twice adds a second
             ' entry.
-            Dim pos As Integer = cmbLay.Items.Add(namItem)
+            cmbLay.Items.Add(namItem)
             Dim idx As Integer = cmbLay.Items.Count - 1
             cmbLay.SelectedIndex = idx
             waitForValueNotEmpty()

@@ -18,11 +18,11 @@ Public Class PolylineCharacteristicsWizard
         filterTyp.Add(GeoType.Polyline)
 
         labMessage.Text = ""
-        Dim lSelect As Integer = cmbLin.Items.Add(App.StringTable.Lookup(13307))
+        cmbLin.Items.Add(App.StringTable.Lookup(13307))
         cmbLin.Items.Add(App.StringTable.Lookup(13313))
-        Dim lID As Integer = cmbLin.Items.Add(App.StringTable.Lookup(13316))
-        Dim lFileName As Integer = cmbLin.Items.Add(App.StringTable.Lookup(13301))
-        Dim lALL As Integer = cmbLin.Items.Add(App.StringTable.Lookup(13310))
+        cmbLin.Items.Add(App.StringTable.Lookup(13316))
+        cmbLin.Items.Add(App.StringTable.Lookup(13301))
+        cmbLin.Items.Add(App.StringTable.Lookup(13310))
         ' On a DropDownList, setting Text only selects an existing item; the same lookup as the
         ' first Add makes that entry the default.
         cmbLin.Text = App.StringTable.Lookup(13307)
@@ -51,7 +51,7 @@ Public Class PolylineCharacteristicsWizard
 
                 ' The new entry is always last, so Count - 1 selects it; choosing the same layer
                 ' again adds a second entry.
-                Dim indF As Integer = cmbLay.Items.Add(inName)
+                cmbLay.Items.Add(inName)
                 Dim iLay = cmbLay.Items.Count - 1
                 cmbLay.SelectedIndex = iLay
                 DoChecks()
