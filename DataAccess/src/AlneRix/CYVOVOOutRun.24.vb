@@ -144,10 +144,7 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally
-			If Not (eInLayer Is Nothing) Then
-				eInLayer.ActiveLayer.Dispose()
-				eInLayer.Dataset.Dispose()
-			End If
+			ReleaseDataset(eInLayer)
 		End Try
 
 	End Function
@@ -264,10 +261,7 @@ Partial Public Class CYVOVOOutRun
 			Return 1
 
 		Finally
-			If Not (eInLayer Is Nothing) Then
-				eInLayer.ActiveLayer.Dispose()
-				eInLayer.Dataset.Dispose()
-			End If
+			ReleaseDataset(eInLayer)
 		End Try
 
 	End Function

@@ -209,10 +209,7 @@ Partial Public Class CYVOVOOutRun
             ' and no run report is written.
             Exit Function
         Finally
-            If Not (oInDS Is Nothing) Then
-                oInDS.ActiveLayer.Dispose()
-                oInDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oInDS)
         End Try
 
 
@@ -411,10 +408,7 @@ Partial Public Class CYVOVOOutRun
             ConnectToClosestPoint = 1
             Exit Function
         Finally
-            If Not (oInDS Is Nothing) Then
-                oInDS.ActiveLayer.Dispose()
-                oInDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oInDS)
         End Try
 
 
@@ -618,10 +612,7 @@ Partial Public Class CYVOVOOutRun
             ConnectUnstructuredPoints = 1
             Exit Function
         Finally
-            If Not (oInDS Is Nothing) Then
-                oInDS.ActiveLayer.Dispose()
-                oInDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oInDS)
         End Try
 
 
@@ -824,10 +815,7 @@ Partial Public Class CYVOVOOutRun
             BuildThiessen = 1
             Exit Function
         Finally
-            If Not (oInDS Is Nothing) Then
-                oInDS.ActiveLayer.Dispose()
-                oInDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oInDS)
         End Try
 
 
@@ -1014,10 +1002,7 @@ Partial Public Class CYVOVOOutRun
             ConvexHull = 1
             Exit Function
         Finally
-            If Not (oInDS Is Nothing) Then
-                oInDS.ActiveLayer.Dispose()
-                oInDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oInDS)
         End Try
 
 
@@ -1230,14 +1215,8 @@ Partial Public Class CYVOVOOutRun
             TransferPolylineAttributes = 1
             Exit Function
         Finally
-            If Not (oSourceDS Is Nothing) Then
-                oSourceDS.ActiveLayer.Dispose()
-                oSourceDS.Dataset.Dispose()
-            End If
-            If Not (oTargetDS Is Nothing) Then
-                oTargetDS.ActiveLayer.Dispose()
-                oTargetDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oSourceDS)
+            ReleaseDataset(oTargetDS)
         End Try
 
 
@@ -1486,14 +1465,8 @@ Partial Public Class CYVOVOOutRun
             ' report.
             Exit Function
         Finally
-            If Not (oSourceDS Is Nothing) Then
-                oSourceDS.ActiveLayer.Dispose()
-                oSourceDS.Dataset.Dispose()
-            End If
-            If Not (oTargetDS Is Nothing) Then
-                oTargetDS.ActiveLayer.Dispose()
-                oTargetDS.Dataset.Dispose()
-            End If
+            ReleaseDataset(oSourceDS)
+            ReleaseDataset(oTargetDS)
         End Try
 
 
