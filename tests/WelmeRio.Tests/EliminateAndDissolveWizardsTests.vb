@@ -73,11 +73,7 @@ Public Class EliminateAndDissolveWizardsTests
             w.cmbDisFields.SelectedItem = "code"
             w.lst2.Items.AddRange({"b", "code", "c"})
             ' The selected later copy of "code" moves; the first copy stays first.
-            w.lst2.SelectedIndex = 2
-            w.cmd4.PerformClick()
-            Assert.Equal({"code", "b", "c", "code"}, w.lst2.Items.Cast(Of String)())
-            w.cmd3.PerformClick()
-            Assert.Equal({"code", "b", "code", "c"}, w.lst2.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(w.lst2, w.cmd4, w.cmd3, {"code", "b", "code", "c"})
             ' A layer without fields gives an empty grid and drops the fields picked on the layer before.
             w.cmbLay.Text = bare
             Assert.Equal(0, w.pFlexGrid.RowCount)

@@ -75,21 +75,13 @@ Public Class MergeAndSplitWizardsTests
             w.Show()
             w.lst2.Items.Clear()
             w.lst2.Items.AddRange({r, p, r, p})
-            w.lst2.SelectedIndex = 2
-            w.cmd4.PerformClick()
-            Assert.Equal({r, p, p, r}, w.lst2.Items.Cast(Of String)())
-            w.cmd3.PerformClick()
-            Assert.Equal({r, p, r, p}, w.lst2.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(w.lst2, w.cmd4, w.cmd3, {r, p, r, p})
         End Using
         Using w As New BatchClipWizard()
             w.Show()
             w.lst2.Items.Clear()
             w.lst2.Items.AddRange({r, p, r, p})
-            w.lst2.SelectedIndex = 2
-            w.cmd4.PerformClick()
-            Assert.Equal({r, p, p, r}, w.lst2.Items.Cast(Of String)())
-            w.cmd3.PerformClick()
-            Assert.Equal({r, p, r, p}, w.lst2.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(w.lst2, w.cmd4, w.cmd3, {r, p, r, p})
         End Using
     End Sub
 

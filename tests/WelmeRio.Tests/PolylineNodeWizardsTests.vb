@@ -125,11 +125,7 @@ Public Class PolylineNodeWizardsTests
             For Each f In {"name", "code", "name", "code"}
                 w.cmbDisFields.SelectedItem = f
             Next
-            w.lst2.SelectedIndex = 2
-            w.cmd4.PerformClick()
-            Assert.Equal({"name", "code", "code", "name"}, w.lst2.Items.Cast(Of String)())
-            w.cmd3.PerformClick()
-            Assert.Equal({"name", "code", "name", "code"}, w.lst2.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(w.lst2, w.cmd4, w.cmd3, {"name", "code", "name", "code"})
         End Using
         Using w As New CleanPseudoWizard()
             w.Show()
@@ -137,11 +133,7 @@ Public Class PolylineNodeWizardsTests
             For Each f In {"name", "code", "name", "code"}
                 w.cmbDisFields.SelectedItem = f
             Next
-            w.lst2.SelectedIndex = 2
-            w.cmd4.PerformClick()
-            Assert.Equal({"name", "code", "code", "name"}, w.lst2.Items.Cast(Of String)())
-            w.cmd3.PerformClick()
-            Assert.Equal({"name", "code", "name", "code"}, w.lst2.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(w.lst2, w.cmd4, w.cmd3, {"name", "code", "name", "code"})
         End Using
     End Sub
 

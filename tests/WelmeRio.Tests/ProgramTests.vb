@@ -65,11 +65,7 @@ Public Class ProgramTests
             For Each f In {"name", "width", "name", "width"}
                 wizard.cmbDisFields.SelectedItem = f
             Next
-            wizard.DissolveList.SelectedIndex = 2
-            wizard.MoveDownButton.PerformClick()
-            Assert.Equal({"name", "width", "width", "name"}, wizard.DissolveList.Items.Cast(Of String)())
-            wizard.MoveUpButton.PerformClick()
-            Assert.Equal({"name", "width", "name", "width"}, wizard.DissolveList.Items.Cast(Of String)())
+            AssertMovesTheSelectedCopy(wizard.DissolveList, wizard.MoveDownButton, wizard.MoveUpButton, {"name", "width", "name", "width"})
         End Using
     End Sub
 

@@ -98,4 +98,17 @@ Friend Module TestData
         End Using
         Return title
     End Function
+
+    ''' <summary>
+    ''' Selects the third of the four entries <paramref name="listed"/> (the list as filled, with one entry
+    ''' twice), moves it down and checks that the two last entries swapped, then moves it up and checks
+    ''' the list is as filled again.
+    ''' </summary>
+    Friend Sub AssertMovesTheSelectedCopy(ByVal list As ListBox, ByVal down As Button, ByVal up As Button, ByVal listed As String())
+        list.SelectedIndex = 2
+        down.PerformClick()
+        Assert.Equal({listed(0), listed(1), listed(3), listed(2)}, list.Items.Cast(Of String)())
+        up.PerformClick()
+        Assert.Equal(listed, list.Items.Cast(Of String)())
+    End Sub
 End Module
