@@ -11,7 +11,6 @@ Public Class GeneralizeWizard
         ' Этот вызов является обязательным для Windows Forms конструктора.
         InitializeComponent()
 
-        Dim helpStr As String = "<a href=""" & helpPath & """>Help Page</a>"
         helpBrowser.Navigate(helpPath)
 
 
