@@ -46,7 +46,7 @@ Public Class AllocateWizard
             End If
 
         Catch ex As Exception
-            Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -64,7 +64,7 @@ Public Class AllocateWizard
             End If
 
         Catch ex As Exception
-            Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -99,7 +99,7 @@ Public Class AllocateWizard
 
 
         Catch ex As Exception
-            Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
 
 
@@ -152,7 +152,7 @@ Public Class AllocateWizard
 
 
                     If valid = False Then
-                        Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(StringTable.Lookup(45431) + l)
+                        MsgBox(StringTable.Lookup(45431) + l)
                         l = String.Empty
                     End If
                 End If
@@ -277,7 +277,7 @@ Public Class AllocateWizard
 
 
                     If valid = False Then
-                        Dim resp As Microsoft.VisualBasic.MsgBoxResult = MsgBox(StringTable.Lookup(45431) + l)
+                        MsgBox(StringTable.Lookup(45431) + l)
                         l = String.Empty
                     End If
                 End If
@@ -286,7 +286,7 @@ Public Class AllocateWizard
             Me.txtLinkResult.Text = Res
             CheckFinish()
         Catch x As Exception
-            Dim resx As Microsoft.VisualBasic.MsgBoxResult = MsgBox(x.Message)
+            MsgBox(x.Message)
             Me.txtLinkResult.Text = String.Empty
         End Try
     End Sub
@@ -393,7 +393,7 @@ Public Class AllocateWizard
             CheckFinish()
 
         Catch ex As Exception
-            Dim r As Microsoft.VisualBasic.MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -112,7 +112,7 @@ Public Class BatchEraseWizard
             End If
             ' The new entry is appended last, and selecting that last index makes it the current
             ' erase layer.
-            Dim item As Integer = Me.cmbLay.Items.Add(zipLayer)
+            Me.cmbLay.Items.Add(zipLayer)
             Dim cont As Integer = Me.cmbLay.Items.Count - 1
             Me.cmbLay.SelectedIndex = cont
             checkControls()

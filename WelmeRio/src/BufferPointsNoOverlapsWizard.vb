@@ -62,7 +62,7 @@ Public Class BufferPointsNoOverlapsWizard
             SetCta()
 
         Catch ex As Exception
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -286,7 +286,7 @@ Public Class BufferPointsNoOverlapsWizard
                 Next
             End If
         Catch ex As Exception
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -155,7 +155,7 @@ Public Class ConnectPointsWizard
             App.AppContext.MainForms.ResultDialog.Left = Me.Left
             App.AppContext.MainForms.ResultDialog.Top = Me.Top
             App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-            Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+            App.AppContext.MainForms.ResultDialog.ShowDialog()
 
             Me.Close()
             Me.Dispose()

@@ -42,7 +42,7 @@ Public Class CreateBidirectionalNetworkWizard
             ValbeLix.SetPath(path)
             ValbeLix.Filter = AddressOf working_FilterGeoItemGeoTypes
 
-            Dim result As System.Windows.Forms.DialogResult = ValbeLix.ShowDialog()
+            ValbeLix.ShowDialog()
 
             '' operation canceled?
             Dim selectedGeoFileItem As GeoFileItem = ValbeLix.GeoFileItem

@@ -236,7 +236,7 @@ Public Class EliminatePolygonsWizard
         App.AppContext.MainForms.ResultDialog.Top = Me.Top
 
         App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
-        Dim result As DialogResult = App.AppContext.MainForms.ResultDialog.ShowDialog()
+        App.AppContext.MainForms.ResultDialog.ShowDialog()
 
         Me.Close()
 

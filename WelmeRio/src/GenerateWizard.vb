@@ -104,7 +104,7 @@ Public Class GenerateWizard
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
         Try
             If cmbLay.Text = String.Empty Then
-                Dim result As MsgBoxResult = MsgBox("Укажите входной слой", , "Внимание")
+                MsgBox("Укажите входной слой", , "Внимание")
                 Exit Sub
             End If
             Dim StrResultName As String
@@ -277,7 +277,7 @@ Public Class GenerateWizard
             CheckEnabled()
 
         Catch exc As Exception
-            Dim result As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
 
     End Sub

@@ -103,7 +103,7 @@ Public Class MergeMultiWizard
             Else
                 AppGlobals.Settings.inputDialogPath = IO.Path.GetDirectoryName(f.FullFileName)
             End If
-            Dim item As Integer = cmbLay.Items.Add(selectedVector)
+            cmbLay.Items.Add(selectedVector)
             ' Selecting the new item fires cmbLay_TextChanged, which clears the merge list before
             ' CheckInputLayers runs.
             Dim layItem As Integer = cmbLay.Items.Count - 1

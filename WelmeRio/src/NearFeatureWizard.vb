@@ -354,7 +354,7 @@ Public Class NearFeatureWizard
             End If
 
             ' Update list
-            Dim Added As Integer = cmbRefLay.Items.Add(outputFullName)
+            cmbRefLay.Items.Add(outputFullName)
             ' Appended last, so Count - 1 selects the entry just added.
             Dim itemCount As Integer = cmbRefLay.Items.Count - 1
             cmbRefLay.SelectedIndex = itemCount

@@ -219,7 +219,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
         Catch ex As Exception
 
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             ' Clearing the text raises TextChanged, which disables Finish through CheckEnable.
             txtResult.Text = String.Empty
 
@@ -406,7 +406,7 @@ Public Class PartitionPolygonsWithPolylinesWizard
 
         Catch ex As Exception
 
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -69,7 +69,7 @@ Public Class PolygonOuterBoundariesWizard
                     App.AppGlobals.Settings.inputDialogPath = Path.GetDirectoryName(gfItem.FullFileName)
             End Select
 
-            Dim item As Integer = LayerCombo.Items.Add(lstName)
+            LayerCombo.Items.Add(lstName)
 
             ' find the index of the new item and set the focus to it
             Dim index As Integer = LayerCombo.Items.Count - 1

@@ -61,7 +61,7 @@ Public Class ProjectLayerWizard
                 End Select
             End If
         Catch ex As Exception
-            Dim a As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -115,7 +115,7 @@ Public Class ProjectLayerWizard
             CheckValues()
 
         Catch exc As Exception
-            Dim a As MsgBoxResult = MsgBox(exc.Message)
+            MsgBox(exc.Message)
         End Try
     End Sub
 

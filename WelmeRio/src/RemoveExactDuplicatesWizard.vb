@@ -127,7 +127,7 @@ Public Class RemoveExactDuplicatesWizard
         Try
             ' The result layer can be chosen only after an input layer is given.
             If cmbLay.Text = String.Empty Then
-                Dim a = MsgBox("не задан входной файл", , "Error")
+                MsgBox("не задан входной файл", , "Error")
                 Exit Sub
             End If
 

@@ -89,7 +89,7 @@ Public Class SelectAndFlipWizard
 
             ' The open dialog shows only items whose GeoType is TABFile.
             LsFileDialog.Filter = AddressOf ZZClass ' фильтр по классу
-            Dim LResult As DialogResult = LsFileDialog.ShowDialog()
+            LsFileDialog.ShowDialog()
 
             ' Cancellation is detected by a null GeoFileItem, not by LResult.
             LGeofileItem = LsFileDialog.GeoFileItem

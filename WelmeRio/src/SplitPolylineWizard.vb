@@ -263,7 +263,7 @@ Public Class SplitPolylineWizard
         Global.App.AppContext.MainForms.ResultDialog.Top = Me.Top
         Global.App.AppContext.MainForms.ResultDialog.Owner = Me.Owner
 
-        Dim result As DialogResult = Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
+        Global.App.AppContext.MainForms.ResultDialog.ShowDialog()
         Me.Close()
         Me.Dispose()
 

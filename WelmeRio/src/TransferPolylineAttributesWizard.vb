@@ -135,7 +135,7 @@ Public Class TransferPolylineAttributesWizard
 
             ' Items.Add appends at the end, so Count - 1 is the new entry. Selecting it raises
             ' cmbLay.TextChanged, which resets the polygon layer.
-            Dim item As Integer = cmbLay.Items.Add(FilePath)
+            cmbLay.Items.Add(FilePath)
             Dim index As Integer = cmbLay.Items.Count - 1
 
             'autoselect recently added item
@@ -461,7 +461,7 @@ Public Class TransferPolylineAttributesWizard
 
             ' Items.Add appends at the end, so Count - 1 is the new entry. Selecting it raises
             ' TextChanged, which reloads the field list and clears the grid.
-            Dim item As Integer = cmbRefLay.Items.Add(FilePath)
+            cmbRefLay.Items.Add(FilePath)
             Dim index As Integer = cmbRefLay.Items.Count - 1
 
             'autoselect recently added item
