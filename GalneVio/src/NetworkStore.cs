@@ -2,12 +2,29 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 
 namespace GalneVio
 {
     public static class NetworkStore
     {
+        /// <summary>
+        /// Admits only the types the network parameters hold (NetworkParams and its NetworkType; the
+        /// rest are strings and numbers), so a file naming any other type is refused before it is built.
+        /// </summary>
+        private sealed class NetworkParamsBinder : SerializationBinder
+        {
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                if (typeName == typeof(NetworkParams).FullName)
+                    return typeof(NetworkParams);
+                if (typeName == typeof(NetworkType).FullName)
+                    return typeof(NetworkType);
+                throw new SerializationException("Invalid file.");
+            }
+        }
+
         private static void WriteHeader(BinaryWriter bw, Network network)
         {
             bw.Write("ver");
@@ -127,7 +144,7 @@ namespace GalneVio
 
         private static void ReadNetworkParams(Stream s, Network network)
         {
-            var formatter = new BinaryFormatter();
+            var formatter = new BinaryFormatter() { Binder = new NetworkParamsBinder() };
             network.Params = ((NetworkParams)formatter.Deserialize(s));
         }
 

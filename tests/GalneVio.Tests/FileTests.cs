@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
 using GalneVio;
 using Xunit;
@@ -47,6 +49,22 @@ namespace GalneVio.Tests
             Assert.Equal("Invalid file.", Assert.Throws<InvalidDataException>(() => NetworkStore.ReadNetwork(file)).Message);
             using (var bw = new BinaryWriter(File.Create(file))) { bw.Write("ver"); bw.Write("2"); }
             Assert.Equal("Invalid Version.", Assert.Throws<InvalidDataException>(() => NetworkStore.ReadNetwork(file)).Message);
+
+            // Parameters naming a type other than NetworkParams are refused before that type is built.
+            using (var fs = File.Create(file))
+            using (var bw = new BinaryWriter(fs)) { bw.Write("ver"); bw.Write("1"); bw.Flush(); new BinaryFormatter().Serialize(fs, new OtherParams()); }
+            OtherParams.Built = false;
+            Assert.Throws<SerializationException>(() => NetworkStore.ReadNetwork(file));
+            Assert.False(OtherParams.Built);
+        }
+
+        [Serializable]
+        public class OtherParams
+        {
+            public static bool Built;
+
+            [OnDeserialized]
+            void OnDeserialized(StreamingContext context) { Built = true; }
         }
 
         [Fact]
