@@ -248,7 +248,7 @@ namespace GalneVio
         public static Network CreateFromShapefile(string fileName, NetworkParams attributeNames)
         {
             // With no cost attribute, both directions use the constants AConst and BConst. With
-            // one, the forward cost is the value times AConst and the reverse cost is 0.
+            // one, both directions cost the value times AConst.
             Network net = CreateFromShapefile(fileName, (a, b) =>
             {
                 double aCost, bCost;
@@ -261,7 +261,7 @@ namespace GalneVio
                 else
                 {
                     aCost = Convert.ToDouble(b.GetRecord()[attributeNames.AttributeName]) * attributeNames.AConst;
-                    bCost = 0;
+                    bCost = aCost;
                 }
 
                 int fromLevel, toLevel;

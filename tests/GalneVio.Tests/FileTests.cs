@@ -130,6 +130,11 @@ namespace GalneVio.Tests
                 Assert.Equal(new[] { "0->1:3 FromTo 0", "0->3:4 ToFrom 4", "2->1:4 ToFrom 1", "3->0:3 FromTo 4", "4->5:3 FromTo 4", "5->4:4 ToFrom 4" },
                     net.Graph.Edges.Select(e => e + " " + e.Direction + " " + e.Polyline.DataIndex).OrderBy(s => s, StringComparer.Ordinal));
 
+                // A cost field gives each edge, either way along its line, the field's value times AConst.
+                var costed = ShapefileSupport.CreateFromShapefile(shp, new NetworkParams { Direction = "DIR", AttributeName = "COST", AConst = 2 });
+                Assert.Equal(6, costed.Graph.EdgeCount);
+                Assert.All(costed.Graph.Edges, e => Assert.Equal(2 * (1.5 + e.Polyline.DataIndex), e.Tag));
+
                 ShapefileSupport.UpdateNetworkCosts(net, shp, "COST");
                 Assert.All(net.Graph.Edges, e => Assert.Equal(1.5 + e.Polyline.DataIndex, e.Tag));
                 ShapefileSupport.UpdateNetworkCosts(net, shp, "CFT", "CTF");
