@@ -16,7 +16,7 @@ Public Class PointsToRectanglesWizard
         helpBrowser.Navigate(helpFileName)
 
         gpTypes = New List(Of GeoCore.GeoType)
-        gpTypes.Add(GeoCore.GeoType.Polygon)
+        gpTypes.Add(GeoCore.GeoType.Point)
         labMessage.Text = ""
 
         getLayers()
@@ -69,8 +69,8 @@ Public Class PointsToRectanglesWizard
     End Sub
 
     Private Function FilterLayers(ByVal file As GeoCore.Tools.FileItem) As Boolean
-        ' Only polygon layers can be picked as input, matching the single type in gpTypes.
-        Return file.GeoItem.GeoType = GeoCore.GeoType.Polygon
+        ' Only point layers can be picked as input, matching the single type in gpTypes.
+        Return file.GeoItem.GeoType = GeoCore.GeoType.Point
     End Function
 
     Private Function FilterOutput(ByVal file As GeoCore.Tools.FileItem) As Boolean

@@ -172,4 +172,13 @@ Public Class PointToolWizardsTests
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub
 
+    <Fact>
+    Public Sub RectanglesOfferThePointLayersTheirEntryTakes()
+        ' PointsToRectangles draws a rectangle at each point of its input.
+        ProximityWizardsTests.SetHostLayers()
+        Using w As New PointsToRectanglesWizard()
+            Assert.Equal({ProximityWizardsTests.Wells}, w.cmbLay.Items.Cast(Of String)())
+        End Using
+    End Sub
+
 End Class
