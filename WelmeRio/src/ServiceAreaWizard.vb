@@ -329,7 +329,9 @@ Public Class ServiceAreaWizard
     End Sub
 
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
-        ' The direction list is rebuilt for every barrier text change, including typed text.
+        ' The direction list is rebuilt and the settings rechecked for every barrier text change,
+        ' including typed text.
         App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+        CheckSettings()
     End Sub
 End Class

@@ -166,4 +166,21 @@ Public Class CatchmentAndBufferWizardsTests
         Assert.Equal({"71946", "72028", "2595", "72127", "72259", "72389", "72523"}, refusedBy)
     End Sub
 
+    <Fact>
+    Public Sub ServiceAreaRechecksATypedOrClearedBarrier()
+        Using w As New ServiceAreaWizard()
+            w.Show()
+            w.txtInputNetwork.Text = StreamNetworkWizardsTests.RoadNet
+            w.cmbLay.Text = ProximityWizardsTests.Wells
+            w.txtTolerance.Text = "2"
+            w.txtResult.Text = Out("service")
+            Assert.True(w.cmdFinish.Enabled)
+            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.Equal("80681", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+            w.cmbBarrier.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
+
 End Class
