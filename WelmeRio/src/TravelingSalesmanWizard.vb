@@ -295,9 +295,9 @@ Public Class TravelingSalesmanWizard
 #Region " Combo Box Handling "
 
     ''' <summary>
-    ''' Typing a site layer name re-runs validation on every change.
+    ''' Typing an origin or site layer name re-runs validation on every change.
     ''' </summary>
-    Private Sub cmbDestinationLay_TextChanged(sender As Object, e As EventArgs) Handles cmbDestinationLay.TextChanged
+    Private Sub cmbDestinationLay_TextChanged(sender As Object, e As EventArgs) Handles cmbDestinationLay.TextChanged, cmbOriginLay.TextChanged
         MessageBox()
     End Sub
 
@@ -686,7 +686,8 @@ Public Class TravelingSalesmanWizard
                 ' - - - - - - - - - - - - - - - - -
                 App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, "integer")
 
-                ' cmbBarrier_TextChanged does not validate, so validation is triggered here.
+                ' cmbBarrier_TextChanged already validated; the call repeats it, matching the other
+                ' pickers.
                 MessageBox()
 
             Catch ex As Exception
@@ -701,11 +702,12 @@ Public Class TravelingSalesmanWizard
     ''' <summary>
     ''' Every barrier text change, typed or picked, refills the direction choices with the integer
     ''' fields of the named layer. The choices therefore always match the current barrier. This
-    ''' handler does not re-run validation.
+    ''' handler then re-runs validation.
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
 
         App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, "integer")
+        MessageBox()
 
     End Sub
 

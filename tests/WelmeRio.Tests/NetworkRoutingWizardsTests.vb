@@ -147,4 +147,26 @@ Public Class NetworkRoutingWizardsTests
             Assert.Equal("You need to have at least one facility allocated", w.labMessage.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SalesmanRechecksAPickedOrClearedOriginAndATypedBarrier()
+        ProximityWizardsTests.SetHostLayers()
+        Using w As New TravelingSalesmanWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            w.cmbDestinationLay.Text = Wells
+            w.txtResult.Text = IO.Path.Combine(Dir, "tsp28b.shp")
+            w.txtTolerance.Text = "1"
+            Assert.Equal("Insert an origin layer.", w.labMessage.Text)
+            w.cmbOriginLay.SelectedItem = Wells
+            Assert.True(w.cmdFinish.Enabled)
+            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.Equal("Layer not mapped.", w.labMessage.Text)
+            w.cmbBarrier.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+            w.cmbOriginLay.Text = ""
+            Assert.Equal("Insert an origin layer.", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
