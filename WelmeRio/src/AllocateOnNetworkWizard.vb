@@ -499,7 +499,7 @@ Public Class AllocateOnNetworkWizard
         Dim keychar As Char = e.KeyChar
         e.Handled = App.NativeMethods.FilterKeyChar(tb, keychar, False)
     End Sub
-    Private Sub DoubleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTolerance.TextChanged
+    Private Sub DoubleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTolerance.TextChanged, txtSnapTol.TextChanged
         LayerCompleted()
     End Sub
 
@@ -643,11 +643,11 @@ Public Class AllocateOnNetworkWizard
     End Sub
 
     ''' <summary>
-    ''' Only refreshes the direction choices. The barrier path is validated the next time another
-    ''' handler calls LayerCompleted.
+    ''' Refreshes the direction choices, then validates the barrier path with the other settings.
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbBarrier.TextChanged
         App.ComboBoxHelper.FillDirectionsField(Me.cmbBarrierDirection, Me.cmbBarrier.Text, App.StringTable.Lookup(59400))
+        LayerCompleted()
     End Sub
 
 End Class

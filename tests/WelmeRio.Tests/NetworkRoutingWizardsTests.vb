@@ -169,4 +169,26 @@ Public Class NetworkRoutingWizardsTests
             Assert.False(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AllocationRechecksAClearedSnappingToleranceAndATypedBarrier()
+        Using w As New AllocateOnNetworkWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Net
+            w.cmbLay.Text = Roads
+            w.txtResult.Text = IO.Path.Combine(Dir, "fac28c.shp")
+            w.cmbRefLay.Text = Roads
+            w.txtSnapTol.Text = "1"
+            w.txtNumFac.Text = "1"
+            Assert.True(w.cmdFinish.Enabled)
+            w.txtSnapTol.Text = ""
+            Assert.Equal("Snapping tolerance must be a positive number", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+            w.txtSnapTol.Text = "1"
+            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.Equal("Barrier layer does not exist", w.labMessage.Text)
+            w.cmbBarrier.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
