@@ -13,7 +13,7 @@ Public Class PolylinesToPointsWizard
         Me.helpBrowser.Navigate(strHelpFileAddress)
 
         Me.lstGeoTypes = New List(Of GeoCore.GeoType)
-        ' Only GEO_REGION layers are listed, the same type the input file dialog accepts in
+        ' Only polyline layers are listed, the same type the input file dialog accepts in
         ' GeoVectorFileItem.
         Me.lstGeoTypes.Add(GeoCore.GeoType.Polyline)
         Me.labMessage.Text = ""
