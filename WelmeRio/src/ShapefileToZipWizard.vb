@@ -99,7 +99,7 @@ Public Class ShapefileToZipWizard
     End Sub
 
     Private Function FilterShapefile(ByVal item As GeoCore.Tools.FileItem) As Boolean
-        ' The file dialog shows only items of type VectorFile.
+        ' The file dialog shows only shapefiles.
         Return (item.GeoItem.FileType = GeoCore.GeoFileType.Shapefile)
     End Function
 
