@@ -379,6 +379,11 @@ namespace GeoCore.Tools
             // once.
             lvFiles.ListViewItemSorter = null;
 
+            // The folder itself is typed here, when it is selected, so that the path box and the
+            // create buttons, which read CurrentFolderItem right after this call, show this folder
+            // and not the one read before. The read below lists what it holds.
+            if (shellItem != null) CurrentFolderItem = InitFileItemForFolder(PrepareFileItemForShellItem(shellItem));
+
             ctsReadFolder = new System.Threading.CancellationTokenSource();
 
             var token = ctsReadFolder.Token;
@@ -699,8 +704,6 @@ namespace GeoCore.Tools
 
 
             InitFileItemForFolder(fileItem);
-
-            CurrentFolderItem = fileItem;
 
             // If file gdb - read its layers
             if (fileItem.Type == FileType.FileGdb)
@@ -1073,6 +1076,7 @@ namespace GeoCore.Tools
         private void OpenLayerDialog_Shown(object sender, EventArgs e)
         {
             ReadFolderForItem(stvFolders.SelectedShellItem);
+            tbPath.Text = CurrentFolderItem?.FullPath;
             if (InSaveMode && !WorkplaceOnly)
                 tbFileName.Focus();
             else

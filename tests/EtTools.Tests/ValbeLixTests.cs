@@ -126,6 +126,34 @@ namespace EtTools.Tests
         }
 
         [Fact]
+        public void PathBoxAndCreateButtons_FollowTheFolderListed()
+        {
+            string gdb = Path.Combine(dir, "city.gdb");
+            Make("OpenFileGDB", gdb, "wells", wkbGeometryType.wkbPoint, "POINT(1 1)");
+            using (ValbeLix dlg = new ValbeLix())
+            {
+                // A wizard opens the dialog on its folder.
+                dlg.SetPath(dir);
+                dlg.Show();
+                Rows(dlg);
+                OBRITRA.ShellTreeView tree = Field<OBRITRA.ShellTreeView>(dlg, "stvFolders");
+                ToolStripTextBox path = Field<ToolStripTextBox>(dlg, "tbPath");
+                ToolStripButton newFolder = Field<ToolStripButton>(dlg, "tsbNewFolder");
+                Assert.Equal(dir, path.Text);
+
+                // Nothing can be created inside the geodatabase the user picks in the tree.
+                tree.SetPath(gdb);
+                Assert.Equal(gdb, path.Text);
+                Assert.False(newFolder.Enabled);
+                Rows(dlg);
+
+                tree.SetPath(dir);
+                Assert.Equal(dir, path.Text);
+                Assert.True(newFolder.Enabled);
+            }
+        }
+
+        [Fact]
         public void Save_ReturnsThePathAWizardHandsTheEngine()
         {
             GeoFileItem Save(string folder, string name)
