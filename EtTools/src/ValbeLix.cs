@@ -1204,10 +1204,10 @@ namespace GeoCore.Tools
             {
                 // The handler is detached while the tree moves, so the tree's own selection event
                 // does not start a read. A single read follows here, and only while the dialog is
-                // visible.
+                // visible. The handler is attached again below, also when the tree cannot go to
+                // the path.
                 stvFolders.SelectedItem -= new OBRITRA.ShellTreeView.SelectedItemDelegate(stvFolders_SelectedItem);
                 stvFolders.SetPath(path);
-                stvFolders.SelectedItem += new OBRITRA.ShellTreeView.SelectedItemDelegate(stvFolders_SelectedItem);
                 if (Visible) ReadFolderForItem(stvFolders.SelectedShellItem);
             }
             catch
@@ -1215,6 +1215,7 @@ namespace GeoCore.Tools
 
             }finally
             {
+                stvFolders.SelectedItem += new OBRITRA.ShellTreeView.SelectedItemDelegate(stvFolders_SelectedItem);
 
                 tbPath.Text = CurrentFolderItem?.FullPath;
 

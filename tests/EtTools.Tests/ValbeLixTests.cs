@@ -154,6 +154,24 @@ namespace EtTools.Tests
         }
 
         [Fact]
+        public void PathTheTreeCannotOpen_TreeSelectionStillListsTheFolder()
+        {
+            string sub = Path.Combine(dir, "sub");
+            Directory.CreateDirectory(sub);
+            Make("ESRI Shapefile", Path.Combine(sub, "parcels.shp"), "parcels", wkbGeometryType.wkbPolygon, "POLYGON((0 0,1 0,1 1,0 0))");
+            using (ValbeLix dlg = new ValbeLix())
+            {
+                dlg.SetPath(dir);
+                dlg.Show();
+                Rows(dlg);
+                // Blanks typed into the path box, then Enter.
+                dlg.SetPath("   ");
+                Field<OBRITRA.ShellTreeView>(dlg, "stvFolders").SetPath(sub);
+                Assert.Contains("parcels.shp", Rows(dlg).Select(r => r.Name));
+            }
+        }
+
+        [Fact]
         public void Save_ReturnsThePathAWizardHandsTheEngine()
         {
             GeoFileItem Save(string folder, string name)
