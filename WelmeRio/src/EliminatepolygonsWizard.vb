@@ -96,7 +96,7 @@ Public Class EliminatePolygonsWizard
         Try
             Dim mytest As String = Me.cmbLay.Text
             If mytest = String.Empty Then
-                Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_SelectInputLayer), , My.Resources.ResourceCYVOVO.Str_Information)
+                Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_SelectInputLayer, , My.Resources.ResourceCYVOVO.Str_Information)
 
                 Return
             End If
@@ -129,7 +129,7 @@ Public Class EliminatePolygonsWizard
                 If p Then
                     res = LayerService.IsLayerFileValid(layerName)
                     If res = False Then
-                        Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_CannotOverwrite) + " " + layerName)
+                        Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_CannotOverwrite + " " + layerName)
 
                         layerName = String.Empty
                     End If
@@ -207,7 +207,7 @@ Public Class EliminatePolygonsWizard
             ' The field is checked again here even though EnableCmdFinish also blocks Finish
             ' without a field.
             If Me.cmbFields.SelectedIndex < 0 Then
-                MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired), , My.Resources.ResourceCYVOVO.Str_Information)
+                MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired, , My.Resources.ResourceCYVOVO.Str_Information)
 
                 Return
             End If
@@ -226,10 +226,10 @@ Public Class EliminatePolygonsWizard
 
         If nFeat = 0 Then
             ResultStore.SaveResultPath(outputLayer)
-            App.AppContext.MainForms.ResultDialog.labRes.Text = NameOf(My.Resources.ResourceCYVOVO.Str_SuccessfulOperation_result_empty)
+            App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.ResourceCYVOVO.Str_SuccessfulOperation_result_empty
         Else
             ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = NameOf(My.Resources.ResourceCYVOVO.Str_SuccessfulOperation)
+            App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.ResourceCYVOVO.Str_SuccessfulOperation
         End If
         App.AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual
         App.AppContext.MainForms.ResultDialog.Left = Me.Left
@@ -291,7 +291,7 @@ Public Class EliminatePolygonsWizard
         sql = Me.cmbLay.Text
 
         If Trim(sql).Length = 0 Then
-            Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_InputRequired)
+            Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_InputRequired
             Me.cmdFinish.Enabled = False
 
             Return
@@ -300,7 +300,7 @@ Public Class EliminatePolygonsWizard
         s = cmbLay.Text
         Dim res As Boolean = PathValidator.IsValidPath(s, ModDataFod.gAcceptedVectorExtensions)
         If res = False Then
-            Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_InputRequiredWrongName)
+            Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_InputRequiredWrongName
             Me.cmdFinish.Enabled = False
 
             Return
@@ -309,13 +309,13 @@ Public Class EliminatePolygonsWizard
         ' labSQLStart holds the fixed start of the count query for the current layer.
         ' Button1_Click appends the AND token and the expression, so this must run whenever the
         ' input layer changes.
-        sql = NameOf(My.Resources.ResourceCYVOVO.Str_SelectOuter) & LayerService.GetLayerName(s) & NameOf(My.Resources.ResourceCYVOVO.Str_SelectMid)
+        sql = My.Resources.ResourceCYVOVO.Str_SelectOuter & LayerService.GetLayerName(s) & My.Resources.ResourceCYVOVO.Str_SelectMid
         Me.labSQLStart.Text = sql
 
 
         layerName = txtResult.Text
         If Trim(layerName).Length = 0 Then
-            Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_OutputRequired)
+            Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_OutputRequired
             Me.cmdFinish.Enabled = False
 
 
@@ -330,9 +330,9 @@ Public Class EliminatePolygonsWizard
         ' threshold selection.
         If d = 0 Then
             If Me.opAttribute.Checked Then
-                Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_SelectionMissing)
+                Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_SelectionMissing
             Else
-                Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_SelectionMissingAlt)
+                Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_SelectionMissingAlt
 
 
             End If
@@ -344,7 +344,7 @@ Public Class EliminatePolygonsWizard
 
         If Me.opField.Checked Then
             If Me.cmbFields.SelectedIndex < 0 Then
-                Me.labMessage.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired)
+                Me.labMessage.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_FieldRequired
                 Me.cmdFinish.Enabled = False
 
                 Return
@@ -457,7 +457,7 @@ Public Class EliminatePolygonsWizard
             ' The count is reset because a count from the other mode does not apply to this
             ' threshold. The user must recount before Finish enables.
             Me.labSelected.Text = "0"
-            Me.grRatio.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_MeanThickness)
+            Me.grRatio.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_MeanThickness
 
             Try
                 Dim min As Double = 0
@@ -469,7 +469,7 @@ Public Class EliminatePolygonsWizard
                     ' the label text must contain ": " just before the number.
                     Me.labMin.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Min & FormatNumber(min, 8)
                     Me.labMax.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Max & FormatNumber(max, 8)
-                    Me.labMean.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Mean) & FormatNumber(mean, 8)
+                    Me.labMean.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Mean & FormatNumber(mean, 8)
 
                 End If
 
@@ -487,7 +487,7 @@ Public Class EliminatePolygonsWizard
             Me.grRatio.Visible = True
             Me.grAtt.Visible = False
             Me.labSelected.Text = "0"
-            Me.grRatio.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_MeanName)
+            Me.grRatio.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_MeanName
             Try
                 Dim min As Double = 0
                 Dim max As Double = 0
@@ -496,7 +496,7 @@ Public Class EliminatePolygonsWizard
                 If b Then
                     Me.labMin.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Min & FormatNumber(min, 8)
                     Me.labMax.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Max & FormatNumber(max, 8)
-                    Me.labMean.Text = NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_Mean) & FormatNumber(mean, 8)
+                    Me.labMean.Text = My.Resources.ResourceCYVOVO.Str_Eliminate_Mean & FormatNumber(mean, 8)
 
                 End If
 
@@ -510,7 +510,7 @@ Public Class EliminatePolygonsWizard
     Private Sub cmdExpression_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExpression.Click
 
         If Trim(Me.cmbLay.Text).Length = 0 Then
-            MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
+            MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired)
             Return
         End If
 
@@ -531,20 +531,20 @@ Public Class EliminatePolygonsWizard
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Using New WaitCursor()
             If Trim(cmbLay.Text).Length = 0 Then
-                Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
+                Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired)
                 Return
 
             End If
 
             Dim layerSelection As PathValidator = PathValidator.OpenOGRVectPath(Me.cmbLay.Text)
             If layerSelection Is Nothing Then
-                Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired))
+                Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_FieldsRequired)
                 Return
             End If
 
             ' This relies on labSQLStart having been rebuilt by EnableCmdFinish for the layer now
             ' in cmbLay.
-            Dim mysql As String = labSQLStart.Text & NameOf(My.Resources.ResourceCYVOVO.Str_AND) & Trim(txtExpression.Text)
+            Dim mysql As String = labSQLStart.Text & My.Resources.ResourceCYVOVO.Str_AND & Trim(txtExpression.Text)
 
             Try
                 Dim lsStruct As New PathValidator()
@@ -592,7 +592,7 @@ Public Class EliminatePolygonsWizard
             ' 10 is rejected.
             If CType(Me.txtRatio.Text, Double) >= maxVal Then
 
-                Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_ValueTooBig), , My.Resources.ResourceCYVOVO.Str_Information)
+                Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_ValueTooBig, , My.Resources.ResourceCYVOVO.Str_Information)
                 ' The reset uses the same 1.2 × min default as the mode switch, but converts with
                 ' CType, so it is not rounded to 8 decimals.
                 Me.txtRatio.Text = CType(minVal * 1.2, String)
@@ -603,7 +603,7 @@ Public Class EliminatePolygonsWizard
 
             If CType(Me.txtRatio.Text, Double) < minVal Then
 
-                Dim myResult As MsgBoxResult = MsgBox(NameOf(My.Resources.ResourceCYVOVO.Str_Eliminate_ValueTooLow), , My.Resources.ResourceCYVOVO.Str_Information)
+                Dim myResult As MsgBoxResult = MsgBox(My.Resources.ResourceCYVOVO.Str_Eliminate_ValueTooLow, , My.Resources.ResourceCYVOVO.Str_Information)
                 Me.txtRatio.Text = CType(minVal * 1.2, String)
 
                 Return

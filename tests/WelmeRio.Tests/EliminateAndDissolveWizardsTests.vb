@@ -80,4 +80,19 @@ Public Class EliminateAndDissolveWizardsTests
             Assert.Empty(w.lst2.Items)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EliminateCountsTheFeaturesTheConditionMatches()
+        Using w As New EliminatePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Squares
+            w.txtResult.Text = IO.Path.Combine(Dir, "elimcount25.shp")
+            Assert.Equal("SELECT * FROM sq WHERE 1=1", w.labSQLStart.Text)
+            ' The count query runs without an error box, and its count lets Finish through.
+            w.txtExpression.Text = "code = 1"
+            Assert.Null(AnswerMessage(AddressOf w.Button1.PerformClick))
+            Assert.Equal("2", w.labSelected.Text)
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class

@@ -210,12 +210,13 @@ Namespace My.Resources
     End Module
 
     ''' <summary>
-    ''' EliminatepolygonsWizard's texts. The wizard shows most through NameOf (their names); read as
-    ''' values are the message box title and the Min/Max labels, which it reads back after ": ".
+    ''' EliminatepolygonsWizard's texts. Str_SelectOuter, the layer name and Str_SelectMid make the
+    ''' start of its count query, to which it adds Str_AND and the user's condition; the Min/Max
+    ''' labels are read back after ": "; the other texts give their own names.
     ''' </summary>
     Friend Module ResourceCYVOVO
         Friend Const Str_Information As String = "Information"
-        Friend Const Str_AND As String = "Str_AND"
+        Friend Const Str_AND As String = " AND "
         Friend Const Str_CannotOverwrite As String = "Str_CannotOverwrite"
         Friend Const Str_EliminateX As String = "Str_EliminateX"
         Friend Const Str_Eliminate_FieldRequired As String = "Str_Eliminate_FieldRequired"
@@ -233,8 +234,8 @@ Namespace My.Resources
         Friend Const Str_Eliminate_SelectionMissingAlt As String = "Str_Eliminate_SelectionMissingAlt"
         Friend Const Str_Eliminate_ValueTooBig As String = "Str_Eliminate_ValueTooBig"
         Friend Const Str_Eliminate_ValueTooLow As String = "Str_Eliminate_ValueTooLow"
-        Friend Const Str_SelectMid As String = "Str_SelectMid"
-        Friend Const Str_SelectOuter As String = "Str_SelectOuter"
+        Friend Const Str_SelectMid As String = " WHERE 1=1"
+        Friend Const Str_SelectOuter As String = "SELECT * FROM "
         Friend Const Str_SuccessfulOperation As String = "Str_SuccessfulOperation"
         Friend Const Str_SuccessfulOperation_result_empty As String = "Str_SuccessfulOperation_result_empty"
     End Module
