@@ -264,8 +264,8 @@ Public Class OrderFieldsWizard
     End Sub
     Private Sub lst1_Down(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmd4.Click
         Dim op As Integer = lst2.SelectedIndex
-        ' The last item has nowhere to go, so it stays in place.
-        If op < lst2.Items.Count - 1 Then
+        ' The last item has nowhere to go, so it stays in place; with no selection (-1) nothing moves.
+        If op >= 0 And op < lst2.Items.Count - 1 Then
             Dim v As String = lst2.SelectedItem.ToString
             Dim n As Integer = lst2.SelectedIndex
             lst2.Items.Remove(v)

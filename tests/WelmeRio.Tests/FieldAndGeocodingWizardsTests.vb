@@ -129,4 +129,22 @@ Public Class FieldAndGeocodingWizardsTests
             Assert.Equal("strLYRNOTOK", Finish(w.cmdFinish))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OrderFieldsMovesNothingWhenNoFieldIsSelected()
+        Using w As New OrderFieldsWizard()
+            w.Show()
+            w.cmbLay.Text = ProximityWizardsTests.Parcels
+            w.cmbDisFields.SelectedItem = "code"
+            w.lst2.SelectedIndex = 0
+            ' All refills the list with nothing selected, and the move buttons stay on.
+            w.cmdAll.PerformClick()
+            Dim listed = w.lst2.Items.Cast(Of String)().ToArray()
+            Assert.Equal(-1, w.lst2.SelectedIndex)
+            Assert.True(w.cmd4.Enabled)
+            w.cmd4.PerformClick()
+            w.cmd3.PerformClick()
+            Assert.Equal(listed, w.lst2.Items.Cast(Of String)())
+        End Using
+    End Sub
 End Class
