@@ -185,7 +185,7 @@ Public Class FlipPolylinesWizard
                     'Если выходной слой не является входным...
                     If Not Correct Then
                         'То предупреждаем, что выходной слой уже существует
-                        Dim Answer = MsgBox("Output layer already exists. It will be owerwritten: " & LayerName, MsgBoxStyle.OkOnly)
+                        Dim Answer = MsgBox("Output layer already exists and cannot be overwritten: " & LayerName, MsgBoxStyle.OkOnly)
                         ' When an existing path fails the layer check, the chosen name is dropped
                         ' after the warning, and the result below is built from an empty name.
                         LayerName = String.Empty

@@ -183,4 +183,52 @@ Public Class PolylineSplitAndSnapWizardsTests
             Assert.False(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FlipOutputPickerSaysAnExistingLayerItCannotWriteIsNotOverwrittenAndKeepsANewName()
+        ' GML layers open for reading only.
+        Dim ds As OGR.DataSource = OGR.Ogr.GetDriverByName("GML").CreateDataSource(IO.Path.Combine(Dir, "flipped21.gml"), Nothing)
+        Dim lyr As OGR.Layer = ds.CreateLayer("flipped21", Nothing, OGR.wkbGeometryType.wkbLineString, Nothing)
+        Using f As New OGR.Feature(lyr.GetLayerDefn())
+            f.SetGeometry(OGR.Geometry.CreateFromWkt("LINESTRING (0 0,1 1)"))
+            lyr.CreateFeature(f)
+        End Using
+        ds.Dispose()
+        ' Saves the name in Dir in the output dialog and returns the text of the message box that follows.
+        Dim pick = Function(w As FlipPolylinesWizard, name As String) As String
+                       App.AppGlobals.Settings.outputDialogPath = Dir
+                       Dim message As String = Nothing
+                       Using t As New Timer With {.Interval = 50}
+                           AddHandler t.Tick,
+                               Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).ToList()
+                                       Dim dlg = TryCast(f, GeoCore.Tools.ValbeLix)
+                                       If dlg IsNot Nothing AndAlso dlg.CurrentFolderItem IsNot Nothing AndAlso dlg.CurrentFolderItem.FullPath.TrimEnd("/"c) = Dir Then
+                                           dlg.Controls.Find("tbFileName", True)(0).Text = name
+                                           dlg.DialogResult = DialogResult.OK
+                                       ElseIf f.GetType().Name = "MessageBoxForm" Then
+                                           message = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+                           t.Start()
+                           w.cmdResult.PerformClick()
+                       End Using
+                       Return message
+                   End Function
+        Dim before As String = App.AppGlobals.Settings.outputDialogPath
+        Try
+            Using w As New FlipPolylinesWizard()
+                w.Show()
+                w.cmbLay.Text = Lines
+                Assert.StartsWith("Output layer already exists and cannot be overwritten: ", pick(w, "flipped21.gml"))
+                Assert.Equal("", w.txtResult.Text)
+                Assert.Null(pick(w, "flipnew21.shp"))
+                Assert.Equal(IO.Path.Combine(Dir, "flipnew21.shp"), w.txtResult.Text)
+            End Using
+        Finally
+            App.AppGlobals.Settings.outputDialogPath = before
+        End Try
+    End Sub
 End Class
