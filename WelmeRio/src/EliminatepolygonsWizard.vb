@@ -229,7 +229,7 @@ Public Class EliminatePolygonsWizard
             App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.ResourceCYVOVO.Str_SuccessfulOperation_result_empty
         Else
             ResultStore.ResultPath = ""
-            App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.ResourceCYVOVO.Str_SuccessfulOperation
+            App.AppContext.MainForms.ResultDialog.labRes.Text = My.Resources.ResourceCYVOVO.Str_OperationFailed
         End If
         App.AppContext.MainForms.ResultDialog.StartPosition = FormStartPosition.Manual
         App.AppContext.MainForms.ResultDialog.Left = Me.Left

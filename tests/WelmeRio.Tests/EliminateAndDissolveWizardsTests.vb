@@ -59,7 +59,7 @@ Public Class EliminateAndDissolveWizardsTests
             Assert.Equal("Str_Eliminate_FieldRequired", w.labMessage.Text)
             w.cmbFields.SelectedItem = "code"
             Assert.True(w.cmdFinish.Enabled)
-            Assert.Equal("Str_SuccessfulOperation", Finish(w.cmdFinish))
+            Assert.Equal("Str_OperationFailed", Finish(w.cmdFinish))
         End Using
         Assert.Equal("", App.ResultStore.ResultPath)
     End Sub

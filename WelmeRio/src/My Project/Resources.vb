@@ -234,6 +234,7 @@ Namespace My.Resources
         Friend Const Str_Eliminate_SelectionMissingAlt As String = "Str_Eliminate_SelectionMissingAlt"
         Friend Const Str_Eliminate_ValueTooBig As String = "Str_Eliminate_ValueTooBig"
         Friend Const Str_Eliminate_ValueTooLow As String = "Str_Eliminate_ValueTooLow"
+        Friend Const Str_OperationFailed As String = "Str_OperationFailed"
         Friend Const Str_SelectMid As String = " WHERE 1=1"
         Friend Const Str_SelectOuter As String = "SELECT * FROM "
         Friend Const Str_SuccessfulOperation As String = "Str_SuccessfulOperation"
