@@ -436,7 +436,8 @@ Public Class EliminatePolygonsWizard
     End Sub
 
     Private Sub txtRatio_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRatio.TextChanged
-
+        ' A count made for another threshold does not apply to this one, so the user must recount.
+        Me.labSelected.Text = "0"
         Call EnableCmdFinish()
     End Sub
 

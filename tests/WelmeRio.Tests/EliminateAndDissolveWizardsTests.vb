@@ -95,4 +95,21 @@ Public Class EliminateAndDissolveWizardsTests
             Assert.True(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EliminateWantsANewCountAfterTheThresholdChanges()
+        Using w As New EliminatePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = Squares
+            w.txtResult.Text = IO.Path.Combine(Dir, "elimratio25.shp")
+            w.opThickness.PerformClick()
+            w.txtRatio.Text = "1.5"
+            w.cmdRatio.PerformClick()
+            Assert.True(w.cmdFinish.Enabled)
+            ' The count was for 1.5; a cleared box would reach Finish's number conversion.
+            w.txtRatio.Text = ""
+            Assert.Equal("Str_Eliminate_SelectionMissingAlt", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+        End Using
+    End Sub
 End Class
