@@ -409,7 +409,7 @@ Public Class BatchClipWizard
     End Sub
 
     Private Sub cmdDown_Click(sender As System.Object, e As System.EventArgs) Handles cmd4.Click
-        If lst2.SelectedIndex < lst2.Items.Count - 1 Then
+        If lst2.SelectedIndex >= 0 And lst2.SelectedIndex < lst2.Items.Count - 1 Then
             Dim strItem As String = lst2.SelectedItem.ToString
             Dim indx As Integer = lst2.SelectedIndex
             lst2.Items.RemoveAt(indx)

@@ -474,9 +474,9 @@ Public Class BatchEraseWizard
     End Sub
 
     Private Sub cmd4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd4.Click
-        ' Moving down is allowed only when the item is not already last, so index + 1 stays within
-        ' the list.
-        If Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
+        ' Moving down is allowed only when an item is selected (not -1) and it is not already last,
+        ' so index + 1 stays within the list.
+        If Me.lst2.SelectedIndex >= 0 And Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
             Dim it As String = Me.lst2.SelectedItem.ToString
             Dim index As Integer = Me.lst2.SelectedIndex
             Me.lst2.Items.RemoveAt(index)

@@ -483,8 +483,8 @@ cmdFinish_Click_Error:
     End Sub
 
     Private Sub cmd4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd4.Click
-        ' The last item cannot move down.
-        If Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
+        ' The last item cannot move down; with no selection (-1) nothing moves.
+        If Me.lst2.SelectedIndex >= 0 And Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
             Dim st As String
             Dim Ind As Integer
             st = Me.lst2.SelectedItem.ToString

@@ -364,7 +364,7 @@ Public Class BufferWizard
         End If
     End Sub
     Private Sub MoveDownButton_Click(sender As System.Object, e As System.EventArgs) Handles MoveDownButton.Click   ' СЃРґРІРёРЅСѓС‚СЊ РІРЅРёР·
-        If DissolveList.SelectedIndex < DissolveList.Items.Count - 1 Then
+        If DissolveList.SelectedIndex >= 0 And DissolveList.SelectedIndex < DissolveList.Items.Count - 1 Then
             Dim sRoad As String = DissolveList.SelectedItem.ToString
             Dim selIdx1 As Integer = DissolveList.SelectedIndex
             DissolveList.Items.RemoveAt(selIdx1)

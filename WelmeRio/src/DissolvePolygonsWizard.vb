@@ -422,7 +422,7 @@ exitDissolve:
     End Sub
 
     Private Sub cmd4_Click(sender As Object, e As EventArgs) Handles cmd4.Click
-        If lst2.SelectedIndex < (lst2.Items.Count - 1) Then
+        If lst2.SelectedIndex >= 0 And lst2.SelectedIndex < (lst2.Items.Count - 1) Then
             Dim str As String = lst2.SelectedItem.ToString
             Dim i As Integer = lst2.SelectedIndex
             lst2.Items.RemoveAt(i)

@@ -405,8 +405,8 @@ Public Class ExportToPostgreSQLPostGIS
     End Sub
 
     Private Sub cmdDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmd4.Click
-        ' The last item cannot move down.
-        If Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
+        ' The last item cannot move down; with no selection (-1) nothing moves.
+        If Me.lst2.SelectedIndex >= 0 And Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
             Dim itemTxt = Me.lst2.SelectedItem.ToString
             Dim itemIdx = Me.lst2.SelectedIndex
 

@@ -408,7 +408,7 @@ Public Class MergeMultiWizard
 
     Private Sub cmd4_Click(sender As Object, e As EventArgs) Handles cmd4.Click
         ' Down
-        If Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
+        If Me.lst2.SelectedIndex >= 0 And Me.lst2.SelectedIndex < Me.lst2.Items.Count - 1 Then
             Dim selItem As String = Me.lst2.SelectedItem.ToString
             Dim selItemIndex As Integer = Me.lst2.SelectedIndex
 

@@ -114,4 +114,69 @@ Public Class MergeAndSplitWizardsTests
             Assert.Equal({p, r, r, p}, w.lst2.Items.Cast(Of String)())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MoveDownWithNoEntrySelectedMovesNothing()
+        ' A list emptied while an entry is selected keeps its move buttons on, and entries added then
+        ' come unselected. Dissolve and merge empty the list on a new layer (Items.Clear raises no
+        ' SelectedIndexChanged). The others empty it by Delete, which on .NET Framework leaves the same
+        ' state (its event comes with the list already empty); Mono raises it sooner, so Items.Clear
+        ' stands in for that Delete here.
+        Dim p As String = ProximityWizardsTests.Parcels, r As String = ProximityWizardsTests.Roads
+        Dim check = Sub(list As ListBox, down As Button, up As Button, fill As Action, empty As Action)
+                        fill()
+                        list.SelectedIndex = 0
+                        empty()
+                        fill()
+                        Dim listed = list.Items.Cast(Of String)().ToArray()
+                        Assert.Equal(-1, list.SelectedIndex)
+                        Assert.True(down.Enabled)
+                        down.PerformClick()
+                        up.PerformClick()
+                        Assert.Equal(listed, list.Items.Cast(Of String)())
+                    End Sub
+        Using w As New DissolvePolygonsWizard()
+            w.Show()
+            w.cmbLay.Text = p
+            check(w.lst2, w.cmd4, w.cmd3, Sub()
+                                              w.cmbDisFields.SelectedItem = "name"
+                                              w.cmbDisFields.SelectedItem = "code"
+                                          End Sub, Sub() w.cmbLay.Text = r)
+        End Using
+        Using w As New MergeMultiWizard()
+            w.Show()
+            w.cmbLay.Text = p
+            check(w.lst2, w.cmd4, w.cmd3, Sub() w.lst2.Items.AddRange({p, r}), Sub() w.cmbLay.Text = r)
+        End Using
+        Using w As New BatchClipWizard()
+            w.Show()
+            check(w.lst2, w.cmd4, w.cmd3, Sub() w.lst2.Items.AddRange({r, p}), AddressOf w.lst2.Items.Clear)
+        End Using
+        Using w As New BatchEraseWizard()
+            w.Show()
+            check(w.lst2, w.cmd4, w.cmd3, Sub() w.lst2.Items.AddRange({r, p}), AddressOf w.lst2.Items.Clear)
+        End Using
+        Using w As New ExportToPostgreSQLPostGIS()
+            w.Show()
+            check(w.lst2, w.cmd4, w.cmd3, Sub() w.lst2.Items.AddRange({r, p}), AddressOf w.lst2.Items.Clear)
+        End Using
+        Using w As New BufferPolylinesWizard()
+            w.Show()
+            w.chkDissolve.Checked = True
+            w.cmbLay.Text = r
+            check(w.lst2, w.cmd4, w.cmd3, Sub()
+                                              w.cmbDisFields.SelectedItem = "name"
+                                              w.cmbDisFields.SelectedItem = "code"
+                                          End Sub, AddressOf w.lst2.Items.Clear)
+        End Using
+        Using w As New BufferWizard()
+            w.Show()
+            w.chkDissolve.Checked = True
+            w.cmbLay.Text = p
+            check(w.DissolveList, w.MoveDownButton, w.MoveUpButton, Sub()
+                                                                        w.cmbDisFields.SelectedItem = "name"
+                                                                        w.cmbDisFields.SelectedItem = "width"
+                                                                    End Sub, AddressOf w.DissolveList.Items.Clear)
+        End Using
+    End Sub
 End Class
