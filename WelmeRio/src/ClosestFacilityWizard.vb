@@ -533,8 +533,9 @@ Public Class ClosestFacilityWizard
 
     'Fills the direction list box with available field names of layer
     Private Sub cmbBarrier_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbBarrier.TextChanged
-        ' The direction choices depend on the barrier layer. They are rebuilt on every text
-        ' change, including typing.
+        ' The direction choices depend on the barrier layer. They are rebuilt, and the settings
+        ' rechecked, on every text change, including typing.
         ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        updateNextButton()
     End Sub
 End Class

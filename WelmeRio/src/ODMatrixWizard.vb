@@ -518,10 +518,11 @@ Public Class ODMatrixWizard
 
     ''' <summary>
     ''' Keeps the direction list in step with the barrier text, including text typed directly into
-    ''' the box.
+    ''' the box, and rechecks the form.
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
         App.ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, App.StringTable.Lookup(59400))
+        CheckForm()
     End Sub
 
 

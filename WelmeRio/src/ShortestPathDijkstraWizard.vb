@@ -426,11 +426,13 @@ Public Class ShortestPathDijkstraWizard
     End Sub
 
     ''' <summary>
-    ''' Clearing the barrier text also rebuilds the direction list, from an empty layer name.
+    ''' Clearing the barrier text also rebuilds the direction list, from an empty layer name. Every
+    ''' barrier text change, typed or cleared, rechecks the parameters.
     ''' </summary>
     Private Sub cmbBarrier_TextChanged(sender As Object, e As EventArgs) Handles cmbBarrier.TextChanged
 
         ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        Call CheckParam()
 
     End Sub
 End Class

@@ -405,6 +405,7 @@ Public Class UnreachableLinksWizard
 
     Private Sub cmbBarrier_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbBarrier.TextChanged
         ComboBoxHelper.FillDirectionsField(cmbBarrierDirection, cmbBarrier.Text, StringTable.Lookup(59400))
+        checkAnalysisData()
     End Sub
 #End Region
 

@@ -191,4 +191,50 @@ Public Class NetworkRoutingWizardsTests
             Assert.True(w.cmdFinish.Enabled)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ClosestFacilityODMatrixShortestPathAndUnreachableLinksRecheckATypedOrClearedBarrier()
+        ' Each form is filled until Finish is enabled; typing a barrier that does not exist must
+        ' then disable Finish, and clearing the barrier must enable it again.
+        Dim cf As New ClosestFacilityWizard()
+        Dim od As New ODMatrixWizard()
+        Dim sp As New ShortestPathDijkstraWizard()
+        Dim ul As New UnreachableLinksWizard()
+        Try
+            For Each w As Form In {cf, od, sp, ul}
+                w.Show()
+            Next
+            cf.txtInputNetwork.Text = Net
+            cf.cmbDestinationLay.Text = Wells
+            cf.txtResult.Text = IO.Path.Combine(Dir, "cf28c.gdb") & "\closest"
+            cf.txtFacilities.Text = "1"
+            cf.txtTolerance.Text = "1"
+            cf.cmbOriginLay.Text = Wells
+            od.txtInputNetwork.Text = Net
+            od.cmbOriginLay.Text = Wells
+            od.cmbDestinationLay.Text = Wells
+            od.txtResult.Text = IO.Path.Combine(Dir, "od28c.shp")
+            od.txtTolerance.Text = "1"
+            sp.txtInputNetwork.Text = Net
+            sp.cmbLay.Text = Wells
+            sp.txtTolerance.Text = "1"
+            ul.txtInputNetwork.Text = Net
+            ul.cmbLay.Text = Wells
+            ul.txtTolerance.Text = "0"
+            For Each f In {Tuple.Create(cf.cmbBarrier, cf.cmdFinish, cf.labMessage), Tuple.Create(od.cmbBarrier, od.cmdFinish, od.labMessage),
+                           Tuple.Create(sp.cmbBarrier, sp.cmdFinish, sp.labMessage), Tuple.Create(ul.cmbBarrier, ul.cmdFinish, ul.labMessage)}
+                Assert.True(f.Item2.Enabled)
+                f.Item1.Text = IO.Path.Combine(Dir, "none.shp")
+                Assert.Equal("80681", f.Item3.Text)
+                Assert.False(f.Item2.Enabled)
+                f.Item1.Text = ""
+                Assert.Equal("", f.Item3.Text)
+                Assert.True(f.Item2.Enabled)
+            Next
+        Finally
+            For Each w As Form In {cf, od, sp, ul}
+                w.Dispose()
+            Next
+        End Try
+    End Sub
 End Class
