@@ -172,7 +172,7 @@ Public Class TraverseNetworkWizard
     Private Sub cmbLay_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbLay.SelectedIndexChanged
     End Sub
 
-    Private Sub cmbLay_TextChanged(sender As Object, e As EventArgs) Handles cmbLay.TextChanged
+    Private Sub cmbLay_TextChanged(sender As Object, e As EventArgs) Handles cmbLay.TextChanged, cmbBarrier.TextChanged
         checkWizard()
     End Sub
 
@@ -327,9 +327,7 @@ Public Class TraverseNetworkWizard
                 Dim dsIndex = cmbBarrier.Items.Count - 1
                 cmbBarrier.SelectedIndex = dsIndex
 
-                ' cmbBarrier has no TextChanged handler, so this call is the only re-check after a
-                ' barrier is picked. A barrier name typed by hand is not validated until another
-                ' field changes.
+                ' cmbBarrier's TextChanged already rechecked; the call repeats it.
                 checkWizard()
             Catch ex As Exception
                 MsgBox(ex.Message,, Nothing)

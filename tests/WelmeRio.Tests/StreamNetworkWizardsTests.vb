@@ -140,4 +140,20 @@ Public Class StreamNetworkWizardsTests
         Assert.Equal({"71287", "71622", "71389", "71504", "71558", "71785"}, refusedBy)
     End Sub
 
+    <Fact>
+    Public Sub TraverseRechecksATypedOrClearedBarrier()
+        Using w As New TraverseNetworkWizard()
+            w.Show()
+            w.txtInputNetwork.Text = Streams
+            w.cmbLay.Text = ProximityWizardsTests.Wells
+            w.txtTolerance.Text = "1"
+            Assert.True(w.cmdFinish.Enabled)
+            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
+            Assert.Equal("ERROR: barrier layer not exist.", w.labMessage.Text)
+            Assert.False(w.cmdFinish.Enabled)
+            w.cmbBarrier.Text = ""
+            Assert.True(w.cmdFinish.Enabled)
+        End Using
+    End Sub
+
 End Class
