@@ -700,10 +700,8 @@ namespace GeoCore.Tools
             {
                  if (shellItem == null) return;
 
-            FileItem fileItem = PrepareFileItemForShellItem(shellItem);
-
-
-            InitFileItemForFolder(fileItem);
+            // ReadFolderForItem typed the folder before this read started.
+            FileItem fileItem = CurrentFolderItem;
 
             // If file gdb - read its layers
             if (fileItem.Type == FileType.FileGdb)
