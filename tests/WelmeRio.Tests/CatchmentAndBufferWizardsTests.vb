@@ -174,12 +174,7 @@ Public Class CatchmentAndBufferWizardsTests
             w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "2"
             w.txtResult.Text = Out("service")
-            Assert.True(w.cmdFinish.Enabled)
-            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
-            Assert.Equal("80681", w.labMessage.Text)
-            Assert.False(w.cmdFinish.Enabled)
-            w.cmbBarrier.Text = ""
-            Assert.True(w.cmdFinish.Enabled)
+            AssertRechecksTheBarrier(w.cmbBarrier, w.cmdFinish, w.labMessage, "80681")
         End Using
     End Sub
 

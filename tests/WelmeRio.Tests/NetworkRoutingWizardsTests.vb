@@ -159,11 +159,7 @@ Public Class NetworkRoutingWizardsTests
             w.txtTolerance.Text = "1"
             Assert.Equal("Insert an origin layer.", w.labMessage.Text)
             w.cmbOriginLay.SelectedItem = Wells
-            Assert.True(w.cmdFinish.Enabled)
-            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
-            Assert.Equal("Layer not mapped.", w.labMessage.Text)
-            w.cmbBarrier.Text = ""
-            Assert.True(w.cmdFinish.Enabled)
+            AssertRechecksTheBarrier(w.cmbBarrier, w.cmdFinish, w.labMessage, "Layer not mapped.")
             w.cmbOriginLay.Text = ""
             Assert.Equal("Insert an origin layer.", w.labMessage.Text)
             Assert.False(w.cmdFinish.Enabled)
@@ -185,10 +181,7 @@ Public Class NetworkRoutingWizardsTests
             Assert.Equal("Snapping tolerance must be a positive number", w.labMessage.Text)
             Assert.False(w.cmdFinish.Enabled)
             w.txtSnapTol.Text = "1"
-            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
-            Assert.Equal("Barrier layer does not exist", w.labMessage.Text)
-            w.cmbBarrier.Text = ""
-            Assert.True(w.cmdFinish.Enabled)
+            AssertRechecksTheBarrier(w.cmbBarrier, w.cmdFinish, w.labMessage, "Barrier layer does not exist")
         End Using
     End Sub
 
@@ -223,13 +216,8 @@ Public Class NetworkRoutingWizardsTests
             ul.txtTolerance.Text = "0"
             For Each f In {Tuple.Create(cf.cmbBarrier, cf.cmdFinish, cf.labMessage), Tuple.Create(od.cmbBarrier, od.cmdFinish, od.labMessage),
                            Tuple.Create(sp.cmbBarrier, sp.cmdFinish, sp.labMessage), Tuple.Create(ul.cmbBarrier, ul.cmdFinish, ul.labMessage)}
-                Assert.True(f.Item2.Enabled)
-                f.Item1.Text = IO.Path.Combine(Dir, "none.shp")
-                Assert.Equal("80681", f.Item3.Text)
-                Assert.False(f.Item2.Enabled)
-                f.Item1.Text = ""
+                AssertRechecksTheBarrier(f.Item1, f.Item2, f.Item3, "80681")
                 Assert.Equal("", f.Item3.Text)
-                Assert.True(f.Item2.Enabled)
             Next
         Finally
             For Each w As Form In {cf, od, sp, ul}

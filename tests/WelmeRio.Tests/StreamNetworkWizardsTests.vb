@@ -147,12 +147,7 @@ Public Class StreamNetworkWizardsTests
             w.txtInputNetwork.Text = Streams
             w.cmbLay.Text = ProximityWizardsTests.Wells
             w.txtTolerance.Text = "1"
-            Assert.True(w.cmdFinish.Enabled)
-            w.cmbBarrier.Text = IO.Path.Combine(Dir, "none.shp")
-            Assert.Equal("ERROR: barrier layer not exist.", w.labMessage.Text)
-            Assert.False(w.cmdFinish.Enabled)
-            w.cmbBarrier.Text = ""
-            Assert.True(w.cmdFinish.Enabled)
+            AssertRechecksTheBarrier(w.cmbBarrier, w.cmdFinish, w.labMessage, "ERROR: barrier layer not exist.")
         End Using
     End Sub
 

@@ -111,4 +111,17 @@ Friend Module TestData
         up.PerformClick()
         Assert.Equal(listed, list.Items.Cast(Of String)())
     End Sub
+
+    ''' <summary>
+    ''' On a form whose Finish is enabled: a barrier typed that does not exist must show
+    ''' <paramref name="refusal"/> and turn Finish off, and clearing it must turn Finish on again.
+    ''' </summary>
+    Friend Sub AssertRechecksTheBarrier(ByVal barrier As ComboBox, ByVal finish As Button, ByVal message As Label, ByVal refusal As String)
+        Assert.True(finish.Enabled)
+        barrier.Text = IO.Path.Combine(Dir, "none.shp")
+        Assert.Equal(refusal, message.Text)
+        Assert.False(finish.Enabled)
+        barrier.Text = ""
+        Assert.True(finish.Enabled)
+    End Sub
 End Module
